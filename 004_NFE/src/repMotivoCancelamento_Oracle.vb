@@ -1,0 +1,10 @@
+''' <summary>
+''' Constructing this class always throws NotImplementedException, so Oracle is unsupported.
+''' </summary>
+Friend Class repMotivoCancelamento_Oracle
+
+    Public Sub New()
+        Throw New NotImplementedException("Tipo de banco não implementado: Oracle")
+    End Sub
+
+End Class

@@ -1,0 +1,51 @@
+Partial Class frmManutencao
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Titulo As sa_glo_Componentes.Titulo
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtCPFCNPJ As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents txtCodigoCliente As System.Windows.Forms.TextBox
+    Friend WithEvents cmbAtividade As System.Windows.Forms.ComboBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents lblInscricaoRG As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents txtNomeFantasia As System.Windows.Forms.TextBox
+    Friend WithEvents txtRazSocial As System.Windows.Forms.TextBox
+    Friend WithEvents lblRazaoSocial As System.Windows.Forms.Label
+    Friend WithEvents txtInscricaoMunincipal As System.Windows.Forms.TextBox
+    Friend WithEvents txtInscricaoEstadual As System.Windows.Forms.TextBox
+    Friend WithEvents cmbEscolaridade As System.Windows.Forms.ComboBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents txtNacionalidade As System.Windows.Forms.TextBox
+    Friend WithEvents txtNaturalidade As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents cmbEstadoCivil As System.Windows.Forms.ComboBox
+    Friend WithEvents txtProfissao As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents dtpDataNascimento As System.Windows.Forms.DateTimePicker
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents lblCFPCNPJ As System.Windows.Forms.Label
+    Friend WithEvents cmbPessoa As System.Windows.Forms.ComboBox
+    Friend WithEvents lblNomeFantasia As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents cmbSexo As System.Windows.Forms.ComboBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents cmbPais As System.Windows.Forms.ComboBox
+    Friend WithEvents txtCaixaPostal As System.Windows.Forms.TextBox
+    Friend WithEvents txtCEP As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents cmbCidade As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbUF As System.Windows.Forms.ComboBox
+End Class

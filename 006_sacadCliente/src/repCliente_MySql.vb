@@ -1,0 +1,5 @@
+Friend Class repCliente_MySql
+    Public Sub New()
+        Throw New NotImplementedException("Tipo de banco não implementado: MySql")
+    End Sub
+End Class

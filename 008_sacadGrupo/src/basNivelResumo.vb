@@ -1,0 +1,111 @@
+Imports Newtonsoft.Json
+''' <summary>
+''' Short form of a level. Only CODIGO, TIPO, DSCGRP and TAMGRP are exposed, all read-only, and they
+''' use the same JSON names as basNivel.
+''' </summary>
+Public Class basNivelResumo
+    Inherits absNivel
+
+
+    Public Sub New()
+
+        MyBase.New()
+
+    End Sub
+    Public Sub New(ByVal p_xmlEntrada As System.Xml.Linq.XDocument)
+
+        MyBase.New(p_xmlEntrada)
+
+    End Sub
+    ''' <summary>
+    ''' All absNivel fields come across through the XML, including the hidden ones, so converting
+    ''' back to basNivel keeps them.
+    ''' </summary>
+    Public Sub New(ByVal p_objNivel As basNivel)
+
+        MyBase.New(p_objNivel.fnToXml())
+
+    End Sub
+    Public Function Clone() As basNivelResumo
+
+        Try
+
+            Clone = New basNivelResumo(Me.fnToXml())
+
+        Catch ex As Exception
+
+            Throw ex
+
+        End Try
+
+    End Function
+
+    Public Function fnSerializar() As String
+
+        Try
+
+            fnSerializar = JsonConvert.SerializeObject(Me)
+
+        Catch ex As Exception
+
+            Throw
+
+        End Try
+
+    End Function
+    Public Shared Function fnSerializar(p_objNivel As basNivelResumo) As String
+
+        Try
+
+            fnSerializar = JsonConvert.SerializeObject(p_objNivel)
+
+        Catch ex As Exception
+
+            Throw
+
+        End Try
+
+    End Function
+    Public Shared Function fnDeserializar(p_strJson As String) As basNivelResumo
+
+        Try
+
+            fnDeserializar = JsonConvert.DeserializeObject(Of basNivelResumo)(p_strJson)
+
+        Catch ex As Exception
+
+            Throw
+
+        End Try
+
+    End Function
+
+    <JsonProperty("CODIGO")> _
+    Public ReadOnly Property Codigo() As Int32
+        Get
+            Return intCodigo
+        End Get
+    End Property
+
+    <JsonProperty("TIPO")> _
+    Public ReadOnly Property Tipo() As Int32
+        Get
+            Return intTipo
+        End Get
+    End Property
+
+    <JsonProperty("DSCGRP")> _
+    Public ReadOnly Property Descricao() As String
+        Get
+            Return strDscgrp
+        End Get
+    End Property
+
+    <JsonProperty("TAMGRP")> _
+    Public ReadOnly Property Tamanho() As String
+        Get
+            Return strTamgrp
+        End Get
+    End Property
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmCadastro
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents bntTributacoes As sa_glo_Componentes.Botao
+    Friend WithEvents grpOpcoes As System.Windows.Forms.GroupBox
+    Friend WithEvents btnVendas As sa_glo_Componentes.Botao
+    Friend WithEvents btnCompras As sa_glo_Componentes.Botao
+    Friend WithEvents btnGerencial As sa_glo_Componentes.Botao
+    Friend WithEvents btnMovimentacao As sa_glo_Componentes.Botao
+    Friend WithEvents btnFornecedor As sa_glo_Componentes.Botao
+    Friend WithEvents btnDistribuicao As sa_glo_Componentes.Botao
+    Friend WithEvents btnAlteraGondoa As sa_glo_Componentes.Botao
+    Friend WithEvents btnInformacoes As sa_glo_Componentes.Botao
+    Friend WithEvents btnSalvar As sa_glo_Componentes.Botao
+    Friend WithEvents btnNovo As sa_glo_Componentes.Botao
+    Friend WithEvents btnCopiar As sa_glo_Componentes.Botao
+    Friend WithEvents grdObrigaLote As System.Windows.Forms.GroupBox
+    Friend WithEvents radNaoObrigaLote As System.Windows.Forms.RadioButton
+    Friend WithEvents radObrigaLote As System.Windows.Forms.RadioButton
+    Friend WithEvents grpFaixaFlex As System.Windows.Forms.GroupBox
+    Friend WithEvents cmbFaixaFlex As System.Windows.Forms.ComboBox
+    Friend WithEvents grpInformacoesVEnda As System.Windows.Forms.GroupBox
+    Friend WithEvents txtCodTicketCar As System.Windows.Forms.TextBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents txtBonificacao As System.Windows.Forms.TextBox
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents txtComissao As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents txtGarantia As System.Windows.Forms.TextBox
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents txtMetaProd As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents txtDescMax As System.Windows.Forms.TextBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents grpFoto As System.Windows.Forms.GroupBox
+    Friend WithEvents pctImagemProduto As System.Windows.Forms.PictureBox
+    Friend WithEvents grpObservacao As System.Windows.Forms.GroupBox
+    Friend WithEvents txtObservacao As System.Windows.Forms.TextBox
+    Friend WithEvents btnFoto As sa_glo_Componentes.Botao
+    Friend WithEvents grpCentroDeCusto As System.Windows.Forms.GroupBox
+    Friend WithEvents txtDescricaoCentroCusto As System.Windows.Forms.TextBox
+    Friend WithEvents txtCentroDeCusto As System.Windows.Forms.TextBox
+    Friend WithEvents btnPesquisa As sa_glo_Componentes.Botao
+    Friend WithEvents mnuMenuPrincipal As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents MovimentaçãoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PesquisarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AtualizaçãoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InicioToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RetornarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AvançarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FinalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,224 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmPrecoPlano
+    Inherits System.Windows.Forms.Form
+
+    'Descartar substituições de formulário para limpar a lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Exigido pelo Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'OBSERVAÇÃO: o procedimento a seguir é exigido pelo Windows Form Designer
+    'Pode ser modificado usando o Windows Form Designer.  
+    'Não o modifique usando o editor de códigos.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Me.Titulo1 = New sa_glo_Componentes.Titulo()
+        Me.txtPrecoIPI = New System.Windows.Forms.TextBox()
+        Me.lblPrecoIPI = New System.Windows.Forms.Label()
+        Me.lblPreco = New System.Windows.Forms.Label()
+        Me.txtPreco = New System.Windows.Forms.TextBox()
+        Me.lblProduto = New System.Windows.Forms.Label()
+        Me.txtProduto = New System.Windows.Forms.TextBox()
+        Me.grdPrecoPlano = New System.Windows.Forms.DataGridView()
+        Me.btnSair = New sa_glo_Componentes.Botao()
+        CType(Me.grdPrecoPlano, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'Titulo1
+        '
+        Me.Titulo1.BackColor = System.Drawing.Color.Navy
+        Me.Titulo1.BordaAutomatica = True
+        Me.Titulo1.ComMenu = False
+        Me.Titulo1.Empresa = 0
+        Me.Titulo1.ExibeLogotipo = True
+        Me.Titulo1.ExibeRodape = False
+        Me.Titulo1.Location = New System.Drawing.Point(3, 3)
+        Me.Titulo1.Menu = Nothing
+        Me.Titulo1.Name = "Titulo1"
+        Me.Titulo1.RodapeXml = "<Mensagens></Mensagens>"
+        Me.Titulo1.Size = New System.Drawing.Size(546, 53)
+        Me.Titulo1.TabIndex = 0
+        Me.Titulo1.TabStop = False
+        Me.Titulo1.TamanhoAutomatico = True
+        Me.Titulo1.Texto = ""
+        Me.Titulo1.Titulo = "Pequisa Preço por Plano"
+        Me.Titulo1.TituloMenor = False
+        Me.Titulo1.Usuario = ""
+        Me.Titulo1.Versao = ""
+        '
+        'txtPrecoIPI
+        '
+        Me.txtPrecoIPI.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtPrecoIPI.Location = New System.Drawing.Point(355, 97)
+        Me.txtPrecoIPI.Name = "txtPrecoIPI"
+        Me.txtPrecoIPI.ReadOnly = True
+        Me.txtPrecoIPI.Size = New System.Drawing.Size(185, 21)
+        Me.txtPrecoIPI.TabIndex = 13
+        '
+        'lblPrecoIPI
+        '
+        Me.lblPrecoIPI.AutoSize = True
+        Me.lblPrecoIPI.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPrecoIPI.ForeColor = System.Drawing.Color.Navy
+        Me.lblPrecoIPI.Location = New System.Drawing.Point(264, 100)
+        Me.lblPrecoIPI.Name = "lblPrecoIPI"
+        Me.lblPrecoIPI.Size = New System.Drawing.Size(74, 15)
+        Me.lblPrecoIPI.TabIndex = 12
+        Me.lblPrecoIPI.Text = "Preço c/ IPI:"
+        '
+        'lblPreco
+        '
+        Me.lblPreco.AutoSize = True
+        Me.lblPreco.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPreco.ForeColor = System.Drawing.Color.Navy
+        Me.lblPreco.Location = New System.Drawing.Point(12, 100)
+        Me.lblPreco.Name = "lblPreco"
+        Me.lblPreco.Size = New System.Drawing.Size(44, 15)
+        Me.lblPreco.TabIndex = 11
+        Me.lblPreco.Text = "Preço:"
+        '
+        'txtPreco
+        '
+        Me.txtPreco.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtPreco.Location = New System.Drawing.Point(73, 97)
+        Me.txtPreco.Name = "txtPreco"
+        Me.txtPreco.ReadOnly = True
+        Me.txtPreco.Size = New System.Drawing.Size(185, 21)
+        Me.txtPreco.TabIndex = 10
+        '
+        'lblProduto
+        '
+        Me.lblProduto.AutoSize = True
+        Me.lblProduto.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblProduto.ForeColor = System.Drawing.Color.Navy
+        Me.lblProduto.Location = New System.Drawing.Point(12, 74)
+        Me.lblProduto.Name = "lblProduto"
+        Me.lblProduto.Size = New System.Drawing.Size(55, 15)
+        Me.lblProduto.TabIndex = 9
+        Me.lblProduto.Text = "Produto:"
+        '
+        'txtProduto
+        '
+        Me.txtProduto.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtProduto.Location = New System.Drawing.Point(73, 71)
+        Me.txtProduto.Name = "txtProduto"
+        Me.txtProduto.ReadOnly = True
+        Me.txtProduto.Size = New System.Drawing.Size(467, 21)
+        Me.txtProduto.TabIndex = 8
+        '
+        'grdPrecoPlano
+        '
+        Me.grdPrecoPlano.AllowUserToAddRows = False
+        Me.grdPrecoPlano.AllowUserToDeleteRows = False
+        Me.grdPrecoPlano.AllowUserToResizeColumns = False
+        Me.grdPrecoPlano.AllowUserToResizeRows = False
+        Me.grdPrecoPlano.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.grdPrecoPlano.BackgroundColor = System.Drawing.Color.White
+        DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle1.BackColor = System.Drawing.SystemColors.Control
+        DataGridViewCellStyle1.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle1.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle1.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.grdPrecoPlano.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle1
+        Me.grdPrecoPlano.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.grdPrecoPlano.Location = New System.Drawing.Point(15, 124)
+        Me.grdPrecoPlano.Name = "grdPrecoPlano"
+        Me.grdPrecoPlano.ReadOnly = True
+        DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle2.BackColor = System.Drawing.Color.White
+        DataGridViewCellStyle2.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle2.ForeColor = System.Drawing.Color.Navy
+        DataGridViewCellStyle2.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.grdPrecoPlano.RowHeadersDefaultCellStyle = DataGridViewCellStyle2
+        Me.grdPrecoPlano.RowHeadersVisible = False
+        Me.grdPrecoPlano.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.grdPrecoPlano.Size = New System.Drawing.Size(525, 336)
+        Me.grdPrecoPlano.TabIndex = 14
+        '
+        'btnSair
+        '
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
+        Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
+        Me.btnSair.CorFonte = System.Drawing.Color.Navy
+        Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
+        Me.btnSair.CorFonteFocus = System.Drawing.Color.Navy
+        Me.btnSair.CorFonteHover = System.Drawing.Color.Navy
+        Me.btnSair.CorFrente1 = System.Drawing.Color.White
+        Me.btnSair.CorFrente2 = System.Drawing.Color.LightGray
+        Me.btnSair.CorFrenteClick1 = System.Drawing.Color.White
+        Me.btnSair.CorFrenteClick2 = System.Drawing.Color.SteelBlue
+        Me.btnSair.CorFrenteFocus1 = System.Drawing.Color.White
+        Me.btnSair.CorFrenteFocus2 = System.Drawing.Color.LightGray
+        Me.btnSair.CorFrenteHover1 = System.Drawing.Color.White
+        Me.btnSair.CorFrenteHover2 = System.Drawing.Color.LightBlue
+        Me.btnSair.CorFundo = System.Drawing.Color.DarkGray
+        Me.btnSair.CorFundoClick = System.Drawing.Color.CornflowerBlue
+        Me.btnSair.CorFundoFocus = System.Drawing.Color.DarkGray
+        Me.btnSair.CorFundoHover = System.Drawing.Color.DarkGray
+        Me.btnSair.CorSombra = System.Drawing.Color.FromArgb(CType(CType(20, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.btnSair.CorSombraClick = System.Drawing.Color.Gray
+        Me.btnSair.CorSombraFocus = System.Drawing.Color.Blue
+        Me.btnSair.CorSombraHover = System.Drawing.Color.White
+        Me.btnSair.FonteClick = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.btnSair.FonteFocus = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.btnSair.FonteHover = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.btnSair.FonteNormal = New System.Drawing.Font("Arial", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.btnSair.Imagem = Nothing
+        Me.btnSair.ImeMode = System.Windows.Forms.ImeMode.NoControl
+        Me.btnSair.Location = New System.Drawing.Point(465, 466)
+        Me.btnSair.Name = "btnSair"
+        Me.btnSair.RedimensionarImagem = False
+        Me.btnSair.Size = New System.Drawing.Size(75, 31)
+        Me.btnSair.TabIndex = 15
+        Me.btnSair.TamnhoImagem = New System.Drawing.Size(24, 24)
+        Me.btnSair.Texto = "Sair"
+        '
+        'frmPrecoPlano
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(552, 509)
+        Me.Controls.Add(Me.btnSair)
+        Me.Controls.Add(Me.grdPrecoPlano)
+        Me.Controls.Add(Me.txtPrecoIPI)
+        Me.Controls.Add(Me.lblPrecoIPI)
+        Me.Controls.Add(Me.lblPreco)
+        Me.Controls.Add(Me.txtPreco)
+        Me.Controls.Add(Me.lblProduto)
+        Me.Controls.Add(Me.txtProduto)
+        Me.Controls.Add(Me.Titulo1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
+        Me.Name = "frmPrecoPlano"
+        Me.Text = "frmPrecoPlano"
+        CType(Me.grdPrecoPlano, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents Titulo1 As sa_glo_Componentes.Titulo
+    Friend WithEvents txtPrecoIPI As System.Windows.Forms.TextBox
+    Friend WithEvents lblPrecoIPI As System.Windows.Forms.Label
+    Friend WithEvents lblPreco As System.Windows.Forms.Label
+    Friend WithEvents txtPreco As System.Windows.Forms.TextBox
+    Friend WithEvents lblProduto As System.Windows.Forms.Label
+    Friend WithEvents txtProduto As System.Windows.Forms.TextBox
+    Friend WithEvents grdPrecoPlano As System.Windows.Forms.DataGridView
+    Friend WithEvents btnSair As sa_glo_Componentes.Botao
+End Class

@@ -1,0 +1,199 @@
+Imports BancoDados
+''' <summary>
+''' Factory for the IRelatorioMelhoresPorVenda repository. The overloads differ only in which
+''' connection details they pass on.
+''' </summary>
+Module facRelatorioMelhoresPorVenda
+
+#Region "Construir"
+    ''' <summary>
+    ''' Only FIREBIRD builds a repository. Any other type returns Nothing rather than throwing, so
+    ''' the caller receives a null repository.
+    ''' </summary>
+    Public Function fnConstruir(ByVal p_strServidor As String, _
+                                ByVal p_strBanco As String, _
+                                ByVal p_strUsuarioBanco As String, _
+                                ByVal p_strSenhaBanco As String, _
+                                ByVal p_intIdConexao As Int32, _
+                                ByVal p_enmTipoBanco As Dados.enmTipoBanco) As IRelatorioMelhoresPorVenda
+
+        Try
+            Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
+
+            ' To support another database type, add a Case here and in every overload that takes a
+            ' database type.
+            Select Case p_enmTipoBanco
+
+                Case Dados.enmTipoBanco.FIREBIRD
+
+                    objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+                                                                                                        p_strBanco, _
+                                                                                                        p_strUsuarioBanco, _
+                                                                                                        p_strSenhaBanco, _
+                                                                                                        p_intIdConexao)
+                Case Else
+                    objRelatorioMelhoresPorVenda = Nothing
+            End Select
+
+            fnConstruir = objRelatorioMelhoresPorVenda
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' Same choice as above, without a connection id; the repository receives none.
+    ''' </summary>
+    Public Function fnConstruir(ByVal p_strServidor As String, _
+                                ByVal p_strBanco As String, _
+                                ByVal p_strUsuarioBanco As String, _
+                                ByVal p_strSenhaBanco As String, _
+                                ByVal p_enmTipoBanco As Dados.enmTipoBanco) As IRelatorioMelhoresPorVenda
+
+        Try
+            Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
+
+            Select Case p_enmTipoBanco
+
+                Case Dados.enmTipoBanco.FIREBIRD
+
+                    objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+                                                                                                        p_strBanco, _
+                                                                                                        p_strUsuarioBanco, _
+                                                                                                        p_strSenhaBanco)
+                Case Else
+                    objRelatorioMelhoresPorVenda = Nothing
+            End Select
+
+            fnConstruir = objRelatorioMelhoresPorVenda
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+
+    End Function
+
+    ''' <summary>
+    ''' Overloads without a database type always build the repository class that FIREBIRD selects.
+    ''' </summary>
+    Public Function fnConstruir(ByVal p_strServidor As String, _
+                                ByVal p_strBanco As String, _
+                                ByVal p_strUsuarioBanco As String, _
+                                ByVal p_strSenhaBanco As String, _
+                                ByVal p_intIdConexao As Int32) As IRelatorioMelhoresPorVenda
+
+        Try
+            Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
+
+            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+                                                                                                        p_strBanco, _
+                                                                                                        p_strUsuarioBanco, _
+                                                                                                        p_strSenhaBanco, _
+                                                                                                        p_intIdConexao)
+            fnConstruir = objRelatorioMelhoresPorVenda
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+    End Function
+
+    Public Function fnConstruir(ByVal p_strServidor As String, _
+                                ByVal p_strBanco As String, _
+                                ByVal p_intIdConexao As Int32) As IRelatorioMelhoresPorVenda
+
+        Try
+            Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
+
+            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+                                                                                                        p_strBanco, _
+                                                                                                        p_intIdConexao)
+            fnConstruir = objRelatorioMelhoresPorVenda
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+    End Function
+
+    Public Function fnConstruir(ByVal p_strServidor As String, _
+                                ByVal p_strBanco As String) As IRelatorioMelhoresPorVenda
+
+        Try
+            Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
+
+            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+                                                                                                        p_strBanco)
+
+            fnConstruir = objRelatorioMelhoresPorVenda
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+
+    End Function
+
+    Public Function fnConstruir(ByVal p_intIdConexao As Int32) As IRelatorioMelhoresPorVenda
+
+        Try
+            Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
+
+            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_intIdConexao)
+
+            fnConstruir = objRelatorioMelhoresPorVenda
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Same choice as above, but the FIREBIRD repository is built with no connection details.
+    ''' </summary>
+    Public Function fnConstruir(ByVal p_enmTipoBanco As Dados.enmTipoBanco) As IRelatorioMelhoresPorVenda
+
+        Try
+            Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
+
+            Select Case p_enmTipoBanco
+
+                Case Dados.enmTipoBanco.FIREBIRD
+
+                    objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda()
+
+                Case Else
+                    objRelatorioMelhoresPorVenda = Nothing
+            End Select
+
+            fnConstruir = objRelatorioMelhoresPorVenda
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' Builds the repository with no arguments and no database-type check.
+    ''' </summary>
+    Public Function fnConstruir() As IRelatorioMelhoresPorVenda
+        Try
+            Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
+
+
+            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda()
+
+            fnConstruir = objRelatorioMelhoresPorVenda
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+    End Function
+#End Region
+
+End Module

@@ -1,0 +1,54 @@
+Partial Class frmImportacao
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Titulo1 As sa_glo_Componentes.Titulo
+    Friend WithEvents labelablabla As System.Windows.Forms.Label
+    Friend WithEvents label232 As System.Windows.Forms.Label
+    Friend WithEvents txtTipoMov As System.Windows.Forms.TextBox
+    Friend WithEvents txtFornecedor As System.Windows.Forms.TextBox
+    Friend WithEvents txtTipoMovDescricao As System.Windows.Forms.TextBox
+    Friend WithEvents txtFornecedorDescricao As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtCFOP As System.Windows.Forms.TextBox
+    Friend WithEvents txtCFOPDescricao As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox73 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtDepartamentoDescricao As System.Windows.Forms.TextBox
+    Friend WithEvents txtDepartamento As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtCompradorDescricao As System.Windows.Forms.TextBox
+    Friend WithEvents txtComprador As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents txtTotalItens As System.Windows.Forms.TextBox
+    Friend WithEvents txtOutrasDespesas As System.Windows.Forms.TextBox
+    Friend WithEvents txtBaseICMSST As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents txtImportacao As System.Windows.Forms.TextBox
+    Friend WithEvents txtSeguro As System.Windows.Forms.TextBox
+    Friend WithEvents txtValorICMS As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents txtDesconto As System.Windows.Forms.TextBox
+    Friend WithEvents txtValorFrete As System.Windows.Forms.TextBox
+    Friend WithEvents txtBaseICMS As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents txtTotalNota As System.Windows.Forms.TextBox
+    Friend WithEvents txtTotalProduto As System.Windows.Forms.TextBox
+    Friend WithEvents txtValorIPI As System.Windows.Forms.TextBox
+    Friend WithEvents txtValorICMSST As System.Windows.Forms.TextBox
+    Friend WithEvents grdItens As System.Windows.Forms.DataGridView
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+End Class

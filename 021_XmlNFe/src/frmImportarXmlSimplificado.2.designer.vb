@@ -1,0 +1,54 @@
+Partial Class frmImportarXmlSimplificado
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents grpImportar As System.Windows.Forms.GroupBox
+    Friend WithEvents txDepartamento As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txComprador As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txBaseIcmsTotal As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents txNomeComprador As System.Windows.Forms.TextBox
+    Friend WithEvents btImportarNFE As sa_glo_Componentes.Botao
+    Friend WithEvents btRejeitar As sa_glo_Componentes.Botao
+    Friend WithEvents btLiberarXml As sa_glo_Componentes.Botao
+    Friend WithEvents btSair As sa_glo_Componentes.Botao
+    Friend WithEvents btLeitura As sa_glo_Componentes.Botao
+    Friend WithEvents txTipoMovimento As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents btDuplicatas As sa_glo_Componentes.Botao
+    Friend WithEvents Titulo1 As sa_glo_Componentes.Titulo
+    Friend WithEvents grpTotaisDaNota As System.Windows.Forms.GroupBox
+    Friend WithEvents dpDataEntrada As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents txUf As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents txDataNf As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents txSerieNf As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents TxChaveNfe As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents txNumeroNf As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents txCodEmit As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents txIEemit As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents txCnpjEmit As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents TxNomeEmit As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents txBaseIPITotal As System.Windows.Forms.TextBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents txValorCofinsTotal As System.Windows.Forms.TextBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents txValorPISTotal As System.Windows.Forms.TextBox
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents txValorIPITotal As System.Windows.Forms.TextBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents txValorICMSSTotal As System.Windows.Forms.TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents txBaseICMSSTotal As System.Windows.Forms.TextBox
+End Class

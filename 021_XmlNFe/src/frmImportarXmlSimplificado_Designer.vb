@@ -1,0 +1,4 @@
+Partial Class frmImportarXmlSimplificado
+    Inherits System.Windows.Forms.Form
+
+End Class
