@@ -96,15 +96,15 @@ Public Class AtivacaoAutomatica
 
             Try
                 If intWebservice = 0 Then
-                    webService.Url = "http://203.0.113.10:5555/ada2000/webservice/serviceintegraweb.php"
+                    webService.Url = My.Settings.Selbetec_WebReference_server_ServiceElroro
                 Else
-                    webService.Url = "http://203.0.113.20:5555/ADA2000/Webservice/Serviceintegraweb.php"
+                    webService.Url = My.Settings.Selbetec_WebReference_server_ServiceElroroAlternativo
                 End If
 
                 retorno = webService.ServiceElroro(XMLenvio, "ValidaSegurancaHTTP")
             Catch ex1 As Exception
                 Try
-                    webService.Url = "http://203.0.113.20:5555/ADA2000/Webservice/Serviceintegraweb.php"
+                    webService.Url = My.Settings.Selbetec_WebReference_server_ServiceElroroAlternativo
                     retorno = webService.ServiceElroro(XMLenvio, "ValidaSegurancaHTTP")
                 Catch ex2 As Exception
                     retorno = "ERRO 1: " & ex1.Message & vbCrLf & "ERRO 2: " & ex2.Message & vbCrLf
