@@ -672,13 +672,13 @@ Public Class basEquivalenciaTela
     <DisplayName("Código de Equivalencia")>
     Public Overrides Property Codequiv As String
         Get
-            ' Codes are trimmed and left-padded with zeros to Config.IN_TamCodigo, so "123" with a
+            ' Codes are trimmed and left-padded with zeros to Config.IN_TamanhoCodigo, so "123" with a
             ' length of 6 becomes "000123". PadLeft never shortens, and the base setter then cuts
             ' anything past 20 characters from the right.
-            Return MyBase.Codequiv.Trim.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+            Return MyBase.Codequiv.Trim.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
         End Get
         Set(value As String)
-            MyBase.Codequiv = value.Trim.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+            MyBase.Codequiv = value.Trim.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
         End Set
     End Property
 
@@ -921,9 +921,9 @@ Public Class basEquivalenciaResumo
     <DisplayName("Equivalencia")>
     Public ReadOnly Property Equivalencia As String
         Get
-            ' Pads with zeros to Config.IN_TamCodigo but, unlike the screen view, does not trim
+            ' Pads with zeros to Config.IN_TamanhoCodigo but, unlike the screen view, does not trim
             ' first, so trailing spaces count towards the length.
-            Return Me.strCodequiv.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+            Return Me.strCodequiv.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
         End Get
 
     End Property

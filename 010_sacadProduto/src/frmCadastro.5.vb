@@ -263,12 +263,12 @@ Partial Public Class frmCadastro
                             objProdutos = objNegocio.fnConsultaFiltros(Config.Empresa, objFiltros)
                         End If
                     Case enm_TipoPesquisaProduto.Equivalencia
-                        strTermo = MostraMsg.sbMsgPrompt("Pesquisa por equivalência.", "Produto", False, True, CInt(Config.IN_TamCodigo))
+                        strTermo = MostraMsg.sbMsgPrompt("Pesquisa por equivalência.", "Produto", False, True, CInt(Config.IN_TamanhoCodigo))
 
                         'Verifica se a preenchido o cógido 
                         If strTermo.Trim <> "" Then
                             'Completa o código com zeros
-                            strTermo = strTermo.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+                            strTermo = strTermo.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
 
                             'Chama a rotina
                             MostraMsg.sbIniciaMsgAguarde(-1, -1, "")

@@ -672,7 +672,7 @@ Public Class frmConsulta
                     objProdutoEstoqueResumo = objNegocio.fnConsultaLimitadorEstoqueFiltroResumo(Config.Empresa, New basFiltros With {.Codigo = strConteudo})
 
                 Case strOpcoes(2)
-                    If strConteudo <> "" Then strConteudo = strConteudo.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+                    If strConteudo <> "" Then strConteudo = strConteudo.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
                     'PadLeft texto para preencher codigo de produto.
                     txtConteudo.Text = strConteudo
                     objProdutoEstoqueResumo = objNegocio.fnConsultaLimitadorEstoqueFiltroResumo(Config.Empresa, New basFiltros With {.CodigoEquiv = strConteudo})

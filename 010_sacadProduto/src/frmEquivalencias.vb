@@ -365,7 +365,7 @@ Public Class frmEquivalencias
             grdEquivalencias.DataSource = objDataBidingLista
 
             ' The length of the code box follows the configured code type; any other type uses
-            ' IN_TamCodigo.
+            ' IN_TamanhoCodigo.
             Select Case Config.IN_TipoCod.Trim.ToUpper
                 Case "EAN8"
                     txtEquivalencia.MaxLength = 8
@@ -374,7 +374,7 @@ Public Class frmEquivalencias
                 Case "DUN14EAN13", "DUN14"
                     txtEquivalencia.MaxLength = 14
                 Case Else
-                    txtEquivalencia.MaxLength = Config.IN_TamCodigo
+                    txtEquivalencia.MaxLength = Config.IN_TamanhoCodigo
             End Select
 
             ' Columns are addressed by position. Their order follows the property order of

@@ -121,7 +121,7 @@ Public Class frmFiltros
                 txtGrupo1.Enabled = False
             Else
                 txtGrupo1.Enabled = True
-                objGrupos = objNegGrupo.fnConsulta01(Configuracao.Empresa, 1, txtGrupo1.Text)
+                objGrupos = objNegGrupo.fnConsulta01(Configuracao.Config.Empresa, 1, txtGrupo1.Text)
                 If objGrupos.Count > 0 Then
                     txtGrupo1Descricao.Text = objGrupos.First.Dscgrp
                 End If
@@ -130,7 +130,7 @@ Public Class frmFiltros
                 txtGrupo2.Enabled = False
             Else
                 txtGrupo2.Enabled = True
-                objGrupos = objNegGrupo.fnConsulta01(Configuracao.Empresa, 2, txtGrupo2.Text)
+                objGrupos = objNegGrupo.fnConsulta01(Configuracao.Config.Empresa, 2, txtGrupo2.Text)
                 If objGrupos.Count > 0 Then
                     txtGrupo2Descricao.Text = objGrupos.First.Dscgrp
                 End If
@@ -139,7 +139,7 @@ Public Class frmFiltros
                 txtGrupo3.Enabled = False
             Else
                 txtGrupo3.Enabled = True
-                objGrupos = objNegGrupo.fnConsulta01(Configuracao.Empresa, 3, txtGrupo3.Text)
+                objGrupos = objNegGrupo.fnConsulta01(Configuracao.Config.Empresa, 3, txtGrupo3.Text)
                 If objGrupos.Count > 0 Then
                     txtGrupo3Descricao.Text = objGrupos.First.Dscgrp
                 End If
@@ -148,7 +148,7 @@ Public Class frmFiltros
                 txtGrupo4.Enabled = False
             Else
                 txtGrupo4.Enabled = True
-                objGrupos = objNegGrupo.fnConsulta01(Configuracao.Empresa, 4, txtGrupo4.Text)
+                objGrupos = objNegGrupo.fnConsulta01(Configuracao.Config.Empresa, 4, txtGrupo4.Text)
                 If objGrupos.Count > 0 Then
                     txtGrupo4Descricao.Text = objGrupos.First.Dscgrp
                 End If
@@ -209,8 +209,8 @@ Public Class frmFiltros
         Try
             Dim objGrupo As sa_cad_Grupo.basGrupo
             Dim strGrupo As String = ""
-            objGrupo = sa_cad_Grupo.NegGrupo.fnAbreTelaCaptura(Configuracao.Empresa, _
-                                                    Configuracao.Usuario, p_intTipo)
+            objGrupo = sa_cad_Grupo.NegGrupo.fnAbreTelaCaptura(Configuracao.Config.Empresa, _
+                                                    Configuracao.Config.Usuario, p_intTipo)
             ' When the lookup returns Nothing the result is "", so the calling KeyDown clears the
             ' code box while its description box keeps its old text.
             If Not objGrupo Is Nothing Then
@@ -235,7 +235,7 @@ Public Class frmFiltros
         Try
             sbCarregarTela()
         Catch ex As Exception
-            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Usuario)
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub txtFornecedor_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles txtFornecedor.KeyDown
@@ -245,7 +245,7 @@ Public Class frmFiltros
                 sender.Text = fnBuscaFornecedor()
             End If
         Catch ex As Exception
-            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Usuario)
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub txtGrupo1_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles txtGrupo1.KeyDown
@@ -256,7 +256,7 @@ Public Class frmFiltros
                 sender.text = fnBuscaGrupo(1)
             End If
         Catch ex As Exception
-            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Usuario)
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
 
         End Try
     End Sub
@@ -294,7 +294,7 @@ Public Class frmFiltros
                 sender.text = fnBuscaGrupo(2)
             End If
         Catch ex As Exception
-            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Usuario)
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
 
         End Try
     End Sub
@@ -327,7 +327,7 @@ Public Class frmFiltros
                 sender.text = fnBuscaGrupo(3)
             End If
         Catch ex As Exception
-            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Usuario)
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
 
         End Try
     End Sub
@@ -360,7 +360,7 @@ Public Class frmFiltros
                 sender.text = fnBuscaGrupo(4)
             End If
         Catch ex As Exception
-            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Usuario)
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
 
         End Try
     End Sub
@@ -422,7 +422,7 @@ Public Class frmFiltros
         Try
             sbSair(True)
         Catch ex As Exception
-            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Usuario)
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
 
@@ -430,7 +430,7 @@ Public Class frmFiltros
         Try
             sbSair(False)
         Catch ex As Exception
-            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Usuario)
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     ''' <summary>

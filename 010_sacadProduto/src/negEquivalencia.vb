@@ -84,12 +84,12 @@ Public Class negEquivalencia
     Public Function fnConsulta01(ByVal p_intEMPRESA As Integer, ByVal p_strCODEQUIVInicial As String, ByVal p_strCODEQUIVFinal As String) As List(Of basEquivalencia)
         Try
             ' The flag matches "SIM" after trimming and upper-casing, so " sim " also enables
-            ' padding. CInt throws if IN_TamCodigo is not numeric.
+            ' padding. CInt throws if IN_TamanhoCodigo is not numeric.
             If Config.IN_TratamentoCodigo.Trim.ToUpper = "SIM" Then
-                ' PadLeft only pads and never truncates. With IN_TamCodigo = 6, "42" becomes
+                ' PadLeft only pads and never truncates. With IN_TamanhoCodigo = 6, "42" becomes
                 ' "000042", but "1234567" is passed on unchanged.
-                p_strCODEQUIVInicial = p_strCODEQUIVInicial.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
-                p_strCODEQUIVFinal = p_strCODEQUIVFinal.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+                p_strCODEQUIVInicial = p_strCODEQUIVInicial.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
+                p_strCODEQUIVFinal = p_strCODEQUIVFinal.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
             End If
             Return objRepositorio.fnConsulta01(p_intEMPRESA, p_strCODEQUIVInicial, p_strCODEQUIVFinal)
         Catch ex As Exception
@@ -100,7 +100,7 @@ Public Class negEquivalencia
     Public Function fnConsulta02(ByVal p_intEMPRESA As Integer, ByVal p_strCODEQUIV As String) As List(Of basEquivalencia)
         Try
             If Config.IN_TratamentoCodigo.Trim.ToUpper = "SIM" Then
-                p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+                p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
             End If
             Return objRepositorio.fnConsulta02(p_intEMPRESA, p_strCODEQUIV)
         Catch ex As Exception
@@ -114,7 +114,7 @@ Public Class negEquivalencia
 
         Try
             ' This goes through the two-argument overload, so the code is trimmed or padded to
-            ' IN_TamCodigo before the lookup.
+            ' IN_TamanhoCodigo before the lookup.
             Dim lista = fnConsultaCodEquiv(p_intEMPRESA, p_strCODEQUIV)
             If lista.Count > 0 Then
                 ' This returns Nothing when the list is empty or when no entry has the requested
@@ -131,13 +131,13 @@ Public Class negEquivalencia
         Try
             If Config.IN_TratamentoCodigo.Trim.ToUpper = "SIM" Then
                 ' This is the only lookup that also shortens codes. A code longer than
-                ' IN_TamCodigo keeps only its rightmost characters, and a shorter one is
-                ' zero-padded. With IN_TamCodigo = 6, "1234567" becomes "234567" and "42" becomes
+                ' IN_TamanhoCodigo keeps only its rightmost characters, and a shorter one is
+                ' zero-padded. With IN_TamanhoCodigo = 6, "1234567" becomes "234567" and "42" becomes
                 ' "000042".
-                If p_strCODEQUIV.Length > CInt(Config.IN_TamCodigo) Then
-                    p_strCODEQUIV = p_strCODEQUIV.Substring(p_strCODEQUIV.Length - CInt(Config.IN_TamCodigo), CInt(Config.IN_TamCodigo))
-                ElseIf p_strCODEQUIV.Length < CInt(Config.IN_TamCodigo) Then
-                    p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+                If p_strCODEQUIV.Length > CInt(Config.IN_TamanhoCodigo) Then
+                    p_strCODEQUIV = p_strCODEQUIV.Substring(p_strCODEQUIV.Length - CInt(Config.IN_TamanhoCodigo), CInt(Config.IN_TamanhoCodigo))
+                ElseIf p_strCODEQUIV.Length < CInt(Config.IN_TamanhoCodigo) Then
+                    p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
                 End If
             End If
             Return objRepositorio.fnConsultaCodEquiv(p_intEMPRESA, p_strCODEQUIV)
@@ -150,7 +150,7 @@ Public Class negEquivalencia
     Public Function fnConsultaCodEquiv(ByVal p_intEMPRESA As Integer, ByVal p_strCODEQUIV As String, ByVal p_estoque As String) As List(Of basEquivalencia)
         Try
             If Config.IN_TratamentoCodigo.Trim.ToUpper = "SIM" Then
-                p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+                p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
             End If
             Return objRepositorio.fnConsultaCodEquiv(p_intEMPRESA, p_strCODEQUIV, p_estoque)
         Catch ex As Exception
@@ -176,7 +176,7 @@ Public Class negEquivalencia
                                  ByVal p_intTIPO As Integer) As List(Of basEquivalencia)
         Try
             If Config.IN_TratamentoCodigo.Trim.ToUpper = "SIM" Then
-                p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+                p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
             End If
             Return objRepositorio.fnConsulta01(p_intEMPRESA, p_strCODEQUIV, p_intTIPO)
         Catch ex As Exception
@@ -252,7 +252,7 @@ Public Class negEquivalencia
             ' The equivalent code and the item code are normalised separately, each under its own
             ' flag and length.
             If Config.IN_TratamentoCodigo.Trim.ToUpper = "SIM" Then
-                p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamCodigo), "0"c)
+                p_strCODEQUIV = p_strCODEQUIV.PadLeft(CInt(Config.IN_TamanhoCodigo), "0"c)
             End If
             If Config.IN_ZeroCodigoItem.Trim.ToUpper = "SIM" Then
                 p_strCODITEM = p_strCODITEM.PadLeft(CInt(Config.IN_TamCodigoItem), "0"c)

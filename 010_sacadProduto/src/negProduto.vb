@@ -688,7 +688,7 @@ Public Class negProduto
     Public Function fnVerificaMovimentacaoEquivalencia(p_intEmpresa As Integer, p_strCodEquiv As String) As Boolean
         Try
             ' PadLeft never shortens, so codes longer than IN_TamanhoCodigo pass unchanged.
-            Return objRepositorio.fnVerificaMovimentacaoEquivalencia(p_intEmpresa, p_strCodEquiv.PadLeft(Config.IN_TamCodigo, "0"))
+            Return objRepositorio.fnVerificaMovimentacaoEquivalencia(p_intEmpresa, p_strCodEquiv.PadLeft(Config.IN_TamanhoCodigo, "0"))
         Catch ex As Exception
             Throw
         End Try
@@ -696,7 +696,7 @@ Public Class negProduto
 
     Public Function fnVerificaEquivalencia(p_intEmpresa As Integer, p_strCodEquiv As String, p_intTipo As Integer) As Boolean
         Try
-            Return objRepositorio.fnVerificaEquivalencia(p_intEmpresa, p_strCodEquiv.PadLeft(Config.IN_TamCodigo, "0"), p_intTipo)
+            Return objRepositorio.fnVerificaEquivalencia(p_intEmpresa, p_strCodEquiv.PadLeft(Config.IN_TamanhoCodigo, "0"), p_intTipo)
         Catch ex As Exception
             Throw
         End Try

@@ -354,7 +354,7 @@ Partial Public Class frmVenda
                         Dim formTipoImp As New frmSelecaoTipoImp
                         enviar = formTipoImp.ShowDialog
 
-                    ElseIf Configuracao.Config.IN_TipoEmissaoPadraoNFCE = Configuracao.enm_TipoEmissaoPadraoNFCE.PDF Then
+                    ElseIf Configuracao.Config.IN_TipoEmissaoPadraoNFCE = Configuracao.enm_TipoEmissaoPadraoNFCE.ContingenciaSimplificada Then
                         enviar = True
                         'realizar emissão NFCE
 

@@ -354,7 +354,7 @@ Public Class frmConfiguracaoNFCE
                     cbAmbiente.SelectedIndex = 1
                 End If
                 Select Case Config.IN_TipoEmissaoPadraoNFCE
-                    Case Configuracao.enm_TipoEmissaoPadraoNFCE.Normal
+                    Case Configuracao.enm_TipoEmissaoPadraoNFCE.SelecionarManualmente
                         cbTipoEmissaoNFCE.SelectedIndex = 0
                     Case Configuracao.enm_TipoEmissaoPadraoNFCE.ContingenciaCompleta
                         cbTipoEmissaoNFCE.SelectedIndex = 1

@@ -1126,7 +1126,7 @@ Public Class frmConsultaNFCE
                         MostraMsg.sbIniciaMsgAguarde(-1, -1, "Emitindo.")
                         ' The third argument is True only when the default emission type is
                         ' Eletronica.
-                        xmlRetorno = objNegocio.fnEmitirNFCE(objNFCESelecionado, True, Config.IN_TipoEmissaoPadraoNFCE = Config.enm_TipoEmissaoPadraoNFCE.Eletronica, "", strLogotipo, "Reenvio", "")
+                        xmlRetorno = objNegocio.fnEmitirNFCE(objNFCESelecionado, True, Config.IN_TipoEmissaoPadraoNFCE = Config.enm_TipoEmissaoPadraoNFCE.ContingenciaCompleta, "", strLogotipo, "Reenvio", "")
                         MostraMsg.sbFinalizaMsgAguarde()
                         sbVerificarRetornoEmissaoNFCE(xmlRetorno)
 

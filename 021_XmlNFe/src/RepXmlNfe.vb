@@ -1424,7 +1424,7 @@ Friend Class RepXmlNfe
             ' Codes are zero-padded on the left to the configured widths. For example, width 6
             ' turns "123" into "000123". Longer codes are kept whole and not cut.
             strSQL += " CODITEM = '" & p_objItem.CodigoMaterial.Trim.PadLeft(Configuracao.Config.IN_TamCodigoItem, "0"c).Replace("'", "''") & "', "
-            strSQL += " CODEQUIVCOMP = '" & p_objItem.Codigo.Trim.PadLeft(Configuracao.Config.IN_TamCodigo, "0"c).Replace("'", "''") & "', "
+            strSQL += " CODEQUIVCOMP = '" & p_objItem.Codigo.Trim.PadLeft(Configuracao.Config.IN_TamanhoCodigo, "0"c).Replace("'", "''") & "', "
             strSQL += " UNIDADE = '" & p_objItem.Unidade.Trim().Replace("'", "''") & "', "
             strSQL += " QTDUND = " & p_objItem.QuantidadeDaEmbalagem.ToString().Replace(",", ".")
 
@@ -1452,7 +1452,7 @@ Friend Class RepXmlNfe
                 strSQL += " '" & p_objItem.CodigoMaterial.Trim.PadLeft(Configuracao.Config.IN_TamCodigoItem, "0"c).Replace("'", "''") & "', "
                 strSQL += " " & p_intCodForn & ","
                 strSQL += " '" & p_strCodMatForn.Trim().Replace("'", "''") & "',"
-                strSQL += " '" & p_objItem.Codigo.Trim.PadLeft(Configuracao.Config.IN_TamCodigo, "0"c).Replace("'", "''") & "',"
+                strSQL += " '" & p_objItem.Codigo.Trim.PadLeft(Configuracao.Config.IN_TamanhoCodigo, "0"c).Replace("'", "''") & "',"
                 strSQL += " 0,"
                 strSQL += " '" & p_objItem.Unidade.Trim().Replace("'", "''") & "',"
                 ' QuantidadeDaEmbalagem is written with a dot as decimal separator whatever the
