@@ -5,6 +5,7 @@
 -- duplicate-key handling. Batches are separated by lines holding only GO.
 
 -- Version of the database schema. 015 allaZo (repPririLio) reads and stores the version in
+-- Version of the database schema. 015 allaZo (repPririLio) reads and stores the version in
 -- the row SISTEMA = 'BANCO_C'; 002 Selbetec reads the same row.
 CREATE TABLE TBADA (
     SISTEMA varchar(20) NOT NULL,
@@ -562,7 +563,7 @@ CREATE TABLE TBCRE (
     NUMPARC int NULL,
     DATAPARC varchar(8) NULL,
     VALPARC numeric(18,4) NULL,
-    TIPOPED int NULL,
+    TIPOPED varchar(1) NULL,
     NUMDUP varchar(20) NULL
 )
 GO
@@ -817,7 +818,7 @@ CREATE TABLE TBDOCLT (
     QTDITEM numeric(18,4) NULL,
     SERIE varchar(20) NULL,
     STATUS varchar(10) NULL,
-    TIPOPED int NULL,
+    TIPOPED varchar(1) NULL,
     TIPOPROD int NULL
 )
 GO
@@ -828,21 +829,21 @@ CREATE TABLE TBDOCNE (
     TPMOV int NULL,
     SERIENF varchar(3) NULL,
     NUMNF bigint NULL,
-    NUMNFE varchar(20) NULL,
+    NUMNFE varchar(50) NULL,
     DTEMDOC varchar(8) NULL,
     STTRNFE varchar(20) NULL,
     DATANFE varchar(8) NULL,
     HORANFE varchar(6) NULL,
-    CODVERIF varchar(20) NULL,
+    CODVERIF varchar(50) NULL,
     IDLOTE int NULL,
     STTRREC int NULL,
     NUMREC varchar(100) NULL,
     STTROK int NULL,
-    NUMPROOK varchar(20) NULL,
+    NUMPROOK varchar(50) NULL,
     STTRERRO int NULL,
     MSGERRO varchar(1000) NULL,
     STTRCANINU int NULL,
-    NPROCANINU varchar(20) NULL,
+    NPROCANINU varchar(50) NULL,
     TIPOEMISS int NULL,
     CONSTRAINT PK_TBDOCNE PRIMARY KEY (EMPRESA, SEQ)
 )
