@@ -690,7 +690,7 @@ Friend Class frmDanfe
                 fdFolder.Description = "Selecione a pasta para salvar o(s) Xml(s)."
                 If fdFolder.ShowDialog() = DialogResult.OK Then
                     objNegocio.sbExportarXml(objNotas, fdFolder.SelectedPath)
-                    sa_glo_Componentes.MostraMsg.sbMsgOk("Exportação concluída na pasta: " & fdFolder.SelectedPath, "Danfe", sa_glo_Componentes.ImagemMsg.Info)
+                    sa_glo_Componentes.MostraMsg.sbMsgOk("Exportação concluída na pasta: " & fdFolder.SelectedPath, "Danfe", sa_glo_Componentes.ImagemMsg.Informacao)
                 Else
                     sa_glo_Componentes.MostraMsg.sbMsgOk("Exportação não concluída.", "Danfe", sa_glo_Componentes.ImagemMsg.Alerta)
                 End If

@@ -53,8 +53,8 @@ Partial Class frmImportaXmlBanco
         '
         'btnAbrirXml
         '
-        Me.btnAbrirXml.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.eDireita
-        Me.btnAbrirXml.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.eEsquerda
+        Me.btnAbrirXml.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnAbrirXml.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnAbrirXml.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.btnAbrirXml.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnAbrirXml.CorFonte = System.Drawing.Color.Navy
@@ -92,8 +92,8 @@ Partial Class frmImportaXmlBanco
         '
         'btnImportarXml
         '
-        Me.btnImportarXml.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.eDireita
-        Me.btnImportarXml.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.eEsquerda
+        Me.btnImportarXml.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnImportarXml.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnImportarXml.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.btnImportarXml.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImportarXml.CorFonte = System.Drawing.Color.Navy

@@ -57,10 +57,10 @@ Public Class frmSelecionarData
             ' and passes, while plus 31 is refused.
             intDataDiferente = DateDiff(DateInterval.Day, dtEmissao.Value, dtEntSaid.Value)
             If intDataDiferente > 30 Then
-                MostraMsg.sbMsgOk("O prazo de Entrada/Saída permitido pela SEFAZ, é de no máximo 30 dias após a Data de Emissão.", "Danfe", ImagemMsg.Aviso)
+                MostraMsg.sbMsgOk("O prazo de Entrada/Saída permitido pela SEFAZ, é de no máximo 30 dias após a Data de Emissão.", "Danfe", ImagemMsg.Alerta)
                 dtEntSaid.Focus()
             ElseIf intDataDiferente < 0 Then
-                MostraMsg.sbMsgOk("A Data de Entrada/Saída não pode ser anterior a Data de Emissão.", "Danfe", ImagemMsg.Aviso)
+                MostraMsg.sbMsgOk("A Data de Entrada/Saída não pode ser anterior a Data de Emissão.", "Danfe", ImagemMsg.Alerta)
                 dtEntSaid.Focus()
             Else
                 Return True

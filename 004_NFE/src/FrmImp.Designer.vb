@@ -241,8 +241,8 @@ Partial Class FrmImp
         '
         'BtPesquisar
         '
-        Me.BtPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.BtPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.BtPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.BtPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.BtPesquisar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.BtPesquisar.CorFonte = System.Drawing.Color.Navy
         Me.BtPesquisar.CorFonteClick = System.Drawing.Color.Navy
@@ -279,8 +279,8 @@ Partial Class FrmImp
         '
         'BtImprimir
         '
-        Me.BtImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.BtImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.BtImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.BtImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.BtImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.BtImprimir.CorFonte = System.Drawing.Color.Navy
         Me.BtImprimir.CorFonteClick = System.Drawing.Color.Navy
@@ -317,8 +317,8 @@ Partial Class FrmImp
         '
         'BtVisualizar
         '
-        Me.BtVisualizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.BtVisualizar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.BtVisualizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.BtVisualizar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.BtVisualizar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.BtVisualizar.CorFonte = System.Drawing.Color.Navy
         Me.BtVisualizar.CorFonteClick = System.Drawing.Color.Navy
@@ -355,8 +355,8 @@ Partial Class FrmImp
         '
         'BtSair
         '
-        Me.BtSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.BtSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.BtSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.BtSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.BtSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.BtSair.CorFonte = System.Drawing.Color.Navy
         Me.BtSair.CorFonteClick = System.Drawing.Color.Navy

@@ -306,7 +306,7 @@ Public Class NegNFSE_FrmNFSE
 
                     ' One message box is shown per lot that returns errors, and the loop continues
                     ' with the next Seq.
-                    MostraMsg.sbMsgOk("Ocorreram erros no envio: " & vbNewLine & StrMotivoErro, "NFSE", ImagemMsg.MsgWarning)
+                    MostraMsg.sbMsgOk("Ocorreram erros no envio: " & vbNewLine & StrMotivoErro, "NFSE", ImagemMsg.Alerta)
 
                     'Caso o tamanho da mensagem seja maior que o campo tem no banco, ajusta para inserir no campo.
                     If StrMotivoErro.Trim.Length > 255 Then
@@ -611,7 +611,7 @@ Public Class NegNFSE_FrmNFSE
             objMotivo = frmConsultaMotivoCancelamento.MotivoSelecionado
 
             If objMotivo Is Nothing Then
-                MostraMsg.sbMsgOk("Favor selecionar um motivo para o cancelamento", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.MsgStop)
+                MostraMsg.sbMsgOk("Favor selecionar um motivo para o cancelamento", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.Erro)
                 Return
             End If
 
@@ -685,7 +685,7 @@ Public Class NegNFSE_FrmNFSE
 
                 Repositorio.sbAtualizaCancelamento(CStr(intSeqNFE), xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaNFSE").Elements("NFSE")(y).Elements("IndentificacaoNFSE").Elements("CodVerificacao").Value.ToString.Trim)
                 ' One message box is shown per cancelled note.
-                MostraMsg.sbMsgOk("Nota(s) cancelada(s).", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.MsgInformation)
+                MostraMsg.sbMsgOk("Nota(s) cancelada(s).", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.Informacao)
             Next
 
             ' Notes the city reports as already cancelled are handled exactly like new
@@ -700,7 +700,7 @@ Public Class NegNFSE_FrmNFSE
                     sbCancelaDocumento(CInt(intSeqNFE))
 
                     Repositorio.sbAtualizaCancelamento(CStr(intSeqNFE), xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaAlerta").Elements("JaCancelada")(y).Elements("CodVerificacao").Value.ToString.Trim)
-                    MostraMsg.sbMsgOk("Nota(s) cancelada(s).", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.MsgInformation)
+                    MostraMsg.sbMsgOk("Nota(s) cancelada(s).", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.Informacao)
                 Next
             End If
 
@@ -755,11 +755,11 @@ Public Class NegNFSE_FrmNFSE
                     sbCancelaDocumento(CInt(intSeq))
 
                     'Mostrar msg de sucesso.
-                    MostraMsg.sbMsgOk("Nota(s) cancelada(s).", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.MsgInformation)
+                    MostraMsg.sbMsgOk("Nota(s) cancelada(s).", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.Informacao)
                 Next
             Else
                 'Caso usuario não selecione motivo, avisa na tela.
-                MostraMsg.sbMsgOk("Favor selecionar um motivo para o cancelamento", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.MsgStop)
+                MostraMsg.sbMsgOk("Favor selecionar um motivo para o cancelamento", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.Erro)
             End If
 
         Catch ex As BancoDados.ExcecaoBancoDados
@@ -997,7 +997,7 @@ Public Class NegNFSE_FrmNFSE
                             xmlRetorno = Metodo.fnCancelarNFSE(p_EntradaXml)
 
                         Else
-                            MostraMsg.sbMsgOk("Não há Cancelamento em homologação para São Luis.", "NFSE", ImagemMsg.MsgStop)
+                            MostraMsg.sbMsgOk("Não há Cancelamento em homologação para São Luis.", "NFSE", ImagemMsg.Erro)
                             ' In test mode no request is made. The synthetic RETORNO has an empty
                             ' DADOS, so the result loops in sbCancelar find nothing to update.
                             xmlRetorno = New XDocument(New XElement("RETORNO", New XElement("DADOS", ""), New XElement("STATUS", "22"), New XElement("MENSAGEM", "Não há Cancelamento em homologação para São Luis")))

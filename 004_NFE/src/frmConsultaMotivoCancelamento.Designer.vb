@@ -50,8 +50,8 @@ Partial Class frmConsultaMotivoCancelamento
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
@@ -96,8 +96,8 @@ Partial Class frmConsultaMotivoCancelamento
         '
         'btnCaptura
         '
-        Me.btnCaptura.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
-        Me.btnCaptura.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
+        Me.btnCaptura.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnCaptura.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnCaptura.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnCaptura.CorFonte = System.Drawing.Color.Navy
         Me.btnCaptura.CorFonteClick = System.Drawing.Color.Navy

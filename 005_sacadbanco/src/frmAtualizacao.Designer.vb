@@ -714,7 +714,7 @@ Partial Class frmAtualizacao
         'bntSair
         '
         Me.bntSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
-        Me.bntSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroVertical
+        Me.bntSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.bntSair.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.bntSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.bntSair.CorFonte = System.Drawing.Color.Navy
@@ -753,7 +753,7 @@ Partial Class frmAtualizacao
         'btnSalvar
         '
         Me.btnSalvar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
-        Me.btnSalvar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroVertical
+        Me.btnSalvar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSalvar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnSalvar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSalvar.CorFonte = System.Drawing.Color.Navy
@@ -792,7 +792,7 @@ Partial Class frmAtualizacao
         'btnContatos
         '
         Me.btnContatos.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
-        Me.btnContatos.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroVertical
+        Me.btnContatos.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnContatos.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnContatos.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnContatos.CorFonte = System.Drawing.Color.Navy

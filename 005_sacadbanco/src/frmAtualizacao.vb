@@ -236,12 +236,12 @@ Friend Class frmAtualizacao
         Try
             ' The contacts screen needs both bank and branch, because its key is built from them.
             If txtBanco.Text = "" Then
-                sbMsgOk(" Porfavor  Preencher o campo Banco", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk(" Porfavor  Preencher o campo Banco", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
             If txtAgencia.Text = "" Then
-                sbMsgOk(" Porfavor  o campo Agência", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk(" Porfavor  o campo Agência", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
@@ -581,57 +581,57 @@ Friend Class frmAtualizacao
 
             'Valida se o Agencia foram preenchidas
             If txtAgencia.Text = "" Then
-                sbMsgOk("Por favor informar o Número da Agência", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk("Por favor informar o Número da Agência", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
 
             'Valida se o Banco foi preenchido
             If txtBanco.Text = "" Then
-                sbMsgOk("Por favor informar o Número do Banco", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk("Por favor informar o Número do Banco", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
 
             'Valida se o Agencia foi preenchido
             If txtNomeAg.Text = "" Then
-                sbMsgOk("Por favor informar o Nome do Agência", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk("Por favor informar o Nome do Agência", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
             If txtNomeBanco.Text = "" Then
-                sbMsgOk("Por favor preencher o campo Nome do Banco", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk("Por favor preencher o campo Nome do Banco", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
             'Valida se o número da conta foi preenchido
             If txtNumConta.Text = "" Then
-                sbMsgOk("Por favor informar uma Conta Corrente", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk("Por favor informar uma Conta Corrente", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
             'Valida se o número da conta foi preenchido(segundo campo)
             If txtNumConta2.Text = "" Then
-                sbMsgOk("Por favor preencher o segundo campo Número da Conta", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk("Por favor preencher o segundo campo Número da Conta", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
             'Valida se o combo Cobrança foi selecionado
             If cmbIdentDaCobranca.Text = "" Then
-                sbMsgOk("Por favor selecionar Cobrança", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk("Por favor selecionar Cobrança", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
             'Valida se o combo Conta foi selecionado
             If cmbTipodaConta.Text = "" Then
-                sbMsgOk("Por favor selecionar uma Opção da Conta", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk("Por favor selecionar uma Opção da Conta", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
             'Valida se o Carteira foi preenchido
 
             If txtCarteira.Text = "" Then
-                sbMsgOk("Por favor informar a Carteira", "Campo vazio", ImagemMsg.Importante)
+                sbMsgOk("Por favor informar a Carteira", "Campo vazio", ImagemMsg.Alerta)
                 Exit Sub
             End If
 

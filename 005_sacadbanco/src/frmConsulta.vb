@@ -425,7 +425,7 @@ Friend Class frmConsulta
             objBinding.DataSource = objBancoResumo
 
             If objBancoResumo.Count = 0 Then
-                MostraMsg.sbMsgOk("Não há bancos cadastrados com a conta Corrente informada", "elroro", ImagemMsg.I)
+                MostraMsg.sbMsgOk("Não há bancos cadastrados com a conta Corrente informada", "elroro", ImagemMsg.Informacao)
             Else
                 grdBancos.DataSource = objBinding
             End If
@@ -440,7 +440,7 @@ Friend Class frmConsulta
             objBinding.DataSource = objBancoResumo
 
             If objBancoResumo.Count = 0 Then
-                MostraMsg.sbMsgOk("Não há bancos cadastrados com a agência informada", "elroro", ImagemMsg.I)
+                MostraMsg.sbMsgOk("Não há bancos cadastrados com a agência informada", "elroro", ImagemMsg.Informacao)
             Else
                 grdBancos.DataSource = objBinding
             End If
@@ -455,7 +455,7 @@ Friend Class frmConsulta
             objBinding.DataSource = objBancoResumo
 
             If objBancoResumo.Count = 0 Then
-                MostraMsg.sbMsgOk("Não há bancos cadastrados com o código informado", "elroro", ImagemMsg.I)
+                MostraMsg.sbMsgOk("Não há bancos cadastrados com o código informado", "elroro", ImagemMsg.Informacao)
             Else
                 grdBancos.DataSource = objBinding
             End If
@@ -496,7 +496,7 @@ Friend Class frmConsulta
             objBinding.DataSource = objBancoResumo
 
             If objBancoResumo.Count = 0 Then
-                MostraMsg.sbMsgOk("Não ha bancos cadastrados", "elroro", ImagemMsg.I)
+                MostraMsg.sbMsgOk("Não ha bancos cadastrados", "elroro", ImagemMsg.Informacao)
             Else
                 grdBancos.DataSource = objBinding
             End If
@@ -517,7 +517,7 @@ Friend Class frmConsulta
 
 
             If objBancoResumo.Count = 0 Then
-                MostraMsg.sbMsgOk("Não há regristros para estes dados informados", "elroro", ImagemMsg.I)
+                MostraMsg.sbMsgOk("Não há regristros para estes dados informados", "elroro", ImagemMsg.Informacao)
             Else
                 grdBancos.DataSource = objBinding
             End If

@@ -185,7 +185,7 @@ Partial Class frmAgenda
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.NoCentro
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
@@ -223,7 +223,7 @@ Partial Class frmAgenda
         '
         'btnSalvar
         '
-        Me.btnSalvar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.NoCentro
+        Me.btnSalvar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSalvar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSalvar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSalvar.CorFonte = System.Drawing.Color.Navy
@@ -261,7 +261,7 @@ Partial Class frmAgenda
         '
         'btnExcluir
         '
-        Me.btnExcluir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.NoCentro
+        Me.btnExcluir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnExcluir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnExcluir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnExcluir.CorFonte = System.Drawing.Color.Navy

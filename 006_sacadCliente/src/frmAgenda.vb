@@ -171,14 +171,14 @@ Public Class frmAgenda
 
                 objNegAgenda.sbPersistir(New basAgenda(objAgenda))
 
-                sbMsgOk("Salvo com sucesso!", "Cliente - Agenda", ImagemMsg.Check)
+                sbMsgOk("Salvo com sucesso!", "Cliente - Agenda", ImagemMsg.Sucesso)
 
                 ' Reloading also resets the edit fields to a new empty entry.
                 sbCarregarGrid()
 
             Else
 
-                sbMsgOk("Há campos em branco.", "Cliente - Agenda", ImagemMsg.Advertencia)
+                sbMsgOk("Há campos em branco.", "Cliente - Agenda", ImagemMsg.Alerta)
 
 
             End If
@@ -204,7 +204,7 @@ Public Class frmAgenda
                                                     Item.Agenda.Trim = objAgenda.Agenda.Trim AndAlso _
                                                     Item.Nomeresp.Trim = objAgenda.Nomeresp.Trim) IsNot Nothing Then
 
-                If sbMsgSimNao("Realmente deseja excluir o agendamento selecionado?", "Cliente - Agenda", ImagemMsg.Advertencia, 0) = vbYes Then
+                If sbMsgSimNao("Realmente deseja excluir o agendamento selecionado?", "Cliente - Agenda", ImagemMsg.Alerta, 0) = vbYes Then
 
                     objBindingTela.EndEdit()
                     objNegAgenda.sbExcluir(New basAgenda(objAgenda))
@@ -214,7 +214,7 @@ Public Class frmAgenda
 
             Else
 
-                sbMsgOk("Agenda não selecionada.", "Cliente - Agenda", ImagemMsg.Advertencia)
+                sbMsgOk("Agenda não selecionada.", "Cliente - Agenda", ImagemMsg.Alerta)
 
             End If
 

@@ -111,8 +111,8 @@ Partial Class frmCobranca
         '
         'btnVisualizarEndereco
         '
-        Me.btnVisualizarEndereco.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Yes
-        Me.btnVisualizarEndereco.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.No
+        Me.btnVisualizarEndereco.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnVisualizarEndereco.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnVisualizarEndereco.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnVisualizarEndereco.CorFonte = System.Drawing.Color.Navy
         Me.btnVisualizarEndereco.CorFonteClick = System.Drawing.Color.Navy

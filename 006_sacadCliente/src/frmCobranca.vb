@@ -301,7 +301,7 @@ Public Class frmCobranca
                     ' saved even if the city name does not match an item.
                     Me.objClienteCB.Codcidade = objRetornoCEP.CodCidade
                 ElseIf XMLEndereco.<RETORNO>.<SITUACAO>.Value.ToString = "23" Then
-                    Call sbMsgOk("Endereço não localizado", "Atenção", ImagemMsg.Info)
+                    Call sbMsgOk("Endereço não localizado", "Atenção", ImagemMsg.Informacao)
                 Else
                     Call sbMsgErro("Endereço não localizado", "Atenção", XMLEndereco.<RETORNO>.<MENSAGEM>.Value.ToString, Configuracao.Config.Usuario, "sbBuscarEndereco")
                 End If

@@ -219,7 +219,7 @@ Friend Class frmConsulta
                     sbSair(False)
                 Else
                     objClienteSelecionado = Nothing
-                    MostraMsg.sbMsgOk("Nenhum cliente selecionado.", "Cliente", ImagemMsg.Nao)
+                    MostraMsg.sbMsgOk("Nenhum cliente selecionado.", "Cliente", ImagemMsg.Alerta)
                 End If
             End If
         Catch ex As Exception
@@ -526,7 +526,7 @@ Friend Class frmConsulta
 
         Try
             If objClienteSelecionado IsNot Nothing Then
-                If MostraMsg.sbMsgSimNao("Realmente deseja excluir o cliente " & objClienteSelecionado.Nomefant & "?", "Consulta de Clientes", ImagemMsg.Nao, 0) = MsgBoxResult.Yes Then
+                If MostraMsg.sbMsgSimNao("Realmente deseja excluir o cliente " & objClienteSelecionado.Nomefant & "?", "Consulta de Clientes", ImagemMsg.Alerta, 0) = MsgBoxResult.Yes Then
 
                     ' fnSituacaoCliente shows Sitcli "2" as "Cancelado". The search asks only for
                     ' status 0 and 1, so the client drops out of the refresh below while its
@@ -538,7 +538,7 @@ Friend Class frmConsulta
                 End If
 
             Else
-                MostraMsg.sbMsgOk("Favor selecionar um cliente para exclusão.", "Cliente - Consulta", ImagemMsg.Nao)
+                MostraMsg.sbMsgOk("Favor selecionar um cliente para exclusão.", "Cliente - Consulta", ImagemMsg.Alerta)
             End If
 
         Catch ex As Exception

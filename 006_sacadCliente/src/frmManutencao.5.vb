@@ -171,28 +171,28 @@ Partial Friend Class frmManutencao
         blnRetorno = False
         Try
             If cmbPessoa.SelectedIndex < 0 Then
-                MostraMsg.sbMsgOk("Favor selecionar o Tipo de Pessoa", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor selecionar o Tipo de Pessoa", "Atenção", ImagemMsg.Alerta)
                 cmbPessoa.Focus()
                 Exit Try
             End If
 
             If String.IsNullOrEmpty(txtRazSocial.Text.Trim) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""Nome/Razão Social""", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""Nome/Razão Social""", "Atenção", ImagemMsg.Alerta)
                 txtRazSocial.Focus()
                 Exit Try
             End If
 
             If String.IsNullOrEmpty(txtCPFCNPJ.Text.Trim) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""CPF/CNPJ""", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""CPF/CNPJ""", "Atenção", ImagemMsg.Alerta)
                 txtCPFCNPJ.Focus()
                 Exit Try
             Else
                 If cmbPessoa.SelectedIndex = 0 AndAlso Not sa_glo_FuncoesGlobais.Globais.fnValidaCPF(txtCPFCNPJ.Text.Trim) Then
-                    MostraMsg.sbMsgOk("Favor informar um CPF válido", "Atenção", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Favor informar um CPF válido", "Atenção", ImagemMsg.Alerta)
                     txtCPFCNPJ.Focus()
                     Exit Try
                 ElseIf cmbPessoa.SelectedIndex = 1 AndAlso Not sa_glo_FuncoesGlobais.Globais.fnValidaCNPJ(txtCPFCNPJ.Text.Trim) Then
-                    MostraMsg.sbMsgOk("Favor informar um CNPJ válido", "Atenção", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Favor informar um CNPJ válido", "Atenção", ImagemMsg.Alerta)
                     txtCPFCNPJ.Focus()
                     Exit Try
                 End If
@@ -201,77 +201,77 @@ Partial Friend Class frmManutencao
             ' This compares strings against today formatted as yyyyMMdd. It orders correctly only
             ' while fnConverterData returns the same 8-digit form.
             If sa_glo_FuncoesGlobais.Globais.fnConverterData(dtpDataNascimento.Value) > Format(Now(), "yyyyMMdd") Then
-                MostraMsg.sbMsgOk("A data de nascimento não pode ser maior que a data atual.", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("A data de nascimento não pode ser maior que a data atual.", "Atenção", ImagemMsg.Alerta)
                 dtpDataNascimento.Focus()
                 Exit Try
             End If
 
             If String.IsNullOrEmpty(txtCEP.Text.Trim) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""CEP""", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""CEP""", "Atenção", ImagemMsg.Alerta)
                 txtCEP.Focus()
                 Exit Try
             End If
 
             If String.IsNullOrEmpty(txtLogradouro.Text.Trim) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""Logradouro""", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""Logradouro""", "Atenção", ImagemMsg.Alerta)
                 txtLogradouro.Focus()
                 Exit Try
             End If
 
             If String.IsNullOrEmpty(txtNumero.Text.Trim) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""Número""", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""Número""", "Atenção", ImagemMsg.Alerta)
                 txtNumero.Focus()
                 Exit Try
             End If
 
             If String.IsNullOrEmpty(txtBairro.Text.Trim) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""Bairro""", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""Bairro""", "Atenção", ImagemMsg.Alerta)
                 txtBairro.Focus()
                 Exit Try
             End If
 
             If cmbPais.SelectedIndex < 0 Then
-                MostraMsg.sbMsgOk("Favor selecionar o País", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor selecionar o País", "Atenção", ImagemMsg.Alerta)
                 cmbPais.Focus()
                 Exit Try
             End If
 
             If cmbUF.SelectedIndex < 0 Then
-                MostraMsg.sbMsgOk("Favor selecionar o Estado", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor selecionar o Estado", "Atenção", ImagemMsg.Alerta)
                 cmbUF.Focus()
                 Exit Try
             End If
 
             ' só valida, caso existam itens no combo
             If cmbCidade.SelectedIndex < 0 AndAlso cmbUF.Items.Count > 1 Then
-                MostraMsg.sbMsgOk("Favor selecionar a Cidade", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor selecionar a Cidade", "Atenção", ImagemMsg.Alerta)
                 cmbCidade.Focus()
                 Exit Try
             End If
 
             If cmbSituacao.SelectedIndex < 0 Then
-                MostraMsg.sbMsgOk("Favor selecionar a Situação", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor selecionar a Situação", "Atenção", ImagemMsg.Alerta)
                 cmbSituacao.Focus()
                 Exit Try
             End If
 
             If cmbPessoa.SelectedIndex = 0 AndAlso cmbTipoInscricao.SelectedIndex = 1 AndAlso txtInscricaoEstadual.Text.Trim = "ISENTO" AndAlso Not sa_glo_FuncoesGlobais.Globais.fnValidaInscricaoEstadual(txtInscricaoEstadual.Text.Trim, cmbUF.Text.Trim.ToUpper) Then
-                MostraMsg.sbMsgOk("Favor informar uma RG válida", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor informar uma RG válida", "Atenção", ImagemMsg.Alerta)
                 txtInscricaoEstadual.Focus()
                 Exit Try
 
             ElseIf cmbPessoa.SelectedIndex = 1 AndAlso cmbTipoInscricao.SelectedIndex = 0 AndAlso Not sa_glo_FuncoesGlobais.Globais.fnValidaInscricaoEstadual(txtInscricaoEstadual.Text.Trim, cmbUF.Text.Trim.ToUpper) Then
-                MostraMsg.sbMsgOk("Favor informar uma Inscrição Estadual válida", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor informar uma Inscrição Estadual válida", "Atenção", ImagemMsg.Alerta)
                 txtInscricaoEstadual.Focus()
                 Exit Try
 
             ElseIf cmbPessoa.SelectedIndex = 0 AndAlso cmbTipoInscricao.SelectedIndex = 0 AndAlso (txtInscricaoEstadual.Text.Trim = "ISENTO" Or txtInscricaoEstadual.Text.Trim = "") Then
-                MostraMsg.sbMsgOk("Favor informar uma RG válido", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor informar uma RG válido", "Atenção", ImagemMsg.Alerta)
                 txtInscricaoEstadual.Focus()
                 Exit Try
 
             ElseIf cmbPessoa.SelectedIndex = 1 AndAlso cmbTipoInscricao.SelectedIndex = 0 AndAlso (txtInscricaoEstadual.Text.Trim = "ISENTO" Or txtInscricaoEstadual.Text.Trim = "") Then
-                MostraMsg.sbMsgOk("Favor informar uma Inscrição Estadual válido", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor informar uma Inscrição Estadual válido", "Atenção", ImagemMsg.Alerta)
                 txtInscricaoEstadual.Focus()
                 Exit Try
             ElseIf fnValidaTelefone() Then
@@ -313,26 +313,26 @@ Partial Friend Class frmManutencao
                 ' number of at least 8. For example, DDD "11" with "1234-567" counts 7 digits and
                 ' is rejected. Fully empty slots are skipped.
                 If ((txtDDD1.Text.Trim.Length < 2 Or txtTelefone1.Text.Replace("-", "").Trim.Length < 8) And (Not String.IsNullOrEmpty(txtDDD1.Text.Trim) Or Not String.IsNullOrEmpty(txtTelefone1.Text.Replace("-", "").Trim))) Then
-                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Alerta)
                     txtTelefone1.Focus()
                     Exit Try
                 ElseIf ((txtDDD2.Text.Trim.Length < 2 Or txtTelefone2.Text.Replace("-", "").Trim.Length < 8) And (Not String.IsNullOrEmpty(txtDDD2.Text.Trim) Or Not String.IsNullOrEmpty(txtTelefone2.Text.Replace("-", "").Trim))) Then
-                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Alerta)
                     txtTelefone2.Focus()
                     Exit Try
                 ElseIf ((txtDDD3.Text.Trim.Length < 2 Or txtTelefone3.Text.Replace("-", "").Trim.Length < 8) And (Not String.IsNullOrEmpty(txtDDD3.Text.Trim) Or Not String.IsNullOrEmpty(txtTelefone3.Text.Replace("-", "").Trim))) Then
-                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Alerta)
                     txtTelefone3.Focus()
                     Exit Try
                 ElseIf ((txtDDD4.Text.Trim.Length < 2 Or txtTelefone4.Text.Replace("-", "").Trim.Length < 8) And (Not String.IsNullOrEmpty(txtDDD4.Text.Trim) Or Not String.IsNullOrEmpty(txtTelefone4.Text.Replace("-", "").Trim))) Then
-                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Alerta)
                     txtTelefone4.Focus()
                     Exit Try
                 Else
                     blnRetorno = True
                 End If
             Else
-                MostraMsg.sbMsgOk("Favor informar um Telefone", "Atenção", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Favor informar um Telefone", "Atenção", ImagemMsg.Alerta)
                 cmbTipo1.Focus()
                 Exit Try
             End If
@@ -405,11 +405,11 @@ Partial Friend Class frmManutencao
                         ' Any status other than ATIVA only produces a warning, and the data stays
                         ' filled in.
                         If xml.<RETORNO>.<DADOS>.<SituacaoCadastral>.Value.Trim.ToUpper <> "ATIVA" Then
-                            MostraMsg.sbMsgOk("Cliente com CNPJ Inativo na SEFAZ.", "Atenção", ImagemMsg.Warning, ImagemMsg.Warning)
+                            MostraMsg.sbMsgOk("Cliente com CNPJ Inativo na SEFAZ.", "Atenção", ImagemMsg.Alerta, ImagemMsg.Alerta)
                         End If
                     End If
                 Else
-                    MostraMsg.sbMsgOk(xml.<RETORNO>.<MENSAGEM>.Value.Trim, "Atenção", ImagemMsg.Warning, ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk(xml.<RETORNO>.<MENSAGEM>.Value.Trim, "Atenção", ImagemMsg.Alerta, ImagemMsg.Alerta)
                 End If
 
 
@@ -453,7 +453,7 @@ Partial Friend Class frmManutencao
                     ' The lookup never supplies the number, so focus moves to it next.
                     txtNumero.Focus()
                 ElseIf xmlRetorno.<RETORNO>.<SITUACAO>.Value.ToString = "23" Then
-                    MostraMsg.sbMsgOk("Endereço não localizado", "Atenção", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Endereço não localizado", "Atenção", ImagemMsg.Alerta)
                 Else
                     MostraMsg.sbMsgErro("Endereço não localizado", "Atenção", xmlRetorno.<RETORNO>.<MENSAGEM>.Value.ToString, Configuracao.Config.Usuario, "sbBuscarEndereco", 0, "")
                 End If

@@ -170,7 +170,7 @@ Partial Friend Class frmManutencao
                     ' A record with Codcliente 0 exists as a supplier only. Answering No leaves
                     ' the screen and the current record untouched.
                     If objClienteConsulta.Codcliente = 0 Then
-                        If MostraMsg.sbMsgSimNao("Já existe um CPF/CNPJ cadastrado como Fornecedor no sistema. Deseja carrega-lo na tela?", "Cliente", ImagemMsg.Aviso, 0) = MsgBoxResult.No Then
+                        If MostraMsg.sbMsgSimNao("Já existe um CPF/CNPJ cadastrado como Fornecedor no sistema. Deseja carrega-lo na tela?", "Cliente", ImagemMsg.Alerta, 0) = MsgBoxResult.No Then
                             Exit Sub
                         End If
                     End If
@@ -231,7 +231,7 @@ Partial Friend Class frmManutencao
             ' Ctrl+E does not delete. After confirmation it sets the client's status to
             ' "Cancelado".
             If e.KeyCode = Keys.E And e.Modifiers = Keys.Control Then
-                If MostraMsg.sbMsgSimNao("A situação do cliente será alterada para ""Cancelado"". Você deseja continuar?", "Atenção", ImagemMsg.Aviso, 0) = MsgBoxResult.Yes Then
+                If MostraMsg.sbMsgSimNao("A situação do cliente será alterada para ""Cancelado"". Você deseja continuar?", "Atenção", ImagemMsg.Alerta, 0) = MsgBoxResult.Yes Then
                     sbExcluirCliente()
                 End If
             End If
@@ -301,7 +301,7 @@ Partial Friend Class frmManutencao
     Private Sub LimparCamposToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LimparCamposToolStripMenuItem.Click
         Try
             ' Unlike Ctrl+M, this path asks before discarding the current record.
-            If MostraMsg.sbMsgSimNao("Tem certeza que deseja limpar os campos?", "Atenção", ImagemMsg.Aviso, 0) = MsgBoxResult.Yes Then
+            If MostraMsg.sbMsgSimNao("Tem certeza que deseja limpar os campos?", "Atenção", ImagemMsg.Alerta, 0) = MsgBoxResult.Yes Then
                 sbLimparObjetos()
                 objCliente = New basCliente
                 sbCarregarTela()
@@ -361,7 +361,7 @@ Partial Friend Class frmManutencao
 
     Private Sub ExcluirToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExcluirToolStripMenuItem.Click
         Try
-            If MostraMsg.sbMsgSimNao("A situação do cliente será alterada para ""Cancelado"". Você deseja continuar?", "Atenção", ImagemMsg.Aviso, 0) = MsgBoxResult.Yes Then
+            If MostraMsg.sbMsgSimNao("A situação do cliente será alterada para ""Cancelado"". Você deseja continuar?", "Atenção", ImagemMsg.Alerta, 0) = MsgBoxResult.Yes Then
                 sbExcluirCliente()
             End If
         Catch ex As Exception

@@ -37,7 +37,7 @@ Partial Friend Class frmManutencao
             If objCliente.Codcliente <> 0 Then
                 negCliente.sbChamarTelaAgenda(Empresa, Usuario, objCliente)
             Else
-                sbMsgOk("O cliente precisa ser inserido antes de adicionar uma agenda.", "Manutenção de Clientes", ImagemMsg.Aviso)
+                sbMsgOk("O cliente precisa ser inserido antes de adicionar uma agenda.", "Manutenção de Clientes", ImagemMsg.Alerta)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao abrir tela agenda", ex)
@@ -57,7 +57,7 @@ Partial Friend Class frmManutencao
             If objCliente.Codcliente <> 0 Then
                 negCliente.sbChamarTelaTransportadora(p_intEmpresa, p_intCodCliente)
             Else
-                sbMsgOk("O cliente precisa ser inserido antes de adicionar uma transportadora.", "Manutenção de Clientes", ImagemMsg.Aviso)
+                sbMsgOk("O cliente precisa ser inserido antes de adicionar uma transportadora.", "Manutenção de Clientes", ImagemMsg.Alerta)
             End If
         Catch ex As Exception
             Throw ex

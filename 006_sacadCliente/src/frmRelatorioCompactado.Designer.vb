@@ -74,8 +74,8 @@ Partial Class frmRelatorioCompactado
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
@@ -112,8 +112,8 @@ Partial Class frmRelatorioCompactado
         '
         'btnImprimir
         '
-        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImprimir.CorFonte = System.Drawing.Color.Navy
         Me.btnImprimir.CorFonteClick = System.Drawing.Color.Navy

@@ -117,11 +117,11 @@ Partial Public Class fnChamaTelaCapturaUnico
                     ' An inactive registration only warns; the data already filled stays on screen
                     ' and saving is not blocked.
                     If xmlRetorno.<RETORNO>.<DADOS>.<SituacaoCadastral>.Value.Trim.ToUpper <> "ATIVA" Then
-                        MostraMsg.sbMsgOk("Fornecedor com CNPJ Inativo na SEFAZ.", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                        MostraMsg.sbMsgOk("Fornecedor com CNPJ Inativo na SEFAZ.", "Atenção", ImagemMsg.Alerta)
                     End If
                 End If
             Else
-                MostraMsg.sbMsgOk(xmlRetorno.<RETORNO>.<MENSAGEM>.Value.Trim, "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk(xmlRetorno.<RETORNO>.<MENSAGEM>.Value.Trim, "Atenção", ImagemMsg.Alerta)
                 Exit Sub
             End If
 
@@ -172,7 +172,7 @@ Partial Public Class fnChamaTelaCapturaUnico
                 txtNumero.Focus()
 
             ElseIf (xmlCEP.<RETORNO>.<SITUACAO>.Value.ToString = "23") Then
-                MostraMsg.sbMsgOk("Endereço não localizado", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Endereço não localizado", "Atenção", ImagemMsg.Alerta)
             Else
                 sa_glo_Componentes.MostraMsg.sbMsgErro("Endereço não localizado", "Atenção", xmlCEP.<RETORNO>.<MENSAGEM>.Value.ToString, Configuracao.Config.Usuario)
             End If
@@ -192,67 +192,67 @@ Partial Public Class fnChamaTelaCapturaUnico
 
         Try
             If cmbPessoa.SelectedIndex < 0 Then
-                MostraMsg.sbMsgOk("Favor selecionar o Tipo de Pessoa", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor selecionar o Tipo de Pessoa", "Atenção", ImagemMsg.Alerta)
                 cmbPessoa.Focus()
                 Exit Function
             ElseIf String.IsNullOrEmpty(txtRazaoSocial.Text.Trim) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""Nome/Razão Social""", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""Nome/Razão Social""", "Atenção", ImagemMsg.Alerta)
                 txtRazaoSocial.Focus()
                 Exit Function
             ElseIf (String.IsNullOrEmpty(fnRetiraMascara(txtCNPJCPF.Text.Trim))) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""CPF/CNPJ""", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""CPF/CNPJ""", "Atenção", ImagemMsg.Alerta)
                 txtCNPJCPF.Focus()
                 Exit Function
             ElseIf (cmbPessoa.SelectedIndex = 0 AndAlso (fnValidaCPF(fnRetiraMascara(txtCNPJCPF.Text.Trim)) = False)) Then
-                MostraMsg.sbMsgOk("Favor informar um CPF válido", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor informar um CPF válido", "Atenção", ImagemMsg.Alerta)
                 txtCNPJCPF.Focus()
                 Exit Function
             ElseIf (cmbPessoa.SelectedIndex = 1 AndAlso (fnValidaCNPJ(fnRetiraMascara(txtCNPJCPF.Text.Trim)) = False)) Then
-                MostraMsg.sbMsgOk("Favor informar um CNPJ válido", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor informar um CNPJ válido", "Atenção", ImagemMsg.Alerta)
                 txtCNPJCPF.Focus()
                 Exit Function
             ElseIf (String.IsNullOrEmpty(txtCep.Text.Trim)) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""CEP""", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""CEP""", "Atenção", ImagemMsg.Alerta)
                 txtCep.Focus()
                 Exit Function
             ElseIf (String.IsNullOrEmpty(txtEndereco.Text.Trim)) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""Logradouro""", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""Logradouro""", "Atenção", ImagemMsg.Alerta)
                 txtEndereco.Focus()
                 Exit Function
             ElseIf (String.IsNullOrEmpty(txtNumero.Text.Trim)) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""Número""", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""Número""", "Atenção", ImagemMsg.Alerta)
                 txtNumero.Focus()
                 Exit Function
             ElseIf (String.IsNullOrEmpty(txtBairro.Text.Trim)) Then
-                MostraMsg.sbMsgOk("Favor preencher o campo ""Bairro""", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor preencher o campo ""Bairro""", "Atenção", ImagemMsg.Alerta)
                 txtBairro.Focus()
                 Exit Function
             ElseIf cmbPais.SelectedIndex < 0 Then
-                MostraMsg.sbMsgOk("Favor selecionar o País", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor selecionar o País", "Atenção", ImagemMsg.Alerta)
                 cmbPais.Focus()
                 Exit Function
             ElseIf cmbUF.SelectedIndex < 0 Then
-                MostraMsg.sbMsgOk("Favor selecionar o Estado", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor selecionar o Estado", "Atenção", ImagemMsg.Alerta)
                 cmbUF.Focus()
                 Exit Function
             ElseIf cmbCidade.SelectedIndex < 0 AndAlso cmbUF.Items.Count > 1 Then
-                MostraMsg.sbMsgOk("Favor selecionar a Cidade", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor selecionar a Cidade", "Atenção", ImagemMsg.Alerta)
                 cmbCidade.Focus()
                 Exit Function
             ElseIf (cmbPessoa.SelectedIndex = 0 AndAlso cmbTipoInscricao.SelectedIndex = 1 AndAlso txtInscEstadual.Text.Trim = "ISENTO" AndAlso fnValidaInscricaoEstadual(txtInscEstadual.Text.Trim, cmbUF.Text.Trim.ToUpper) = False) Then
-                MostraMsg.sbMsgOk("Favor informar uma RG válida", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor informar uma RG válida", "Atenção", ImagemMsg.Alerta)
                 txtInscEstadual.Focus()
                 Exit Function
             ElseIf (cmbPessoa.SelectedIndex = 1 AndAlso cmbTipoInscricao.SelectedIndex = 0 AndAlso fnValidaInscricaoEstadual(txtInscEstadual.Text.Trim, cmbUF.Text.Trim.ToUpper) = False) Then
-                MostraMsg.sbMsgOk("Favor informar uma Inscrição Estadual válida", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor informar uma Inscrição Estadual válida", "Atenção", ImagemMsg.Alerta)
                 txtInscEstadual.Focus()
                 Exit Function
             ElseIf (cmbPessoa.SelectedIndex = 0 AndAlso cmbTipoInscricao.SelectedIndex = 0 AndAlso (txtInscEstadual.Text.Trim = "ISENTO" Or txtInscEstadual.Text.Trim = "")) Then
-                MostraMsg.sbMsgOk("Favor informar uma RG válido", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor informar uma RG válido", "Atenção", ImagemMsg.Alerta)
                 txtInscEstadual.Focus()
                 Exit Function
             ElseIf (cmbPessoa.SelectedIndex = 1 AndAlso cmbTipoInscricao.SelectedIndex = 0 AndAlso (txtInscEstadual.Text.Trim = "ISENTO" Or txtInscEstadual.Text.Trim = "")) Then
-                MostraMsg.sbMsgOk("Favor informar uma Inscrição Estadual válido", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor informar uma Inscrição Estadual válido", "Atenção", ImagemMsg.Alerta)
                 txtInscEstadual.Focus()
                 Exit Function
             ElseIf fnValidaTelefone() Then
@@ -280,23 +280,23 @@ Partial Public Class fnChamaTelaCapturaUnico
                 ' number is under 8 digits after removing the hyphen; a fully empty pair passes.
                 ' DDD "11" with "9876-543" gives 7 digits and is rejected.
                 If (txtDDD1.Text.Trim.Length < 2 Or txtTelefone1.Text.Replace("-", "").Trim.Length < 8) And (Not String.IsNullOrEmpty(txtDDD1.Text.Trim) Or Not String.IsNullOrEmpty(txtTelefone1.Text.Replace("-", "").Trim)) Then
-                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Alerta)
                     txtTelefone1.Focus()
                 ElseIf (txtDDD2.Text.Trim.Length < 2 Or txtTelefone2.Text.Replace("-", "").Trim.Length < 8) And (Not String.IsNullOrEmpty(txtDDD2.Text.Trim) Or Not String.IsNullOrEmpty(txtTelefone2.Text.Replace("-", "").Trim)) Then
-                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Alerta)
                     txtTelefone2.Focus()
                 ElseIf (txtDDD3.Text.Trim.Length < 2 Or txtTelefone3.Text.Replace("-", "").Trim.Length < 8) And (Not String.IsNullOrEmpty(txtDDD3.Text.Trim) Or Not String.IsNullOrEmpty(txtTelefone3.Text.Replace("-", "").Trim)) Then
-                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Alerta)
                     txtTelefone3.Focus()
                 ElseIf (txtDDD4.Text.Trim.Length < 2 Or txtTelefone4.Text.Replace("-", "").Trim.Length < 8) And (Not String.IsNullOrEmpty(txtDDD4.Text.Trim) Or Not String.IsNullOrEmpty(txtTelefone4.Text.Replace("-", "").Trim)) Then
-                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                    MostraMsg.sbMsgOk("Favor informar um DDD/Telefone", "Atenção", ImagemMsg.Alerta)
                     txtTelefone4.Focus()
                 Else
                     fnValidaTelefone = True
                 End If
             Else
                 ' No complete pair was found, so focus goes to the first phone type.
-                MostraMsg.sbMsgOk("Favor informar um Telefone", "Atenção", ImagemMsg.ExclamacaoAmarela)
+                MostraMsg.sbMsgOk("Favor informar um Telefone", "Atenção", ImagemMsg.Alerta)
                 cmbTipo1.Focus()
             End If
         Catch
@@ -331,7 +331,7 @@ Partial Public Class fnChamaTelaCapturaUnico
                     ' Shows the code that was persisted, including one just assigned above.
                     txtCodigo.Text = objFornecedor.Codforn
 
-                    MostraMsg.sbMsgOk("Informações Salvas com sucesso!", "Sucesso", ImagemMsg.Correto)
+                    MostraMsg.sbMsgOk("Informações Salvas com sucesso!", "Sucesso", ImagemMsg.Sucesso)
 
                     ' Fields are reloaded after saving; in quick registration mode the form then
                     ' closes.
@@ -354,7 +354,7 @@ Partial Public Class fnChamaTelaCapturaUnico
 
                 txtCodigo.Text = objFornecedor.Codforn
 
-                MostraMsg.sbMsgOk("Informações Salvas com sucesso!", "Sucesso", ImagemMsg.Correto)
+                MostraMsg.sbMsgOk("Informações Salvas com sucesso!", "Sucesso", ImagemMsg.Sucesso)
 
                 sbPreencherCampos()
                 If (blnCadastroRapido) Then

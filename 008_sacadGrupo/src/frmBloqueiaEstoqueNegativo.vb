@@ -180,10 +180,10 @@ Public Class frmBloqueiaEstoqueNegativo
                     End If
 
                 Else
-                    MostraMsg.sbMsgOk("Não há produtos cadastrados nesse grupo.", "Bloqueia Estoque Negativo", ImagemMsg.Advertencia)
+                    MostraMsg.sbMsgOk("Não há produtos cadastrados nesse grupo.", "Bloqueia Estoque Negativo", ImagemMsg.Alerta)
                 End If
             Else
-                MostraMsg.sbMsgOk("Grupo inexistente.", "Bloqueia Estoque Negativo", ImagemMsg.Advertencia)
+                MostraMsg.sbMsgOk("Grupo inexistente.", "Bloqueia Estoque Negativo", ImagemMsg.Alerta)
             End If
 
         Catch ex As Exception

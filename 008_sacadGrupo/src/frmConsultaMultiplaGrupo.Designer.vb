@@ -117,8 +117,8 @@ Partial Class frmConsultaMultiplaGrupo
         '
         'btnSelecionarTodos
         '
-        Me.btnSelecionarTodos.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.centro
-        Me.btnSelecionarTodos.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.centro
+        Me.btnSelecionarTodos.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnSelecionarTodos.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSelecionarTodos.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSelecionarTodos.CorFonte = System.Drawing.Color.Navy
         Me.btnSelecionarTodos.CorFonteClick = System.Drawing.Color.Navy
@@ -155,8 +155,8 @@ Partial Class frmConsultaMultiplaGrupo
         '
         'btnRemoverTodos
         '
-        Me.btnRemoverTodos.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.centro
-        Me.btnRemoverTodos.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.centro
+        Me.btnRemoverTodos.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnRemoverTodos.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnRemoverTodos.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnRemoverTodos.CorFonte = System.Drawing.Color.Navy
         Me.btnRemoverTodos.CorFonteClick = System.Drawing.Color.Navy
@@ -193,8 +193,8 @@ Partial Class frmConsultaMultiplaGrupo
         '
         'btnRemover
         '
-        Me.btnRemover.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.centro
-        Me.btnRemover.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.centro
+        Me.btnRemover.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnRemover.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnRemover.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnRemover.CorFonte = System.Drawing.Color.Navy
         Me.btnRemover.CorFonteClick = System.Drawing.Color.Navy
@@ -231,8 +231,8 @@ Partial Class frmConsultaMultiplaGrupo
         '
         'btnSelecionar
         '
-        Me.btnSelecionar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.centro
-        Me.btnSelecionar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.centro
+        Me.btnSelecionar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnSelecionar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSelecionar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSelecionar.CorFonte = System.Drawing.Color.Navy
         Me.btnSelecionar.CorFonteClick = System.Drawing.Color.Navy
@@ -269,8 +269,8 @@ Partial Class frmConsultaMultiplaGrupo
         '
         'btnFinalizar
         '
-        Me.btnFinalizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.esquerda
-        Me.btnFinalizar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.centro
+        Me.btnFinalizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnFinalizar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnFinalizar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnFinalizar.CorFonte = System.Drawing.Color.Navy
         Me.btnFinalizar.CorFonteClick = System.Drawing.Color.Navy
@@ -307,8 +307,8 @@ Partial Class frmConsultaMultiplaGrupo
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.esquerda
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.centro
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

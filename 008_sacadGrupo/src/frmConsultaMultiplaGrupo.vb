@@ -216,7 +216,7 @@ Public Class frmConsultaMultiplaGrupo
 
                 Else
 
-                    MostraMsg.sbMsgOk("Este grupo já foi selecionado.", "Grupos", ImagemMsg.Atencao)
+                    MostraMsg.sbMsgOk("Este grupo já foi selecionado.", "Grupos", ImagemMsg.Alerta)
 
                 End If
 

@@ -467,7 +467,7 @@ Public Class frmManutencaoGrupo
                 objBindingFiltros.DataSource = objFiltro
             Else
                 objGrupoSelecionado = Nothing
-                Call MostraMsg.sbMsgOk("Nenhum Grupo selecionado.", "Grupo", ImagemMsg.Info)
+                Call MostraMsg.sbMsgOk("Nenhum Grupo selecionado.", "Grupo", ImagemMsg.Informacao)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao capturar.", ex)
@@ -603,7 +603,7 @@ Public Class frmManutencaoGrupo
                     End If
                 End With
             Else
-                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nenhum Grupo selecionado.", "Grupo", ImagemMsg.Info)
+                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nenhum Grupo selecionado.", "Grupo", ImagemMsg.Informacao)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao alterar.", ex)
@@ -633,7 +633,7 @@ Public Class frmManutencaoGrupo
 
                     Call sa_glo_Componentes.MostraMsg.sbMsgOk("Grupo incluído com sucesso.", "Grupo", ImagemMsg.Sucesso)
                 Else
-                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("Código de Grupo já existente.", "Grupo", ImagemMsg.Info)
+                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("Código de Grupo já existente.", "Grupo", ImagemMsg.Informacao)
                 End If
             End If
         Catch ex As Exception
@@ -767,7 +767,7 @@ Public Class frmManutencaoGrupo
                 Call sbPesquisar()
                 Call sa_glo_Componentes.MostraMsg.sbMsgOk("Grupo excluído com sucesso.", "Grupo", ImagemMsg.Sucesso)
             Else
-                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nenhum Grupo selecionado.", "Grupo", ImagemMsg.Info)
+                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nenhum Grupo selecionado.", "Grupo", ImagemMsg.Informacao)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao excluir.", ex)
@@ -808,22 +808,22 @@ Public Class frmManutencaoGrupo
             ' Checks stop at the first failure, which shows its own message and returns False. The
             ' caller then saves nothing.
             If txtCodigo.Text.Trim = "" Then
-                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Código do Grupo não informado.", "Grupo", ImagemMsg.Info)
+                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Código do Grupo não informado.", "Grupo", ImagemMsg.Informacao)
                 Return False
             End If
             If txtNivel.Text.Trim = "" Then
-                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nível do Grupo não informado.", "Grupo", ImagemMsg.Info)
+                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nível do Grupo não informado.", "Grupo", ImagemMsg.Informacao)
                 Return False
             End If
             If txtNome.Text.Trim = "" Then
-                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nome do Grupo não informado.", "Grupo", ImagemMsg.Info)
+                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nome do Grupo não informado.", "Grupo", ImagemMsg.Informacao)
                 Return False
             End If
             ' The level must exist in negNivel for the selected group type. The earlier check
             ' guarantees the text is not blank here.
             If txtNivel.Text.Trim <> "" Then
                 If objNegNivel.fnConsulta01(intEmpresa, cbGrupo.SelectedItem, txtNivel.Text).Count = 0 Then
-                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nível de Grupo inexistente.", "Grupo", ImagemMsg.Info)
+                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("Nível de Grupo inexistente.", "Grupo", ImagemMsg.Informacao)
                     Return False
                 End If
             End If

@@ -71,8 +71,8 @@ Partial Class frmRelatorioGrupo
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.None
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.None
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
@@ -110,7 +110,7 @@ Partial Class frmRelatorioGrupo
         'btnImprimir
         '
         Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
-        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.None
+        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImprimir.CorFonte = System.Drawing.Color.Navy
         Me.btnImprimir.CorFonteClick = System.Drawing.Color.Navy

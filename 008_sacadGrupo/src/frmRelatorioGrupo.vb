@@ -209,7 +209,7 @@ Public Class frmRelatorioGrupo
                 Else
                     sa_glo_Componentes.MostraMsg.sbMsgOk( _
                         "Não há dados.", "Relatório de Grupo", _
-                        ImagemMsg.AlertaAmarelo)
+                        ImagemMsg.Alerta)
 
                 End If
 
@@ -235,7 +235,7 @@ Public Class frmRelatorioGrupo
 
                 sa_glo_Componentes.MostraMsg.sbMsgOk( _
                        "Nível inicial maior que Nível final.", "Relatório de Grupo", _
-                       ImagemMsg.AlertaAmarelo)
+                       ImagemMsg.Alerta)
 
             End If
 

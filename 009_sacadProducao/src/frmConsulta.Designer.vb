@@ -213,8 +213,8 @@ Partial Class frmConsulta
         '
         'btnPesquisar
         '
-        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.ENVQuadroImagemMeio
-        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.ENVQuadroImagemDireita
+        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnPesquisar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnPesquisar.CorFonte = System.Drawing.Color.Navy
         Me.btnPesquisar.CorFonteClick = System.Drawing.Color.Navy
@@ -398,8 +398,8 @@ Partial Class frmConsulta
         '
         'btnCapturar
         '
-        Me.btnCapturar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.ENVQuadroImagemMeio
-        Me.btnCapturar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.ENVQuadroImagemDireita
+        Me.btnCapturar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnCapturar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnCapturar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnCapturar.CorFonte = System.Drawing.Color.Navy
         Me.btnCapturar.CorFonteClick = System.Drawing.Color.Navy
@@ -436,8 +436,8 @@ Partial Class frmConsulta
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.ENVQuadroImagemMeio
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.ENVQuadroImagemDireita
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

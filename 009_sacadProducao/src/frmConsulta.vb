@@ -566,7 +566,7 @@ Friend Class frmConsulta
 
                 Else
 
-                    MostraMsg.sbMsgOk("Nenhum lote selecionado, favor selecionar um lote para a captura.", negProducaoLote.NomeAplicacao, ImagemMsg.eInformacao)
+                    MostraMsg.sbMsgOk("Nenhum lote selecionado, favor selecionar um lote para a captura.", negProducaoLote.NomeAplicacao, ImagemMsg.Informacao)
 
                 End If
 

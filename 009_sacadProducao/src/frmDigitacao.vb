@@ -553,17 +553,17 @@ Friend Class frmDigitacao
                             Call sbCarregarGrids()
                             MostraMsg.sbMsgOk("Lote Criado com sucesso.", negProducaoLote.NomeAplicacao)
                         Else
-                            MostraMsg.sbMsgOk("O lote não foi criado, favor repitir a operação.", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                            MostraMsg.sbMsgOk("O lote não foi criado, favor repitir a operação.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                         End If
 
                     Else
-                        MostraMsg.sbMsgOk("A quantidade deve ser maior que 0, favor informar uma quantidade válida.", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                        MostraMsg.sbMsgOk("A quantidade deve ser maior que 0, favor informar uma quantidade válida.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                     End If
                 Else
-                    MostraMsg.sbMsgOk("Produto não encontrado, favor informar um produto válido.", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                    MostraMsg.sbMsgOk("Produto não encontrado, favor informar um produto válido.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                 End If
             Else
-                MostraMsg.sbMsgOk("Cliente não encontrado, favor informar um cliente válido.", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                MostraMsg.sbMsgOk("Cliente não encontrado, favor informar um cliente válido.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
             End If
 
         Catch ex As Exception
@@ -592,7 +592,7 @@ Friend Class frmDigitacao
 
                     MostraMsg.sbMsgOk("Produção cancelada.", negProducaoLote.NomeAplicacao)
                 Else
-                    MostraMsg.sbMsgOk("Produção não cancelada.", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                    MostraMsg.sbMsgOk("Produção não cancelada.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                 End If
 
                 frmMot = Nothing
@@ -683,7 +683,7 @@ Friend Class frmDigitacao
                 ' Differing peripheral counts per item only lead to a confirmation prompt, not a
                 ' refusal. With no items, the check returns False, so the prompt still appears.
                 If Not fnVerificaQuantidesPerifericos() Then
-                    If MostraMsg.sbMsgSimNao("Existem itens com quantidades diferentes de periféricos." & vbCrLf & "Deseja concluir a produção mesmo assim?", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao) = MsgBoxResult.Yes Then
+                    If MostraMsg.sbMsgSimNao("Existem itens com quantidades diferentes de periféricos." & vbCrLf & "Deseja concluir a produção mesmo assim?", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta) = MsgBoxResult.Yes Then
                         blnContinua = True
 
                     Else
@@ -725,7 +725,7 @@ Friend Class frmDigitacao
                         ' the last two characters is always possible.
                         strLotes = strLotes.Substring(0, strLotes.Length - 2)
 
-                        MostraMsg.sbMsgOk("Existem produtos com séries ja utilizadas em outros lotes de produção pendentes e/ou concluídos." & vbCrLf & "Favor verificar serialização." & vbCrLf & "Lote(s): " & strLotes, negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                        MostraMsg.sbMsgOk("Existem produtos com séries ja utilizadas em outros lotes de produção pendentes e/ou concluídos." & vbCrLf & "Favor verificar serialização." & vbCrLf & "Lote(s): " & strLotes, negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
 
                         sbSelecionaCampos()
                         sbCarregarGrids()
@@ -824,7 +824,7 @@ Friend Class frmDigitacao
                         MostraMsg.sbMsgOk("Item " & CStr(intItem) & " cancelado.", negProducaoLote.NomeAplicacao)
 
                     Else
-                        MostraMsg.sbMsgOk("Item " & CStr(intItem) & " não cancelado.", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                        MostraMsg.sbMsgOk("Item " & CStr(intItem) & " não cancelado.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
 
                     End If
 
@@ -866,11 +866,11 @@ Friend Class frmDigitacao
                         sbCarregarGrids()
                         MostraMsg.sbMsgOk("Item " & CStr(intItem) & " removido.", negProducaoLote.NomeAplicacao)
                     Else
-                        MostraMsg.sbMsgOk("Item " & CStr(intItem) & " não removido.", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                        MostraMsg.sbMsgOk("Item " & CStr(intItem) & " não removido.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                     End If
                 End If
             Else
-                MostraMsg.sbMsgOk("Não é possível remover o último item.", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                MostraMsg.sbMsgOk("Não é possível remover o último item.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
             End If
 
         Catch ex As Exception
@@ -894,7 +894,7 @@ Friend Class frmDigitacao
                     sbCarregarGrids()
                     MostraMsg.sbMsgOk("Periférico removido.", negProducaoLote.NomeAplicacao)
                 Else
-                    MostraMsg.sbMsgOk("Periférico não removido.", negProducaoLote.NomeAplicacao, ImagemMsg.Atencao)
+                    MostraMsg.sbMsgOk("Periférico não removido.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                 End If
 
             End If

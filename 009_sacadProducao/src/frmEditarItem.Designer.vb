@@ -207,8 +207,8 @@ Partial Class frmEditarItem
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MiddleCenter
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MiddleLeft
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

@@ -64,8 +64,8 @@ Partial Class frmImprimir
         '
         'btnImprimir
         '
-        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro_Direita
-        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro_Esquerda
+        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImprimir.CorFonte = System.Drawing.Color.Navy
         Me.btnImprimir.CorFonteClick = System.Drawing.Color.Navy
@@ -102,8 +102,8 @@ Partial Class frmImprimir
         '
         'btnFechar
         '
-        Me.btnFechar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro_Direita
-        Me.btnFechar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro_Esquerda
+        Me.btnFechar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnFechar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnFechar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnFechar.CorFonte = System.Drawing.Color.Navy
         Me.btnFechar.CorFonteClick = System.Drawing.Color.Navy

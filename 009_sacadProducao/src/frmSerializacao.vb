@@ -168,7 +168,7 @@ Friend Class frmSerializacao
                             ' which trims and uppercases both sides.
                             If grdSerie.Rows(i).Cells(0).Value.ToString = strSerie Then
                                 grdSerie.Rows(p_intIndex).Cells(0).Value = ""
-                                MostraMsg.sbMsgOk("Número de série já listado.", negProducaoLote.NomeAplicacao, ImagemMsg.Exclamacao)
+                                MostraMsg.sbMsgOk("Número de série já listado.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                                 grdSerie.Rows(p_intIndex).Selected = True
                                 blnContinua = False
                                 ' Tells the next RowEnter to return to this row.
@@ -184,7 +184,7 @@ Friend Class frmSerializacao
                                                                 .FindAll(Function(Periferico As basProducaoPeriferico) strSerie.Trim.ToUpper = Periferico.Serie.Trim.ToUpper _
                                                                                 And Periferico.Iditem <> objPerifericos.First.Iditem).Count > 0 Then
                             grdSerie.Rows(p_intIndex).Cells(0).Value = ""
-                            MostraMsg.sbMsgOk("Número de série já adiciondo a outro item.", negProducaoLote.NomeAplicacao, ImagemMsg.Exclamacao)
+                            MostraMsg.sbMsgOk("Número de série já adiciondo a outro item.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                             grdSerie.Rows(p_intIndex).Selected = True
                             blnContinua = False
                             blnRetorno = True
@@ -194,7 +194,7 @@ Friend Class frmSerializacao
                     'Verifica se já existe em estoque
                     If blnContinua AndAlso objNegocio.fnVerificaExistenciaDaSerieMatLote(objPerifericos.First.Codmat.Trim, strSerie.Trim) Then
                         grdSerie.Rows(p_intIndex).Cells(0).Value = ""
-                        MostraMsg.sbMsgOk("A série já existe no estoque.", negProducaoLote.NomeAplicacao, ImagemMsg.Exclamacao)
+                        MostraMsg.sbMsgOk("A série já existe no estoque.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                         grdSerie.Rows(p_intIndex).Selected = True
 
                         blnContinua = False

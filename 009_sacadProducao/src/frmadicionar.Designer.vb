@@ -70,8 +70,8 @@ Partial Class frmAdicionar
         '
         'btnDistribuicaoAutomatica
         '
-        Me.btnDistribuicaoAutomatica.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.sa_glo_Esq
-        Me.btnDistribuicaoAutomatica.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.sa_glo_Dir
+        Me.btnDistribuicaoAutomatica.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnDistribuicaoAutomatica.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnDistribuicaoAutomatica.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnDistribuicaoAutomatica.CorFonte = System.Drawing.Color.Navy
         Me.btnDistribuicaoAutomatica.CorFonteClick = System.Drawing.Color.Navy
@@ -108,8 +108,8 @@ Partial Class frmAdicionar
         '
         'btnDistribuicaoManual
         '
-        Me.btnDistribuicaoManual.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.sa_glo_Esq
-        Me.btnDistribuicaoManual.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.sa_glo_Dir
+        Me.btnDistribuicaoManual.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnDistribuicaoManual.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnDistribuicaoManual.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnDistribuicaoManual.CorFonte = System.Drawing.Color.Navy
         Me.btnDistribuicaoManual.CorFonteClick = System.Drawing.Color.Navy
@@ -146,8 +146,8 @@ Partial Class frmAdicionar
         '
         'btnCancelar
         '
-        Me.btnCancelar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.sa_glo_Esq
-        Me.btnCancelar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.sa_glo_Dir
+        Me.btnCancelar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnCancelar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnCancelar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnCancelar.CorFonte = System.Drawing.Color.Navy
         Me.btnCancelar.CorFonteClick = System.Drawing.Color.Navy

@@ -315,7 +315,7 @@ Partial Public Class frmCadastro
                             ' "CHECA" rejects an invalid code and "CALCULA" recomputes its digit.
                             ' Any other setting accepts the code as typed.
                             If Config.IN_TrataCodigoItem.Trim = "CHECA" Then
-                                sbMsgOk("Favor informar um código " & Config.IN_TipoCodigoItem.Trim & " válido.", "Produto", ImagemMsg.Critico)
+                                sbMsgOk("Favor informar um código " & Config.IN_TipoCodigoItem.Trim & " válido.", "Produto", ImagemMsg.Erro)
                                 blnRetorno = False
                             ElseIf Config.IN_TrataCodigoItem.Trim = "CALCULA" Then
 
@@ -344,7 +344,7 @@ Partial Public Class frmCadastro
             End Select
 
             If blnRetorno AndAlso objProdutoTela.Dscitem.Trim = "" Then
-                sbMsgOk("Favor informar uma descrição para o produto.", "Produto", ImagemMsg.Critico)
+                sbMsgOk("Favor informar uma descrição para o produto.", "Produto", ImagemMsg.Erro)
                 txtDescricao.Focus()
                 blnRetorno = False
             End If
@@ -353,7 +353,7 @@ Partial Public Class frmCadastro
                 ' An NCM that is blank or parses to zero counts as missing. It is edited on the
                 ' taxation screen, not here.
                 If objProdutoTela.Nbm.Trim = "" OrElse Globais.fnToDbl(objProdutoTela.Nbm.Trim) = 0 Then
-                    sbMsgOk("Favor informar o NCM do produto, na tela de tributações.", "Produto", ImagemMsg.Critico)
+                    sbMsgOk("Favor informar o NCM do produto, na tela de tributações.", "Produto", ImagemMsg.Erro)
                     blnRetorno = False
                 End If
             End If
@@ -429,7 +429,7 @@ Partial Public Class frmCadastro
             blnAtualizaPreco = False
 
             If objProduto.Equals(objProdutoTela) Then
-                sbMsgOk("Produto sem nenhuma alteração para ser salva.", "Produto", ImagemMsg.Critico)
+                sbMsgOk("Produto sem nenhuma alteração para ser salva.", "Produto", ImagemMsg.Erro)
                 blnContinua = False
             Else
                 blnContinua = True
@@ -502,11 +502,11 @@ Partial Public Class frmCadastro
                         ' final code.
                         sbReplicarParaEmpresas(True, strUsuario)
 
-                        sbMsgOk("Produto salvo com sucesso.", "Produto", ImagemMsg.Informativo)
+                        sbMsgOk("Produto salvo com sucesso.", "Produto", ImagemMsg.Informacao)
                         Exit Do
 
                     Else
-                        If sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Critico, 0) = vbNo Then
+                        If sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Erro, 0) = vbNo Then
                             Exit Do
                         End If
                     End If
@@ -553,11 +553,11 @@ Partial Public Class frmCadastro
                     End If
 
                 ElseIf p_blnMostraMensagem Then
-                    sbMsgOk("Não há empresas configuradas para replicação.", "Produto", ImagemMsg.Critico)
+                    sbMsgOk("Não há empresas configuradas para replicação.", "Produto", ImagemMsg.Erro)
                 End If
 
             ElseIf p_blnMostraMensagem Then
-                sbMsgOk("Não há empresas configuradas para replicação.", "Produto", ImagemMsg.Critico)
+                sbMsgOk("Não há empresas configuradas para replicação.", "Produto", ImagemMsg.Erro)
             End If
 
         Catch ex As Exception
@@ -601,11 +601,11 @@ Partial Public Class frmCadastro
                     End If
 
                 ElseIf p_blnMostraMensagem Then
-                    sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.Critico)
+                    sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.Erro)
                 End If
 
             ElseIf p_blnMostraMensagem Then
-                sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.Critico)
+                sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.Erro)
             End If
 
             Return blnRetorno
@@ -647,14 +647,14 @@ Partial Public Class frmCadastro
                                     ' through fnVerificaAlteracoes, so it may prompt if the screen
                                     ' copy differs from objProduto.
                                     sbNovo()
-                                    sbMsgOk("Produto excluido com sucesso.", "Produto", ImagemMsg.Informativo)
+                                    sbMsgOk("Produto excluido com sucesso.", "Produto", ImagemMsg.Informacao)
                                 Else
-                                    sbMsgOk("Exclusão cancelada, o produto possui movimentações em outras empresas.", "Produto", ImagemMsg.Critico)
+                                    sbMsgOk("Exclusão cancelada, o produto possui movimentações em outras empresas.", "Produto", ImagemMsg.Erro)
                                 End If
 
                                 Exit Do
                             Else
-                                If sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Critico, 0) = vbNo Then
+                                If sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Erro, 0) = vbNo Then
                                     Exit Do
                                 End If
                             End If
@@ -663,10 +663,10 @@ Partial Public Class frmCadastro
 
                     End If
                 Else
-                    sbMsgOk("O produto possui movimentações, não é possível excluir o mesmo.", "Produto", ImagemMsg.Critico)
+                    sbMsgOk("O produto possui movimentações, não é possível excluir o mesmo.", "Produto", ImagemMsg.Erro)
                 End If
             Else
-                sbMsgOk("Nemnhum produto selecionado para exclusão.", "Produto", ImagemMsg.Critico)
+                sbMsgOk("Nemnhum produto selecionado para exclusão.", "Produto", ImagemMsg.Erro)
             End If
 
         Catch ex As Exception

@@ -38,7 +38,7 @@ Partial Public Class frmCadastro
                 End If
                 op = Nothing
             Else
-                MostraMsg.sbMsgOk("Favor informar o código do produto para assim poder associar uma foto.", "Produto", ImagemMsg.blnInformacao)
+                MostraMsg.sbMsgOk("Favor informar o código do produto para assim poder associar uma foto.", "Produto", ImagemMsg.Informacao)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao capturar o centro de custo.", ex)
@@ -126,7 +126,7 @@ Partial Public Class frmCadastro
                     frmNovo = Nothing
                     Exit Do
                 End If
-            Loop While MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.blnInformacao, 0) <> MsgBoxResult.No
+            Loop While MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Informacao, 0) <> MsgBoxResult.No
         Catch ex As Exception
             Throw New Exception("Erro ao chamar a tela de Equivalencias.", ex)
         End Try

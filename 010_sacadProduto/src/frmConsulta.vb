@@ -626,7 +626,7 @@ Public Class frmConsulta
                 sbVerificaLocalidade()
                 sbConsultaLimitador()
             Else
-                MostraMsg.sbMsgOk("Nenhuma localidade selecionada.", "Produto", ImagemMsg.Advertencia)
+                MostraMsg.sbMsgOk("Nenhuma localidade selecionada.", "Produto", ImagemMsg.Alerta)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao buscar a localidade.", ex)
@@ -821,7 +821,7 @@ Public Class frmConsulta
                 negProduto.sbChamarTelaCadastro(CInt(Config.IN_CodEmpresa), Config.Usuario, ojbProdutoSelecionadoComEstoque.CodigoItem)
             Else
                 ojbProdutoSelecionadoComEstoque = Nothing
-                MostraMsg.sbMsgOk("Nenhum Produto selecionado.", "Produto", ImagemMsg.Advertencia)
+                MostraMsg.sbMsgOk("Nenhum Produto selecionado.", "Produto", ImagemMsg.Alerta)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao capturar.", ex)
@@ -848,7 +848,7 @@ Public Class frmConsulta
                 objRetornoCaptura = New basEquivalencia(CType(ojbProdutoSelecionadoComEstoque, basEquivalenciaResumo))
             Else
                 ojbProdutoSelecionadoComEstoque = Nothing
-                MostraMsg.sbMsgOk("Nenhum Produto selecionado.", "Produto", ImagemMsg.Advertencia)
+                MostraMsg.sbMsgOk("Nenhum Produto selecionado.", "Produto", ImagemMsg.Alerta)
             End If
 
         Catch ex As Exception
@@ -1463,7 +1463,7 @@ Public Class frmConsulta
                 custo.ZProcessaCusto(intEmpresa.ToString(), "", "", "6", objProdutoEstoqueResumo(intLimitador + grdProdutos.SelectedRows(0).Index).CodigoItem.ToString(),
                                    intFornecedor.ToString(), "EXC", "0", "0", "0", "0", "", True)
             Else
-                MostraMsg.sbMsgOk("Produto sem Fornecedor definido para o Custo.", "Produto", ImagemMsg.Advertencia)
+                MostraMsg.sbMsgOk("Produto sem Fornecedor definido para o Custo.", "Produto", ImagemMsg.Alerta)
                 Exit Sub
             End If
 

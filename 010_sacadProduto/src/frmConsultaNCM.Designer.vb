@@ -102,8 +102,8 @@ Partial Class frmConsultaNCM
         '
         'btnNovo
         '
-        Me.btnNovo.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro_Esquerda
-        Me.btnNovo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro_Direita
+        Me.btnNovo.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnNovo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnNovo.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnNovo.CorFonte = System.Drawing.Color.Navy
         Me.btnNovo.CorFonteClick = System.Drawing.Color.Navy
@@ -140,8 +140,8 @@ Partial Class frmConsultaNCM
         '
         'btnCapturar
         '
-        Me.btnCapturar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro_Esquerda
-        Me.btnCapturar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro_Direita
+        Me.btnCapturar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnCapturar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnCapturar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnCapturar.CorFonte = System.Drawing.Color.Navy
         Me.btnCapturar.CorFonteClick = System.Drawing.Color.Navy
@@ -178,8 +178,8 @@ Partial Class frmConsultaNCM
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro_Esquerda
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro_Direita
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
@@ -216,8 +216,8 @@ Partial Class frmConsultaNCM
         '
         'btnPesquisar
         '
-        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro_Esquerda
-        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro_Direita
+        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnPesquisar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnPesquisar.CorFonte = System.Drawing.Color.Navy
         Me.btnPesquisar.CorFonteClick = System.Drawing.Color.Navy

@@ -236,10 +236,10 @@ Public Class frmConsultaNCM
                     objNCMSelecionado = New basNCM(objListaNCM.Item(grdNCM.SelectedRows(0).Index))
                     sbSair(True)
                 Else
-                    MostraMsg.sbMsgOk("Nenhum NCM selecionado.", "NCM", ImagemMsg.Atencao)
+                    MostraMsg.sbMsgOk("Nenhum NCM selecionado.", "NCM", ImagemMsg.Alerta)
                 End If
             Else
-                MostraMsg.sbMsgOk("Nenhum NCM selecionado.", "NCM", ImagemMsg.Atencao)
+                MostraMsg.sbMsgOk("Nenhum NCM selecionado.", "NCM", ImagemMsg.Alerta)
             End If
 
         Catch ex As Exception

@@ -661,8 +661,8 @@ Partial Class frmEquivalencias
         '
         'btnSalvar
         '
-        Me.btnSalvar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.EsquerdaCentro
-        Me.btnSalvar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroCentro
+        Me.btnSalvar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnSalvar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSalvar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnSalvar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSalvar.CorFonte = System.Drawing.Color.Navy
@@ -700,8 +700,8 @@ Partial Class frmEquivalencias
         '
         'btnCopiar
         '
-        Me.btnCopiar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.EsquerdaCentro
-        Me.btnCopiar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroCentro
+        Me.btnCopiar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnCopiar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnCopiar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnCopiar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnCopiar.CorFonte = System.Drawing.Color.Navy
@@ -739,8 +739,8 @@ Partial Class frmEquivalencias
         '
         'btnNovo
         '
-        Me.btnNovo.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.EsquerdaCentro
-        Me.btnNovo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroCentro
+        Me.btnNovo.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnNovo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnNovo.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnNovo.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnNovo.CorFonte = System.Drawing.Color.Navy
@@ -778,8 +778,8 @@ Partial Class frmEquivalencias
         '
         'btnExcluir
         '
-        Me.btnExcluir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.EsquerdaCentro
-        Me.btnExcluir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroCentro
+        Me.btnExcluir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnExcluir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnExcluir.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnExcluir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnExcluir.CorFonte = System.Drawing.Color.Navy
@@ -817,8 +817,8 @@ Partial Class frmEquivalencias
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.EsquerdaCentro
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroCentro
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy

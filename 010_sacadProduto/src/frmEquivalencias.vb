@@ -604,7 +604,7 @@ Public Class frmEquivalencias
                             ' A wrong check digit is rejected under CHECA and replaced under
                             ' CALCULA. Any other IN_Digito value accepts the code as typed.
                             If Config.IN_Digito.Trim = "CHECA" Then
-                                MostraMsg.sbMsgOk("Favor informar um código " + Config.IN_TipoCod.Trim + " válido.", "Produto", ImagemMsg.ERRO)
+                                MostraMsg.sbMsgOk("Favor informar um código " + Config.IN_TipoCod.Trim + " válido.", "Produto", ImagemMsg.Erro)
                                 blnValida = False
                             ElseIf Config.IN_Digito.Trim = "CALCULA" Then
                                 Select Case Config.IN_TipoCod.Trim.ToUpper
@@ -764,10 +764,10 @@ Public Class frmEquivalencias
                         ' sbSelcionarEquivalencia has just rebuilt from the saved entry.
                         sbReplicarParaEmpresas(True, strLogin)
 
-                        MostraMsg.sbMsgOk("Equivalência alterada com sucesso.", "Produto", ImagemMsg.OK)
+                        MostraMsg.sbMsgOk("Equivalência alterada com sucesso.", "Produto", ImagemMsg.Sucesso)
                         Exit Do
                     End If
-                Loop While MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.ERRO, 0) <> MsgBoxResult.No
+                Loop While MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Erro, 0) <> MsgBoxResult.No
 
             Else
                 ' Duplicates are checked twice. The database check covers the current branch; the
@@ -804,15 +804,15 @@ Public Class frmEquivalencias
 
                                 sbReplicarParaEmpresas(True, strLogin)
 
-                                MostraMsg.sbMsgOk("Equivalência incluida com sucesso.", "Produto", ImagemMsg.OK)
+                                MostraMsg.sbMsgOk("Equivalência incluida com sucesso.", "Produto", ImagemMsg.Sucesso)
                                 Exit Do
                             End If
-                        Loop While MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.ERRO, 0) <> MsgBoxResult.No
+                        Loop While MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Erro, 0) <> MsgBoxResult.No
                     Else
-                        MostraMsg.sbMsgOk("A equivalência ja existe, favor utilizar outro código ou tipo de preço.", "Produto", ImagemMsg.ERRO)
+                        MostraMsg.sbMsgOk("A equivalência ja existe, favor utilizar outro código ou tipo de preço.", "Produto", ImagemMsg.Erro)
                     End If
                 Else
-                    MostraMsg.sbMsgOk("A equivalência ja existe, favor utilizar outro código ou tipo de preço.", "Produto", ImagemMsg.ERRO)
+                    MostraMsg.sbMsgOk("A equivalência ja existe, favor utilizar outro código ou tipo de preço.", "Produto", ImagemMsg.Erro)
                 End If
             End If
         Catch ex As Exception
@@ -830,7 +830,7 @@ Public Class frmEquivalencias
                 ' Movement is checked here only for objProduto.Empresa. Other branches are left to
                 ' fnDeletarEquivalenciaEmpresas.
                 If Not objNegocio.fnVerificaMovimentacaoEquivalencia(objProduto.Empresa, objEquivalenciaSelecionada.Equivalencia) Then
-                    If MostraMsg.sbMsgSimNao("Deseja realmente excluir esta equivalencia?", "Produto", ImagemMsg.OK) = MsgBoxResult.Yes Then
+                    If MostraMsg.sbMsgSimNao("Deseja realmente excluir esta equivalencia?", "Produto", ImagemMsg.Sucesso) = MsgBoxResult.Yes Then
                         Dim strLogin As String
                         Do
                             If sa_seg_Seguranca.negSeguranca.fnChecaSeguranca(Empresa, Usuario, "PJOLEMAT", "EXCLUI") = False Then
@@ -859,23 +859,23 @@ Public Class frmEquivalencias
                                     sbNovo()
                                     objDataBidingLista.ResetBindings(True)
 
-                                    MostraMsg.sbMsgOk("Equivalencia excluida com sucesso.", "Produto", ImagemMsg.OK)
+                                    MostraMsg.sbMsgOk("Equivalencia excluida com sucesso.", "Produto", ImagemMsg.Sucesso)
 
                                 Else
-                                    MostraMsg.sbMsgOk("Exclusão cancelada, o produto possui movimentações em outras empresas.", "Produto", ImagemMsg.ERRO)
+                                    MostraMsg.sbMsgOk("Exclusão cancelada, o produto possui movimentações em outras empresas.", "Produto", ImagemMsg.Erro)
                                 End If
 
                                 ' Exit Do runs on both outcomes, so a cancelled delete does not
                                 ' bring back the permission prompt.
                                 Exit Do
                             End If
-                        Loop While MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.ERRO, 0) <> MsgBoxResult.No
+                        Loop While MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Erro, 0) <> MsgBoxResult.No
                     End If
                 Else
-                    MostraMsg.sbMsgOk("O produto possui movimentações, não é possível excluir o mesmo.", "Produto", ImagemMsg.ERRO)
+                    MostraMsg.sbMsgOk("O produto possui movimentações, não é possível excluir o mesmo.", "Produto", ImagemMsg.Erro)
                 End If
             Else
-                MostraMsg.sbMsgOk("Nenhuma equivalencia selecionada.", "Produto", ImagemMsg.ERRO)
+                MostraMsg.sbMsgOk("Nenhuma equivalencia selecionada.", "Produto", ImagemMsg.Erro)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao Excluir.", ex)
@@ -913,7 +913,7 @@ Public Class frmEquivalencias
                     ' dialog is still shown.
                     If p_blnMostraMensagem Then
                         'Exibir a mensagem com a Confirmação
-                        If MostraMsg.sbMsgSimNao("Deseja copiar a equivalência para as outras empresas?", "Produto", ImagemMsg.SemImagem) = MsgBoxResult.Yes Then
+                        If MostraMsg.sbMsgSimNao("Deseja copiar a equivalência para as outras empresas?", "Produto", ImagemMsg.Nenhuma) = MsgBoxResult.Yes Then
                             blnReplicar = True
                         End If
                     Else
@@ -938,10 +938,10 @@ Public Class frmEquivalencias
                         End If
                     End If
                 ElseIf p_blnMostraMensagem Then
-                    MostraMsg.sbMsgOk("Não há empresas configuradas para replicação.", "Produto", ImagemMsg.ERRO)
+                    MostraMsg.sbMsgOk("Não há empresas configuradas para replicação.", "Produto", ImagemMsg.Erro)
                 End If
             ElseIf p_blnMostraMensagem Then
-                MostraMsg.sbMsgOk("Não há empresas configuradas para replicação.", "Produto", ImagemMsg.ERRO)
+                MostraMsg.sbMsgOk("Não há empresas configuradas para replicação.", "Produto", ImagemMsg.Erro)
             End If
 
 
@@ -964,7 +964,7 @@ Public Class frmEquivalencias
                     Dim blnExclui As Boolean = False
                     If p_blnMostraMensagem Then
                         'Exibir a mensagem com a Confirmação
-                        If MostraMsg.sbMsgSimNao("Deseja excluir a equivalência nas outras empresas?", "Produto", ImagemMsg.SemImagem) = MsgBoxResult.Yes Then
+                        If MostraMsg.sbMsgSimNao("Deseja excluir a equivalência nas outras empresas?", "Produto", ImagemMsg.Nenhuma) = MsgBoxResult.Yes Then
                             blnExclui = True
                         End If
                     Else
@@ -986,10 +986,10 @@ Public Class frmEquivalencias
                         End If
                     End If
                 ElseIf p_blnMostraMensagem Then
-                    MostraMsg.sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.ERRO)
+                    MostraMsg.sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.Erro)
                 End If
             ElseIf p_blnMostraMensagem Then
-                MostraMsg.sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.ERRO)
+                MostraMsg.sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.Erro)
             End If
 
             ' Stays False unless fnDeletarEquivalenciaEmpresas ran and returned True.

@@ -272,7 +272,7 @@ Public Class frmFiltros
             If txtGrupo1.Text <> "" Then
                 objGrupos = objNegGrupo.fnConsulta01(Configuracao.Config.Empresa, 1, txtGrupo1.Text)
                 If objGrupos.Count = 0 Then
-                    sa_glo_Componentes.MostraMsg.sbMsgOk("Código de grupo não existente.", "Filtros", sa_glo_Componentes.ImagemMsg.Error)
+                    sa_glo_Componentes.MostraMsg.sbMsgOk("Código de grupo não existente.", "Filtros", sa_glo_Componentes.ImagemMsg.Erro)
                     txtGrupo1.Text = ""
                     txtGrupo1Descricao.Text = ""
                 Else
@@ -306,7 +306,7 @@ Public Class frmFiltros
             If txtGrupo2.Text <> "" Then
                 objGrupos = objNegGrupo.fnConsulta01(Configuracao.Config.Empresa, 2, txtGrupo2.Text)
                 If objGrupos.Count = 0 Then
-                    sa_glo_Componentes.MostraMsg.sbMsgOk("Código de grupo não existente.", "Filtros", sa_glo_Componentes.ImagemMsg.Error)
+                    sa_glo_Componentes.MostraMsg.sbMsgOk("Código de grupo não existente.", "Filtros", sa_glo_Componentes.ImagemMsg.Erro)
                     txtGrupo2.Text = ""
                     txtGrupo2Descricao.Text = ""
                 Else
@@ -339,7 +339,7 @@ Public Class frmFiltros
             If txtGrupo3.Text <> "" Then
                 objGrupos = objNegGrupo.fnConsulta01(Configuracao.Config.Empresa, 3, txtGrupo3.Text)
                 If objGrupos.Count = 0 Then
-                    sa_glo_Componentes.MostraMsg.sbMsgOk("Código de grupo não existente.", "Filtros", sa_glo_Componentes.ImagemMsg.Error)
+                    sa_glo_Componentes.MostraMsg.sbMsgOk("Código de grupo não existente.", "Filtros", sa_glo_Componentes.ImagemMsg.Erro)
                     txtGrupo3.Text = ""
                     txtGrupo3Descricao.Text = ""
                 Else
@@ -372,7 +372,7 @@ Public Class frmFiltros
             If txtGrupo4.Text <> "" Then
                 objGrupos = objNegGrupo.fnConsulta01(Configuracao.Config.Empresa, 4, txtGrupo4.Text)
                 If objGrupos.Count = 0 Then
-                    sa_glo_Componentes.MostraMsg.sbMsgOk("Código de grupo não existente.", "Filtros", sa_glo_Componentes.ImagemMsg.Error)
+                    sa_glo_Componentes.MostraMsg.sbMsgOk("Código de grupo não existente.", "Filtros", sa_glo_Componentes.ImagemMsg.Erro)
                     txtGrupo4.Text = ""
                     txtGrupo4Descricao.Text = ""
                 Else

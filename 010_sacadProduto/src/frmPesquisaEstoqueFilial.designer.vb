@@ -62,8 +62,8 @@ Partial Class frmPesquisaEstoqueFilial
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.EsquerdaAEsquerda
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.EsquerdaAEsquerda
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

@@ -143,7 +143,7 @@ Partial Class frmRelatorioProdutosSemMovimento
         'btnConsultar
         '
         Me.btnConsultar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
-        Me.btnConsultar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Inferior
+        Me.btnConsultar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.btnConsultar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnConsultar.CorFonte = System.Drawing.Color.Navy
         Me.btnConsultar.CorFonteClick = System.Drawing.Color.Navy
@@ -185,7 +185,7 @@ Partial Class frmRelatorioProdutosSemMovimento
         'bntGerarTxt
         '
         Me.bntGerarTxt.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.bntGerarTxt.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Inferior
+        Me.bntGerarTxt.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.bntGerarTxt.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.bntGerarTxt.CorFonte = System.Drawing.Color.Navy
         Me.bntGerarTxt.CorFonteClick = System.Drawing.Color.Navy
@@ -223,7 +223,7 @@ Partial Class frmRelatorioProdutosSemMovimento
         'bntGimprimir
         '
         Me.bntGimprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.bntGimprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Inferior
+        Me.bntGimprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.bntGimprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.bntGimprimir.CorFonte = System.Drawing.Color.Navy
         Me.bntGimprimir.CorFonteClick = System.Drawing.Color.Navy
@@ -261,7 +261,7 @@ Partial Class frmRelatorioProdutosSemMovimento
         'btnGpdf
         '
         Me.btnGpdf.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnGpdf.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Inferior
+        Me.btnGpdf.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.btnGpdf.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnGpdf.CorFonte = System.Drawing.Color.Navy
         Me.btnGpdf.CorFonteClick = System.Drawing.Color.Navy
@@ -299,7 +299,7 @@ Partial Class frmRelatorioProdutosSemMovimento
         'btnSair
         '
         Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Inferior
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

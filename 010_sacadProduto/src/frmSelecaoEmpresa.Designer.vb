@@ -117,8 +117,8 @@ Partial Class frmSelecaoEmpresa
         '
         'btnOk
         '
-        Me.btnOk.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.eEsquerda
-        Me.btnOk.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.eDireita
+        Me.btnOk.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnOk.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnOk.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnOk.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnOk.CorFonte = System.Drawing.Color.Navy
@@ -156,8 +156,8 @@ Partial Class frmSelecaoEmpresa
         '
         'btnCancelar
         '
-        Me.btnCancelar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.eEsquerda
-        Me.btnCancelar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.eDireita
+        Me.btnCancelar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnCancelar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnCancelar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnCancelar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnCancelar.CorFonte = System.Drawing.Color.Navy

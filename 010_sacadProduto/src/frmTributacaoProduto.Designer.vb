@@ -76,8 +76,8 @@ Partial Class frmTributacaoProduto
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
@@ -147,8 +147,8 @@ Partial Class frmTributacaoProduto
         '
         'bntSituacoes
         '
-        Me.bntSituacoes.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
-        Me.bntSituacoes.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
+        Me.bntSituacoes.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.bntSituacoes.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.bntSituacoes.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.bntSituacoes.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.bntSituacoes.CorFonte = System.Drawing.Color.Navy
@@ -186,8 +186,8 @@ Partial Class frmTributacaoProduto
         '
         'bntTributacoes
         '
-        Me.bntTributacoes.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
-        Me.bntTributacoes.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
+        Me.bntTributacoes.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.bntTributacoes.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.bntTributacoes.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.bntTributacoes.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.bntTributacoes.CorFonte = System.Drawing.Color.Navy

@@ -492,7 +492,7 @@ REDO:
 
             Else
                 'verifica se quer tentar novamente
-                If MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Atencao, 0) <> MsgBoxResult.No Then
+                If MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Alerta, 0) <> MsgBoxResult.No Then
                     'tenta novamente
                     GoTo REDO
                 End If
@@ -523,7 +523,7 @@ REDO:
 
             Else
                 'verifica se quer tentar novamente
-                If MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Atencao, 0) <> MsgBoxResult.No Then
+                If MostraMsg.sbMsgSimNao("Usuário sem permissão. Deseja tentar novamente?", "Produto", ImagemMsg.Alerta, 0) <> MsgBoxResult.No Then
                     'tenta novamente
                     GoTo REDO
                 End If

@@ -209,8 +209,8 @@ Partial Class frmBoleto
         '
         'btnPesquisar
         '
-        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Topo
-        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Baixo
+        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Top
+        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.btnPesquisar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnPesquisar.CorFonte = System.Drawing.Color.Navy
         Me.btnPesquisar.CorFonteClick = System.Drawing.Color.Navy
@@ -350,7 +350,7 @@ Partial Class frmBoleto
         '
         'btnPdf
         '
-        Me.btnPdf.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Topo
+        Me.btnPdf.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Top
         Me.btnPdf.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnPdf.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnPdf.CorFonte = System.Drawing.Color.Navy
@@ -388,7 +388,7 @@ Partial Class frmBoleto
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Topo
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Top
         Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
@@ -426,7 +426,7 @@ Partial Class frmBoleto
         '
         'btnGerar
         '
-        Me.btnGerar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Topo
+        Me.btnGerar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Top
         Me.btnGerar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnGerar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnGerar.CorFonte = System.Drawing.Color.Navy

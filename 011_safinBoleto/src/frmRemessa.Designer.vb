@@ -223,8 +223,8 @@ Partial Class frmRemessa
         '
         'btnPesquisar
         '
-        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MI
-        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MD
+        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnPesquisar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnPesquisar.CorFonte = System.Drawing.Color.Navy
         Me.btnPesquisar.CorFonteClick = System.Drawing.Color.Navy
@@ -364,8 +364,8 @@ Partial Class frmRemessa
         '
         'btnGerar
         '
-        Me.btnGerar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MI
-        Me.btnGerar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.ME
+        Me.btnGerar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnGerar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnGerar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnGerar.CorFonte = System.Drawing.Color.Navy
         Me.btnGerar.CorFonteClick = System.Drawing.Color.Navy
@@ -402,8 +402,8 @@ Partial Class frmRemessa
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MI
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.ME
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

@@ -201,7 +201,7 @@ Public Class frmRemessa
                 lblQuantidadeSelecionados.Text = "Quantidade Selecionados:  0"
                 lblValorTotalSelecionados.Text = "Valor Total Selecionados:  0"
                 If exibirMensagem Then
-                    MostraMsg.sbMsgOk("Sem dados.", "AVISO", ImagemMsg.Grave)
+                    MostraMsg.sbMsgOk("Sem dados.", "AVISO", ImagemMsg.Erro)
                 End If
                 objBoletos = New List(Of clsBoletoRemessaResumo)
                 objDataBind.DataSource = objBoletos
@@ -283,7 +283,7 @@ Public Class frmRemessa
                     ' state after generation. This also clears the selection.
                     sbPesquisar(False)
                     MostraMsg.sbFinalizaMsgAguarde()
-                    MostraMsg.sbMsgOk("Remessa gerada com sucesso.", "Elroro", ImagemMsg.Information)
+                    MostraMsg.sbMsgOk("Remessa gerada com sucesso.", "Elroro", ImagemMsg.Informacao)
                 End If
             Else
                 MostraMsg.sbFinalizaMsgAguarde()

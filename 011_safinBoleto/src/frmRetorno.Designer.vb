@@ -108,8 +108,8 @@ Partial Class frmRetorno
         '
         'btnImprimir
         '
-        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
-        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImprimir.CorFonte = System.Drawing.Color.Navy
         Me.btnImprimir.CorFonteClick = System.Drawing.Color.Navy
@@ -146,8 +146,8 @@ Partial Class frmRetorno
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
@@ -184,8 +184,8 @@ Partial Class frmRetorno
         '
         'btnImportar
         '
-        Me.btnImportar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
-        Me.btnImportar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.btnImportar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnImportar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnImportar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImportar.CorFonte = System.Drawing.Color.Navy
         Me.btnImportar.CorFonteClick = System.Drawing.Color.Navy
@@ -222,8 +222,8 @@ Partial Class frmRetorno
         '
         'btnBuscarArquivo
         '
-        Me.btnBuscarArquivo.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
-        Me.btnBuscarArquivo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.btnBuscarArquivo.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnBuscarArquivo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnBuscarArquivo.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnBuscarArquivo.CorFonte = System.Drawing.Color.Navy
         Me.btnBuscarArquivo.CorFonteClick = System.Drawing.Color.Navy

@@ -117,7 +117,7 @@ Public Class frmGerarSintegra
                     ' The Original option passes True; the Rectifying option passes False.
                     objNegocio.sbGerarArquivo(datInicial, datFinal, strNomeArquivo, optArquivoOriginal.Checked, chkGerarInventario.Checked, False)
 
-                    MostraMsg.sbMsgOk("Arquivo gerado com sucesso: " & strNomeArquivo, "Gerador do Arquivo Sintegra.", ImagemMsg.Information)
+                    MostraMsg.sbMsgOk("Arquivo gerado com sucesso: " & strNomeArquivo, "Gerador do Arquivo Sintegra.", ImagemMsg.Informacao)
 
                     sbCarregarCriticas(objNegocio.Criticas)
 
@@ -127,7 +127,7 @@ Public Class frmGerarSintegra
 
             Else
 
-                MostraMsg.sbMsgOk("Data inicial não pode ser maior que a data final.", "Gerador do Arquivo sintegra.", ImagemMsg.Exclamation)
+                MostraMsg.sbMsgOk("Data inicial não pode ser maior que a data final.", "Gerador do Arquivo sintegra.", ImagemMsg.Alerta)
 
             End If
 
@@ -135,7 +135,7 @@ Public Class frmGerarSintegra
             ' A trimmed message of exactly "97" is shown as a "not generated" warning instead of
             ' being raised as an error.
             If ex.Message.Trim = "97" Then
-                MostraMsg.sbMsgOk("Arquivo não gerado.", "Gerador do Arquivo sintegra.", ImagemMsg.Exclamation)
+                MostraMsg.sbMsgOk("Arquivo não gerado.", "Gerador do Arquivo sintegra.", ImagemMsg.Alerta)
             Else
                 Throw New Exception("Erro ao gerar o arquivo sintegra.", ex)
             End If
@@ -182,7 +182,7 @@ Public Class frmGerarSintegra
 
                     strArquivo.Close()
 
-                    MostraMsg.sbMsgOk("Críticas salvas." & vbNewLine & Save_File_Dialog.FileName, "Escrituração", ImagemMsg.Information)
+                    MostraMsg.sbMsgOk("Críticas salvas." & vbNewLine & Save_File_Dialog.FileName, "Escrituração", ImagemMsg.Informacao)
 
                 End If
 
@@ -191,7 +191,7 @@ Public Class frmGerarSintegra
 
             Else
 
-                MostraMsg.sbMsgOk("Não há críticas para salvar.", "Escrituração", ImagemMsg.Information)
+                MostraMsg.sbMsgOk("Não há críticas para salvar.", "Escrituração", ImagemMsg.Informacao)
 
             End If
 

@@ -73,8 +73,8 @@ Partial Class frmRelatorioMelhoresFornecedoresPorCompra
         '
         'btnImprimir
         '
-        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
+        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImprimir.CorFonte = System.Drawing.Color.Navy
         Me.btnImprimir.CorFonteClick = System.Drawing.Color.Navy
@@ -111,8 +111,8 @@ Partial Class frmRelatorioMelhoresFornecedoresPorCompra
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
@@ -329,8 +329,8 @@ Partial Class frmRelatorioMelhoresFornecedoresPorCompra
         '
         'btnGerarArquivo
         '
-        Me.btnGerarArquivo.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.btnGerarArquivo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
+        Me.btnGerarArquivo.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnGerarArquivo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnGerarArquivo.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnGerarArquivo.CorFonte = System.Drawing.Color.Navy
         Me.btnGerarArquivo.CorFonteClick = System.Drawing.Color.Navy

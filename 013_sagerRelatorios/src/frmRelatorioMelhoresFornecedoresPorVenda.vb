@@ -162,7 +162,7 @@ Public Class frmRelatorioMelhoresFornecedoresPorVenda
                             lblDatas = "Por Mês:"
                         Else
                             MostraMsg.sbFinalizaMsgAguarde()
-                            MostraMsg.sbMsgOk("Preencher o campo de data selecionado!", "Fornecedores por Venda", ImagemMsg.Exclamacao)
+                            MostraMsg.sbMsgOk("Preencher o campo de data selecionado!", "Fornecedores por Venda", ImagemMsg.Alerta)
                         End If
                     ElseIf rdTipoConsultaPorAno.Checked = True Then
                         If txtAno.Text <> "" Then
@@ -173,7 +173,7 @@ Public Class frmRelatorioMelhoresFornecedoresPorVenda
                             lblDatas = "Por Ano:"
                         Else
                             MostraMsg.sbFinalizaMsgAguarde()
-                            MostraMsg.sbMsgOk("Preencher o campo de data selecionado!", "Fornecedores por Venda", ImagemMsg.Exclamacao)
+                            MostraMsg.sbMsgOk("Preencher o campo de data selecionado!", "Fornecedores por Venda", ImagemMsg.Alerta)
                         End If
                     End If
                     ' An unassigned String is Nothing, and VB compares Nothing equal to "". So
@@ -253,16 +253,16 @@ Public Class frmRelatorioMelhoresFornecedoresPorVenda
                             End If
                         Else
                             MostraMsg.sbFinalizaMsgAguarde()
-                            MostraMsg.sbMsgOk("Nenhum registro encontrado!", "Fornecedores por Venda", ImagemMsg.Exclamacao)
+                            MostraMsg.sbMsgOk("Nenhum registro encontrado!", "Fornecedores por Venda", ImagemMsg.Alerta)
                         End If
                     End If
                 Else
                     MostraMsg.sbFinalizaMsgAguarde()
-                    MostraMsg.sbMsgOk("Preencher os Tipos de Movimentos!", "Relatório de Melhores Fornecedores por Venda", ImagemMsg.Exclamacao)
+                    MostraMsg.sbMsgOk("Preencher os Tipos de Movimentos!", "Relatório de Melhores Fornecedores por Venda", ImagemMsg.Alerta)
                 End If
             Else
                 MostraMsg.sbFinalizaMsgAguarde()
-                MostraMsg.sbMsgOk("Preencher o número de fornecedores no relatorio!", "Relatório de Melhores Fornecedores por Venda", ImagemMsg.Exclamacao)
+                MostraMsg.sbMsgOk("Preencher o número de fornecedores no relatorio!", "Relatório de Melhores Fornecedores por Venda", ImagemMsg.Alerta)
             End If
             ' This runs on every path, so the wait message never stays open after a validation
             ' message or a finished report.

@@ -139,8 +139,8 @@ Partial Class frmMenuElroro
         '
         'btnLimpar
         '
-        Me.btnLimpar.AlinharImagem = Botao.Botao.eAlinhar.EsqCent
-        Me.btnLimpar.AlinharTexto = Botao.Botao.eAlinhar.DirCent
+        Me.btnLimpar.AlinharImagem = Botao.Botao.eAlinhar.Esquerda
+        Me.btnLimpar.AlinharTexto = Botao.Botao.eAlinhar.Direita
         Me.btnLimpar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnLimpar.CorFonte = System.Drawing.Color.Navy
         Me.btnLimpar.CorFonteClick = System.Drawing.Color.Navy
@@ -288,8 +288,8 @@ Partial Class frmMenuElroro
         '
         'btnSalvar
         '
-        Me.btnSalvar.AlinharImagem = Botao.Botao.eAlinhar.EsqCent
-        Me.btnSalvar.AlinharTexto = Botao.Botao.eAlinhar.DirCent
+        Me.btnSalvar.AlinharImagem = Botao.Botao.eAlinhar.Esquerda
+        Me.btnSalvar.AlinharTexto = Botao.Botao.eAlinhar.Direita
         Me.btnSalvar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSalvar.CorFonte = System.Drawing.Color.Navy
         Me.btnSalvar.CorFonteClick = System.Drawing.Color.Navy
@@ -326,8 +326,8 @@ Partial Class frmMenuElroro
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = Botao.Botao.eAlinhar.EsqCent
-        Me.btnSair.AlinharTexto = Botao.Botao.eAlinhar.DirCent
+        Me.btnSair.AlinharImagem = Botao.Botao.eAlinhar.Esquerda
+        Me.btnSair.AlinharTexto = Botao.Botao.eAlinhar.Direita
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

@@ -250,7 +250,7 @@ Friend Class frmMenuElroro
 
                 sbLimpar()
             Else
-                sbMsgOk("Menu inválido.", negMenuElroro.NomeAplicacao, ImagemMsg.Critico)
+                sbMsgOk("Menu inválido.", negMenuElroro.NomeAplicacao, ImagemMsg.Erro)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao carregar os menus.", ex)

@@ -815,7 +815,7 @@ Public Class frmDevolucao
             ' Keeps sbSair from clearing the screen, so the caller can still read
             ' DocumentoDevolvido.
             blnFaturamento = True
-            Call sbMsgOk("Devolução realizada com sucesso. Documento : " & objNovoDocumento.Seq, "NF-e", ImagemMsg.Confirmacao)
+            Call sbMsgOk("Devolução realizada com sucesso. Documento : " & objNovoDocumento.Seq, "NF-e", ImagemMsg.Pergunta)
         Catch ex As Exception
             Throw ex
         End Try

@@ -59,7 +59,7 @@ Partial Public Class frmImportacao
                 Else
 
                     ' Mostra mensagem
-                    MostraMsg.sbMsgOk("Tipo de movimento não encontrado!", negDocumento.NomeDaAplicacao, ImagemMsg.Atencao)
+                    MostraMsg.sbMsgOk("Tipo de movimento não encontrado!", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta)
 
                     ' Limpar descrição
                     txtTipoMovDescricao.Text = ""
@@ -125,7 +125,7 @@ Partial Public Class frmImportacao
                         Else
 
                             ' Mostra mensagem
-                            MostraMsg.sbMsgOk("O CFOP não é relacionado com o tipo de movimento selecionado.", negDocumento.NomeDaAplicacao, ImagemMsg.Atencao)
+                            MostraMsg.sbMsgOk("O CFOP não é relacionado com o tipo de movimento selecionado.", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta)
 
                         End If
 
@@ -134,14 +134,14 @@ Partial Public Class frmImportacao
                 Else
 
                     ' Mostra mensagem
-                    MostraMsg.sbMsgOk("O CFOP não é de Entrada!", negDocumento.NomeDaAplicacao, ImagemMsg.Atencao)
+                    MostraMsg.sbMsgOk("O CFOP não é de Entrada!", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta)
 
                 End If
 
             Else
 
                 ' Mostra mensagem
-                MostraMsg.sbMsgOk("CFOP não encontrado!", negDocumento.NomeDaAplicacao, ImagemMsg.Atencao)
+                MostraMsg.sbMsgOk("CFOP não encontrado!", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta)
 
             End If
 
@@ -271,7 +271,7 @@ Partial Public Class frmImportacao
                     Else
 
                         ' Mostra mensagem
-                        MostraMsg.sbMsgOk("O CFOP não é relacionado com o tipo de movimento selecionado.", negDocumento.NomeDaAplicacao, ImagemMsg.Atencao)
+                        MostraMsg.sbMsgOk("O CFOP não é relacionado com o tipo de movimento selecionado.", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta)
 
                     End If
 
@@ -279,14 +279,14 @@ Partial Public Class frmImportacao
                 Else
 
                     ' Mostra mensagem
-                    MostraMsg.sbMsgOk("O CFOP não é de Entrada!", negDocumento.NomeDaAplicacao, ImagemMsg.Atencao)
+                    MostraMsg.sbMsgOk("O CFOP não é de Entrada!", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta)
 
                 End If
 
             Else
 
                 ' Mostra mensagem
-                MostraMsg.sbMsgOk("CFOP não encontrado!", negDocumento.NomeDaAplicacao, ImagemMsg.Atencao)
+                MostraMsg.sbMsgOk("CFOP não encontrado!", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta)
 
             End If
 
@@ -376,7 +376,7 @@ Partial Public Class frmImportacao
             ' Val reads only the leading number in the text and treats only "." as a decimal
             ' separator. For example, "150,75" compares as 150.
             If Val(txtDesconto.Text) > Val(txtTotalNota.Text) Then
-                MostraMsg.sbMsgOk("O valor máximo de desconto não pode ser maior que nota.", negDocumento.NomeDaAplicacao, ImagemMsg.Atencao)
+                MostraMsg.sbMsgOk("O valor máximo de desconto não pode ser maior que nota.", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta)
                 ' An excessive discount is reset to 0, not capped at the note total. The footer
                 ' totals are not recalculated on this path.
                 objDocumento.Valdesc = 0
@@ -512,7 +512,7 @@ Partial Public Class frmImportacao
 
                 Dim intItem As Integer = grdItens.CurrentRow.Index
 
-                If MostraMsg.sbMsgSimNao("Realmente deseja excluir o item " & objItens(intItem).Descricao & "?", negDocumento.NomeDaAplicacao, ImagemMsg.Atencao, 0) = vbYes Then
+                If MostraMsg.sbMsgSimNao("Realmente deseja excluir o item " & objItens(intItem).Descricao & "?", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta, 0) = vbYes Then
 
                     ' Atualizar grid
                     objItens.RemoveAt(intItem)

@@ -155,7 +155,7 @@ Partial Public Class frmImportacao
         Try
 
             ' Nothing on the form changes unless the user answers Yes.
-            If MostraMsg.sbMsgSimNao("Essa opção irá apagar todos os dados da tela." & vbTab & " Deseja prosseguir?", negDocumento.NomeDaAplicacao, ImagemMsg.SimNao, 0) = MsgBoxResult.Yes Then
+            If MostraMsg.sbMsgSimNao("Essa opção irá apagar todos os dados da tela." & vbTab & " Deseja prosseguir?", negDocumento.NomeDaAplicacao, ImagemMsg.Pergunta, 0) = MsgBoxResult.Yes Then
 
                 Titulo1.Texto = ""
 

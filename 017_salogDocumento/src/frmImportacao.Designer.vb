@@ -1022,7 +1022,7 @@ Partial Class frmImportacao
         'btnIncluir
         '
         Me.btnIncluir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnIncluir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DIREITA
+        Me.btnIncluir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnIncluir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnIncluir.CorFonte = System.Drawing.Color.Navy
         Me.btnIncluir.CorFonteClick = System.Drawing.Color.Navy
@@ -1060,7 +1060,7 @@ Partial Class frmImportacao
         'btnFaturar
         '
         Me.btnFaturar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnFaturar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DIREITA
+        Me.btnFaturar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnFaturar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnFaturar.CorFonte = System.Drawing.Color.Navy
         Me.btnFaturar.CorFonteClick = System.Drawing.Color.Navy
@@ -1098,7 +1098,7 @@ Partial Class frmImportacao
         'btnAlterar
         '
         Me.btnAlterar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnAlterar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DIREITA
+        Me.btnAlterar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnAlterar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnAlterar.CorFonte = System.Drawing.Color.Navy
         Me.btnAlterar.CorFonteClick = System.Drawing.Color.Navy
@@ -1136,7 +1136,7 @@ Partial Class frmImportacao
         'btnExcluir
         '
         Me.btnExcluir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnExcluir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DIREITA
+        Me.btnExcluir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnExcluir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnExcluir.CorFonte = System.Drawing.Color.Navy
         Me.btnExcluir.CorFonteClick = System.Drawing.Color.Navy
@@ -1174,7 +1174,7 @@ Partial Class frmImportacao
         'btnObservacao
         '
         Me.btnObservacao.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnObservacao.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DIREITA
+        Me.btnObservacao.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnObservacao.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnObservacao.CorFonte = System.Drawing.Color.Navy
         Me.btnObservacao.CorFonteClick = System.Drawing.Color.Navy
@@ -1212,7 +1212,7 @@ Partial Class frmImportacao
         'btnDuplicatas
         '
         Me.btnDuplicatas.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnDuplicatas.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DIREITA
+        Me.btnDuplicatas.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnDuplicatas.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnDuplicatas.CorFonte = System.Drawing.Color.Navy
         Me.btnDuplicatas.CorFonteClick = System.Drawing.Color.Navy
@@ -1272,7 +1272,7 @@ Partial Class frmImportacao
         'btnNovo
         '
         Me.btnNovo.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnNovo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DIREITA
+        Me.btnNovo.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnNovo.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnNovo.CorFonte = System.Drawing.Color.Navy
         Me.btnNovo.CorFonteClick = System.Drawing.Color.Navy

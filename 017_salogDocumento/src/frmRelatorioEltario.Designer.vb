@@ -132,7 +132,7 @@ Partial Class frmRelatorioEltario
         '
         'btnVisualizar
         '
-        Me.btnVisualizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MaisEsquerda
+        Me.btnVisualizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnVisualizar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnVisualizar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnVisualizar.CorFonte = System.Drawing.Color.Navy
@@ -170,7 +170,7 @@ Partial Class frmRelatorioEltario
         '
         'btnImprimir
         '
-        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MaisEsquerda
+        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImprimir.CorFonte = System.Drawing.Color.Navy
@@ -208,7 +208,7 @@ Partial Class frmRelatorioEltario
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MaisEsquerda
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy

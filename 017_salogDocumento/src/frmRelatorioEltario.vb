@@ -122,10 +122,10 @@ Public Class frmRelatorioEltario
                                        }
                                             ).ToList()
                 Else
-                    sa_glo_Componentes.MostraMsg.sbMsgOk("Não há dados de acordo com os filtros selecionados.", "Relatório ELTARIO", sa_glo_Componentes.ImagemMsg.erro)
+                    sa_glo_Componentes.MostraMsg.sbMsgOk("Não há dados de acordo com os filtros selecionados.", "Relatório ELTARIO", sa_glo_Componentes.ImagemMsg.Erro)
                 End If
             Else
-                sa_glo_Componentes.MostraMsg.sbMsgOk("A data final não pode ser menor que a inicial.", "Relatório ELTARIO", sa_glo_Componentes.ImagemMsg.erro)
+                sa_glo_Componentes.MostraMsg.sbMsgOk("A data final não pode ser menor que a inicial.", "Relatório ELTARIO", sa_glo_Componentes.ImagemMsg.Erro)
                 dtDataInicial.Focus()
             End If
         Catch ex As Exception

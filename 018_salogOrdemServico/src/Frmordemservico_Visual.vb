@@ -208,7 +208,7 @@ Partial Class frmOrdemServico
             If Not blItemServico Then
                 Dim strMensagem As String = "É necessário informar ao menos um item de serviço"
 
-                MostraMsg.sbMsgOk(strMensagem, "AVISO", ImagemMsg.Advertencia, ImagemMsg.Nenhum)
+                MostraMsg.sbMsgOk(strMensagem, "AVISO", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
             End If
         End If
 
@@ -228,7 +228,7 @@ Partial Class frmOrdemServico
                     txtVendedor.Focus()
                     txtVendedor.Enabled = True
                     Dim strMensagem As String = "Favor preencher o Técnico."
-                    MostraMsg.sbMsgOk(strMensagem, "Ordem de Serviço", ImagemMsg.Advertencia, ImagemMsg.Nenhum)
+                    MostraMsg.sbMsgOk(strMensagem, "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                     Return False
                 Else
                     If p_ordemServico.Status.Trim <> "CANCELADA" And p_ordemServico.Status.Trim <> "ENTREGUE CANCELADO" Then

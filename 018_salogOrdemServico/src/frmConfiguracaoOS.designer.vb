@@ -92,8 +92,8 @@ Partial Class frmConfiguracaoOS
         '
         'btnSalvar
         '
-        Me.btnSalvar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
-        Me.btnSalvar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
+        Me.btnSalvar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnSalvar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSalvar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSalvar.CorFonte = System.Drawing.Color.Navy
         Me.btnSalvar.CorFonteClick = System.Drawing.Color.Navy
@@ -131,8 +131,8 @@ Partial Class frmConfiguracaoOS
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

@@ -242,7 +242,7 @@ Friend Class frmConfiguracaoOS
             ' branch, where anything that is not ComercioNFe is checked as ServicoNFe.
             If p_tipoComercioServico = TipoComercioServico.Comercio OrElse p_tipoComercioServico = TipoComercioServico.Servico Then
                 If Not IsNumeric(p_strTipoMovimento) Then
-                    sbMsgOk("Tipo de movimento inválido.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                    sbMsgOk("Tipo de movimento inválido.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                     Exit Function
                 Else
                     ' Only the first record returned is checked. Nothing means the code does not
@@ -250,11 +250,11 @@ Friend Class frmConfiguracaoOS
                     Dim objTpMov As sa_cad_TipoMovimento.basTipoMovimento = New sa_cad_TipoMovimento.negTipoMovimento(Configuracao.Config.Empresa, Configuracao.Config.Usuario).fnConsulta01(Configuracao.Config.Empresa, p_strTipoMovimento).FirstOrDefault()
                     If p_tipoComercioServico = TipoComercioServico.Comercio Then
                         If objTpMov Is Nothing Then
-                            sbMsgOk("Tipo de movimento de Comércio inexistente.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                            sbMsgOk("Tipo de movimento de Comércio inexistente.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                             Exit Function
                         Else
                             If Not objTpMov.Tpsercom.Trim() = "2" Then
-                                sbMsgOk("Tipo de movimento inválido para Comércio.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                                sbMsgOk("Tipo de movimento inválido para Comércio.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                                 Exit Function
                             Else
                                 ' Comercio requires Tipodoc "2" and Recemiss anything but "1".
@@ -263,18 +263,18 @@ Friend Class frmConfiguracaoOS
                                 If objTpMov.Flgfc.Trim() = "2" And objTpMov.Tipodoc.Trim() = "2" And objTpMov.Flges.Trim() = "2" And Not objTpMov.Recemiss.Trim() = "1" And objTpMov.Tipopedido.Trim() = "1" Then
                                     blnRetorno = True
                                 Else
-                                    sbMsgOk("Tipo de movimento de Comércio não esta configurado corretamente.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                                    sbMsgOk("Tipo de movimento de Comércio não esta configurado corretamente.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                                     Exit Function
                                 End If
                             End If
                         End If
                     Else
                         If objTpMov Is Nothing Then
-                            sbMsgOk("Tipo de movimento de Serviço inexistente.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                            sbMsgOk("Tipo de movimento de Serviço inexistente.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                             Exit Function
                         Else
                             If Not objTpMov.Tpsercom.Trim() = "1" Then
-                                sbMsgOk("Tipo de movimento inválido para Serviço.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                                sbMsgOk("Tipo de movimento inválido para Serviço.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                                 Exit Function
                             Else
 
@@ -284,7 +284,7 @@ Friend Class frmConfiguracaoOS
                                 If objTpMov.Flgfc.Trim() = "2" And objTpMov.Tipodoc.Trim() = "2" And objTpMov.Flges.Trim() = "2" And objTpMov.Recemiss.Trim() = "1" And objTpMov.Tipopedido.Trim() = "1" Then
                                     blnRetorno = True
                                 Else
-                                    sbMsgOk("Tipo de movimento de Serviço não esta configurado corretamente.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                                    sbMsgOk("Tipo de movimento de Serviço não esta configurado corretamente.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                                     Exit Function
                                 End If
                             End If
@@ -294,17 +294,17 @@ Friend Class frmConfiguracaoOS
 
             Else
                 If Not IsNumeric(p_strTipoMovimento) Then
-                    sbMsgOk("Tipo de movimento inválido.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                    sbMsgOk("Tipo de movimento inválido.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                     Exit Function
                 Else
                     Dim objTpMov As sa_cad_TipoMovimento.basTipoMovimento = New sa_cad_TipoMovimento.negTipoMovimento(Configuracao.Config.Empresa, Configuracao.Config.Usuario).fnConsulta01(Configuracao.Config.Empresa, p_strTipoMovimento).FirstOrDefault()
                     If p_tipoComercioServico = TipoComercioServico.ComercioNFe Then
                         If objTpMov Is Nothing Then
-                            sbMsgOk("Tipo de movimento de ComercioNFe inexistente.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                            sbMsgOk("Tipo de movimento de ComercioNFe inexistente.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                             Exit Function
                         Else
                             If Not objTpMov.Tpsercom.Trim() = "2" Then
-                                sbMsgOk("Tipo de movimento inválido para ComercioNFe.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                                sbMsgOk("Tipo de movimento inválido para ComercioNFe.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                                 Exit Function
                             Else
                                 ' Emite must be one of these listed codes. ComercioNFe and
@@ -313,25 +313,25 @@ Friend Class frmConfiguracaoOS
                                 If objTpMov.Flgfc.Trim() = "2" And (objTpMov.Tipodoc.Trim() = "1" And (objTpMov.Emite = 16 Or objTpMov.Emite = 22 Or objTpMov.Emite = 20 Or objTpMov.Emite = 18 Or objTpMov.Emite = 24 Or objTpMov.Emite = 48 Or objTpMov.Emite = 56 Or objTpMov.Emite = 50 Or objTpMov.Emite = 52)) And objTpMov.Flges.Trim() = "2" And Not objTpMov.Recemiss.Trim() = "1" And objTpMov.Tipopedido.Trim() = "1" Then
                                     blnRetorno = True
                                 Else
-                                    sbMsgOk("Tipo de movimento de ComercioNFe não esta configurado corretamente.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                                    sbMsgOk("Tipo de movimento de ComercioNFe não esta configurado corretamente.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                                     Exit Function
                                 End If
                             End If
                         End If
                     Else
                         If objTpMov Is Nothing Then
-                            sbMsgOk("Tipo de movimento de ServiçoNFe inexistente.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                            sbMsgOk("Tipo de movimento de ServiçoNFe inexistente.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                             Exit Function
                         Else
                             If Not objTpMov.Tpsercom.Trim() = "1" Then
-                                sbMsgOk("Tipo de movimento inválido para ServiçoNFe.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                                sbMsgOk("Tipo de movimento inválido para ServiçoNFe.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                                 Exit Function
                             Else
 
                                 If objTpMov.Flgfc.Trim() = "2" And (objTpMov.Tipodoc.Trim() = "1" And (objTpMov.Emite = 16 Or objTpMov.Emite = 22 Or objTpMov.Emite = 20 Or objTpMov.Emite = 18 Or objTpMov.Emite = 24 Or objTpMov.Emite = 48 Or objTpMov.Emite = 56 Or objTpMov.Emite = 50 Or objTpMov.Emite = 52)) And objTpMov.Flges.Trim() = "2" And objTpMov.Recemiss.Trim() = "1" And objTpMov.Tipopedido.Trim() = "1" Then
                                     blnRetorno = True
                                 Else
-                                    sbMsgOk("Tipo de movimento de ServiçoNFe não esta configurado corretamente.", "Aviso", ImagemMsg.Aviso, ImagemMsg.Nenhuma)
+                                    sbMsgOk("Tipo de movimento de ServiçoNFe não esta configurado corretamente.", "Aviso", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                                     Exit Function
                                 End If
 

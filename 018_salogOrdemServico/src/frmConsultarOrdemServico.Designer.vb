@@ -135,7 +135,7 @@ Partial Class frmConsultarOrdemServico
         'btnImprimir
         '
         Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
-        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Baixo
+        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.btnImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImprimir.CorFonte = System.Drawing.Color.Navy
         Me.btnImprimir.CorFonteClick = System.Drawing.Color.Navy
@@ -425,7 +425,7 @@ Partial Class frmConsultarOrdemServico
         'btnConsultar
         '
         Me.btnConsultar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
-        Me.btnConsultar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Baixo
+        Me.btnConsultar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.btnConsultar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnConsultar.CorFonte = System.Drawing.Color.Navy
         Me.btnConsultar.CorFonteClick = System.Drawing.Color.Navy

@@ -70,8 +70,8 @@ Partial Class frmInformacao
         '
         'btnFechar
         '
-        Me.btnFechar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.btnFechar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioCentro
+        Me.btnFechar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnFechar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnFechar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnFechar.CorFonte = System.Drawing.Color.Navy
         Me.btnFechar.CorFonteClick = System.Drawing.Color.Navy

@@ -294,7 +294,7 @@ Partial Class frmIpem
         'btnFechar
         '
         Me.btnFechar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnFechar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centralizado
+        Me.btnFechar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnFechar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnFechar.CorFonte = System.Drawing.Color.Navy
         Me.btnFechar.CorFonteClick = System.Drawing.Color.Navy

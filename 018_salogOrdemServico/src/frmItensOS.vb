@@ -305,7 +305,7 @@ Friend Class frmItensOS
             ' This only warns. Loading continues, and edits are blocked by the read-only checkbox
             ' cells and the delete check.
             If strStatus = "FINALIZADA COM PENDENCIA" Or strStatus = "FINALIZADA" Then
-                sbMsgOk("Itens não poderão ser alterados quando o status for FINALIZADA COM PENDENCIA ou FINALIZADA.", "Ordem de Serviço", ImagemMsg.Aviso, 0)
+                sbMsgOk("Itens não poderão ser alterados quando o status for FINALIZADA COM PENDENCIA ou FINALIZADA.", "Ordem de Serviço", ImagemMsg.Alerta, 0)
             End If
 
             Me.Titulo.sbAlteraMensagem(1, "Versão: " & GetVersionInfo(Assembly.GetExecutingAssembly.Location).FileVersion)
@@ -402,11 +402,11 @@ Friend Class frmItensOS
                             fnMoveProdutoGrid(objItemCap)
                         End If
                     Else
-                        sbMsgOk("Produto " & objItemCap.Codequiv.Trim & " não existe na localidade configurada.", "Aviso", ImagemMsg.Aviso, 0)
+                        sbMsgOk("Produto " & objItemCap.Codequiv.Trim & " não existe na localidade configurada.", "Aviso", ImagemMsg.Alerta, 0)
                     End If
                 End If
             Else
-                sbMsgOk("Item inexistente", "AVISO", ImagemMsg.Aviso, 0)
+                sbMsgOk("Item inexistente", "AVISO", ImagemMsg.Alerta, 0)
             End If
 
         Catch ex As Exception
@@ -439,7 +439,7 @@ Friend Class frmItensOS
                         blnSerializa = objNegOS.fnProdutoSerializa(objItemCap)
                         If blnSerializa Then
                             If objNegOS.fnSerieExistenaLocalidade(objItemCap, p_strSerie) Then
-                                sbMsgOk("Série informada não existe na localidade", "Aviso", ImagemMsg.Aviso, 0)
+                                sbMsgOk("Série informada não existe na localidade", "Aviso", ImagemMsg.Alerta, 0)
                             Else
                                 fnMoveProdutoGrid(objItemCap, p_strSerie)
                             End If
@@ -447,11 +447,11 @@ Friend Class frmItensOS
                             fnMoveProdutoGrid(objItemCap)
                         End If
                     Else
-                        sbMsgOk("Produto " & objItemCap.Codequiv.Trim & " não existe na localidade configurada.", "Aviso", ImagemMsg.Aviso, 0)
+                        sbMsgOk("Produto " & objItemCap.Codequiv.Trim & " não existe na localidade configurada.", "Aviso", ImagemMsg.Alerta, 0)
                     End If
                 End If
             Else
-                sbMsgOk("Item inexistente", "AVISO", ImagemMsg.Aviso, 0)
+                sbMsgOk("Item inexistente", "AVISO", ImagemMsg.Alerta, 0)
             End If
 
         Catch ex As Exception
@@ -468,7 +468,7 @@ Friend Class frmItensOS
 
             If p_strSerie.Trim <> "" And Not it Is Nothing Then
                 'já existe no pedido
-                sbMsgOk("Serie já existe no pedido.", "Atenção", ImagemMsg.Aviso, 0)
+                sbMsgOk("Serie já existe no pedido.", "Atenção", ImagemMsg.Alerta, 0)
             Else
                 it = Nothing
                 ' A row that already has this code gets one more unit instead of a second row.

@@ -66,12 +66,12 @@ Partial Class frmOrdemServico
         Try
             'Verificar se pode alterar OS
             If alterarOS = "SIM" And cmbStatus.SelectedItem = "FINALIZADA COM PENDENCIA" Then
-                MostraMsg.sbMsgOk("Status OS: FINALIZADA COM PENDENCIA, todos os itens estão sendo utilizados, será preciso desmarcar pelo menos um item", "Ordem de Serviço", ImagemMsg.Exclamacao, Botao.BotaoOk)
+                MostraMsg.sbMsgOk("Status OS: FINALIZADA COM PENDENCIA, todos os itens estão sendo utilizados, será preciso desmarcar pelo menos um item", "Ordem de Serviço", ImagemMsg.Alerta, Botao.BotaoOk)
             Else
 
                 'Verificar se pode alterar OS
                 If alterarOS = "NAO" And cmbStatus.SelectedItem = "FINALIZADA" Then
-                    MostraMsg.sbMsgOk("Status OS: FINALIZADA, todos os itens precisam ser marcados como utilizados", "Ordem de Serviço", ImagemMsg.Exclamacao, Botao.BotaoOk)
+                    MostraMsg.sbMsgOk("Status OS: FINALIZADA, todos os itens precisam ser marcados como utilizados", "Ordem de Serviço", ImagemMsg.Alerta, Botao.BotaoOk)
                 Else
                     If Not blnExecutando Then
                         blnExecutando = True
@@ -166,7 +166,7 @@ Partial Class frmOrdemServico
         Try
             sbConsultaCliente()
         Catch ex As Exception
-            MostraMsg.sbMsgOk("Cliente Não Encontrado", "Ordem de Serviço", ImagemMsg.Exclamacao, BotaoOk)
+            MostraMsg.sbMsgOk("Cliente Não Encontrado", "Ordem de Serviço", ImagemMsg.Alerta, BotaoOk)
         End Try
     End Sub
 
@@ -174,7 +174,7 @@ Partial Class frmOrdemServico
         Try
             sbConsultaAtendente()
         Catch ex As Exception
-            MostraMsg.sbMsgOk("Atendente Não Encontrado", "Ordem de Serviço", ImagemMsg.Exclamacao, BotaoOk)
+            MostraMsg.sbMsgOk("Atendente Não Encontrado", "Ordem de Serviço", ImagemMsg.Alerta, BotaoOk)
         End Try
     End Sub
 
@@ -182,7 +182,7 @@ Partial Class frmOrdemServico
         Try
             sbConsultaVendedor()
         Catch ex As Exception
-            MostraMsg.sbMsgOk("Técnico Não Encontrado", "Ordem de Serviço", ImagemMsg.Exclamacao, BotaoOk)
+            MostraMsg.sbMsgOk("Técnico Não Encontrado", "Ordem de Serviço", ImagemMsg.Alerta, BotaoOk)
         End Try
     End Sub
 
@@ -492,7 +492,7 @@ Partial Class frmOrdemServico
                 Else
                     ' If the order is not found, the field is cleared and refocused so another
                     ' code can be typed.
-                    sbMsgOk("O.S não encontrada.", "ORDEM SERVIÇO", ImagemMsg.Exclamacao, BotaoOk)
+                    sbMsgOk("O.S não encontrada.", "ORDEM SERVIÇO", ImagemMsg.Alerta, BotaoOk)
                     txtRetorno.Text = ""
                     txtRetorno.Focus()
                 End If
@@ -508,7 +508,7 @@ Partial Class frmOrdemServico
             ' not "FINALIZADA". Cancel keeps the form open.
             If txtAtendente.Text <> "" Or txtCodigoCliente.Text <> "" Then
                 If cmbStatus.SelectedItem.ToString() <> "FINALIZADA" Then
-                    If sbMsgOkCancel("Deseja Realmente sair da Ordem de Serviço..", "ORDEM SERVIÇO", ImagemMsg.Exclamacao, Botao.BotaoOk) = MsgBoxResult.Ok Then
+                    If sbMsgOkCancel("Deseja Realmente sair da Ordem de Serviço..", "ORDEM SERVIÇO", ImagemMsg.Alerta, Botao.BotaoOk) = MsgBoxResult.Ok Then
                         Me.Close()
                     End If
                 Else

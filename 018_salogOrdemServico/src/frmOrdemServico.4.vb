@@ -211,7 +211,7 @@ Partial Class frmOrdemServico
                     txtVendedor.Text = objVendedor.Codvend
                     txtNomeVendedor.Text = objVendedor.Nome
                 Else
-                    Call sbMsgOk("Técnico não encontrado", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                    Call sbMsgOk("Técnico não encontrado", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                     txtVendedor.Text = ""
                     txtNomeVendedor.Text = ""
                 End If
@@ -255,7 +255,7 @@ Partial Class frmOrdemServico
                     txtAtendente.Text = objVendedor.Codvend
                     txtNomeAtendente.Text = objVendedor.Nome
                 Else
-                    Call sbMsgOk("Atendente não encontrado", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                    Call sbMsgOk("Atendente não encontrado", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                     txtAtendente.Text = ""
                     txtNomeAtendente.Text = ""
                 End If
@@ -301,35 +301,35 @@ Partial Class frmOrdemServico
 
             If cmbRetorno.SelectedItem = "SIM" And txtRetorno.Text = "" Then
                 txtRetorno.Focus()
-                Call sbMsgOk("Favor preencher O.S de Retorno.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher O.S de Retorno.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                 Sbvalidacampos = False
             ElseIf p_objOrdemServico.Codcli = 0 Then
                 txtCodigoCliente.Focus()
-                Call sbMsgOk("Favor preencher o cliente.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher o cliente.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                 Sbvalidacampos = False
             ElseIf p_objOrdemServico.CodAtendente = 0 Then
                 txtAtendente.Focus()
-                Call sbMsgOk("Favor preencher o Atendente.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher o Atendente.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                 Sbvalidacampos = False
             ElseIf p_objItem.NumeroLacre.Trim = "" And cmbLacre.SelectedItem.ToString <> "SEM LACRE" Then
                 Sbvalidacampos = False
                 txtNLacre.Focus()
-                Call sbMsgOk("Favor preencher o número do lacre do produto.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher o número do lacre do produto.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
             ElseIf p_objItem.Numeroserie.Trim = "" And cmbSerie.SelectedItem.ToString <> "SEM SERIE" Then
                 Sbvalidacampos = False
                 txtNSerie.Focus()
-                Call sbMsgOk("Favor preencher o número de série do produto.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher o número de série do produto.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
             ElseIf p_objItem.Descricao.Trim = "" Then
                 Sbvalidacampos = False
                 txtDescricao.Focus()
-                Call sbMsgOk("Favor preencher a descrição.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher a descrição.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
             ElseIf p_objOrdemServico.Problema.Trim = "" Then
                 Sbvalidacampos = False
-                Call sbMsgOk("Favor preencher o problema apresentado.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher o problema apresentado.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                 txtExtra.Focus()
             ElseIf p_objOrdemServico.Material.Trim = "" Then
                 Sbvalidacampos = False
-                Call sbMsgOk("Favor preencher o material deixado", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher o material deixado", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                 sbChamaTelaInformacao("problema")
             End If
         Catch f As Exception
@@ -352,20 +352,20 @@ Partial Class frmOrdemServico
             If cmbRetorno.SelectedIndex = 1 Then
                 If txtRetorno.Text = "" Then
                     txtRetorno.Focus()
-                    Call sbMsgOk("Favor preencher O.S de Retorno.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                    Call sbMsgOk("Favor preencher O.S de Retorno.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                     Sbvalidacampos = False
                 End If
             ElseIf p_objOrdemServico.Codcli = 0 Then
                 txtCodigoCliente.Focus()
-                Call sbMsgOk("Favor preencher o cliente.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher o cliente.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                 Sbvalidacampos = False
             ElseIf p_objOrdemServico.Problema.Trim = "" Then
                 Sbvalidacampos = False
-                Call sbMsgOk("Favor preencher o problema apresentado.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher o problema apresentado.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                 sbChamaTelaInformacao("problema")
             ElseIf p_objOrdemServico.Material.Trim = "" Then
                 Sbvalidacampos = False
-                Call sbMsgOk("Favor preencher o material", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Favor preencher o material", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
                 txtExtra.Focus()
 
             End If
@@ -477,7 +477,7 @@ Partial Class frmOrdemServico
                 mnuImprimeSaida.Enabled = True
                 btnAlterar.Enabled = True
                 menuAlterar.Enabled = True
-                Call sbMsgOk("Incluido com sucesso.", "Ordem de Serviço", ImagemMsg.Ok, ImagemMsg.Nenhuma)
+                Call sbMsgOk("Incluido com sucesso.", "Ordem de Serviço", ImagemMsg.Sucesso, ImagemMsg.Nenhuma)
                 sbCarregarTela()
 
             End If

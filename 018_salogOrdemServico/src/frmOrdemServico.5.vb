@@ -29,7 +29,7 @@ Partial Friend Class frmOrdemServico
             ' Any change is refused while the stored status is FINALIZADA COM PENDENCIA. First
             ' throws if the lookup returns no row.
             If Me.objNegocio.fnChecaFinalizadoComPendencia(Me.txtCodigo.Text).First.Status = "FINALIZADA COM PENDENCIA" Then
-                MostraMsg.sbMsgOk("O.S. Não pode ser alterada com status: FINALIZADO COM PENDENCIA.", "Ordem de Serviço", ImagemMsg.Exclamacao)
+                MostraMsg.sbMsgOk("O.S. Não pode ser alterada com status: FINALIZADO COM PENDENCIA.", "Ordem de Serviço", ImagemMsg.Alerta)
             Else
                 Me.objOrdemServico.Idordemservico = Me.txtCodigo.Text
                 Me.objOrdemServico.Dtabertura = sa_glo_FuncoesGlobais.Globais.fnConverterData(Me.dtpDataCriacao.Value)
@@ -83,7 +83,7 @@ Partial Friend Class frmOrdemServico
                             objHistoricoBas.Status = Me.objOrdemServico.Status
                             objHistoricoBas.Idordemservico = Me.objOrdemServico.Idordemservico
                             objHistoricoNegocio.sbInserir(objHistoricoBas)
-                            MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso.", "Ordem de Serviço", ImagemMsg.Ok)
+                            MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso.", "Ordem de Serviço", ImagemMsg.Sucesso)
                             Me.sbCarregarTela()
                         ElseIf Me.cmbStatus.SelectedItem.ToString = "ENTREGUE" Or Me.cmbStatus.SelectedItem.ToString = "ENTREGUE CONCLUIDO" And Me.objNegocio.objOrdemServico.Status.Trim <> "ENTREGUE" And Me.objNegocio.objOrdemServico.Status.Trim <> "ENTREGUE CONCLUIDO" Then
                             ' Delivery is blocked until fnVerificaPagamento succeeds. The screen
@@ -105,10 +105,10 @@ Partial Friend Class frmOrdemServico
                                 objHistoricoBas.Status = Me.objOrdemServico.Status
                                 objHistoricoBas.Idordemservico = Me.objOrdemServico.Idordemservico
                                 objHistoricoNegocio.sbInserir(objHistoricoBas)
-                                MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso.", "Ordem de Serviço", ImagemMsg.Ok)
+                                MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso.", "Ordem de Serviço", ImagemMsg.Sucesso)
                                 Me.sbCarregarTela()
                             Else
-                                MostraMsg.sbMsgOk("Status não pode ser alterado para entregue devido a emissão de documento fiscal não realizado.", "Ordem de Serviço", ImagemMsg.Exclamacao)
+                                MostraMsg.sbMsgOk("Status não pode ser alterado para entregue devido a emissão de documento fiscal não realizado.", "Ordem de Serviço", ImagemMsg.Alerta)
 
                                 Me.sbCarregarTela()
                             End If
@@ -134,13 +134,13 @@ Partial Friend Class frmOrdemServico
                             If Config.GLO_ConfiguracaoOS.OficinaSelecionada = "SIM" And Me.cmbStatus.SelectedItem.ToString = "FINALIZADA COM PENDENCIA" Then
                                 result = sbAlterarOS2(strInformacao)
                                 If Me.cmbStatus.SelectedItem.ToString = "FINALIZADA COM PENDENCIA" Then
-                                    MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso. Uma nova OS foi criada com o codigo " & result & "", "Ordem de Serviço", ImagemMsg.Ok)
+                                    MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso. Uma nova OS foi criada com o codigo " & result & "", "Ordem de Serviço", ImagemMsg.Sucesso)
                                 Else
-                                    MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso.", "Ordem de Serviço", ImagemMsg.Ok)
+                                    MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso.", "Ordem de Serviço", ImagemMsg.Sucesso)
                                 End If
 
                             Else
-                                MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso.", "Ordem de Serviço", ImagemMsg.Ok)
+                                MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso.", "Ordem de Serviço", ImagemMsg.Sucesso)
                             End If
                             Me.sbCarregarTela()
                         End If
@@ -245,7 +245,7 @@ Partial Friend Class frmOrdemServico
             ' dialog.
             strArquivo = Me.sfdImpressao.FileName
             Me.objNegocio.sbImprimirOsEntrada(Me.objOrdemServicoCompleta, strArquivo)
-            MostraMsg.sbMsgOk("Impressão gerada com sucesso.", "Ordem de Serviço", ImagemMsg.Ok)
+            MostraMsg.sbMsgOk("Impressão gerada com sucesso.", "Ordem de Serviço", ImagemMsg.Sucesso)
         Catch ex As Exception
             Throw
         End Try
@@ -256,7 +256,7 @@ Partial Friend Class frmOrdemServico
             Dim strArquivo As String
             strArquivo = Me.sfdImpressao.FileName
             Me.objNegocio.sbImprimirOsSaida(Me.objOrdemServicoCompleta, strArquivo)
-            MostraMsg.sbMsgOk("Impressão gerada com sucesso.", "Ordem de Serviço", ImagemMsg.Ok)
+            MostraMsg.sbMsgOk("Impressão gerada com sucesso.", "Ordem de Serviço", ImagemMsg.Sucesso)
         Catch ex As Exception
             Throw
         End Try
@@ -265,7 +265,7 @@ Partial Friend Class frmOrdemServico
     Public Sub sbImprimeIpem()
         Try
             Me.objNegocio.sbImprimeOsIpem(Me.objOrdemServicoCompleta)
-            MostraMsg.sbMsgOk("Impressão gerada com sucesso.", "Ordem de Serviço", ImagemMsg.Ok)
+            MostraMsg.sbMsgOk("Impressão gerada com sucesso.", "Ordem de Serviço", ImagemMsg.Sucesso)
         Catch ex As Exception
             Throw ex
         End Try

@@ -512,7 +512,7 @@ Partial Friend Class frmOrdemServico
                             ' The message calls txtVendedor the technician field. After
                             ' filling it, the user must press Alterar for the change to be
                             ' saved.
-                            sbMsgOk("O campo técnico ainda está vazio, preencha e clique alterar para atualizar e prosseguir.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Informacao)
+                            sbMsgOk("O campo técnico ainda está vazio, preencha e clique alterar para atualizar e prosseguir.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Informacao)
                             txtVendedor.Enabled = True
                         End If
                     End If
@@ -548,7 +548,7 @@ Partial Friend Class frmOrdemServico
 
                     If txtVendedor.Text.Trim = "" Then
                         If Not (p_ordemServico.SeqDocComercio > 0 AndAlso p_ordemServico.SeqDocServico > 0) Then
-                            sbMsgOk("O campo técnico ainda está vazio, preencha e clique alterar para atualizar e prosseguir.", "Ordem de Serviço", ImagemMsg.Atencao, ImagemMsg.Informacao)
+                            sbMsgOk("O campo técnico ainda está vazio, preencha e clique alterar para atualizar e prosseguir.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Informacao)
                             txtVendedor.Enabled = True
                         End If
                     End If

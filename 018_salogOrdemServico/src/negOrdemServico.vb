@@ -1926,14 +1926,14 @@ Public Class negordemServico
                                 Me.strGuardaData = frmCondPag.GuardaData
                             End If
                         Else
-                            Call sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario informar a Condição de Pagamento para o documento de serviço", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhum)
+                            Call sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario informar a Condição de Pagamento para o documento de serviço", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhuma)
                             ' sbLimparDoc also empties strTpSelecionado, so the product block and
                             ' the service generation further down are both skipped.
                             Call sbLimparDoc()
                         End If ' Fim if tipo de pagamento servico
                     End If ' Fim frm condição de pagamento
                 Else
-                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario informar o tipo movimento para o documento de serviço", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhum)
+                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario informar o tipo movimento para o documento de serviço", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhuma)
                     Call sbLimparDoc()
                 End If ' Fim tipo movimento
                 'Buscando os documentos de produto
@@ -1973,12 +1973,12 @@ Public Class negordemServico
                                         Me.strGuardaData1 = frmCondPag.GuardaData
                                     End If
                                 Else
-                                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario informar a Condição de Pagamento para o documento de Comercio", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhum)
+                                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario informar a Condição de Pagamento para o documento de Comercio", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhuma)
                                     Call sbLimparDoc()
                                 End If
                             End If ' Fim frm condição de pagamento Produtos
                         Else
-                            Call sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario  informar o tipo movimento para o documento de Comercio", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhum)
+                            Call sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario  informar o tipo movimento para o documento de Comercio", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhuma)
                             Call sbLimparDoc()
                         End If
                     End If
@@ -2067,7 +2067,7 @@ Public Class negordemServico
                 Return True
             Else
                 'Avisar que não existe serviço
-                sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario informar ao menos um item de serviço", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhum)
+                sa_glo_Componentes.MostraMsg.sbMsgOk("É necessario informar ao menos um item de serviço", "AVISO", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhuma)
                 Return False
             End If
 
@@ -2305,11 +2305,11 @@ Public Class negordemServico
                     'Vendedor encontrado.
                     p_blnOK = True
                 Else
-                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("Vendedor " & p_strCodVendedor.Trim & " não existe.", "Aviso", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhum)
+                    Call sa_glo_Componentes.MostraMsg.sbMsgOk("Vendedor " & p_strCodVendedor.Trim & " não existe.", "Aviso", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhuma)
 
                 End If
             Else
-                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Código do vendedor inválido.", "Aviso", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhum)
+                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Código do vendedor inválido.", "Aviso", sa_glo_Componentes.ImagemMsg.Informacao, sa_glo_Componentes.ImagemMsg.Nenhuma)
 
             End If
 

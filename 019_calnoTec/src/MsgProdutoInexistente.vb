@@ -59,7 +59,7 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Nenhuma
                     Imagem = Nothing
 
-                Case ImagemMsg.Ok
+                Case ImagemMsg.Sucesso
                     Imagem = My.Resources.Ok
 
                 Case ImagemMsg.Cancelar
@@ -68,13 +68,13 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Sair
                     Imagem = My.Resources.Sair
 
-                Case ImagemMsg.Critico
+                Case ImagemMsg.Erro
                     Imagem = My.Resources.Critico
 
                 Case ImagemMsg.Informacao
                     Imagem = My.Resources.Informacao
 
-                Case ImagemMsg.Atencao
+                Case ImagemMsg.Alerta
                     Imagem = My.Resources.Atencao
 
                 Case ImagemMsg.Adicionar
@@ -123,7 +123,7 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Nenhuma
                     Imagem = Nothing
 
-                Case ImagemMsg.Ok
+                Case ImagemMsg.Sucesso
                     Imagem = My.Resources.Ok
 
                 Case ImagemMsg.Cancelar
@@ -132,13 +132,13 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Sair
                     Imagem = My.Resources.Sair
 
-                Case ImagemMsg.Critico
+                Case ImagemMsg.Erro
                     Imagem = My.Resources.Critico
 
                 Case ImagemMsg.Informacao
                     Imagem = My.Resources.Informacao
 
-                Case ImagemMsg.Atencao
+                Case ImagemMsg.Alerta
                     Imagem = My.Resources.Atencao
 
                 Case ImagemMsg.Adicionar
@@ -159,7 +159,7 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Nenhuma
                     ImagemBotao = Nothing
 
-                Case ImagemMsg.Ok
+                Case ImagemMsg.Sucesso
                     ImagemBotao = My.Resources.Ok
 
                 Case ImagemMsg.Cancelar
@@ -168,13 +168,13 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Sair
                     ImagemBotao = My.Resources.Sair
 
-                Case ImagemMsg.Critico
+                Case ImagemMsg.Erro
                     ImagemBotao = My.Resources.Critico
 
                 Case ImagemMsg.Informacao
                     ImagemBotao = My.Resources.Informacao
 
-                Case ImagemMsg.Atencao
+                Case ImagemMsg.Alerta
                     ImagemBotao = My.Resources.Atencao
 
                 Case ImagemMsg.Adicionar
@@ -220,7 +220,7 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Nenhuma
                     Imagem = Nothing
 
-                Case ImagemMsg.Ok
+                Case ImagemMsg.Sucesso
                     Imagem = My.Resources.Ok
 
                 Case ImagemMsg.Cancelar
@@ -229,13 +229,13 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Sair
                     Imagem = My.Resources.Sair
 
-                Case ImagemMsg.Critico
+                Case ImagemMsg.Erro
                     Imagem = My.Resources.Critico
 
                 Case ImagemMsg.Informacao
                     Imagem = My.Resources.Informacao
 
-                Case ImagemMsg.Atencao
+                Case ImagemMsg.Alerta
                     Imagem = My.Resources.Atencao
 
                 Case ImagemMsg.Adicionar
@@ -256,7 +256,7 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Nenhuma
                     ImagemBotao = Nothing
 
-                Case ImagemMsg.Ok
+                Case ImagemMsg.Sucesso
                     ImagemBotao = My.Resources.Ok
 
                 Case ImagemMsg.Cancelar
@@ -265,13 +265,13 @@ Public Class MsgProdutoInexistente
                 Case ImagemMsg.Sair
                     ImagemBotao = My.Resources.Sair
 
-                Case ImagemMsg.Critico
+                Case ImagemMsg.Erro
                     ImagemBotao = My.Resources.Critico
 
                 Case ImagemMsg.Informacao
                     ImagemBotao = My.Resources.Informacao
 
-                Case ImagemMsg.Atencao
+                Case ImagemMsg.Alerta
                     ImagemBotao = My.Resources.Atencao
 
                 Case ImagemMsg.Adicionar

@@ -102,7 +102,7 @@ Partial Public Class frmVenda
             If blnContingencia Then
                 'Se entrou neste trecho, ele quer sair do modo de contingência.
                 Dim msgRetorno As MsgBoxResult
-                msgRetorno = MostraMsg.sbMsgSimNao(msg:="Deseja sair do modo de contingência?", strCriador:="NFCE", img:=ImagemMsg.Informação)
+                msgRetorno = MostraMsg.sbMsgSimNao(msg:="Deseja sair do modo de contingência?", strCriador:="NFCE", img:=ImagemMsg.Informacao)
                 If msgRetorno = MsgBoxResult.Yes Then
                     blnContingencia = False
                     ' On leaving contingency, the reported service state comes from a live check
@@ -116,7 +116,7 @@ Partial Public Class frmVenda
                 ' Model "55" (NF-e) cannot use contingency here. This check runs before the
                 ' always-contingency setting, so that setting cannot override it.
                 If Not objTipoMovimento Is Nothing AndAlso objTipoMovimento.Nfemiss.Trim = "55" Then
-                    MostraMsg.sbMsgOk(strMsg:="Não é possível utilizar contigência na emissão de NFE.", strCriador:="NFCE", img:=ImagemMsg.Stop_Error)
+                    MostraMsg.sbMsgOk(strMsg:="Não é possível utilizar contigência na emissão de NFE.", strCriador:="NFCE", img:=ImagemMsg.Erro)
                 Else
                     ' With IN_EmiteSempreContingencia = "SIM", contingency starts with no prompt
                     ' and no permission check.
@@ -124,7 +124,7 @@ Partial Public Class frmVenda
                         blnContingencia = True
                         RaiseEvent evStatusServico(Me, True, blnContingencia)
                     Else
-                        msgRetorno = MostraMsg.sbMsgSimNao(msg:="Deseja entrar no modo de contingência?", strCriador:="NFCE", img:=ImagemMsg.Informação)
+                        msgRetorno = MostraMsg.sbMsgSimNao(msg:="Deseja entrar no modo de contingência?", strCriador:="NFCE", img:=ImagemMsg.Informacao)
                         If msgRetorno = MsgBoxResult.Yes Then
                             ' fnPermissaoUsuario returns the authorized user. An empty string
                             ' means permission was denied and contingency stays off.
@@ -312,7 +312,7 @@ Partial Public Class frmVenda
 
                 objnegimpnfce.sbGerarCumpomDevolucaoNFCE(objNotadeDev, objnegitens, telaDevolucao, objNegPdv)
                 ' The number shown is the return document's sequence, not the Id of the new note.
-                MostraMsg.sbMsgOk("Documento Faturado com sucesso! Número do documento gerado: " & telaDevolucao.Seq, sa_log_Documento.negDocumento.NomeDaAplicacao, ImagemMsg.Informação)
+                MostraMsg.sbMsgOk("Documento Faturado com sucesso! Número do documento gerado: " & telaDevolucao.Seq, sa_log_Documento.negDocumento.NomeDaAplicacao, ImagemMsg.Informacao)
 
             End If
 
@@ -365,7 +365,7 @@ Partial Public Class frmVenda
                     'Verifica se existe observação para ser incluida na nota
                     If Not objTipoMovimento Is Nothing AndAlso objTipoMovimento.Nfemiss.Trim = "55" _
                         AndAlso objTipoMovimento.Observacoes.Count > 0 AndAlso
-                        sa_glo_Componentes.MostraMsg.sbMsgSimNao("Existe uma observação configurada para este tipo de movimento, deseja incluí-la na nota?", "Emissão", ImagemMsg.Interrogação, 0) = MsgBoxResult.Yes Then
+                        sa_glo_Componentes.MostraMsg.sbMsgSimNao("Existe uma observação configurada para este tipo de movimento, deseja incluí-la na nota?", "Emissão", ImagemMsg.Pergunta, 0) = MsgBoxResult.Yes Then
                         strObs = objTipoMovimento.Observacoes.First.Obs.Trim
                     End If
 
@@ -393,7 +393,7 @@ Partial Public Class frmVenda
                                 sbVerificarRetornoEmissaoNFCE(xmlRetorno)
                             Else
                                 sbMudaModoTela(enm_ModoTela.PagamentoRealizado, True)
-                                MostraMsg.sbMsgOk(strMsg:="Vendedor obrigatório para Emissão de Nota, por favor informe-o.", strCriador:="NFCE", img:=ImagemMsg.Stop_Error)
+                                MostraMsg.sbMsgOk(strMsg:="Vendedor obrigatório para Emissão de Nota, por favor informe-o.", strCriador:="NFCE", img:=ImagemMsg.Erro)
                             End If
                         End If
                     End If
@@ -464,7 +464,7 @@ Partial Public Class frmVenda
                 sa_glo_Componentes.MostraMsg.sbMsgOk(strMsg:="Erro na emissão da " & IIf(objNota.Modelo.Trim = "55", "NF-e", "NFC-e") & ": " & vbNewLine & xmlRetornoAux.<RETORNO>.<SITUACAO>.Value & " - " & xmlRetornoAux.<RETORNO>.<MENSAGEM>.Value, strCriador:="NFCE")
                 sbMudaModoTela(enm_ModoTela.PagamentoRealizado, True)
             Else
-                sa_glo_Componentes.MostraMsg.sbMsgOk(strMsg:="Erro na emissão da " & IIf(objNota.Modelo.Trim = "55", "NF-e", "NFC-e") & ", favor verifica o log de sistema.", strCriador:="NFCE", img:=ImagemMsg.Stop_Error)
+                sa_glo_Componentes.MostraMsg.sbMsgOk(strMsg:="Erro na emissão da " & IIf(objNota.Modelo.Trim = "55", "NF-e", "NFC-e") & ", favor verifica o log de sistema.", strCriador:="NFCE", img:=ImagemMsg.Erro)
                 sbMudaModoTela(enm_ModoTela.PagamentoRealizado, True)
             End If
         Catch ex As Exception

@@ -54,8 +54,8 @@ Partial Class frmAdministradora
         '
         'btnOk
         '
-        Me.btnOk.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.BottomCenter
-        Me.btnOk.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MiddleCenter
+        Me.btnOk.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Bottom
+        Me.btnOk.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnOk.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnOk.CorFonte = System.Drawing.Color.Navy
         Me.btnOk.CorFonteClick = System.Drawing.Color.Navy
@@ -92,8 +92,8 @@ Partial Class frmAdministradora
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.BottomCenter
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MiddleCenter
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Bottom
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

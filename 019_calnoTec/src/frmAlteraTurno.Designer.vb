@@ -30,7 +30,7 @@ Partial Class frmAlteraTurno
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerdo
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
@@ -68,7 +68,7 @@ Partial Class frmAlteraTurno
         '
         'btnAtualizar
         '
-        Me.btnAtualizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerdo
+        Me.btnAtualizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnAtualizar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnAtualizar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnAtualizar.CorFonte = System.Drawing.Color.Navy

@@ -107,8 +107,8 @@ Partial Class frmAnaliseFaturamento
         '
         'btnPesquisar
         '
-        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerda
-        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioDireita
+        Me.btnPesquisar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnPesquisar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnPesquisar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnPesquisar.CorFonte = System.Drawing.Color.Navy
         Me.btnPesquisar.CorFonteClick = System.Drawing.Color.Navy

@@ -550,7 +550,7 @@ Partial Class frmConfiguracaoNFCE
         'btnFinanceiro
         '
         Me.btnFinanceiro.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnFinanceiro.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroDireita
+        Me.btnFinanceiro.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnFinanceiro.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnFinanceiro.CorFonte = System.Drawing.Color.Navy
         Me.btnFinanceiro.CorFonteClick = System.Drawing.Color.Navy
@@ -588,7 +588,7 @@ Partial Class frmConfiguracaoNFCE
         'btnSalvar
         '
         Me.btnSalvar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnSalvar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroDireita
+        Me.btnSalvar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnSalvar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSalvar.CorFonte = System.Drawing.Color.Navy
         Me.btnSalvar.CorFonteClick = System.Drawing.Color.Navy
@@ -626,7 +626,7 @@ Partial Class frmConfiguracaoNFCE
         'btnSelecionaCertificado
         '
         Me.btnSelecionaCertificado.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnSelecionaCertificado.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroDireita
+        Me.btnSelecionaCertificado.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnSelecionaCertificado.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSelecionaCertificado.CorFonte = System.Drawing.Color.Navy
         Me.btnSelecionaCertificado.CorFonteClick = System.Drawing.Color.Navy
@@ -664,7 +664,7 @@ Partial Class frmConfiguracaoNFCE
         'btnSair
         '
         Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroDireita
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy

@@ -427,7 +427,7 @@ Public Class frmConfiguracaoNFCE
                 ' step.
                 If listTipoMov.Count > 0 AndAlso (listTipoMov.First.Nfemiss.Trim <> "65" OrElse listTipoMov.First.Tipodoc.Trim <> "5") Then
 
-                    MostraMsg.sbMsgOk("O tipo de movimento deve ser do tipo NFC-e e ter o modelo de nota 65.", "NFCE", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O tipo de movimento deve ser do tipo NFC-e e ter o modelo de nota 65.", "NFCE", ImagemMsg.Alerta)
                     Exit Sub
                 End If
 
@@ -436,7 +436,7 @@ Public Class frmConfiguracaoNFCE
                 ' 5 rule as the sale type.
                 If listTipoMovReceb.Count > 0 AndAlso (listTipoMovReceb.First.Nfemiss.Trim <> "65" OrElse listTipoMovReceb.First.Tipodoc.Trim <> "5") Then
 
-                    MostraMsg.sbMsgOk("O tipo de movimento do recebimento diverso deve ser do tipo NFC-e e ter o modelo de nota 65.", "NFCE", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O tipo de movimento do recebimento diverso deve ser do tipo NFC-e e ter o modelo de nota 65.", "NFCE", ImagemMsg.Alerta)
                     Exit Sub
                 End If
 
@@ -480,24 +480,24 @@ Public Class frmConfiguracaoNFCE
                 ' A zero result means the box was empty or held 0. Both are rejected, and the
                 ' cursor is placed on the field.
                 If intClienteAvulsoNFCE = Nothing OrElse intClienteAvulsoNFCE = 0 Then
-                    MostraMsg.sbMsgOk("O campo Cliente Avulso está vazio.", "Configurações NFCE", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O campo Cliente Avulso está vazio.", "Configurações NFCE", ImagemMsg.Alerta)
                     txtClienteAvulso.Focus()
                     Exit Sub
                 End If
 
                 If intTpMovNFCE = Nothing OrElse intTpMovNFCE = 0 Then
-                    MostraMsg.sbMsgOk("O campo Tipo de Movimento está vazio.", "Configurações NFCE", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O campo Tipo de Movimento está vazio.", "Configurações NFCE", ImagemMsg.Alerta)
                     txtTipoMov.Focus()
                     Exit Sub
                 End If
                 If intTpDevolucaoMovNFCE = Nothing OrElse intTpDevolucaoMovNFCE = 0 Then
-                    MostraMsg.sbMsgOk("O campo Tipo de Movimento de Devolução está vazio.", "Configurações NFCE", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O campo Tipo de Movimento de Devolução está vazio.", "Configurações NFCE", ImagemMsg.Alerta)
                     txtTipoMovDev.Focus()
                     Exit Sub
                 End If
 
                 If blnUlitizaWebService = True AndAlso (strEnderecoWebService = Nothing OrElse strEnderecoWebService = "") Then
-                    MostraMsg.sbMsgOk("O campo Endereço WebService está vazio.", "Configurações NFCE", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O campo Endereço WebService está vazio.", "Configurações NFCE", ImagemMsg.Alerta)
                     txtEndWebService.Focus()
                     Exit Sub
                 End If
@@ -505,13 +505,13 @@ Public Class frmConfiguracaoNFCE
                 ' The discount limit must be between 0 and 99 inclusive. For example, 99.5 or -1
                 ' are refused and 99.00 is accepted.
                 If Globais.fnToDbl(txtDescontoMaximo.Text) > 99 OrElse Globais.fnToDbl(txtDescontoMaximo.Text) < 0 Then
-                    MostraMsg.sbMsgOk("Desconto máximno inválido.", "Configurações NFCE", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("Desconto máximno inválido.", "Configurações NFCE", ImagemMsg.Alerta)
                     txtDescontoMaximo.Focus()
                     Exit Sub
                 End If
 
                 If intTipoMovimentoNfe = Nothing OrElse intTipoMovimentoNfe = 0 Then
-                    MostraMsg.sbMsgOk("O campo Tipo de Movimento Nf-e está vazio.", "Configurações NF-e", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O campo Tipo de Movimento Nf-e está vazio.", "Configurações NF-e", ImagemMsg.Alerta)
                     txtTipoMovimentoNFe.Focus()
                     Exit Sub
                 End If
@@ -618,7 +618,7 @@ Public Class frmConfiguracaoNFCE
                 End With
             Else
                 ' Nothing is validated or stored when the sale movement type box is empty.
-                MostraMsg.sbMsgOk("Preencha os campos de Tipo de Movimento", "NFCE", ImagemMsg.gAlerta)
+                MostraMsg.sbMsgOk("Preencha os campos de Tipo de Movimento", "NFCE", ImagemMsg.Alerta)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao Salvar.", ex)
@@ -650,7 +650,7 @@ Public Class frmConfiguracaoNFCE
                     blnValidar = True
                 Else
                     txtTipoMovimentoNFe.Text = ""
-                    MostraMsg.sbMsgOk("Produto de gorjeta não encontrado", "NF-e", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("Produto de gorjeta não encontrado", "NF-e", ImagemMsg.Alerta)
                     blnValidar = False
                 End If
 
@@ -687,7 +687,7 @@ Public Class frmConfiguracaoNFCE
                 ' The sale movement type must be model 65 with Tipodoc "5". When a pick is
                 ' rejected, the box keeps its previous code.
                 If objTipoMov.Nfemiss.Trim <> "65" OrElse objTipoMov.Tipodoc.Trim <> "5" Then
-                    MostraMsg.sbMsgOk("O tipo de movimento deve ser do tipo NFC-e e ter o modelo de nota 65.", "NFCE", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O tipo de movimento deve ser do tipo NFC-e e ter o modelo de nota 65.", "NFCE", ImagemMsg.Alerta)
 
                 Else
                     ' The previous code is kept in auxTpMovimento before being replaced.
@@ -706,7 +706,7 @@ Public Class frmConfiguracaoNFCE
             Dim objTipoMov As basTipoMovimento = negTipoMovimento.fnAbreTelaCaptura(Config.Empresa, Config.Usuario, False, True)
             If objTipoMov IsNot Nothing Then
                 If objTipoMov.Nfemiss.Trim <> "65" OrElse objTipoMov.Tipodoc.Trim <> "5" Then
-                    MostraMsg.sbMsgOk("O tipo de movimento deve ser do tipo NFC-e e ter o modelo de nota 65.", "NFCE", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O tipo de movimento deve ser do tipo NFC-e e ter o modelo de nota 65.", "NFCE", ImagemMsg.Alerta)
 
                 Else
                     ' The previous code is kept in auxTpMovimentoRecebimentoDiverso before being
@@ -808,7 +808,7 @@ Public Class frmConfiguracaoNFCE
                 Else
                     txtTipoMovimentoNFe.Text = ""
 
-                    MostraMsg.sbMsgOk("O tipo de movimento deve ter o modelo de nota 55, Não atualizar estoque e de Saída.", "NF-e", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O tipo de movimento deve ter o modelo de nota 55, Não atualizar estoque e de Saída.", "NF-e", ImagemMsg.Alerta)
                 End If
 
 
@@ -835,14 +835,14 @@ Public Class frmConfiguracaoNFCE
                     blnValidacao = True
                 Else
                     txtTipoMovimentoNFe.Text = ""
-                    MostraMsg.sbMsgOk("O tipo de movimento deve ter o modelo de nota 55, Não atualizar estoque e de Saída.", "NF-e", ImagemMsg.gAlerta)
+                    MostraMsg.sbMsgOk("O tipo de movimento deve ter o modelo de nota 55, Não atualizar estoque e de Saída.", "NF-e", ImagemMsg.Alerta)
                     blnValidacao = False
                 End If
             Else
                 ' If the code is not found, the box is emptied, so a later save fails at the
                 ' "vazio" check until a valid type is entered.
                 txtTipoMovimentoNFe.Text = ""
-                MostraMsg.sbMsgOk("Tipo Movimento NF-e não encontrado", "NF-e", ImagemMsg.gAlerta)
+                MostraMsg.sbMsgOk("Tipo Movimento NF-e não encontrado", "NF-e", ImagemMsg.Alerta)
                 blnValidacao = False
             End If
             Return blnValidacao

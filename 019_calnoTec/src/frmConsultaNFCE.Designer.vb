@@ -476,7 +476,7 @@ Partial Class frmConsultaNFCE
         'btnGerarDocumento
         '
         Me.btnGerarDocumento.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Top
-        Me.btnGerarDocumento.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MiddleCenter
+        Me.btnGerarDocumento.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnGerarDocumento.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnGerarDocumento.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnGerarDocumento.CorFonte = System.Drawing.Color.Navy

@@ -224,8 +224,8 @@ Partial Class frmConsultaNFCEPedido
         '
         'btnAtualizar
         '
-        Me.btnAtualizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.EsquerdaDireita
-        Me.btnAtualizar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DireitaEsquerda
+        Me.btnAtualizar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnAtualizar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnAtualizar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnAtualizar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnAtualizar.CorFonte = System.Drawing.Color.Navy
@@ -263,8 +263,8 @@ Partial Class frmConsultaNFCEPedido
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.EsquerdaDireita
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DireitaEsquerda
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnSair.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy

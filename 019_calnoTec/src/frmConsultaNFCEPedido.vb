@@ -159,7 +159,7 @@ Public Class frmConsultaNFCEPedido
                     selFiltrosPedido.DataInicial = ""
                     selFiltrosPedido.DataFinal = ""
 
-                    MostraMsg.sbMsgOk("Data Inicial maior que a Data Final. ", "NFC-e", ImagemMsg.clsErro)
+                    MostraMsg.sbMsgOk("Data Inicial maior que a Data Final. ", "NFC-e", ImagemMsg.Erro)
                 End If
             Else
                 selFiltrosPedido.DataInicial = ""

@@ -167,8 +167,8 @@ Partial Class frmContingencia
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centralizado
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro_Esquerda
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
@@ -205,8 +205,8 @@ Partial Class frmContingencia
         '
         'btnEmitir
         '
-        Me.btnEmitir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centralizado
-        Me.btnEmitir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro_Esquerda
+        Me.btnEmitir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnEmitir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnEmitir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnEmitir.CorFonte = System.Drawing.Color.Navy
         Me.btnEmitir.CorFonteClick = System.Drawing.Color.Navy

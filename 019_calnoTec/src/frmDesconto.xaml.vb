@@ -268,7 +268,7 @@ Class frmDesconto
                         End If
                     End If
                 Else
-                    MostraMsg.sbMsgOk("Desconto ultrapassa o valor total da nota", "NFC-e", ImagemMsg.Atencao)
+                    MostraMsg.sbMsgOk("Desconto ultrapassa o valor total da nota", "NFC-e", ImagemMsg.Alerta)
                 End If
             Else
 
@@ -278,7 +278,7 @@ Class frmDesconto
                     If dblPercentual <= objDesconto.DescontoProduto Then
                         blnLiberado = True
                     Else
-                        MostraMsg.sbMsgOk("Desconto ultrapassa o limite de desconto do produto.", "NFC-e", ImagemMsg.Atencao)
+                        MostraMsg.sbMsgOk("Desconto ultrapassa o limite de desconto do produto.", "NFC-e", ImagemMsg.Alerta)
                     End If
                 ElseIf objDesconto.DescontoVendedor > 0 Then
                     If dblPercentual <= objDesconto.DescontoVendedor Then
@@ -317,7 +317,7 @@ Class frmDesconto
                     If dblPercentual <= objDesconto.DescontoConfigurado Then
                         blnLiberado = True
                     Else
-                        MostraMsg.sbMsgOk("Desconto ultrapassa o limite de desconto configurado para NFC-e.", "NFC-e", ImagemMsg.Atencao)
+                        MostraMsg.sbMsgOk("Desconto ultrapassa o limite de desconto configurado para NFC-e.", "NFC-e", ImagemMsg.Alerta)
                     End If
                 End If
             End If

@@ -107,8 +107,8 @@ Partial Class frmFiltroRelatorioMovimentacao
         '
         'btnOk
         '
-        Me.btnOk.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.CentroAoLado
-        Me.btnOk.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroEsquerda
+        Me.btnOk.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnOk.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnOk.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnOk.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnOk.CorFonte = System.Drawing.Color.Navy
@@ -168,8 +168,8 @@ Partial Class frmFiltroRelatorioMovimentacao
         '
         'btnCancelar
         '
-        Me.btnCancelar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.CentroAoLado
-        Me.btnCancelar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroEsquerda
+        Me.btnCancelar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
+        Me.btnCancelar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnCancelar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnCancelar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnCancelar.CorFonte = System.Drawing.Color.Navy

@@ -34,8 +34,8 @@ Partial Class frmInformaCPFCNPJ
     '
     'btnSair
     '
-    Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.CentroEsquerda
-    Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroDireita
+    Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+    Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
     Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
     Me.btnSair.CorFonte = System.Drawing.Color.Navy
     Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
@@ -72,8 +72,8 @@ Partial Class frmInformaCPFCNPJ
     '
     'btnOk
     '
-    Me.btnOk.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.CentroEsquerda
-    Me.btnOk.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CentroDireita
+    Me.btnOk.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+    Me.btnOk.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
     Me.btnOk.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
     Me.btnOk.CorFonte = System.Drawing.Color.Navy
     Me.btnOk.CorFonteClick = System.Drawing.Color.Navy

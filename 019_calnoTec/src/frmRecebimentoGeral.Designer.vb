@@ -111,8 +111,8 @@ Partial Class frmRecebimentoGeral
         '
         'btnEmitir
         '
-        Me.btnEmitir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.ESQUERDA
-        Me.btnEmitir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CENTRO
+        Me.btnEmitir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnEmitir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnEmitir.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnEmitir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnEmitir.CorFonte = System.Drawing.Color.Navy
@@ -150,8 +150,8 @@ Partial Class frmRecebimentoGeral
         '
         'btnAdicionar
         '
-        Me.btnAdicionar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.ESQUERDA
-        Me.btnAdicionar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CENTRO
+        Me.btnAdicionar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnAdicionar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnAdicionar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnAdicionar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnAdicionar.CorFonte = System.Drawing.Color.Navy
@@ -189,8 +189,8 @@ Partial Class frmRecebimentoGeral
         '
         'btnCancelar
         '
-        Me.btnCancelar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.ESQUERDA
-        Me.btnCancelar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.CENTRO
+        Me.btnCancelar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnCancelar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnCancelar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnCancelar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnCancelar.CorFonte = System.Drawing.Color.Navy

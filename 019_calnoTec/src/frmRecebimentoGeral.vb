@@ -221,7 +221,7 @@ Public Class frmRecebimentoGeral
 
                 sbCarregarTela()
             Else
-                MostraMsg.sbMsgOk("Preencha Todos os Campos", "", ImagemMsg.Atencao)
+                MostraMsg.sbMsgOk("Preencha Todos os Campos", "", ImagemMsg.Alerta)
             End If
 
         Catch ex As Exception

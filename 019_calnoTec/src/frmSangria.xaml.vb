@@ -165,7 +165,7 @@ Public Class frmSangria
                     For Each CaixaVerifica As basCaixa In Me.objListValoresCaixa
                         CaixaVerifica.Data = strDataInformada
                     Next
-                    MostraMsg.sbMsgOk("Há sangrias pendentes do dia anterior, será necessário realizá-las.", "Sangria", ImagemMsg.Exclamacao)
+                    MostraMsg.sbMsgOk("Há sangrias pendentes do dia anterior, será necessário realizá-las.", "Sangria", ImagemMsg.Alerta)
                 Else
                     Me.objListValoresCaixa = objNegCaixa.fnConsultaValorAtualCaixa(Config.Empresa, intPDV, Me.strDataMovimento, Me.intTurno)
                     Me.objListValoresSangria = New List(Of basCaixa)
@@ -180,7 +180,7 @@ Public Class frmSangria
                     For Each CaixaVerifica As basCaixa In Me.objListValoresCaixa
                         CaixaVerifica.Data = strDataInformada
                     Next
-                    MostraMsg.sbMsgOk("Há sangrias pendentes do dia anterior, será necessário realizá-las.", "Sangria", ImagemMsg.Exclamacao)
+                    MostraMsg.sbMsgOk("Há sangrias pendentes do dia anterior, será necessário realizá-las.", "Sangria", ImagemMsg.Alerta)
                 End If
             End If
 
@@ -596,12 +596,12 @@ Public Class frmSangria
             ' When the turn is closing, any balance row still listed blocks saving, including
             ' blind rows not yet counted.
             If blnFechamento AndAlso stkValores.Children.Count > 0 Then
-                MostraMsg.sbMsgOk("É necessário executar a sangria total no fechamento do turno.", "AVISO", ImagemMsg.Exclamacao)
+                MostraMsg.sbMsgOk("É necessário executar a sangria total no fechamento do turno.", "AVISO", ImagemMsg.Alerta)
             Else
 
                 ' An empty queue saves nothing and leaves the window open.
                 If Me.objListValoresSangria Is Nothing OrElse Me.objListValoresSangria.Count = 0 Then
-                    MostraMsg.sbMsgOk("Nenhum valor selecionado para sangria.", "AVISO", ImagemMsg.Exclamacao)
+                    MostraMsg.sbMsgOk("Nenhum valor selecionado para sangria.", "AVISO", ImagemMsg.Alerta)
                 Else
 
                     For Each Caixa As basCaixa In Me.objListValoresSangria

@@ -136,7 +136,7 @@ Class frmSuprimento
             If IsNumeric(txtValor.Text.Trim) AndAlso CDbl(txtValor.Text.Trim) > 0 Then
                 blnRetorno = True
             Else
-                sa_glo_Componentes.MostraMsg.sbMsgOk("Suprimento inválido.", "AVISO", sa_glo_Componentes.ImagemMsg.Aviso)
+                sa_glo_Componentes.MostraMsg.sbMsgOk("Suprimento inválido.", "AVISO", sa_glo_Componentes.ImagemMsg.Alerta)
             End If
 
             Return blnRetorno

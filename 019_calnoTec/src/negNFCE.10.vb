@@ -379,7 +379,7 @@ Partial Public Class negNFCE
 
                                     Else
                                         If intStatus <> 12 Then
-                                            If MostraMsg.sbMsgSimNao("NFC-e não encontrada na base da SEFAZ, Deseja Cancelar?", "NFC-e", ImagemMsg.Question) = MsgBoxResult.Yes Then
+                                            If MostraMsg.sbMsgSimNao("NFC-e não encontrada na base da SEFAZ, Deseja Cancelar?", "NFC-e", ImagemMsg.Pergunta) = MsgBoxResult.Yes Then
                                                 xmlResposta2.Elements("RETORNO").Elements("DADOS").Elements("XMLNFE").First.Element("{http://www.portalfiscal.inf.br/nfe}nfeProc").Element("{http://www.portalfiscal.inf.br/nfe}protNFe").Element("{http://www.portalfiscal.inf.br/nfe}infProt").Element("{http://www.portalfiscal.inf.br/nfe}nProt").Value = strProtocoloCons
                                                 xmlResposta2.Elements("RETORNO").Elements("DADOS").Elements("XMLNFE").First.Element("{http://www.portalfiscal.inf.br/nfe}nfeProc").Element("{http://www.portalfiscal.inf.br/nfe}protNFe").Element("{http://www.portalfiscal.inf.br/nfe}infProt").Element("{http://www.portalfiscal.inf.br/nfe}digVal").Value = strDigVal
                                                 xmlResposta2.Elements("RETORNO").Elements("DADOS").Elements("XMLNFE").First.Element("{http://www.portalfiscal.inf.br/nfe}nfeProc").Element("{http://www.portalfiscal.inf.br/nfe}protNFe").Element("{http://www.portalfiscal.inf.br/nfe}infProt").Element("{http://www.portalfiscal.inf.br/nfe}chNFe").Value = objDodcumento.NotaFiscalEletronica.Numnfe

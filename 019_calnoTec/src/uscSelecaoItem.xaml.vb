@@ -190,7 +190,7 @@ Public Class uscSelecaoItem
                 objItemSelecionado = objItens(CInt(lblNumero.Content) - 1)
                 RaiseEvent evDesconto(Me, objItemSelecionado)
             Else
-                Call sa_glo_Componentes.MostraMsg.sbMsgOk("O item esta cancelado, favor selecionar outro item.", "NFCE", sa_glo_Componentes.ImagemMsg.Atencao)
+                Call sa_glo_Componentes.MostraMsg.sbMsgOk("O item esta cancelado, favor selecionar outro item.", "NFCE", sa_glo_Componentes.ImagemMsg.Alerta)
             End If
 
 
@@ -206,7 +206,7 @@ Public Class uscSelecaoItem
                 objItemSelecionado = objItens(CInt(lblNumero.Content) - 1)
                 RaiseEvent evCancelar(Me, objItemSelecionado)
             Else
-                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Item já cancelado, favor selecionar outro item.", "NFCE", sa_glo_Componentes.ImagemMsg.Atencao)
+                Call sa_glo_Componentes.MostraMsg.sbMsgOk("Item já cancelado, favor selecionar outro item.", "NFCE", sa_glo_Componentes.ImagemMsg.Alerta)
             End If
 
 

@@ -380,8 +380,8 @@ Partial Class frmFaturamento
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireito
-        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MeioEsquerdo
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
         Me.btnSair.CorFonteClick = System.Drawing.Color.Navy
@@ -418,8 +418,8 @@ Partial Class frmFaturamento
         '
         'btnImprimir
         '
-        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireito
-        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DireitoCentralizado
+        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImprimir.CorFonte = System.Drawing.Color.Navy
         Me.btnImprimir.CorFonteClick = System.Drawing.Color.Navy
@@ -456,8 +456,8 @@ Partial Class frmFaturamento
         '
         'btnPesquisarMovimentos
         '
-        Me.btnPesquisarMovimentos.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.EsquerdaCentralizado
-        Me.btnPesquisarMovimentos.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DireitoCentralizado
+        Me.btnPesquisarMovimentos.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Esquerda
+        Me.btnPesquisarMovimentos.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnPesquisarMovimentos.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnPesquisarMovimentos.CorFonte = System.Drawing.Color.Navy
         Me.btnPesquisarMovimentos.CorFonteClick = System.Drawing.Color.Navy
@@ -613,8 +613,8 @@ Partial Class frmFaturamento
         '
         'btnNota
         '
-        Me.btnNota.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MeioDireito
-        Me.btnNota.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.DireitoCentralizado
+        Me.btnNota.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnNota.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Direita
         Me.btnNota.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnNota.CorFonte = System.Drawing.Color.Navy
         Me.btnNota.CorFonteClick = System.Drawing.Color.Navy

@@ -72,7 +72,7 @@ Partial Class frmMovimentacaoCaixas
         '
         'btnSair
         '
-        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Abaixo
+        Me.btnSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.btnSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSair.CorFonte = System.Drawing.Color.Navy
@@ -110,7 +110,7 @@ Partial Class frmMovimentacaoCaixas
         '
         'btnImprimir
         '
-        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Abaixo
+        Me.btnImprimir.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Bottom
         Me.btnImprimir.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnImprimir.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnImprimir.CorFonte = System.Drawing.Color.Navy

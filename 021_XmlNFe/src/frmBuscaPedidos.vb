@@ -149,7 +149,7 @@ Friend Class frmBuscaPedidos
 
             ' A search with no results leaves the grid showing its previous rows.
             If objPedidosDeCompras Is Nothing Then
-                MostraMsg.sbMsgOk("A consulta não obteve resultados.", "Importador de XML de NFe", sa_glo_Componentes.ImagemMsg.Ok)
+                MostraMsg.sbMsgOk("A consulta não obteve resultados.", "Importador de XML de NFe", sa_glo_Componentes.ImagemMsg.Sucesso)
             Else
                 sbCarregaGrid()
             End If

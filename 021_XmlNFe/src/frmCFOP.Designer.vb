@@ -60,8 +60,8 @@ Partial Class frmCFOP
         '
         'btnConfirmar
         '
-        Me.btnConfirmar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MR
-        Me.btnConfirmar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MC
+        Me.btnConfirmar.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btnConfirmar.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Centro
         Me.btnConfirmar.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnConfirmar.CorFonte = System.Drawing.Color.Navy
         Me.btnConfirmar.CorFonteClick = System.Drawing.Color.Navy

@@ -122,10 +122,10 @@ Friend Class frmCodigoBarra
                                 ' found" one as well.
                                 If structLeitura.<RETORNO>.<SITUACAO>.Value = "23" Then
                                     'NF-e importada anteriormente
-                                    Call MostraMsg.sbMsgOk(structLeitura.<RETORNO>.<MENSAGEM>.Value, "Importador de NF-e", ImagemMsg.eError)
+                                    Call MostraMsg.sbMsgOk(structLeitura.<RETORNO>.<MENSAGEM>.Value, "Importador de NF-e", ImagemMsg.Erro)
                                 Else
                                     Call sa_glo_Componentes.NegLog.sbGravaLog(Configuracao.Config.Usuario, New Exception(structLeitura.<RETORNO>.<MENSAGEM>.Value))
-                                    Call MostraMsg.sbMsgOk("Não foi possível importar o Xml on-line.", "Importador de NF-e", ImagemMsg.eError)
+                                    Call MostraMsg.sbMsgOk("Não foi possível importar o Xml on-line.", "Importador de NF-e", ImagemMsg.Erro)
 
                                     sCaminho = ""
                                     ' Marks that an error was already shown, so the generic "not
@@ -135,7 +135,7 @@ Friend Class frmCodigoBarra
                             End If
                         Catch ex As Exception
                             Call sa_glo_Componentes.NegLog.sbGravaLog(Configuracao.Config.Usuario, ex)
-                            Call MostraMsg.sbMsgOk("Não foi possível importar o Xml on-line.", "Importador de NF-e", ImagemMsg.eError)
+                            Call MostraMsg.sbMsgOk("Não foi possível importar o Xml on-line.", "Importador de NF-e", ImagemMsg.Erro)
 
                             sCaminho = ""
                             bAcessoOnLineBaixaXml = True
@@ -152,7 +152,7 @@ Friend Class frmCodigoBarra
                 Else
                     'não baixou o xml.
                     If Not bAcessoOnLineBaixaXml Then
-                        Call MostraMsg.sbMsgOk("Xml da NF-e não encontrado.", "Importador de NF-e", ImagemMsg.eError)
+                        Call MostraMsg.sbMsgOk("Xml da NF-e não encontrado.", "Importador de NF-e", ImagemMsg.Erro)
                     End If
 
                     ' Clearing raises TextChanged again, but the empty text fails the 44-character

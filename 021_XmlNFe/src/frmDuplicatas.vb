@@ -535,7 +535,7 @@ Friend Class frmDuplicatas
                 ' An earlier stored date only triggers a warning; the picker keeps its previous
                 ' value.
                 If DataDuplicataDefault < oHoje Then
-                    MostraMsg.sbMsgOk("Data de vencimento do pagamento da nota é menor que a data de emissão.", "", ImagemMsg.Advertencia)
+                    MostraMsg.sbMsgOk("Data de vencimento do pagamento da nota é menor que a data de emissão.", "", ImagemMsg.Alerta)
                 Else
                     dpDataDuplicata.Value = DataDuplicataDefault
                 End If
@@ -656,7 +656,7 @@ Friend Class frmDuplicatas
                 ' four-digit days box. 12 × 30 = 360 passes, while 100 × 100 = 10000 is refused.
                 If fnVerificaMaximoDeDias() Then
 
-                    MostraMsg.sbMsgOk("A quantidade de dias da ultima parcela não pode ultrapassar 9999 dias.", "Importador de NF-e", ImagemMsg.Advertencia)
+                    MostraMsg.sbMsgOk("A quantidade de dias da ultima parcela não pode ultrapassar 9999 dias.", "Importador de NF-e", ImagemMsg.Alerta)
                     txPeriodicidade.Text = iPeriodo
                 ElseIf Val(txPeriodicidade.Text.Trim()) <> iPeriodo Then
 
@@ -707,7 +707,7 @@ Friend Class frmDuplicatas
             ' form has one element, so typing 1 would match its length and skip the recalculation.
             If Val(txQtdParcelas.Text) <> oDuplicatas.Count Or oDuplicatas(0).DataParc = "88888888" And Val(txQtdParcelas.Text) > 0 Then
                 If fnVerificaMaximoDeDias() Then
-                    MostraMsg.sbMsgOk("A quantidade de dias da ultima parcela não pode ultrapassar 9999 dias.", "Importador de NF-e", ImagemMsg.Advertencia)
+                    MostraMsg.sbMsgOk("A quantidade de dias da ultima parcela não pode ultrapassar 9999 dias.", "Importador de NF-e", ImagemMsg.Alerta)
                     If oDuplicatas(0).DataParc <> "88888888" Then
                         txQtdParcelas.Text = oDuplicatas.Length
                     Else
@@ -801,7 +801,7 @@ Friend Class frmDuplicatas
 
             ' Both boxes hold values rounded to two decimals, so this compares to the cent.
             If CDbl(txValorTotalDuplicatas.Text.Trim()) <> CDbl(txValorTotalPedido.Text.Trim()) Then
-                MostraMsg.sbMsgOk("Valor da(s) duplicata(s) divergente do valor total da nota fiscal.", "Importador de NF-e", ImagemMsg.Advertencia)
+                MostraMsg.sbMsgOk("Valor da(s) duplicata(s) divergente do valor total da nota fiscal.", "Importador de NF-e", ImagemMsg.Alerta)
             Else
                 Me.Close()
             End If

@@ -81,11 +81,11 @@ Partial Class frmImportarXml
                 ' rethrowing, so an invalid code never stays on screen.
                 objTipoMovimento = objNegTipoMovimento.fnConsulta01(Configuracao.Config.Empresa, CType(txTipoMovimento.Text.Trim, Integer))
                 If objTipoMovimento.Count = 0 Then
-                    MostraMsg.sbMsgOk("Tipo de movimento não encontrado", "importador de NF-e", ImagemMsg.itwarning)
+                    MostraMsg.sbMsgOk("Tipo de movimento não encontrado", "importador de NF-e", ImagemMsg.Alerta)
                     txTipoMovimento.Text = ""
                     txTipoMovimento.Focus()
                 ElseIf objTipoMovimento.Item(0).Flges = 2 Then
-                    MostraMsg.sbMsgOk("Tipo de movimento deve ser de entrada", "importador de NF-e", ImagemMsg.itwarning)
+                    MostraMsg.sbMsgOk("Tipo de movimento deve ser de entrada", "importador de NF-e", ImagemMsg.Alerta)
                     txTipoMovimento.Text = ""
                     txTipoMovimento.Focus()
                 ElseIf (objTipoMovimento.Item(0).Flgcunit = "0" And _

@@ -79,7 +79,7 @@ Partial Friend Class frmImportarXml
         Try
             If oPedidoCompra IsNot Nothing Then
                 ' The invoice is discarded and the screen cleared only after the user confirms.
-                If MostraMsg.sbMsgSimNao("Deseja realmente rejeitar esta NF-e?", "Importardor de NF-e", ImagemMsg.PontodeExclamacao, 1) = vbYes Then
+                If MostraMsg.sbMsgSimNao("Deseja realmente rejeitar esta NF-e?", "Importardor de NF-e", ImagemMsg.Alerta, 1) = vbYes Then
                     oPedidoCompra = Nothing
                     sbLimparTela()
                 End If
@@ -259,10 +259,10 @@ Partial Friend Class frmImportarXml
                         End If
                         auxForm = Nothing
                     Else
-                        MostraMsg.sbMsgOk("Existem itens sem associações.", "Importador de NF-e", ImagemMsg.Exclamacao)
+                        MostraMsg.sbMsgOk("Existem itens sem associações.", "Importador de NF-e", ImagemMsg.Alerta)
                     End If
                 Else
-                    MostraMsg.sbMsgOk("Não há pedidos selecionados para conciliação.", "Importador de NF-e", ImagemMsg.Exclamacao)
+                    MostraMsg.sbMsgOk("Não há pedidos selecionados para conciliação.", "Importador de NF-e", ImagemMsg.Alerta)
                 End If
             End If
             Return auxRet
@@ -316,7 +316,7 @@ Partial Friend Class frmImportarXml
             If Not objTelaObservacao Is Nothing Then
                 objTelaObservacao.ShowDialog()
             Else
-                MostraMsg.sbMsgOk("Não existe NF-e importada", "Importador de XML NFe", ImagemMsg.Exclamacao)
+                MostraMsg.sbMsgOk("Não existe NF-e importada", "Importador de XML NFe", ImagemMsg.Alerta)
             End If
         Catch ex As Exception
             Throw New Exception("Erro na chamada da tela de observações.", ex)
@@ -335,20 +335,20 @@ Partial Friend Class frmImportarXml
                         ' starting with "2" is rejected with the in-state message.
                         If oPedidoCompra.Associacoes(ItemSelecionado).CFOPsPossiveis(0).Substring(0, 1) <> cbCFOPItem.Text.Trim.Substring(0, 1) Then
                             Select Case oPedidoCompra.Associacoes(ItemSelecionado).CFOPsPossiveis(0).Substring(0, 1)
-                                Case "1" : sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP deve ser de dentro do estado.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Exclamacao)
-                                Case "2" : sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP deve ser de fora do estado.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Exclamacao)
-                                Case "3" : sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP deve ser de importação.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Exclamacao)
+                                Case "1" : sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP deve ser de dentro do estado.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Alerta)
+                                Case "2" : sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP deve ser de fora do estado.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Alerta)
+                                Case "3" : sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP deve ser de importação.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Alerta)
                             End Select
                             cbCFOPItem.Text = ""
                             auxRet = False
                         End If
                     Else
-                        sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP inválido.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Exclamacao)
+                        sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP inválido.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Alerta)
                         cbCFOPItem.Text = ""
                         auxRet = False
                     End If
                 Else
-                    sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP inválido.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Exclamacao)
+                    sa_glo_Componentes.MostraMsg.sbMsgOk("CFOP inválido.", "Importador de XML NFe", sa_glo_Componentes.ImagemMsg.Alerta)
                     cbCFOPItem.Text = ""
                     auxRet = False
                 End If
@@ -400,7 +400,7 @@ Partial Friend Class frmImportarXml
                 ' buyer name.
                 auxRet = Negocio.fnAdicionaFornecedor(p_xmlNFE, CInt(Globais.fnToDbl(txComprador.Text.Trim())), txNomeComprador.Text.Trim())
             Else
-                If MostraMsg.sbMsgSimNao("Usuário sem permissão, deseja tentar novamente?", "Importador de NF-e", sa_glo_Componentes.ImagemMsg.PontodeExclamacao, 0) = vbYes Then
+                If MostraMsg.sbMsgSimNao("Usuário sem permissão, deseja tentar novamente?", "Importador de NF-e", sa_glo_Componentes.ImagemMsg.Alerta, 0) = vbYes Then
                     auxRet = fnAdicionarFornecedor(p_xmlNFE)
                 End If
             End If

@@ -81,7 +81,7 @@ Partial Class frmImportarXml
 
             If strAviso.Trim <> "" Then
 
-                If sbMsgSimNao("Existem divergencias fiscais no cadastro do produto: " & p_objItemAssociado.Codigo.Trim & "." & vbNewLine & strAviso & "Deseja alterar o produto?", "Importador de XML", ImagemMsg.Atencao1, 0) = MsgBoxResult.Yes Then
+                If sbMsgSimNao("Existem divergencias fiscais no cadastro do produto: " & p_objItemAssociado.Codigo.Trim & "." & vbNewLine & strAviso & "Deseja alterar o produto?", "Importador de XML", ImagemMsg.Alerta, 0) = MsgBoxResult.Yes Then
 
                     'Parametros passados pelo XML
                     Dim p_codemp As Int16 = Config.Empresa
@@ -195,7 +195,7 @@ Partial Class frmImportarXml
 
             If boolImportadorXML Then
 
-                If sbMsgSimNao("Alteração de valores pode causar problemas na geração do documento de compra. Deseja realmente desbloquear os campos de valores da Nota e de Itens ?", "Atenção", ImagemMsg.Atencao1, 1) = MsgBoxResult.Yes Then
+                If sbMsgSimNao("Alteração de valores pode causar problemas na geração do documento de compra. Deseja realmente desbloquear os campos de valores da Nota e de Itens ?", "Atenção", ImagemMsg.Alerta, 1) = MsgBoxResult.Yes Then
 
                     Dim objImportado As NegXmlNfe = New NegXmlNfe(Config.Empresa, Config.Usuario)
                     objImportado.sbAbreTelaImportadorXmlSimlificado(Config.Empresa, Config.Usuario)

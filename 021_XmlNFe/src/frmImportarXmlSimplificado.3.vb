@@ -46,7 +46,7 @@ Partial Friend Class frmImportarXmlSimplificado
                 oPedidoCompra.Pedido.UsuarioAbatimento = objConfig.Usuario
 
                 If intQtdItensAbatimento = grdItens.RowCount - 1 Then
-                    MostraMsg.sbMsgOk("Não é possível marcar todos os itens como ""Remessa Garantia"" .", "Importador de NF-e", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Não é possível marcar todos os itens como ""Remessa Garantia"" .", "Importador de NF-e", ImagemMsg.Alerta)
                     blnVerifica = False
                 End If
 
@@ -80,14 +80,14 @@ Partial Friend Class frmImportarXmlSimplificado
                             sbImportarXML(objOpenDialog.FileName)
                         End If
                     Else
-                        MostraMsg.sbMsgOk("Informar o tipo de movimento para importação.", "Importador de NF-e", ImagemMsg.Warning)
+                        MostraMsg.sbMsgOk("Informar o tipo de movimento para importação.", "Importador de NF-e", ImagemMsg.Alerta)
 
                     End If
                 Else
-                    MostraMsg.sbMsgOk("Comprador não encontrado.", "Importador de NF-e", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Comprador não encontrado.", "Importador de NF-e", ImagemMsg.Alerta)
                 End If
             Else
-                MostraMsg.sbMsgOk("Informar o comprador para importação.", "Importador de NF-e", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("Informar o comprador para importação.", "Importador de NF-e", ImagemMsg.Alerta)
             End If
 
         Catch ERR As Exception
@@ -131,7 +131,7 @@ Partial Friend Class frmImportarXmlSimplificado
                 If lngCodigoFornecedor = 0 Or lngCodigoFornecedor = -1 Then
 
                     If MostraMsg.sbMsgSimNao("Fornecedor não encontrado, deseja incluí-lo com os dados da NF-e?",
-                                             "Importador de NF-e", ImagemMsg.Question) = MsgBoxResult.Yes Then
+                                             "Importador de NF-e", ImagemMsg.Pergunta) = MsgBoxResult.Yes Then
 
                         Dim strEmpresaGera = objConfig.IN_EmpresaGera
                         lngCodigoFornecedor = fnAdicionarFornecedor(xNFe)
@@ -142,7 +142,7 @@ Partial Friend Class frmImportarXmlSimplificado
                 ' If the user declined to register the supplier, the code is still 0 or -1, so no
                 ' order linking is offered.
                 If lngCodigoFornecedor <> 0 And lngCodigoFornecedor <> -1 Then
-                    If MostraMsg.sbMsgSimNao("Deseja associar algum pedido de compra a este XML?", "Importador de NF-e", ImagemMsg.Question) = MsgBoxResult.Yes Then
+                    If MostraMsg.sbMsgSimNao("Deseja associar algum pedido de compra a este XML?", "Importador de NF-e", ImagemMsg.Pergunta) = MsgBoxResult.Yes Then
                         sbMostraTelaBuscaPedidos(lngCodigoFornecedor)
                     Else
                         ' Clear the linked orders so a selection made for an earlier file is not
@@ -202,17 +202,17 @@ Partial Friend Class frmImportarXmlSimplificado
                         txTipoMovimento.Focus()
 
                     Else
-                        MostraMsg.sbMsgOk("O tipo de movimento " + txTipoMovimento.Text.Trim + " não possui CFOPs associados.", "Importador de NF-e", ImagemMsg.Warning)
+                        MostraMsg.sbMsgOk("O tipo de movimento " + txTipoMovimento.Text.Trim + " não possui CFOPs associados.", "Importador de NF-e", ImagemMsg.Alerta)
                         oPedidoCompra = Nothing
                     End If
 
                 Else
-                    MostraMsg.sbMsgOk("Esta NF-e já foi importada, com o numero de pedido: " + scNumeroPedido, "Importador de NF-e", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Esta NF-e já foi importada, com o numero de pedido: " + scNumeroPedido, "Importador de NF-e", ImagemMsg.Alerta)
                     oPedidoCompra = Nothing
                 End If
 
             Else
-                MostraMsg.sbMsgOk("O CNPJ do destinatário da NF-e não corresponde ao da empresa atual.", "Importador de NF-e", ImagemMsg.Warning)
+                MostraMsg.sbMsgOk("O CNPJ do destinatário da NF-e não corresponde ao da empresa atual.", "Importador de NF-e", ImagemMsg.Alerta)
                 oPedidoCompra = Nothing
             End If
 
@@ -534,11 +534,11 @@ Partial Friend Class frmImportarXmlSimplificado
 
                 ' An empty result means the movement type does not exist for the current company.
                 If objTipoMovimento.Count = 0 Then
-                    MostraMsg.sbMsgOk("Tipo de movimento não encontrado", "importador de NF-e", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Tipo de movimento não encontrado", "importador de NF-e", ImagemMsg.Alerta)
                     txTipoMovimento.Text = ""
                     txTipoMovimento.Focus()
                 ElseIf objTipoMovimento(0).Flges = 2 Then
-                    MostraMsg.sbMsgOk("Tipo de movimento deve ser de entrada", "importador de NF-e", ImagemMsg.Warning)
+                    MostraMsg.sbMsgOk("Tipo de movimento deve ser de entrada", "importador de NF-e", ImagemMsg.Alerta)
                     txTipoMovimento.Text = ""
                     txTipoMovimento.Focus()
                 ElseIf objTipoMovimento(0).Flgcunit = "0" And objTipoMovimento(0).Flgcpad = "0" And objTipoMovimento(0).Flgcmed = "0" Or objTipoMovimento(0).Ctaest.Trim <> "1" Then

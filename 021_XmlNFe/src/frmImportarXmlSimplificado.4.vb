@@ -396,7 +396,7 @@ Partial Friend Class frmImportarXmlSimplificado
             ' With nothing loaded there is no prompt. Only a Yes answer discards the invoice data
             ' and clears the screen.
             If Not oPedidoCompra Is Nothing Then
-                If MostraMsg.sbMsgSimNao("Deseja realmente rejeitar esta NF-e?", "Importardor de NF-e", ImagemMsg.icObserv, 1) = MsgBoxResult.Yes Then
+                If MostraMsg.sbMsgSimNao("Deseja realmente rejeitar esta NF-e?", "Importardor de NF-e", ImagemMsg.Informacao, 1) = MsgBoxResult.Yes Then
                     oPedidoCompra = Nothing
                     Call sbLimparTela()
                 End If

@@ -124,11 +124,11 @@ Partial Friend Class frmImportarXmlSimplificado
                         End If
                         frmConciliacao = Nothing
                     Else
-                        MostraMsg.sbMsgOk("Existem itens sem associações.", "Importador de NF-e", ImagemMsg.Advertencia)
+                        MostraMsg.sbMsgOk("Existem itens sem associações.", "Importador de NF-e", ImagemMsg.Alerta)
                         Exit Function
                     End If
                 Else
-                    MostraMsg.sbMsgOk("Não há pedidos selecionados para conciliação.", "Importador de NF-e", ImagemMsg.Advertencia)
+                    MostraMsg.sbMsgOk("Não há pedidos selecionados para conciliação.", "Importador de NF-e", ImagemMsg.Alerta)
                     Exit Function
                 End If
             End If
@@ -185,7 +185,7 @@ Partial Friend Class frmImportarXmlSimplificado
             If objTelaObservacao IsNot Nothing Then
                 objTelaObservacao.ShowDialog()
             Else
-                MostraMsg.sbMsgOk("Não existe NF-e importada", "Importador de XML NFe", ImagemMsg.Advertencia)
+                MostraMsg.sbMsgOk("Não existe NF-e importada", "Importador de XML NFe", ImagemMsg.Alerta)
             End If
         Catch ex As Exception
             Throw New Exception("Erro na chamada da tela de observações.", ex)
@@ -204,7 +204,7 @@ Partial Friend Class frmImportarXmlSimplificado
                 If cbCFOPItem.Text.Trim.Length = 4 Then
                     ' The global lookup returns blank for a code it does not know.
                     If sa_glo_FuncoesGlobais.Globais.fnVerificaCFOP(cbCFOPItem.Text.Trim).Trim = "" Then
-                        MostraMsg.sbMsgOk("CFOP inválido.", "Importador de XML NFe", ImagemMsg.Advertencia)
+                        MostraMsg.sbMsgOk("CFOP inválido.", "Importador de XML NFe", ImagemMsg.Alerta)
                         cbCFOPItem.Text = ""
                         fnVerificaCFOP = False
                         Exit Function
@@ -215,11 +215,11 @@ Partial Friend Class frmImportarXmlSimplificado
                         If oPedidoCompra.Associacoes(ItemSelecionado).CFOPsPossiveis(0).Substring(0, 1) <> cbCFOPItem.Text.Trim.Substring(0, 1) Then
                             Select Case oPedidoCompra.Associacoes(ItemSelecionado).CFOPsPossiveis(0).Substring(0, 1)
                                 Case "1"
-                                    MostraMsg.sbMsgOk("CFOP deve ser de dentro do estado.", "Importador de XML NFe", ImagemMsg.Advertencia)
+                                    MostraMsg.sbMsgOk("CFOP deve ser de dentro do estado.", "Importador de XML NFe", ImagemMsg.Alerta)
                                 Case "2"
-                                    MostraMsg.sbMsgOk("CFOP deve ser de fora do estado.", "Importador de XML NFe", ImagemMsg.Advertencia)
+                                    MostraMsg.sbMsgOk("CFOP deve ser de fora do estado.", "Importador de XML NFe", ImagemMsg.Alerta)
                                 Case "3"
-                                    MostraMsg.sbMsgOk("CFOP deve ser de importação.", "Importador de XML NFe", ImagemMsg.Advertencia)
+                                    MostraMsg.sbMsgOk("CFOP deve ser de importação.", "Importador de XML NFe", ImagemMsg.Alerta)
                             End Select
                             cbCFOPItem.Text = ""
                             fnVerificaCFOP = False
@@ -227,7 +227,7 @@ Partial Friend Class frmImportarXmlSimplificado
                         End If
                     End If
                 Else
-                    MostraMsg.sbMsgOk("CFOP inválido.", "Importador de XML NFe", ImagemMsg.Advertencia)
+                    MostraMsg.sbMsgOk("CFOP inválido.", "Importador de XML NFe", ImagemMsg.Alerta)
                     cbCFOPItem.Text = ""
                     fnVerificaCFOP = False
                     Exit Function
@@ -327,7 +327,7 @@ Partial Friend Class frmImportarXmlSimplificado
             End If
             If auxResultado.Trim <> "" Then
                 If MostraMsg.sbMsgSimNao("Existem divergencias fiscais no cadastro do produto: " & p_objItemAssociado.Codigo.Trim & "." + vbNewLine _
-                                         & auxResultado & "Deseja alterar o produto?", "Importador de XML", ImagemMsg.Advertencia, 0) = vbYes Then
+                                         & auxResultado & "Deseja alterar o produto?", "Importador de XML", ImagemMsg.Alerta, 0) = vbYes Then
                     Dim shtEmpresa As Short
                     Dim strUsuario As String
                     Dim shtOpcao As Short
@@ -408,7 +408,7 @@ Partial Friend Class frmImportarXmlSimplificado
             ' an explicit confirmation.
             If oPedidoCompra IsNot Nothing AndAlso New sa_seg_Seguranca.negTarefa(Configuracao.Config.Empresa, Configuracao.Config.Usuario).fnConsulta01(Configuracao.Config.Empresa, "XmlNFe") IsNot Nothing Then
                 If sa_seg_Seguranca.negSeguranca.fnChecaSeguranca(Configuracao.Config.Empresa, Configuracao.Config.Usuario, "XmlNFe", "NFeSim") Then
-                    If MostraMsg.sbMsgSimNao("Alteração de valores pode causar problemas na geração do documento de compra. Deseja realmente desbloquear os campos de CST, ICMS Sub. e Total da Nota ?", "Atenção", ImagemMsg.Advertencia, 1) = vbYes Then
+                    If MostraMsg.sbMsgSimNao("Alteração de valores pode causar problemas na geração do documento de compra. Deseja realmente desbloquear os campos de CST, ICMS Sub. e Total da Nota ?", "Atenção", ImagemMsg.Alerta, 1) = vbYes Then
                         Dim AuxNeg As New NegXmlNfe(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
                         AuxNeg.sbAbreTelaImportadorXmlSimlificado(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
                     End If

@@ -86,8 +86,8 @@ Partial Class frmObservacao
         '
         'btSair
         '
-        Me.btSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.MEIO_DIREITA
-        Me.btSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.MEIO_ESQUERDA
+        Me.btSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Direita
+        Me.btSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btSair.CorFonte = System.Drawing.Color.Navy
         Me.btSair.CorFonteClick = System.Drawing.Color.Navy

@@ -472,7 +472,7 @@ Partial Class frmVisualizar
         'btSair
         '
         Me.btSair.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
-        Me.btSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.I_esquerda
+        Me.btSair.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btSair.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btSair.CorFonte = System.Drawing.Color.Navy
         Me.btSair.CorFonteClick = System.Drawing.Color.Navy
@@ -1497,7 +1497,7 @@ Partial Class frmVisualizar
         'btnConciliacao
         '
         Me.btnConciliacao.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
-        Me.btnConciliacao.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.I_esquerda
+        Me.btnConciliacao.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnConciliacao.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnConciliacao.CorFonte = System.Drawing.Color.Navy
         Me.btnConciliacao.CorFonteClick = System.Drawing.Color.Navy
@@ -1535,7 +1535,7 @@ Partial Class frmVisualizar
         'btnSalvarXml
         '
         Me.btnSalvarXml.AlinharImagem = sa_glo_Componentes.Botao.eAlinhar.Centro
-        Me.btnSalvarXml.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.I_esquerda
+        Me.btnSalvarXml.AlinharTexto = sa_glo_Componentes.Botao.eAlinhar.Esquerda
         Me.btnSalvarXml.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.btnSalvarXml.CorFonte = System.Drawing.Color.Navy
         Me.btnSalvarXml.CorFonteClick = System.Drawing.Color.Navy
