@@ -1,0 +1,29 @@
+''' <summary>
+''' Um texto da página: formato, ponto, alinhamento e os seus valores, um por linha.
+''' </summary>
+<Serializable>
+Public Class basTexto
+
+    Public Property Cor As Color = Color.Black
+    Public Property Fonte As String = "ARIAL"
+    Public Property Tamanho As Double = 8
+    Public Property Posicao As New basPosicao
+    Public Property Estilo As FontStyle = FontStyle.Regular
+    ''' <summary>Graus, no sentido horário (270 escreve de baixo para cima).</summary>
+    Public Property Rotacao As Double
+    ''' <summary>Espaço (mm) somado à altura da fonte entre uma linha e a seguinte.</summary>
+    Public Property Espacamento As Double
+    Public Property AlinhamentoVertical As basAlinhamento.enmAlinVertical = basAlinhamento.enmAlinVertical.Superior
+    Public Property AlinhamentoHorizontal As basAlinhamento.enmAlinHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda
+    ''' <summary>Largura (mm) em que o texto quebra em linhas; 0 não quebra.</summary>
+    Public Property LarguraMaxima As Double
+    ''' <summary>Altura (mm) além da qual as linhas não são impressas; 0 não limita.</summary>
+    Public Property AlturaMaxima As Double
+    Public Property MargemSuperior As Double
+    Public Property Valores As New List(Of String)
+
+    Public Sub sbAdicionaValor(Valor As String)
+        Valores.Add(If(Valor, ""))
+    End Sub
+
+End Class

@@ -1,0 +1,28 @@
+Imports System.Runtime.Serialization
+
+''' <summary>
+''' A forma XML das classes da impressão (DataContractSerializer) e as cópias feitas por ela.
+''' </summary>
+Friend Module modSerializacao
+
+    Friend Function fnParaXml(Of T)(p_obj As T) As XDocument
+        Dim xmlDocumento As New XDocument
+        Using objEscritor = xmlDocumento.CreateWriter()
+            Dim objSerializador As New DataContractSerializer(GetType(T))
+            objSerializador.WriteObject(objEscritor, p_obj)
+        End Using
+        Return xmlDocumento
+    End Function
+
+    Friend Function fnDeXml(Of T)(p_xmlDocumento As XDocument) As T
+        Using objLeitor = p_xmlDocumento.CreateReader()
+            Dim objSerializador As New DataContractSerializer(GetType(T))
+            Return DirectCast(objSerializador.ReadObject(objLeitor), T)
+        End Using
+    End Function
+
+    Friend Function fnClona(Of T)(p_obj As T) As T
+        Return fnDeXml(Of T)(fnParaXml(p_obj))
+    End Function
+
+End Module
