@@ -348,17 +348,17 @@ Partial Friend Class repProduto_SqlServer
                 Case sa_glo_FuncoesGlobais.enm_gloDirecaoNavegacao.Inicio
                     Comando = Comando & " Order By Coditem asc"
                     'Anterior
-                Case sa_glo_FuncoesGlobais.enm_gloDirecaoNavegacao.Anterior
+                Case sa_glo_FuncoesGlobais.enm_gloDirecaoNavegacao.Retornar
                     ' A Nothing current code throws here for Anterior and Proximo, and the
                     ' error reaches the caller.
                     Comando = Comando & " And CODITEM < '" & p_strCoditemAtual.Trim.Replace("'", "''") & "'"
                     Comando = Comando & " Order By Coditem desc"
                     'Proximo
-                Case sa_glo_FuncoesGlobais.enm_gloDirecaoNavegacao.Proximo
+                Case sa_glo_FuncoesGlobais.enm_gloDirecaoNavegacao.Avancar
                     Comando = Comando & " And CODITEM > '" & p_strCoditemAtual.Trim.Replace("'", "''") & "'"
                     Comando = Comando & " Order By Coditem asc"
                     'Buscar o ultimo da tabela
-                Case sa_glo_FuncoesGlobais.enm_gloDirecaoNavegacao.Fim
+                Case sa_glo_FuncoesGlobais.enm_gloDirecaoNavegacao.Final
                     Comando = Comando & " Order By Coditem desc"
             End Select
 
