@@ -119,62 +119,62 @@ Friend Class clsBlocoDestinatario
             objSaidaBloco.sbAdicionaRetangulo(Color.Black, 0, 6, 27, 173, PosicaoY + 13.75)
 
             'Texto principal
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 1, PosicaoY, "DESTINATÁRIO/REMETENTE", FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 1, PosicaoY, "DESTINATÁRIO/REMETENTE", FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
 
             '-----------------------------------------------------------------------
             'Elementos de linha 1
 
             'Textos
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 3.25, "NOME/RAZÃO SOCIAL", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 3.25, "NOME/RAZÃO SOCIAL", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             ' Captions start one unit right of their box edge (119 for the box at 118) and sit
             ' above the value line of the same row.
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 119, PosicaoY + 3.25, "CPF/CNPJ", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 119, PosicaoY + 3.25, "CPF/CNPJ", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
 
             '-----------------------------------------------------------------------
             'Elementos de linha 2
 
             'Textos
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 9.5, "ENDEREÇO", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 102, PosicaoY + 9.5, "BAIRRO/DISTRITO", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 149, PosicaoY + 9.5, "CEP", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 174, PosicaoY + 9.5, "DATA DE ENTRADA/SAÍDA", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 9.5, "ENDEREÇO", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 102, PosicaoY + 9.5, "BAIRRO/DISTRITO", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 149, PosicaoY + 9.5, "CEP", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 174, PosicaoY + 9.5, "DATA DE ENTRADA/SAÍDA", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             ' The emission date caption belongs to row 1 (offset 3.25), though it is added
             ' with the row 2 captions.
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 174, PosicaoY + 3.25, "DATA DA EMISSÃO", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 174, PosicaoY + 3.25, "DATA DA EMISSÃO", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
 
             '-----------------------------------------------------------------------
             'Elementos de linha 3
 
             'Textos
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 15.25, "MUNICÍPIO", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 102, PosicaoY + 15.25, "FONE/FAX", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 133, PosicaoY + 15.25, "UF", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 140, PosicaoY + 15.25, "INSCRIÇÃO ESTADUAL", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 174, PosicaoY + 15.25, "HORA DE ENTRADA/SAÍDA", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 15.25, "MUNICÍPIO", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 102, PosicaoY + 15.25, "FONE/FAX", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 133, PosicaoY + 15.25, "UF", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 140, PosicaoY + 15.25, "INSCRIÇÃO ESTADUAL", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 174, PosicaoY + 15.25, "HORA DE ENTRADA/SAÍDA", FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
 
             'Criando espaços para escrita das informações
 
             'Linha 1
-            objSaidaBloco.sbAdicionaColuna("RAZAOSOCIALDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 6, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("RAZAOSOCIALDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 6, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' Each column name here must match the name used in sbAdicionaValorAColuna below,
             ' or the value has no place to be drawn.
-            objSaidaBloco.sbAdicionaColuna("CNPJCFPDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 119, PosicaoY + 6, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
-            objSaidaBloco.sbAdicionaColuna("DATAEMISSAODESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 174, PosicaoY + 6, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("CNPJCFPDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 119, PosicaoY + 6, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("DATAEMISSAODESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 174, PosicaoY + 6, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             'Linha 2
-            objSaidaBloco.sbAdicionaColuna("DATAENTSAIDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 174, PosicaoY + 12, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("DATAENTSAIDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 174, PosicaoY + 12, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' The time goes in the row 3 box of the right-hand column (offset 18), below the
             ' entry/exit date.
-            objSaidaBloco.sbAdicionaColuna("HORAENTSAIIDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 174, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
-            objSaidaBloco.sbAdicionaColuna("ENDERECODESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 12, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
-            objSaidaBloco.sbAdicionaColuna("BAIRRODESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 102, PosicaoY + 12, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
-            objSaidaBloco.sbAdicionaColuna("CEPDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 149, PosicaoY + 12, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("HORAENTSAIIDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 174, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("ENDERECODESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 12, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("BAIRRODESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 102, PosicaoY + 12, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("CEPDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 149, PosicaoY + 12, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             'Linha 3
-            objSaidaBloco.sbAdicionaColuna("MUNICIPIODESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
-            objSaidaBloco.sbAdicionaColuna("TELEFONEDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 102, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
-            objSaidaBloco.sbAdicionaColuna("UFDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 133, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
-            objSaidaBloco.sbAdicionaColuna("INSCESTDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 140, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Texto_acima, Impressao.basAlinhamento.enmAlinHorizontal.Texto_a_esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("MUNICIPIODESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("TELEFONEDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 102, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("UFDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 133, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objSaidaBloco.sbAdicionaColuna("INSCESTDESTINATARIO", Color.Black, "TIMES NEW ROMAN", 8, 140, PosicaoY + 18, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
 
             'Adicionar os valores

@@ -57,21 +57,21 @@ Friend Class clsBlocoISSQN
             objSaidaBloco.sbAdicionaRetangulo(Color.Black, 0, 6, 50, 100, PosicaoY + 1.5)
             objSaidaBloco.sbAdicionaRetangulo(Color.Black, 0, 6, 50, 150, PosicaoY + 1.5)
 
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 1.0#, PosicaoY + 0, "CÁLCULO DO ISSQN", FontStyle.Bold, enmAlinHorizontal:=enmAlinHorizontal.Esq)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 1.0#, PosicaoY + 0, "CÁLCULO DO ISSQN", FontStyle.Bold, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
 
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1.0#, PosicaoY + 3.25, "INSCRIÇÃO MUNICIPAL", FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Esq)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 51, PosicaoY + 3.25, "VALOR TOTAL DOS SERVIÇOS", FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Esq)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 101, PosicaoY + 3.25, "BASE DE CÁLCULO DO ISSQN", FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Esq)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 151, PosicaoY + 3.25, "VALOR DO ISSQN", FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Esq)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1.0#, PosicaoY + 3.25, "INSCRIÇÃO MUNICIPAL", FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 51, PosicaoY + 3.25, "VALOR TOTAL DOS SERVIÇOS", FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 101, PosicaoY + 3.25, "BASE DE CÁLCULO DO ISSQN", FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 151, PosicaoY + 3.25, "VALOR DO ISSQN", FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
 
             'INSCRIÇÃO MUNICIPAL
-            objSaidaBloco.sbAdicionaColuna("INSCMUNICIPALEMISSOR", Color.Black, "TIMES NEW ROMAN", 8, 1.0#, PosicaoY + 5.75, FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Esq)
+            objSaidaBloco.sbAdicionaColuna("INSCMUNICIPALEMISSOR", Color.Black, "TIMES NEW ROMAN", 8, 1.0#, PosicaoY + 5.75, FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
             'VALOR TOTAL DOS SERVIÇOS
-            objSaidaBloco.sbAdicionaColuna("VALORTOTALSERVICOS", Color.Black, "TIMES NEW ROMAN", 8, 99.5, PosicaoY + 5.5, FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Dir)
+            objSaidaBloco.sbAdicionaColuna("VALORTOTALSERVICOS", Color.Black, "TIMES NEW ROMAN", 8, 99.5, PosicaoY + 5.5, FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Direita)
             'BASE DE CÁLCULO DO ISSQN
-            objSaidaBloco.sbAdicionaColuna("BASEISSQNSERVICOS", Color.Black, "TIMES NEW ROMAN", 8, 149.5, PosicaoY + 5.5, FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Dir)
+            objSaidaBloco.sbAdicionaColuna("BASEISSQNSERVICOS", Color.Black, "TIMES NEW ROMAN", 8, 149.5, PosicaoY + 5.5, FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Direita)
             'VALOR DO ISSQN
-            objSaidaBloco.sbAdicionaColuna("VALORISSQNSERVICOS", Color.Black, "TIMES NEW ROMAN", 8, 199.5, PosicaoY + 5.5, FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Dir)
+            objSaidaBloco.sbAdicionaColuna("VALORISSQNSERVICOS", Color.Black, "TIMES NEW ROMAN", 8, 199.5, PosicaoY + 5.5, FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Direita)
 
             ' Column keys must match the names given to sbAdicionaColuna above. The three amounts
             ' are right-aligned at 99.5, 149.5 and 199.5, half a unit inside the right edge of

@@ -47,14 +47,14 @@ Friend Class clsBlocoInformacoesAdicionais
             objSaidaBloco.sbAdicionaRetangulo(Color.Black, 0.0#, 30.0#, 100.0#, 100.0#, PosicaoY + 1.75)
 
             'Dados Adidionais
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 1.0#, PosicaoY + 0, "DADOS ADICIONAIS", FontStyle.Bold, enmAlinHorizontal:=enmAlinHorizontal.Esq)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 1.0#, PosicaoY + 0, "DADOS ADICIONAIS", FontStyle.Bold, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
 
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1.0#, PosicaoY + 3.25, "INFORMAÇÕES COMPLEMENTARES", FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Esq)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 101, PosicaoY + 3.25, "RESERVADO AO FISCO", FontStyle.Regular, enmAlinHorizontal:=enmAlinHorizontal.Esq)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1.0#, PosicaoY + 3.25, "INFORMAÇÕES COMPLEMENTARES", FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 101, PosicaoY + 3.25, "RESERVADO AO FISCO", FontStyle.Regular, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
 
             ' Wrapped within 100. fnPreencherCampos has already split every word longer than 100
             ' characters.
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 6, 1.0#, PosicaoY + 6.25, objCampos.Valor("strInformacoesAdicionais"), FontStyle.Regular, intLarguraMaxima:=100.0#, enmAlinHorizontal:=enmAlinHorizontal.Esq)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 6, 1.0#, PosicaoY + 6.25, objCampos.Valor("strInformacoesAdicionais"), FontStyle.Regular, intLarguraMaxima:=100.0#, enm_AlinHorizontal:=enmAlinHorizontal.Esquerda)
 
         Catch ex As Exception
             Throw ex

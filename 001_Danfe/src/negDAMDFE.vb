@@ -306,151 +306,151 @@ Public Class negDAMDFE
 
             ''textos de dados
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 22, 2, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 22, 2, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             ' Each sbAdicionaValor targets Textos.Last, so it must come straight after its own
             ' sbAdicionaTexto. Adding another text in between would attach the value to the wrong
             ' position.
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.NomeEmpresa)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 22, 6, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 22, 6, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Endereco1)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 22, 10, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 22, 10, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Endereco2)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 22, 14, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 22, 14, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CNPJ:")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 31, 14, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 31, 14, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.CNPJ)
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 58, 14, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 58, 14, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("IE:")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 62, 14, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 62, 14, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.IE)
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 86, 14, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 86, 14, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("RNTRC:")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 98, 14, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 98, 14, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.RNTRC)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 24, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 24, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("DAMDFE")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 15, 24, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 15, 24, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("- Documento Auxiliar de Manifesto Eletrônico de Documentos Fiscais")
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 1, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 1, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Modelo")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 16, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 16, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Série")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 29, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 29, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Número")
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 1, 38, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 1, 38, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("58")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 16, 38, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 16, 38, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Serie)
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 29, 38, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 29, 38, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Numero)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 47, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 47, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("FL")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 46, 38, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 46, 38, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Folha)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 61, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 61, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Data e Hora de Emissão")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 61, 38, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 61, 38, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.DatahoraEmissao)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 97, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 97, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("UF Carreg.")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 97, 38, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 97, 38, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.UFCarreg)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 115, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 115, 33, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("UF Descarreg.")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 115, 38, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 115, 38, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.UFDEscarreg)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 50, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 50, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Tipo)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 1, 60, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 1, 60, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Qtd. CTe")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 1, 65, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 1, 65, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             ' The counts are passed as numbers. The header keeps 0 when the XML has no totals for
             ' them.
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.QtdCte)
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 22, 60, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 22, 60, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Qtd. NFe")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 22, 65, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 22, 65, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.QtdNFe)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 43, 60, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 43, 60, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Peso Total (Kg)")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 43, 65, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 43, 65, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Peso)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 50, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 50, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Controle do Fisco")
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 80, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 80, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Protocolo de Autorização")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 85, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 85, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Protocolo)
 
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 80, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 80, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Chave de Acesso")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 85, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 85, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Chave)
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 90, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 90, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("consulte em")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 103, 90, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 103, 90, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("https://dfe-portal.svrs.rs.gov.br/MDFe/consulta")
 
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 100, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 100, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Condutor")
 
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 100, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 100, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Veículo")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 108, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 108, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Placa")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 30, 108, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 30, 108, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("RNTRC")
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 108, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 83, 108, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CPF")
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 120, 108, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 120, 108, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Nome")
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 145, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 145, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Vale Pedágio")
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 153, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 153, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Responsável")
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 30, 153, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 30, 153, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Fornecedor")
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 60, 153, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 60, 153, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Nº comprovante")
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 185, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 185, System.Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Observações")
 
             ' Unlike most texts, the observations and the vale pedágio values pass 195 in that
             ' argument position.
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 195, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 195, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 9, 0, 195, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 195, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Observacoes)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 0, 160, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 195, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 0, 160, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 195, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Responsavel)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 30, 160, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 195, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 30, 160, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 195, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Fornecedor)
 
-            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 60, 160, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 195, False, 0)
+            objEstrutura.sbAdicionaTexto(System.Drawing.Color.Black, "ARIAL", 8, 60, 160, System.Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 195, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDAMDFE.Cabecalho.Comprovante)
             Return objEstrutura
 
@@ -540,10 +540,10 @@ Public Class negDAMDFE
             ' Column keys must match the names used with sbAdicionaValorAColuna in fnMontaDados.
             ' The x positions 0, 30, 83 and 120 line up with the Placa, RNTRC, CPF and Nome labels
             ' printed at y 108.
-            objPagina.sbAdicionaColuna("PLACA", Drawing.Color.Black, "ARIAL", 9, 0, 115, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("RNTRCITEM", Drawing.Color.Black, "ARIAL", 9, 30, 115, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("CPF", Drawing.Color.Black, "ARIAL", 9, 83, 115, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("NOME", Drawing.Color.Black, "ARIAL", 9, 120, 115, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Meio, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("PLACA", Drawing.Color.Black, "ARIAL", 9, 0, 115, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("RNTRCITEM", Drawing.Color.Black, "ARIAL", 9, 30, 115, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("CPF", Drawing.Color.Black, "ARIAL", 9, 83, 115, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("NOME", Drawing.Color.Black, "ARIAL", 9, 120, 115, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             Return objPagina
 

@@ -221,8 +221,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             20,
                                             18, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
             objDadoPagina.sbAdicionaColuna("RAZAOSOCIAL2",
@@ -232,8 +232,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             120,
                                             18, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
             objDadoPagina.sbAdicionaColuna("ENDERECO",
@@ -243,8 +243,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             20,
                                             24, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
             objDadoPagina.sbAdicionaColuna("ENDERECO2",
@@ -254,8 +254,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             120,
                                             24, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
             objDadoPagina.sbAdicionaColuna("NUMEROBAIRROCOMP",
@@ -265,8 +265,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             20,
                                             30, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
             objDadoPagina.sbAdicionaColuna("NUMEROBAIRROCOMP2",
@@ -276,8 +276,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             120,
                                             30, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
             objDadoPagina.sbAdicionaColuna("UFCIDADECEP",
@@ -287,8 +287,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             20,
                                             36, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
             objDadoPagina.sbAdicionaColuna("UFCIDADECEP2",
@@ -298,8 +298,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             120,
                                             36, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
             objDadoPagina.sbAdicionaColuna("FONE",
@@ -309,8 +309,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             20,
                                             42, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
             objDadoPagina.sbAdicionaColuna("FONE2",
@@ -320,8 +320,8 @@ Public Class negRelatorioRelatorioClienteMalaDireta
                                             120,
                                             42, FontStyle.Regular,
                                             0, 40,
-                                            basAlinhamento.enmAlinVertical.AlineTop,
-                                            basAlinhamento.enmAlinHorizontal.AlineEsquerda,
+                                            basAlinhamento.enmAlinVertical.Superior,
+                                            basAlinhamento.enmAlinHorizontal.Esquerda,
                                             0)
 
 

@@ -276,46 +276,46 @@ Public Class negRelatorioRelatorioClienteSelecionado
             fnMontaEstrutura.sbAdicionaLinha(Color.Black, 0.25, 0, 217, 200, 217)
             ' X 100 is half the 200 frame width, so with centred alignment the title sits in
             ' the middle of the page.
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 100, 26, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Centro, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 100, 26, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Centro, 0, False, 0)
             ' Textos.Last is the entry just added, so each sbAdicionaValor must come straight
             ' after its sbAdicionaTexto. Any other text added between them would receive the
             ' value instead.
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("FICHA DO CLIENTE - DADOS GERAIS")
 
             'Empresa
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 58, 6, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 58, 6, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("EMPRESA:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 58, 11, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 58, 11, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("CNPJ:")
 
             ' Right header column: labels at x 149, values at x 170. "FOLHA:" gets no value
             ' here; fnMontaPagina draws the page number at (170, 6) on each page, since it
             ' differs per page.
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 6, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 6, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("FOLHA:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 11, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 11, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("USUÁRIO:")
 
             ' Company name and CNPJ values start at x 76, on the same rows (y 6 and 11) as
             ' their labels at x 58.
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 6, FontStyle.Regular, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 6, FontStyle.Regular, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioClienteSelecionado.Cabecalho.NomeEmpresa)
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 11, FontStyle.Regular, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 11, FontStyle.Regular, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioClienteSelecionado.Cabecalho.CNPJ)
 
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 11, FontStyle.Regular, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 11, FontStyle.Regular, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioClienteSelecionado.Cabecalho.Usuario)
 
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 16, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 16, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             ' VB string literals have no escape sequences, so the backslash prints as is.
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("DATA\HORA:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 16, FontStyle.Regular, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 16, FontStyle.Regular, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioClienteSelecionado.Cabecalho.DataHora)
 
             'Cliente
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 41, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 41, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Código:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 47, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 47, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Nome Fantasia:")
             ' The structure is built once and shared by every page, so this label follows the
             ' first customer only and repeats on all pages. Dados.First throws
@@ -323,107 +323,107 @@ Public Class negRelatorioRelatorioClienteSelecionado
             ' least one customer. A value longer than 11 characters after fnRetiraMascara gets
             ' "CNPJ:", otherwise "CPF:"; e.g. 14 characters pick CNPJ, 11 pick CPF.
             If fnRetiraMascara(p_objRelatorioClienteSelecionado.Dados.First.CNPJCli).Count > 11 Then
-                fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 53, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+                fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 53, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
                 fnMontaEstrutura.Textos.Last.sbAdicionaValor("CNPJ:")
             Else
-                fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 53, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+                fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 53, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
                 fnMontaEstrutura.Textos.Last.sbAdicionaValor("CPF:")
             End If
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 59, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 59, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Insc. Municipal:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 106, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 106, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Endereço:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 112, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 112, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Complemento:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 118, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 118, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Cidade:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 124, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 124, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("CEP:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 141, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 141, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Fone:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 182, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 182, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Endereço:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 188, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 188, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Cidade:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 194, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 194, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("CEP:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 200, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 200, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Banco:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 222, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 222, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Interno:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 65, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 65, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Classificação ABC:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 71, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 71, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Profissão:")
 
             ' "Situação Cliente:" shares row y 77 with "Naturalidade:" at x 3; its value
             ' SITUACAO is drawn at x 165.
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 77, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 77, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Situação Cliente:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 77, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 77, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Naturalidade:")
 
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 83, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 83, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Estado Civil:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 231, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 231, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Observação")
             ' Must use the same test as the CNPJ/CPF label above, so "Insc. Estadual:" appears
             ' with CNPJ and "RG:" with CPF. The INSCESTADUAL value at x 165, y 41 sits beside
             ' whichever label is chosen.
             If fnRetiraMascara(p_objRelatorioClienteSelecionado.Dados.First.CNPJCli).Count > 11 Then
-                fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 41, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+                fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 41, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
                 fnMontaEstrutura.Textos.Last.sbAdicionaValor("Insc. Estadual:")
             Else
-                fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 41, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+                fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 41, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
                 fnMontaEstrutura.Textos.Last.sbAdicionaValor("RG:")
             End If
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 47, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 47, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Cta.Contábill:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 106, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 106, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Número:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 112, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 112, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Bairro:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 118, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 118, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("País:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 124, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 124, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Caixa Postal:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 182, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 182, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Bairro:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 188, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 188, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("País:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 194, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 194, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Caixa Postal:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 200, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 200, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Agência:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 113, 222, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 113, 222, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Externo:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 59, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 59, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Escolaridade:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 53, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 53, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Nascimento:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 65, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 65, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Nacionalidade:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 71, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 71, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Cancelamento:")
 
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 45, 141, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 45, 141, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Ramal:")
 
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 33, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 33, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Dados do Cliente")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 98, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 98, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Endereço do Cliente")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 133, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 133, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Contato")
 
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 85, 141, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 85, 141, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("E-mail:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 85, 165, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 85, 165, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Url:")
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 174, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 174, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Endereço de Cobrança")
 
-            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 214, FontStyle.Bold, 0, 0, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 214, FontStyle.Bold, 0, 0, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Repres. Comercial")
 
         Catch ex As Exception
@@ -527,70 +527,70 @@ Public Class negRelatorioRelatorioClienteSelecionado
             'Cria uma linha
             fnMontaPagina = New basDadoPagina
             'Número da página
-            fnMontaPagina.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 6, CStr(p_intNumPagina), FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0, False, 0)
+            fnMontaPagina.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 6, CStr(p_intNumPagina), FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0, False, 0)
             ' Column keys must match exactly the keys passed to sbAdicionaValorAColuna in
             ' fnMontaDados. Each value uses the same Y as its label in fnMontaEstrutura:
             ' "Código:" is at (3, 41) and CODIGO at (45, 41). Labels at x 128 take their
             ' values at x 165.
-            fnMontaPagina.sbAdicionaColuna("CODIGO", Color.Black, "ARIAL", 8, 45, 41, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("NOMEFANTASIA", Color.Black, "ARIAL", 8, 45, 47, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("CNPJCLI", Color.Black, "ARIAL", 8, 45, 53, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("INSCMUNICIPAL", Color.Black, "ARIAL", 8, 45, 59, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("ENDERECOCLI", Color.Black, "ARIAL", 8, 45, 106, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("COMPLEMENTO", Color.Black, "ARIAL", 8, 45, 112, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("CIDADECLI", Color.Black, "ARIAL", 8, 45, 118, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("CEPCLI", Color.Black, "ARIAL", 8, 45, 124, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CODIGO", Color.Black, "ARIAL", 8, 45, 41, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("NOMEFANTASIA", Color.Black, "ARIAL", 8, 45, 47, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CNPJCLI", Color.Black, "ARIAL", 8, 45, 53, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("INSCMUNICIPAL", Color.Black, "ARIAL", 8, 45, 59, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("ENDERECOCLI", Color.Black, "ARIAL", 8, 45, 106, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("COMPLEMENTO", Color.Black, "ARIAL", 8, 45, 112, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CIDADECLI", Color.Black, "ARIAL", 8, 45, 118, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CEPCLI", Color.Black, "ARIAL", 8, 45, 124, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
 
             ' The contact block is a grid below the labels at y 141. Phones are at x 3,
             ' extensions at x 45 and e-mails at x 85, on rows y 147, 153, 159 and 165. FONE2
             ' and RAMAL2 share y 153, so a number and its extension print on the same row. URL
             ' takes x 100 on row 165, next to its label at x 85.
-            fnMontaPagina.sbAdicionaColuna("FONE", Color.Black, "ARIAL", 8, 3, 147, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("CIDADECOB", Color.Black, "ARIAL", 8, 45, 188, FontStyle.Regular, 0, 245, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("ENDCOBRANCA", Color.Black, "ARIAL", 8, 45, 182, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("CEPCOB", Color.Black, "ARIAL", 8, 45, 194, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("BANCO", Color.Black, "ARIAL", 8, 45, 200, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("FONE", Color.Black, "ARIAL", 8, 3, 147, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CIDADECOB", Color.Black, "ARIAL", 8, 45, 188, FontStyle.Regular, 0, 245, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("ENDCOBRANCA", Color.Black, "ARIAL", 8, 45, 182, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CEPCOB", Color.Black, "ARIAL", 8, 45, 194, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("BANCO", Color.Black, "ARIAL", 8, 45, 200, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
             ' VENDEDOR at x 25 follows the "Interno:" label at (3, 222), and REPRESCOMERCIAL
             ' at x 135 follows "Externo:" at (113, 222), so both reps share one row.
-            fnMontaPagina.sbAdicionaColuna("VENDEDOR", Color.Black, "ARIAL", 8, 25, 222, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("VENDEDOR", Color.Black, "ARIAL", 8, 25, 222, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
 
-            fnMontaPagina.sbAdicionaColuna("CLASSIFICACAO", Color.Black, "ARIAL", 8, 45, 65, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("PROFISSAO", Color.Black, "ARIAL", 8, 45, 71, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("SITUACAO", Color.Black, "ARIAL", 8, 165, 77, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("NATURALIDADE", Color.Black, "ARIAL", 8, 45, 77, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("ESTADOCIVIL", Color.Black, "ARIAL", 8, 45, 83, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CLASSIFICACAO", Color.Black, "ARIAL", 8, 45, 65, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("PROFISSAO", Color.Black, "ARIAL", 8, 45, 71, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("SITUACAO", Color.Black, "ARIAL", 8, 165, 77, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("NATURALIDADE", Color.Black, "ARIAL", 8, 45, 77, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("ESTADOCIVIL", Color.Black, "ARIAL", 8, 45, 83, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
             ' OBSERVACAO at (3, 239) sits under the "Observação" heading at y 231, the last
             ' section on the page.
-            fnMontaPagina.sbAdicionaColuna("OBSERVACAO", Color.Black, "ARIAL", 8, 3, 239, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("INSCESTADUAL", Color.Black, "ARIAL", 8, 165, 41, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("CTACONTABIL", Color.Black, "ARIAL", 8, 165, 47, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("NUMERO", Color.Black, "ARIAL", 8, 165, 106, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("BAIRROCLI", Color.Black, "ARIAL", 8, 165, 112, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("PAISCLI", Color.Black, "ARIAL", 8, 165, 118, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("CAIXAPOSTALCLI", Color.Black, "ARIAL", 8, 165, 124, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("OBSERVACAO", Color.Black, "ARIAL", 8, 3, 239, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("INSCESTADUAL", Color.Black, "ARIAL", 8, 165, 41, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CTACONTABIL", Color.Black, "ARIAL", 8, 165, 47, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("NUMERO", Color.Black, "ARIAL", 8, 165, 106, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("BAIRROCLI", Color.Black, "ARIAL", 8, 165, 112, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("PAISCLI", Color.Black, "ARIAL", 8, 165, 118, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CAIXAPOSTALCLI", Color.Black, "ARIAL", 8, 165, 124, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
 
-            fnMontaPagina.sbAdicionaColuna("RAMAL2", Color.Black, "ARIAL", 8, 45, 153, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("BAIRROCOB", Color.Black, "ARIAL", 8, 165, 182, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("PAISCOB", Color.Black, "ARIAL", 8, 165, 188, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("CAIXAPOSTALCOB", Color.Black, "ARIAL", 8, 165, 194, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("AGENCIA", Color.Black, "ARIAL", 8, 165, 200, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("RAMAL2", Color.Black, "ARIAL", 8, 45, 153, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("BAIRROCOB", Color.Black, "ARIAL", 8, 165, 182, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("PAISCOB", Color.Black, "ARIAL", 8, 165, 188, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CAIXAPOSTALCOB", Color.Black, "ARIAL", 8, 165, 194, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("AGENCIA", Color.Black, "ARIAL", 8, 165, 200, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
 
-            fnMontaPagina.sbAdicionaColuna("REPRESCOMERCIAL", Color.Black, "ARIAL", 8, 135, 222, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("NASCIMENTO", Color.Black, "ARIAL", 8, 165, 53, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("ESCOLARIDADE", Color.Black, "ARIAL", 8, 165, 59, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("NACIONALIDADE", Color.Black, "ARIAL", 8, 165, 65, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("CANCELAMENTO", Color.Black, "ARIAL", 8, 165, 71, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("REPRESCOMERCIAL", Color.Black, "ARIAL", 8, 135, 222, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("NASCIMENTO", Color.Black, "ARIAL", 8, 165, 53, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("ESCOLARIDADE", Color.Black, "ARIAL", 8, 165, 59, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("NACIONALIDADE", Color.Black, "ARIAL", 8, 165, 65, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("CANCELAMENTO", Color.Black, "ARIAL", 8, 165, 71, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
 
-            fnMontaPagina.sbAdicionaColuna("EMAIL", Color.Black, "ARIAL", 8, 85, 147, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("URL", Color.Black, "ARIAL", 8, 100, 165, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("FONE2", Color.Black, "ARIAL", 8, 3, 153, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("FONE3", Color.Black, "ARIAL", 8, 3, 159, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("FONE4", Color.Black, "ARIAL", 8, 3, 165, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("EMAIL2", Color.Black, "ARIAL", 8, 85, 153, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("EMAIL3", Color.Black, "ARIAL", 8, 85, 159, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("RAMAL", Color.Black, "ARIAL", 8, 45, 147, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("RAMAL3", Color.Black, "ARIAL", 8, 45, 159, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
-            fnMontaPagina.sbAdicionaColuna("RAMAL4", Color.Black, "ARIAL", 8, 45, 165, FontStyle.Regular, 0, 4, enmAlinVertical.Medio, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("EMAIL", Color.Black, "ARIAL", 8, 85, 147, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("URL", Color.Black, "ARIAL", 8, 100, 165, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("FONE2", Color.Black, "ARIAL", 8, 3, 153, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("FONE3", Color.Black, "ARIAL", 8, 3, 159, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("FONE4", Color.Black, "ARIAL", 8, 3, 165, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("EMAIL2", Color.Black, "ARIAL", 8, 85, 153, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("EMAIL3", Color.Black, "ARIAL", 8, 85, 159, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("RAMAL", Color.Black, "ARIAL", 8, 45, 147, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("RAMAL3", Color.Black, "ARIAL", 8, 45, 159, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
+            fnMontaPagina.sbAdicionaColuna("RAMAL4", Color.Black, "ARIAL", 8, 45, 165, FontStyle.Regular, 0, 4, enmAlinVertical.Centro, enmAlinHorizontal.Esquerda, 0)
 
 
         Catch ex As Exception

@@ -199,82 +199,82 @@ Public Class negRelatorioRelatorioCompactadoCliente
             objEstrutura.sbAdicionaLinha(Color.Black, 0.3, 91, 35, 91, 290) ' Linha da esquerda
             objEstrutura.sbAdicionaLinha(Color.Black, 0.3, 171, 35, 171, 290) ' Linha do meio
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 7, 15, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 7, 15, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Empresa:")
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 7, 21, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 7, 21, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Data:")
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 7, 27, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 7, 27, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Hora:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 170, 15, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 170, 15, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Página:")
 
             'Título
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 14, 57, 8, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinTopo, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 14, 57, 8, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("RELATÓRIO COMPACTADO DE CLIENTES", objLinha)
 
             ' Captions sit just right of each divider, at x 4, 22, 93 and 173, inside the band
             ' from y 35 to 70.
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 37, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 37, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CÓDIGO")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 37, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 37, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("RAZÃO SOCIAL")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 42, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 42, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("ENDEREÇO, NUMERO")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CONTATO")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 52, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 52, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("COD VENDEDOR")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 57, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 57, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("FORMA DE PAGAMENTO")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 64, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 22, 64, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("OBSERVAÇÃO")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 37, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 37, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("NOME FANTASIA")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 42, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 42, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("COMPLEMENTO")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("ENDEREÇO")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 52, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 52, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("FONE/RAMAL/FAX/CONTATO")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 57, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 57, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("COD REP COMERCIAL")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 62, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 93, 62, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CONDIÇÃO DE PAGAMENTO")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 173, 37, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 173, 37, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("ATIVIDADE")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 173, 42, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 173, 42, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CPF/CNPJ")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 173, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 173, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("INSC. ESTAD.")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 173, 52, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 173, 52, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("LIMITE CRÉDITO")
 
             ' Header values start at x 27, right of the Empresa, Data and Hora captions at x 7.
             ' Each one is 0.5 lower than its caption.
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 9, 27, 15.5, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 9, 27, 15.5, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioCompactadoCliente.Cabecalho.txtEmpresa)
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 9, 27, 21.5, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 9, 27, 21.5, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioCompactadoCliente.Cabecalho.txtData)
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 9, 27, 27.5, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 9, 27, 27.5, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioCompactadoCliente.Cabecalho.txtHora)
 
             Return objEstrutura
@@ -395,36 +395,36 @@ Public Class negRelatorioRelatorioCompactadoCliente
 
             ' The x positions follow the dividers drawn in fnMontaEstrutura at 20, 91 and 171.
             ' TXTCODIGO is centred at x 11, near the middle of the 3 to 20 strip.
-            objDadoPagina.sbAdicionaColuna("TXTCODIGO", Color.Black, "ARIAL", 9, 11, 73, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinCentro, 0)
-            objDadoPagina.sbAdicionaColuna("TXTRAZAOSOCIAL", Color.Black, "ARIAL", 8, 21, 73, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTCONTATO", Color.Black, "ARIAL", 8, 21, 83, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTCODVENDEDOR", Color.Black, "ARIAL", 8, 21, 88, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTFORMAPAG", Color.Black, "ARIAL", 8, 21, 93, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTOBS", Color.Black, "ARIAL", 8, 21, 99, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTCODIGO", Color.Black, "ARIAL", 9, 11, 73, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objDadoPagina.sbAdicionaColuna("TXTRAZAOSOCIAL", Color.Black, "ARIAL", 8, 21, 73, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTCONTATO", Color.Black, "ARIAL", 8, 21, 83, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTCODVENDEDOR", Color.Black, "ARIAL", 8, 21, 88, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTFORMAPAG", Color.Black, "ARIAL", 8, 21, 93, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTOBS", Color.Black, "ARIAL", 8, 21, 99, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
-            objDadoPagina.sbAdicionaColuna("TXTNOMEFANTASIA", Color.Black, "ARIAL", 8, 93, 73, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTCOMPLEMENTO", Color.Black, "ARIAL", 8, 93, 78, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTENDERECO1", Color.Black, "ARIAL", 8, 93, 83, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTFONERAMALFAX", Color.Black, "ARIAL", 8, 93, 88, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTCODREPCOMERCIAL", Color.Black, "ARIAL", 8, 93, 93, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTCONDICAOPAG", Color.Black, "ARIAL", 8, 93, 98, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTNOMEFANTASIA", Color.Black, "ARIAL", 8, 93, 73, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTCOMPLEMENTO", Color.Black, "ARIAL", 8, 93, 78, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTENDERECO1", Color.Black, "ARIAL", 8, 93, 83, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTFONERAMALFAX", Color.Black, "ARIAL", 8, 93, 88, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTCODREPCOMERCIAL", Color.Black, "ARIAL", 8, 93, 93, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTCONDICAOPAG", Color.Black, "ARIAL", 8, 93, 98, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             ' The third column is centred on x 187, the midpoint of divider 171 and frame edge
             ' 203: (171 + 203) / 2 = 187.
-            objDadoPagina.sbAdicionaColuna("TXTATIVIDADE", Color.Black, "ARIAL", 8, 187, 73, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinCentro, 0)
-            objDadoPagina.sbAdicionaColuna("TXTCPFCNPJ", Color.Black, "ARIAL", 8, 187, 78, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinCentro, 0)
-            objDadoPagina.sbAdicionaColuna("TXTINSCESTADUAL", Color.Black, "ARIAL", 8, 187, 83, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinCentro, 0)
-            objDadoPagina.sbAdicionaColuna("TXTLIMITECRED", Color.Black, "ARIAL", 8, 187, 88, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinCentro, 0)
+            objDadoPagina.sbAdicionaColuna("TXTATIVIDADE", Color.Black, "ARIAL", 8, 187, 73, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objDadoPagina.sbAdicionaColuna("TXTCPFCNPJ", Color.Black, "ARIAL", 8, 187, 78, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objDadoPagina.sbAdicionaColuna("TXTINSCESTADUAL", Color.Black, "ARIAL", 8, 187, 83, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objDadoPagina.sbAdicionaColuna("TXTLIMITECRED", Color.Black, "ARIAL", 8, 187, 88, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0)
             ' TXTENDERECO is declared out of order but sits at x 21, y 78, between TXTRAZAOSOCIAL
             ' at 73 and TXTCONTATO at 83.
-            objDadoPagina.sbAdicionaColuna("TXTENDERECO", Color.Black, "ARIAL", 8, 21, 78, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
-            objDadoPagina.sbAdicionaColuna("TXTOBS2", Color.Black, "ARIAL", 8, 21, 104, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTENDERECO", Color.Black, "ARIAL", 8, 21, 78, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTOBS2", Color.Black, "ARIAL", 8, 21, 104, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
-            objDadoPagina.sbAdicionaColuna("TXTOBS3", Color.Black, "ARIAL", 8, 21, 109, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TXTOBS3", Color.Black, "ARIAL", 8, 21, 109, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             ' The page number sits at x 186, to the right of the "Página:" caption at x 170 in
             ' fnMontaEstrutura.
-            objDadoPagina.sbAdicionaTexto(Color.Black, "ARIAL", 9, 186, 15.48, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.AlinCentro, basAlinhamento.enmAlinHorizontal.AlinEsquerda, 0, False, 0)
+            objDadoPagina.sbAdicionaTexto(Color.Black, "ARIAL", 9, 186, 15.48, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
 
             objDadoPagina.Textos.Last.sbAdicionaValor(CStr(p_intNumPagina))
 

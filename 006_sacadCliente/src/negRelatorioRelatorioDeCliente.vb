@@ -71,7 +71,7 @@ Public Class negRelatorioRelatorioDeCliente
             objRetorno.Configuracao.Preview = p_blnVisualizar
             ' The dialog flag is set True for both the print path and the PDF path.
             objRetorno.Configuracao.ExibeDialogo = True
-            objRetorno.Configuracao.Orientacao = Impressao.basConfiguracao.enmOrientacao.Vertical
+            objRetorno.Configuracao.Orientacao = Impressao.basConfiguracao.enmOrientacao.Retrato
             ' 297 by 210 is A4 portrait in millimetres, matching the Vertical orientation set
             ' above.
             objRetorno.Configuracao.Tamanho.Altura = 297
@@ -122,115 +122,115 @@ Public Class negRelatorioRelatorioDeCliente
 
             ' x 100 is half the 200 frame width, so with centre alignment the title sits in the
             ' middle of the frame.
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 11, 100, 5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 11, 100, 5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False)
             ' sbAdicionaValor writes to Textos.Last, which is the text added on the line just
             ' above. Each sbAdicionaTexto must therefore be followed by its own value call before
             ' the next text is added. If the pairs are reordered, labels land at another text's
             ' position and font.
             objRetorno.Textos.Last.sbAdicionaValor("CADASTRO DE CLIENTE")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 2, 2, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 2, 2, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("EMPRESA:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 14, 2, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 14, 2, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Empresa)
 
             ' Empresa, Data, Hora and Pagina come from the report object and go into the
             ' structure, not into the page data. Labels are at x 175 and values at x 185, in rows
             ' 3 apart.
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 175, 2, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 175, 2, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("DATA:")
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 185, 2, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 185, 2, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Data)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 175, 5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 175, 5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("HORA:")
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 185, 5, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 185, 5, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Hora)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 175, 8, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 175, 8, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("PÁGINA:")
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 185, 8, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 6, 185, 8, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Pagina)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 2, 13, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 2, 13, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Dados do Cliente")
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 2, 52.5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 2, 52.5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Endereço")
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 2, 77.5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 2, 77.5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Contato")
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 2, 112.5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 2, 112.5, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Informações Fiscais")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Codigo:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Razão Social:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 30, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 30, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Nome Fantasia:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 35, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 35, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Inscrição Estadual:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 40, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 40, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Inscrição Estadual Reduzida:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 45, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 45, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Código CNAE:")
 
 
             ' Right column of customer data. Labels are at x 120 and values at x 155 in
             ' fnMontaPagina, on the same rows 20 to 45 as the left column.
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("CPF / CNPJ:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Data de Nascimento:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 30, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 30, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Sexo:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 35, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 35, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Estado Civil:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 40, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 40, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Escolaridade:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 45, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 45, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Situcação:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 60, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 60, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Endereço:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 65, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 65, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Cidade:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 70, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 70, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("CEP:")
 
             ' The three contact labels share one row at y 85, and their values are listed beneath
             ' them. Each value column is 2 in from its label: 4 to 6, 50 to 52 and 120 to 122.
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 85, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 85, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Telefone:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 85, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 85, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("E-mail:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 85, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 120, 85, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Site:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 120, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 120, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Simples Nacional:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 125, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 125, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Em Zona Especial:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 130, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 130, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Franquia:")
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 135, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 4, 135, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False)
             objRetorno.Textos.Last.sbAdicionaValor("Zona Franca de Manaus:")
 
 
@@ -268,99 +268,99 @@ Public Class negRelatorioRelatorioDeCliente
 
             Dim objRetorno As New Impressao.basDadoPagina
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 20, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 20, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             ' The same Textos.Last pairing applies here. Each value uses the same y as its label
             ' in fnMontaEstrutura: the Codigo label is at 4,20 and its value at 50,20. Moving a
             ' row means changing both methods.
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Codigo)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 25, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 25, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.RazaoSocial)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 30, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 30, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.NomeFantasia)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 35, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 35, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.InscricaoEstadual)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 40, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 40, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.InscricaoEstadualReduzida)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 45, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 45, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.CNAE)
 
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 20, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 20, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.CNPJ)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 25, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 25, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.DanaNascimento)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 30, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 30, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Sexo)
 
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 35, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 35, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.EstadoCivil)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 40, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 40, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Escolaridade)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 45, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 45, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Situacao)
 
 
             ' Address values start at x 25, not 50, because the address labels are short. The rows
             ' match the labels at 60, 65 and 70.
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 25, 60, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 25, 60, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Endereco)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 25, 65, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 25, 65, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Cidade)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 25, 70, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 25, 70, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.CEP)
 
             ' Phones fill rows 90 to 105 in steps of 5. Another row would be at 110, where the
             ' Informações Fiscais band begins.
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 6, 90, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 6, 90, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Telefone1)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 6, 95, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 6, 95, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Telefone2)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 6, 100, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 6, 100, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Telefone3)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 6, 105, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 6, 105, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Telefone4)
 
             ' E-mails use rows 90 to 100 under the E-mail label, and the site has the single row
             ' 90 under Site.
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 52, 90, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 52, 90, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Email1)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 52, 95, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 52, 95, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Email2)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 52, 100, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 52, 100, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Email3)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 122, 90, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 122, 90, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Site)
 
             ' Fiscal values use x 50 like the customer data block. The rows match the labels at
             ' 120 to 135.
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 120, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 120, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Simples)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 125, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 125, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.EmZonaEspecial)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 130, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 130, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.Franquia)
 
-            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 135, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objRetorno.sbAdicionaTexto(Color.Black, "ARIAL", 8, 50, 135, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objRetorno.Textos.Last.sbAdicionaValor(p_objRelatorioDeCliente.Dados.ZonaFranca)
 
             Return objRetorno

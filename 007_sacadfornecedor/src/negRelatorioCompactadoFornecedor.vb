@@ -202,7 +202,7 @@ Public Class negRelatorioCompactadoFornecedor
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 170, 15, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Baixo, basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Página:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 14, 48, 8, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Cima, basAlinhamento.enmAlinHorizontal.Esquerda)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 14, 48, 8, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda)
             ' The title carries objLinha, the same 200 mm rule attached to each supplier's last
             ' observation line.
             objEstrutura.Textos.Last.sbAdicionaValor("RELATÓRIO COMPACTADO DE FORNECEDORES", objLinha)

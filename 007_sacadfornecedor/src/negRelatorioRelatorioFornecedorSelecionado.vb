@@ -363,42 +363,42 @@ Public Class negRelatorioRelatorioFornecedorSelecionado
             objEstrutura.sbAdicionaLinha(Color.Black, 0.25, 0, 177, 200, 177)
 
             'Titulo 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 100, 26, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 100, 26, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             ' X 100 is the middle of the 200-wide frame, so the centred title sits in the 22–29
             ' strip at Y 26.
             objEstrutura.Textos.Last.sbAdicionaValor("FICHA DO FORNECEDOR - DADOS GERAIS")
 
             'cabecalho da empresa
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 58, 6, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 58, 6, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("EMPRESA:")
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 58, 11, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 58, 11, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CNPJ:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 11, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 11, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedorSelecionado.Cabecalho.CNPJ)
 
             'cabecalho das páginas
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 6, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 6, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("FOLHA:")
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 11, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 11, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("USUÁRIO:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 6, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 6, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedorSelecionado.Cabecalho.NomeEmpresa)
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 11, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 11, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedorSelecionado.Cabecalho.Usuario)
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 16, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 149, 16, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("DATA\HORA:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 16, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 16, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedorSelecionado.Cabecalho.DataHora)
 
             'Corpo
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 41, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 41, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Código:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Nome Fantasia:")
 
             ' The label depends on the first record only. With the mask removed, a number longer
@@ -407,106 +407,106 @@ Public Class negRelatorioRelatorioFornecedorSelecionado
             ' multi-record report carry the label chosen for Dados.First. Dados must hold at least
             ' one record, since First fails on an empty list.
             If sa_glo_FuncoesGlobais.Globais.fnRetiraMascara(p_objRelatorioFornecedorSelecionado.Dados.First.CNPJFor).Count > 11 Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 53, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 53, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("CNPJ:")
             Else
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 53, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 53, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("CPF:")
             End If
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 59, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 59, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Insc. Municipal:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 106, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 106, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Endereço:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 112, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 112, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Complemento:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 118, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 118, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Cidade:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 124, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 124, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CEP:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 141, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 141, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Fone:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 65, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 65, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Classificação ABC:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 71, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 71, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Profissão:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 77, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 77, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             ' Situação sits in the right column at Y 77, on the same row as Naturalidade on the
             ' left.
             objEstrutura.Textos.Last.sbAdicionaValor("Situação:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 77, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 77, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Naturalidade:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 83, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 3, 83, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Estado Civil:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 174, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 174, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Observação")
 
             ' Same test as the CNPJ/CPF label above, again on the first record only. A company
             ' gets "Insc. Estadual:" and a person gets "RG:", both at 128, 41, over the
             ' INSCESTADUAL value at 165, 41.
             If sa_glo_FuncoesGlobais.Globais.fnRetiraMascara(p_objRelatorioFornecedorSelecionado.Dados.First.CNPJFor).Count > 11 Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 41, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 41, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("Insc. Estadual:")
             Else
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 41, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 41, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("RG:")
             End If
 
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 47, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Cta.Contábill:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 106, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 106, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Número:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 112, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 112, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Bairro:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 118, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 118, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("País:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 124, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 124, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Caixa Postal:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 59, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 59, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Escolaridade:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 53, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 53, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Nascimento:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 65, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 65, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Nacionalidade:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 71, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 128, 71, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Cancelamento:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 45, 141, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 45, 141, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Ramal:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 33, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 33, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Dados do Fornecedor")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 98, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 98, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Endereço do Fornecedor")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 133, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 1, 133, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Contato")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 85, 141, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 85, 141, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("E-mail:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 85, 165, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 85, 165, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Url:")
 
             Return objEstrutura
@@ -613,55 +613,55 @@ Public Class negRelatorioRelatorioFornecedorSelecionado
             ' Page number, printed beside the "FOLHA:" label at 149, 6. It changes per page, so it
             ' is built here and not in the shared structure. X 170 is the same value column used
             ' for user and date/time in the header.
-            objPagina.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 6, p_intNumPagina, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objPagina.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 6, p_intNumPagina, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
 
             'campos dados do fornecedor
-            objPagina.sbAdicionaColuna("CODIGO", Color.Black, "ARIAL", 8, 45, 41, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("CODIGO", Color.Black, "ARIAL", 8, 45, 41, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' Each value column shares its Y with the bold label drawn in fnMontaEstrutura. Left
             ' labels sit at X 3 with values at X 45, and right labels sit at X 128 with values at
             ' X 165. Moving a label means moving its column too.
-            objPagina.sbAdicionaColuna("NOMEFANTASIA", Color.Black, "ARIAL", 8, 45, 47, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("CNPJFOR", Color.Black, "ARIAL", 8, 45, 53, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("INSCMUNICIPAL", Color.Black, "ARIAL", 8, 45, 59, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("ENDERECOFOR", Color.Black, "ARIAL", 8, 45, 106, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("COMPLEMENTO", Color.Black, "ARIAL", 8, 45, 112, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("CIDADEFOR", Color.Black, "ARIAL", 8, 45, 118, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("CEPFOR", Color.Black, "ARIAL", 8, 45, 124, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("NOMEFANTASIA", Color.Black, "ARIAL", 8, 45, 47, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("CNPJFOR", Color.Black, "ARIAL", 8, 45, 53, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("INSCMUNICIPAL", Color.Black, "ARIAL", 8, 45, 59, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("ENDERECOFOR", Color.Black, "ARIAL", 8, 45, 106, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("COMPLEMENTO", Color.Black, "ARIAL", 8, 45, 112, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("CIDADEFOR", Color.Black, "ARIAL", 8, 45, 118, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("CEPFOR", Color.Black, "ARIAL", 8, 45, 124, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' The contact block works differently. Its labels are at Y 141, and the values fill
             ' rows 147, 153, 159 and 165 underneath. That gives four phones at X 3, four
             ' extensions at X 45 and three e-mails at X 85.
-            objPagina.sbAdicionaColuna("FONE", Color.Black, "ARIAL", 8, 3, 147, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("CLASSIFICACAO", Color.Black, "ARIAL", 8, 45, 65, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("PROFISSAO", Color.Black, "ARIAL", 8, 45, 71, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("SITUACAO", Color.Black, "ARIAL", 8, 165, 77, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("NATURALIDADE", Color.Black, "ARIAL", 8, 45, 77, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("ESTADOCIVIL", Color.Black, "ARIAL", 8, 45, 83, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("FONE", Color.Black, "ARIAL", 8, 3, 147, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("CLASSIFICACAO", Color.Black, "ARIAL", 8, 45, 65, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("PROFISSAO", Color.Black, "ARIAL", 8, 45, 71, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("SITUACAO", Color.Black, "ARIAL", 8, 165, 77, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("NATURALIDADE", Color.Black, "ARIAL", 8, 45, 77, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("ESTADOCIVIL", Color.Black, "ARIAL", 8, 45, 83, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' The notes value starts at Y 182, below the 170–177 band that holds the "Observação"
             ' heading.
-            objPagina.sbAdicionaColuna("OBSERVACAO", Color.Black, "ARIAL", 8, 3, 182, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("INSCESTADUAL", Color.Black, "ARIAL", 8, 165, 41, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("CTACONTABIL", Color.Black, "ARIAL", 8, 165, 47, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("NUMERO", Color.Black, "ARIAL", 8, 165, 106, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("BAIRROFOR", Color.Black, "ARIAL", 8, 165, 112, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("PAISFOR", Color.Black, "ARIAL", 8, 165, 118, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("CAIXAPOSTALFOR", Color.Black, "ARIAL", 8, 165, 124, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("RAMAL2", Color.Black, "ARIAL", 8, 45, 153, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("NASCIMENTO", Color.Black, "ARIAL", 8, 165, 53, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("ESCOLARIDADE", Color.Black, "ARIAL", 8, 165, 59, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("NACIONALIDADE", Color.Black, "ARIAL", 8, 165, 65, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("CANCELAMENTO", Color.Black, "ARIAL", 8, 165, 71, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("EMAIL", Color.Black, "ARIAL", 8, 85, 147, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("OBSERVACAO", Color.Black, "ARIAL", 8, 3, 182, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("INSCESTADUAL", Color.Black, "ARIAL", 8, 165, 41, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("CTACONTABIL", Color.Black, "ARIAL", 8, 165, 47, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("NUMERO", Color.Black, "ARIAL", 8, 165, 106, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("BAIRROFOR", Color.Black, "ARIAL", 8, 165, 112, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("PAISFOR", Color.Black, "ARIAL", 8, 165, 118, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("CAIXAPOSTALFOR", Color.Black, "ARIAL", 8, 165, 124, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("RAMAL2", Color.Black, "ARIAL", 8, 45, 153, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("NASCIMENTO", Color.Black, "ARIAL", 8, 165, 53, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("ESCOLARIDADE", Color.Black, "ARIAL", 8, 165, 59, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("NACIONALIDADE", Color.Black, "ARIAL", 8, 165, 65, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("CANCELAMENTO", Color.Black, "ARIAL", 8, 165, 71, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("EMAIL", Color.Black, "ARIAL", 8, 85, 147, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' Url takes the fourth row of the e-mail column, since there are only three e-mails.
             ' Its value starts at X 100 to clear the "Url:" label at 85, 165.
-            objPagina.sbAdicionaColuna("URL", Color.Black, "ARIAL", 8, 100, 165, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("FONE2", Color.Black, "ARIAL", 8, 3, 153, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("FONE3", Color.Black, "ARIAL", 8, 3, 159, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("FONE4", Color.Black, "ARIAL", 8, 3, 165, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("EMAIL2", Color.Black, "ARIAL", 8, 85, 153, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("EMAIL3", Color.Black, "ARIAL", 8, 85, 159, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("RAMAL", Color.Black, "ARIAL", 8, 45, 147, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("RAMAL3", Color.Black, "ARIAL", 8, 45, 159, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objPagina.sbAdicionaColuna("RAMAL4", Color.Black, "ARIAL", 8, 45, 165, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Topo, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("URL", Color.Black, "ARIAL", 8, 100, 165, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("FONE2", Color.Black, "ARIAL", 8, 3, 153, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("FONE3", Color.Black, "ARIAL", 8, 3, 159, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("FONE4", Color.Black, "ARIAL", 8, 3, 165, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("EMAIL2", Color.Black, "ARIAL", 8, 85, 153, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("EMAIL3", Color.Black, "ARIAL", 8, 85, 159, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("RAMAL", Color.Black, "ARIAL", 8, 45, 147, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("RAMAL3", Color.Black, "ARIAL", 8, 45, 159, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objPagina.sbAdicionaColuna("RAMAL4", Color.Black, "ARIAL", 8, 45, 165, FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
 
             Return objPagina

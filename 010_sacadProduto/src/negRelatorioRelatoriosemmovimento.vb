@@ -269,7 +269,7 @@ Public Class negRelatorioRelatoriosemmovimento
             objDadoPagina.sbAdicionaColuna("CODITEM2", Color.Black, "ARIAL", 9, 23, 37, FontStyle.Regular, , , , , 0)
             ' Only the description is left-aligned. It starts at X 31, just right of the
             ' divider at 30.
-            objDadoPagina.sbAdicionaColuna("DSCITEM2", Color.Black, "ARIAL", 9, 31, 37, FontStyle.Regular, , , , basAlinhamento.enmAlinHorizontal.Esquerdo, 0)
+            objDadoPagina.sbAdicionaColuna("DSCITEM2", Color.Black, "ARIAL", 9, 31, 37, FontStyle.Regular, , , , basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             objDadoPagina.sbAdicionaColuna("DESTOQUE", Color.Black, "ARIAL", 9, 142, 37, FontStyle.Regular, , , , , 0)
             objDadoPagina.sbAdicionaColuna("DVENDA", Color.Black, "ARIAL", 9, 172, 37, FontStyle.Regular, , , , , 0)
             objDadoPagina.sbAdicionaColuna("DCUSTO", Color.Black, "ARIAL", 9, 205, 37, FontStyle.Regular, , , , , 0)

@@ -161,18 +161,18 @@ Public Class negRelatorioImpArquivoRetorno
                 .Textos.Last.sbAdicionaValor("Nosso Número")
                 .sbAdicionaTexto(Color.Black, "ARIAL", 9, 120, 43, FontStyle.Bold)
                 .Textos.Last.sbAdicionaValor("Valor")
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 148, 43, FontStyle.Bold, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 148, 43, FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Textos.Last.sbAdicionaValor("Dt. Vencto.")
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 170, 43, FontStyle.Bold, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 170, 43, FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Textos.Last.sbAdicionaValor("Dt. Pagto.")
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 193, 43, FontStyle.Bold, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 193, 43, FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Textos.Last.sbAdicionaValor("Status")
                 .sbAdicionaTexto(Color.Black, "ARIAL", 9, 208, 43, FontStyle.Bold)
                 .Textos.Last.sbAdicionaValor("Mensagem de Retorno do Processo")
 
                 'Adiciona Texto
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 15, 147, 30, FontStyle.Bold, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 15, 147, 30, FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Textos.Last.sbAdicionaValor(p_objImpArquivoRetorno.Cabecalho.Titulo)
                 ' Each value sits at x 25 on the same y as its label at x 5, so the label and the
                 ' value must move together.
@@ -231,20 +231,20 @@ Public Class negRelatorioImpArquivoRetorno
             With fnMontaPagina
                 ' Date and time are read from Now for each page, so pages built across a second
                 ' boundary can show different times.
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 292, 5, Format(Now, "dd/MM/yyyy"), fontStyle:=FontStyle.Regular, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 292, 10, Format(Now, "HH:mm:ss"), fontStyle:=FontStyle.Regular, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 292, 5, Format(Now, "dd/MM/yyyy"), fontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 292, 10, Format(Now, "HH:mm:ss"), fontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
                 ' The page number is padded to three digits, so 7 becomes "007". From 1000 on, all
                 ' digits are shown.
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 292, 15, Format(p_intNumPagina, "000"), fontStyle:=FontStyle.Regular, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 292, 15, Format(p_intNumPagina, "000"), fontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
                 ' These column keys must match the keys used in fnMontaDados character for
                 ' character.
                 .sbAdicionaColuna("TXTRAZAOSOCIALCLIENTE", Color.Black, "ARIAL", 9, 5, 50, fontStyle:=FontStyle.Regular)
-                .sbAdicionaColuna("TXTNUMEROTITULO", Color.Black, "ARIAL", 9, 70, 50, fontStyle:=FontStyle.Regular, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
-                .sbAdicionaColuna("TXTNOSSONUMERO", Color.Black, "ARIAL", 9, 109, 50, fontStyle:=FontStyle.Regular, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
-                .sbAdicionaColuna("TXTVALOR", Color.Black, "ARIAL", 9, 132, 50, fontStyle:=FontStyle.Regular, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
-                .sbAdicionaColuna("TXTDATAVENCIMENTO", Color.Black, "ARIAL", 9, 148, 50, fontStyle:=FontStyle.Regular, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
-                .sbAdicionaColuna("TXTDATAPAGAMENTO", Color.Black, "ARIAL", 9, 170, 50, fontStyle:=FontStyle.Regular, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
-                .sbAdicionaColuna("TXTSTATUS", Color.Black, "ARIAL", 9, 193, 50, fontStyle:=FontStyle.Regular, alinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                .sbAdicionaColuna("TXTNUMEROTITULO", Color.Black, "ARIAL", 9, 70, 50, fontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                .sbAdicionaColuna("TXTNOSSONUMERO", Color.Black, "ARIAL", 9, 109, 50, fontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaColuna("TXTVALOR", Color.Black, "ARIAL", 9, 132, 50, fontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaColuna("TXTDATAVENCIMENTO", Color.Black, "ARIAL", 9, 148, 50, fontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                .sbAdicionaColuna("TXTDATAPAGAMENTO", Color.Black, "ARIAL", 9, 170, 50, fontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                .sbAdicionaColuna("TXTSTATUS", Color.Black, "ARIAL", 9, 193, 50, fontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .sbAdicionaColuna("TXTMENSAGEMRETORNO", Color.Black, "ARIAL", 9, 208, 50, fontStyle:=FontStyle.Regular)
             End With
         Catch ex As Exception

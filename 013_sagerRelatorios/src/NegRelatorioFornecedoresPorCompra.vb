@@ -158,97 +158,97 @@ Public Class negRelatorioFornecedoresPorCompra
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 100, 24,
                                          FontStyle.Bold, 0, 0,
-                                         Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                         Impressao.basAlinhamento.enmAlinVertical.Centro,
                                          Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             ' "#QtdFornecedores" is the token registered in fnMontaMatrizDeSubstituicao with
             ' SubsQtdFornecedores as its value.
             objEstrutura.Textos.Last.sbAdicionaValor("Relatório dos #QtdFornecedores Melhores Fornecedores por Compras")
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 3, 6, FontStyle.Bold, 0, 0,
-                                Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                Impressao.basAlinhamento.enmAlinVertical.Centro,
                                 Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Empresa:")
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 3, 11, FontStyle.Bold, 0, 0,
-                                        Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                        Impressao.basAlinhamento.enmAlinVertical.Centro,
                                         Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Sistema:")
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 3, 16, FontStyle.Bold, 0, 0,
-                      Impressao.basAlinhamento.enmAlinVertical.Meio,
+                      Impressao.basAlinhamento.enmAlinVertical.Centro,
                       Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Módulo:")
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 160, 16, FontStyle.Regular, 0, 0,
-                        Impressao.basAlinhamento.enmAlinVertical.Meio,
+                        Impressao.basAlinhamento.enmAlinVertical.Centro,
                         Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Pag.:")
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 160, 11, FontStyle.Regular, 0, 0,
-                        Impressao.basAlinhamento.enmAlinVertical.Meio,
+                        Impressao.basAlinhamento.enmAlinVertical.Centro,
                         Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Hora:")
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 19, 6, FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedoresPorCompra.Cabecalho.NomeEmpresa)
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 19, 11, FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedoresPorCompra.Cabecalho.Elroro)
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 19, 16, FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedoresPorCompra.Cabecalho.Modulo)
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 180, 11, FontStyle.Regular, 0, 0,
-                        Impressao.basAlinhamento.enmAlinVertical.Meio,
+                        Impressao.basAlinhamento.enmAlinVertical.Centro,
                         Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedoresPorCompra.Cabecalho.Hora)
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 160, 6,
                                     FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Data:")
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 177, 6,
                                     FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedoresPorCompra.Cabecalho.Data)
 
             ' The month label and its value sit side by side at Y 28, between the title at Y 24
             ' and the rule at Y 32.
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 90, 28, FontStyle.Bold, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedoresPorCompra.Cabecalho.lblMesAno)
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 120, 28, FontStyle.Bold, 0, 0,
-                                   Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                   Impressao.basAlinhamento.enmAlinVertical.Centro,
                                    Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioFornecedoresPorCompra.Cabecalho.MesAno)
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 3, 37, FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Código")
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 23, 37, FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Fornecedor")
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 116, 37, FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Qtd.Notas")
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 155, 37, FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("Valor Total")
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 184, 37, FontStyle.Regular, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("% Compras")
 
@@ -325,14 +325,14 @@ Public Class negRelatorioFornecedoresPorCompra
 
             objDadosCol.Last.sbAdicionaColuna("TOTAIS", Color.Black, "ARIAL", 8, 3, intControlePiso + 3,
                                     FontStyle.Bold, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             objDadosCol.Last.sbAdicionaValorAColuna("TOTAIS", "Totais:")
 
             objDadosCol.Last.sbAdicionaColuna("QTDTOTALNOTAS", Color.Black, "ARIAL", 8, 120, intControlePiso + 3,
                                     FontStyle.Bold, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             objDadosCol.Last.sbAdicionaValorAColuna("QTDTOTALNOTAS", p_objRelatorioFornecedoresPorCompra.Cabecalho.QtdNotasTotais)
 
@@ -340,14 +340,14 @@ Public Class negRelatorioFornecedoresPorCompra
             ' the VALTOTAL and PORCENTAGEMCOMPRAS columns built in fnMontaPagina.
             objDadosCol.Last.sbAdicionaColuna("QTDVALTOTAL", Color.Black, "ARIAL", 8, 170, intControlePiso + 3,
                                     FontStyle.Bold, 0, 0,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0)
             objDadosCol.Last.sbAdicionaValorAColuna("QTDVALTOTAL", p_objRelatorioFornecedoresPorCompra.Cabecalho.QtdValorTotal)
 
 
             objDadosCol.Last.sbAdicionaColuna("PERCTOTALCOMPRAS", Color.Black, "ARIAL", 8, 200, intControlePiso + 3,
                                                FontStyle.Bold, 0, 0,
-                                               Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                               Impressao.basAlinhamento.enmAlinVertical.Centro,
                                                Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0)
             objDadosCol.Last.sbAdicionaValorAColuna("PERCTOTALCOMPRAS", p_objRelatorioFornecedoresPorCompra.Cabecalho.QtdComprasTotal)
 
@@ -371,34 +371,34 @@ Public Class negRelatorioFornecedoresPorCompra
             ' 160.
             objPagina.sbAdicionaColuna("NUMEROPAGINA", Color.Black, "ARIAL", 8, 190, 16,
                         FontStyle.Regular, 0, 4,
-                        Impressao.basAlinhamento.enmAlinVertical.Meio,
+                        Impressao.basAlinhamento.enmAlinVertical.Centro,
                         Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             objPagina.sbAdicionaColuna("CODFORNECEDOR", Color.Black, "ARIAL", 8, 7, 45,
                                     FontStyle.Regular, 0, 3,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             objPagina.sbAdicionaColuna("NOMEFORNECEDOR", Color.Black, "ARIAL", 8, 23, 45,
                                     FontStyle.Regular, 0, 3,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             ' Numeric columns are right-aligned, so X 127, 170 and 200 are where values end. The
             ' left-aligned headings at 116, 155 and 184 start before those edges.
             objPagina.sbAdicionaColuna("QTDNOTAS", Color.Black, "ARIAL", 8, 127, 45,
                                     FontStyle.Regular, 0, 3,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0)
 
             objPagina.sbAdicionaColuna("VALTOTAL", Color.Black, "ARIAL", 8, 170, 45,
                                     FontStyle.Regular, 0, 3,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0)
 
             objPagina.sbAdicionaColuna("PORCENTAGEMCOMPRAS", Color.Black, "ARIAL", 8, 200, 45,
                                     FontStyle.Regular, 0, 3,
-                                    Impressao.basAlinhamento.enmAlinVertical.Meio,
+                                    Impressao.basAlinhamento.enmAlinVertical.Centro,
                                     Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0)
 
 

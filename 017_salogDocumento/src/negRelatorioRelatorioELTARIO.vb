@@ -390,16 +390,16 @@ Public Class negRelatorioRelatorioELTARIO
 
             ' The column keys must match, letter for letter, the keys used in fnMontaDados and
             ' sbAdicionarLinhaEmBranco.
-            objDadoPagina.sbAdicionaColuna("TXTFABRICANTE", Color.Black, "ARIAL", 9, 8, 50, FontStyle.Regular, 0, 1, alinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
+            objDadoPagina.sbAdicionaColuna("TXTFABRICANTE", Color.Black, "ARIAL", 9, 8, 50, FontStyle.Regular, 0, 1, enm_AlinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
             ' The right-aligned columns end at x 74, 100 and 138, just inside the separators at
             ' 75, 101 and 140.
-            objDadoPagina.sbAdicionaColuna("TXTCODBARRA", Color.Black, "ARIAL", 9, 74, 50, FontStyle.Regular, 0, 1, alinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro, alinHorizontal:=Impressao.basAlinhamento.enmAlinHorizontal.Direita)
-            objDadoPagina.sbAdicionaColuna("TXTQUANTIDADE", Color.Black, "ARIAL", 9, 100, 50, FontStyle.Regular, 0, 1, alinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro, alinHorizontal:=Impressao.basAlinhamento.enmAlinHorizontal.Direita)
-            objDadoPagina.sbAdicionaColuna("TXTVALORLIQUIDOTOTAL", Color.Black, "ARIAL", 9, 138, 50, FontStyle.Regular, 0, 1, alinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro, alinHorizontal:=Impressao.basAlinhamento.enmAlinHorizontal.Direita)
-            objDadoPagina.sbAdicionaColuna("TXTDATATRANSACAO", Color.Black, "ARIAL", 9, 142, 50, FontStyle.Regular, 0, 1, alinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
-            objDadoPagina.sbAdicionaColuna("TXTDESCRICAOCLIENTE", Color.Black, "ARIAL", 9, 205, 50, FontStyle.Regular, 0, 1, alinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
-            objDadoPagina.sbAdicionaColuna("TXTSIFRAO", Color.Black, "ARIAL", 9, 103, 50, FontStyle.Regular, 0, 1, alinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
-            objDadoPagina.sbAdicionaColuna("TXTCPFCNPJ", Color.Black, "ARIAL", 9, 168, 50, FontStyle.Regular, 0, 1, alinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
+            objDadoPagina.sbAdicionaColuna("TXTCODBARRA", Color.Black, "ARIAL", 9, 74, 50, FontStyle.Regular, 0, 1, enm_AlinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro, enm_AlinHorizontal:=Impressao.basAlinhamento.enmAlinHorizontal.Direita)
+            objDadoPagina.sbAdicionaColuna("TXTQUANTIDADE", Color.Black, "ARIAL", 9, 100, 50, FontStyle.Regular, 0, 1, enm_AlinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro, enm_AlinHorizontal:=Impressao.basAlinhamento.enmAlinHorizontal.Direita)
+            objDadoPagina.sbAdicionaColuna("TXTVALORLIQUIDOTOTAL", Color.Black, "ARIAL", 9, 138, 50, FontStyle.Regular, 0, 1, enm_AlinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro, enm_AlinHorizontal:=Impressao.basAlinhamento.enmAlinHorizontal.Direita)
+            objDadoPagina.sbAdicionaColuna("TXTDATATRANSACAO", Color.Black, "ARIAL", 9, 142, 50, FontStyle.Regular, 0, 1, enm_AlinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
+            objDadoPagina.sbAdicionaColuna("TXTDESCRICAOCLIENTE", Color.Black, "ARIAL", 9, 205, 50, FontStyle.Regular, 0, 1, enm_AlinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
+            objDadoPagina.sbAdicionaColuna("TXTSIFRAO", Color.Black, "ARIAL", 9, 103, 50, FontStyle.Regular, 0, 1, enm_AlinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
+            objDadoPagina.sbAdicionaColuna("TXTCPFCNPJ", Color.Black, "ARIAL", 9, 168, 50, FontStyle.Regular, 0, 1, enm_AlinVertical:=Impressao.basAlinhamento.enmAlinVertical.Centro)
 
             Return objDadoPagina
 

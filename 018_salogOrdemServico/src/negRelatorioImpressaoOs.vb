@@ -200,116 +200,116 @@ Public Class negRelatorioImpressaoOs
         ' sbAdicionaTexto and sbAdicionaValor pair must stay adjacent and in this order.
         objEstrutura.Textos.Last.sbAdicionaValor("ORDEM DE SERVIÇO")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 42, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 42, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("N° da Ordem de Serviço:")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 48, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 48, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("Cliente:")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 54, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 54, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("Endereço:")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 60, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 60, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("Telefone(s):")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 130, 48, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 130, 48, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("CNPJ/CPF:")
 
         objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 110, 20, FontStyle.Bold)
         objEstrutura.Textos.Last.sbAdicionaValor("Fone: (11) 5555-0100")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 70, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 70, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("Produto:")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 97, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 97, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("Solução:")
 
         ' The terms are wrapped by hand, one text entry per printed line, mostly 4 units apart,
         ' from 140 down to 245. Extra spaces inside the strings pad the lines to a similar width.
         ' Adding or splitting a line means shifting every y below it, and the last line must stay
         ' above the signature line at 270.
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 140, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 140, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("DECLARO    QUE   ESTOU   CIENTE  E    MANIFESTO    CONCORDÂNCIA")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 144, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 144, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("ABSOLUTA, COM AS SEGUINTES CONDIÇÕES:")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 149, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 149, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("1) O prazo de garantia de serviços é de 30 (trinta) dias  a partir da data de")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 153, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 153, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("retirada do equipamento;")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 157, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 157, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("2) As peças  substituídas, não reclamadas  na  entrega  do  equipamento,")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 161, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 161, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("serão sucateadas;")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 165, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 165, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("3) A não retirada dos bens, objeto da presente  autorização  dentro  de 90")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 169, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 169, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("(noventa) dias contados da entrada do equipamento, isentará a Dalvafen")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 173, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 173, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("Informática de qualquer responsabilidade quanto  ao equipamento objeto")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 177, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 177, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("desta  Ordem  de   Serviço.  Ficando  a   Dalvafen  Informática   desde   já")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 181, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 181, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("autorizada  a  se  desfazer  do  equipamento com forma de  cobrir  custos")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 185, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 185, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("operacionais, materiais e armazenamento.")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 189, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 189, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("4) A retirada dos equipamentos só será permitida mediante apresentação")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 193, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 193, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("desta ordem de serviço ou documento de identidade;")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 197, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 197, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("5) Ordem   de   Serviço   com   orçamento  não   aprovado   está   sujeito a")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 201, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 201, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("cobrança de taxas no diagnóstico feito pelo técnico;")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 205, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 205, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("6) Softwares  ou  sistemas  operacionais  não licenciados  são  de  inteira")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 209, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 209, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("responsabilidade o cliente;")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 213, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 213, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("7) Não  nos   responsabilizamos   por dados  pré-existentes  em  qualquer")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 217, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 217, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("disco  rígido  ou  computador,  o  cliente, antes de qualquer serviço, deve")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 221, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 221, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("providenciar o backup dos seus dados;")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 225, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 225, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("8) Impressoras    fiscais     serão   aceitas   somente    acompanhadas   do")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 229, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 229, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("comprovantes da nota fiscal de remessa para conserto;")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 233, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 233, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("9) Cessação de uso de impressoras fiscais serão efetuadas  apenas  com")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 237, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 237, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("pagamento adiantado;")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 241, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 241, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("10) APENAS  SERÁ  PERMITIDO RETIRAR   O   PRODUTO  MEDIANTE   A")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 245, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 30, 245, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("APRESENTAÇÃO DESTA ORDEM DE SERVIÇO.")
 
-        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 130, 42, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+        objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 130, 42, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
         objEstrutura.Textos.Last.sbAdicionaValor("Status:")
 
         Return objEstrutura
@@ -415,7 +415,7 @@ Public Class negRelatorioImpressaoOs
                                   "ARIAL",
                                   9,
                                   50, 42,
-                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
                 ' Each column's y must equal the y of its label in fnMontaEstrutura, and its x
                 ' sits past the end of that label. For example, NUMEROOS at 50,42 follows the
@@ -426,48 +426,48 @@ Public Class negRelatorioImpressaoOs
                                   "ARIAL",
                                   9,
                                   25, 48,
-                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
                 .sbAdicionaColuna("ENDERECOCLIENTE",
                                   Drawing.Color.Black,
                                   "ARIAL",
                                   9,
                                   28, 54,
-                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
                 .sbAdicionaColuna("TELEFONECLIENTE",
                                   Drawing.Color.Black,
                                   "ARIAL",
                                   9,
                                   30, 60,
-                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
                 .sbAdicionaColuna("CNPJCPFCLIENTE",
                                   Drawing.Color.Black,
                                   "ARIAL",
                                   9,
                                   150, 48,
-                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
                 .sbAdicionaColuna("PRODUTO",
                                   Drawing.Color.Black,
                                   "ARIAL",
                                   9,
                                   27, 70,
-                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
                 .sbAdicionaColuna("SOLUCAO",
                                   Drawing.Color.Black,
                                   "ARIAL",
                                   9,
                                   27, 97,
-                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
                 .sbAdicionaColuna("STATUS",
                                   Drawing.Color.Black,
                                   "ARIAL",
                                   9,
                                   150, 42,
-                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
                 ' Placed at 32,273, just under the line drawn from x 30 to 120 at y 270 in
                 ' fnMontaEstrutura. The name therefore prints beneath that line, and the two must
@@ -477,7 +477,7 @@ Public Class negRelatorioImpressaoOs
                                   "ARIAL",
                                   9,
                                   32, 273,
-                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Topo, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                                  FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
             End With
 

@@ -205,7 +205,7 @@ Public Class negRelatorioOsSaida
                 With .Configuracao
                     .Preview = p_blnVisualizar
                     .ExibeDialogo = True
-                    .Orientacao = Impressao.basConfiguracao.enmOrientacao.enmOrientRetrato
+                    .Orientacao = Impressao.basConfiguracao.enmOrientacao.Retrato
 
                     ' 297 by 210 is the A4 sheet size in millimetres, in portrait. All x and y
                     ' positions below are placed on this sheet.
@@ -344,7 +344,7 @@ Public Class negRelatorioOsSaida
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 9, 10, 226, FontStyle.Bold)
             objEstrutura.Textos.Last.sbAdicionaValor("Data de Saida:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 9, 140, 226, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.enmAlinVerTop, basAlinhamento.enmAlinHorizontal.enmAlinHorLeft)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 9, 140, 226, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda)
             objEstrutura.Textos.Last.sbAdicionaValor("autorizado por:")
 
 
@@ -534,7 +534,7 @@ Public Class negRelatorioOsSaida
 
             ' CLIENTEASS is at y 240, below the signature rule at y 236 and under the
             ' "autorizado por:" label at x 140, y 226.
-            objPagina.sbAdicionaColuna("CLIENTEASS", Color.Black, "ARIAL", 9, 140, 240, FontStyle.Regular, , , basAlinhamento.enmAlinVertical.enmAlinVerTop, basAlinhamento.enmAlinHorizontal.enmAlinHorLeft)
+            objPagina.sbAdicionaColuna("CLIENTEASS", Color.Black, "ARIAL", 9, 140, 240, FontStyle.Regular, , , basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda)
 
             objPagina.sbAdicionaColuna("DATACOMPLETA", Color.Black, "ARIAL", 9, 15, 260)
 

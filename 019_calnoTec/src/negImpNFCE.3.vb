@@ -124,7 +124,7 @@ Partial Public Class negImpNFCE
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
                 ' Endereço
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<enderEmit>.Value IsNot Nothing Then
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, Height:=0.001, Alignment:=basAlinhamento.enmAlinHorizontal.Center, LargurePapel:=70)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, Height:=0.001, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=70)
                     Dim ln As String = ""
                     ' Parts are joined as "xLgr, nro - xCpl", skipping missing or empty parts. For
                     ' example, "Rua A", "10" and no xCpl give "Rua A, 10". Each separator belongs
@@ -147,7 +147,7 @@ Partial Public Class negImpNFCE
                     Else
                         p_objImpressao = fnChecaVariante(p_objImpressao, 8, 3)
                     End If
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, Alignment:=basAlinhamento.enmAlinHorizontal.Center, LargurePapel:=70)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=70)
                     ln = ""
                     ' Joined as "xBairro - xMun - UF", with the same skipping rule as the street
                     ' line.
@@ -181,15 +181,15 @@ Partial Public Class negImpNFCE
                 .Dados.Last.sbAdicionaLinha(Color.Black, 0, 0, sngVariante, 76, sngVariante)
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 5)
                 ' Texto DANFE NFC-e
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="DANFE NFC-e Documento Auxiliar")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 5)
                 ' Texto da Nota Fiscal de Consumidor Eletrônica
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="da Nota Fiscal de Consumidor Eletrônica")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 3)
                 ' Texto Nota Fiscal de Consumidor Eletrônica
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Left)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Não permite aproveitamento de créditos de ICMS")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
                 ' Linha
@@ -203,20 +203,20 @@ Partial Public Class negImpNFCE
                 ' line are all skipped.
                 If p_blnCompleta Then
                     ' Cabecalho descriçao
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Nº")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=29, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=29, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Descrição")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=7, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=7, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Código")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 4, 2)
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=6, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=6, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Qtde.")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=17, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=17, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Und.")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=27, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=27, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Val. Unit.(R$)")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=50, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=50, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Valor Total(R$)")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 2, 3)
                     ' Linha
@@ -238,18 +238,18 @@ Partial Public Class negImpNFCE
                 End If
 
                 '' Quantidade total
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="QTD. TOTAL DE ITENS")
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, Alignment:=basAlinhamento.enmAlinHorizontal.Right)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
                 ' Counts the det elements in the XML, so this total is printed even when
                 ' p_blnCompleta leaves out the item lines.
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<det>.Count)
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 5)
                 ' Desconto
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="DESCONTOS (R$)")
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, Alignment:=basAlinhamento.enmAlinHorizontal.Right)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
 
                 ' A missing vDesc prints "0,00".
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vDesc>.Value IsNot Nothing Then
@@ -261,9 +261,9 @@ Partial Public Class negImpNFCE
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 5)
                 ' Acrescimo
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="ACRÉSCIMOS (R$)")
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, Alignment:=basAlinhamento.enmAlinHorizontal.Right)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
 
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vDesc>.Value IsNot Nothing Then
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=Globais.fnFormataValorMonetario(Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vOutro>.Value)))
@@ -274,16 +274,16 @@ Partial Public Class negImpNFCE
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 5)
                 ' Valor total
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="VALOR TOTAL (R$)")
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, Alignment:=basAlinhamento.enmAlinHorizontal.Right)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=Globais.fnFormataValorMonetario(Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vNF>.Value)))
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 5)
                 ' Pagamento
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="FORMA DE PAGAMENTO")
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=49, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=49, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Valor Pago (R$)")
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 4)
@@ -300,7 +300,7 @@ Partial Public Class negImpNFCE
                     ' amount still prints.
                     For i = 0 To p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<detPag>.Count - 1
 
-                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
 
                         Select Case p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<detPag>(i).<tPag>.Value.Trim
 
@@ -358,7 +358,7 @@ Partial Public Class negImpNFCE
                         End Select
 
 
-                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, Alignment:=basAlinhamento.enmAlinHorizontal.Right)
+                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
                         If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<detPag>(i).<vPag>.Value IsNot Nothing Then
                             If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<detPag>(i).<tPag>.Value.Trim <> "05" Then
                                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=Globais.fnFormataValorMonetario(Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<detPag>(i).<vPag>.Value)))
@@ -378,7 +378,7 @@ Partial Public Class negImpNFCE
                     ' get no label here.
                     For i = 0 To p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.Count - 1
 
-                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
 
                         Select Case p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>(i).<tPag>.Value.Trim
 
@@ -414,7 +414,7 @@ Partial Public Class negImpNFCE
 
                         End Select
 
-                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, Alignment:=basAlinhamento.enmAlinHorizontal.Right)
+                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
                         If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>(i).<vPag>.Value IsNot Nothing Then
                             If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>(i).<tPag>.Value.Trim <> "05" Then
                                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=Globais.fnFormataValorMonetario(Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>(i).<vPag>.Value)))
@@ -432,9 +432,9 @@ Partial Public Class negImpNFCE
                 ' greater than zero.
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<vTroco>.Value IsNot Nothing AndAlso Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<vTroco>.Value) > 0 Then
                     ' Troco
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Troco")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, Alignment:=basAlinhamento.enmAlinHorizontal.Right)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=Globais.fnFormataValorMonetario(Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<vTroco>.Value)))
 
                     p_objImpressao = fnChecaVariante(p_objImpressao, 5, 4)
@@ -445,12 +445,12 @@ Partial Public Class negImpNFCE
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 4)
                 ' Informação dos Tributos Totais Incidentes (Lei Federal 12.741/2012)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Informação dos Tributos Totais Incidentes (R$)")
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 3)
 
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="(Lei Federal 12.741/2012)")
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
@@ -465,7 +465,7 @@ Partial Public Class negImpNFCE
                     dblAliquota = 0
                 End If
 
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Right)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
 
                 ' Without vTotTrib only "0,00" is printed, with no percentage.
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vTotTrib>.Value IsNot Nothing Then
@@ -484,7 +484,7 @@ Partial Public Class negImpNFCE
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
 
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Vendedor : " & objDadosExtras.Vendedor)
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
@@ -509,7 +509,7 @@ Partial Public Class negImpNFCE
                     ' The loop reuses strTexto, overwriting the phone text built above, which is
                     ' not read again.
                     For Each strTexto In lstMensagem
-                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                         .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=strTexto)
                         p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
                     Next
@@ -520,7 +520,7 @@ Partial Public Class negImpNFCE
 
                 ElseIf p_xmlNFCE.<nfeProc>.<protNFe>.<infProt>.<tpAmb>.Value = 2 Then
 
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Center)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="NFc-e emitido em ambiente de homologação.")
 
                     p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
@@ -533,23 +533,23 @@ Partial Public Class negImpNFCE
 
 
                 ' Numero e serie
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                 ' The # tokens here, in the emission line and in the consumer document line are
                 ' added as literal text. This method does not fill them in.
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Número #NumNF Série #Serie")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 5)
 
                 ' Data emissao
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Emissao #DataHora")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 4)
 
                 ' Texto de consulta pela chave de acesso em
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Consulte Pela Chave de Acesso em")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 10)
                 ' Texto
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=65)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=65)
                 ' Endereco de consulta
                 If objEmpresa.Uf <> "AL" Then
                     ' Addresses over 40 characters are added as two values of the same text: the
@@ -571,10 +571,10 @@ Partial Public Class negImpNFCE
                 ' values.
                 p_objImpressao = fnChecaVariante(p_objImpressao, 10, 4)
                 ' Chave de acesso
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="CHAVE DE ACESSO")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 3)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=7, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=7, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=p_xmlNFCE.<nfeProc>.<protNFe>.<infProt>.<chNFe>.Value)
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
                 ' Linha
@@ -582,15 +582,15 @@ Partial Public Class negImpNFCE
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 5)
                 ' Consumidor
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.Value IsNot Nothing Then
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="CONSUMIDOR")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 5, 4)
 
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="#TipoDocumento: #NumeroDocumento")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
                     ' Nome consumidor
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                     ' Without xNome, the text is added with no value.
                     If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<xNome>.Value IsNot Nothing Then
                         .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<xNome>.Value)
@@ -603,7 +603,7 @@ Partial Public Class negImpNFCE
 
                     ' Endereço
                     If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.Value IsNot Nothing Then
-                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left)
+                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                         Dim ln As String = ""
                         If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xLgr>.Value IsNot Nothing AndAlso p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xLgr>.Value <> "" Then
                             ln &= p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xLgr>.Value
@@ -618,7 +618,7 @@ Partial Public Class negImpNFCE
 
                         p_objImpressao = fnChecaVariante(p_objImpressao, 4, 3)
 
-                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left)
+                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                         ln = ""
 
                         If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xBairro>.Value IsNot Nothing AndAlso p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xBairro>.Value <> "" Then
@@ -635,7 +635,7 @@ Partial Public Class negImpNFCE
                     End If
                 Else
                     ' Nao informacao do consumidor
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
 
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="CONSUMIDOR NÃO INFORMADO")
                 End If
@@ -644,7 +644,7 @@ Partial Public Class negImpNFCE
                 .Dados.Last.sbAdicionaLinha(Color.Black, 0, 0, sngVariante, 76, sngVariante)
                 ' Qrcode
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Consulta Via Leitor ")
                 ' The 54 here and in the call after the QR code go with the 50 x 50 code size.
                 ' Change them together if the size changes.
@@ -653,15 +653,15 @@ Partial Public Class negImpNFCE
                 ' The QR content is built by fnMontaQrCode from the same XML.
                 .Dados.Last.sbAdicionaCodigoDeBarra(basCodigoDeBarra.enmTipoCodigo.QRCode, fnMontaQrCode(p_xmlNFCE), 50, 50, 12, sngVariante, True)
                 p_objImpressao = fnChecaVariante(p_objImpressao, 54, 4)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Protocolo de Autorização:")
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                 ' Protocolo
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=p_xmlNFCE.<nfeProc>.<protNFe>.<infProt>.<nProt>.Value)
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                 ' Protocolo data
                 Dim dtData As Date
                 If p_xmlNFCE.<nfeProc>.<protNFe>.<infProt>.<dhRecbto>.Value IsNot Nothing Then
@@ -681,15 +681,15 @@ Partial Public Class negImpNFCE
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, IIf(objDadosExtras.Cancelada = True, 4, IIf(objDadosExtras.Reimpressao = True, 3, 0)))
 
                 If objDadosExtras.Cancelada = True Then
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Protocolo de Cancelamento:")
 
                     p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                     ' Protocolo
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=objDadosExtras.ProtocoloCancelamento)
                     p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                     ' Protocolo data
                     dtData = objDadosExtras.DataHoraCancelamento
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=dtData.ToString("dd/MM/yyyy HH:mm:ss zzz"))
@@ -702,7 +702,7 @@ Partial Public Class negImpNFCE
                 ' gap of 8 before and after it.
                 If Config.IN_MensagemNFCE.Trim.Length > 0 Then
                     p_objImpressao = fnChecaVariante(p_objImpressao, 8, 0)
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, Alignment:=basAlinhamento.enmAlinHorizontal.Center, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=Config.IN_MensagemNFCE.Trim)
                     p_objImpressao = fnChecaVariante(p_objImpressao, 8, 0)
                 End If
@@ -714,7 +714,7 @@ Partial Public Class negImpNFCE
 
                     ' This white text is readable only over the black filled rectangle added just
                     ' before it, so the two must stay together.
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.White, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=38, Top:=sngVariante, FontStyle:=FontStyle.Bold, Alignment:=basAlinhamento.enmAlinHorizontal.Left, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.White, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=38, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="REIMPRESSÃO ")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 8, 0)
                 End If

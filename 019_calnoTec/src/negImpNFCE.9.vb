@@ -128,42 +128,42 @@ Partial Public Class negImpNFCE
 
                 Dim objImpTermica As New Impressao.basImpressaoTermica
                 objImpTermica.EspacamentoPadrao = 5
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = True, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centralizar, .Tipo = enm_TipoValorTermica.Texto, .Valor = "SEPARAÇÂO"})
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = True, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centralizar, .Tipo = enm_TipoValorTermica.Texto, .Valor = "NAO E DOCUMENTO FISCAL"})
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centralizar, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------"})
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Cód - Descrição"})
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "              Qtd. - Valor Unit. - Valor Total"})
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centralizar, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------"})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = True, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "SEPARAÇÂO"})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = True, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "NAO E DOCUMENTO FISCAL"})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------"})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Cód - Descrição"})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "              Qtd. - Valor Unit. - Valor Total"})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------"})
                 dblQtdTotal = 0
                 For Each objItem As sa_log_Documento.basItemDocumento In p_objDocumento.Itens
 
                     ' The thermal slip never truncates descriptions, whatever the line-break
                     ' setting says.
-                    objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = objItem.Codmat.Trim + " - " + objItem.Dscmat.Trim})
+                    objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = objItem.Codmat.Trim + " - " + objItem.Dscmat.Trim})
 
                     ' The 14 leading spaces line the numbers up under the "Qtd." heading, which
                     ' starts after the same 14 spaces.
-                    objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "              " + Globais.fnFormataValorMonetario(objItem.Qtdmat, 2, False, False) + "   -   " + Globais.fnFormataValorMonetario(objItem.Valunit, 2, False, False) + "   -   " + Globais.fnFormataValorMonetario(objItem.Valtotal, 2, False, False)})
+                    objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "              " + Globais.fnFormataValorMonetario(objItem.Qtdmat, 2, False, False) + "   -   " + Globais.fnFormataValorMonetario(objItem.Valunit, 2, False, False) + "   -   " + Globais.fnFormataValorMonetario(objItem.Valtotal, 2, False, False)})
 
                     dblQtdTotal = dblQtdTotal + objItem.Qtdmat
                 Next
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centralizar, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------"})
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centralizar, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Quantidade total: " + Globais.fnFormataValorMonetario(dblQtdTotal, 2, False, False)})
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centralizar, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Valor total: " + Globais.fnFormataValorMonetario(p_objDocumento.Valtotnota, 2, False, False)})
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centralizar, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------"})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------"})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Quantidade total: " + Globais.fnFormataValorMonetario(dblQtdTotal, 2, False, False)})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Valor total: " + Globais.fnFormataValorMonetario(p_objDocumento.Valtotnota, 2, False, False)})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------"})
 
                 ' Each footer line is an 11-character label followed by the value right-aligned in
                 ' 35 characters, 46 in all; for example "PDV: " plus register 7 becomes 5
                 ' characters, 6 spaces, 34 spaces and "7". PadLeft never shortens, so a value
                 ' longer than 35 characters pushes the line past 46.
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Operador: ".PadRight(11, " "c) + Configuracao.Config.Usuario.PadLeft(35, " "c)})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Operador: ".PadRight(11, " "c) + Configuracao.Config.Usuario.PadLeft(35, " "c)})
                 ' The register line is printed only when a register number is passed; the default
                 ' of 0 leaves it out.
                 If p_intNumPDV <> 0 Then
-                    objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "PDV: ".PadRight(11, " "c) + p_intNumPDV.ToString.PadLeft(35, " "c)})
+                    objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "PDV: ".PadRight(11, " "c) + p_intNumPDV.ToString.PadLeft(35, " "c)})
                 End If
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Pedido: ".PadRight(11, " "c) + p_objDocumento.Numped.ToString.PadLeft(35, " "c)})
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Doc.: ".PadRight(11, " "c) + p_objDocumento.Seq.ToString.PadLeft(35, " "c)})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Pedido: ".PadRight(11, " "c) + p_objDocumento.Numped.ToString.PadLeft(35, " "c)})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Doc.: ".PadRight(11, " "c) + p_objDocumento.Seq.ToString.PadLeft(35, " "c)})
                 ' When the lookup finds no customer, the thermal slip prints no customer line at
                 ' all, whereas the formatted report falls back to the name stored on the document.
                 If lstCliente.Count > 0 Then
@@ -174,7 +174,7 @@ Partial Public Class negImpNFCE
                             objImpTermica.Valores.Add(New Impressao.basValorTermica With {
                                                                 .Negrito = False,
                                                                 .Condensado = True,
-                                                                .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda,
+                                                                .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda,
                                                                 .Tipo = enm_TipoValorTermica.Texto,
                                                                 .Valor = "Cliente: ".PadRight(11, " "c)
                                                                   })
@@ -186,7 +186,7 @@ Partial Public Class negImpNFCE
                                 objImpTermica.Valores.Add(New Impressao.basValorTermica With {
                                                                   .Negrito = False,
                                                                   .Condensado = True,
-                                                                  .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda,
+                                                                  .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda,
                                                                   .Tipo = enm_TipoValorTermica.Texto,
                                                                   .Valor = "Cliente: ".PadRight(11, " "c) + lstCliente.First.Nome.Substring(0, 35)
                                                                   })
@@ -194,7 +194,7 @@ Partial Public Class negImpNFCE
                                 objImpTermica.Valores.Add(New Impressao.basValorTermica With {
                                                                   .Negrito = False,
                                                                   .Condensado = True,
-                                                                  .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda,
+                                                                  .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda,
                                                                   .Tipo = enm_TipoValorTermica.Texto,
                                                                   .Valor = "Cliente: ".PadRight(11, " "c) + lstCliente.First.Nome.PadLeft(35, " "c)
                                                                   })
@@ -206,11 +206,11 @@ Partial Public Class negImpNFCE
                 ' The format "dd/MM/yyyy HH:mm:ss zzz" yields 26 characters, including the UTC
                 ' offset, which PadLeft right-aligns in the 35-character field. The time is when
                 ' the slip is printed, not when the sale was made.
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Alinhar_a_esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Data/Hora: ".PadRight(11, " "c) + Now.ToString("dd/MM/yyyy HH:mm:ss zzz").PadLeft(35, " "c)})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "Data/Hora: ".PadRight(11, " "c) + Now.ToString("dd/MM/yyyy HH:mm:ss zzz").PadLeft(35, " "c)})
 
                 ' Avancar on this last separator feeds the paper, so the cut that follows falls
                 ' below the printed text rather than through it.
-                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centralizar, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------", .Avancar = True})
+                objImpTermica.Valores.Add(New Impressao.basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "-------------------------", .Avancar = True})
 
                 ' The cut must be the last entry, because everything added after it would print on
                 ' the next slip.
