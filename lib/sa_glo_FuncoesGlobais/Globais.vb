@@ -276,6 +276,16 @@ Public Module Globais
         Return If(intDigito = 0 OrElse intDigito = 1 OrElse intDigito > 9, 1, intDigito).ToString
     End Function
 
+    ''' <summary>Dígito do nosso número do Banco do Nordeste, módulo 10 como fnCalculaMOD10.</summary>
+    Public Function fnCalculaMOD10NossoNumeroBancoDoNordeste(p_strNossoNumero As String) As String
+        Return fnCalculaMOD10(fnRetiraMascara(p_strNossoNumero))
+    End Function
+
+    ''' <summary>Dígito geral do código de barras do Banco do Nordeste (a regra geral do boleto, como fnCalculaMOD11Bradesco).</summary>
+    Public Function fnCalculaMOD11BancoDoNordeste(p_strNumero As String) As String
+        Return fnCalculaMOD11Bradesco(p_strNumero)
+    End Function
+
     ''' <summary>Dígito GTIN (EAN-8, EAN-13, DUN-14): pesos 3 e 1 a partir da direita.</summary>
     Private Function fnDigitoGTIN(p_strBase As String) As String
         Dim intSoma As Integer = 0
@@ -324,6 +334,11 @@ Public Module Globais
     ''' <summary>Tira acentos e os caracteres que o XML não aceita como texto (&lt; &gt; &amp; aspas e controles).</summary>
     Public Function fnLimpaCaracteresEspeciais(p_strTexto As String) As String
         Return New String(fnSemAcentos(p_strTexto).Where(Function(c) Not Char.IsControl(c) AndAlso "<>&""'".IndexOf(c) < 0).ToArray)
+    End Function
+
+    ''' <summary>Tira os caracteres que o XML não aceita como texto (&lt; &gt; &amp; aspas e controles), mantendo os acentos.</summary>
+    Public Function fnLimpaCaracteresXML(p_strTexto As String) As String
+        Return New String(If(p_strTexto, "").Where(Function(c) Not Char.IsControl(c) AndAlso "<>&""'".IndexOf(c) < 0).ToArray).Trim
     End Function
 
     Private Function fnSemAcentos(p_strTexto As String) As String
@@ -412,6 +427,37 @@ Public Module Globais
         If chrTecla = p_chrSeparador AndAlso Not strTexto.Contains(p_chrSeparador) Then Return p_intTecla
         Return 0
     End Function
+
+    ''' <summary>Filtro de digitação de uma lista de números: dígitos, teclas de controle e o separador; recusada, volta o caractere 0.</summary>
+    Public Function fnVerificaEntradaNumericaComSeparador(p_chrTecla As Char, p_strSeparador As String) As Char
+        If Char.IsDigit(p_chrTecla) OrElse Char.IsControl(p_chrTecla) OrElse p_strSeparador.Contains(p_chrTecla) Then Return p_chrTecla
+        Return ChrW(0)
+    End Function
+
+    ''' <summary>Arruma a lista de números da caixa: tira espaços e itens vazios ou não numéricos ("1,,2, x,3," dá "1,2,3").</summary>
+    Public Sub sbFormataEntradaNumericaComSeparador(p_objCaixa As TextBox, p_strSeparador As String)
+        p_objCaixa.Text = String.Join(p_strSeparador, p_objCaixa.Text.Split(New String() {p_strSeparador}, StringSplitOptions.None).
+                                      Select(Function(s) s.Trim).Where(Function(s) s <> "" AndAlso s.All(Function(c) Char.IsDigit(c))))
+    End Sub
+
+    ''' <summary>Filtro da caixa do separador de colunas: aceita pontuação e teclas de controle, recusa letras, dígitos e espaço.</summary>
+    Public Function fnVerificaSeparador(p_chrTecla As Char) As Char
+        If Char.IsLetterOrDigit(p_chrTecla) OrElse p_chrTecla = " "c Then Return ChrW(0)
+        Return p_chrTecla
+    End Function
+
+    ''' <summary>Grava as colunas visíveis da grade num arquivo de texto (cabeçalho e linhas), separadas por p_strSeparador (";" se vazio).</summary>
+    Public Sub sbExportartgrid(p_objGrade As DataGridView, p_strArquivo As String, p_strSeparador As String)
+        Dim strSeparador As String = If(String.IsNullOrEmpty(p_strSeparador), ";", p_strSeparador)
+        Dim lstColunas = p_objGrade.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).ToList
+        Using objArquivo As New StreamWriter(p_strArquivo, False, Encoding.UTF8)
+            objArquivo.WriteLine(String.Join(strSeparador, lstColunas.Select(Function(c) c.HeaderText)))
+            For Each objLinha As DataGridViewRow In p_objGrade.Rows
+                If objLinha.IsNewRow Then Continue For
+                objArquivo.WriteLine(String.Join(strSeparador, lstColunas.Select(Function(c) Convert.ToString(objLinha.Cells(c.Index).Value))))
+            Next
+        End Using
+    End Sub
 
     ''' <summary>Seleciona todo o texto da caixa; com p_blnAposFoco, depois que o foco termina de chegar (MaskedTextBox).</summary>
     Public Sub sbSelecionaTudo(p_objControle As Object, Optional p_blnAposFoco As Boolean = False)
