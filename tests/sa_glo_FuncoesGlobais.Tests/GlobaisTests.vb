@@ -112,6 +112,22 @@ Public Class GlobaisTests
     End Sub
 
     <Fact>
+    Public Sub SoValor_FiltraADigitacao()
+        Using objCaixa As New TextBox With {.Text = "12"}
+            Assert.Equal("5"c, Globais.fnSoValor(objCaixa, "5"c, False, False))
+            Assert.Equal(ChrW(0), Globais.fnSoValor(objCaixa, "a"c, True, True))
+            Assert.Equal(ChrW(0), Globais.fnSoValor(objCaixa, ","c, False, False))
+            Assert.Equal(","c, Globais.fnSoValor(objCaixa, "."c, True, False))
+            Assert.Equal(ChrW(8), Globais.fnSoValor(objCaixa, ChrW(8), False, False))
+            Assert.Equal(AscW("7"c), Globais.fnSoValor(objCaixa, AscW("7"c), False, False))
+            objCaixa.Text = "1,5"
+            Assert.Equal(ChrW(0), Globais.fnSoValor(objCaixa, ","c, True, False))
+            Assert.Equal(0, Globais.fnSoValorComSeparador(objCaixa, AscW(","c), ","c))
+            Assert.Equal(AscW("3"c), Globais.fnSoValorComSeparador(objCaixa, AscW("3"c), ","c))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UFQuebraEDicionario()
         Assert.Equal("35", Globais.fnCodigoUF("sp"))
         Assert.Equal("SP", Globais.fnCodigoUF(35))
