@@ -34,7 +34,7 @@ Public Class negEventoCartaDeCorrecao
         Catch ex As ExcecaoBancoDados
             ' Only the no-data case becomes a message to the user; every other database error goes
             ' back to the caller.
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.DadosNaoEncontrados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 MostraMsg.sbMsgOk("Não há carta de correção para o documento: " & numeroDocumento, "Aviso", ImagemMsg.Informacao)
             Else
                 Throw ex

@@ -178,7 +178,7 @@ Public Class repDanfe
 
         Catch ex As BancoDados.ExcecaoBancoDados
             ' "No records" becomes an empty list. Every other database error is rewrapped.
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO_FOI_ENCONTRADO Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
             Else
                 fnBuscaNotas = New List(Of basDanfePesq)
@@ -309,7 +309,7 @@ Public Class repDanfe
             fnBuscaDadosProtocolo = objBanco.fnExecutaComando(strComando)
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO_FOI_ENCONTRADO Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
             Else
                 Return Nothing
@@ -335,7 +335,7 @@ Public Class repDanfe
             fnBuscaLogotipo = dstConsulta.Tables(0).Rows(0).Item("Logotipo").ToString
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO_FOI_ENCONTRADO Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
             Else
                 fnBuscaLogotipo = ""

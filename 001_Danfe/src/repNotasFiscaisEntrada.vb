@@ -47,7 +47,7 @@ Public Class repNotasFiscaisEntrada
         Catch ex As BancoDados.ExcecaoBancoDados
             ' "No records" becomes an empty list. Other database errors are rethrown with
             ' their code.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO_FOI_ENCONTRADO Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of XDocument)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

@@ -123,7 +123,7 @@ Public Class repXmlServico
 
             ' A database error meaning no rows is not treated as an error, and the caller gets an
             ' empty list. Any other database error is rethrown with its code and message.
-            If exErro.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If exErro.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 Throw New Exception("Erro de banco de dados: " & exErro.Codigo & " - " & exErro.Mensagem)
 

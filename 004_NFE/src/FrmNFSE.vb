@@ -43,7 +43,7 @@ Public Class FrmNFSE
             daoNFe = Nothing
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.EmpresaNaoEncontrada Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("Empresa não encontrada.")
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)

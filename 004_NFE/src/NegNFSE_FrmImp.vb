@@ -71,7 +71,7 @@ Public Class NegNFSE_FrmImp
         Catch ex As BancoDados.ExcecaoBancoDados
 
             ' Retorna que não carregou as saidas
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.DadosNaoEncontrados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' Only the no-data code is turned into an empty result. Every other database error
                 ' is rethrown.
                 Dim XMLSaida As XDocument

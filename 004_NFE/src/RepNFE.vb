@@ -28,7 +28,7 @@ Public Class RepNFE
             Return Val(banco.fnExecutaComando(strComando).Tables(0).Rows(0)("NumRps"))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ExistemNenhumRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 sbIncluirHDRExterno(p_strMunicipio)
                 Return 1
             Else
@@ -787,7 +787,7 @@ Public Class RepNFE
             Return IIf(dtsRetorno.Tables(0).Rows(0)(0).ToString.Trim() <> "", dtsRetorno.Tables(0).Rows(0)(0).ToString().Trim(), 0)
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ExistemNenhumRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return 0
             Else
                 Throw ex
@@ -892,7 +892,7 @@ Public Class RepNFE
             Return banco.fnExecutaComando(strComando).Tables(0).Rows(0)("numlote").ToString
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ExistemNenhumRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return 1
             Else
                 Throw ex
@@ -934,7 +934,7 @@ Public Class RepNFE
             Return objEntrada
         Catch ex As ExcecaoBancoDados
             sa_glo_Componentes.NegLog.sbGravaLog(Configuracao.Config.Usuario, "Erro ", ex.Mensagem & " - Comando:" & strComando, "NFE", "RepNFEvb.fnBuscaDadosDocumentoNFE", True, 0)
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ExistemNenhumRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw ex
@@ -974,7 +974,7 @@ Public Class RepNFE
 
             Catch ex As ExcecaoBancoDados
                 '-- INCLUSÃO
-                If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ExistemNenhumRegistro Then
+                If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                     strComando = "Insert into TBXMLNFE (Empresa, ChvNfe, Seq, NumPed, NumNf, SerieNf, XMLNFe, Status, TpMov, TipoFc, CodFc, DataInclusao, HoraInclusao, Usuario) Values ("
                     strComando = strComando & p_objEntrada.Valor("Empresa") & ", "

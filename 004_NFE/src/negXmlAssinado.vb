@@ -285,7 +285,7 @@ Public Class negXmlAssinado
 
         Catch ex As BancoDados.ExcecaoBancoDados
             ' Code 23 from the data layer is reported as no record found for the key.
-            If (ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao._23) Then
+            If (ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado) Then
                 Throw New Exception("Não foi encontrado nenhum registro - Função sbAdicionarTagProtNfe - negXmlAssinado")
             Else
                 Throw ex

@@ -26,7 +26,7 @@ Friend Class repMotivoCancelamento_SqlServer
     End Sub
 
     ''' <summary>
-    ''' Returns all reasons of the company. When BancoDados reports REG_NAO_EXISTE an empty list is
+    ''' Returns all reasons of the company. When BancoDados reports RegistroNaoEncontrado an empty list is
     ''' returned instead of Nothing.
     ''' </summary>
     Public Function fnConsulta01(p_intEmpresa As Integer) As List(Of basMotivoCancelamento) Implements IMotivoCancelamento.fnConsulta01
@@ -49,7 +49,7 @@ Friend Class repMotivoCancelamento_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.REG_NAO_EXISTE Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMotivoCancelamento)
             Else
                 ' Other database errors are rethrown as a plain Exception with the text "code -
@@ -87,7 +87,7 @@ Friend Class repMotivoCancelamento_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.REG_NAO_EXISTE Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMotivoCancelamento)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -124,7 +124,7 @@ Friend Class repMotivoCancelamento_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.REG_NAO_EXISTE Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMotivoCancelamento)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

@@ -64,9 +64,9 @@ Class repXmlAssinado_SqlServer
 			Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
 		Catch ex As BancoDados.ExcecaoBancoDados
-			' The data layer reports an empty result as SemRegistros. That becomes an empty list,
+			' The data layer reports an empty result as RegistroNaoEncontrado. That becomes an empty list,
 			' so callers never get Nothing; other codes are rethrown as "code - message".
-			If (ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros) Then
+			If (ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado) Then
 				Retorno = New List(Of basXmlAssinado)
 			Else
 				Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -96,7 +96,7 @@ Class repXmlAssinado_SqlServer
 			Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
 		Catch ex As BancoDados.ExcecaoBancoDados
-			If (ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros) Then
+			If (ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado) Then
 				Retorno = New List(Of basXmlAssinado)
 			Else
 				Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -129,7 +129,7 @@ Class repXmlAssinado_SqlServer
 			Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
 		Catch ex As BancoDados.ExcecaoBancoDados
-			If (ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros) Then
+			If (ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado) Then
 				Retorno = New List(Of basXmlAssinado)
 			Else
 				Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -162,7 +162,7 @@ Class repXmlAssinado_SqlServer
 			Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
 		Catch ex As BancoDados.ExcecaoBancoDados
-			If (ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros) Then
+			If (ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado) Then
 				Retorno = New List(Of basXmlAssinado)
 			Else
 				Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

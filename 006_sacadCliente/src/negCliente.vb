@@ -52,7 +52,7 @@ Public Class negCliente
                    ByVal p_intIdConexao As Integer)
         Try
             intIdConexao = p_intIdConexao
-            Me.objRepositorio = facCliente.fnConstruir(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenha, p_intIdConexao, BancoDados.Dados.enmTipoBanco.SQL)
+            Me.objRepositorio = facCliente.fnConstruir(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenha, p_intIdConexao, BancoDados.Dados.enmTipoBanco.SqlServer)
             objNegocioFicha = New negFichaFinanceira(Configuracao.Config.Empresa, Configuracao.Config.Usuario, p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenha, p_intIdConexao)
         Catch err As Exception
             Throw err

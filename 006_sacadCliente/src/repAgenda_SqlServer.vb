@@ -112,7 +112,7 @@ Friend Class repAgenda_SqlServer
             ' A query with no rows comes back from Dados as this exception code, and it is turned
             ' into an empty list, so callers test Count instead of catching an error. Any other
             ' database code is rethrown as a plain Exception with the text "code - message".
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NENHUM_DADO_RETORNADO Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basAgenda)
             Else
                 Throw New Exception(CStr(ex.Codigo) & " - " & ex.Mensagem)
@@ -169,7 +169,7 @@ Friend Class repAgenda_SqlServer
             Comando &= " TBCLIAG"
             Retorno = fnMontaRetorno(Me.objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NENHUM_DADO_RETORNADO Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basAgenda)
             Else
                 Throw New Exception(CStr(ex.Codigo) & " - " & ex.Mensagem)
@@ -223,7 +223,7 @@ Friend Class repAgenda_SqlServer
             Comando &= " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(Me.objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NENHUM_DADO_RETORNADO Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basAgenda)
             Else
                 Throw New Exception(CStr(ex.Codigo) & " - " & ex.Mensagem)
@@ -274,7 +274,7 @@ Friend Class repAgenda_SqlServer
             Comando &= " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(Me.objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NENHUM_DADO_RETORNADO Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basAgenda)
             Else
                 Throw New Exception(CStr(ex.Codigo) & " - " & ex.Mensagem)
@@ -339,7 +339,7 @@ Friend Class repAgenda_SqlServer
             Comando &= " And HRAGE = '" & fnTextoSql(p_strHrage) & "'" & vbNewLine
             Retorno = fnMontaRetorno(Me.objDados.fnExecutaComando(Comando))
         Catch p_Erro As ExcecaoBancoDados
-            If p_Erro.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NENHUM_DADO_RETORNADO Then
+            If p_Erro.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basAgenda)
             Else
                 Throw New Exception(CStr(p_Erro.Codigo) & " - " & p_Erro.Mensagem)

@@ -41,7 +41,7 @@ Friend Class repClienteCB_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch excecao As BancoDados.ExcecaoBancoDados
-            If excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basClienteCB)
             Else
                 Throw New Exception(CInt(excecao.Codigo) & " - " & excecao.Mensagem)
@@ -186,7 +186,7 @@ Friend Class repClienteCB_SqlServer
                 Retorno.Add(DsConsulta.Tables(0).Rows(x)("Codigo").ToString().Trim().PadLeft(4, "0"c) & " - " & DsConsulta.Tables(0).Rows(x)("Descricao").ToString().Trim())
             Next
         Catch excecao As BancoDados.ExcecaoBancoDados
-            If excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of String)
             Else
                 Throw New Exception(CInt(excecao.Codigo) & " - " & excecao.Mensagem)

@@ -114,9 +114,9 @@ Friend Class repCliente_Badge_MySql
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' SemRegistro is not an error here: when the view has no rows, callers get an
+            ' RegistroNaoEncontrado is not an error here: when the view has no rows, callers get an
             ' empty list, never Nothing.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente_Badge)()
             Else
                 ' Any other database error becomes a plain Exception. Its message is the enum
@@ -193,7 +193,7 @@ Friend Class repCliente_Badge_MySql
 
         Catch ex As BancoDados.ExcecaoBancoDados
             ' A company with no cards yields an empty list, the same as in fnConsultaTodos.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente_Badge)()
             Else
                 Throw New Exception(CType(ex.Codigo, Integer) & " - " & ex.Mensagem)

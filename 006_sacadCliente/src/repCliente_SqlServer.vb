@@ -163,11 +163,11 @@ Friend Class repCliente_SqlServer
 
 
         Catch ex As ExcecaoBancoDados
-            ' fnExecutaComando reports zero rows as ErroNaoExisteRegistro. That case becomes an
+            ' fnExecutaComando reports zero rows as RegistroNaoEncontrado. That case becomes an
             ' empty list, so callers never get Nothing for "not found". Any other database error
             ' is rethrown as a plain Exception with "code - message" text, so callers cannot catch
             ' the typed exception.
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -367,7 +367,7 @@ Friend Class repCliente_SqlServer
             Retorno = fnMontaRetornoAdaSell(objDados.fnExecutaComando(Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -527,7 +527,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -635,7 +635,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -743,7 +743,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -853,7 +853,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -963,7 +963,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1073,7 +1073,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1183,7 +1183,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1299,7 +1299,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1410,7 +1410,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1532,7 +1532,7 @@ Friend Class repCliente_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1565,7 +1565,7 @@ Friend Class repCliente_SqlServer
             ' The value comes back as text and is converted to Integer on assignment.
             intMaxCodCli = objDados.fnExecutaComando(Comando).Tables(0).Rows(0).Item("NovoCodigo").ToString
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' Gives the same 1 that an empty table gives through ISNULL.
                 intMaxCodCli = 1
             Else
@@ -1598,7 +1598,7 @@ Friend Class repCliente_SqlServer
         Try
             strNome = objDados.fnExecutaComando(Comando).Tables(0).Rows(0).Item("Nome").ToString.Trim
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 strNome = ""
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1629,7 +1629,7 @@ Friend Class repCliente_SqlServer
         Try
             strNome = objDados.fnExecutaComando(Comando).Tables(0).Rows(0).Item("RAZSOCIAL").ToString.Trim
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 strNome = ""
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1740,7 +1740,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1851,7 +1851,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1962,7 +1962,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -2073,7 +2073,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -2182,7 +2182,7 @@ Friend Class repCliente_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basCliente)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -2612,7 +2612,7 @@ Friend Class repCliente_SqlServer
         Catch ex As ExcecaoBancoDados
             ' The no-rows code is dropped here without touching Retorno. The empty list set before
             ' the query is the result. Every other code is rethrown with "code/message" text.
-            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.ErroNaoExisteRegistro Then
+            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(ex.Codigo & "/" & ex.Mensagem)
             End If
         Catch ex As Exception

@@ -125,7 +125,7 @@ Friend Class repContato_SqlServer : Implements IContato
 
         Catch ex As BancoDados.ExcecaoBancoDados
             'Não existem registros, retorna uma lista vazia.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basContato)()
             Else
                 ' Other database errors become a plain Exception with the message "code -
@@ -180,7 +180,7 @@ Friend Class repContato_SqlServer : Implements IContato
 
         Catch ex As BancoDados.ExcecaoBancoDados
             'Não existem registros, retorna uma lista vazia.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basContato)()
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -236,7 +236,7 @@ Friend Class repContato_SqlServer : Implements IContato
 
         Catch ex As BancoDados.ExcecaoBancoDados
             'Não existem registros, retorna uma lista vazia.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basContato)()
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -291,7 +291,7 @@ Friend Class repContato_SqlServer : Implements IContato
 
         Catch ex As BancoDados.ExcecaoBancoDados
             'Não existem registros, retorna uma lista vazia.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basContato)()
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -356,7 +356,7 @@ Friend Class repContato_SqlServer : Implements IContato
 
         Catch ex As BancoDados.ExcecaoBancoDados
             'Não existem registros, retorna uma lista vazia.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basContato)()
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

@@ -96,11 +96,11 @@ Friend Class repFichaFinanceira_SqlServer
             Comando += " savw_FichaFinanceira"
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
-            ' SemRegistros means the query ran but matched nothing. That case becomes an empty
+            ' RegistroNaoEncontrado means the query ran but matched nothing. That case becomes an empty
             ' list, so callers never get Nothing. Every other database error is rethrown as a
             ' plain Exception whose message is "code - message", so callers cannot catch
             ' ExcecaoBancoDados from these methods.
-            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basFichaFinanceira)
             Else
                 Throw New Exception(exDados.Codigo & " - " & exDados.Mensagem)
@@ -142,7 +142,7 @@ Friend Class repFichaFinanceira_SqlServer
             Comando += " savw_FichaFinanceira"
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
-            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basFichaFinanceira)
             Else
                 Throw New Exception(exDados.Codigo & " - " & exDados.Mensagem)
@@ -190,7 +190,7 @@ Friend Class repFichaFinanceira_SqlServer
             Comando += " And DataAtualizacao > '" & Replace(p_strData, "'", "''") & "'"
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
-            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basFichaFinanceira)
             Else
                 Throw New Exception(exDados.Codigo & " - " & exDados.Mensagem)
@@ -232,7 +232,7 @@ Friend Class repFichaFinanceira_SqlServer
             Comando += " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
-            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basFichaFinanceira)
             Else
                 Throw New Exception(exDados.Codigo & " - " & exDados.Mensagem)
@@ -277,7 +277,7 @@ Friend Class repFichaFinanceira_SqlServer
             Comando += " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
-            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basFichaFinanceira)
             Else
                 Throw New Exception(exDados.Codigo & " - " & exDados.Mensagem)
@@ -322,7 +322,7 @@ Friend Class repFichaFinanceira_SqlServer
             Comando += " And CodCliente = " & p_intCodcliente & vbNewLine
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
-            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basFichaFinanceira)
             Else
                 Throw New Exception(exDados.Codigo & " - " & exDados.Mensagem)
@@ -370,7 +370,7 @@ Friend Class repFichaFinanceira_SqlServer
             Comando += " And MaiorCompra = " & p_dblMaiorcompra & vbNewLine
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
-            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basFichaFinanceira)
             Else
                 Throw New Exception(exDados.Codigo & " - " & exDados.Mensagem)
@@ -498,7 +498,7 @@ Friend Class repFichaFinanceira_MySql
             Comando += " LIMIT 0, " & p_intLimite
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
-            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basFichaFinanceira)
             Else
                 Throw New Exception(exDados.Codigo & " - " & exDados.Mensagem)
@@ -544,7 +544,7 @@ Friend Class repFichaFinanceira_MySql
             Comando += " LIMIT 0, " & p_intLimite
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
-            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basFichaFinanceira)
             Else
                 Throw New Exception(exDados.Codigo & " - " & exDados.Mensagem)

@@ -80,7 +80,7 @@ Friend Class RepTBFOR_SqlServer
     ''' <summary>
     ''' Filtered supplier list for one company, sorted by CODFORN. A filter property that equals ""
     ''' is skipped, and in VB a Nothing string also equals "". A nonzero p_intLimitador caps the row
-    ''' count with TOP. When the data layer reports ComandoRetornaVazio, the result is an empty list
+    ''' count with TOP. When the data layer reports RegistroNaoEncontrado, the result is an empty list
     ''' rather than Nothing.
     ''' </summary>
     Public Function fnConsultaFiltros(p_intEmpresa As Integer, p_objFiltros As basFiltrosFornecedor, Optional p_intLimitador As Integer = 0) As List(Of basTBFOR) Implements ITBFOR.fnConsultaFiltros
@@ -157,7 +157,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return New List(Of basTBFOR)
             End If
 
@@ -174,7 +174,7 @@ Friend Class RepTBFOR_SqlServer
 
     ''' <summary>
     ''' Returns the highest CODFORN, not the next free code. It returns 0 when there are no rows,
-    ''' when CODFORN is NULL, or when the data layer reports ComandoRetornaVazio.
+    ''' when CODFORN is NULL, or when the data layer reports RegistroNaoEncontrado.
     ''' </summary>
     Public Function fnConsultaUltimoCodigo(p_intEmpresa As Integer) As Integer Implements ITBFOR.fnConsultaUltimoCodigo
         fnConsultaUltimoCodigo = 0
@@ -198,7 +198,7 @@ Friend Class RepTBFOR_SqlServer
             ' text form of the code, converted to the Integer return type.
             fnConsultaUltimoCodigo = IIf(ds.Tables(0).Rows(0).Item("CODFORN").ToString <> "", ds.Tables(0).Rows(0).Item("CODFORN").ToString, 0)
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 fnConsultaUltimoCodigo = 0
             Else
                 Throw eBanco
@@ -281,7 +281,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' Empty results return Nothing here. fnConsultaFiltros returns an empty list in
                 ' the same case.
                 Retorno = Nothing
@@ -370,7 +370,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -492,7 +492,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -577,7 +577,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -662,7 +662,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -746,7 +746,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -831,7 +831,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -916,7 +916,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -940,7 +940,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             fnMaxCodFor = objDados.fnExecutaComando(Comando).Tables(0).Rows(0).Item("NovoCodigo").ToString
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' If the data layer reports an empty result, this falls back to 1, the same value
                 ' the SQL gives for an empty table.
                 fnMaxCodFor = 1
@@ -1026,7 +1026,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -1115,7 +1115,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -1197,7 +1197,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -1292,7 +1292,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -1385,7 +1385,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -1473,7 +1473,7 @@ Friend Class RepTBFOR_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = Nothing
             Else
                 Throw eBanco
@@ -1566,8 +1566,8 @@ Friend Class RepTBFOR_SqlServer
             objDados.sbExecutaComando(Comando)
             objDados.sbFazCommit()
         Catch eBanco As BancoDados.ExcecaoBancoDados
-            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoRetornaVazio Then
-                ' ComandoRetornaVazio on an update means no row had this key. It is reported with
+            If eBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
+                ' RegistroNaoEncontrado on an update means no row had this key. It is reported with
                 ' the supplier code in the message.
                 Throw New Exception("23/Fornecedor não encontrado, código: " & p_TBFOR.Codforn)
             Else
@@ -1724,7 +1724,7 @@ Friend Class RepTBFOR_SqlServer
     ''' <summary>
     ''' Maps every row of the first table into a basTBFOR, reading each column by name. Zero rows
     ''' leave the result as Nothing, not an empty array, so every finder treats "no rows" and
-    ''' ComandoRetornaVazio the same way.
+    ''' RegistroNaoEncontrado the same way.
     ''' </summary>
     Private Function fnMontaRetorno(ByVal p_Entrada As DataSet) As basTBFOR()
         Dim linha As Integer

@@ -142,7 +142,7 @@ Public Class negFornecedor
     ''' <param name="p_intempresa"></param>
     ''' <returns>Um objeto do tipo BasTBFOR em array.</returns>
     ''' <remarks></remarks>
-    Public Function fnConsultarTodos(ByVal p_intempresa As Integer) As BancoDados.basTBFOR()
+    Public Function fnConsultarTodos(ByVal p_intempresa As Integer) As basTBFOR()
         Try
             Return objRepFornecedor.fnConsulta01(p_intempresa)
         Catch ex As Exception
@@ -258,7 +258,7 @@ Public Class negFornecedor
     ''' <param name="p_intCodFinal">CodigoFinal</param>
     ''' <returns>Um objeto do tipo BasTBFOR em array.</returns>
     ''' <remarks></remarks>
-    Public Function fnConsultarTodos(ByVal p_intempresa As Integer, ByVal p_intCodInicial As Integer, ByVal p_intCodFinal As Integer) As BancoDados.basTBFOR()
+    Public Function fnConsultarTodos(ByVal p_intempresa As Integer, ByVal p_intCodInicial As Integer, ByVal p_intCodFinal As Integer) As basTBFOR()
         Try
             Return objRepFornecedor.fnConsulta01(p_intempresa, p_intCodInicial, p_intCodFinal)
         Catch ex As Exception
@@ -273,7 +273,7 @@ Public Class negFornecedor
     ''' <param name="p_intCodfornecedor">Código do Fornecedor.</param>
     ''' <returns>Um objeto do tipo BasTBFOR.</returns>
     ''' <remarks>Este tipo de função deve se atentar para o fim de transação e fechamento do objeto do tipo banco de dados.</remarks>
-    Public Function fnConsultarFornecedor(ByVal p_intempresa As Integer, ByVal p_intCodfornecedor As Integer) As BancoDados.basTBFOR
+    Public Function fnConsultarFornecedor(ByVal p_intempresa As Integer, ByVal p_intCodfornecedor As Integer) As basTBFOR
         Try
             Dim objRetorno As basTBFOR = Nothing
             Dim objTBFOR() As basTBFOR = objRepFornecedor.fnConsulta01(p_intempresa, p_intCodfornecedor)
@@ -295,7 +295,7 @@ Public Class negFornecedor
     ''' <param name="p_strCPFCNPJ">CPF/CNPJ</param>
     ''' <returns>Um objeto do tipo BasTBFOR.</returns>
     ''' <remarks></remarks>
-    Public Function fnConsultarFornecedor(ByVal p_intempresa As Integer, ByVal p_strCPFCNPJ As String) As BancoDados.basTBFOR
+    Public Function fnConsultarFornecedor(ByVal p_intempresa As Integer, ByVal p_strCPFCNPJ As String) As basTBFOR
         Try
             Dim objRetorno As basTBFOR = Nothing
             Dim objTBFOR() As basTBFOR = objRepFornecedor.fnConsulta03(p_intempresa, fnRetiraMascara(p_strCPFCNPJ).Trim)
@@ -315,7 +315,7 @@ Public Class negFornecedor
     ''' <param name="p_strInscEstad">Insc.Estadual</param>
     ''' <returns>Um objeto do tipo BasTBFOR.</returns>
     ''' <remarks></remarks>
-    Public Function fnConsultarFornecedorIncEstad(ByVal p_intempresa As Integer, ByVal p_strInscEstad As String) As BancoDados.basTBFOR
+    Public Function fnConsultarFornecedorIncEstad(ByVal p_intempresa As Integer, ByVal p_strInscEstad As String) As basTBFOR
         Try
             Dim objRetorno As basTBFOR = Nothing
             Dim objTBFOR() As basTBFOR = objRepFornecedor.fnConsulta04(p_intempresa, fnRetiraMascara(p_strInscEstad).Trim)
@@ -333,7 +333,7 @@ Public Class negFornecedor
     ''' <param name="p_strNomeFantasia">Nome fantasia</param>
     ''' <returns>Retorna um objeto do tipo BasTBFOR.</returns>
     ''' <remarks></remarks>
-    Public Function fnConsultarFornecedorNomeFant(ByVal p_intempresa As Integer, ByVal p_strNomeFantasia As String) As BancoDados.basTBFOR
+    Public Function fnConsultarFornecedorNomeFant(ByVal p_intempresa As Integer, ByVal p_strNomeFantasia As String) As basTBFOR
         Try
             Dim objRetorno As basTBFOR = Nothing
             Dim objTBFOR() As basTBFOR = objRepFornecedor.fnConsulta02(p_intempresa, p_strNomeFantasia.Trim)
@@ -353,7 +353,7 @@ Public Class negFornecedor
     ''' <param name="p_strRazSocial">Razão </param>
     ''' <returns>Um objeto do tipo BasTBFOR.</returns>
     ''' <remarks></remarks>
-    Public Function fnConsultarFornecedorRazSocial(ByVal p_intempresa As Integer, ByVal p_strRazSocial As String) As BancoDados.basTBFOR
+    Public Function fnConsultarFornecedorRazSocial(ByVal p_intempresa As Integer, ByVal p_strRazSocial As String) As basTBFOR
         Try
             Dim objRetorno As basTBFOR = Nothing
             Dim objTBFOR() As basTBFOR = objRepFornecedor.fnConsulta01(p_intempresa, p_strRazSocial.Trim)
@@ -372,7 +372,7 @@ Public Class negFornecedor
     ''' <param name="p_objFornecedor">Objeto do Tipo basTBFOR</param>
     ''' <returns>Codigo  Inserido</returns>
     ''' <remarks></remarks>
-    Public Function fnInserirFornecedor(ByVal p_objFornecedor As BancoDados.basTBFOR) As Integer
+    Public Function fnInserirFornecedor(ByVal p_objFornecedor As basTBFOR) As Integer
         Try
             Dim intCodForn As Integer
             intCodForn = 0
@@ -537,7 +537,7 @@ Public Class negFornecedor
     ''' <returns>Código alterado.</returns>
     ''' <remarks>Note qua caso seja inclusão um select será realizado para buscar o codigo do registro inserido, procedimentos de update/insert devem ser
     ''' preparados com os campos totais.</remarks>
-    Public Function fnAlterarFornecedor(ByVal p_objFornecedor As BancoDados.basTBFOR) As Integer
+    Public Function fnAlterarFornecedor(ByVal p_objFornecedor As basTBFOR) As Integer
         Try
             Dim intRetorno As Integer = 0
 
@@ -596,7 +596,7 @@ Public Class negFornecedor
     ''' <remarks>Tente evitar usar o método "PERSISTIR" que realiza um utilizando se de banco de dados, complicando a execução devida a necessidade
     ''' do mesmo de ser executado na estação que possui o banco, tentar sempre identificar a EXISTÊNCIA ou não da CHAVE do registro para a realização do
     ''' "UPDATE/INSERT"</remarks>
-    Public Function fnPersistirDirect(ByVal p_objFornecedor As BancoDados.basTBFOR) As Integer
+    Public Function fnPersistirDirect(ByVal p_objFornecedor As basTBFOR) As Integer
         ' Upsert by trial: the update runs first, and any exception whose message starts with "23"
         ' is taken to mean the record does not exist, so an insert follows. Any other message, or
         ' one shorter than three characters, is rethrown unchanged.
@@ -642,7 +642,7 @@ Public Class negFornecedor
     ''' <returns>Código alterado.</returns>
     ''' <remarks>Note qua caso seja inclusão um select será realizado para buscar o codigo do registro inserido, procedimentos de update/insert devem ser
     ''' preparados com os campos totais.</remarks>
-    Public Function fnPersistir(ByVal p_objFornecedor As BancoDados.basTBFOR) As Integer
+    Public Function fnPersistir(ByVal p_objFornecedor As basTBFOR) As Integer
         Try
             Dim intRetorno As Integer = 0
 
@@ -1170,7 +1170,7 @@ Public Class negFornecedor
         End Try
     End Sub
 
-    Public Shared Sub sbChamaTelaManutencao(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_objFornecedor As BancoDados.basTBFOR)
+    Public Shared Sub sbChamaTelaManutencao(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_objFornecedor As basTBFOR)
         Try
             Dim objTelaCaptura As New fnChamaTelaCapturaUnico(p_intEmpresa, p_strUsuario, p_objFornecedor)
             objTelaCaptura.ShowDialog()

@@ -154,7 +154,7 @@ Friend Class RepTbGrp_SqlServer
             ' not an empty array, and callers must test for Nothing. Any other database error
             ' is rethrown as a plain Exception with the code and message in its text. Callers
             ' therefore cannot catch ExcecaoBancoDados from these queries.
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.Banco_Dados_Consulta_Vazia Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("erro de banco de dados: " & CStr(ex.Codigo) & " - " & ex.Mensagem)
             End If
         Catch ex As Exception
@@ -203,7 +203,7 @@ Friend Class RepTbGrp_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.Banco_Dados_Consulta_Vazia Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("erro de banco de dados: " & CStr(ex.Codigo) & " - " & ex.Mensagem)
             End If
         Catch ex As Exception
@@ -253,7 +253,7 @@ Friend Class RepTbGrp_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.Banco_Dados_Consulta_Vazia Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("erro de banco de dados: " & CStr(ex.Codigo) & " - " & ex.Mensagem)
             End If
         Catch ex As Exception
@@ -302,7 +302,7 @@ Friend Class RepTbGrp_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.Banco_Dados_Consulta_Vazia Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("erro de banco de dados: " & CStr(ex.Codigo) & " - " & ex.Mensagem)
             End If
         Catch ex As Exception
@@ -355,7 +355,7 @@ Friend Class RepTbGrp_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.Banco_Dados_Consulta_Vazia Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("erro de banco de dados: " & CStr(ex.Codigo) & " - " & ex.Mensagem)
             End If
         Catch ex As Exception
@@ -407,7 +407,7 @@ Friend Class RepTbGrp_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.Banco_Dados_Consulta_Vazia Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("erro de banco de dados: " & CStr(ex.Codigo) & " - " & ex.Mensagem)
             End If
         Catch ex As Exception

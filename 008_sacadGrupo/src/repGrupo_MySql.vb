@@ -76,8 +76,8 @@ Friend Class repNivel_MySql
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' A SemRegistro code means no rows matched. It becomes an empty list, not an error.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            ' A RegistroNaoEncontrado code means no rows matched. It becomes an empty list, not an error.
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNivel)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -111,7 +111,7 @@ Friend Class repNivel_MySql
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNivel)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

@@ -45,7 +45,7 @@ Friend Class repGrupo_SqlServer
     ''' </summary>
     Public Sub New(ByVal p_strServidor As String, p_strBanco As String, p_strUsuario As String, p_strSenha As String, p_intIdConexao As Integer)
         Try
-            objDados = New BancoDados.Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, BancoDados.Dados.enmTipoBanco.SQL_Server, p_intIdConexao)
+            objDados = New BancoDados.Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, BancoDados.Dados.enmTipoBanco.SqlServer, p_intIdConexao)
         Catch ex As Exception
             Throw ex
         End Try
@@ -93,10 +93,10 @@ Friend Class repGrupo_SqlServer
             ' fnExecutaComando hands back a DataSet, and only its first table is read.
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' The data layer reports "no rows" as an exception with code TabelaVazia. It is turned
+            ' The data layer reports "no rows" as an exception with code RegistroNaoEncontrado. It is turned
             ' into an empty list, so callers get an empty list rather than an error or Nothing
             ' when nothing matches. The query methods below repeat this pattern.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 ' Any other data-layer error is rethrown as a plain Exception with the text "code
@@ -137,7 +137,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -182,7 +182,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -224,7 +224,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -265,7 +265,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -312,7 +312,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -356,7 +356,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -402,7 +402,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -447,7 +447,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -492,7 +492,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -536,7 +536,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -580,7 +580,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -632,7 +632,7 @@ Friend Class repGrupo_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basGrupo)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

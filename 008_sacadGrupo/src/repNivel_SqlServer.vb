@@ -69,9 +69,9 @@ Friend Class repNivel_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' SemRegistro means no rows matched and is returned as an empty list. Any other
+            ' RegistroNaoEncontrado means no rows matched and is returned as an empty list. Any other
             ' database error is rethrown as a plain Exception with the text "code - message".
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNivel)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -102,7 +102,7 @@ Friend Class repNivel_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNivel)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -134,7 +134,7 @@ Friend Class repNivel_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNivel)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -166,7 +166,7 @@ Friend Class repNivel_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNivel)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -204,7 +204,7 @@ Friend Class repNivel_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNivel)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -243,7 +243,7 @@ Friend Class repNivel_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNivel)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -279,7 +279,7 @@ Friend Class repNivel_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNivel)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

@@ -58,10 +58,10 @@ Friend Class repProducaoLote_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' SELECT_SEM_DADOS means no rows and is turned into an empty list, so callers test
+            ' RegistroNaoEncontrado means no rows and is turned into an empty list, so callers test
             ' Count instead of catching. Other database errors become a plain Exception with the
             ' text "code - message".
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoLote)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -101,7 +101,7 @@ Friend Class repProducaoLote_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoLote)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -143,7 +143,7 @@ Friend Class repProducaoLote_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoLote)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -185,7 +185,7 @@ Friend Class repProducaoLote_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoLote)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -231,7 +231,7 @@ Friend Class repProducaoLote_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoLote)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -271,7 +271,7 @@ Friend Class repProducaoLote_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoLote)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -335,7 +335,7 @@ Friend Class repProducaoLote_SqlServer
             tabela = objDados.fnExecutaComando(Comando)
             intquantidade = CInt(tabela.Tables(0).Rows(0)("QUANTIDADE").ToString)
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 intquantidade = 0
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -350,7 +350,7 @@ Friend Class repProducaoLote_SqlServer
     ''' <summary>
     ''' Issues the next label number from the PRODUCAOETIQUETA row of SATBGLO_HDR. It reads Seq,
     ''' adds one, writes the new value back and returns it. With Seq at 41 the call returns 42 and
-    ''' leaves 42 stored. If the select raises SELECT_SEM_DADOS, it returns 0 and writes nothing.
+    ''' leaves 42 stored. If the select raises RegistroNaoEncontrado, it returns 0 and writes nothing.
     ''' </summary>
     Public Function fnConsultarMaxEtiqueta() As Integer Implements IProducaoLote.fnConsultarMaxEtiqueta
 
@@ -380,7 +380,7 @@ Friend Class repProducaoLote_SqlServer
             Comando = "UPDATE SATBGLO_HDR SET seq = " & intSequencia & " WHERE chave = 'PRODUCAOETIQUETA'"
             objDados.sbExecutaComando(Comando)
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 intSequencia = 0
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -468,7 +468,7 @@ Friend Class repProducaoLote_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoLote)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -482,7 +482,7 @@ Friend Class repProducaoLote_SqlServer
 
     ''' <summary>
     ''' Same scheme as fnConsultarMaxEtiqueta, for the PRODUCAOLOTE key. Seq 41 gives lot 42 and
-    ''' stores 42. SELECT_SEM_DADOS returns 0 with no update.
+    ''' stores 42. RegistroNaoEncontrado returns 0 with no update.
     ''' </summary>
     Public Function fnConsultarIdLote() As Integer Implements IProducaoLote.fnConsultarIdLote
 
@@ -509,7 +509,7 @@ Friend Class repProducaoLote_SqlServer
             Comando = "UPDATE SATBGLO_HDR SET seq = " & intSequencia & " WHERE chave = 'PRODUCAOLOTE'"
             objDados.sbExecutaComando(Comando)
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 intSequencia = 0
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -561,7 +561,7 @@ Friend Class repProducaoLote_SqlServer
             Next
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SELECT_SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 strLista = New List(Of String)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)

@@ -48,9 +48,9 @@ Friend Class repProducaoNaoDistribuidos_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As ExcecaoBancoDados
-            ' semRegistro means the query found no rows. It becomes an empty list so callers
+            ' RegistroNaoEncontrado means the query found no rows. It becomes an empty list so callers
             ' never receive Nothing. Any other database code is rethrown as "code - message".
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.semRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoNaoDistribuidos)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -88,7 +88,7 @@ Friend Class repProducaoNaoDistribuidos_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.semRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoNaoDistribuidos)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -127,7 +127,7 @@ Friend Class repProducaoNaoDistribuidos_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.semRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoNaoDistribuidos)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -169,7 +169,7 @@ Friend Class repProducaoNaoDistribuidos_SqlServer
             objDados.sbExecutaComando(Comando)
             objDados.sbFazCommit()
         Catch ex As ExcecaoBancoDados
-            ' Unlike the queries, this does not treat semRegistro specially. Every database
+            ' Unlike the queries, this does not treat RegistroNaoEncontrado specially. Every database
             ' code surfaces as "code/message".
             Throw New Exception(ex.Codigo & "/" & ex.Mensagem)
         Catch ex As Exception
@@ -212,7 +212,7 @@ Friend Class repProducaoNaoDistribuidos_SqlServer
     End Sub
 
     ''' <summary>
-    ''' Removes every device of the batch. When semRegistro is raised, nothing is deleted, the
+    ''' Removes every device of the batch. When RegistroNaoEncontrado is raised, nothing is deleted, the
     ''' commit is not reached and the call returns quietly.
     ''' </summary>
     Public Sub sbDeletar(ByVal p_intEmpresa As Integer, ByVal p_intIdlote As Integer) Implements IProducaoNaoDistribuidos.sbDeletar
@@ -227,7 +227,7 @@ Friend Class repProducaoNaoDistribuidos_SqlServer
             objDados.sbFazCommit()
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.semRegistro Then
+            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(ex.Codigo & "/" & ex.Mensagem)
             End If
         Catch ex As Exception
@@ -248,7 +248,7 @@ Friend Class repProducaoNaoDistribuidos_SqlServer
             objDados.sbFazCommit()
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.semRegistro Then
+            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(ex.Codigo & "/" & ex.Mensagem)
             End If
         Catch ex As Exception

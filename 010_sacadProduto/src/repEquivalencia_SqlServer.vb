@@ -108,7 +108,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -186,7 +186,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -263,7 +263,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -341,7 +341,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -420,7 +420,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -497,7 +497,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -577,7 +577,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -664,7 +664,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             RetornoComEstoque = fnMontaRetornoComEstoqueProducao(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 RetornoComEstoque = New List(Of basEquivalenciaEstoque)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -698,7 +698,7 @@ Friend Class repEquivalencia_SqlServer
             Return objDados.fnExecutaComando(Comando).Tables.Item(0).Rows.Item(0).Item(0)
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return 0
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -795,7 +795,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             RetornoComEstoque = fnMontaRetornoComEstoque(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 RetornoComEstoque = New List(Of basEquivalenciaEstoque)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -888,7 +888,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             RetornoComEstoque = fnMontaRetornoComEstoque(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 RetornoComEstoque = New List(Of basEquivalenciaEstoque)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1054,7 +1054,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             RetornoComEstoque = fnMontaRetornoComEstoque(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 RetornoComEstoque = New List(Of basEquivalenciaEstoque)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1144,7 +1144,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             RetornoComEstoque = fnMontaRetornoComEstoque(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 RetornoComEstoque = New List(Of basEquivalenciaEstoque)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1306,7 +1306,7 @@ Friend Class repEquivalencia_SqlServer
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 Retorno = New List(Of basEquivalencia)
             Else
@@ -1463,7 +1463,7 @@ Friend Class repEquivalencia_SqlServer
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 Retorno = New List(Of basEquivalencia)
             Else
@@ -1555,7 +1555,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             RetornoComEstoque = fnMontaRetornoComEstoque(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 RetornoComEstoque = New List(Of basEquivalenciaEstoque)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1632,7 +1632,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1708,7 +1708,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1784,7 +1784,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1866,7 +1866,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -1948,7 +1948,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -2039,7 +2039,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -2122,7 +2122,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -2214,7 +2214,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -2290,7 +2290,7 @@ Friend Class repEquivalencia_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -2325,7 +2325,7 @@ Friend Class repEquivalencia_SqlServer
 
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 qtd = 0
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -3086,7 +3086,7 @@ Friend Class repEquivalencia_SqlServer
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 Retorno = New List(Of basEquivalencia)
             Else
@@ -3248,7 +3248,7 @@ Friend Class repEquivalencia_SqlServer
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.NaoEncontrouDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 Retorno = New List(Of basEquivalencia)
             Else

@@ -86,7 +86,7 @@ Friend Class repMaterialLote_SqlServer
    Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
   Catch ex As BancoDados.ExcecaoBancoDados
    ' Not-found becomes an empty list; any other database error is rethrown as "code - message".
-   If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmDataNotFound Then
+   If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
     Retorno = New List(Of basMaterialLote)
    Else
     Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -129,7 +129,7 @@ Friend Class repMaterialLote_SqlServer
   Try
    Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
   Catch ex As BancoDados.ExcecaoBancoDados
-   If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmDataNotFound Then
+   If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
     Retorno = New List(Of basMaterialLote)
    Else
     Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -171,7 +171,7 @@ Friend Class repMaterialLote_SqlServer
   Try
    Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
   Catch ex As BancoDados.ExcecaoBancoDados
-   If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmDataNotFound Then
+   If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
     Retorno = New List(Of basMaterialLote)
    Else
     Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -214,7 +214,7 @@ Friend Class repMaterialLote_SqlServer
   Try
    Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
   Catch ex As BancoDados.ExcecaoBancoDados
-   If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmDataNotFound Then
+   If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
     Retorno = New List(Of basMaterialLote)
    Else
     Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -263,7 +263,7 @@ Friend Class repMaterialLote_SqlServer
    Catch exc As Exception
    End Try
    ' Updating a missing row is not treated as an error; the call returns without change.
-   If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmDataNotFound Then
+   If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
     Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
    End If
   Catch ex As Exception
@@ -350,7 +350,7 @@ Friend Class repMaterialLote_SqlServer
    Catch exc As Exception
    End Try
    ' Deleting rows that do not exist is not an error.
-   If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmDataNotFound Then
+   If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
     Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
    End If
   Catch ex As Exception

@@ -51,9 +51,9 @@ Friend Class repNCM_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' A NaoExistemRegistros result becomes an empty list, so callers get an empty list
+            ' A RegistroNaoEncontrado result becomes an empty list, so callers get an empty list
             ' rather than an error or Nothing. Any other code is rethrown as "code - message".
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoExistemRegistros Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNCM)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -83,7 +83,7 @@ Friend Class repNCM_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoExistemRegistros Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNCM)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -115,7 +115,7 @@ Friend Class repNCM_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoExistemRegistros Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNCM)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -145,7 +145,7 @@ Friend Class repNCM_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoExistemRegistros Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNCM)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -177,7 +177,7 @@ Friend Class repNCM_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoExistemRegistros Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNCM)
             Else
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
@@ -219,9 +219,9 @@ Friend Class repNCM_SqlServer
 
             End Try
 
-            ' NaoExistemRegistros is rolled back but not rethrown, so the update ends without an
+            ' RegistroNaoEncontrado is rolled back but not rethrown, so the update ends without an
             ' error. Other codes are rethrown.
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoExistemRegistros Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
             End If
         Catch ex As Exception

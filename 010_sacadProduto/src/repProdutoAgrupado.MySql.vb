@@ -82,7 +82,7 @@ Friend Class repProdutoAgrupado_MySql
         Catch objexcecao As BancoDados.ExcecaoBancoDados
             ' A query with no rows becomes an empty list. Any other database error is rethrown as
             ' a plain Exception whose message is "code - message".
-            If objexcecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaNaoRetornouRegistros Then
+            If objexcecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(objexcecao.Codigo & " - " & objexcecao.Mensagem)
             Else
                 'Limpar itens da lista
@@ -136,7 +136,7 @@ Friend Class repProdutoAgrupado_MySql
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch objexcecao As BancoDados.ExcecaoBancoDados
-            If objexcecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaNaoRetornouRegistros Then
+            If objexcecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(objexcecao.Codigo & " - " & objexcecao.Mensagem)
             Else
                 'Limpar itens da lista

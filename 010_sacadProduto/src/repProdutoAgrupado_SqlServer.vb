@@ -75,7 +75,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
 #Region "Métodos de Consulta"
     ''' <summary>
-    ''' Returns every row of every company. If the data layer reports eceNaoHaDados, the result
+    ''' Returns every row of every company. If the data layer reports RegistroNaoEncontrado, the result
     ''' is an empty list and not an error.
     ''' </summary>
     Public Overridable Function fnConsultaTodos() As List(Of basProdutoAgrupado) Implements IProdutoAgrupado.fnConsultaTodos
@@ -115,7 +115,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
             ' An empty result arrives from the data layer as this exception code. Translating
             ' it here is what gives callers an empty list instead of a failure.
-            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eceNaoHaDados Then
+            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 '// Caso ocorra erro de não existe registros, cria uma lista vazio
                 Retorno = New List(Of basProdutoAgrupado)
             Else
@@ -171,7 +171,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
         Catch EX As BancoDados.ExcecaoBancoDados
 
-            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eceNaoHaDados Then
+            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 '// Caso ocorra erro de não existe registros, cria uma lista vazio
                 Retorno = New List(Of basProdutoAgrupado)
             Else
@@ -226,7 +226,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
         Catch EX As BancoDados.ExcecaoBancoDados
 
-            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eceNaoHaDados Then
+            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 '// Caso ocorra erro de não existe registros, cria uma lista vazio
                 Retorno = New List(Of basProdutoAgrupado)
             Else
@@ -280,7 +280,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
         Catch EX As BancoDados.ExcecaoBancoDados
 
-            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eceNaoHaDados Then
+            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 '// Caso ocorra erro de não existe registros, cria uma lista vazio
                 Retorno = New List(Of basProdutoAgrupado)
             Else
@@ -339,7 +339,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
         Catch EX As BancoDados.ExcecaoBancoDados
 
-            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eceNaoHaDados Then
+            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 '// Caso ocorra erro de não existe registros, cria uma lista vazio
                 Retorno = New List(Of basProdutoAgrupado)
             Else
@@ -380,7 +380,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
         Catch EX As BancoDados.ExcecaoBancoDados
 
-            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eceNaoHaDados Then
+            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 '// Caso ocorra erro de não existe registros, cria uma lista vazio
                 Return New List(Of basProdutoAgrupadoGrid)
             Else
@@ -427,7 +427,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
         Catch EX As BancoDados.ExcecaoBancoDados
 
-            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eceNaoHaDados Then
+            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 '// Caso ocorra erro de não existe registros, cria uma lista vazio
                 Return New List(Of basProdutoAgrupadoItensGrid)
             Else
@@ -482,7 +482,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
         Catch EX As BancoDados.ExcecaoBancoDados
 
-            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eceNaoHaDados Then
+            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 '// Caso ocorra erro de não existe registros, cria uma lista vazio
                 Retorno = New List(Of basProdutoAgrupado)
             Else
@@ -539,7 +539,7 @@ Friend Class repProdutoAgrupado_SqlServer
 
         Catch EX As BancoDados.ExcecaoBancoDados
 
-            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eceNaoHaDados Then
+            If EX.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 '// Caso ocorra erro de não existe registros, cria uma lista vazio
                 Retorno = New List(Of basProdutoAgrupado)
             Else

@@ -34,7 +34,7 @@ Partial Friend Class repProduto_SqlServer
         Catch ex As BancoDados.ExcecaoBancoDados
             ' The data layer can report an empty result as this exception code rather than as zero
             ' rows. It is mapped to the same answer as zero rows.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.Sql_NenhumRegistroEncontrado Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return False
             Else
                 ' Any other database error is rethrown as a plain Exception with the text "code -
@@ -191,7 +191,7 @@ Partial Friend Class repProduto_SqlServer
         Catch ex As BancoDados.ExcecaoBancoDados
             ' No records becomes an empty list, so callers can iterate without checking for
             ' Nothing.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.Sql_NenhumRegistroEncontrado Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -341,7 +341,7 @@ Partial Friend Class repProduto_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.Sql_NenhumRegistroEncontrado Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -531,7 +531,7 @@ Partial Friend Class repProduto_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.Sql_NenhumRegistroEncontrado Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -724,7 +724,7 @@ Partial Friend Class repProduto_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.Sql_NenhumRegistroEncontrado Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

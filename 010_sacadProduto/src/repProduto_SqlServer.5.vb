@@ -351,7 +351,7 @@ Partial Friend Class repProduto_SqlServer
             ' A primary key violation, such as a code already used in the company, ends the
             ' function without an exception. It then returns Nothing, so callers must treat
             ' Nothing as "not inserted". Every other database error is raised.
-            If err.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.PrimaryKey Then
+            If err.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ComandoInserirRegistroExistente Then
                 Exit Function
             Else
                 ' Database errors other than a primary key violation reach the caller as a

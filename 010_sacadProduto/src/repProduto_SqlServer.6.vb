@@ -65,7 +65,7 @@ Partial Friend Class repProduto_SqlServer
                 End Try
 
                 ' A not-found error is not raised, so the equivalence codes are still processed.
-                If exBancoDados.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegNaoEncontrado Then
+                If exBancoDados.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw New Exception(exBancoDados.Codigo & " - " & exBancoDados.Mensagem)
                 End If
             End Try
@@ -107,7 +107,7 @@ Partial Friend Class repProduto_SqlServer
                 Catch ex As Exception
                 End Try
 
-                If exBancoDados.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegNaoEncontrado Then
+                If exBancoDados.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw New Exception(exBancoDados.Codigo & " - " & exBancoDados.Mensagem)
                 End If
             End Try
@@ -189,7 +189,7 @@ Partial Friend Class repProduto_SqlServer
             End Try
 
             ' A not-found error is rolled back without being raised.
-            If exBancoDados.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegNaoEncontrado Then
+            If exBancoDados.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(exBancoDados.Codigo & " - " & exBancoDados.Mensagem)
             End If
         Catch ex As Exception

@@ -143,7 +143,7 @@ Partial Friend Class repProduto_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
             ' A query with no rows comes back as an empty list instead of an error.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 ' Any other database error is rethrown as a plain Exception with the text
@@ -291,7 +291,7 @@ Partial Friend Class repProduto_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -321,7 +321,7 @@ Partial Friend Class repProduto_SqlServer
 
         Catch ex As BancoDados.ExcecaoBancoDados
             ' A no-data result counts as zero products.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return 0
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -358,7 +358,7 @@ Partial Friend Class repProduto_SqlServer
             Return objDados.fnExecutaComando(Comando).Tables(0).Rows(0)(0)
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' A product that does not exist in this company gives 0.
                 Return 0
             Else
@@ -413,7 +413,7 @@ Partial Friend Class repProduto_SqlServer
             ' EMPRESA, RAZSOCIAL, PRCITEM and QTDITATU.
             Return fnMontaRetornoEstoqueFilial(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return New List(Of basEstoqueFilial)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -441,7 +441,7 @@ Partial Friend Class repProduto_SqlServer
         Catch ex As BancoDados.ExcecaoBancoDados
             ' On no data, execution leaves the Try without returning a value, so the function
             ' returns the Double default of 0.
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
             End If
         Catch ex As Exception

@@ -95,9 +95,9 @@ Partial Friend Class repProduto_SqlServer
 
             Next
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' A SemDados error ends the work at that point. The method still returns Retorno2
+            ' A RegistroNaoEncontrado error ends the work at that point. The method still returns Retorno2
             ' as it stands, which is empty when the error comes from the first query.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 ' Any other database error is rethrown as a plain Exception whose text is
@@ -147,7 +147,7 @@ Partial Friend Class repProduto_SqlServer
         Dim dtsDados As DataSet
 
         Try
-            ' This default is what gets returned when the data layer reports SemDados. For
+            ' This default is what gets returned when the data layer reports RegistroNaoEncontrado. For
             ' example, with a size of 6, "SIM" gives "000001" and any other setting gives five
             ' spaces followed by 1. The setting is compared after trimming and without regard
             ' to case.
@@ -194,8 +194,8 @@ Partial Friend Class repProduto_SqlServer
             End If
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' SemDados is not an error here: the padded default code from above is returned.
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            ' RegistroNaoEncontrado is not an error here: the padded default code from above is returned.
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
             End If
         Catch ex As Exception
@@ -368,9 +368,9 @@ Partial Friend Class repProduto_SqlServer
             fnNavegar = Retorno.First
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' SemDados maps to Nothing, which callers read as the start or end of the table
+            ' RegistroNaoEncontrado maps to Nothing, which callers read as the start or end of the table
             ' having been reached.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 fnNavegar = Nothing
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -522,7 +522,7 @@ Partial Friend Class repProduto_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -668,7 +668,7 @@ Partial Friend Class repProduto_SqlServer
 
         Catch ex As BancoDados.ExcecaoBancoDados
             ' An empty table gives an empty list, so callers never have to handle Nothing.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

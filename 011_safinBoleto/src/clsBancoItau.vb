@@ -21,7 +21,7 @@ Public Class clsBancoItau
             Dim objBoletoImp As clsBoletoImp
             Dim objExtratoDuplicata As clsExtratoDuplicata
             Dim strNossoNumero As String
-            Dim objBoletoBanco As BancoDados.basBoleto
+            Dim objBoletoBanco As basBoleto
 
             For Each itemDuplicata In p_objDados
 
@@ -68,7 +68,7 @@ Public Class clsBancoItau
                 objBoletoImp.NossoNumeroNaoFormatado = strNossoNumero
 
                 'Salvando o histórico
-                objBoletoBanco = New BancoDados.basBoleto With {
+                objBoletoBanco = New basBoleto With {
                     .Empresa = objBoletoImp.Empresa,
                     .Codbco = objBoletoImp.CodigoDoBanco,
                     .Codage = objBoletoImp.Agencia,
@@ -111,7 +111,7 @@ Public Class clsBancoItau
         End Try
     End Function
 
-    Public Function fnGerarRemessa(p_strCaminho As String, p_objBanco As clsDadosBanco, p_objDados As List(Of clsDadosBoleto), p_objNegocio As negFinBoleto) As List(Of BancoDados.basRemessa) Implements IBanco.fnGerarRemessa
+    Public Function fnGerarRemessa(p_strCaminho As String, p_objBanco As clsDadosBanco, p_objDados As List(Of clsDadosBoleto), p_objNegocio As negFinBoleto) As List(Of basRemessa) Implements IBanco.fnGerarRemessa
         Try
             'Declaração de variáveis
             Dim intLinha As Integer = 0
@@ -119,11 +119,11 @@ Public Class clsBancoItau
             ' These rows are built before the file is opened. ToList runs the query at once, with
             ' one fnBuscarSequencialDoExtrato call per slip. Every row gets batch Lote + 1, but
             ' p_objBanco.Lote itself is not changed here, and Now is read separately for each row.
-            Dim lstRemessa As List(Of BancoDados.basRemessa)
+            Dim lstRemessa As List(Of basRemessa)
 
             'Montando remessa no banco de dados
             lstRemessa = (From Boleto In p_objDados
-                          Select New BancoDados.basRemessa With {
+                          Select New basRemessa With {
                               .Empresa = p_objBanco.Empresa,
                               .Tpcodigo = Boleto.TipoCodigo,
                               .Numdup = Boleto.NumeroDuplicata,

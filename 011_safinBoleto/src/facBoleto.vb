@@ -12,14 +12,14 @@ Friend Class facBoleto
     Private Shared objDados As BancoDados.Dados
     ''' <summary>
     ''' A connection id of 0 selects the repository constructors without an id. A type other than
-    ''' SqlServer2000, MySql or Oracle returns Nothing rather than throwing.
+    ''' SqlServer, MySql or Oracle returns Nothing rather than throwing.
     ''' </summary>
     Public Shared Function fnConstruir(ByVal p_strServidor As String, ByVal p_strBanco As String, ByVal p_strUsuario As String, ByVal p_strSenha As String, ByVal p_intIdConexao As Integer, ByVal p_enmTipoBanco As BancoDados.Dados.enmTipoBanco) As IBoleto
         Try
             Dim objRet As IBoleto = Nothing
             ' Any nonzero id, negative included, is passed through to the repository.
             If p_intIdConexao <> 0 Then
-                If p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.SqlServer2000 Then
+                If p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.SqlServer Then
                     objRet = New repBoleto_SqlServer(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, p_intIdConexao)
                 ElseIf p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.MySql Then
                     objRet = New repBoleto_MySql(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, p_intIdConexao)
@@ -27,7 +27,7 @@ Friend Class facBoleto
                     objRet = New repBoleto_Oracle(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, p_intIdConexao)
                 End If
             Else
-                If p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.SqlServer2000 Then
+                If p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.SqlServer Then
                     objRet = New repBoleto_SqlServer(p_strServidor, p_strBanco, p_strUsuario, p_strSenha)
                 ElseIf p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.MySql Then
                     objRet = New repBoleto_MySql(p_strServidor, p_strBanco, p_strUsuario, p_strSenha)

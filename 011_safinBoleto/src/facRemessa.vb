@@ -19,7 +19,7 @@ Friend Class facRemessa
             Dim objRet As IRemessa = Nothing
             ' Negative ids count as nonzero and are passed through.
             If p_intIdConexao <> 0 Then
-                If p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.SqlServer2000 Then
+                If p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.SqlServer Then
                     objRet = New repRemessa_SqlServer(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, p_intIdConexao)
                 ElseIf p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.MySql Then
                     objRet = New repRemessa_MySql(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, p_intIdConexao)
@@ -27,7 +27,7 @@ Friend Class facRemessa
                     objRet = New repRemessa_Oracle(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, p_intIdConexao)
                 End If
             Else
-                If p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.SqlServer2000 Then
+                If p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.SqlServer Then
                     objRet = New repRemessa_SqlServer(p_strServidor, p_strBanco, p_strUsuario, p_strSenha)
                 ElseIf p_enmTipoBanco = BancoDados.Dados.enmTipoBanco.MySql Then
                     objRet = New repRemessa_MySql(p_strServidor, p_strBanco, p_strUsuario, p_strSenha)

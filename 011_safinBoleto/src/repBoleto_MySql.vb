@@ -69,7 +69,7 @@ Friend Class repBoleto_MySql
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex_banco As ExcecaoBancoDados
             ' No rows is not an error here: callers get an empty list instead of an exception.
-            If ex_banco.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegitroNaoEncontrado Then
+            If ex_banco.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 ' Other database errors lose their type and become plain Exceptions, with code and
@@ -111,7 +111,7 @@ Friend Class repBoleto_MySql
             Comando += " LIMIT 0, " & p_intLimite
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex_banco As ExcecaoBancoDados
-            If ex_banco.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegitroNaoEncontrado Then
+            If ex_banco.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(CStr(ex_banco.Codigo) & " - " & ex_banco.Mensagem)

@@ -88,7 +88,7 @@ Friend Class repBoleto_SqlServer
             ' The data layer reports an empty result as an exception. This code alone turns it
             ' into an empty list; every other code is rethrown as a plain Exception whose text is
             ' "code - message".
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -128,7 +128,7 @@ Friend Class repBoleto_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -167,7 +167,7 @@ Friend Class repBoleto_SqlServer
             Comando = Comando & " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -206,7 +206,7 @@ Friend Class repBoleto_SqlServer
             Comando = Comando & " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -249,7 +249,7 @@ Friend Class repBoleto_SqlServer
             Comando = Comando & " And TpCodigo = " & p_intTpcodigo & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -291,7 +291,7 @@ Friend Class repBoleto_SqlServer
             Comando = Comando & " And CodBco = '" & Replace(p_strCodbco, "'", "''") & "'" & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -331,7 +331,7 @@ Friend Class repBoleto_SqlServer
             Comando = Comando & " And NumDup = '" & Replace(p_strNumdup, "'", "''") & "'" & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -372,7 +372,7 @@ Friend Class repBoleto_SqlServer
             Comando = Comando & " And DtEmiss = '" & Replace(p_strDtemiss, "'", "''") & "'" & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -413,7 +413,7 @@ Friend Class repBoleto_SqlServer
             Comando = Comando & " And DtVenc = '" & Replace(p_strDtvenc, "'", "''") & "'" & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -453,7 +453,7 @@ Friend Class repBoleto_SqlServer
             Comando = Comando & " And SitBoleto = '" & Replace(p_strSitboleto, "'", "''") & "'" & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroEncontrado Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basBoleto)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)

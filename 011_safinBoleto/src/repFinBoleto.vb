@@ -2,7 +2,7 @@ Imports sa_glo_ImpressaoServer
 
 ''' <summary>
 ''' Data access for payment slips. Every method builds SQL text and runs it through its own
-''' BancoDados.Dados instance. Queries turn SEM_DADOS into an empty or default result, except
+''' BancoDados.Dados instance. Queries turn RegistroNaoEncontrado into an empty or default result, except
 ''' where noted.
 ''' </summary>
 Public Class repFinBoleto
@@ -37,9 +37,9 @@ Public Class repFinBoleto
                                                .Selecao = False}).ToList()
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' fnExecutaComando signals an empty result with the SEM_DADOS exception. Here it
+            ' fnExecutaComando signals an empty result with the RegistroNaoEncontrado exception. Here it
             ' becomes an empty list, and any other database error propagates.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 objListaRetorno = New List(Of clsTipoDuplicata)
             Else
                 Throw ex
@@ -161,7 +161,7 @@ Public Class repFinBoleto
                                                .OutrosAcrecimos = CDbl(Dado("VALOUTACR").ToString().Trim())
                             }).ToList()
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 objListaRetorno = New List(Of clsDuplicata)
             Else
                 Throw ex
@@ -172,7 +172,7 @@ Public Class repFinBoleto
     End Function
     ''' <summary>
     ''' Loads one title by company, type and number, whether its slip is printed or not. Returns
-    ''' Nothing when the query raises SEM_DADOS. Only the first row is read.
+    ''' Nothing when the query raises RegistroNaoEncontrado. Only the first row is read.
     ''' </summary>
     Public Function fnBuscaDuplicata(ByVal p_intEmpresa As Integer, ByVal p_intTipoCodigo As Integer, ByVal p_strNumeroDuplicata As String) As clsDuplicata
         Dim strSQL As String
@@ -226,7 +226,7 @@ Public Class repFinBoleto
                         .OutrosAcrecimos = CDbl(objDs.Tables(0).Rows(0)("VALOUTACR").ToString().Trim())})
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 objRetorno = Nothing
             Else
                 Throw ex
@@ -330,7 +330,7 @@ Public Class repFinBoleto
                                                .OutrosAcrecimos = CDbl(Dado("VALOUTACR").ToString().Trim())
                             }).ToList()
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 objListaRetorno = New List(Of clsDuplicata)
             Else
                 Throw ex
@@ -342,7 +342,7 @@ Public Class repFinBoleto
 
     ''' <summary>
     ''' Builds the print data for one title of the SATBFIN_TITULO tables. The id must pass
-    ''' fnValorNumerico. Only the first row is read. When the query raises SEM_DADOS, an empty
+    ''' fnValorNumerico. Only the first row is read. When the query raises RegistroNaoEncontrado, an empty
     ''' basBoletoSimples with no Dados lines is returned.
     ''' </summary>
     Public Function fnConsultaTituloCorporate(p_intEmpresa As Integer, p_strIdTitulo As String) As basBoletoSimples
@@ -448,7 +448,7 @@ Public Class repFinBoleto
             objRetorno.Cabecalho.SubsBeneficiarioNome = lds.Tables(0).Rows(0)("RAZSOCIAL_EMPRESA").ToString.Trim
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 objRetorno = New basBoletoSimples
             Else
                 Throw ex
@@ -482,7 +482,7 @@ Public Class repFinBoleto
             objRetorno = CInt(objDados.fnExecutaComando(strSQL).Tables(0).Rows(0)("SeqReg").ToString().Trim())
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 objRetorno = 0
             Else
                 Throw ex
@@ -565,7 +565,7 @@ Public Class repFinBoleto
         Catch ex As BancoDados.ExcecaoBancoDados
             ' When no boleto matches, the same object comes back with the other fields
             ' unchanged, this motive text and ValorPago 0.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 objRetorno = p_objDetalhes
                 objRetorno.MotivoOcorrencia = "Título não encontrado."
                 objRetorno.ValorPago = 0
@@ -620,7 +620,7 @@ Public Class repFinBoleto
         Catch ex As BancoDados.ExcecaoBancoDados
             ' A missing customer is an error here, not an empty result, and the message
             ' carries the title number.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("Cliente não encontrado para a duplicata: " & p_objBoleto.NumeroDuplicata)
             Else
                 Throw ex
@@ -661,7 +661,7 @@ Public Class repFinBoleto
             If objRetorno.Lote = "" Then objRetorno.Lote = 0
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw ex
@@ -767,7 +767,7 @@ Public Class repFinBoleto
                                .Lote = CInt(Dado("Lote").ToString().Trim())
                             }).ToList()
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 objListaRetorno = New List(Of clsBoletoRemessa)
             Else
                 Throw ex
@@ -973,9 +973,9 @@ Public Class repFinBoleto
 
             objDados.sbExecutaComando(strSQL, False)
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' A SEM_DADOS result is ignored. Any other database error is rethrown as is, not
+            ' A RegistroNaoEncontrado result is ignored. Any other database error is rethrown as is, not
             ' wrapped like in the other update methods.
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.SEM_DADOS Then Throw ex
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw ex
         End Try
     End Sub
 

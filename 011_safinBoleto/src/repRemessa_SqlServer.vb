@@ -29,14 +29,14 @@ Friend Class repRemessa_SqlServer
     ''' </summary>
     Public Sub New(p_strServidor As String, p_strBanco As String, p_strUsuario As String, p_strSenha As String, p_intIdConexao As Integer)
         Try
-            objDados = New Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, Dados.enmTipoBanco.SQL_SERVER, p_intIdConexao)
+            objDados = New Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, Dados.enmTipoBanco.SqlServer, p_intIdConexao)
         Catch ex As Exception
             Throw ex
         End Try
     End Sub
     Public Sub New(p_strServidor As String, p_strBanco As String, p_strUsuario As String, p_strSenha As String)
         Try
-            objDados = New Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, Dados.enmTipoBanco.SQL_SERVER)
+            objDados = New Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, Dados.enmTipoBanco.SqlServer)
         Catch ex As Exception
             Throw ex
         End Try
@@ -88,9 +88,9 @@ Friend Class repRemessa_SqlServer
             Comando += " SATBFIN_REMESSA"
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch e As ExcecaoBancoDados
-            ' Dados reports an empty result as NENHUM_REGISTRO. Mapping it to an empty list lets
+            ' Dados reports an empty result as RegistroNaoEncontrado. Mapping it to an empty list lets
             ' callers loop over the result without a special case.
-            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO Then
+            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 ' Other database errors are rethrown as a plain Exception with the text "code -
@@ -135,7 +135,7 @@ Friend Class repRemessa_SqlServer
             Comando += " SATBFIN_REMESSA"
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch e As ExcecaoBancoDados
-            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO Then
+            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 Throw New Exception(e.Codigo & " - " & e.Mensagem)
@@ -179,7 +179,7 @@ Friend Class repRemessa_SqlServer
             Comando += " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch e As ExcecaoBancoDados
-            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO Then
+            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 Throw New Exception(e.Codigo & " - " & e.Mensagem)
@@ -222,7 +222,7 @@ Friend Class repRemessa_SqlServer
             Comando += " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch e As ExcecaoBancoDados
-            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO Then
+            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 Throw New Exception(e.Codigo & " - " & e.Mensagem)
@@ -269,7 +269,7 @@ Friend Class repRemessa_SqlServer
             Comando += " And TpCodigo = " & p_intTpcodigo & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch e As ExcecaoBancoDados
-            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO Then
+            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 Throw New Exception(e.Codigo & " - " & e.Mensagem)
@@ -316,7 +316,7 @@ Friend Class repRemessa_SqlServer
             Comando += " And NumDup = '" & fnAspas(p_strNumdup) & "'" & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch e As ExcecaoBancoDados
-            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO Then
+            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 Throw New Exception(e.Codigo & " - " & e.Mensagem)
@@ -363,7 +363,7 @@ Friend Class repRemessa_SqlServer
             Comando += " And DtGeracao = '" & fnAspas(p_strDtgeracao) & "'" & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch e As ExcecaoBancoDados
-            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO Then
+            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 Throw New Exception(e.Codigo & " - " & e.Mensagem)
@@ -410,7 +410,7 @@ Friend Class repRemessa_SqlServer
             Comando += " And NossoNum = '" & fnAspas(p_strNossonum) & "'" & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch e As ExcecaoBancoDados
-            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.NENHUM_REGISTRO Then
+            If e.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 Throw New Exception(e.Codigo & " - " & e.Mensagem)

@@ -7,7 +7,7 @@ Module facMelhoresFornecedoresPorVenda
 
 #Region "Construir"
     ''' <summary>
-    ''' Only FIREBIRD builds a repository. Any other type returns Nothing rather than throwing, so
+    ''' Only SqlServer builds a repository. Any other type returns Nothing rather than throwing, so
     ''' the caller receives a null repository.
     ''' </summary>
     Public Function fnConstruir(ByVal p_strServidor As String, _
@@ -24,7 +24,7 @@ Module facMelhoresFornecedoresPorVenda
             ' database type.
             Select Case p_enmTipoBanco
 
-                Case Dados.enmTipoBanco.FIREBIRD
+                Case Dados.enmTipoBanco.SqlServer
 
                     objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda(p_strServidor, _
                                                                                                         p_strBanco, _
@@ -57,7 +57,7 @@ Module facMelhoresFornecedoresPorVenda
 
             Select Case p_enmTipoBanco
 
-                Case Dados.enmTipoBanco.FIREBIRD
+                Case Dados.enmTipoBanco.SqlServer
 
                     objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda(p_strServidor, _
                                                                                                         p_strBanco, _
@@ -77,7 +77,7 @@ Module facMelhoresFornecedoresPorVenda
     End Function
 
     ''' <summary>
-    ''' Overloads without a database type always build the repository class that FIREBIRD selects.
+    ''' Overloads without a database type always build the repository class that SqlServer selects.
     ''' </summary>
     Public Function fnConstruir(ByVal p_strServidor As String, _
                                 ByVal p_strBanco As String, _
@@ -152,7 +152,7 @@ Module facMelhoresFornecedoresPorVenda
     End Function
 
     ''' <summary>
-    ''' Same choice as above, but the FIREBIRD repository is built with no connection details at
+    ''' Same choice as above, but the SqlServer repository is built with no connection details at
     ''' all.
     ''' </summary>
     Public Function fnConstruir(ByVal p_enmTipoBanco As Dados.enmTipoBanco) As IMelhoresFornecedoresPorVenda
@@ -162,7 +162,7 @@ Module facMelhoresFornecedoresPorVenda
 
             Select Case p_enmTipoBanco
 
-                Case Dados.enmTipoBanco.FIREBIRD
+                Case Dados.enmTipoBanco.SqlServer
 
                     objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda()
 

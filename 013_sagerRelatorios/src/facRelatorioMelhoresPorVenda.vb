@@ -7,7 +7,7 @@ Module facRelatorioMelhoresPorVenda
 
 #Region "Construir"
     ''' <summary>
-    ''' Only FIREBIRD builds a repository. Any other type returns Nothing rather than throwing, so
+    ''' Only SqlServer builds a repository. Any other type returns Nothing rather than throwing, so
     ''' the caller receives a null repository.
     ''' </summary>
     Public Function fnConstruir(ByVal p_strServidor As String, _
@@ -24,7 +24,7 @@ Module facRelatorioMelhoresPorVenda
             ' database type.
             Select Case p_enmTipoBanco
 
-                Case Dados.enmTipoBanco.FIREBIRD
+                Case Dados.enmTipoBanco.SqlServer
 
                     objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
                                                                                                         p_strBanco, _
@@ -57,7 +57,7 @@ Module facRelatorioMelhoresPorVenda
 
             Select Case p_enmTipoBanco
 
-                Case Dados.enmTipoBanco.FIREBIRD
+                Case Dados.enmTipoBanco.SqlServer
 
                     objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
                                                                                                         p_strBanco, _
@@ -77,7 +77,7 @@ Module facRelatorioMelhoresPorVenda
     End Function
 
     ''' <summary>
-    ''' Overloads without a database type always build the repository class that FIREBIRD selects.
+    ''' Overloads without a database type always build the repository class that SqlServer selects.
     ''' </summary>
     Public Function fnConstruir(ByVal p_strServidor As String, _
                                 ByVal p_strBanco As String, _
@@ -152,7 +152,7 @@ Module facRelatorioMelhoresPorVenda
     End Function
 
     ''' <summary>
-    ''' Same choice as above, but the FIREBIRD repository is built with no connection details.
+    ''' Same choice as above, but the SqlServer repository is built with no connection details.
     ''' </summary>
     Public Function fnConstruir(ByVal p_enmTipoBanco As Dados.enmTipoBanco) As IRelatorioMelhoresPorVenda
 
@@ -161,7 +161,7 @@ Module facRelatorioMelhoresPorVenda
 
             Select Case p_enmTipoBanco
 
-                Case Dados.enmTipoBanco.FIREBIRD
+                Case Dados.enmTipoBanco.SqlServer
 
                     objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda()
 

@@ -15,7 +15,7 @@ Public Class negMelhoresFornecedoresPorVenda
     Private intIdConexao As Int32
 
     ''' <summary>
-    ''' Only FIREBIRD yields a repository. Any other database type leaves it Nothing, and every
+    ''' Only SqlServer yields a repository. Any other database type leaves it Nothing, and every
     ''' later call then fails with NullReferenceException.
     ''' </summary>
     Public Sub New(ByVal p_strServidor As String, _
@@ -111,7 +111,7 @@ Public Class negMelhoresFornecedoresPorVenda
     End Sub
 
     ''' <summary>
-    ''' The factory builds the same repository class that FIREBIRD selects, with no connection
+    ''' The factory builds the same repository class that SqlServer selects, with no connection
     ''' details.
     ''' </summary>
     Public Sub New()

@@ -12,7 +12,7 @@ Public Class negRelatorioMelhoresPorCompra
     Private intIdConexao As Int32
 
     ''' <summary>
-    ''' Only FIREBIRD yields a repository. Any other database type leaves it Nothing, and every
+    ''' Only SqlServer yields a repository. Any other database type leaves it Nothing, and every
     ''' later call then fails with NullReferenceException.
     ''' </summary>
     Public Sub New(ByVal p_strServidor As String, _

@@ -22,7 +22,7 @@ Friend Class repRelatorioMelhoresPorVenda_MySql
                                             p_strBanco,
                                             p_strUsuario,
                                             p_strSenha,
-                                            BancoDados.Dados.enmTipoBanco.My_SQL,
+                                            BancoDados.Dados.enmTipoBanco.MySql,
                                             p_intIdConexao)
 
         Catch ex As Exception
@@ -39,7 +39,7 @@ Friend Class repRelatorioMelhoresPorVenda_MySql
                                             p_strBanco,
                                             p_strUsuario,
                                             p_strSenha,
-                                            BancoDados.Dados.enmTipoBanco.My_SQL)
+                                            BancoDados.Dados.enmTipoBanco.MySql)
 
         Catch ex As Exception
             Throw ex

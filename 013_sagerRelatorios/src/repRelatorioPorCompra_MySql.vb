@@ -23,7 +23,7 @@ Friend Class repRelatorioPorCompra_MySql
                                             p_strBanco,
                                             p_strUsuario,
                                             p_strSenha,
-                                            BancoDados.Dados.enmTipoBanco.My_SQL,
+                                            BancoDados.Dados.enmTipoBanco.MySql,
                                             p_intIdConexao)
 
         Catch ex As Exception
@@ -40,7 +40,7 @@ Friend Class repRelatorioPorCompra_MySql
                                             p_strBanco,
                                             p_strUsuario,
                                             p_strSenha,
-                                            BancoDados.Dados.enmTipoBanco.My_SQL)
+                                            BancoDados.Dados.enmTipoBanco.MySql)
 
         Catch ex As Exception
             Throw ex

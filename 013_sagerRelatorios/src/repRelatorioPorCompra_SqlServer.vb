@@ -32,7 +32,7 @@ Friend Class repRelatorioPorCompra_SqlServer
                                             p_strBanco,
                                             p_strUsuario,
                                             p_strSenha,
-                                            BancoDados.Dados.enmTipoBanco.SQL_Server,
+                                            BancoDados.Dados.enmTipoBanco.SqlServer,
                                             p_intIdConexao)
 
         Catch ex As Exception
@@ -49,7 +49,7 @@ Friend Class repRelatorioPorCompra_SqlServer
                                             p_strBanco,
                                             p_strUsuario,
                                             p_strSenha,
-                                            BancoDados.Dados.enmTipoBanco.SQL_Server)
+                                            BancoDados.Dados.enmTipoBanco.SqlServer)
 
         Catch ex As Exception
             Throw ex

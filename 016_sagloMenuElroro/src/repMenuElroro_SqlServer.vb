@@ -18,7 +18,7 @@ Friend Class repMenuElroro_SqlServer
 	End Sub
 
 	''' <summary>
-	''' Reads one company's row. If the company has none (NoDataFound), it returns every
+	''' Reads one company's row. If the company has none (RegistroNaoEncontrado), it returns every
 	''' company's rows instead of an empty list.
 	''' </summary>
 	Public Function fnConsulta01(ByVal p_intEmpresa As Integer) As List(Of basMenuElroro) Implements IMenuElroro.fnConsulta01 
@@ -39,7 +39,7 @@ Friend Class repMenuElroro_SqlServer
 		Try
 			Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))				
 		Catch ex As BancoDados.ExcecaoBancoDados
-			If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NoDataFound Then
+			If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 				Retorno = fnConsulta01()
 			Else
 				' Other database errors are rethrown as a plain Exception, for example "code -
@@ -54,7 +54,7 @@ Friend Class repMenuElroro_SqlServer
 	End Function
 	
 	''' <summary>
-	''' Reads all rows. NoDataFound gives an empty list, never Nothing.
+	''' Reads all rows. RegistroNaoEncontrado gives an empty list, never Nothing.
 	''' </summary>
 	Public Function fnConsulta01() As List(Of basMenuElroro) Implements IMenuElroro.fnConsulta01 
 		
@@ -72,7 +72,7 @@ Friend Class repMenuElroro_SqlServer
 		Try
 			Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))				
 		Catch ex As BancoDados.ExcecaoBancoDados
-			If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NoDataFound Then
+			If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 				Retorno = New List(Of basMenuElroro)
 			Else
 				Throw New Exception(CStr(ex.Codigo) & " - " & ex.Mensagem)

@@ -75,7 +75,7 @@ Class repMenusNFCE_SqlServer
         Catch exBanco As BancoDados.ExcecaoBancoDados
             ' A query with no rows comes back as an empty list, not an exception. Any other
             ' database error is rethrown as a plain Exception with the text "code - message".
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemRegistros Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMenusNFCE)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -108,7 +108,7 @@ Class repMenusNFCE_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemRegistros Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMenusNFCE)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -141,7 +141,7 @@ Class repMenusNFCE_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemRegistros Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMenusNFCE)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -176,7 +176,7 @@ Class repMenusNFCE_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemRegistros Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMenusNFCE)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -217,7 +217,7 @@ Class repMenusNFCE_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemRegistros Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMenusNFCE)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)
@@ -254,7 +254,7 @@ Class repMenusNFCE_SqlServer
 
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exBanco As BancoDados.ExcecaoBancoDados
-            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemRegistros Then
+            If exBanco.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMenusNFCE)
             Else
                 Throw New Exception(exBanco.Codigo & " - " & exBanco.Mensagem)

@@ -115,10 +115,10 @@ Partial Class repDocumento_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' A query with no rows is reported as NaoEncontrado. Here it becomes an empty
+            ' A query with no rows is reported as RegistroNaoEncontrado. Here it becomes an empty
             ' list. Any other database error is rethrown as a plain Exception whose message is
             ' "code - message".
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoEncontrado Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basDocumento)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -263,7 +263,7 @@ Class repDocumentoLotes_SqlServer
         Catch ex As BancoDados.ExcecaoBancoDados
             ' As in the other lookups, no rows gives an empty list. Other database errors are
             ' rethrown as "code - message".
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoEncontrado Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basDocumentoLotes)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -310,7 +310,7 @@ Class repDocumentoLotes_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoEncontrado Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basDocumentoLotes)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -356,7 +356,7 @@ Class repDocumentoLotes_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoEncontrado Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basDocumentoLotes)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)

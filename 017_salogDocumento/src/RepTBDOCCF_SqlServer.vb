@@ -33,7 +33,7 @@ Friend Class repTBDOCCF_SqlServer
                  ByVal p_strSenha As String, _
                  ByVal p_intIdConexao As Integer)
     Try
-      objDados = New Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, Dados.enmTipoBanco.SQL_Server, p_intIdConexao)
+      objDados = New Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, Dados.enmTipoBanco.SqlServer, p_intIdConexao)
     Catch ex As Exception
       Throw ex
     End Try
@@ -44,7 +44,7 @@ Friend Class repTBDOCCF_SqlServer
                  ByVal p_strUsuario As String, _
                  ByVal p_strSenha As String)
     Try
-      objDados = New Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, Dados.enmTipoBanco.SQL_Server)
+      objDados = New Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, Dados.enmTipoBanco.SqlServer)
     Catch ex As Exception
       Throw ex
     End Try
@@ -104,7 +104,7 @@ Friend Class repTBDOCCF_SqlServer
       ' an empty result, not an error, when nothing matches. Every other database error becomes a
       ' plain Exception with the text "code - message", so it can no longer be caught as
       ' ExcecaoBancoDados.
-      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.N_RegistroNaoExiste Then
+      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
         Retorno = New List(Of basTBDOCCF)
       Else
         Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -155,7 +155,7 @@ Friend Class repTBDOCCF_SqlServer
       Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
     Catch ex As ExcecaoBancoDados
-      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.N_RegistroNaoExiste Then
+      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
         Retorno = New List(Of basTBDOCCF)
       Else
         Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -210,7 +210,7 @@ Friend Class repTBDOCCF_SqlServer
       Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
     Catch ex As ExcecaoBancoDados
-      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.N_RegistroNaoExiste Then
+      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
         Retorno = New List(Of basTBDOCCF)
       Else
         Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -265,7 +265,7 @@ Friend Class repTBDOCCF_SqlServer
       Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
     Catch ex As ExcecaoBancoDados
-      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.N_RegistroNaoExiste Then
+      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
         Retorno = New List(Of basTBDOCCF)
       Else
         Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -335,7 +335,7 @@ Friend Class repTBDOCCF_SqlServer
       Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
     Catch ex As ExcecaoBancoDados
-      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.N_RegistroNaoExiste Then
+      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
         Retorno = New List(Of basTBDOCCF)
       Else
         Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -394,7 +394,7 @@ Friend Class repTBDOCCF_SqlServer
       Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
     Catch ex As ExcecaoBancoDados
-      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.N_RegistroNaoExiste Then
+      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
         Retorno = New List(Of basTBDOCCF)
       Else
         Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -463,7 +463,7 @@ Friend Class repTBDOCCF_SqlServer
       Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
     Catch ex As ExcecaoBancoDados
-      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.N_RegistroNaoExiste Then
+      If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
         Retorno = New List(Of basTBDOCCF)
       Else
         Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)

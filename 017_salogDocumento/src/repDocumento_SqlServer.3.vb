@@ -128,10 +128,10 @@ Partial Class repDocumento_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch Excecao As BancoDados.ExcecaoBancoDados
-            ' An empty result is reported by BancoDados as enmSemRegistros rather than as an empty
+            ' An empty result is reported by BancoDados as RegistroNaoEncontrado rather than as an empty
             ' table. That case is turned into an empty list, so callers never get Nothing for "no
             ' complements".
-            If Excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmSemRegistros Then
+            If Excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basDocumento)
             Else
                 ' Any other database error is rethrown as a plain Exception carrying the code and
@@ -165,7 +165,7 @@ Partial Class repDocumento_SqlServer
             ' value is converted from Object to Integer on assignment.
             Valor = IIf(Not IsDBNull(ds.Tables(0).Rows(0).Item("SttrNFE")), ds.Tables(0).Rows(0).Item("SttrNFE"), 0)
         Catch ExcSttrNFE As BancoDados.ExcecaoBancoDados
-            If ExcSttrNFE.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmSemRegistros Then
+            If ExcSttrNFE.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Valor = 0
             Else
                 ' Unlike fnConsulta16, this message uses Message and a "/" separator.
@@ -195,7 +195,7 @@ Partial Class repDocumento_SqlServer
             ' treat "0" as "no access key", not as a real key.
             NumNfe = IIf(Not IsDBNull(ds.Tables(0).Rows(0).Item("NumNFE")), ds.Tables(0).Rows(0).Item("NumNFE"), "0")
         Catch ExcSttrNFE As BancoDados.ExcecaoBancoDados
-            If ExcSttrNFE.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmSemRegistros Then
+            If ExcSttrNFE.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 NumNfe = "0"
             Else
                 Throw New Exception(ExcSttrNFE.Codigo & "/" & ExcSttrNFE.Message)

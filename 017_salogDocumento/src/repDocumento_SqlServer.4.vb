@@ -208,9 +208,9 @@ Partial Friend Class repDocumento_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' An empty result arrives as SemRegistro and becomes an empty list, so callers
+            ' An empty result arrives as RegistroNaoEncontrado and becomes an empty list, so callers
             ' never receive Nothing for no matches.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basDocumento)
 
             Else
@@ -283,7 +283,7 @@ Partial Friend Class repDocumento_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basDocumento)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -380,7 +380,7 @@ Partial Friend Class repDocumento_SqlServer
 
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return New List(Of basSELLOUT_R)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -522,7 +522,7 @@ Partial Friend Class repDocumento_SqlServer
 
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basDocumento)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

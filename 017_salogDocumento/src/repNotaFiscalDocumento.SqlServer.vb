@@ -88,7 +88,7 @@ Class repNotaFiscalEletronicaDocumento_SqlServer
         Catch ex As ExcecaoBancoDados
             ' Only "no record" is turned into an empty result. Any other database error is
             ' rethrown as a plain Exception with the text "code - message".
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNotaFiscalEletronicaDocumento)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -145,7 +145,7 @@ Class repNotaFiscalEletronicaDocumento_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNotaFiscalEletronicaDocumento)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -205,7 +205,7 @@ Class repNotaFiscalEletronicaDocumento_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNotaFiscalEletronicaDocumento)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -238,7 +238,7 @@ Class repNotaFiscalEletronicaDocumento_SqlServer
         Catch ex As ExcecaoBancoDados
             ' Deleting a row that does not exist counts as success, and the commit is still
             ' issued.
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 objDados.sbFazCommit()
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

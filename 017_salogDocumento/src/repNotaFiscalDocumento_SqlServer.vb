@@ -148,7 +148,7 @@ Friend Class repNotaFiscalDocumento_SqlServer
             ' A query with no rows comes back from BancoDados as an exception with this code. It
             ' is turned into an empty list, so callers should test Count rather than catch an
             ' error.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroTabela Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNotaFiscalDocumento)
             Else
                 ' Only the code and message text of the BancoDados error are kept in the new
@@ -243,7 +243,7 @@ Friend Class repNotaFiscalDocumento_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
             ' The same no-rows rule as the two-key overload: an empty list, not an error.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.NenhumRegistroTabela Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNotaFiscalDocumento)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

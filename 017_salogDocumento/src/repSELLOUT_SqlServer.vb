@@ -87,7 +87,7 @@ Friend Class repSELLOUT_SqlServer : Implements ISELLOUT
         Catch ex As BancoDados.ExcecaoBancoDados
             ' An empty result arrives as an exception with this code and is returned as an empty
             ' list.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.enmBaseVazia Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 RetornoSELLOUT_R = New List(Of basSELLOUT_R)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)

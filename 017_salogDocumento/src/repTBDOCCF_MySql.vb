@@ -92,7 +92,7 @@ Friend Class repTBDOCCF_MySql
 
 			' A "data not found" error turns into an empty list, so a table with no rows is not
 			' reported as an error.
-			If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.Dados_Nao_Encontrados Then
+			If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
 				Retorno = New List(Of basTBDOCCF)
 
@@ -162,7 +162,7 @@ Friend Class repTBDOCCF_MySql
 
 		Catch ex As ExcecaoBancoDados
 
-			If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.Dados_Nao_Encontrados Then
+			If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
 				Retorno = New List(Of basTBDOCCF)
 

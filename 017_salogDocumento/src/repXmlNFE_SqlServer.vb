@@ -66,7 +66,7 @@ Friend Class repXmlNFE_SqlServer
 
             '--
 
-            objDados = New BancoDados.Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, 0, p_intIdConexao)
+            objDados = New BancoDados.Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, BancoDados.Dados.enmTipoBanco.SqlServer, p_intIdConexao)
 
             '--
 
@@ -139,7 +139,7 @@ Friend Class repXmlNFE_SqlServer
             ' another transaction has not yet committed, or miss rows being moved.
             Comando += " TBXMLNFE (nolock)"
 
-            ' A database error with code LerDados yields an empty list instead of an exception;
+            ' A database error with code RegistroNaoEncontrado yields an empty list instead of an exception;
             ' any other code is rethrown as a plain Exception with code and message joined by " -
             ' ". Every query method below repeats this handling, so callers cannot tell that case
             ' apart from a query with no matching rows.
@@ -149,7 +149,7 @@ Friend Class repXmlNFE_SqlServer
 
             '--
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.LerDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 '--
 
@@ -227,7 +227,7 @@ Friend Class repXmlNFE_SqlServer
 
             '--
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.LerDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 '--
 
@@ -305,7 +305,7 @@ Friend Class repXmlNFE_SqlServer
 
             '--
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.LerDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 '--
 
@@ -386,7 +386,7 @@ Friend Class repXmlNFE_SqlServer
 
             '--
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.LerDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 '--
 
@@ -473,7 +473,7 @@ Friend Class repXmlNFE_SqlServer
 
             '--
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.LerDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 '--
 
@@ -562,7 +562,7 @@ Friend Class repXmlNFE_SqlServer
 
             '--
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.LerDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 '--
 
@@ -646,7 +646,7 @@ Friend Class repXmlNFE_SqlServer
 
             '--
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.LerDados Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 '--
 

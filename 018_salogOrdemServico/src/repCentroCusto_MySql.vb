@@ -64,7 +64,7 @@ Friend Class repCentroCusto_MySql
             Me.Retorno = Me.fnMontaRetorno(objDados.fnExecutaComando(Me.Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Me.Retorno = New List(Of basCentroCusto)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)

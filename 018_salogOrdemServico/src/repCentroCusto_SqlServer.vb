@@ -83,7 +83,7 @@ Friend Class repCentroCusto_SqlServer
             Me.Retorno = Me.fnMontaRetorno(objDados.fnExecutaComando(Me.Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Me.Retorno = New List(Of basCentroCusto)
             Else
                 ' Any other database error loses its ExcecaoBancoDados type and is rethrown as a
@@ -124,7 +124,7 @@ Friend Class repCentroCusto_SqlServer
             Me.Retorno = Me.fnMontaRetorno(objDados.fnExecutaComando(Me.Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Me.Retorno = New List(Of basCentroCusto)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -167,7 +167,7 @@ Friend Class repCentroCusto_SqlServer
             Me.Retorno = Me.fnMontaRetorno(objDados.fnExecutaComando(Me.Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Me.Retorno = New List(Of basCentroCusto)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -210,7 +210,7 @@ Friend Class repCentroCusto_SqlServer
             Me.Retorno = Me.fnMontaRetorno(objDados.fnExecutaComando(Me.Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Me.Retorno = New List(Of basCentroCusto)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -248,7 +248,7 @@ Friend Class repCentroCusto_SqlServer
             Me.Retorno = Me.fnMontaRetorno(objDados.fnExecutaComando(Me.Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Me.Retorno = New List(Of basCentroCusto)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -290,7 +290,7 @@ Friend Class repCentroCusto_SqlServer
             Me.Retorno = Me.fnMontaRetorno(objDados.fnExecutaComando(Me.Comando))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Me.Retorno = New List(Of basCentroCusto)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)

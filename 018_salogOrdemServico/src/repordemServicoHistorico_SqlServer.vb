@@ -21,7 +21,7 @@ Friend Class repordemServicoHistorico_SqlServer
 
     ''' <summary>
     ''' Returns every history entry of one order. When the data layer reports
-    ''' ConsultaNaoRetornouValor, the result is an empty list rather than an error.
+    ''' RegistroNaoEncontrado, the result is an empty list rather than an error.
     ''' </summary>
     Public Function fnConsultaHistorico(ByVal p_intIdordemservico As Integer) As System.Collections.Generic.List(Of basordemServicoHistorico) Implements IordemServicoHistorico.fnConsultaHistorico
 
@@ -43,7 +43,7 @@ Friend Class repordemServicoHistorico_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaNaoRetornouValor Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basordemServicoHistorico)
             Else
                 ' Any other data-layer error is rethrown as a plain Exception carrying "code -

@@ -52,7 +52,7 @@ Friend Class repordemServicoItm_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaNaoRetornouValor Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basordemServicoItm)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -90,7 +90,7 @@ Friend Class repordemServicoItm_SqlServer
             Comando += "from SATBLOG_ORDEMSERVICO_ITM where idordemservico = " & p_intIdordemservico & " and (Utilizado = 'NAO' or Utilizado = '')"
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaNaoRetornouValor Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basordemServicoItm)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -132,7 +132,7 @@ Friend Class repordemServicoItm_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaNaoRetornouValor Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basordemServicoItm)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

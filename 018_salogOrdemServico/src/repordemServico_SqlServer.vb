@@ -128,7 +128,7 @@ Friend Class repordemServico_SqlServer
         Try
             Retorno = fnMontaRetornoOSCompleta(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eConsultaSemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basOrdemServicoCompleta)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -273,7 +273,7 @@ Friend Class repordemServico_SqlServer
         Try
             Retorno = fnMontaRetornoOSCompleta(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eConsultaSemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basOrdemServicoCompleta)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -441,7 +441,7 @@ Friend Class repordemServico_SqlServer
         Try
             Retorno = fnMontaRetornoOSCompleta(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eConsultaSemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basOrdemServicoCompleta)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -505,7 +505,7 @@ Friend Class repordemServico_SqlServer
             Comando &= "FROM SATBLOG_ORDEMSERVICO ORDER BY idordemservico DESC"
             lstRetorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eConsultaSemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basOrdemServicoCompleta)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -570,7 +570,7 @@ Friend Class repordemServico_SqlServer
             lstRetorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eConsultaSemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basOrdemServicoCompleta)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -601,7 +601,7 @@ Friend Class repordemServico_SqlServer
                 ultimaAlteracao = myDs.Tables(0).Rows(i).Item("descricao")
             Next
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eConsultaSemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ultimaAlteracao = ""
             End If
         Catch ex As Exception
@@ -629,7 +629,7 @@ Friend Class repordemServico_SqlServer
                 ultimousuario = myDs.Tables(0).Rows(i).Item("usuario")
             Next
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eConsultaSemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ultimousuario = ""
             End If
         Catch ex As Exception
@@ -652,7 +652,7 @@ Friend Class repordemServico_SqlServer
                 proximoId = myDs.Tables(0).Rows(i).Item("ID")
             Next
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eConsultaSemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 proximoId = "0"
             End If
         Catch ex As Exception
@@ -681,7 +681,7 @@ Friend Class repordemServico_SqlServer
                 Retorno.Last.Quantidade = myDs.Tables(0).Rows(i).Item("QtdMat").ToString.Trim
             Next
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.eConsultaSemDados Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basItensOS)
             End If
         Catch ex As Exception

@@ -102,7 +102,7 @@ Friend Class repNFCEITEM_SqlServer
 
             ' A select that finds no rows is reported as this exception code and becomes an empty
             ' list. Callers therefore get an empty list, not Nothing, when nothing matches.
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SelectSemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNFCEITEM)
             Else
                 ' Any other database error is rethrown as a plain Exception with the text "code -
@@ -160,7 +160,7 @@ Friend Class repNFCEITEM_SqlServer
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SelectSemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNFCEITEM)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -214,7 +214,7 @@ Friend Class repNFCEITEM_SqlServer
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SelectSemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNFCEITEM)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -268,7 +268,7 @@ Friend Class repNFCEITEM_SqlServer
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SelectSemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNFCEITEM)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -328,7 +328,7 @@ Friend Class repNFCEITEM_SqlServer
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SelectSemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNFCEITEM)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -389,7 +389,7 @@ Friend Class repNFCEITEM_SqlServer
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SelectSemRegistros Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basNFCEITEM)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

@@ -57,7 +57,7 @@ Partial Friend Class repNFCE_SqlServer
         Catch ex As BancoDados.ExcecaoBancoDados
             Select Case ex.Codigo
                 ' No rows is not an error here; an empty list is returned.
-                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.nenhumRegistro
+                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
                     Retorno = New List(Of basNFCE)
                 Case Else
                     ' Other database errors are rethrown as a plain Exception carrying the
@@ -98,7 +98,7 @@ Partial Friend Class repNFCE_SqlServer
             Select Case ex.Codigo
                 ' With no due-date rows, the plan falls back to a single installment at 30
                 ' days for 100%. Callers therefore always receive at least one entry.
-                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.nenhumRegistro
+                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
                     Retorno = New List(Of basPlanoVencimento)
                     Retorno.Add(New basPlanoVencimento())
                     Retorno.First.Dias = 30
@@ -363,7 +363,7 @@ Partial Friend Class repNFCE_SqlServer
 
             Select Case ex.Codigo
                 ' No matching row leaves Retorno False and does not throw.
-                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.nenhumRegistro
+                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
                     'Não faz nada
                 Case Else
                     Throw New Exception(ex.Codigo & "/" & ex.Mensagem)
@@ -401,7 +401,7 @@ Partial Friend Class repNFCE_SqlServer
 
             Select Case ex.Codigo
                 ' No matching row is silently accepted and no exception is raised.
-                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.nenhumRegistro
+                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
                     'Não faz nada
                 Case Else
                     Throw New Exception(ex.Codigo & "/" & ex.Mensagem)
@@ -468,7 +468,7 @@ Partial Friend Class repNFCE_SqlServer
         Catch ex As BancoDados.ExcecaoBancoDados
             Select Case ex.Codigo
                 ' No rows yields an empty list rather than an exception.
-                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.nenhumRegistro
+                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
                     Retorno = New List(Of basNFCE)
                 Case Else
                     Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

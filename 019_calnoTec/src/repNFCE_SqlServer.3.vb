@@ -69,7 +69,7 @@ Partial Friend Class repNFCE_SqlServer
             Select Case excecaoSQL.Codigo
                 ' An empty result arrives as this exception, so callers get an empty list, not
                 ' Nothing.
-                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoExistemRegistros
+                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
                     Retorno = New List(Of basNFCE)
                 Case Else
                     ' Other database errors are rethrown as a plain Exception carrying the
@@ -99,11 +99,11 @@ Partial Friend Class repNFCE_SqlServer
             ' Status 12 is not counted here, unlike in fnConsultaPendencias.
             Comando = Comando & " And STATUS in (5,6)"
             ' The rows are discarded; existence is inferred from the call not raising
-            ' NaoExistemRegistros.
+            ' RegistroNaoEncontrado.
             objDados.fnExecutaComando(Comando)
         Catch excecaoSQL As BancoDados.ExcecaoBancoDados
             Select Case excecaoSQL.Codigo
-                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.NaoExistemRegistros
+                Case BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
                     Return False
                 Case Else
                     Throw New System.Exception(excecaoSQL.Codigo & " - " & excecaoSQL.Mensagem)

@@ -85,9 +85,9 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                ' ConsultaSemDados means this query found nothing. It is swallowed so the section
+                ' RegistroNaoEncontrado means this query found nothing. It is swallowed so the section
                 ' is simply absent and the report goes on; any other code is rethrown.
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -141,7 +141,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -232,7 +232,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -278,7 +278,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -366,7 +366,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -416,7 +416,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -454,7 +454,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -546,7 +546,7 @@ Partial Friend Class repNFCE_SqlServer
                                        .TipoValor = Registro("DESCRICAO").ToString,
                                        .Valor = Registro("VALOR").ToString}).ToList())
                 Catch exError As BancoDados.ExcecaoBancoDados
-                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         'gera a exceção novamente
                         Throw exError
                     End If
@@ -596,7 +596,7 @@ Partial Friend Class repNFCE_SqlServer
                                        .TipoValor = Registro("DESCRICAO").ToString,
                                        .Valor = Registro("VALOR").ToString}).ToList())
                 Catch exError As BancoDados.ExcecaoBancoDados
-                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         'gera a exceção novamente
                         Throw exError
                     End If
@@ -674,7 +674,7 @@ Partial Friend Class repNFCE_SqlServer
                                        .TipoValor = Registro("DESCRICAO").ToString,
                                        .Valor = Registro("VALOR").ToString}).ToList())
                 Catch exError As BancoDados.ExcecaoBancoDados
-                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         'gera a exceção novamente
                         Throw exError
                     End If
@@ -721,7 +721,7 @@ Partial Friend Class repNFCE_SqlServer
                                        .TipoValor = Registro("DESCRICAO").ToString,
                                        .Valor = Registro("VALOR").ToString}).ToList())
                 Catch exError As BancoDados.ExcecaoBancoDados
-                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         'gera a exceção novamente
                         Throw exError
                     End If
@@ -803,7 +803,7 @@ Partial Friend Class repNFCE_SqlServer
                                        .TipoValor = Registro("DESCRICAO").ToString,
                                        .Valor = Registro("VALOR").ToString}).ToList())
                 Catch exError As BancoDados.ExcecaoBancoDados
-                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                    If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         'gera a exceção novamente
                         Throw exError
                     End If
@@ -813,10 +813,10 @@ Partial Friend Class repNFCE_SqlServer
 
             Catch exError As BancoDados.ExcecaoBancoDados
                 ' Only the first NF-e command has no handler of its own. When it raises
-                ' ConsultaSemDados, the NF-e headers and every NF-e section are skipped, and the
+                ' RegistroNaoEncontrado, the NF-e headers and every NF-e section are skipped, and the
                 ' report continues with the cancellations below. Other codes, including those
                 ' rethrown by the inner handlers, are rethrown again from here.
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -855,7 +855,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -890,7 +890,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -967,7 +967,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -1006,7 +1006,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -1108,7 +1108,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -1142,7 +1142,7 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
@@ -1183,14 +1183,14 @@ Partial Friend Class repNFCE_SqlServer
                                    .TipoValor = Registro("DESCRICAO").ToString,
                                    .Valor = Registro("VALOR").ToString}).ToList())
             Catch exError As BancoDados.ExcecaoBancoDados
-                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+                If exError.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     'gera a exceção novamente
                     Throw exError
                 End If
             End Try
 
         Catch exError As BancoDados.ExcecaoBancoDados
-            If exError.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.ConsultaSemDados Then
+            If exError.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 lstRelatorio = New List(Of basDadosNFCERelatorio)
             Else
                 ' Every other database code is rethrown as a plain Exception whose message is the

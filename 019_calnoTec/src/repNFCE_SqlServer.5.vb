@@ -80,11 +80,11 @@ Partial Friend Class repNFCE_SqlServer
                                 .Valor = Registro.Item("VALOR").ToString()
                                     }).ToList
             Catch excecao As ExcecaoBancoDados
-                ' Empty results arrive as ExcecaoBancoDados with code DATASET_SEM_DADOS rather
+                ' Empty results arrive as ExcecaoBancoDados with code RegistroNaoEncontrado rather
                 ' than as an empty table. Swallowing only that code lets a section with no
                 ' movement drop out while the later sections still run. Every other code
                 ' propagates.
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -134,7 +134,7 @@ Partial Friend Class repNFCE_SqlServer
                                     }).ToList
 
             Catch excecao As ExcecaoBancoDados
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -177,7 +177,7 @@ Partial Friend Class repNFCE_SqlServer
                                     }).ToList
 
             Catch excecao As ExcecaoBancoDados
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -222,7 +222,7 @@ Partial Friend Class repNFCE_SqlServer
                                     }).ToList
 
             Catch excecao As ExcecaoBancoDados
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -230,7 +230,7 @@ Partial Friend Class repNFCE_SqlServer
             'Começa a NF-e
             Try
                 ' This query only tests whether any NF-e rows exist, and its rows are never read.
-                ' When it comes back empty, the DATASET_SEM_DADOS exception lands in the catch
+                ' When it comes back empty, the RegistroNaoEncontrado exception lands in the catch
                 ' that closes this block. The whole NF-e section is then left out of the report,
                 ' including its headings and separators. Only company, date range and model filter
                 ' it, not terminal or shift, so the section can appear with no detail rows when
@@ -304,7 +304,7 @@ Partial Friend Class repNFCE_SqlServer
                                     .Valor = Registro.Item("VALOR").ToString()
                                         }).ToList
                 Catch excecao As ExcecaoBancoDados
-                    If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                    If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         Throw excecao
                     End If
                 End Try
@@ -348,7 +348,7 @@ Partial Friend Class repNFCE_SqlServer
                                         }).ToList
 
                 Catch excecao As ExcecaoBancoDados
-                    If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                    If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         Throw excecao
                     End If
                 End Try
@@ -388,7 +388,7 @@ Partial Friend Class repNFCE_SqlServer
                                         }).ToList
 
                 Catch excecao As ExcecaoBancoDados
-                    If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                    If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         Throw excecao
                     End If
                 End Try
@@ -433,7 +433,7 @@ Partial Friend Class repNFCE_SqlServer
                                             }).ToList
 
                 Catch excecao As ExcecaoBancoDados
-                    If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                    If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         Throw excecao
                     End If
                 End Try
@@ -441,7 +441,7 @@ Partial Friend Class repNFCE_SqlServer
                 objRetorno.Add(New basDadosNFCERelatorio With {.TipoValor = "--------------------------------------", .Valor = ""})
 
             Catch excecao As ExcecaoBancoDados
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -484,7 +484,7 @@ Partial Friend Class repNFCE_SqlServer
                                     }).ToList
 
             Catch excecao As ExcecaoBancoDados
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -526,7 +526,7 @@ Partial Friend Class repNFCE_SqlServer
                                         }).ToList
 
             Catch excecao As ExcecaoBancoDados
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -570,7 +570,7 @@ Partial Friend Class repNFCE_SqlServer
                                         }).ToList
 
             Catch excecao As ExcecaoBancoDados
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -607,7 +607,7 @@ Partial Friend Class repNFCE_SqlServer
                                         }).ToList
 
             Catch excecao As ExcecaoBancoDados
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -646,7 +646,7 @@ Partial Friend Class repNFCE_SqlServer
                 objRetorno.Add(New basDadosNFCERelatorio With {.TipoValor = "DINHEIRO", .Valor = "__________"})
 
             Catch excecao As ExcecaoBancoDados
-                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+                If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -656,7 +656,7 @@ Partial Friend Class repNFCE_SqlServer
             ' empty list is returned. Any other database code is rethrown as a plain Exception
             ' whose message joins the code and the text, so callers of this method never receive
             ' ExcecaoBancoDados.
-            If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.DATASET_SEM_DADOS Then
+            If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(excecao.Codigo & " - " & excecao.Mensagem)
             End If
             objRetorno = New List(Of basDadosNFCERelatorio)

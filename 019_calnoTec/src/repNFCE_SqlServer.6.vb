@@ -65,7 +65,7 @@ Partial Class repNFCE_SqlServer
             ' When no administrator exists for this network, the operator is asked to register
             ' one, and the lookup then runs again. Each retry that still finds nothing reopens the
             ' dialog, so the loop ends only when a row is found or the dialog is not confirmed.
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.dbErroSemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' The dialog receives the network name as typed by the caller. Registration is
                 ' done under Config.Empresa rather than p_intEmpresa.
                 If fnCadastraAdministradora(p_strRedeCartao) Then
@@ -119,7 +119,7 @@ Partial Class repNFCE_SqlServer
                 ' "No record" is the expected case for an unknown product. Any other database
                 ' error propagates and is rewrapped below as a plain Exception with code and
                 ' message.
-                If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.dbErroSemRegistro Then
+                If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw ex
                 End If
             End Try
@@ -131,7 +131,7 @@ Partial Class repNFCE_SqlServer
                 Dim dtbRetorno As DataSet = objDados.fnExecutaComando(Comando)
                 objDescontos.DescontoVendedor = Globais.fnToDbl(dtbRetorno.Tables(0).Rows(0).Item("DESCONTO").ToString)
             Catch ex As ExcecaoBancoDados
-                If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.dbErroSemRegistro Then
+                If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw ex
                 End If
             End Try
@@ -171,7 +171,7 @@ Partial Class repNFCE_SqlServer
             fnBuscaDescontoGerente = Globais.fnToDbl(dtsRetorno.Tables(0).Rows(0).Item("DESCONTO").ToString)
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.dbErroSemRegistro Then
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
             End If
         Catch ex As Exception
@@ -262,7 +262,7 @@ Partial Class repNFCE_SqlServer
             End If
             Return fnMontaRetornoNFCEPedido(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.dbErroSemRegistro Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return New List(Of basNFCEPedido)
             End If
             Throw New Exception(ex.Codigo & " - " & ex.Mensagem)

@@ -30,7 +30,7 @@ Partial Friend Class repNFCE_SqlServer
         Try
             ' The database type is always SQL Server here. The connection id is passed through
             ' unchanged.
-            objDados = New BancoDados.Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, BancoDados.Dados.enmTipoBanco.Sql_Server, p_intIdConexao)
+            objDados = New BancoDados.Dados(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, BancoDados.Dados.enmTipoBanco.SqlServer, p_intIdConexao)
         Catch ex As Exception
             Throw ex
         End Try

@@ -131,7 +131,7 @@ Public Class repMovimentacaoCaixa
 
                 ' A "no records" error counts as an empty result and returns an empty list, not a
                 ' failure.
-                If excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaSemRegistro Then
+                If excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Return New List(Of basMovimentacaoCaixa)
                 Else
                     ' Other database errors are rethrown as a plain System.Exception carrying the
@@ -226,7 +226,7 @@ Public Class repMovimentacaoCaixa
 
                 ' Here the original database exception is rethrown unchanged, unlike
                 ' fnConsultaMovimentacaoCaixa. A "no records" error leaves the total at 0.
-                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaSemRegistro Then
+                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
 
@@ -320,7 +320,7 @@ Public Class repMovimentacaoCaixa
 
             Catch excecao As BancoDados.ExcecaoBancoDados
 
-                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaSemRegistro Then
+                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
 
@@ -396,7 +396,7 @@ Public Class repMovimentacaoCaixa
                 objRegistro.Add(New Componentes.basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorSangria, 2), .Descicao = "Suprimentos"})
 
             Catch excecao As BancoDados.ExcecaoBancoDados
-                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaSemRegistro Then
+                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -466,7 +466,7 @@ Public Class repMovimentacaoCaixa
 
             Catch excecao As BancoDados.ExcecaoBancoDados
 
-                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaSemRegistro Then
+                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
 
@@ -542,7 +542,7 @@ Public Class repMovimentacaoCaixa
                 Next
                 objRegistro.Add(New Componentes.basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorVenda, 2), .Descicao = "Venda Bruta"})
             Catch excecao As BancoDados.ExcecaoBancoDados
-                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaSemRegistro Then
+                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
             End Try
@@ -612,7 +612,7 @@ Public Class repMovimentacaoCaixa
 
             Catch excecao As BancoDados.ExcecaoBancoDados
 
-                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaSemRegistro Then
+                If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
                 End If
 
@@ -682,7 +682,7 @@ Public Class repMovimentacaoCaixa
             Catch excecao As BancoDados.ExcecaoBancoDados
 
                 ' No records means a withdrawal total of 0.
-                If excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.TabelaSemRegistro Then
+                If excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Return lngValor
                 Else
                     Throw New System.Exception(excecao.Codigo & " - " & excecao.Mensagem)

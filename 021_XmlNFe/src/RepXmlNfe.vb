@@ -82,7 +82,7 @@ Friend Class RepXmlNfe
             Return New clsXmlNfe(dst.Tables(0).Rows(0))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -134,7 +134,7 @@ Friend Class RepXmlNfe
             Return New clsXmlNfe(dst.Tables(0).Rows(0))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -187,7 +187,7 @@ Friend Class RepXmlNfe
             Return New clsXmlNfe(dst.Tables(0).Rows(0))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -240,7 +240,7 @@ Friend Class RepXmlNfe
             Return New clsXmlNfe(dst.Tables(0).Rows(0))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -294,7 +294,7 @@ Friend Class RepXmlNfe
             Return New clsXmlNfe(dst.Tables(0).Rows(0))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -353,7 +353,7 @@ Friend Class RepXmlNfe
             Return vetXmlNfe
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -412,7 +412,7 @@ Friend Class RepXmlNfe
             Return vetXmlNfe
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -481,7 +481,7 @@ Friend Class RepXmlNfe
             Return vetXmlNfe
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -538,7 +538,7 @@ Friend Class RepXmlNfe
             Return vetXmlNfe
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -591,7 +591,7 @@ Friend Class RepXmlNfe
             Return New clsXmlNfeExibicao(dst.Tables(0).Rows(0))
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -650,7 +650,7 @@ Friend Class RepXmlNfe
             Return vetXmlNfe
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -723,7 +723,7 @@ Friend Class RepXmlNfe
             Return vetXmlNfe
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -875,7 +875,7 @@ Friend Class RepXmlNfe
             Return vetXmlNfe
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -1169,8 +1169,8 @@ Friend Class RepXmlNfe
             strSql += " And F.CGCCPF = '" & p_Cnpj.Replace("'", "''") & "'"
             Return Me.Banco.fnExecutaComando(strSql).Tables(0).Rows(0).Item(0).ToString
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
-                ' On SemRegistro, fnBuscaCodFornecedorCNPJ repeats the CNPJ lookup. The result is
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
+                ' On RegistroNaoEncontrado, fnBuscaCodFornecedorCNPJ repeats the CNPJ lookup. The result is
                 ' 0 when that also finds no supplier, and -1 otherwise. Only the CNPJ takes part
                 ' in the match.
                 If fnBuscaCodFornecedorCNPJ(p_Cnpj) = 0 Then
@@ -1207,7 +1207,7 @@ Friend Class RepXmlNfe
             strSql += " And F.CGCCPF = '" & p_Cnpj.Replace("'", "''") & "'"
             Return Me.Banco.fnExecutaComando(strSql).Tables(0).Rows(0).Item(0).ToString
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return 0
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -1247,7 +1247,7 @@ Friend Class RepXmlNfe
             End If
             Return Me.Banco.fnExecutaComando(strSql).Tables(0).Rows(0).Item(0).ToString
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' 0 means no carrier was found for the filters given.
                 Return 0
             Else
@@ -1311,7 +1311,7 @@ Friend Class RepXmlNfe
             Return Globais.fnToDbl(dst.Tables(0).Rows(0).Item(0).ToString.Trim)
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return 0
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -1364,7 +1364,7 @@ Friend Class RepXmlNfe
             strSQL += " and E.TIPO = " & Configuracao.Config.IN_PrecoVenda
             Dim dst As DataSet = Me.Banco.fnExecutaComando(strSQL)
 
-            ' The list is created only after the query succeeds. A failure other than SemRegistro
+            ' The list is created only after the query succeeds. A failure other than RegistroNaoEncontrado
             ' propagates instead of returning a partial list.
             fnBuscaProdutoAssociado = New List(Of clsItemAssociado)
 
@@ -1389,7 +1389,7 @@ Friend Class RepXmlNfe
             Next
 
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' No association gives an empty list, not Nothing. Callers can test Count without
                 ' a null check.
                 Return New List(Of clsItemAssociado)
@@ -1416,7 +1416,7 @@ Friend Class RepXmlNfe
 
         Try
 
-            ' Update first, insert second. The insert runs only from the SemRegistro handler
+            ' Update first, insert second. The insert runs only from the RegistroNaoEncontrado handler
             ' below, so an existing association for this company, supplier and supplier item code
             ' is overwritten rather than duplicated.
             strSQL = "update TBMATFO set "
@@ -1441,7 +1441,7 @@ Friend Class RepXmlNfe
 
         Catch ex As ExcecaoBancoDados
 
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
                 ' This insert has no column list, so values go in by the table's physical column
                 ' order: empresa, internal item code, supplier code, supplier item code,
@@ -1500,10 +1500,10 @@ Friend Class RepXmlNfe
             Dim strCodigo As String = p_Codigo
             Dim intTamCodigoItem As Integer = Configuracao.Config.IN_TamCodigoItem
             ' The length is checked on the untrimmed p_Codigo. A code under five characters raises
-            ' SemRegistro on purpose, which skips the search and goes straight to the reference
+            ' RegistroNaoEncontrado on purpose, which skips the search and goes straight to the reference
             ' and description fallbacks in the handler below.
             If strCodigo.Length < 5 Then
-                Throw New ExcecaoBancoDados(ExcecaoBancoDados.enmCodigoExecao.SemRegistro, "Codigo menor que 5 digitos.")
+                Throw New ExcecaoBancoDados(ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado, "Codigo menor que 5 digitos.")
             End If
             If strCodigo.Length > intTamCodigoItem Then
                 strCodigo = strCodigo.Substring(strCodigo.Length - intTamCodigoItem)
@@ -1649,8 +1649,8 @@ Friend Class RepXmlNfe
 
         Catch ex As ExcecaoBancoDados
             ' The fallback chain is reference first, then description. Each step runs only when
-            ' the step before reports SemRegistro and its own input is not blank.
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            ' the step before reports RegistroNaoEncontrado and its own input is not blank.
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 If p_Referencia.Trim <> "" Then
                     Return fnBuscaAproximacoesREF(p_Descricao, p_Referencia)
                 Else
@@ -1725,7 +1725,7 @@ Friend Class RepXmlNfe
             Next
             Return ret
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' A blank description ends the chain here with Nothing.
                 If p_Descricao.Trim <> "" Then
                     Return fnBuscaAproximacoesDESC(p_Descricao)
@@ -1822,7 +1822,7 @@ Friend Class RepXmlNfe
             End If
             Return ret
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return Nothing
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -1854,7 +1854,7 @@ Friend Class RepXmlNfe
                 Return strCGC
             End If
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("Erro empresa não encontrada: " & Configuracao.Config.Empresa)
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -1876,7 +1876,7 @@ Friend Class RepXmlNfe
             Dim strNome As String = Me.Banco.fnExecutaComando(strSql).Tables(0).Rows(0).Item(0).ToString.Trim().ToUpper()
             Return strNome
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("Erro empresa não encontrada: " & Configuracao.Config.Empresa)
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -1910,7 +1910,7 @@ Friend Class RepXmlNfe
             strSQL += " and V.CodVend = " & fnNumeroSql(p_Codigo)
             Return Me.Banco.fnExecutaComando(strSQL).Tables(0).Rows(0).Item(0).ToString.Trim()
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return ""
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -1941,7 +1941,7 @@ Friend Class RepXmlNfe
             strSQL += " and V.CodVend = " & fnNumeroSql(p_Codigo)
             Return Me.Banco.fnExecutaComando(strSQL).Tables(0).Rows(0).Item(0).ToString.Trim()
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return ""
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -2194,7 +2194,7 @@ Friend Class RepXmlNfe
             strSql += " CodIBGE = '" & p_strCodCidade.Trim().Replace("'", "''") & "'"
             Return Me.Banco.fnExecutaComando(strSql).Tables(0).Rows(0).Item(0).ToString.Trim()
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return 0
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
@@ -2226,7 +2226,7 @@ Friend Class RepXmlNfe
             ' missing code gives 0.
             Return Globais.fnToDbl(Globais.fnFormataValor(Globais.fnToDbl(Me.Banco.fnExecutaComando(strSql).Tables(0).Rows(0).Item(0).ToString.Trim()), 2))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.SemRegistro Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return 0D
             Else
                 Throw New Exception("Erro de banco de dados: " & ex.Codigo & " - " & ex.Mensagem)
