@@ -393,7 +393,7 @@ Public Class repMovimentacaoCaixa
 
                 ' FormatNumber turns the total into text with two decimals in the current culture.
                 ' For example, 1500 becomes "1,500.00" under en-US.
-                objRegistro.Add(New Componentes.basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorSangria, 2), .Descicao = "Suprimentos"})
+                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorSangria, 2), .Descicao = "Suprimentos"})
 
             Catch excecao As BancoDados.ExcecaoBancoDados
                 If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -403,7 +403,7 @@ Public Class repMovimentacaoCaixa
             ' fnConsultaSangria overwrites the shared comando field, so this call has to stay
             ' after the supply query has run and before comando is rebuilt for cancellations. Any
             ' database error other than an empty result escapes from it and aborts the whole list.
-            objRegistro.Add(New Componentes.basMovimentacaoCaixa() With {.Valor = FormatNumber(fnConsultaSangria(p_objFiltro), 2), .Descicao = "Sangrias"})
+            objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(fnConsultaSangria(p_objFiltro), 2), .Descicao = "Sangrias"})
             '/////////////////////////////////////////////////////////////////////////NFCE
             comando = " Select " & vbCrLf
             comando &= " " & vbTab & "'Cancelamentos' As 'DESCRICAO', " & vbCrLf
@@ -462,7 +462,7 @@ Public Class repMovimentacaoCaixa
                     lngValorCancelamento += objLinha("valor")
                 Next
 
-                objRegistro.Add(New Componentes.basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorCancelamento, 2), .Descicao = "Cancelamentos"})
+                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorCancelamento, 2), .Descicao = "Cancelamentos"})
 
             Catch excecao As BancoDados.ExcecaoBancoDados
 
@@ -540,7 +540,7 @@ Public Class repMovimentacaoCaixa
                 For Each objLinha As DataRow In objDados.fnExecutaComando(comando).Tables(0).Rows
                     lngValorVenda += objLinha("valor")
                 Next
-                objRegistro.Add(New Componentes.basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorVenda, 2), .Descicao = "Venda Bruta"})
+                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorVenda, 2), .Descicao = "Venda Bruta"})
             Catch excecao As BancoDados.ExcecaoBancoDados
                 If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
@@ -608,7 +608,7 @@ Public Class repMovimentacaoCaixa
                     lngValorDesconto += objLinha("valor")
                 Next
 
-                objRegistro.Add(New Componentes.basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorDesconto, 2), .Descicao = "Descontos"})
+                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorDesconto, 2), .Descicao = "Descontos"})
 
             Catch excecao As BancoDados.ExcecaoBancoDados
 
@@ -702,7 +702,7 @@ Public Class repMovimentacaoCaixa
             Try
                 Dim objBasObjetos As New List(Of basMovimentacaoCaixa)
 
-                objBasObjetos.AddRange((From dt As DataRow In p_dtsEntrada.Tables(0).Rows Select New Componentes.basMovimentacaoCaixa With {.Descicao = dt("DESCRICAO"), .Valor = dt("VALOR"), .TipoTransacao = dt("TIPOTRANSACAO")}).ToList)
+                objBasObjetos.AddRange((From dt As DataRow In p_dtsEntrada.Tables(0).Rows Select New basMovimentacaoCaixa With {.Descicao = dt("DESCRICAO"), .Valor = dt("VALOR"), .TipoTransacao = dt("TIPOTRANSACAO")}).ToList)
 
                 Return objBasObjetos
             Catch excecao As Exception
