@@ -76,7 +76,7 @@ Public Class NegImprimir
     Private Function fnDocumento(p_objImpressao As basImpressao) As PrintDocument
         Dim objDocumento As New PrintDocument
         Dim objConfiguracao As basConfiguracao = p_objImpressao.Configuracao
-        Dim objDesenho As New NegDesenho(objConfiguracao)
+        Dim objDesenho As New NegDesenho(objConfiguracao, If(Type.GetType("Mono.Runtime") Is Nothing, 1, 72.0F / 96))
         Dim intPagina As Integer = 0
 
         objDocumento.DocumentName = "Impressao"

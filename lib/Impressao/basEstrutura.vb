@@ -22,12 +22,13 @@ Public Class basEstrutura
 #Region "Textos"
 
     ''' <summary>
-    ''' Um texto cujos valores vêm depois, por Textos.Last.sbAdicionaValor.
+    ''' Um texto cujos valores vêm depois, por Textos.Last.sbAdicionaValor. Os alinhamentos são
+    ''' valores de basAlinhamento.enmAlinVertical e enmAlinHorizontal (há chamadas com os números).
     ''' </summary>
     Public Sub sbAdicionaTexto(ForeColor As Color, Font As String, FontSize As Double, Left As Double, Top As Double,
                                Optional FontStyle As FontStyle = FontStyle.Regular, Optional Rotacao As Double = 0, Optional Height As Double = 0,
-                               Optional enm_AlinVertical As basAlinhamento.enmAlinVertical = basAlinhamento.enmAlinVertical.Superior,
-                               Optional enm_AlinHorizontal As basAlinhamento.enmAlinHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda,
+                               Optional enm_AlinVertical As Integer = basAlinhamento.enmAlinVertical.Superior,
+                               Optional enm_AlinHorizontal As Integer = basAlinhamento.enmAlinHorizontal.Esquerda,
                                Optional LargurePapel As Double = 0, Optional blnSublinhado As Boolean = False,
                                Optional sngAlturaMaxima As Double = 0, Optional sngMargemSuperior As Double = 0)
         Try
@@ -52,18 +53,18 @@ Public Class basEstrutura
     End Sub
 
     ''' <summary>
-    ''' Um texto já com o seu valor.
+    ''' Um texto já com o seu valor (um texto, ou um número como o da página).
     ''' </summary>
-    Public Sub sbAdicionaTexto(ForeColor As Color, Font As String, FontSize As Double, Left As Double, Top As Double, Valor As String,
+    Public Sub sbAdicionaTexto(ForeColor As Color, Font As String, FontSize As Double, Left As Double, Top As Double, Valor As Object,
                                Optional FontStyle As FontStyle = FontStyle.Regular, Optional Rotacao As Double = 0, Optional Height As Double = 0,
-                               Optional enm_AlinVertical As basAlinhamento.enmAlinVertical = basAlinhamento.enmAlinVertical.Superior,
-                               Optional enm_AlinHorizontal As basAlinhamento.enmAlinHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda,
+                               Optional enm_AlinVertical As Integer = basAlinhamento.enmAlinVertical.Superior,
+                               Optional enm_AlinHorizontal As Integer = basAlinhamento.enmAlinHorizontal.Esquerda,
                                Optional intLarguraMaxima As Double = 0, Optional blnSublinhado As Boolean = False,
                                Optional sngAlturaMaxima As Double = 0, Optional sngMargemSuperior As Double = 0)
         Try
             sbAdicionaTexto(ForeColor, Font, FontSize, Left, Top, FontStyle, Rotacao, Height, enm_AlinVertical, enm_AlinHorizontal,
                             intLarguraMaxima, blnSublinhado, sngAlturaMaxima, sngMargemSuperior)
-            Textos.Last.sbAdicionaValor(Valor)
+            Textos.Last.sbAdicionaValor(If(Valor Is Nothing, "", Valor.ToString))
         Catch ex As Exception
             Throw ex
         End Try

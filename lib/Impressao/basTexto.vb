@@ -21,9 +21,12 @@ Public Class basTexto
     Public Property AlturaMaxima As Double
     Public Property MargemSuperior As Double
     Public Property Valores As New List(Of String)
+    ''' <summary>A linha desenhada com o valor de cada índice, com Y relativos à linha desse valor.</summary>
+    Public Property LinhasDosValores As New Dictionary(Of Integer, basLinha)
 
-    Public Sub sbAdicionaValor(Valor As String)
+    Public Sub sbAdicionaValor(Valor As String, Optional p_objLinha As basLinha = Nothing)
         Valores.Add(If(Valor, ""))
+        If p_objLinha IsNot Nothing Then LinhasDosValores(Valores.Count - 1) = p_objLinha
     End Sub
 
 End Class
