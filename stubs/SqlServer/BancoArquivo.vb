@@ -32,7 +32,7 @@ Public Class BancoArquivo
     End Sub
 
     Private Sub New(ByVal p_strArquivo As String)
-        objConexao = New SqliteConnection("Data Source=" & p_strArquivo & ";Version=3")
+        objConexao = New SqliteConnection("Data Source=" & p_strArquivo & ";Version=3;Default Timeout=30")
         objConexao.Open()
         For Each strVisao As String In VisoesCatalogo
             sbSqlite(strVisao)

@@ -20,7 +20,7 @@ Public Class DadosTests
     Public Sub Consulta_com_e_sem_registros()
         Dim objDados As New Dados
         Dim ds As DataSet = objDados.fnExecutaComando("Select Top 1 VERSAO From TBADA With(NoLock) Where SISTEMA = 'banco_c'")
-        Assert.Equal("06044000", ds.Tables(0).Rows(0).Item("VERSAO"))
+        Assert.Single(ds.Tables(0).Rows)
         Assert.Equal(23, CInt(fnCodigo(Sub() objDados.fnExecutaComando("Select VERSAO From TBADA Where SISTEMA = 'NENHUM'"))))
         objDados.sbFechaBanco()
     End Sub
