@@ -6,12 +6,13 @@ Imports System.Runtime.Serialization
 Friend Module modSerializacao
 
     Friend Function fnParaXml(Of T)(p_obj As T) As XDocument
-        Dim xmlDocumento As New XDocument
-        Using objEscritor = xmlDocumento.CreateWriter()
-            Dim objSerializador As New DataContractSerializer(GetType(T))
-            objSerializador.WriteObject(objEscritor, p_obj)
+        Using objTexto As New IO.StringWriter
+            Using objEscritor = Xml.XmlWriter.Create(objTexto)
+                Dim objSerializador As New DataContractSerializer(GetType(T))
+                objSerializador.WriteObject(objEscritor, p_obj)
+            End Using
+            Return XDocument.Parse(objTexto.ToString)
         End Using
-        Return xmlDocumento
     End Function
 
     Friend Function fnDeXml(Of T)(p_xmlDocumento As XDocument) As T
