@@ -172,6 +172,23 @@ Public Class Dados
         End If
     End Sub
 
+    ''' <summary>Runs an INSERT/UPDATE/DELETE inside the transaction with its values as parameters (name: @X).</summary>
+    Public Sub sbExecutaComando(ByVal p_strComando As String, ByVal p_dicParametros As Dictionary(Of String, Object))
+        Try
+            sbAbreTransacao()
+            Dim objComando As DbCommand = fnComando(p_strComando, objSubConexao.Conexao, objSubConexao.Transacao)
+            For Each objValor As KeyValuePair(Of String, Object) In p_dicParametros
+                Dim objParametro As DbParameter = objComando.CreateParameter
+                objParametro.ParameterName = objValor.Key
+                objParametro.Value = If(objValor.Value, DBNull.Value)
+                objComando.Parameters.Add(objParametro)
+            Next
+            objComando.ExecuteNonQuery()
+        Catch ex As Exception
+            Throw fnExcecao(ex)
+        End Try
+    End Sub
+
     Private Function fnComando(ByVal p_strComando As String, ByVal p_objConexao As DbConnection, ByVal p_objTransacao As DbTransaction) As DbCommand
         Dim objComando As DbCommand = p_objConexao.CreateCommand
         objComando.CommandText = p_strComando
