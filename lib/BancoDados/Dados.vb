@@ -189,6 +189,29 @@ Public Class Dados
         End Try
     End Sub
 
+    ''' <summary>Runs a query inside the transaction with its values as parameters (name: @X). No row: ExcecaoBancoDados 23.</summary>
+    Public Function fnExecutaComando(ByVal p_strComando As String, ByVal p_dicParametros As Dictionary(Of String, Object)) As DataSet
+        Dim dsRetorno As New DataSet
+        Try
+            sbAbreTransacao()
+            Dim objAdaptador As DbDataAdapter = objFabrica.CreateDataAdapter
+            objAdaptador.SelectCommand = fnComando(p_strComando, objSubConexao.Conexao, objSubConexao.Transacao)
+            For Each objValor As KeyValuePair(Of String, Object) In p_dicParametros
+                Dim objParametro As DbParameter = objAdaptador.SelectCommand.CreateParameter
+                objParametro.ParameterName = objValor.Key
+                objParametro.Value = If(objValor.Value, DBNull.Value)
+                objAdaptador.SelectCommand.Parameters.Add(objParametro)
+            Next
+            objAdaptador.Fill(dsRetorno)
+        Catch ex As Exception
+            Throw fnExcecao(ex)
+        End Try
+        If dsRetorno.Tables.Count = 0 OrElse dsRetorno.Tables(0).Rows.Count = 0 Then
+            Throw New ExcecaoBancoDados(ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado, "Nenhum registro encontrado.")
+        End If
+        Return dsRetorno
+    End Function
+
     Private Function fnComando(ByVal p_strComando As String, ByVal p_objConexao As DbConnection, ByVal p_objTransacao As DbTransaction) As DbCommand
         Dim objComando As DbCommand = p_objConexao.CreateCommand
         objComando.CommandText = p_strComando
