@@ -251,6 +251,7 @@ Public Class Tradutor
             If p_lst(i).fnSimbolo("(") AndAlso p_lst(i + 1).fnE("NOLOCK") AndAlso p_lst(i + 2).fnSimbolo(")") Then
                 Dim intInicio As Integer = If(i > 0 AndAlso p_lst(i - 1).fnE("WITH"), i - 1, i)
                 p_lst.RemoveRange(intInicio, i + 3 - intInicio)
+                i = Math.Min(intInicio, p_lst.Count - 2)
             End If
         Next
         Return p_lst
