@@ -24,11 +24,13 @@ Public Class basEstrutura
     ''' <summary>
     ''' Um texto cujos valores vêm depois, por Textos.Last.sbAdicionaValor. Os alinhamentos são
     ''' valores de basAlinhamento.enmAlinVertical e enmAlinHorizontal (há chamadas com os números).
+    ''' Os parâmetros depois do estilo são Double nas duas formas, para que a forma com o valor só seja
+    ''' escolhida quando o sexto argumento não é um FontStyle.
     ''' </summary>
     Public Sub sbAdicionaTexto(ForeColor As Color, Font As String, FontSize As Double, Left As Double, Top As Double,
                                Optional FontStyle As FontStyle = FontStyle.Regular, Optional Rotacao As Double = 0, Optional Height As Double = 0,
-                               Optional enm_AlinVertical As Integer = basAlinhamento.enmAlinVertical.Superior,
-                               Optional enm_AlinHorizontal As Integer = basAlinhamento.enmAlinHorizontal.Esquerda,
+                               Optional enm_AlinVertical As Double = basAlinhamento.enmAlinVertical.Superior,
+                               Optional enm_AlinHorizontal As Double = basAlinhamento.enmAlinHorizontal.Esquerda,
                                Optional LargurePapel As Double = 0, Optional blnSublinhado As Boolean = False,
                                Optional sngAlturaMaxima As Double = 0, Optional sngMargemSuperior As Double = 0)
         Try
@@ -56,13 +58,13 @@ Public Class basEstrutura
     ''' Um texto já com o seu valor (um texto, ou um número como o da página).
     ''' </summary>
     Public Sub sbAdicionaTexto(ForeColor As Color, Font As String, FontSize As Double, Left As Double, Top As Double, Valor As Object,
-                               Optional FontStyle As FontStyle = FontStyle.Regular, Optional Rotacao As Double = 0, Optional Height As Double = 0,
-                               Optional enm_AlinVertical As Integer = basAlinhamento.enmAlinVertical.Superior,
-                               Optional enm_AlinHorizontal As Integer = basAlinhamento.enmAlinHorizontal.Esquerda,
+                               Optional FontStyle As Double = FontStyle.Regular, Optional Rotacao As Double = 0, Optional Height As Double = 0,
+                               Optional enm_AlinVertical As Double = basAlinhamento.enmAlinVertical.Superior,
+                               Optional enm_AlinHorizontal As Double = basAlinhamento.enmAlinHorizontal.Esquerda,
                                Optional intLarguraMaxima As Double = 0, Optional blnSublinhado As Boolean = False,
                                Optional sngAlturaMaxima As Double = 0, Optional sngMargemSuperior As Double = 0)
         Try
-            sbAdicionaTexto(ForeColor, Font, FontSize, Left, Top, FontStyle, Rotacao, Height, enm_AlinVertical, enm_AlinHorizontal,
+            sbAdicionaTexto(ForeColor, Font, FontSize, Left, Top, CType(CInt(FontStyle), Drawing.FontStyle), Rotacao, Height, enm_AlinVertical, enm_AlinHorizontal,
                             intLarguraMaxima, blnSublinhado, sngAlturaMaxima, sngMargemSuperior)
             Textos.Last.sbAdicionaValor(If(Valor Is Nothing, "", Valor.ToString))
         Catch ex As Exception
