@@ -76,7 +76,6 @@ Public Class NegImprimir
     Private Function fnDocumento(p_objImpressao As basImpressao) As PrintDocument
         Dim objDocumento As New PrintDocument
         Dim objConfiguracao As basConfiguracao = p_objImpressao.Configuracao
-        Dim objDesenho As New NegDesenho(objConfiguracao, If(Type.GetType("Mono.Runtime") Is Nothing, 1, 72.0F / 96))
         Dim intPagina As Integer = 0
 
         objDocumento.DocumentName = "Impressao"
@@ -95,7 +94,10 @@ Public Class NegImprimir
         AddHandler objDocumento.PrintPage,
             Sub(sender, e)
                 Dim objPagina As basDadoPagina = If(intPagina < p_objImpressao.Dados.Count, p_objImpressao.Dados(intPagina), Nothing)
-                objDesenho.sbDesenhaPagina(e.Graphics, p_objImpressao.Estrutura, objPagina)
+                ' No Mono a impressora (PostScript do libgdiplus) escreve as fontes 96/72 maiores; a
+                ' visualização não.
+                Dim blnPostScript As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not objDocumento.PrintController.IsPreview
+                Call New NegDesenho(objConfiguracao, If(blnPostScript, 72.0F / 96, 1)).sbDesenhaPagina(e.Graphics, p_objImpressao.Estrutura, objPagina)
                 intPagina += 1
                 e.HasMorePages = intPagina < p_objImpressao.Dados.Count
             End Sub

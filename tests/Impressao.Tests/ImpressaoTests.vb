@@ -46,16 +46,14 @@ Public Class ImpressaoTests
 
         Call New NegImprimir().sbImprimir(fnImpressao())
 
-        ' O cups-pdf grava o PDF quando termina o trabalho.
-        Dim strPdf As String = Nothing
+        ' O cups-pdf grava o PDF quando termina o trabalho; outros trabalhos podem chegar ao mesmo tempo.
+        Dim strTexto As String = ""
         For i = 1 To 120
-            strPdf = Directory.GetFiles(PASTA_PDF, "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).FirstOrDefault()
-            If strPdf IsNot Nothing AndAlso New FileInfo(strPdf).Length > 0 Then Exit For
             Threading.Thread.Sleep(500)
+            strTexto = Directory.GetFiles(PASTA_PDF, "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
+                Select(Function(f) fnTextoDoPdf(f)).FirstOrDefault(Function(t) t.Contains("Melhores Fornecedores"))
+            If strTexto IsNot Nothing Then Exit For
         Next
-        Assert.NotNull(strPdf)
-        Threading.Thread.Sleep(500)
-        Dim strTexto As String = fnTextoDoPdf(strPdf)
         Assert.Contains("Relatorio dos 3 Melhores Fornecedores", strTexto)
         Assert.Contains("Fornecedor Alfa", strTexto)
         Assert.Contains("Fornecedor Beta", strTexto)
