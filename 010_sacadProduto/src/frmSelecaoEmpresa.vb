@@ -204,7 +204,7 @@ Public Class frmSelecaoEmpresa
                     blnOk = True
                 Else
                     MostraMsg.sbMsgOk("Nenhuma empresa selecionada, favor selecionar as empresas.",
-                                      "Produto", sa_glo_Componentes.ImagemMsg.eAtencao)
+                                      "Produto", sa_glo_Componentes.ImagemMsg.Alerta)
                 End If
             Else
                 ' 'Todas' ignores the text box and takes every configured company except the own
