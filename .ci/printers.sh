@@ -1,6 +1,6 @@
 #!/bin/bash
 # The printers of this machine (issue 6): CUPS with a PDF printer as the default printer, so a printout
-# becomes a PDF (in /var/spool/cups-pdf/ANONYMOUS/, or /root/PDF when cups-pdf is set per user), and a
+# becomes a PDF in /var/spool/cups-pdf/ANONYMOUS/ (named after the job's title), and a
 # pseudo-terminal standing in for the receipt printer's serial port (/tmp/ttyTermica) that records the
 # bytes it gets in /tmp/termica.bin. Run as root; safe to run again.
 set -e
@@ -11,7 +11,8 @@ if ! dpkg -s $PACOTES >/dev/null 2>&1; then
   apt-get install -y -qq --no-install-recommends $PACOTES >/dev/null
 fi
 # every job to one folder, whoever prints it
-sed -i -e 's|^#\?Out .*|Out /var/spool/cups-pdf/ANONYMOUS|' -e 's|^#\?AnonDirName .*|AnonDirName /var/spool/cups-pdf/ANONYMOUS|' /etc/cups/cups-pdf.conf
+sed -i -e 's|^#\?Out .*|Out /var/spool/cups-pdf/ANONYMOUS|' -e 's|^#\?AnonDirName .*|AnonDirName /var/spool/cups-pdf/ANONYMOUS|' \
+       -e 's|^#\?AnonUMask .*|AnonUMask 0000|' /etc/cups/cups-pdf.conf
 mkdir -p /var/spool/cups-pdf/ANONYMOUS && chmod 1777 /var/spool/cups-pdf/ANONYMOUS
 if ! lpstat -r 2>/dev/null | grep -q "is running"; then
   mkdir -p /run/cups
