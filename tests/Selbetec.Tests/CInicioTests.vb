@@ -1,4 +1,5 @@
 Imports System.IO
+Imports Configuracao
 Imports Selbetec
 
 ''' <summary>
@@ -8,6 +9,13 @@ Imports Selbetec
 Public Class CInicioTests
     Private Const CNPJ As String = "11222333000181"
     Private Const PRODUTO As String = "0002 - Gold"
+
+    ' The activation reads the database version (TBADA) through the SQL Server stand-in.
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "Selbetec.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "Elroro"
+    End Sub
 
     Private Function fnArquivoInexistente() As String
         ' Built as 014 builds it: folder, "\SSTI", product code, company, ".lic".
