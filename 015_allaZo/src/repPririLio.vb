@@ -72,15 +72,15 @@ Friend Class repPririLio
     Public Sub sbAtualizaVersao(p_strVersao As String)
 
         Try
-            Try
-                objDados.sbExecutaComando("UPDATE TBADA SET VERSAO = '" & p_strVersao & "' WHERE UPPER(RTRIM(LTRIM(SISTEMA))) = 'BANCO_C'", False)
-            Catch ex As ExcecaoBancoDados
-                If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
-                    Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
-                End If
-                objDados.sbExecutaComando("INSERT INTO TBADA (SISTEMA, VERSAO) VALUES ('BANCO_C', '" & p_strVersao & "')", False)
-            End Try
+            Dim dicParametros As New Dictionary(Of String, Object) From {{"@VERSAO", p_strVersao}}
+            objDados.sbExecutaComando("UPDATE TBADA SET VERSAO = @VERSAO WHERE UPPER(RTRIM(LTRIM(SISTEMA))) = 'BANCO_C'", dicParametros)
+            objDados.sbExecutaComando("INSERT INTO TBADA (SISTEMA, VERSAO) SELECT 'BANCO_C', @VERSAO WHERE NOT EXISTS (SELECT 1 FROM TBADA WHERE UPPER(RTRIM(LTRIM(SISTEMA))) = 'BANCO_C')", dicParametros)
+            objDados.sbFazCommit()
         Catch ex As Exception
+            Try
+                objDados.sbFazRollback()
+            Catch
+            End Try
             Throw ex
         End Try
 

@@ -134,6 +134,7 @@ Public Class BancoArquivo
     ''' <summary>Runs a T-SQL batch; returns the rows its INSERT/UPDATE/DELETE statements touched, -1 when it has none.</summary>
     Public Function fnExecutar(ByVal p_strLote As String, ByVal p_objParametros As DbParameterCollection) As Integer
         SyncLock Me
+            If LoteTSql.fnEhLote(p_strLote) Then Return fnExecutarLote(p_strLote, p_objParametros)
             Return fnExecutar(fnTraduzir(p_strLote), p_objParametros)
         End SyncLock
     End Function
