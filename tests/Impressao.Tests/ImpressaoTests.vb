@@ -68,7 +68,7 @@ Public Class ImpressaoTests
         objCupom.Valores.Add(New basValorTermica With {.Negrito = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "CUPOM"})
         objCupom.Valores.Add(New basValorTermica With {.Guilhotina = True})
 
-        objCupom.sbImprimir("/tmp/ttyTermica", 9600, negTermica.enm_TipoTermica.Pos80)
+        objCupom.sbImprimir("/tmp/ttyTermica", "9600", negTermica.enm_TipoTermica.Pos80)
 
         Dim bytEsperados As Byte() = {&H1B, &H40, &H1B, &H74, 2,
                                       &H1B, &H61, 1, &H1B, &H21, 0, &H1B, &H45, 1, &H1D, &H21, 0, AscW("C"c), AscW("U"c), AscW("P"c), AscW("O"c), AscW("M"c), &HA,
