@@ -1,0 +1,76 @@
+Option Strict On
+Option Explicit On
+
+Namespace My.Resources
+
+    ''' <summary>Acesso aos recursos do projeto (My Project\Resources.resx).</summary>
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>
+    Friend Module Resources
+
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Private resourceCulture As Global.System.Globalization.CultureInfo
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    resourceMan = New Global.System.Resources.ResourceManager("sa_fin_Boleto.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set(ByVal value As Global.System.Globalization.CultureInfo)
+                resourceCulture = value
+            End Set
+        End Property
+
+        Friend ReadOnly Property Abrir() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Abrir", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Boleto() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Boleto", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Final_A_Baixo() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Final_A_Baixo", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Impressora() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Impressora", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Pesquisar() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Pesquisar", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Sair() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Sair", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Salvar() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Salvar", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+    End Module
+End Namespace
