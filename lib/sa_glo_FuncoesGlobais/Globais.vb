@@ -384,6 +384,21 @@ Public Module Globais
         Return dicCodigosUF.Where(Function(uf) uf.Value = p_intCodigo).Select(Function(uf) uf.Key).FirstOrDefault
     End Function
 
+    ''' <summary>Nome da natureza de operação (CFOP) da empresa da sessão, da tabela TBNOP; "" se o código não existe.</summary>
+    Public Function fnVerificaCFOP(p_objCFOP As Object) As String
+        Dim objBanco As BancoDados.Dados = Nothing
+        Try
+            objBanco = New BancoDados.Dados
+            Dim dicParametros As New Dictionary(Of String, Object) From {
+                {"@EMPRESA", Configuracao.Config.Empresa}, {"@CODIGO", Convert.ToString(p_objCFOP).Trim}}
+            Return objBanco.fnExecutaComando("SELECT DESCRICAO FROM TBNOP WHERE EMPRESA = @EMPRESA AND CODIGO = @CODIGO", dicParametros).Tables(0).Rows(0)("DESCRICAO").ToString.Trim
+        Catch ex As BancoDados.ExcecaoBancoDados When ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
+            Return ""
+        Finally
+            If objBanco IsNot Nothing Then objBanco.sbFechaBanco()
+        End Try
+    End Function
+
 #End Region
 
 #Region "Teclado e tela"
