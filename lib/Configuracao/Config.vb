@@ -94,7 +94,7 @@ Partial Public Module Config
         End Try
     End Function
 
-    Public Sub sbGravarConexao()
+    Friend Sub sbGravarConexao()
         Try
             sbGravarRegistro("Servidor", IN_Servidor)
             sbGravarRegistro("Banco", IN_Banco)
@@ -125,14 +125,14 @@ Partial Public Module Config
     End Sub
 
     ''' <summary>Valor da configuração, lido do registro uma vez a cada sbLimparConfig.</summary>
-    Public Function fnLerConfig(p_strNome As String, p_strPadrao As String) As String
+    Private Function fnLerConfig(p_strNome As String, p_strPadrao As String) As String
         SyncLock dicConfig
             If Not dicConfig.ContainsKey(p_strNome) Then dicConfig(p_strNome) = fnLerRegistro(p_strNome, Nothing)
             Return If(dicConfig(p_strNome), p_strPadrao)
         End SyncLock
     End Function
 
-    Public Sub sbGravarConfig(p_strNome As String, p_strValor As String)
+    Private Sub sbGravarConfig(p_strNome As String, p_strValor As String)
         SyncLock dicConfig
             sbGravarRegistro(p_strNome, p_strValor)
             dicConfig(p_strNome) = p_strValor
