@@ -26,7 +26,7 @@ Module facMelhoresFornecedoresPorVenda
 
                 Case Dados.enmTipoBanco.SqlServer
 
-                    objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda(p_strServidor, _
+                    objMelhoresFornecedoresPorVenda = New repMelhoresFornecedoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_strUsuarioBanco, _
                                                                                                         p_strSenhaBanco, _
@@ -59,7 +59,7 @@ Module facMelhoresFornecedoresPorVenda
 
                 Case Dados.enmTipoBanco.SqlServer
 
-                    objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda(p_strServidor, _
+                    objMelhoresFornecedoresPorVenda = New repMelhoresFornecedoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_strUsuarioBanco, _
                                                                                                         p_strSenhaBanco)
@@ -82,13 +82,27 @@ Module facMelhoresFornecedoresPorVenda
     Public Function fnConstruir(ByVal p_strServidor As String, _
                                 ByVal p_strBanco As String, _
                                 ByVal p_strUsuarioBanco As String, _
+                                ByVal p_strSenhaBanco As String) As IMelhoresFornecedoresPorVenda
+
+        Try
+            fnConstruir = New repMelhoresFornecedoresPorVenda_SqlServer(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenhaBanco)
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+    End Function
+
+    Public Function fnConstruir(ByVal p_strServidor As String, _
+                                ByVal p_strBanco As String, _
+                                ByVal p_strUsuarioBanco As String, _
                                 ByVal p_strSenhaBanco As String, _
                                 ByVal p_intIdConexao As Int32) As IMelhoresFornecedoresPorVenda
 
         Try
             Dim objMelhoresFornecedoresPorVenda As IMelhoresFornecedoresPorVenda
 
-            objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda(p_strServidor, _
+            objMelhoresFornecedoresPorVenda = New repMelhoresFornecedoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_strUsuarioBanco, _
                                                                                                         p_strSenhaBanco, _
@@ -108,7 +122,7 @@ Module facMelhoresFornecedoresPorVenda
         Try
             Dim objMelhoresFornecedoresPorVenda As IMelhoresFornecedoresPorVenda
 
-            objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda(p_strServidor, _
+            objMelhoresFornecedoresPorVenda = New repMelhoresFornecedoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_intIdConexao)
             fnConstruir = objMelhoresFornecedoresPorVenda
@@ -125,7 +139,7 @@ Module facMelhoresFornecedoresPorVenda
         Try
             Dim objMelhoresFornecedoresPorVenda As IMelhoresFornecedoresPorVenda
 
-            objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda(p_strServidor, _
+            objMelhoresFornecedoresPorVenda = New repMelhoresFornecedoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco)
 
             fnConstruir = objMelhoresFornecedoresPorVenda
@@ -142,7 +156,7 @@ Module facMelhoresFornecedoresPorVenda
         Try
             Dim objMelhoresFornecedoresPorVenda As IMelhoresFornecedoresPorVenda
 
-            objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda(p_intIdConexao)
+            objMelhoresFornecedoresPorVenda = New repMelhoresFornecedoresPorVenda_SqlServer(p_intIdConexao)
 
             fnConstruir = objMelhoresFornecedoresPorVenda
 
@@ -164,7 +178,7 @@ Module facMelhoresFornecedoresPorVenda
 
                 Case Dados.enmTipoBanco.SqlServer
 
-                    objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda()
+                    objMelhoresFornecedoresPorVenda = New repMelhoresFornecedoresPorVenda_SqlServer()
 
                 Case Else
                     objMelhoresFornecedoresPorVenda = Nothing
@@ -186,7 +200,7 @@ Module facMelhoresFornecedoresPorVenda
             Dim objMelhoresFornecedoresPorVenda As IMelhoresFornecedoresPorVenda
 
 
-            objMelhoresFornecedoresPorVenda = New redMelhoresFornecedoresPorVenda.repMelhoresFornecedoresPorVenda()
+            objMelhoresFornecedoresPorVenda = New repMelhoresFornecedoresPorVenda_SqlServer()
 
             fnConstruir = objMelhoresFornecedoresPorVenda
 

@@ -26,7 +26,7 @@ Module facRelatorioMelhoresPorVenda
 
                 Case Dados.enmTipoBanco.SqlServer
 
-                    objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+                    objRelatorioMelhoresPorVenda = New repRelatorioMelhoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_strUsuarioBanco, _
                                                                                                         p_strSenhaBanco, _
@@ -59,7 +59,7 @@ Module facRelatorioMelhoresPorVenda
 
                 Case Dados.enmTipoBanco.SqlServer
 
-                    objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+                    objRelatorioMelhoresPorVenda = New repRelatorioMelhoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_strUsuarioBanco, _
                                                                                                         p_strSenhaBanco)
@@ -82,13 +82,27 @@ Module facRelatorioMelhoresPorVenda
     Public Function fnConstruir(ByVal p_strServidor As String, _
                                 ByVal p_strBanco As String, _
                                 ByVal p_strUsuarioBanco As String, _
+                                ByVal p_strSenhaBanco As String) As IRelatorioMelhoresPorVenda
+
+        Try
+            fnConstruir = New repRelatorioMelhoresPorVenda_SqlServer(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenhaBanco)
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+    End Function
+
+    Public Function fnConstruir(ByVal p_strServidor As String, _
+                                ByVal p_strBanco As String, _
+                                ByVal p_strUsuarioBanco As String, _
                                 ByVal p_strSenhaBanco As String, _
                                 ByVal p_intIdConexao As Int32) As IRelatorioMelhoresPorVenda
 
         Try
             Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
 
-            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+            objRelatorioMelhoresPorVenda = New repRelatorioMelhoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_strUsuarioBanco, _
                                                                                                         p_strSenhaBanco, _
@@ -108,7 +122,7 @@ Module facRelatorioMelhoresPorVenda
         Try
             Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
 
-            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+            objRelatorioMelhoresPorVenda = New repRelatorioMelhoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_intIdConexao)
             fnConstruir = objRelatorioMelhoresPorVenda
@@ -125,7 +139,7 @@ Module facRelatorioMelhoresPorVenda
         Try
             Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
 
-            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_strServidor, _
+            objRelatorioMelhoresPorVenda = New repRelatorioMelhoresPorVenda_SqlServer(p_strServidor, _
                                                                                                         p_strBanco)
 
             fnConstruir = objRelatorioMelhoresPorVenda
@@ -142,7 +156,7 @@ Module facRelatorioMelhoresPorVenda
         Try
             Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
 
-            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda(p_intIdConexao)
+            objRelatorioMelhoresPorVenda = New repRelatorioMelhoresPorVenda_SqlServer(p_intIdConexao)
 
             fnConstruir = objRelatorioMelhoresPorVenda
 
@@ -163,7 +177,7 @@ Module facRelatorioMelhoresPorVenda
 
                 Case Dados.enmTipoBanco.SqlServer
 
-                    objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda()
+                    objRelatorioMelhoresPorVenda = New repRelatorioMelhoresPorVenda_SqlServer()
 
                 Case Else
                     objRelatorioMelhoresPorVenda = Nothing
@@ -185,7 +199,7 @@ Module facRelatorioMelhoresPorVenda
             Dim objRelatorioMelhoresPorVenda As IRelatorioMelhoresPorVenda
 
 
-            objRelatorioMelhoresPorVenda = New redRelatorioMelhoresPorVenda.repRelatorioMelhoresPorVenda()
+            objRelatorioMelhoresPorVenda = New repRelatorioMelhoresPorVenda_SqlServer()
 
             fnConstruir = objRelatorioMelhoresPorVenda
 

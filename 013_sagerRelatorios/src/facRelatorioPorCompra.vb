@@ -26,7 +26,7 @@ Module facRelatorioPorCompra
 
                 Case Dados.enmTipoBanco.SqlServer
 
-                    objRelatorioPorCompra = New redRelatorioPorCompra.repRelatorioPorCompra(p_strServidor, _
+                    objRelatorioPorCompra = New repRelatorioPorCompra_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_strUsuarioBanco, _
                                                                                                         p_strSenhaBanco, _
@@ -59,7 +59,7 @@ Module facRelatorioPorCompra
 
                 Case Dados.enmTipoBanco.SqlServer
 
-                    objRelatorioPorCompra = New redRelatorioPorCompra.repRelatorioPorCompra(p_strServidor, _
+                    objRelatorioPorCompra = New repRelatorioPorCompra_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_strUsuarioBanco, _
                                                                                                         p_strSenhaBanco)
@@ -82,13 +82,27 @@ Module facRelatorioPorCompra
     Public Function fnConstruir(ByVal p_strServidor As String, _
                                 ByVal p_strBanco As String, _
                                 ByVal p_strUsuarioBanco As String, _
+                                ByVal p_strSenhaBanco As String) As IRelatorioPorCompra
+
+        Try
+            fnConstruir = New repRelatorioPorCompra_SqlServer(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenhaBanco)
+
+        Catch ex As Exception
+            Throw (ex)
+        End Try
+
+    End Function
+
+    Public Function fnConstruir(ByVal p_strServidor As String, _
+                                ByVal p_strBanco As String, _
+                                ByVal p_strUsuarioBanco As String, _
                                 ByVal p_strSenhaBanco As String, _
                                 ByVal p_intIdConexao As Int32) As IRelatorioPorCompra
 
         Try
             Dim objRelatorioPorCompra As IRelatorioPorCompra
 
-            objRelatorioPorCompra = New redRelatorioPorCompra.repRelatorioPorCompra(p_strServidor, _
+            objRelatorioPorCompra = New repRelatorioPorCompra_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_strUsuarioBanco, _
                                                                                                         p_strSenhaBanco, _
@@ -108,7 +122,7 @@ Module facRelatorioPorCompra
         Try
             Dim objRelatorioPorCompra As IRelatorioPorCompra
 
-            objRelatorioPorCompra = New redRelatorioPorCompra.repRelatorioPorCompra(p_strServidor, _
+            objRelatorioPorCompra = New repRelatorioPorCompra_SqlServer(p_strServidor, _
                                                                                                         p_strBanco, _
                                                                                                         p_intIdConexao)
             fnConstruir = objRelatorioPorCompra
@@ -125,7 +139,7 @@ Module facRelatorioPorCompra
         Try
             Dim objRelatorioPorCompra As IRelatorioPorCompra
 
-            objRelatorioPorCompra = New redRelatorioPorCompra.repRelatorioPorCompra(p_strServidor, _
+            objRelatorioPorCompra = New repRelatorioPorCompra_SqlServer(p_strServidor, _
                                                                                                         p_strBanco)
 
             fnConstruir = objRelatorioPorCompra
@@ -142,7 +156,7 @@ Module facRelatorioPorCompra
         Try
             Dim objRelatorioPorCompra As IRelatorioPorCompra
 
-            objRelatorioPorCompra = New redRelatorioPorCompra.repRelatorioPorCompra(p_intIdConexao)
+            objRelatorioPorCompra = New repRelatorioPorCompra_SqlServer(p_intIdConexao)
 
             fnConstruir = objRelatorioPorCompra
 
@@ -163,7 +177,7 @@ Module facRelatorioPorCompra
 
                 Case Dados.enmTipoBanco.SqlServer
 
-                    objRelatorioPorCompra = New redRelatorioPorCompra.repRelatorioPorCompra()
+                    objRelatorioPorCompra = New repRelatorioPorCompra_SqlServer()
 
                 Case Else
                     objRelatorioPorCompra = Nothing
@@ -185,7 +199,7 @@ Module facRelatorioPorCompra
             Dim objRelatorioPorCompra As IRelatorioPorCompra
 
 
-            objRelatorioPorCompra = New redRelatorioPorCompra.repRelatorioPorCompra()
+            objRelatorioPorCompra = New repRelatorioPorCompra_SqlServer()
 
             fnConstruir = objRelatorioPorCompra
 

@@ -16,9 +16,23 @@ Class repRelatorioMelhoresPorVenda_SqlServer
 
 #Region "Construtores..."
     ''' <summary>
-    ''' Opens no connection, leaving a subclass free to assign objDados itself.
+    ''' Connects with the configured settings. Opens no connection yet, leaving a subclass free to
+    ''' assign objDados itself.
     ''' </summary>
-    Protected Sub New()
+    Public Sub New()
+        objDados = New BancoDados.Dados()
+    End Sub
+    ''' <summary>
+    ''' Server and database given; user and password from the connection settings.
+    ''' </summary>
+    Public Sub New(ByVal p_strServidor As String, ByVal p_strBanco As String, ByVal p_intIdConexao As Integer)
+        Me.New(p_strServidor, p_strBanco, Configuracao.Config.IN_UsuarioBanco, Configuracao.Config.IN_SenhaBanco, p_intIdConexao)
+    End Sub
+    Public Sub New(ByVal p_strServidor As String, ByVal p_strBanco As String)
+        Me.New(p_strServidor, p_strBanco, Configuracao.Config.IN_UsuarioBanco, Configuracao.Config.IN_SenhaBanco)
+    End Sub
+    Public Sub New(ByVal p_intIdConexao As Integer)
+        Me.New(Configuracao.Config.IN_Servidor, Configuracao.Config.IN_Banco, Configuracao.Config.IN_UsuarioBanco, Configuracao.Config.IN_SenhaBanco, p_intIdConexao)
     End Sub
     Public Sub New(ByVal p_strServidor As String,
                    ByVal p_strBanco As String,

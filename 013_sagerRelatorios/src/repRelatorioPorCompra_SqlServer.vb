@@ -16,10 +16,23 @@ Friend Class repRelatorioPorCompra_SqlServer
 #Region "Construtores"
 
     ''' <summary>
-    ''' Lets subclasses skip the SQL Server connection and assign objDados themselves.
+    ''' Connects with the configured settings; opens no connection yet, so a subclass still assigns
+    ''' objDados itself.
     ''' </summary>
-    Protected Sub New()
-
+    Public Sub New()
+        objDados = New BancoDados.Dados()
+    End Sub
+    ''' <summary>
+    ''' Server and database given; user and password from the connection settings.
+    ''' </summary>
+    Public Sub New(ByVal p_strServidor As String, ByVal p_strBanco As String, ByVal p_intIdConexao As Integer)
+        Me.New(p_strServidor, p_strBanco, Configuracao.Config.IN_UsuarioBanco, Configuracao.Config.IN_SenhaBanco, p_intIdConexao)
+    End Sub
+    Public Sub New(ByVal p_strServidor As String, ByVal p_strBanco As String)
+        Me.New(p_strServidor, p_strBanco, Configuracao.Config.IN_UsuarioBanco, Configuracao.Config.IN_SenhaBanco)
+    End Sub
+    Public Sub New(ByVal p_intIdConexao As Integer)
+        Me.New(Configuracao.Config.IN_Servidor, Configuracao.Config.IN_Banco, Configuracao.Config.IN_UsuarioBanco, Configuracao.Config.IN_SenhaBanco, p_intIdConexao)
     End Sub
 
     Public Sub New(ByVal p_strServidor As String,

@@ -1,0 +1,13 @@
+''' <summary>
+''' A movement type (table TBPNF): its code and the flags the parts read.
+''' </summary>
+Public Class basTipoMovimento
+
+    Public Property Codigo As String = ""
+    ''' <summary>"2" for an exit (sale) type; any other value is an entry.</summary>
+    Public Property Flges As String = ""
+    ''' <summary>Model of the fiscal note the type emits ("55", "65", ...).</summary>
+    Public Property Nfemiss As String = ""
+    Public Property Tipodoc As String = ""
+
+End Class

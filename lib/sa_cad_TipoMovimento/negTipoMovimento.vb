@@ -1,0 +1,60 @@
+Imports BancoDados
+
+''' <summary>
+''' Movement types of a company (table TBPNF) and the screen where the user picks one.
+''' </summary>
+Public Class negTipoMovimento
+
+    Private ReadOnly intEmpresa As Integer
+    Private ReadOnly strUsuario As String
+
+    Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String)
+        intEmpresa = p_intEmpresa
+        strUsuario = p_strUsuario
+    End Sub
+
+    ''' <summary>
+    ''' The company's movement types: entry types (FLGES other than "2") when p_blnEntrada, exit types
+    ''' (FLGES "2") when p_blnSaida; all of them when both or neither are asked. Ordered by code.
+    ''' </summary>
+    Public Function fnConsultaCaptura(ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean) As List(Of basTipoMovimento)
+        Dim lstRetorno As New List(Of basTipoMovimento)
+        Dim objDados As New Dados()
+        Try
+            Dim strComando As String = "Select CODIGO, FLGES, NFEMISS, TIPODOC From TBPNF Where EMPRESA = @Empresa"
+            If p_blnEntrada And Not p_blnSaida Then strComando &= " and isnull(FLGES,'') <> '2'"
+            If p_blnSaida And Not p_blnEntrada Then strComando &= " and FLGES = '2'"
+            strComando &= " Order by CODIGO"
+            Dim dstConsulta As DataSet = objDados.fnExecutaComando(strComando, New Dictionary(Of String, Object) From {{"@Empresa", intEmpresa}})
+            For Each objLinha As DataRow In dstConsulta.Tables(0).Rows
+                lstRetorno.Add(New basTipoMovimento With {.Codigo = objLinha("CODIGO").ToString.Trim,
+                                                          .Flges = objLinha("FLGES").ToString.Trim,
+                                                          .Nfemiss = objLinha("NFEMISS").ToString.Trim,
+                                                          .Tipodoc = objLinha("TIPODOC").ToString.Trim})
+            Next
+        Catch ex As ExcecaoBancoDados
+            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw
+        Finally
+            objDados.sbFechaBanco()
+        End Try
+        Return lstRetorno
+    End Function
+
+    ''' <summary>
+    ''' Opens the picking screen over the company's entry and/or exit types; returns the type chosen, or
+    ''' Nothing when the user leaves without choosing.
+    ''' </summary>
+    Public Shared Function fnAbreTelaCaptura(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String,
+                                             ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean) As basTipoMovimento
+        Try
+            Dim lstTipos As List(Of basTipoMovimento) = New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaCaptura(p_blnEntrada, p_blnSaida)
+            Using frmTela As New frmCapturaTipoMovimento(lstTipos)
+                If frmTela.ShowDialog() <> DialogResult.OK Then Return Nothing
+                Return frmTela.TipoMovimento
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Function
+
+End Class
