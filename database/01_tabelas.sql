@@ -577,8 +577,8 @@ CREATE TABLE TBCREDT (
 )
 GO
 
+-- PERCICMS is renamed ALIQUOTA by 06044001.
 CREATE TABLE TBCUP (
-    ALIQUOTA numeric(18,4) NULL,
     CODITEM varchar(20) NULL,
     CODMAT varchar(20) NULL,
     EMPRESA smallint NULL,

@@ -339,11 +339,10 @@ Friend Class DdlTSql
     Private Shared Function fnPadrao(ByVal p_lstTokens As List(Of TokenTSql)) As String
         Dim strTexto As String = LoteTSql.fnJunta(p_lstTokens, Function(x)
                                                                    If x.Tipo = "S"c AndAlso (x.Texto.StartsWith("N") OrElse x.Texto.StartsWith("n")) Then Return x.Texto.Substring(1)
-                                                                   If x.fnEh("getdate", "sysdatetime", "current_timestamp") Then Return "datetime('now', 'localtime')"
                                                                    If x.fnEh("newid") Then Return "lower(hex(randomblob(16)))"
                                                                    Return Nothing
                                                                End Function)
-        strTexto = strTexto.Replace("datetime('now', 'localtime')()", "datetime('now', 'localtime')").Replace("datetime('now', 'localtime') ()", "datetime('now', 'localtime')").Replace("lower(hex(randomblob(16)))()", "lower(hex(randomblob(16)))")
+        strTexto = strTexto.Replace("lower(hex(randomblob(16)))()", "lower(hex(randomblob(16)))")
         Return "(" & strTexto & ")"
     End Function
 
@@ -562,7 +561,27 @@ Friend Class DdlTSql
         sbGravaRestricoes(objTabela)
     End Sub
 
+    ''' <summary>sp_rename. SQLite checks every view and trigger when a name changes; SQL Server leaves them as
+    ''' written, so they are set aside and put back unchanged.</summary>
     Public Sub sbRenomeia(ByVal p_strObjeto As String, ByVal p_strNovo As String, ByVal p_strTipo As String)
+        Dim dtDependentes As DataTable = fnTabela("SELECT type, name, sql FROM sqlite_master WHERE type IN ('view', 'trigger') AND name NOT IN (SELECT name FROM sqlite_master WHERE sql LIKE '%sys_restricoes%' OR name LIKE 'sys%' OR name LIKE 'INFORMATION_SCHEMA%') ORDER BY type DESC")
+        For Each objLinha As DataRow In dtDependentes.Rows
+            sbSqlite("DROP " & CStr(objLinha(0)).ToUpperInvariant & " " & fnAspas(CStr(objLinha(1))))
+        Next
+        Try
+            sbRenomeiaObjeto(p_strObjeto, p_strNovo, p_strTipo)
+        Finally
+            For Each objLinha As DataRow In dtDependentes.Rows
+                Try
+                    sbSqlite(CStr(objLinha(2)))
+                Catch ex As SqliteException
+                    ' A trigger whose table is gone goes with it.
+                End Try
+            Next
+        End Try
+    End Sub
+
+    Private Sub sbRenomeiaObjeto(ByVal p_strObjeto As String, ByVal p_strNovo As String, ByVal p_strTipo As String)
         Dim strPartes() As String = p_strObjeto.Split("."c).Select(Function(s) s.Trim("["c, "]"c)).ToArray
         If p_strTipo.Equals("COLUMN", StringComparison.OrdinalIgnoreCase) Then
             Dim strTabela As String = fnNomeReal("table", strPartes(strPartes.Length - 2))
@@ -731,15 +750,15 @@ Friend Class DdlTSql
         Dim lstEventos As List(Of String) = t.GetRange(i + 1, intAs - i - 1).Where(Function(x) x.Tipo = "P"c).Select(Function(x) x.Texto.ToUpperInvariant).ToList
         Dim lstCorpo As List(Of ComandoTSql) = LoteTSql.fnAnalisa(t.GetRange(intAs + 1, t.Count - intAs - 1))
         Dim lstColunas As List(Of String) = fnDefinicao(strTabela).Colunas.Select(Function(c) c.Nome).ToList
-        Dim strFisico As String = strNome
+        Dim strFisico As String = Nothing
         For Each strEvento As String In {"INSERT", "UPDATE", "DELETE"}
             If Not lstEventos.Contains(strEvento) Then Continue For
             Dim lstSaida As New List(Of String)
             Dim dicValores As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
             sbSimbolico(lstCorpo, strEvento, lstColunas, dicValores, "", lstSaida)
             If lstSaida.Count = 0 Then Continue For
+            strFisico = If(strFisico Is Nothing, strNome, strNome & "$" & strEvento.Substring(0, 1))
             sbSqlite("CREATE TRIGGER " & fnAspas(strFisico) & " AFTER " & strEvento & " ON " & fnAspas(strTabela) & " FOR EACH ROW BEGIN " & String.Join("; ", lstSaida.Select(Function(c) objLote.Traduz.Invoke(c))) & "; END")
-            strFisico = strNome & "$" & strEvento.Substring(0, 1)
         Next
     End Sub
 
