@@ -578,7 +578,7 @@ Friend Class repBoleto_SqlServer
             ' IIf evaluates both branches before choosing one. The CInt and CDbl calls convert the
             ' column's string form, so a value like 150.75 depends on the current culture's
             ' decimal separator to parse as intended.
-            Return (From Registro As DataRow In p_dtsEntrada.Tables(0).Rows()
+            Return (From Registro As DataRow In p_dtsEntrada.Tables(0).Rows().Cast(Of DataRow)()
             Select New basBoleto With {.Empresa = CInt(IIf(Registro("Empresa").ToString <> "", Registro("Empresa").ToString, 0)), .Codbco = Registro("CodBco").ToString, .Codage = Registro("CodAge").ToString, .Codcta = Registro("CodCta").ToString, .Tpcodigo = CInt(IIf(Registro("TpCodigo").ToString <> "", Registro("TpCodigo").ToString, 0)), .Numdup = Registro("NumDup").ToString, .Dtemiss = Registro("DtEmiss").ToString, .Dtvenc = Registro("DtVenc").ToString, .Valor = CDbl(IIf(Registro("Valor").ToString <> "", Registro("Valor").ToString, 0)), .Valorliquido = CDbl(IIf(Registro("ValorLiquido").ToString <> "", Registro("ValorLiquido").ToString, 0)), .Sitboleto = Registro("SitBoleto").ToString, .Usuario = Registro("Usuario").ToString, .Dtimpressao = Registro("DtImpressao").ToString, .Hrimpressao = Registro("HrImpressao").ToString, .Nossonum = Registro("NossoNum").ToString, .Linhadig = Registro("LinhaDig").ToString, .Codbarra = Registro("CodBarra").ToString}).ToList
         Catch ex As Exception
             Throw ex
