@@ -1,0 +1,116 @@
+Imports System.IO
+Imports Configuracao
+Imports sa_glo_MenuElroro
+
+''' <summary>
+''' The start from negElroroGold on the SQL Server stand-in, in a database of its own created from
+''' database/ with its seed rows (company 1, user ADMIN of class A, the menu tree). The menu call
+''' needs the DLLs laid out under /Elroro/Dll (bash .ci/layout) and MONO_IOMAP=all.
+''' </summary>
+Public Class negElroroGoldTests
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "sa_glo_ElroroGold.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "Elroro"
+    End Sub
+
+    ''' <summary>
+    ''' Runs p_acao while a timer closes every form that opens meanwhile (the screens and messages
+    ''' it shows modally), and returns the type names of the forms it closed.
+    ''' </summary>
+    Private Shared Function fnFechaTelas(p_acao As Action) As List(Of String)
+        Dim lstTelas As New List(Of String)
+        Dim tmrFecha As New Timer With {.Interval = 500}
+        AddHandler tmrFecha.Tick, Sub()
+                                      For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                          lstTelas.Add(frmTela.GetType.FullName)
+                                          frmTela.Close()
+                                      Next
+                                  End Sub
+        tmrFecha.Start()
+        Try
+            p_acao()
+        Finally
+            tmrFecha.Stop()
+            tmrFecha.Dispose()
+        End Try
+        Return lstTelas
+    End Function
+
+    Private Shared Sub sbExecuta(p_strComando As String, p_dicParametros As Dictionary(Of String, Object))
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando(p_strComando, p_dicParametros)
+        objDados.sbFazCommit()
+        objDados.sbFechaBanco()
+    End Sub
+
+    <Fact>
+    Public Sub Conexao_e_empresa_do_usuario()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        Assert.True(objNegocio.fnVerificaConexao())
+
+        ' A company the user can't see gives way to the first of the user's list.
+        objNegocio.sbConfiguraEmpresaUsuario(7, "ADMIN")
+        Assert.Equal({1}, objNegocio.Empresas.Select(Function(emp) emp.Empresa).ToArray)
+        Assert.Equal(1, objNegocio.EmpresaSelecionada.Empresa)
+        Assert.Equal("11222333000181", objNegocio.EmpresaSelecionada.Cgc)
+        Assert.Equal("ADMIN", Config.Usuario)
+    End Sub
+
+    <Fact>
+    Public Sub Menu_do_usuario_sem_as_entradas_bloqueadas()
+        ' Blocks the bank register for class A, user ADMIN, as the menu block screen stores it.
+        Dim objDados As New BancoDados.Dados
+        Dim xmlMenu As XDocument = XDocument.Parse(objDados.fnExecutaComando("Select MENU From SATBGLO_MENUADAPTA Where EMPRESA = 1").Tables(0).Rows(0)(0).ToString)
+        objDados.sbFechaBanco()
+        Dim xmlBanco As XElement = xmlMenu.Descendants("Menu").First(Function(x) x.Element("Chamada").Value = "MNUCAD_BANCO")
+        xmlBanco.Element("Classes").Add(<Classe><Codigo>A</Codigo><Usuarios><Usuario><Nome>ADMIN</Nome><Ativo>TRUE</Ativo></Usuario></Usuarios><Ativa>TRUE</Ativa></Classe>)
+        sbExecuta("Update SATBGLO_MENUADAPTA Set MENU = @MENU Where EMPRESA = 1", New Dictionary(Of String, Object) From {{"@MENU", xmlMenu.ToString}})
+
+        Dim objMenu As clsMenu = New negMenuElroro(1, "ADMIN").fnMontaMenu("ADMIN")
+
+        Assert.Empty(objMenu.fnBuscaChamada("MNUCAD_BANCO"))
+        Assert.Single(objMenu.fnBuscaChamada("MNUCAD_CLI_CONSULTA"))
+        Assert.Throws(Of Exception)(Function() New negMenuElroro(1, "ADMIN").fnMontaMenu("NINGUEM"))
+    End Sub
+
+    <Fact>
+    Public Sub Seguranca_permite_e_recusa()
+        sbExecuta("Insert Into TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) Values (1, 'TESTE', 'GERENTE', 'Só gerentes', 'Sim', 'G', 'Não', 'Não')", New Dictionary(Of String, Object))
+        Dim blnPermitido As Boolean
+
+        ' Open task (BLOQUEIO Não): allowed, no message.
+        Assert.Empty(fnFechaTelas(Sub() blnPermitido = sa_seg_Seguranca.negSeguranca.fnChecaSeguranca(1, "ADMIN", "PJOLECLI", "CON")))
+        Assert.True(blnPermitido)
+
+        ' Blocked task whose classes don't include A, an unregistered task, a company without the
+        ' user: refused, each with its message.
+        For Each arrCaso As Object() In {New Object() {1, "TESTE", "GERENTE"}, New Object() {1, "TESTE", "NENHUMA"}, New Object() {2, "PJOLECLI", "CON"}}
+            Dim lstTelas As List(Of String) = fnFechaTelas(Sub() blnPermitido = sa_seg_Seguranca.negSeguranca.fnChecaSeguranca(CInt(arrCaso(0)), "ADMIN", CStr(arrCaso(1)), CStr(arrCaso(2))))
+            Assert.False(blnPermitido)
+            Assert.NotEmpty(lstTelas)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Menu_chama_o_cadastro_de_bancos()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+
+        Dim lstTelas As List(Of String) = fnFechaTelas(Sub() objNegocio.sbChamaMenu("MNUCAD_BANCO"))
+
+        Assert.Contains("sa_cad_banco.frmConsulta", lstTelas)
+    End Sub
+
+    <Fact>
+    Public Sub Menu_de_modulo_fora_do_programa_avisa()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+
+        ' A module that isn't among the DLLs, and a VB6 routine.
+        Assert.StartsWith("Dll não encontrada", Assert.Throws(Of Exception)(Sub() objNegocio.sbChamaMenu("MNU_CAD_ROTEIROS")).Message)
+        Assert.Contains("não está disponível", Assert.Throws(Of Exception)(Sub() objNegocio.sbChamaMenu("MNUFIN_QUALQUER")).Message)
+    End Sub
+
+End Class
