@@ -62,4 +62,28 @@ Public Class negSegurancaTests
         Assert.Equal("Usuário ADMIN sem permissão para: Só gerentes.", lstMensagens(1))
     End Sub
 
+    <Fact>
+    Public Sub Menus_mais_utilizados_gravados_e_lidos()
+        ' The column comes with the update 06044301 of 015, with the same statement.
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("alter table TBSEG add MenusMaisUtilizados xml null")
+        objDados.sbFazCommit()
+        objDados.sbFechaBanco()
+
+        Dim objUsuario As sa_seg_Seguranca.basUsuario = New sa_seg_Seguranca.negUsuario(1, "ADMIN").fnConsultaUnico(1, "ADMIN")
+        Assert.Equal("ROOT", objUsuario.MenusMaisUtilizados.Nome)
+        Assert.Empty(objUsuario.MenusMaisUtilizados.SubMenus)
+
+        Dim objMenu As New sa_glo_MenuElroro.clsMenu(objUsuario.MenusMaisUtilizados)
+        objMenu.Nome = "Bancos"
+        objMenu.Chamada = "MNUCAD_BANCO"
+        objMenu.QtdUsos = 3
+        objUsuario.MenusMaisUtilizados.SubMenus.Add(objMenu)
+        Call New sa_seg_Seguranca.negUsuario(1, "ADMIN").sbAlteraMenusMaisUtilizados(1, "ADMIN", objUsuario.MenusMaisUtilizados)
+
+        Dim objLido As sa_glo_MenuElroro.clsMenu = New sa_seg_Seguranca.negUsuario(1, "ADMIN").fnConsultaUnico(1, "ADMIN").MenusMaisUtilizados
+        Assert.Equal("MNUCAD_BANCO", objLido.SubMenus.Single.Chamada)
+        Assert.Equal(3, objLido.SubMenus.Single.QtdUsos)
+    End Sub
+
 End Class
