@@ -113,4 +113,31 @@ Public Class negElroroGoldTests
         Assert.Contains("não está disponível", Assert.Throws(Of Exception)(Sub() objNegocio.sbChamaMenu("MNUFIN_QUALQUER")).Message)
     End Sub
 
+    <Fact>
+    Public Sub Menu_chama_o_bloqueio_de_menus()
+        ' The permission 015 registers (06044301).
+        sbExecuta("Insert Into TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) Values (1, 'MENUADAPTA', 'CFGMNU', 'Configuração de menu Elroro.', 'Não', ' ', 'Não', 'Não')", New Dictionary(Of String, Object))
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+        Dim intNos As Integer = -1
+        Dim intClasses As Integer = -1
+
+        Dim tmrLe As New Timer With {.Interval = 300}
+        AddHandler tmrLe.Tick, Sub()
+                                   For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                       If frmTela.GetType.FullName = "sa_glo_MenuElroro.frmMenuElroro" AndAlso intNos = -1 Then
+                                           intNos = CType(frmTela.Controls.Find("trvMenu", True).First, TreeView).Nodes.Count
+                                           intClasses = CType(frmTela.Controls.Find("lstClasses", True).First, ListBox).Items.Count
+                                       End If
+                                   Next
+                               End Sub
+        tmrLe.Start()
+        Dim lstTelas As List(Of String) = fnFechaTelas(Sub() objNegocio.sbChamaMenu("MNU_CONFIGMENU"))
+        tmrLe.Stop()
+
+        Assert.Equal({"sa_glo_MenuElroro.frmMenuElroro"}, lstTelas.ToArray)
+        Assert.True(intNos > 0)
+        Assert.Equal(1, intClasses)
+    End Sub
+
 End Class
