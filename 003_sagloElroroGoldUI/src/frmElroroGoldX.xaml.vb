@@ -529,7 +529,7 @@ Class MainWindow
 
                     For Each empresa As sa_cad_Empresa.basEmpresa In objNegocio.Empresas
 
-                        If strEmpresasUsuario.Contains(empresa.Empresa) Then
+                        If strEmpresasUsuario.Split(","c).Contains(CStr(empresa.Empresa)) Then
                             ' The first matching company becomes the active one. The lock is
                             ' released, Config.Empresa is switched, and the lock is taken again
                             ' for the new company.
