@@ -333,7 +333,7 @@ Public Class frmEstruturaDosNiveis
             Else
                 objNivelSelecionado = Nothing
                 MostraMsg.sbMsgOk("Nenhum Nível selecionado.", _
-                        "Nível", Imagem:=ImagemMsg.Alerta)
+                        "Nível", img:=ImagemMsg.Alerta)
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao capturar.", ex)
@@ -361,11 +361,11 @@ Public Class frmEstruturaDosNiveis
                     sbPesquisar()
 
                     MostraMsg.sbMsgOk("Nível alterado com sucesso.", _
-                        "Nível", Imagem:=ImagemMsg.Informacao)
+                        "Nível", img:=ImagemMsg.Informacao)
                 End If
             Else
                 MostraMsg.sbMsgOk("Nenhum Nível selecionado.", _
-                        "Nível", Imagem:=ImagemMsg.Alerta)
+                        "Nível", img:=ImagemMsg.Alerta)
             End If
 
         Catch ex As Exception
@@ -399,10 +399,10 @@ Public Class frmEstruturaDosNiveis
                     objNegNivel.sbInserir(objNvl)
                     sbPesquisar()
                     MostraMsg.sbMsgOk("Nível incluído com sucesso.", _
-                        "Nível", Imagem:=ImagemMsg.Informacao)
+                        "Nível", img:=ImagemMsg.Informacao)
                 Else
                     MostraMsg.sbMsgOk("Código de Nível já existente.", _
-                        "Nível", Imagem:=ImagemMsg.Alerta)
+                        "Nível", img:=ImagemMsg.Alerta)
                 End If
             End If
         Catch ex As Exception
@@ -417,10 +417,10 @@ Public Class frmEstruturaDosNiveis
                 objNegNivel.sbExcluir(objNivelSelecionado)
                 sbPesquisar()
                 MostraMsg.sbMsgOk("Nível excluído com sucesso.", _
-                    "Nível", Imagem:=ImagemMsg.Informacao)
+                    "Nível", img:=ImagemMsg.Informacao)
             Else
                 MostraMsg.sbMsgOk("Nenhum Nível selecionado.", _
-                    "Nível", Imagem:=ImagemMsg.Alerta)
+                    "Nível", img:=ImagemMsg.Alerta)
             End If
         Catch ex As Exception
             Throw ex
@@ -439,19 +439,19 @@ Public Class frmEstruturaDosNiveis
             ' trimming, stops validation with its own message.
             If txtCodigo.Text.Trim = "" Then
                 MostraMsg.sbMsgOk("Código do Nível não informado.", _
-                        "Nível", Imagem:=ImagemMsg.Alerta)
+                        "Nível", img:=ImagemMsg.Alerta)
                 Return False
             End If
 
             If txtTamanho.Text.Trim = "" Then
                 MostraMsg.sbMsgOk("Tamanho do Nível não informado.", _
-                        "Nível", Imagem:=ImagemMsg.Alerta)
+                        "Nível", img:=ImagemMsg.Alerta)
                 Return False
             End If
 
             If txtDescricao.Text.Trim = "" Then
                 MostraMsg.sbMsgOk("Descrição do Nível não informado.", _
-                        "Nível", Imagem:=ImagemMsg.Alerta)
+                        "Nível", img:=ImagemMsg.Alerta)
                 Return False
             End If
 
