@@ -69,4 +69,15 @@ Public Class negEmpresa
         End Try
     End Function
 
+    ''' <summary>
+    ''' The name of the company's logo file (under Elroro\Fotos), "" when it has none.
+    ''' </summary>
+    Public Function fnConsultaLogotipo(p_intEmpresa As Integer) As String
+        Try
+            Return objRepositorio.fnConsultaLogotipo(p_intEmpresa)
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Function
+
 End Class

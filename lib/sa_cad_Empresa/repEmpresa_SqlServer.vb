@@ -75,6 +75,24 @@ Friend Class repEmpresa_SqlServer
         End Try
     End Function
 
+    ''' <summary>
+    ''' The name of the company's logo file (TBPARLT.LOGOTIPO), "" when it has none.
+    ''' </summary>
+    Public Function fnConsultaLogotipo(p_intEmpresa As Integer) As String
+        Try
+            Dim dicParametros As New Dictionary(Of String, Object)
+            dicParametros.Add("@EMPRESA", p_intEmpresa)
+            Comando = "Select LOGOTIPO From TBPARLT Where EMPRESA = @EMPRESA"
+            Return objDados.fnExecutaComando(Comando, dicParametros).Tables(0).Rows(0).Item("LOGOTIPO").ToString.Trim
+
+        Catch ex As BancoDados.ExcecaoBancoDados
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Return ""
+            Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Function
+
     Private Function fnMontaRetorno(p_strComando As String, p_dicParametros As Dictionary(Of String, Object)) As List(Of basEmpresa)
         Dim objRetorno As New List(Of basEmpresa)
         Try
