@@ -712,19 +712,19 @@ Friend Class repProducaoLote_SqlServer
             For intLaco = 0 To p_Entrada.Tables(0).Rows.Count - 1
 
                 fnMontaRetorno.Add(New basProducaoLote)
-                fnMontaRetorno(intLaco).Empresa = IIf(p_Entrada.Tables(0).Rows(intLaco)("EMPRESA").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("EMPRESA").ToString, 0)
-                fnMontaRetorno(intLaco).Idlote = IIf(p_Entrada.Tables(0).Rows(intLaco)("IDLOTE").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("IDLOTE").ToString, 0)
-                fnMontaRetorno(intLaco).Codcliente = IIf(p_Entrada.Tables(0).Rows(intLaco)("CODCLIENTE").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("CODCLIENTE").ToString, 0)
-                fnMontaRetorno(intLaco).Codmat = p_Entrada.Tables(0).Rows(intLaco)("CODMAT").ToString
-                fnMontaRetorno(intLaco).Descricao = p_Entrada.Tables(0).Rows(intLaco)("DESCRICAO").ToString
-                fnMontaRetorno(intLaco).Qtdmat = IIf(p_Entrada.Tables(0).Rows(intLaco)("QTDMAT").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("QTDMAT").ToString, 0)
-                fnMontaRetorno(intLaco).Status = p_Entrada.Tables(0).Rows(intLaco)("STATUS").ToString
-                fnMontaRetorno(intLaco).Motcancelamento = p_Entrada.Tables(0).Rows(intLaco)("MOTCANCELAMENTO").ToString
-                fnMontaRetorno(intLaco).Datainclusao = p_Entrada.Tables(0).Rows(intLaco)("DATAINCLUSAO").ToString
-                fnMontaRetorno(intLaco).Horainclusao = p_Entrada.Tables(0).Rows(intLaco)("HORAINCLUSAO").ToString
-                fnMontaRetorno(intLaco).Usuario = p_Entrada.Tables(0).Rows(intLaco)("USUARIO").ToString
-                fnMontaRetorno(intLaco).SeqSaida = IIf(p_Entrada.Tables(0).Rows(intLaco)("SEQSAIDA").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("SEQSAIDA").ToString, 0)
-                fnMontaRetorno(intLaco).SeqEntrada = IIf(p_Entrada.Tables(0).Rows(intLaco)("SEQENTRADA").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("SEQENTRADA").ToString, 0)
+                fnMontaRetorno.Item(intLaco).Empresa = IIf(p_Entrada.Tables(0).Rows(intLaco)("EMPRESA").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("EMPRESA").ToString, 0)
+                fnMontaRetorno.Item(intLaco).Idlote = IIf(p_Entrada.Tables(0).Rows(intLaco)("IDLOTE").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("IDLOTE").ToString, 0)
+                fnMontaRetorno.Item(intLaco).Codcliente = IIf(p_Entrada.Tables(0).Rows(intLaco)("CODCLIENTE").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("CODCLIENTE").ToString, 0)
+                fnMontaRetorno.Item(intLaco).Codmat = p_Entrada.Tables(0).Rows(intLaco)("CODMAT").ToString
+                fnMontaRetorno.Item(intLaco).Descricao = p_Entrada.Tables(0).Rows(intLaco)("DESCRICAO").ToString
+                fnMontaRetorno.Item(intLaco).Qtdmat = IIf(p_Entrada.Tables(0).Rows(intLaco)("QTDMAT").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("QTDMAT").ToString, 0)
+                fnMontaRetorno.Item(intLaco).Status = p_Entrada.Tables(0).Rows(intLaco)("STATUS").ToString
+                fnMontaRetorno.Item(intLaco).Motcancelamento = p_Entrada.Tables(0).Rows(intLaco)("MOTCANCELAMENTO").ToString
+                fnMontaRetorno.Item(intLaco).Datainclusao = p_Entrada.Tables(0).Rows(intLaco)("DATAINCLUSAO").ToString
+                fnMontaRetorno.Item(intLaco).Horainclusao = p_Entrada.Tables(0).Rows(intLaco)("HORAINCLUSAO").ToString
+                fnMontaRetorno.Item(intLaco).Usuario = p_Entrada.Tables(0).Rows(intLaco)("USUARIO").ToString
+                fnMontaRetorno.Item(intLaco).SeqSaida = IIf(p_Entrada.Tables(0).Rows(intLaco)("SEQSAIDA").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("SEQSAIDA").ToString, 0)
+                fnMontaRetorno.Item(intLaco).SeqEntrada = IIf(p_Entrada.Tables(0).Rows(intLaco)("SEQENTRADA").ToString <> "", p_Entrada.Tables(0).Rows(intLaco)("SEQENTRADA").ToString, 0)
             Next
 
         Catch ex As Exception

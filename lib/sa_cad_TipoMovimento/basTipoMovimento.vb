@@ -9,5 +9,7 @@ Public Class basTipoMovimento
     ''' <summary>Model of the fiscal note the type emits ("55", "65", ...).</summary>
     Public Property Nfemiss As String = ""
     Public Property Tipodoc As String = ""
+    ''' <summary>The type's name; TBPNF holds none, so it stays empty.</summary>
+    Public Property Descricao As String = ""
 
 End Class

@@ -41,6 +41,29 @@ Public Class negTipoMovimento
     End Function
 
     ''' <summary>
+    ''' The company's movement types with the code (an empty list when there is none).
+    ''' </summary>
+    Public Function fnConsulta01(ByVal p_intEmpresa As Integer, ByVal p_strCodigo As String) As List(Of basTipoMovimento)
+        Dim lstRetorno As New List(Of basTipoMovimento)
+        Dim objDados As New Dados()
+        Try
+            Dim strComando As String = "Select CODIGO, FLGES, NFEMISS, TIPODOC From TBPNF Where EMPRESA = @Empresa and CODIGO = @Codigo"
+            Dim dstConsulta As DataSet = objDados.fnExecutaComando(strComando, New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}, {"@Codigo", p_strCodigo.Trim}})
+            For Each objLinha As DataRow In dstConsulta.Tables(0).Rows
+                lstRetorno.Add(New basTipoMovimento With {.Codigo = objLinha("CODIGO").ToString.Trim,
+                                                          .Flges = objLinha("FLGES").ToString.Trim,
+                                                          .Nfemiss = objLinha("NFEMISS").ToString.Trim,
+                                                          .Tipodoc = objLinha("TIPODOC").ToString.Trim})
+            Next
+        Catch ex As ExcecaoBancoDados
+            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw
+        Finally
+            objDados.sbFechaBanco()
+        End Try
+        Return lstRetorno
+    End Function
+
+    ''' <summary>
     ''' Opens the picking screen over the company's entry and/or exit types; returns the type chosen, or
     ''' Nothing when the user leaves without choosing.
     ''' </summary>

@@ -1,0 +1,20 @@
+''' <summary>
+''' The picking screen as 009 opens it: the company's entry and/or exit types; TipoSelecionado is the type chosen,
+''' or Nothing when the user leaves without choosing.
+''' </summary>
+Public Class frmPesquisaTipoMovimento
+    Inherits frmCapturaTipoMovimento
+
+    Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_blnCaptura As Boolean,
+                   ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean)
+        MyBase.New(New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaCaptura(p_blnEntrada, p_blnSaida))
+    End Sub
+
+    Public ReadOnly Property TipoSelecionado As basTipoMovimento
+        Get
+            If DialogResult <> DialogResult.OK Then Return Nothing
+            Return TipoMovimento
+        End Get
+    End Property
+
+End Class
