@@ -80,4 +80,27 @@ Public Class negEmpresa
         End Try
     End Function
 
+    ''' <summary>
+    ''' Shows the registered companies for the user to check several; returns the checked ones, an
+    ''' empty list when the user cancels.
+    ''' </summary>
+    Public Shared Function sbChamaTelaCapturaMultipla(p_intEmpresa As Integer, p_strUsuario As String) As List(Of basEmpresa)
+        Try
+            Dim objNegocio As New negEmpresa(p_intEmpresa, p_strUsuario)
+            Dim objEmpresas As List(Of basEmpresa) = objNegocio.fnConsulta()
+            objNegocio.Dispose()
+
+            Dim frmTela As New frmCapturaEmpresa(objEmpresas)
+            Dim objRetorno As New List(Of basEmpresa)
+            If frmTela.ShowDialog() = DialogResult.OK Then
+                objRetorno = frmTela.Selecionadas
+            End If
+            frmTela.Dispose()
+
+            Return objRetorno
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Function
+
 End Class
