@@ -1234,13 +1234,13 @@ Public Class clsBancoDoBrasil
                 If p_strLinha.Substring(0, 1) = "7" Then
                     ' Offsets are 0-based. The payment date at index 110–115 is read as ddMMyy
                     ' and rebuilt as "20" + yy + MM + dd, so years are always taken as 20yy.
-                    ' Valor and ValorPago are kept as the raw 12-character text.
+                    ' Valor and ValorPago come in cents.
                     objDetalhe = New clsDadosRetorno With {.Carteira = p_strLinha.Substring(106, 2),
                                                       .Agencia = p_strLinha.Substring(19, 2),
                                                       .Conta = p_strLinha.Substring(22, 8),
                                                       .NossoNumero = p_strLinha.Substring(63, 17),
-                                                      .Valor = p_strLinha.Substring(153, 12),
-                                                      .ValorPago = p_strLinha.Substring(254, 12),
+                                                      .Valor = CDbl(p_strLinha.Substring(153, 12)) / 100,
+                                                      .ValorPago = CDbl(p_strLinha.Substring(254, 12)) / 100,
                                                       .DataPagamento = fnFormatarData("20" & p_strLinha.Substring(114, 2) & p_strLinha.Substring(112, 2) & p_strLinha.Substring(110, 2)),
                                                       .CodigoOcorrencia = p_strLinha.Substring(108, 2),
                                                       .MotivoOcorrencia = fnIdentificaMotivos(p_strLinha.Substring(108, 2), p_strLinha.Substring(11, 10))}

@@ -600,9 +600,9 @@ Public Class clsBancoSafra
                             .Agencia = p_strLinha.Substring(26, 4),
                             .Conta = p_strLinha.Substring(30, 8),
                             .NossoNumero = p_strLinha.Substring(129, 18),
-                            .Valor = p_strLinha.Substring(152, 11),
-                            .ValorPago = p_strLinha.Substring(253, 11),
-                            .DataPagamento = p_strLinha.Substring(94, 6),
+                            .Valor = CDbl(p_strLinha.Substring(152, 11)) / 100,
+                            .ValorPago = CDbl(p_strLinha.Substring(253, 11)) / 100,
+                            .DataPagamento = fnFormatarData("20" & p_strLinha.Substring(98, 2) & p_strLinha.Substring(96, 2) & p_strLinha.Substring(94, 2)),
                             .CodigoOcorrencia = p_strLinha.Substring(9, 2),
                             .MotivoOcorrencia = fnIdentificaMotivos(p_strLinha.Substring(108, 2), p_strLinha.Substring(11, 10))
                     }

@@ -102,17 +102,12 @@ Public Class clsExtratoDuplicata
         strNumeroDuplicata = p_objDetalhes.NumeroDuplicata
         strDataEmissao = p_objDetalhes.DataEmissao
         intSequencialRegistro = 0
-        ' ValorPago is rounded to an integer by CInt, and a comma is inserted after its first
-        ' digit before parsing. For example, 1500 becomes "1,500", which parses as 1.5 where the
-        ' current culture uses a comma as the decimal separator and as 1500 where it does not. The
-        ' type is 2 when that value is at most Valor, otherwise 1.
-        intTipoRegistro = CInt(IIf(CDbl(CInt(p_objDetalhes.ValorPago).ToString.Insert(1, ",")) <= CDbl(p_objDetalhes.Valor), 2, 1))
+        ' The type is 2 when the amount paid is at most Valor, otherwise 1.
+        intTipoRegistro = CInt(IIf(CDbl(p_objDetalhes.ValorPago) <= CDbl(p_objDetalhes.Valor), 2, 1))
 
         strDataOcorrencia = Format(Now, "yyyyMMdd")
         strHoraOcorrencia = Format(Now, "HHmmss")
-        ' Same conversion as above, assigned from a string, so the stored amount also depends on
-        ' the current culture.
-        dblValorRegistro = CInt(p_objDetalhes.ValorPago).ToString.Insert(1, ",")
+        dblValorRegistro = CDbl(p_objDetalhes.ValorPago)
         strDataRegistro = Format(Now, "yyyyMMdd")
         ' Only this path sets DataPagamento; the slip path leaves it Nothing.
         strDataPagamento = p_objDetalhes.DataPagamento

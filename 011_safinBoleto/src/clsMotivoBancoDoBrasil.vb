@@ -63,11 +63,11 @@ Public Class clsMotivoBancoDoBrasil
 
             ' The relative path is joined to the root of the drive that holds Windows, for example
             ' C:\.
-            If Not File.Exists(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaBancoDoBrasil.ret") Then
+            If Not File.Exists(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaBancoDoBrasil.ret") Then
                 Throw New Exception("Arquivo MotivoOcorrenciaBancoDoBrasil.ret não encontrado.")
             End If
 
-            Dim objArquivo As New StreamReader(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaBancoDoBrasil.ret")
+            Dim objArquivo As New StreamReader(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaBancoDoBrasil.ret")
             Do While Not objArquivo.EndOfStream
                 strLinha = objArquivo.ReadLine()
                 arrCampos = strLinha.Split("|")

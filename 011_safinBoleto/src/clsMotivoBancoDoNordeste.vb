@@ -61,13 +61,13 @@ Public Class clsMotivoBancoDoNordeste
             Dim arrCampos() As String
             Dim objListaMotivo As New List(Of clsMotivoBancoDoNordeste)
 
-            ' The relative path is appended to the root of the drive that holds Windows, for
+            ' The relative path is appended to the root of the drive the program starts from, for
             ' example C:\.
-            If Not File.Exists(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaBancoDoNordeste.ret") Then
+            If Not File.Exists(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaBancoDoNordeste.ret") Then
                 Throw New Exception("Arquivo MotivoOcorrenciaBancoDoNordeste.ret não encontrado.")
             End If
 
-            Dim objArquivo As New StreamReader(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaBancoDoNordeste.ret")
+            Dim objArquivo As New StreamReader(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaBancoDoNordeste.ret")
             Do While Not objArquivo.EndOfStream
                 strLinha = objArquivo.ReadLine()
                 arrCampos = strLinha.Split("|")

@@ -61,12 +61,12 @@ Public Class clsMotivoBradesco
     Private Shared Function fnLoadMotivos() As List(Of clsMotivoBradesco)
         Try
 
-            ' The relative path is appended to the root of the system drive, for example C:\.
-            If Not File.Exists(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaBradesco.ret") Then
+            ' The relative path is appended to the root of the drive the program starts from, for example C:\.
+            If Not File.Exists(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaBradesco.ret") Then
                 Throw New Exception("Arquivo MotivoOcorrenciaBradesco.ret não encontrado.")
             End If
 
-            Dim objArquivo As New StreamReader(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaBradesco.ret")
+            Dim objArquivo As New StreamReader(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaBradesco.ret")
             Dim objListaMotivo As New List(Of clsMotivoBradesco)
 
             Dim strLinha As String = objArquivo.ReadLine()

@@ -64,13 +64,13 @@ Public Class clsMotivoCaixa
     Private Shared Function fnLoadMotivos() As List(Of clsMotivoCaixa)
         Try
 
-            ' The relative path is appended to the root of the drive holding Windows, for example
-            ' C:\.
-            If Not File.Exists(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaCaixa.ret") Then
+            ' The relative path is appended to the root of the drive the program starts from, for
+            ' example C:\.
+            If Not File.Exists(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaCaixa.ret") Then
                 Throw New Exception("Arquivo MotivoOcorrenciaCaixa.ret não encontrado.")
             End If
 
-            Dim objArquivo As New StreamReader(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaCaixa.ret")
+            Dim objArquivo As New StreamReader(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaCaixa.ret")
             Dim objListaMotivo As New List(Of clsMotivoCaixa)
 
             Dim strLinha As String = objArquivo.ReadLine()

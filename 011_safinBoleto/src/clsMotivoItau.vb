@@ -58,11 +58,11 @@ Public Class clsMotivoItau
 
             ' This throws FileNotFoundException, so callers can catch the missing-file case by
             ' type.
-            If Not File.Exists(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaItau.ret") Then
+            If Not File.Exists(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaItau.ret") Then
                 Throw New FileNotFoundException("Arquivo MotivoOcorrenciaItau.ret não encontrado.")
             End If
 
-            Dim objArquivo As New StreamReader(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaItau.ret")
+            Dim objArquivo As New StreamReader(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaItau.ret")
 
             Dim objListaMotivo As New List(Of clsMotivoItau)
 

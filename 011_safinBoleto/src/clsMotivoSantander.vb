@@ -58,12 +58,12 @@ Public Class clsMotivoSantander
         Try
 
             ' This throws FileNotFoundException, so callers can catch the missing-file case by
-            ' type. The path sits under the system drive root, for example C:\.
-            If Not File.Exists(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaSantander.ret") Then
+            ' type. The path sits under the root of the drive the program starts from, for example C:\.
+            If Not File.Exists(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaSantander.ret") Then
                 Throw New FileNotFoundException("Arquivo MotivoOcorrenciaSantander.ret não encontrado.")
             End If
 
-            Dim objArquivo As New StreamReader(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\MotivoOcorrenciaSantander.ret")
+            Dim objArquivo As New StreamReader(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\MotivoOcorrenciaSantander.ret")
 
             Dim objListaMotivo As New List(Of clsMotivoSantander)
 
