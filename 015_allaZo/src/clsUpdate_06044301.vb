@@ -854,7 +854,7 @@ Friend NotInheritable Class clsUpdate_06044301
             strSQL = " if not exists (select * from sysobjects T inner join syscolumns C on C.Id = T.id where T.name = 'TBREDUCAOZ' and T.type = 'U' and C.Name = 'StatusCalces')"
             strSQL += "  Begin"
             strSQL += "  alter table TBREDUCAOZ add StatusCalces Varchar(10) null"
-            strSQL += "  Create Index ITBREDUCAOZCALCES on TBMAT (Empresa, StatusCalces)"
+            strSQL += "  Create Index ITBREDUCAOZCALCES on TBREDUCAOZ (Empresa, StatusCalces)"
             strSQL += "  End"
             objRepositorio.sbExecutar(strSQL)
 
@@ -867,7 +867,7 @@ Friend NotInheritable Class clsUpdate_06044301
             strSQL = " if not exists (select * from sysobjects T inner join syscolumns C on C.Id = T.id where T.name = 'TBREDUCAOZ' and T.type = 'U' and C.Name = 'StatusVertis')"
             strSQL += "  Begin"
             strSQL += "  alter table TBREDUCAOZ add StatusVertis Varchar(10) null"
-            strSQL += "  Create Index ITBREDUCAOZVertis on TBMAT (Empresa, StatusVertis)"
+            strSQL += "  Create Index ITBREDUCAOZVertis on TBREDUCAOZ (Empresa, StatusVertis)"
             strSQL += "  End"
             objRepositorio.sbExecutar(strSQL)
 

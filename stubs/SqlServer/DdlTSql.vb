@@ -122,8 +122,9 @@ Friend Class DdlTSql
         Return fnNome(t, p_intPosicao)
     End Function
 
+    ''' <summary>The name as [name]: SQLite would take a "name" that matches no column for a text.</summary>
     Public Shared Function fnAspas(ByVal p_strNome As String) As String
-        Return """" & p_strNome.Replace("""", """""") & """"
+        Return "[" & p_strNome & "]"
     End Function
 
     Private Function fnTabela(ByVal p_strSql As String, ParamArray p_objValores() As Object) As DataTable
@@ -221,9 +222,10 @@ Friend Class DdlTSql
                 If k < e.Count AndAlso e(k).Texto = "(" Then k = CatalogoTSql.fnFecha(e, k) + 1
             ElseIf x.fnEh("ON") Then
                 k += 2
-            Else
-                ' NULL, ROWGUIDCOL, SPARSE, FOREIGN KEY before REFERENCES, ...
+            ElseIf x.fnEh("NULL", "ROWGUIDCOL", "SPARSE", "FOREIGN", "KEY", "CLUSTERED", "NONCLUSTERED", "ASC", "DESC") Then
                 k += 1
+            Else
+                Throw New SqlServerException(102, "Incorrect syntax near '" & x.Texto & "'.")
             End If
         End While
     End Sub

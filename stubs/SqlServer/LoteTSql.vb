@@ -265,7 +265,8 @@ Friend Class LoteTSql
                     ElseIf x.fnEh("ALTER") Then
                         blnContinua = objProximo IsNot Nothing AndAlso objProximo.fnEh("COLUMN")
                     ElseIf x.fnEh("DROP") Then
-                        blnContinua = objPrimeiro.fnEh("ALTER")
+                        ' ALTER TABLE t DROP CONSTRAINT / COLUMN / c (right after the table name).
+                        blnContinua = (objProximo IsNot Nothing AndAlso objProximo.fnEh("CONSTRAINT", "COLUMN")) OrElse (objPrimeiro.fnEh("ALTER") AndAlso p - intInicio <= 5)
                     ElseIf x.fnEh("OPEN", "CLOSE", "DEALLOCATE", "FETCH") Then
                         blnContinua = objProximo Is Nothing OrElse objProximo.Tipo <> "P"c OrElse objAnterior.Texto = "," OrElse objAnterior.Texto = "."
                     End If
