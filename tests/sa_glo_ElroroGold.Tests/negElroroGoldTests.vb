@@ -115,8 +115,8 @@ Public Class negElroroGoldTests
 
     <Fact>
     Public Sub Menu_chama_o_bloqueio_de_menus()
-        ' The permission 015 registers (06044301).
-        sbExecuta("Insert Into TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) Values (1, 'MENUADAPTA', 'CFGMNU', 'Configuração de menu Elroro.', 'Não', ' ', 'Não', 'Não')", New Dictionary(Of String, Object))
+        ' The permission 015 registers (06044301), when the update hasn't run yet.
+        sbExecuta("If Not Exists (Select * From TBAPM Where PROJETO = 'MENUADAPTA' And CODAPM = 'CFGMNU') Insert Into TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) Values (1, 'MENUADAPTA', 'CFGMNU', 'Configuração de menu Elroro.', 'Não', ' ', 'Não', 'Não')", New Dictionary(Of String, Object))
         Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
         objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
         Dim intNos As Integer = -1
@@ -138,6 +138,14 @@ Public Class negElroroGoldTests
         Assert.Equal({"sa_glo_MenuElroro.frmMenuElroro"}, lstTelas.ToArray)
         Assert.True(intNos > 0)
         Assert.Equal(1, intClasses)
+    End Sub
+
+    <Fact>
+    Public Sub Versao_do_banco_atualizada_na_partida()
+        ' The seed database stands before the first .NET update: the VB6 facade's stand-in hands the
+        ' update on to 015, which runs every script.
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        Assert.Equal("06.04.45.00", objNegocio.fnVerificaVersao(objNegocio.fnVerificaForce()))
     End Sub
 
 End Class
