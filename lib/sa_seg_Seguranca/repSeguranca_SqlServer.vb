@@ -151,6 +151,30 @@ Friend Class repSeguranca_SqlServer
         End Try
     End Function
 
+    ''' <summary>
+    ''' The tasks registered for a project (all of them when p_strCodigo is ""), Nothing when there
+    ''' is none.
+    ''' </summary>
+    Public Function fnConsultaTarefas(p_intEmpresa As Integer, p_strProjeto As String, p_strCodigo As String) As DataSet
+        Try
+            Dim dicParametros As New Dictionary(Of String, Object)
+            dicParametros.Add("@EMPRESA", p_intEmpresa)
+            dicParametros.Add("@PROJETO", p_strProjeto.Trim)
+            Comando = "Select EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE From TBAPM Where EMPRESA = @EMPRESA And PROJETO = @PROJETO"
+            If p_strCodigo.Trim <> "" Then
+                dicParametros.Add("@CODAPM", p_strCodigo.Trim)
+                Comando &= " And CODAPM = @CODAPM"
+            End If
+            Return objDados.fnExecutaComando(Comando, dicParametros)
+
+        Catch ex As BancoDados.ExcecaoBancoDados
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Return Nothing
+            Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Function
+
     Public Sub sbAlteraMenusMaisUtilizados(p_intEmpresa As Integer, p_strCodusr As String, p_strMenusXml As String)
         Try
             Dim dicParametros As New Dictionary(Of String, Object)
