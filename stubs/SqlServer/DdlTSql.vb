@@ -461,6 +461,7 @@ Friend Class DdlTSql
             Dim objNova As New TabelaTSql With {.Nome = strNome}
             sbElemento(objNova, t.GetRange(i + 2, t.Count - i - 2))
             Dim objNovaColuna As ColunaTSql = objNova.Colunas(0)
+            sbVerificaValores(strNome, objNovaColuna)
             sbRecria(strNome, Sub(objTabela)
                                   Dim objColuna As ColunaTSql = objTabela.fnColuna(objNovaColuna.Nome)
                                   If objColuna Is Nothing Then Throw New SqlServerException(4924, "ALTER TABLE ALTER COLUMN failed because column '" & objNovaColuna.Nome & "' does not exist in table '" & strNome & "'.")
@@ -489,6 +490,24 @@ Friend Class DdlTSql
                               End Sub, True)
         End If
         ' CHECK / NOCHECK CONSTRAINT, ENABLE / DISABLE TRIGGER: SQLite keeps every constraint and trigger on.
+    End Sub
+
+    ''' <summary>ALTER COLUMN to a shorter text or a smaller decimal fails, as on SQL Server, when a stored value
+    ''' does not fit (8152 truncation, 8115 overflow).</summary>
+    Private Sub sbVerificaValores(ByVal p_strTabela As String, ByVal p_objColuna As ColunaTSql)
+        Dim strBase As String = fnBase(p_objColuna.Tipo)
+        Dim strTamanho() As String = If(p_objColuna.Tipo.Contains("("), p_objColuna.Tipo.Substring(p_objColuna.Tipo.IndexOf("(") + 1).TrimEnd(")"c).Split(","c), {})
+        If fnDefinicao(p_strTabela).fnColuna(p_objColuna.Nome) Is Nothing OrElse strTamanho.Length = 0 Then Return
+        Dim strColuna As String = fnAspas(p_objColuna.Nome)
+        Dim strTeste As String = Nothing
+        If strTextos.Contains(strBase) Then
+            strTeste = "length(" & strColuna & ") > " & CInt(strTamanho(0))
+        ElseIf strBase = "decimal" OrElse strBase = "numeric" Then
+            strTeste = "abs(" & strColuna & ") >= 1e" & (CInt(strTamanho(0)) - If(strTamanho.Length > 1, CInt(strTamanho(1)), 0))
+        End If
+        If strTeste Is Nothing OrElse fnTabela("SELECT 1 FROM " & fnAspas(p_strTabela) & " WHERE " & strTeste & " LIMIT 1").Rows.Count = 0 Then Return
+        If strTextos.Contains(strBase) Then Throw New SqlServerException(8152, "String or binary data would be truncated.")
+        Throw New SqlServerException(8115, "Arithmetic overflow error converting numeric to data type numeric.")
     End Sub
 
     Private Sub sbAdiciona(ByVal p_strTabela As String, ByVal e As List(Of TokenTSql), ByVal p_blnSemVerificar As Boolean)
