@@ -25,7 +25,9 @@ GO
 INSERT INTO TBSEG (EMPRESA, CODUSR, NOMUSR, PSWUSR, CLASUSR, CODGER) VALUES (1, 'ADMIN', 'Administrador', 'ADMIN', 'A', 0)
 GO
 
--- Permissions the parts check that 015 does not insert, open to class A.
+-- Permissions the parts check that 015 does not insert (PJOLEFOR RELFORCOMP/RELFORVEN and
+-- CALNOTEC DESCIT/DESCMAX only come after a failing insert in 06044500, so they never arrive),
+-- open to class A.
 
 INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'CALNOTEC', 'ANAFAT', 'Análise de faturamento NFC-e', 'Não', 'A', 'Não', 'Não')
 GO
@@ -81,6 +83,36 @@ GO
 INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'XMLNFE', 'NFESIM', 'Importação do XML da NF-e', 'Não', 'A', 'Não', 'Não')
 GO
 
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'CALNOTEC', 'DESCIT', 'Desconto no item acima do limite', 'Não', 'A', 'Não', 'Não')
+GO
+
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'CALNOTEC', 'DESCMAX', 'Desconto acima do limite', 'Não', 'A', 'Não', 'Não')
+GO
+
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'LOGORDEMSERVICO', 'ALTCLI', 'Alterar o cliente da ordem de serviço', 'Não', 'A', 'Não', 'Não')
+GO
+
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'PJOLEFOR', 'RELFORCOMP', 'Relatório de fornecedores por compra', 'Não', 'A', 'Não', 'Não')
+GO
+
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'PJOLEFOR', 'RELFORVEN', 'Relatório de fornecedores por venda', 'Não', 'A', 'Não', 'Não')
+GO
+
+
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'PJOLEFOR', 'RELFORCOMP', 'Rel de Melhores Fornec por Compra', 'Não', 'A', 'Não', 'Não')
+GO
+
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'PJOLEFOR', 'RELFORVEN', 'Rel de Melhores Fornec por Venda', 'Não', 'A', 'Não', 'Não')
+GO
+
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'CALNOTEC', 'DESCIT', 'Desconto no item da NFCE', 'Não', 'A', 'Não', 'Não')
+GO
+
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'CALNOTEC', 'DESCMAX', 'Desconto máximo na NFCE', 'Não', 'A', 'Não', 'Não')
+GO
+
+INSERT INTO TBAPM (EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES (1, 'LOGORDEMSERVICO', 'ALTCLI', 'Alterar cliente da ordem de serviço', 'Não', 'A', 'Não', 'Não')
+GO
 
 -- Menu tree of company 1: an entry for each menu Chamada that reaches one of the parts.
 INSERT INTO SATBGLO_MENUADAPTA (EMPRESA, MENU, DATACRIACAO, HORACRIACAO, DATAALTERACAO, HORAALTERACAO, USUARIOALTERACAO)
