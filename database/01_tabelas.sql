@@ -171,6 +171,49 @@ CREATE TABLE TBHNFNE (
 )
 GO
 
+-- Lots of an item. 015 (06044001) creates this table only when it is missing, without the ID
+-- that the parts (010) and 015's own view VWMULTIPLOESTOQUE join on: the table stood before
+-- the updates, with ID.
+CREATE TABLE SATBGLD_MATLOTE (
+    ID int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    EMPRESA int NOT NULL,
+    CODITEM varchar(20) NOT NULL,
+    NUMLOTE varchar(20) NOT NULL,
+    SERIE varchar(20) NULL,
+    DATAFAB varchar(8) NOT NULL,
+    DATAVAL varchar(8) NULL,
+    QTDITATU float NOT NULL,
+    QTDITBLOQ float NOT NULL,
+    IDENDERECO int NULL,
+    USUARIO varchar(30) NOT NULL,
+    DATA varchar(8) NOT NULL,
+    HORA varchar(6) NOT NULL,
+    STATUS varchar(7) NOT NULL DEFAULT ('ATIVO'),
+    CONSTRAINT SAIDTBMATLOTE UNIQUE (EMPRESA, CODITEM, NUMLOTE, SERIE, IDENDERECO)
+)
+GO
+
+-- Items of a service order. 015 (06044301) creates this table only when it is missing, without
+-- SITUACAOSERIE and UTILIZADO, which 018 reads and writes: the table stood before the updates
+-- with them. 015 adds NUMEROLACRE.
+CREATE TABLE SATBLOG_ORDEMSERVICO_ITM (
+    IDORDEMSERVICO int NOT NULL,
+    CODITEM varchar(20) NOT NULL,
+    DESCRICAO varchar(700) NOT NULL,
+    NUMEROSERIE varchar(30) NOT NULL,
+    SITUACAOLACRE varchar(15) NOT NULL,
+    QUANTIDADE decimal(10,3) NOT NULL,
+    DTINC varchar(8) NOT NULL,
+    HRINC varchar(6) NOT NULL,
+    DTATU varchar(8) NOT NULL,
+    HRATU varchar(6) NOT NULL,
+    USUARIO varchar(50) NOT NULL,
+    SITUACAOSERIE varchar(15) NULL,
+    UTILIZADO varchar(3) NULL,
+    CONSTRAINT CNS_SATBLOG_ORDEMSERVICO_ITM_SITUACAOLACRE CHECK (SITUACAOLACRE = 'REGULAR' OR SITUACAOLACRE = 'IRREGULAR' OR SITUACAOLACRE = 'SEM LACRE')
+)
+GO
+
 CREATE TABLE ADATBCAD_FAIXA_FLEX (
     CODTABELA varchar(20) NULL,
     EMPRESA smallint NULL
@@ -577,7 +620,6 @@ CREATE TABLE TBCREDT (
 )
 GO
 
--- PERCICMS is renamed ALIQUOTA by 06044001.
 CREATE TABLE TBCUP (
     CODITEM varchar(20) NULL,
     CODMAT varchar(20) NULL,
