@@ -3,14 +3,15 @@ Imports Configuracao
 Imports Selbetec
 
 ''' <summary>
-''' The licence check of 002 as the start calls it: CInicio.Fprocessa, then CInicio.Fativar against
-''' the licence server stand-in, which listens at the address of 002's setting.
+''' The licence check of 002 as the start calls it: CInicio.Fprocessa, and through 014's
+''' fnVerificaLicencaLocal the activation against the licence server stand-in, which listens at the
+''' address of 002's setting.
 ''' </summary>
 Public Class CInicioTests
     Private Const CNPJ As String = "11222333000181"
     Private Const PRODUTO As String = "0002 - Gold"
 
-    ' The activation reads the database version (TBADA) through the SQL Server stand-in.
+    ' Company 1 (CNPJ above) and the database version come from the SQL Server stand-in.
     Shared Sub New()
         Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "Selbetec.Tests", Guid.NewGuid.ToString("N")))
         Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
@@ -20,6 +21,23 @@ Public Class CInicioTests
     Private Function fnArquivoInexistente() As String
         ' Built as 014 builds it: folder, "\SSTI", product code, company, ".lic".
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")) & "\SSTI00021.lic"
+    End Function
+
+    ''' <summary>Clicks, in each form that opens meanwhile, the button with one of the texts.</summary>
+    Private Function fnResponde(p_strBotoes() As String, p_fnChama As Func(Of String)) As String
+        Dim tmrResponde As New Timer With {.Interval = 300}
+        AddHandler tmrResponde.Tick, Sub()
+                                         For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                             Dim btnAlvo As Button = frmTela.Controls.OfType(Of Button).FirstOrDefault(Function(b) p_strBotoes.Contains(b.Text.Replace("&", "")))
+                                             If btnAlvo IsNot Nothing Then btnAlvo.PerformClick()
+                                         Next
+                                     End Sub
+        tmrResponde.Start()
+        Try
+            Return p_fnChama()
+        Finally
+            tmrResponde.Dispose()
+        End Try
     End Function
 
     <Fact>
@@ -36,13 +54,15 @@ Public Class CInicioTests
     End Sub
 
     <Fact>
-    Public Sub Fativar_AtivacaoAutomatica_ServidorRecusa()
+    Public Sub fnVerificaLicencaLocal_AtivacaoAutomaticaRecusada_Responde99()
         Dim objServidor As New Licenca.ServidorLicenca("http://127.0.0.1:5555/")
         objServidor.Iniciar()
         Try
-            Dim objLicenca As New CInicio
-            objLicenca.Fprocessa(CNPJ, PRODUTO, fnArquivoInexistente())
-            Dim strResposta As String = objLicenca.Fativar(1)
+            Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+            objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+
+            ' No licence file under /Elroro: Yes to "deseja ativar agora?", then the automatic activation.
+            Dim strResposta As String = fnResponde({"Yes", "Automática"}, Function() objNegocio.fnVerificaLicencaLocal())
 
             Assert.StartsWith("99 - ATENÇÃO", strResposta)
             Assert.Contains(CNPJ, strResposta)
