@@ -5,7 +5,6 @@
 -- duplicate-key handling. Batches are separated by lines holding only GO.
 
 -- Version of the database schema. 015 allaZo (repPririLio) reads and stores the version in
--- Version of the database schema. 015 allaZo (repPririLio) reads and stores the version in
 -- the row SISTEMA = 'BANCO_C'; 002 Selbetec reads the same row.
 CREATE TABLE TBADA (
     SISTEMA varchar(20) NOT NULL,
@@ -373,7 +372,10 @@ CREATE TABLE TBBAN (
     IDCOBR varchar(20) NULL,
     INSTRUCAO varchar(1000) NULL,
     IOC numeric(18,4) NULL,
+    MENSAGEM varchar(1000) NULL,
     MOEDA varchar(20) NULL,
+    MORA numeric(18,4) NULL,
+    MULTA numeric(18,4) NULL,
     NOMAGE varchar(20) NULL,
     NOMBCO varchar(20) NULL,
     NOSSONUM varchar(20) NULL,
@@ -381,6 +383,7 @@ CREATE TABLE TBBAN (
     PRAZOPROT varchar(20) NULL,
     SERVICO varchar(20) NULL,
     TPCTA varchar(20) NULL,
+    TPMORA varchar(1) NULL,
     CONSTRAINT PK_TBBAN PRIMARY KEY (EMPRESA, CODAGE, CODBCO, CODCTA)
 )
 GO
@@ -620,6 +623,7 @@ CREATE TABLE TBCREDT (
 )
 GO
 
+-- PERCICMS is renamed ALIQUOTA by 06044001.
 CREATE TABLE TBCUP (
     CODITEM varchar(20) NULL,
     CODMAT varchar(20) NULL,
