@@ -54,6 +54,18 @@ Public Class CInicioTests
     End Sub
 
     <Fact>
+    Public Sub Fprocessa_ArquivoQueNaoSeLe_RespondeErro()
+        Dim strPasta As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strPasta)
+        File.WriteAllText(Path.Combine(strPasta, "SSTI00021.lic"), "00")
+
+        ' The error is also shown in a message box, answered Ok.
+        Dim strResposta As String = fnResponde({"OK", "Ok"}, Function() New CInicio().Fprocessa(CNPJ, PRODUTO, strPasta & "\SSTI00021.lic"))
+
+        Assert.StartsWith("99 - Erro", strResposta)
+    End Sub
+
+    <Fact>
     Public Sub fnVerificaLicencaLocal_AtivacaoAutomaticaRecusada_Responde99()
         Dim objServidor As New Licenca.ServidorLicenca("http://127.0.0.1:5555/")
         objServidor.Iniciar()
