@@ -59,7 +59,7 @@ Friend NotInheritable Class CatalogoTSql
             "CASE WHEN m.type = 'view' THEN 'V' WHEN m.name LIKE 'sys%' THEN 'S' ELSE 'U' END AS type, 0 AS parent_obj, 1 AS uid, 0 AS category " &
             "FROM sqlite_master m WHERE m.type IN ('table', 'view') AND m.name NOT LIKE 'sqlite%' " &
             "UNION ALL SELECT MIN(m.rowid), CASE WHEN instr(m.name, '$') > 0 THEN substr(m.name, 1, instr(m.name, '$') - 1) ELSE m.name END, 'TR', 'TR', " &
-            "(SELECT t.rowid FROM sqlite_master t WHERE t.type = 'table' AND t.name = m.tbl_name), 1, 0 FROM sqlite_master m WHERE m.type = 'trigger' GROUP BY 2 " &
+            "(SELECT t.rowid FROM sqlite_master t WHERE t.type = 'table' AND t.name = m.tbl_name), 1, 0 FROM sqlite_master m WHERE m.type = 'trigger' AND m.name NOT LIKE '%$NU$%' GROUP BY 2 " &
             "UNION ALL SELECT id, nome, tipo, CASE WHEN tipo IN ('PK', 'UQ') THEN 'K' ELSE tipo END, tabela_id, 1, 0 FROM (" & strRestricao & ")",
         "CREATE VIEW syscolumns AS SELECT id, name COLLATE TSQL AS name, cid + 1 AS colid, cid + 1 AS colorder, " & strTipo & " AS xtype, " & strTipo & " AS xusertype, " &
             strTamanho & " AS length, CASE WHEN b IN ('decimal', 'numeric') THEN IFNULL(a1, 18) WHEN b = 'float' THEN 53 WHEN b IN ('int', 'integer') THEN 10 WHEN b = 'smallint' THEN 5 ELSE 0 END AS xprec, " &

@@ -430,6 +430,7 @@ Friend Class DdlTSql
         Next
         sbSqlite(fnSqlCriacao(objTabela, objTabela.Nome))
         sbGravaRestricoes(objTabela)
+        sbUnicosComNulos(objTabela)
     End Sub
 
     ''' <summary>SELECT ... INTO new FROM ...: the new table from the query's columns and rows.</summary>
@@ -551,7 +552,8 @@ Friend Class DdlTSql
         Dim lstAntigas As List(Of String) = objTabela.Colunas.Select(Function(c) c.Nome).ToList
         p_sbAltera(objTabela)
         Dim lstComuns As List(Of String) = objTabela.Colunas.Select(Function(c) c.Nome).Where(Function(c) lstAntigas.Exists(Function(a) a.Equals(c, StringComparison.OrdinalIgnoreCase))).ToList
-        Dim dtDependentes As DataTable = fnTabela("SELECT sql FROM sqlite_master WHERE type IN ('index', 'trigger') AND tbl_name = @p0 AND sql IS NOT NULL ORDER BY type", objTabela.Nome)
+        Dim dtDependentes As DataTable = fnTabela("SELECT sql FROM sqlite_master WHERE type IN ('index', 'trigger') AND tbl_name = @p0 AND sql IS NOT NULL AND name NOT LIKE '%$NU$%' ORDER BY type", objTabela.Nome)
+        Dim lstUnicos As List(Of String()) = fnTabela("SELECT m.name, (SELECT group_concat(i.name, ',') FROM pragma_index_info(m.name) i) FROM sqlite_master m WHERE m.type = 'index' AND m.tbl_name = @p0 AND m.sql LIKE 'CREATE UNIQUE%'", objTabela.Nome).Rows.Cast(Of DataRow).Select(Function(r) {CStr(r(0)), If(IsDBNull(r(1)), "", CStr(r(1)))}).ToList
         Dim strNova As String = objTabela.Nome & "$nova"
         Dim strColunas As String = String.Join(", ", lstComuns.Select(Function(c) fnAspas(c)))
         sbSqlite(fnSqlCriacao(objTabela, strNova))
@@ -580,6 +582,10 @@ Friend Class DdlTSql
             End Try
         Next
         sbGravaRestricoes(objTabela)
+        sbUnicosComNulos(objTabela)
+        For Each strUnico As String() In lstUnicos
+            If fnNomeReal("index", strUnico(0), False) IsNot Nothing Then sbUnicoComNulos(objTabela.Nome, strUnico(0), strUnico(1).Split(","c).ToList)
+        Next
     End Sub
 
     ''' <summary>sp_rename. SQLite checks every view and trigger when a name changes; SQL Server leaves them as
@@ -637,6 +643,8 @@ Friend Class DdlTSql
                 If dt.Rows.Count = 0 Then Throw New SqlServerException(3701, "Cannot drop the " & strTipo & " '" & If(p_strTabela = "", "", p_strTabela & ".") & p_strNome & "', because it does not exist or you do not have permission.")
                 For Each objLinha As DataRow In dt.Rows
                     sbSqlite("DROP " & strTipo.ToUpperInvariant & " " & fnAspas(CStr(objLinha(0))))
+                    sbSqlite("DROP TRIGGER IF EXISTS " & fnAspas(CStr(objLinha(0)) & "$NU$I"))
+                    sbSqlite("DROP TRIGGER IF EXISTS " & fnAspas(CStr(objLinha(0)) & "$NU$U"))
                 Next
             Case Else
                 Throw New SqlServerException(3701, "Cannot drop the " & strTipo & " '" & p_strNome & "', because it does not exist or you do not have permission.")
@@ -667,9 +675,31 @@ Friend Class DdlTSql
         Next
         Try
             sbSqlite("CREATE " & If(blnUnico, "UNIQUE ", "") & "INDEX " & fnAspas(strFisico) & " ON " & fnAspas(strTabela) & " (" & String.Join(", ", lstColunas) & ")")
+            If blnUnico Then sbUnicoComNulos(strTabela, strFisico, LoteTSql.fnDivide(t.GetRange(i + 1, intFim - i - 1)).Select(Function(e) e(0).Nome).ToList)
         Catch ex As SqliteException When ex.Message.Contains("UNIQUE")
             Throw New SqlServerException(1505, "The CREATE UNIQUE INDEX statement terminated because a duplicate key was found for the object name 'dbo." & strTabela & "' and the index name '" & strIndice & "'.", ex)
         End Try
+    End Sub
+
+    Private Sub sbUnicosComNulos(ByVal p_objTabela As TabelaTSql)
+        For Each objRestricao As RestricaoTSql In p_objTabela.Restricoes.Where(Function(r) r.Tipo = "UQ")
+            sbUnicoComNulos(p_objTabela.Nome, objRestricao.Nome, objRestricao.Colunas)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' SQL Server's unique keys take NULL as one value (a second row with the same NULLs is a duplicate); SQLite's
+    ''' take every NULL as new. A key with a nullable column gets row triggers ([key]$NU$I, $U) that refuse such a
+    ''' row with SQLite's own duplicate-key text.
+    ''' </summary>
+    Private Sub sbUnicoComNulos(ByVal p_strTabela As String, ByVal p_strChave As String, ByVal p_lstColunas As List(Of String))
+        Dim lstNulas As List(Of String) = fnDefinicao(p_strTabela).Colunas.Where(Function(c) Not c.NaoNulo AndAlso p_lstColunas.Exists(Function(n) n.Equals(c.Nome, StringComparison.OrdinalIgnoreCase))).Select(Function(c) c.Nome).ToList
+        If lstNulas.Count = 0 Then Return
+        Dim strIgual As String = String.Join(" AND ", p_lstColunas.Select(Function(c) "x." & fnAspas(c) & " IS NEW." & fnAspas(c)))
+        Dim strNula As String = String.Join(" OR ", lstNulas.Select(Function(c) "NEW." & fnAspas(c) & " IS NULL"))
+        Dim strErro As String = "SELECT RAISE(ABORT, 'UNIQUE constraint failed: " & (p_strTabela & "." & String.Join(", " & p_strTabela & ".", p_lstColunas)).Replace("'", "''") & "'); END"
+        sbSqlite("CREATE TRIGGER IF NOT EXISTS " & fnAspas(p_strChave & "$NU$I") & " BEFORE INSERT ON " & fnAspas(p_strTabela) & " WHEN (" & strNula & ") AND EXISTS (SELECT 1 FROM " & fnAspas(p_strTabela) & " x WHERE " & strIgual & ") BEGIN " & strErro)
+        sbSqlite("CREATE TRIGGER IF NOT EXISTS " & fnAspas(p_strChave & "$NU$U") & " BEFORE UPDATE ON " & fnAspas(p_strTabela) & " WHEN (" & strNula & ") AND EXISTS (SELECT 1 FROM " & fnAspas(p_strTabela) & " x WHERE " & strIgual & " AND x.rowid <> OLD.rowid) BEGIN " & strErro)
     End Sub
 
     Private Sub sbCriaVisao(ByVal t As List(Of TokenTSql))
