@@ -45,6 +45,20 @@ Public Class negbancoTests
         negbanco.sbAbriTelaConsulta(1, "ADMIN")
         tmrLe.Stop()
         Assert.Equal(1, intLinhas)
+
+        ' The maintenance screen shows the account it is given.
+        Dim strNome As String = Nothing
+        Dim tmrManutencao As New Timer With {.Interval = 300}
+        AddHandler tmrManutencao.Tick, Sub()
+                                           For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                               If strNome Is Nothing Then strNome = frmTela.Controls.Find("txtNomeBanco", True).First.Text
+                                               frmTela.Close()
+                                           Next
+                                       End Sub
+        tmrManutencao.Start()
+        negbanco.sbAbrirTelaAtualizacao(1, "ADMIN", objNegocio.fnConsulta01(1, "237", "1234", "55555").Single)
+        tmrManutencao.Stop()
+        Assert.Equal("BANCO BRADESCO", strNome.Trim)
     End Sub
 
 End Class
