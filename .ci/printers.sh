@@ -10,9 +10,9 @@ if ! dpkg -s $PACOTES >/dev/null 2>&1; then
   apt-get update -qq
   apt-get install -y -qq --no-install-recommends $PACOTES >/dev/null
 fi
-# every job to one folder, whoever prints it
+# every job to one folder, whoever prints it, each in a file of its own (the job id leads the name)
 sed -i -e 's|^#\?Out .*|Out /var/spool/cups-pdf/ANONYMOUS|' -e 's|^#\?AnonDirName .*|AnonDirName /var/spool/cups-pdf/ANONYMOUS|' \
-       -e 's|^#\?AnonUMask .*|AnonUMask 0000|' /etc/cups/cups-pdf.conf
+       -e 's|^#\?AnonUMask .*|AnonUMask 0000|' -e 's|^#\?Label .*|Label 2|' /etc/cups/cups-pdf.conf
 mkdir -p /var/spool/cups-pdf/ANONYMOUS && chmod 1777 /var/spool/cups-pdf/ANONYMOUS
 if ! lpstat -r 2>/dev/null | grep -q "is running"; then
   mkdir -p /run/cups
