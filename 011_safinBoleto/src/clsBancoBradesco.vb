@@ -489,8 +489,8 @@ Public Class clsBancoBradesco
             _objBoletoImp.TipoCodigo = p_objBoleto.TipoCodigo
             _objBoletoImp.NumeroDuplicata = p_objBoleto.NumeroDuplicata
 
-            _objBoletoImp.DataEmissao = fnConverterData(p_objBoleto.DataEmissao)
-            _objBoletoImp.DataVencimento = fnConverterData(p_objBoleto.DataVencimento)
+            _objBoletoImp.DataEmissao = fnConverterData(CDate(p_objBoleto.DataEmissao))
+            _objBoletoImp.DataVencimento = fnConverterData(CDate(p_objBoleto.DataVencimento))
             _objBoletoImp.Valor = p_objBoleto.ValorDocumento
             _objBoletoImp.ValorLiquido = p_objBoleto.ValorLiquido
             _objBoletoImp.SituacaoDoBoleto = "E"

@@ -315,8 +315,8 @@ Public Class clsBancoItau
             objBoleto.DigitoDaConta = p_objBanco.DigitoConta
             objBoleto.TipoCodigo = p_objBoleto.TipoCodigo
             objBoleto.NumeroDuplicata = p_objBoleto.NumeroDuplicata
-            objBoleto.DataEmissao = Globais.fnConverterData(p_objBoleto.DataEmissao)
-            objBoleto.DataVencimento = Globais.fnConverterData(p_objBoleto.DataVencimento)
+            objBoleto.DataEmissao = Globais.fnConverterData(CDate(p_objBoleto.DataEmissao))
+            objBoleto.DataVencimento = Globais.fnConverterData(CDate(p_objBoleto.DataVencimento))
             objBoleto.Valor = p_objBoleto.Valor
             objBoleto.ValorLiquido = p_objBoleto.ValorLiquido
             objBoleto.SituacaoDoBoleto = "E"

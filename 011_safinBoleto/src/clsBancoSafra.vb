@@ -497,8 +497,8 @@ Public Class clsBancoSafra
 
             objBoletoImp.TipoCodigo = p_objBoleto.TipoCodigo
             objBoletoImp.NumeroDuplicata = p_objBoleto.NumeroDuplicata
-            objBoletoImp.DataEmissao = Globais.fnConverterData(p_objBoleto.DataEmissao)
-            objBoletoImp.DataVencimento = Globais.fnConverterData(p_objBoleto.DataVencimento)
+            objBoletoImp.DataEmissao = Globais.fnConverterData(CDate(p_objBoleto.DataEmissao))
+            objBoletoImp.DataVencimento = Globais.fnConverterData(CDate(p_objBoleto.DataVencimento))
             objBoletoImp.Valor = p_objBoleto.ValorDocumento
             objBoletoImp.ValorLiquido = p_objBoleto.ValorLiquido
             objBoletoImp.SituacaoDoBoleto = "E"

@@ -852,8 +852,8 @@ Public Class clsBancoSantander
             objDadosBoleto.DigitoDaConta = p_objBanco.DigitoConta
             objDadosBoleto.TipoCodigo = p_objBoleto.TipoCodigo
             objDadosBoleto.NumeroDuplicata = p_objBoleto.NumeroDuplicata
-            objDadosBoleto.DataEmissao = Globais.fnConverterData(p_objBoleto.DataEmissao)
-            objDadosBoleto.DataVencimento = Globais.fnConverterData(p_objBoleto.DataVencimento)
+            objDadosBoleto.DataEmissao = Globais.fnConverterData(CDate(p_objBoleto.DataEmissao))
+            objDadosBoleto.DataVencimento = Globais.fnConverterData(CDate(p_objBoleto.DataVencimento))
             'Pegar o valor liquido da duplicata
             objDadosBoleto.Valor = p_objBoleto.ValorDocumento
             objDadosBoleto.ValorLiquido = p_objBoleto.ValorLiquido
