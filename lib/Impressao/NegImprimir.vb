@@ -45,12 +45,13 @@ Public Class NegImprimir
             Using objDocumento As PrintDocument = fnDocumento(p_objImpressao)
                 objDocumento.PrinterSettings.PrintToFile = True
                 If Environment.OSVersion.Platform = PlatformID.Unix Then
-                    ' Aqui o PrintDocument grava PostScript, que o ps2pdf (Ghostscript) converte.
+                    ' Aqui o PrintDocument grava PostScript, que o ps2pdf (Ghostscript) converte; o ps2pdf
+                    ' recebe o caminho com as barras daqui (o MONO_IOMAP não alcança outro processo).
                     Dim strPostScript As String = Path.GetTempFileName()
                     Try
                         objDocumento.PrinterSettings.PrintFileName = strPostScript
                         objDocumento.Print()
-                        Using objProcesso As Process = Process.Start(New ProcessStartInfo("ps2pdf", """" & strPostScript & """ """ & p_strCaminho & """") With {.UseShellExecute = False, .RedirectStandardError = True})
+                        Using objProcesso As Process = Process.Start(New ProcessStartInfo("ps2pdf", """" & strPostScript & """ """ & p_strCaminho.Replace("\"c, Path.DirectorySeparatorChar) & """") With {.UseShellExecute = False, .RedirectStandardError = True})
                             Dim strErro As String = objProcesso.StandardError.ReadToEnd()
                             objProcesso.WaitForExit()
                             If objProcesso.ExitCode <> 0 Then Throw New IOException("ps2pdf: " & strErro)
