@@ -20,7 +20,8 @@ Public Class Tradutor
         AddressOf fnTop,
         AddressOf fnOutput,
         AddressOf fnCreateTable,
-        AddressOf fnConcatenacao}
+        AddressOf fnConcatenacao,
+        AddressOf fnComparacaoNumerica}
 
     ''' <summary>Words that start a new statement in a batch written without separators.</summary>
     Public Shared ReadOnly InicioComando As New List(Of String) From {"SELECT", "INSERT", "UPDATE", "DELETE", "CREATE", "ALTER", "DROP", "TRUNCATE"}
@@ -449,6 +450,19 @@ Public Class Tradutor
                 p_lst(i).Texto = "||"
                 intForcado = intFimDireito + 1
             End If
+        Next
+        Return p_lst
+    End Function
+
+    ''' <summary>A text function compared with a number (SUBSTRING(...) = 1234): SQL Server converts the text to a
+    ''' number, so the function goes through CAST(... AS NUMERIC).</summary>
+    Private Shared Function fnComparacaoNumerica(ByVal p_lst As List(Of Token), ByVal p_objBanco As BancoArquivo) As List(Of Token)
+        For i As Integer = p_lst.Count - 2 To 2 Step -1
+            If Not p_lst(i).fnSimbolo("=") OrElse p_lst(i + 1).Tipo <> enmTipoToken.Numero OrElse Not p_lst(i - 1).fnSimbolo(")") Then Continue For
+            Dim intAbre As Integer = fnAbertura(p_lst, i - 1)
+            If intAbre < 1 OrElse Not fnOperandoEsquerdo(p_lst, i - 1, p_objBanco).GetValueOrDefault Then Continue For
+            p_lst.InsertRange(i, fnTokens("AS NUMERIC)"))
+            p_lst.InsertRange(intAbre - 1, fnTokens("CAST("))
         Next
         Return p_lst
     End Function
