@@ -428,13 +428,16 @@ Public Class negFinBoleto
 
     ''' <summary>
     ''' Due-date factor: days from 7 Oct 1997 (the VB literal is month/day/year). Example: 3 Jul
-    ''' 2000 gives 1000. Earlier dates give negative values.
+    ''' 2000 gives 1000. Earlier dates give negative values. The factor has four digits: after 9999
+    ''' (21 Feb 2025) it starts again at 1000, so 22 Feb 2025 gives 1000.
     ''' </summary>
     Private Function fnCalcularFatorVencimento(p_dtaData As Date) As Long
         Try
             Dim dataBase As Date = #10/7/1997#
 
-            Return DateDiff(DateInterval.Day, dataBase, p_dtaData)
+            Dim lngFator As Long = DateDiff(DateInterval.Day, dataBase, p_dtaData)
+            If lngFator > 9999 Then lngFator = (lngFator - 10000) Mod 9000 + 1000
+            Return lngFator
         Catch ex As Exception
             Throw
         End Try

@@ -34,7 +34,7 @@ Public Class negFinBoletoTests
         objDados.sbExecutaComando("Insert Into TBDUPTP (EMPRESA, CODIGO, DESCRICAO) Values (1, '1', 'DUPLICATA')", False)
         objDados.sbExecutaComando("Insert Into TBDUP (EMPRESA, DTEMISS, NUMDUP, TPCODIGO, TPDUP, ACCDOC, CODIGO, DTVENCTO, DTPRORR, NUMNF, SITDUP, VALDUP, VALTOTAL, " &
                                   "VALDESCCOND, VALDESC, VALABATEM, VALOUTDED, VALMULTA, VALJUROS, VALMORADIA, VALPARCIAL, VALOUTACR) " &
-                                  "Values (1, '20241101', '000123', 1, 1, 55, '10', '20241210', '', 55, '0', 150.75, 150.75, 0, 0, 0, 0, 0, 0, 0, 0, 0)", False)
+                                  "Values (1, '20241101', '000123', 1, 1, 55, '10', '20261231', '', 55, '0', 150.75, 150.75, 0, 0, 0, 0, 0, 0, 0, 0, 0)", False)
         objDados.sbFechaBanco()
     End Sub
 
@@ -62,7 +62,11 @@ Public Class negFinBoletoTests
         Assert.Equal("42", fnValor("Select NOSSONUM From TBBAN Where EMPRESA = 1 And CODBCO = '237'"))
         Assert.Equal("00000000042", fnValor("Select NossoNum From SATBFIN_BOLETO Where Empresa = 1 And NumDup = '000123'"))
         Assert.Equal("85", fnValor("Select TIPOREG From TBDUPEX Where EMPRESA = 1 And NUMDUP = '000123'"))
-        Assert.Equal(44, fnValor("Select CodBarra From SATBFIN_BOLETO Where Empresa = 1 And NumDup = '000123'").Length)
+        ' Código de barras de 44 dígitos: banco, moeda, DV, fator de vencimento (31/12/2026 dá 1677, depois de 9999 o fator
+        ' recomeça em 1000) e valor.
+        Dim strCodigoBarras As String = fnValor("Select CodBarra From SATBFIN_BOLETO Where Empresa = 1 And NumDup = '000123'")
+        Assert.Equal(44, strCodigoBarras.Length)
+        Assert.Equal("16770000015075", strCodigoBarras.Substring(5, 14))
         Dim strPdf As String = Assert.Single(Directory.GetFiles(strPastaPdf, "*.pdf"))
         Assert.StartsWith("000123_CLIENTE DE TESTE_", Path.GetFileName(strPdf))
         Assert.Empty(objNegocio.fnConsultarDuplicatas(New clsFiltrosBoleto, False))
@@ -84,7 +88,7 @@ Public Class negFinBoletoTests
         Assert.Equal("0090123400567895", strLinhas(1).Substring(21, 16))
         Assert.Equal("00000000042", strLinhas(1).Substring(70, 11))
         Assert.Equal("000123", strLinhas(1).Substring(110, 6))
-        Assert.Equal("101224", strLinhas(1).Substring(120, 6))
+        Assert.Equal("311226", strLinhas(1).Substring(120, 6))
         Assert.Equal("0000000015075", strLinhas(1).Substring(126, 13))
         Assert.Equal("0100012345678909CLIENTE DE TESTE", strLinhas(1).Substring(218, 32))
         Assert.Equal("000002", strLinhas(1).Substring(394, 6))
