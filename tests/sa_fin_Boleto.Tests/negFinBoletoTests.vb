@@ -121,4 +121,17 @@ Public Class negFinBoletoTests
         Assert.StartsWith("06-", fnValor("Select OcorrenciaRetorno From SATBFIN_REMESSA Where Empresa = 1 And NossoNum = '00000000042'"))
     End Sub
 
+    ''' <summary>As três telas do menu (negTelas) abrem com as contas da empresa no combo de bancos.</summary>
+    <Fact>
+    Public Sub Telas_abrem_com_as_contas_da_empresa()
+        For Each frmTela As Form In New Form() {New frmBoleto(1, "TESTE"), New frmRemessa(1, "TESTE"), New frmRetorno(1, "TESTE")}
+            frmTela.Show()
+            Application.DoEvents()
+            Dim cbxBanco As ComboBox = CType(frmTela.Controls.Find("cbxBanco", True).Single, ComboBox)
+            Assert.Contains(cbxBanco.Items.Cast(Of Object), Function(i) i.ToString.StartsWith("237-BRADESCO - ag. 1234"))
+            Assert.True(frmTela.Visible)
+            frmTela.Close()
+        Next
+    End Sub
+
 End Class
