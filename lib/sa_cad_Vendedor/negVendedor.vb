@@ -47,6 +47,13 @@ Public Class negVendedor
     End Function
 
     ''' <summary>
+    ''' Every seller of the company (an empty list when there is none).
+    ''' </summary>
+    Public Function fnConsulta01(p_intEmpresa As Integer) As List(Of basVendedor)
+        Return fnConsulta01(p_intEmpresa, 0)
+    End Function
+
+    ''' <summary>
     ''' The seller of the company with the code, or Nothing when there is none.
     ''' </summary>
     Public Function fnConsultaUnico(p_intEmpresa As Integer, p_lngCodvend As Long) As basVendedor
