@@ -154,6 +154,9 @@ VALUES (1, '<Menu><ID>0</ID><Numero>0</Numero><Nome>ROOT</Nome><Atalho></Atalho>
     <Menu><ID>42</ID><Numero>0.7.2</Numero><Nome>Melhores fornecedores por venda</Nome><Atalho></Atalho><Imagem>Vazio</Imagem><ImagemAlternativa></ImagemAlternativa><Cor>#FF0F62AC</Cor><Duplo>false</Duplo><Chamada>MNUCAD_FOR_RELATORIOS_VENDA</Chamada><QtdUsos>0</QtdUsos><SubMenus></SubMenus><Classes></Classes></Menu>
     <Menu><ID>43</ID><Numero>0.7.3</Numero><Nome>Produtos sem movimentação</Nome><Atalho></Atalho><Imagem>Vazio</Imagem><ImagemAlternativa></ImagemAlternativa><Cor>#FF0F62AC</Cor><Duplo>false</Duplo><Chamada>MNUGER_PRODSEMMOVIMENTACAO</Chamada><QtdUsos>0</QtdUsos><SubMenus></SubMenus><Classes></Classes></Menu>
   </SubMenus><Classes></Classes></Menu>
+  <Menu><ID>44</ID><Numero>0.8</Numero><Nome>Fiscal</Nome><Atalho></Atalho><Imagem>Estrutura</Imagem><ImagemAlternativa></ImagemAlternativa><Cor>#FF0F62AC</Cor><Duplo>false</Duplo><Chamada></Chamada><QtdUsos>0</QtdUsos><SubMenus>
+    <Menu><ID>45</ID><Numero>0.8.1</Numero><Nome>Escrituração fiscal (Sintegra)</Nome><Atalho></Atalho><Imagem>Vazio</Imagem><ImagemAlternativa></ImagemAlternativa><Cor>#FF0F62AC</Cor><Duplo>false</Duplo><Chamada>MNULOG_FISCAL_ESCRITURACAO</Chamada><QtdUsos>0</QtdUsos><SubMenus></SubMenus><Classes></Classes></Menu>
+  </SubMenus><Classes></Classes></Menu>
 </SubMenus><Classes></Classes></Menu>
 ', '20260101', '000000', '20260101', '000000', 'ADMIN')
 GO

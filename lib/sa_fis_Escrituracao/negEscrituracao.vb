@@ -121,7 +121,7 @@ Public Class negEscrituracao
     ''' </summary>
     Public Sub sbChamaTelaEscrituracao(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String)
         Try
-            Dim objTipo As Type = Reflection.Assembly.LoadFrom(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(negEscrituracao).Assembly.Location), "sa_fis_Sintegra.dll")).GetType("sa_fis_Sintegra.negSintegra", True)
+            Dim objTipo As Type = Reflection.Assembly.LoadFrom(IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(negEscrituracao).Assembly.CodeBase).LocalPath), "sa_fis_Sintegra.dll")).GetType("sa_fis_Sintegra.negSintegra", True)
             CallByName(Activator.CreateInstance(objTipo, p_intEmpresa, p_strUsuario), "sbAbreTela", CallType.Method, p_intEmpresa, p_strUsuario)
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, p_strUsuario)

@@ -112,4 +112,23 @@ Public Class negSintegraTests
         Assert.Contains("Nota 1234567: produto P2 sem NCM.", objMarco.Criticas)
     End Sub
 
+    <Fact>
+    Public Sub Menu_fiscal_abre_a_tela_do_Sintegra()
+        ' The menu's MNULOG_FISCAL_ESCRITURACAO creates negEscrituracao with no arguments and calls this; a timer
+        ' closes the modal screen (or the error message shown instead).
+        Dim lstTelas As New List(Of String)
+        Dim tmrFecha As New Windows.Forms.Timer With {.Interval = 500}
+        AddHandler tmrFecha.Tick, Sub()
+                                      For Each frmTela As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList
+                                          lstTelas.Add(frmTela.GetType.FullName)
+                                          frmTela.Close()
+                                      Next
+                                  End Sub
+        tmrFecha.Start()
+        Call New sa_fis_Escrituracao.negEscrituracao().sbChamaTelaEscrituracao(1, "ADMIN")
+        tmrFecha.Stop()
+
+        Assert.Equal({"sa_fis_Sintegra.frmGerarSintegra"}, lstTelas)
+    End Sub
+
 End Class
