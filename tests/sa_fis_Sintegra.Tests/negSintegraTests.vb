@@ -18,8 +18,10 @@ Public Class negSintegraTests
         Config.IN_Banco = "Sintegra"
         Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
         Dim objDados As New Dados
-        ' Movement types: 1 an entry, 2 an exit, both NF-e (model 55).
+        ' Movement types: 1 an entry, 2 an exit, both NF-e (model 55); 3 an entry of a freight bill (model 57).
         objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC) Values (1, '1', '1', '55', '1')")
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC) Values (1, '3', '1', '57', '1')")
+        objDados.sbExecutaComando("Insert Into TBTRA (EMPRESA, CODTRANSP, CGCCPF) Values (1, 30, '11111111000191')")
         objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC) Values (1, '2', '2', '55', '1')")
         objDados.sbExecutaComando("Insert Into TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF, INSCESTAD, UF) Values (1, 10, 'FORNECEDOR', '98765432000110', '123456789', 'MG')")
         objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, RAZSOCIAL, CGCCPF, INSCESTAD, UF) Values (1, 20, 'CLIENTE', '12.345.678/0001-95', '', 'SP')")
@@ -30,7 +32,8 @@ Public Class negSintegraTests
         ' Documents: (seq, movement, TIPOFC, participant, note, issue date, entry/exit date, status).
         For Each objDoc In {New Object() {1, 1, "0", 10, 1234567, "20240305", "20240306", "1"},
                             New Object() {2, 2, "1", 20, 55, "20240310", "", "2"},
-                            New Object() {3, 2, "1", 20, 56, "20240401", "", "1"}}
+                            New Object() {3, 2, "1", 20, 56, "20240401", "", "1"},
+                            New Object() {4, 3, "2", 30, 789, "20240315", "", "1"}}
             objDados.sbExecutaComando("Insert Into TBDOC (EMPRESA, SEQ, TPMOV, TIPOFC, CODFC, NUMNF, SERIENF, DTEMDOC, DTESDOC, STATUS, UF, RESFRETE) " &
                                       "Values (1, @Seq, @TpMov, @TipoFC, @CodFC, @NumNF, '1', @Emissao, @EntSai, @Status, 'SP', '0')",
                                       New Dictionary(Of String, Object) From {{"@Seq", objDoc(0)}, {"@TpMov", objDoc(1)}, {"@TipoFC", objDoc(2)}, {"@CodFC", objDoc(3)},
@@ -40,7 +43,8 @@ Public Class negSintegraTests
         For Each objItem In {New Object() {1, 1, "P1", 1102, 18, "000", 10, 1000, 1000, 180, 1200, 36},
                              New Object() {1, 2, "P2", 1102, 0, "040", 2, 234.5, 0, 0, 0, 0},
                              New Object() {2, 1, "P1", 5102, 18, "000", 1, 100, 100, 18, 0, 0},
-                             New Object() {3, 1, "P1", 5102, 18, "000", 1, 100, 100, 18, 0, 0}}
+                             New Object() {3, 1, "P1", 5102, 18, "000", 1, 100, 100, 18, 0, 0},
+                             New Object() {4, 1, "FRETE", 1352, 12, "000", 1, 50, 50, 6, 0, 0}}
             objDados.sbExecutaComando("Insert Into TBDOCIT (EMPRESA, SEQ, ITEM, CODMAT, CODMAT2, NATOPER, PERCICMS, SITTRIB, QTDMAT, VALTOTAL, BASEICMS, VALICMS, BASEICMSS, VALICMSS) " &
                                       "Values (1, @Seq, @Item, @Mat, @Mat, @CFOP, @Aliq, @CST, @Qtd, @Valor, @Base, @ICMS, @BaseST, @ST)",
                                       New Dictionary(Of String, Object) From {{"@Seq", objItem(0)}, {"@Item", objItem(1)}, {"@Mat", objItem(2)}, {"@CFOP", objItem(3)},
@@ -63,7 +67,7 @@ Public Class negSintegraTests
     Public Sub Gera_o_arquivo_do_periodo_com_os_registros_de_126_posicoes()
         Dim strLinhas As String() = fnGerar(False)
 
-        Assert.Equal({"10", "11", "50", "50", "50", "53", "53", "54", "54", "75", "75", "90"}, strLinhas.Select(Function(l) l.Substring(0, 2)))
+        Assert.Equal({"10", "11", "50", "50", "50", "53", "53", "54", "54", "70", "75", "75", "90"}, strLinhas.Select(Function(l) l.Substring(0, 2)))
         Assert.All(strLinhas, Sub(l) Assert.Equal(126, l.Length))
         ' 10: company, period, original file; 11: address and the user as contact.
         Assert.Equal("1011222333000181ISENTO        EMPRESA EXEMPLO LTDA               SAO PAULO                     SP00000000002024030120240331331", strLinhas(0))
@@ -77,9 +81,11 @@ Public Class negSintegraTests
         Assert.Equal("5398765432000110123456789     20240306SP551  2345671102T000000012000000000000036000000000000000N" & Space(30), strLinhas(5))
         Assert.Equal("5498765432000110551  2345671102000001000000000000P1000000100000000001000000000000000000000001000000000001200000000000000001800", strLinhas(7))
         Assert.Equal("5498765432000110551  2345671102040002000000000000P2000000020000000000234500000000000000000000000000000000000000000000000000000", strLinhas(8))
+        ' 70: the freight bill from the carrier (CIF), with the note's totals.
+        Assert.Equal("7011111111000191ISENTO        20240315SP571  00078913520000000005000000000000050000000000000060000000000000000000000000000001N", strLinhas(9))
         ' 75: one per product over the period; 90: the counts (99 counts every line, itself included).
-        Assert.Equal("752024030120240331000000000000P184713012NOTEBOOK                                             UN    000001800000000000000000000", strLinhas(9))
-        Assert.Equal("9011222333000181ISENTO        1000000001110000000150000000035300000002540000000275000000029900000012".PadRight(125) & "1", strLinhas(11))
+        Assert.Equal("752024030120240331000000000000P184713012NOTEBOOK                                             UN    000001800000000000000000000", strLinhas(10))
+        Assert.Equal("9011222333000181ISENTO        10000000011100000001500000000353000000025400000002700000000175000000029900000013".PadRight(125) & "1", strLinhas(12))
     End Sub
 
     <Fact>
