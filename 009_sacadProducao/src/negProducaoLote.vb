@@ -215,7 +215,7 @@ Public Class negProducaoLote
         End Try
     End Sub
     ''' <summary>
-    ''' The header is saved first, by update or insert, and then each unit with its components.
+    ''' The header is saved first, by update or insert, then each unit with its components, then the pool of components not yet distributed.
     ''' </summary>
     Public Sub sbSalvarLote()
         Try
@@ -224,6 +224,13 @@ Public Class negProducaoLote
                 Dim objNegItem = New negProducaoItem(Config.Empresa, Config.Usuario)
                 For Each item In objLoteCarregado.Itens
                     objNegItem.sbPersistirExtendido(item)
+                Next
+                ' The pool is replaced as a unit's components are: all deleted, then reinserted numbered 1..n.
+                Dim objNegNaoDist = New negProducaoNaoDistribuidos(Config.Empresa, Config.Usuario)
+                objNegNaoDist.sbDeletar(objLoteCarregado.Empresa, objLoteCarregado.Idlote)
+                For I = 0 To objLoteCarregado.NaoDistribuidos.Count - 1
+                    objLoteCarregado.NaoDistribuidos(I).Idperiferico = I + 1
+                    objNegNaoDist.sbInserir(objLoteCarregado.NaoDistribuidos(I))
                 Next
             Else
                 Throw New Exception("Nenhum lote carregado.")
@@ -1024,7 +1031,7 @@ Public Class negProducaoLote
                     objDocumento.Totitens = objDocumento.Itens.Count
                     intResultado = fnInsereDoc(objDocumento)
                     If intResultado = 0 Then
-                        Throw New Exception("Erro na inserção do documento de entrada.")
+                        Throw New Exception("Erro na inserção do documento de saída.")
                     End If
 
                     Dim objNegMatLote As New sa_cad_Produto.negMaterialLote(Config.Empresa, Config.Usuario)
@@ -1145,9 +1152,8 @@ Public Class negProducaoLote
                     ' single lookup serves every unit.
                     Dim objEQ = objNegEquivalencia.fnConsulta03(Config.Empresa, objLoteCarregado.Codmat)
                     Dim objListaLote As New List(Of basDocumentoLotes)
-                    ' One document line is written per unit in Itens, with quantity 1. No status
-                    ' filter is applied in this loop.
-                    For Each item In objLoteCarregado.Itens
+                    ' One document line is written per unit in Itens that was not cancelled, with quantity 1.
+                    For Each item In objLoteCarregado.Itens.FindAll(Function(i) i.Status.Trim.ToUpper <> "CANCELADO")
                         Dim objItem = item
                         '-------------------------------------------- Item ----------------------------------------------------------------
                         objDocumento.Itens.Add(New basItemDocumento)
@@ -1221,7 +1227,7 @@ Public Class negProducaoLote
                     objDocumento.Totitens = objDocumento.Itens.Count
                     intResultado = fnInsereDoc(objDocumento)
                     If intResultado = 0 Then
-                        Throw New Exception("Erro na inserção do documento de saída.")
+                        Throw New Exception("Erro na inserção do documento de entrada.")
                     End If
 
                     For Each Lote In objListaLote
