@@ -61,4 +61,33 @@ Public Class negbancoTests
         Assert.Equal("BANCO BRADESCO", strNome.Trim)
     End Sub
 
+    <Fact>
+    Public Sub Contatos_da_conta_gravados()
+        ' The maintenance screen's Contatos button opens them with the key "bank-branch" and type 4.
+        Dim tmrContatos As New Timer With {.Interval = 300}
+        Dim blnGravou As Boolean = False
+        AddHandler tmrContatos.Tick, Sub()
+                                         For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                             Dim grdContatos As DataGridView = frmTela.Controls.OfType(Of DataGridView).FirstOrDefault
+                                             If grdContatos IsNot Nothing AndAlso Not blnGravou Then
+                                                 CType(grdContatos.DataSource, DataTable).Rows.Add("MARIA", "COBRANCA", "GERENTE", "11", "33334444", "12", "")
+                                                 blnGravou = True
+                                                 Dim btnSalvar As Button = frmTela.Controls.OfType(Of Button).First(Function(btn) btn.Text = "Salvar")
+                                                 frmTela.BeginInvoke(New Action(AddressOf btnSalvar.PerformClick))
+                                             Else
+                                                 frmTela.Close()
+                                             End If
+                                         Next
+                                     End Sub
+        tmrContatos.Start()
+        sa_cad_CadastroGeral.negContato.sbAbrirTelaContatos(1, "ADMIN", "237-01234", 23701234, "BRADESCO", "4")
+        tmrContatos.Stop()
+
+        Dim objDados As New BancoDados.Dados
+        Dim drwContato As DataRow = objDados.fnExecutaComando("Select SEQ, NOME, TELEFONE1 From TBCON Where EMPRESA = 1 And TIPO = '4' And CODIGO = '237-01234'").Tables(0).Rows.Cast(Of DataRow).Single
+        objDados.sbFechaBanco()
+        Assert.Equal("MARIA", drwContato.Item("NOME"))
+        Assert.Equal("33334444", drwContato.Item("TELEFONE1"))
+    End Sub
+
 End Class
