@@ -371,6 +371,7 @@ Friend Class frmConsulta
 				Call negbanco.sbAbrirTelaAtualizacao(Config.Empresa, Config.Usuario, objBancoSelecionado)
 				'Atualiza a lista de bancos após atualização
 				objBancoResumo = objNegocio.fnConsultaResumoEmpresa(intEmpresa)
+				objBinding.DataSource = objBancoResumo
 			End If
 
 		Catch excecao As Exception
