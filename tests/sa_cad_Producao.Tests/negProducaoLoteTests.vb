@@ -113,4 +113,24 @@ Public Class negProducaoLoteTests
         Assert.DoesNotContain(objConsulta.fnConsultaParametrizada(negProducaoLote.enmTipoPesquisa.IdLote, intLote.ToString, New List(Of String) From {"CONCLUIDO", "FINALIZADO"}, False, Now, Now), Function(l) l.Idlote = intLote)
     End Sub
 
+    <Fact>
+    Public Sub Etiquetas_uma_por_unidade_com_o_produto_e_a_serie_de_cada_componente()
+        Dim strPasta As String = Path.Combine(Path.GetTempPath, "sa_cad_Producao.Tests", Guid.NewGuid.ToString("N"))
+        Environment.SetEnvironmentVariable("ZOLEMATET_DIR", strPasta)
+        Dim objNegocio = fnNovoLote(2)
+        objNegocio.sbAdicionarPeriferico("HD01", 1)
+        objNegocio.LoteCarregado.Itens(0).Perifericos(0).Serie = "SN-0001"
+        objNegocio.LoteCarregado.Itens(1).Perifericos(0).Serie = "SN-0002"
+
+        objNegocio.sbGerarEtiquetas(objNegocio.LoteCarregado.Itens)
+
+        Dim strEtiquetas = Directory.GetFiles(strPasta).OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f)).ToList
+        Assert.Equal(2, strEtiquetas.Count)
+        For I = 0 To 1
+            Assert.Contains("^FDPC01^FS", strEtiquetas(I))
+            Assert.Contains("^FDDISCO 1TB^FS", strEtiquetas(I))
+            Assert.Contains("^FDSN-000" & (I + 1) & "^FS", strEtiquetas(I))
+        Next
+    End Sub
+
 End Class
