@@ -276,8 +276,8 @@ Public Class frmRelatorioMelhoresFornecedoresPorCompra
                                 MostraMsg.sbMsgOk("Arquivo de impressão gerado com sucesso!", "Fornecedores por Compra", 5)
                             Else
                                 MostraMsg.sbFinalizaMsgAguarde()
-                                sfdTipoDeArquivo.Filter = "Exel(*.csv)|.csv"
-                                sfdTipoDeArquivo.ShowDialog()
+                                sfdTipoDeArquivo.Filter = "Exel(*.csv)|*.csv"
+                                If sfdTipoDeArquivo.ShowDialog() = DialogResult.OK Then
 
                                 ' OpenFile creates the chosen file. The stream is closed right
                                 ' away so that sbGerarTXT can write to the same path.
@@ -288,6 +288,7 @@ Public Class frmRelatorioMelhoresFornecedoresPorCompra
                                 ' export writes them apart from the rows.
                                 negRelatorioFornecedoresPorCompra.sbGerarTXT(basRelatorioFornecedoresPorCompra, strCaminhoeArquivo, ";"c, intQtdTorentaTrotas, fnFormataValorMonetario(strValorTotalSetado, True, False))
                                 MostraMsg.sbMsgOk("Arquivo Gerado com Sucesso", "Fornecedores por Compra", 5)
+                                End If
                             End If
 
                         Else
