@@ -43,8 +43,33 @@ Public Class RelatoriosTests
                                       New Dictionary(Of String, Object) From {{"@Seq", objItem(0)}, {"@Item", objItem(1)}, {"@Mat", objItem(2)}, {"@Unit", objItem(3)},
                                                                               {"@Qtd", objItem(4)}, {"@Desc", objItem(5)}, {"@ST", objItem(6)}})
         Next
+        ' Movement types: 2 and 4 are entries, 5 an exit (FLGES "2").
+        For Each strTipo In {"2,1", "4,", "5,2"}
+            objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES) Values (1, @Codigo, @ES)",
+                                      New Dictionary(Of String, Object) From {{"@Codigo", strTipo.Split(","c)(0)}, {"@ES", strTipo.Split(","c)(1)}})
+        Next
         objDados.sbFazCommit()
         objDados.sbFechaBanco()
+    End Sub
+
+    <Fact>
+    Public Sub Menu_abre_as_telas_dos_dois_relatorios()
+        ' The menu creates negRelatoriosGerenciais(Empresa, Usuario) and calls these; a timer closes the modal screens.
+        Dim lstTelas As New List(Of String)
+        Dim tmrFecha As New Timer With {.Interval = 500}
+        AddHandler tmrFecha.Tick, Sub()
+                                      For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                          lstTelas.Add(frmTela.GetType.Name)
+                                          frmTela.Close()
+                                      Next
+                                  End Sub
+        tmrFecha.Start()
+        Dim objMenu As New negRelatoriosGerenciais(1, "ADMIN")
+        objMenu.sbChamarTelaMelhoresFornecedoresPorCompra(1, "ADMIN")
+        objMenu.sbChamarTelaMelhoresFornecedoresPorVenda(1, "ADMIN")
+        tmrFecha.Stop()
+
+        Assert.Equal({"frmRelatorioMelhoresFornecedoresPorCompra", "frmRelatorioMelhoresFornecedoresPorVenda"}, lstTelas)
     End Sub
 
     <Fact>
@@ -71,6 +96,14 @@ Public Class RelatoriosTests
         Assert.Equal({"FORNECEDOR VINTE", "FORNECEDOR DEZ", "FORNECEDOR INEXISTENTE"}, lstRelatorio.Select(Function(r) r.Fornecedor))
         ' The seller range (TBDOC.VENDEDOR) narrows the documents.
         Assert.Equal({10}, New negMelhoresFornecedoresPorVenda().fnConsulta01(5, "2,4", "20240101", "20240131", "1", "2", "", "").Select(Function(r) r.Codigo))
+    End Sub
+
+    <Fact>
+    Public Sub Captura_de_tipos_de_movimento_de_entrada_para_compra_e_de_saida_para_venda()
+        ' The purchase screen asks (True, False), the sales screen (False, True).
+        Dim objTipos As New sa_cad_TipoMovimento.negTipoMovimento(1, "ADMIN")
+        Assert.Equal({"2", "4"}, objTipos.fnConsultaCaptura(True, False).Select(Function(t) t.Codigo))
+        Assert.Equal({"5"}, objTipos.fnConsultaCaptura(False, True).Select(Function(t) t.Codigo))
     End Sub
 
     Private Shared Function fnRelatorioCompra() As basRelatorioFornecedoresPorCompra
