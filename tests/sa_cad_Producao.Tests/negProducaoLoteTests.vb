@@ -114,6 +114,26 @@ Public Class negProducaoLoteTests
     End Sub
 
     <Fact>
+    Public Sub Serie_ja_usada_em_outro_lote_em_aberto_e_recusada_e_limpa()
+        Dim objOutro = fnNovoLote(1)
+        objOutro.sbAdicionarPeriferico("HD01", 1)
+        objOutro.LoteCarregado.Itens(0).Perifericos(0).Serie = "SN-REPETIDA"
+        objOutro.sbSalvarLote()
+        Dim objNegocio = fnNovoLote(1)
+        objNegocio.sbAdicionarPeriferico("HD01", 1)
+        objNegocio.LoteCarregado.Itens(0).Perifericos(0).Serie = "sn-repetida"
+        objNegocio.sbSalvarLote()
+
+        Assert.Equal(objOutro.LoteCarregado.Idlote, Assert.Single(objNegocio.fnVerificaSeriesGlobal()).Idlote)
+        Assert.Equal("", objNegocio.LoteCarregado.Itens(0).Perifericos(0).Serie)
+
+        ' A cancelled lot no longer holds its series.
+        objOutro.sbCancelarLote("TESTE")
+        objNegocio.LoteCarregado.Itens(0).Perifericos(0).Serie = "SN-REPETIDA"
+        Assert.Empty(objNegocio.fnVerificaSeriesGlobal())
+    End Sub
+
+    <Fact>
     Public Sub Etiquetas_uma_por_unidade_com_o_produto_e_a_serie_de_cada_componente()
         Dim strPasta As String = Path.Combine(Path.GetTempPath, "sa_cad_Producao.Tests", Guid.NewGuid.ToString("N"))
         Environment.SetEnvironmentVariable("ZOLEMATET_DIR", strPasta)
