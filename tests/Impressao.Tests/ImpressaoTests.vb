@@ -51,7 +51,7 @@ Public Class ImpressaoTests
         For i = 1 To 120
             Threading.Thread.Sleep(500)
             strTexto = Directory.GetFiles(PASTA_PDF, "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
-                Select(Function(f) fnTextoDoPdf(f)).FirstOrDefault(Function(t) t.Contains("Melhores Fornecedores"))
+                Select(Function(f) fnTextoDoPdf(f)).FirstOrDefault(Function(t) t.Contains("Fornecedor Alfa"))
             If strTexto IsNot Nothing Then Exit For
         Next
         Assert.Contains("Relatorio dos 3 Melhores Fornecedores", strTexto)
