@@ -192,6 +192,44 @@ CREATE TABLE SATBGLD_MATLOTE (
 )
 GO
 
+-- Service orders. 015 (06044301) creates this table only when it is missing, without the columns
+-- that 018 reads and writes for the place of service, the scale inspection (IPEM), the note, the
+-- cost centre and the origin order: the table stood before the updates with them. 015 adds the
+-- document and order numbers, the forecast, the technician and the attendant, and the status rule.
+CREATE TABLE SATBLOG_ORDEMSERVICO (
+    EMPRESA smallint NOT NULL,
+    IDORDEMSERVICO int NOT NULL,
+    CODCLI int NOT NULL,
+    RETORNO varchar(3) NOT NULL,
+    CATEGORIA varchar(25) NOT NULL,
+    PROBLEMA varchar(5000) NOT NULL,
+    MATERIAL varchar(1000) NOT NULL,
+    STATUS varchar(25) NOT NULL,
+    DTINC varchar(8) NOT NULL,
+    HRINC varchar(6) NOT NULL,
+    DTATU varchar(8) NOT NULL,
+    HRATU varchar(6) NOT NULL,
+    USUARIO varchar(50) NOT NULL,
+    DTABERTURA varchar(8) NOT NULL,
+    HRABERTURA varchar(6) NOT NULL,
+    OSREF int NULL,
+    LOCREALIZSERV varchar(10) NULL,
+    IVENTARIO varchar(50) NULL,
+    FABRICANTE varchar(100) NULL,
+    MODELO varchar(100) NULL,
+    NUMEROPORTARIA varchar(50) NULL,
+    ETIQUETARETIRADA varchar(50) NULL,
+    LACRE01RETIRADO varchar(50) NULL,
+    LACRE02RETIRADO varchar(50) NULL,
+    ETIQUETAAFIXADA varchar(50) NULL,
+    LACRE01AFIXADO varchar(50) NULL,
+    LACRE02AFIXADO varchar(50) NULL,
+    OBSERVACAO varchar(5000) NULL,
+    CCUSTO int NULL,
+    OSORIGEM int NULL
+)
+GO
+
 -- Items of a service order. 015 (06044301) creates this table only when it is missing, without
 -- SITUACAOSERIE and UTILIZADO, which 018 reads and writes: the table stood before the updates
 -- with them. 015 adds NUMEROLACRE.
@@ -1436,7 +1474,25 @@ CREATE TABLE TBPEV (
     STATUS varchar(10) NULL,
     TOTITENS numeric(18,4) NULL,
     TPTRANS varchar(20) NULL,
-    VALPED numeric(18,4) NULL
+    VALPED numeric(18,4) NULL,
+    TPMOV int NULL,
+    NATOPER int NULL,
+    VALPRODUTO numeric(18,4) NULL,
+    HORAPED varchar(6) NULL,
+    DTVAL varchar(8) NULL,
+    DATASAI varchar(8) NULL,
+    USUARIO varchar(30) NULL,
+    RESFRETE varchar(1) NULL,
+    OBS varchar(500) NULL,
+    CODCIDADE int NULL,
+    SIMPLES varchar(3) NULL,
+    CIDADE varchar(100) NULL,
+    UF varchar(2) NULL,
+    PAIS varchar(50) NULL,
+    CEP varchar(8) NULL,
+    BAIRRO varchar(100) NULL,
+    STSCONF int NULL,
+    DTCANC varchar(8) NULL
 )
 GO
 
@@ -1446,7 +1502,21 @@ CREATE TABLE TBPEVIT (
     DSCMAT varchar(700) NULL,
     EMPRESA smallint NULL,
     NUMPED int NULL,
-    QTDMAT numeric(18,4) NULL
+    QTDMAT numeric(18,4) NULL,
+    ITEM int NULL,
+    UNDMAT varchar(6) NULL,
+    GRPMAT varchar(20) NULL,
+    VALUNIT numeric(18,4) NULL,
+    VALITEM numeric(18,4) NULL,
+    VALDESC numeric(18,4) NULL,
+    VALTOTAL numeric(18,4) NULL,
+    PERCICMS numeric(18,4) NULL,
+    SITTRIB varchar(3) NULL,
+    CODSITTRIB varchar(3) NULL,
+    NATOPER int NULL,
+    PRECOVENDA int NULL,
+    STSCONF int NULL,
+    OBSCONF varchar(200) NULL
 )
 GO
 
@@ -1477,7 +1547,11 @@ CREATE TABLE TBPNF (
     NFEMISS varchar(20) NULL,
     RECEMISS varchar(20) NULL,
     TIPODOC varchar(20) NULL,
-    TPSERCOM int NULL
+    TPSERCOM int NULL,
+    EMITE varchar(20) NULL,
+    FLGDUP varchar(20) NULL,
+    FLGFC varchar(20) NULL,
+    TIPOPEDIDO varchar(20) NULL
 )
 GO
 

@@ -75,7 +75,7 @@ Public Class frmConsultarOrdemServico
             End Select
 
         Catch ex As Exception
-            sbMsgErro(ex, Usuario)
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub sbSoValor_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCodOS.KeyPress, txtCliente.KeyPress, txtCodProduto.KeyPress, txtTecnico.KeyPress
@@ -98,7 +98,7 @@ Public Class frmConsultarOrdemServico
         Try
             sbSelecionaTudo(sender)
         Catch ex As Exception
-            sbMsgErro(ex, Usuario)
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub frmConsultarOrdemServico_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
@@ -112,14 +112,14 @@ Public Class frmConsultarOrdemServico
                 ConsultarOS()
             End If
         Catch ex As Exception
-            sbMsgErro(ex, Usuario)
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub frmConsultarOrdemServico_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             sbCarregarTela()
         Catch ex As Exception
-            sbMsgErro(ex, Usuario)
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub grdConsulta_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdConsulta.CellDoubleClick
@@ -137,14 +137,14 @@ Public Class frmConsultarOrdemServico
                 End If
             End If
         Catch ex As Exception
-            sbMsgErro(ex, Usuario)
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub btnConsultar_Click(sender As Object, e As EventArgs) Handles btnConsultar.Click
         Try
             ConsultarOS()
         Catch ex As Exception
-            sbMsgErro(ex, Usuario)
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub txtCodProduto_KeyDown(sender As Object, e As KeyEventArgs) Handles txtCodProduto.KeyDown
@@ -170,7 +170,7 @@ Public Class frmConsultarOrdemServico
                 dtAberturaFinal.Enabled = False
             End If
         Catch ex As Exception
-            sbMsgErro(ex, Usuario)
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub txtTecnico_KeyDown(sender As Object, e As KeyEventArgs) Handles txtTecnico.KeyDown
@@ -181,14 +181,14 @@ Public Class frmConsultarOrdemServico
                     sbCarregarTecnico()
             End Select
         Catch ex As Exception
-            sbMsgErro(ex, Usuario)
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
     Private Sub btnImprimir_Click(sender As Object, e As EventArgs) Handles btnImprimir.Click
         Try
             sbImprimirOS()
         Catch ex As Exception
-            sbMsgErro(ex, Usuario)
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
 
@@ -200,8 +200,8 @@ Public Class frmConsultarOrdemServico
             ' ConsultarOS reads each combo's SelectedItem and adds six-cell rows.
             sbMontaGrid()
             Titulo.sbAlteraMensagem(1, "Versão: " & System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileVersion)
-            Titulo.sbAlteraMensagem(2, "Operador: " & Usuario)
-            Titulo.Empresa = Empresa
+            Titulo.sbAlteraMensagem(2, "Operador: " & Configuracao.Config.Usuario)
+            Titulo.Empresa = Configuracao.Config.Empresa
             ' The screen opens already filtered to the last seven days and already searched. For
             ' example, opened on the 10th, the range runs from the 3rd to the 10th.
             subCarregaSemanaAnterior()
@@ -415,7 +415,7 @@ Public Class frmConsultarOrdemServico
     Private Sub sbCarregaTelaAltera(p_idOrdem As String)
         Try
 
-            fnChamarTelaCadastro(Empresa, Usuario, p_idOrdem)
+            fnChamarTelaCadastro(Configuracao.Config.Empresa, Configuracao.Config.Usuario, p_idOrdem)
 
         Catch ex As Exception
             Throw
@@ -453,7 +453,7 @@ Public Class frmConsultarOrdemServico
     End Sub
     Public Sub sbCarregarTecnico()
         Try
-            Dim objVendedor As basVendedor = fnChamaTelaConsulta(Empresa, Usuario, True)
+            Dim objVendedor As basVendedor = fnChamaTelaConsulta(Configuracao.Config.Empresa, Configuracao.Config.Usuario, True)
             If objVendedor IsNot Nothing Then
                 txtTecnico.Text = objVendedor.Codvend
             End If

@@ -1917,7 +1917,7 @@ Public Class negordemServico
                                     'pegando data
                                     Me.strGuardaDatas(i) = sa_log_OrdemServico.negordemServico.fnFormatarData(frmCondPag.GuardaDatas(i))
                                     'pegando valor parcelado
-                                    Me.dblGuardaValParc(i) = frmCondPag.ValorParcelado(i)
+                                    Me.dblGuardaValParc(i) = frmCondPag.ValParc(i)
                                 Next
                             Else
                                 'pegando quantidade de dias
@@ -1964,7 +1964,7 @@ Public Class negordemServico
                                             'pegando data
                                             Me.strGuardaDatas1(i) = sa_log_OrdemServico.negordemServico.fnFormatarData(frmCondPag.GuardaDatas(i))
                                             'pegando valor da parcela
-                                            Me.dblGuardaValParc1(i) = frmCondPag.ValorParcelado(i)
+                                            Me.dblGuardaValParc1(i) = frmCondPag.ValParc(i)
                                         Next
                                     Else
                                         'pegando quantidade de dias

@@ -433,9 +433,7 @@ Friend Class repordemServico_SqlServer
             Comando &= " ON T1.IDORDEMSERVICO = T4.IDORDEMSERVICO"
         End If
 
-        If Config.GLO_ConfiguracaoOS.OficinaSelecionada = "SIM" Then
-            Comando &= " LEFT JOIN satbctb_ccusto T5 on T1.ccusto = T5.CCusto"
-        End If
+        Comando &= " LEFT JOIN satbctb_ccusto T5 on T1.ccusto = T5.CCusto"
         Comando &= wComando.Substring(0, wComando.Length - 3) & wComando2.Substring(0, wComando2.Length - 1)
 
         Try

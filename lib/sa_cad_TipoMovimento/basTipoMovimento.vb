@@ -11,5 +11,11 @@ Public Class basTipoMovimento
     Public Property Tipodoc As String = ""
     ''' <summary>The type's name; TBPNF holds none, so it stays empty.</summary>
     Public Property Descricao As String = ""
+    Public Property Emite As String = ""
+    Public Property Flgdup As String = ""
+    Public Property Flgfc As String = ""
+    Public Property Recemiss As String = ""
+    Public Property Tipopedido As String = ""
+    Public Property Tpsercom As String = ""
 
 End Class

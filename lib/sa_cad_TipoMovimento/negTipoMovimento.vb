@@ -47,13 +47,19 @@ Public Class negTipoMovimento
         Dim lstRetorno As New List(Of basTipoMovimento)
         Dim objDados As New Dados()
         Try
-            Dim strComando As String = "Select CODIGO, FLGES, NFEMISS, TIPODOC From TBPNF Where EMPRESA = @Empresa and CODIGO = @Codigo"
+            Dim strComando As String = "Select CODIGO, FLGES, NFEMISS, TIPODOC, EMITE, FLGDUP, FLGFC, RECEMISS, TIPOPEDIDO, TPSERCOM From TBPNF Where EMPRESA = @Empresa and CODIGO = @Codigo"
             Dim dstConsulta As DataSet = objDados.fnExecutaComando(strComando, New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}, {"@Codigo", p_strCodigo.Trim}})
             For Each objLinha As DataRow In dstConsulta.Tables(0).Rows
                 lstRetorno.Add(New basTipoMovimento With {.Codigo = objLinha("CODIGO").ToString.Trim,
                                                           .Flges = objLinha("FLGES").ToString.Trim,
                                                           .Nfemiss = objLinha("NFEMISS").ToString.Trim,
-                                                          .Tipodoc = objLinha("TIPODOC").ToString.Trim})
+                                                          .Tipodoc = objLinha("TIPODOC").ToString.Trim,
+                                                          .Emite = objLinha("EMITE").ToString.Trim,
+                                                          .Flgdup = objLinha("FLGDUP").ToString.Trim,
+                                                          .Flgfc = objLinha("FLGFC").ToString.Trim,
+                                                          .Recemiss = objLinha("RECEMISS").ToString.Trim,
+                                                          .Tipopedido = objLinha("TIPOPEDIDO").ToString.Trim,
+                                                          .Tpsercom = objLinha("TPSERCOM").ToString.Trim})
             Next
         Catch ex As ExcecaoBancoDados
             If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw
