@@ -18,37 +18,26 @@ Public Class negTipoMovimento
     ''' (FLGES "2") when p_blnSaida; all of them when both or neither are asked. Ordered by code.
     ''' </summary>
     Public Function fnConsultaCaptura(ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean) As List(Of basTipoMovimento)
-        Dim lstRetorno As New List(Of basTipoMovimento)
-        Dim objDados As New Dados()
-        Try
-            Dim strComando As String = "Select CODIGO, FLGES, NFEMISS, TIPODOC From TBPNF Where EMPRESA = @Empresa"
-            If p_blnEntrada And Not p_blnSaida Then strComando &= " and isnull(FLGES,'') <> '2'"
-            If p_blnSaida And Not p_blnEntrada Then strComando &= " and FLGES = '2'"
-            strComando &= " Order by CODIGO"
-            Dim dstConsulta As DataSet = objDados.fnExecutaComando(strComando, New Dictionary(Of String, Object) From {{"@Empresa", intEmpresa}})
-            For Each objLinha As DataRow In dstConsulta.Tables(0).Rows
-                lstRetorno.Add(New basTipoMovimento With {.Codigo = objLinha("CODIGO").ToString.Trim,
-                                                          .Flges = objLinha("FLGES").ToString.Trim,
-                                                          .Nfemiss = objLinha("NFEMISS").ToString.Trim,
-                                                          .Tipodoc = objLinha("TIPODOC").ToString.Trim})
-            Next
-        Catch ex As ExcecaoBancoDados
-            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw
-        Finally
-            objDados.sbFechaBanco()
-        End Try
-        Return lstRetorno
+        Dim strFiltro As String = ""
+        If p_blnEntrada And Not p_blnSaida Then strFiltro = " and isnull(FLGES,'') <> '2'"
+        If p_blnSaida And Not p_blnEntrada Then strFiltro = " and FLGES = '2'"
+        Return fnConsulta(strFiltro & " Order by CODIGO", New Dictionary(Of String, Object) From {{"@Empresa", intEmpresa}})
     End Function
 
     ''' <summary>
     ''' The company's movement types with the code (an empty list when there is none).
     ''' </summary>
     Public Function fnConsulta01(ByVal p_intEmpresa As Integer, ByVal p_strCodigo As String) As List(Of basTipoMovimento)
+        Return fnConsulta(" and CODIGO = @Codigo", New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}, {"@Codigo", p_strCodigo.Trim}})
+    End Function
+
+    ''' <summary>The TBPNF rows of @Empresa that the rest of the WHERE clause (p_strFiltro) keeps.</summary>
+    Private Function fnConsulta(ByVal p_strFiltro As String, ByVal p_dicParametros As Dictionary(Of String, Object)) As List(Of basTipoMovimento)
         Dim lstRetorno As New List(Of basTipoMovimento)
         Dim objDados As New Dados()
         Try
-            Dim strComando As String = "Select CODIGO, FLGES, NFEMISS, TIPODOC, EMITE, FLGDUP, FLGFC, RECEMISS, TIPOPEDIDO, TPSERCOM From TBPNF Where EMPRESA = @Empresa and CODIGO = @Codigo"
-            Dim dstConsulta As DataSet = objDados.fnExecutaComando(strComando, New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}, {"@Codigo", p_strCodigo.Trim}})
+            Dim strComando As String = "Select CODIGO, FLGES, NFEMISS, TIPODOC, EMITE, FLGDUP, FLGFC, RECEMISS, TIPOPEDIDO, TPSERCOM From TBPNF Where EMPRESA = @Empresa" & p_strFiltro
+            Dim dstConsulta As DataSet = objDados.fnExecutaComando(strComando, p_dicParametros)
             For Each objLinha As DataRow In dstConsulta.Tables(0).Rows
                 lstRetorno.Add(New basTipoMovimento With {.Codigo = objLinha("CODIGO").ToString.Trim,
                                                           .Flges = objLinha("FLGES").ToString.Trim,
