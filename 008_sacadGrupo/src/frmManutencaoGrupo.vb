@@ -305,8 +305,8 @@ Public Class frmManutencaoGrupo
             ' The version shown is the file version of the executing assembly.
             Titulo1.sbAlteraMensagem(1, "Versão: " & FileVersionInfo.GetVersionInfo(Reflection.Assembly.GetExecutingAssembly.Location).FileVersion)
             Titulo1.sbAlteraMensagem(2, "Operador: " & Configuracao.Config.Usuario)
-            sbCarregarTiposGrupo()
             sbCarregarGrid()
+            sbCarregarTiposGrupo()
         Catch ex As Exception
             Throw New Exception("Erro ao carregar tela.", ex)
         End Try
@@ -506,9 +506,8 @@ Public Class frmManutencaoGrupo
             intLista.Add(3)
             intLista.Add(4)
             intLista.ForEach(Sub(Item) cbGrupo.Items.Add(Item))
-            ' Setting the index already fires cbGrupo_SelectedIndexChanged. sbPesquisar therefore
-            ' runs once here, before sbCarregarGrid has added the bindings and the combo items,
-            ' and runs again at the end of sbCarregarGrid.
+            ' Setting the index fires cbGrupo_SelectedIndexChanged, so sbPesquisar runs again here,
+            ' after sbCarregarGrid has added the bindings and the combo items that it fills.
             cbGrupo.SelectedIndex = 0
         Catch ex As Exception
             Throw New Exception("Erro ao carregar tipo de grupos.", ex)
