@@ -95,18 +95,18 @@ Friend Class repClienteCB_SqlServer
             For x = 0 To p_Entrada.Tables(0).Rows.Count - 1
                 fnMontaRetorno.Add(New basClienteCB())
 
-                fnMontaRetorno(x).Empresa = IIf(p_Entrada.Tables(0).Rows(x)("EMPRESA").ToString() <> "", p_Entrada.Tables(0).Rows(x)("EMPRESA").ToString(), 0)
-                fnMontaRetorno(x).Codcliente = IIf(p_Entrada.Tables(0).Rows(x)("CODCLIENTE").ToString() <> "", p_Entrada.Tables(0).Rows(x)("CODCLIENTE").ToString(), 0)
-                fnMontaRetorno(x).Endereco = p_Entrada.Tables(0).Rows(x)("ENDERECO").ToString()
-                fnMontaRetorno(x).Bairro = p_Entrada.Tables(0).Rows(x)("BAIRRO").ToString()
-                fnMontaRetorno(x).Cidade = p_Entrada.Tables(0).Rows(x)("CIDADE").ToString()
-                fnMontaRetorno(x).Uf = p_Entrada.Tables(0).Rows(x)("UF").ToString()
-                fnMontaRetorno(x).Pais = p_Entrada.Tables(0).Rows(x)("PAIS").ToString()
-                fnMontaRetorno(x).Cep = p_Entrada.Tables(0).Rows(x)("CEP").ToString()
-                fnMontaRetorno(x).Cxapostal = p_Entrada.Tables(0).Rows(x)("CXAPOSTAL").ToString()
-                fnMontaRetorno(x).Codbco = p_Entrada.Tables(0).Rows(x)("CODBCO").ToString()
-                fnMontaRetorno(x).Codage = p_Entrada.Tables(0).Rows(x)("CODAGE").ToString()
-                fnMontaRetorno(x).Codcidade = IIf(p_Entrada.Tables(0).Rows(x)("CODCIDADE").ToString() <> "", p_Entrada.Tables(0).Rows(x)("CODCIDADE").ToString(), 0)
+                fnMontaRetorno.Item(x).Empresa = IIf(p_Entrada.Tables(0).Rows(x)("EMPRESA").ToString() <> "", p_Entrada.Tables(0).Rows(x)("EMPRESA").ToString(), 0)
+                fnMontaRetorno.Item(x).Codcliente = IIf(p_Entrada.Tables(0).Rows(x)("CODCLIENTE").ToString() <> "", p_Entrada.Tables(0).Rows(x)("CODCLIENTE").ToString(), 0)
+                fnMontaRetorno.Item(x).Endereco = p_Entrada.Tables(0).Rows(x)("ENDERECO").ToString()
+                fnMontaRetorno.Item(x).Bairro = p_Entrada.Tables(0).Rows(x)("BAIRRO").ToString()
+                fnMontaRetorno.Item(x).Cidade = p_Entrada.Tables(0).Rows(x)("CIDADE").ToString()
+                fnMontaRetorno.Item(x).Uf = p_Entrada.Tables(0).Rows(x)("UF").ToString()
+                fnMontaRetorno.Item(x).Pais = p_Entrada.Tables(0).Rows(x)("PAIS").ToString()
+                fnMontaRetorno.Item(x).Cep = p_Entrada.Tables(0).Rows(x)("CEP").ToString()
+                fnMontaRetorno.Item(x).Cxapostal = p_Entrada.Tables(0).Rows(x)("CXAPOSTAL").ToString()
+                fnMontaRetorno.Item(x).Codbco = p_Entrada.Tables(0).Rows(x)("CODBCO").ToString()
+                fnMontaRetorno.Item(x).Codage = p_Entrada.Tables(0).Rows(x)("CODAGE").ToString()
+                fnMontaRetorno.Item(x).Codcidade = IIf(p_Entrada.Tables(0).Rows(x)("CODCIDADE").ToString() <> "", p_Entrada.Tables(0).Rows(x)("CODCIDADE").ToString(), 0)
             Next
 
         Catch ex As Exception

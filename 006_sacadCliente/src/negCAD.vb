@@ -1,0 +1,54 @@
+Imports Configuracao
+
+''' <summary>
+''' Business class of the complementary register TBCAD (the client's e-mails and URL are Tipo 1).
+''' The constructor takes the configuration lock as negCliente does.
+''' </summary>
+Public Class negCAD
+    Private objRepositorio As ICAD
+    Private strLockConfig As String
+
+    Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String)
+        Try
+            strLockConfig = ""
+            If Config.LockAtivo = False Then
+                Config.sbLimparConfig(p_intEmpresa, p_strUsuario)
+                strLockConfig = Config.fnAtivarLock()
+            End If
+            Select Case New BancoDados.Dados().TipoBanco
+                Case BancoDados.Dados.enmTipoBanco.MySql
+                    objRepositorio = New repCAD_MySql()
+                Case BancoDados.Dados.enmTipoBanco.Oracle
+                    objRepositorio = New repCAD_Oracle()
+                Case Else
+                    objRepositorio = New repCAD_SqlServer()
+            End Select
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Sub
+
+    Public Function fnConsulta01(ByVal p_intEmpresa As Integer, ByVal p_intTipo As Integer, ByVal p_intCodigo As Integer) As List(Of basCAD)
+        Try
+            Return objRepositorio.fnConsulta01(p_intEmpresa, p_intTipo, p_intCodigo)
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Updates the record; when no row has its key (code 23) it is inserted.
+    ''' </summary>
+    Public Sub sbPersistir(ByVal p_objEntrada As basCAD)
+        Try
+            objRepositorio.sbAlterar(p_objEntrada)
+        Catch err As Exception
+            If err.Message.Length >= 3 AndAlso err.Message.Substring(0, 2) = "23" Then
+                objRepositorio.sbInserir(p_objEntrada)
+            Else
+                Throw err
+            End If
+        End Try
+    End Sub
+
+End Class

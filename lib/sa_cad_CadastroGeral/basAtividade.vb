@@ -1,0 +1,10 @@
+''' <summary>
+''' A line of business (table TBATV).
+''' </summary>
+Public Class basAtividade
+
+    Public Property Empresa As Integer
+    Public Property Codigo As String = ""
+    Public Property Descricao As String = ""
+
+End Class
