@@ -389,7 +389,9 @@ CREATE TABLE TBABAST (
 GO
 
 CREATE TABLE TBATV (
-    EMPRESA smallint NULL
+    EMPRESA smallint NULL,
+    CODIGO varchar(20) NULL,
+    DESCRICAO varchar(60) NULL
 )
 GO
 
