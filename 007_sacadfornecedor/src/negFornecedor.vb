@@ -382,9 +382,9 @@ Public Class negFornecedor
 
             Dim strUsuario As String = Configuracao.Config.Usuario
 
-            ' Only the value "0" (trimmed) selects the local branch here. Every other value goes
-            ' through the cad2k component.
-            If Configuracao.Config.IN_Cad2k.Trim.ToUpper = "0" Then
+            ' Only the value "NAO" (trimmed, upper case) selects the local branch here, as in
+            ' fnAlterarFornecedor. Every other value goes through the cad2k component.
+            If Configuracao.Config.IN_Cad2k.Trim.ToUpper = "NAO" Then
 
                 ' In this configuration the central lookup by CPF/CNPJ decides whether the
                 ' supplier is copied from the central server or created there first.

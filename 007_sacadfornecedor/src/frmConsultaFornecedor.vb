@@ -1,0 +1,144 @@
+''' <summary>
+''' The supplier search: filters by name, trade name, CPF/CNPJ and person type over the company's
+''' suppliers (negFornecedor.fnConsultaFiltros). Opened to browse, a double click shows the supplier
+''' in the maintenance screen; opened to capture, the chosen rows (one, when single) are handed back
+''' in FornecedoresSelecionados.
+''' </summary>
+Public Class frmConsultaFornecedor
+    Inherits Form
+
+    Private ReadOnly intEmpresa As Integer
+    Private ReadOnly strUsuario As String
+    Private ReadOnly blnCaptura As Boolean
+    Private ReadOnly blnUnico As Boolean
+    Private objNegocio As negFornecedor
+    Private lstSelecionados As List(Of basTBFOR)
+
+    Private ReadOnly txtRazaoSocial As New TextBox With {.Name = "txtRazaoSocial", .Width = 200}
+    Private ReadOnly txtNomeFantasia As New TextBox With {.Name = "txtNomeFantasia", .Width = 150}
+    Private ReadOnly txtCPFCNPJ As New TextBox With {.Name = "txtCPFCNPJ", .Width = 120}
+    Private ReadOnly cmbPessoa As New ComboBox With {.Name = "cmbPessoa", .Width = 90, .DropDownStyle = ComboBoxStyle.DropDownList}
+    Private WithEvents btnPesquisar As New Button With {.Name = "btnPesquisar", .Text = "Pesquisar", .AutoSize = True}
+    Private WithEvents grdFornecedores As New DataGridView With {.Name = "grdFornecedores", .Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False,
+                                                                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect,
+                                                                 .AutoGenerateColumns = False, .RowHeadersVisible = False}
+    Private WithEvents btnSelecionar As New Button With {.Name = "btnSelecionar", .Text = "Selecionar", .Dock = DockStyle.Right, .Width = 90}
+    Private ReadOnly btnSair As New Button With {.Name = "btnSair", .Text = "Sair", .Dock = DockStyle.Right, .DialogResult = DialogResult.Cancel}
+
+    Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_blnCaptura As Boolean)
+        Me.New(p_intEmpresa, p_strUsuario, p_blnCaptura, False)
+    End Sub
+
+    Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_blnCaptura As Boolean, ByVal p_blnUnico As Boolean)
+        intEmpresa = p_intEmpresa
+        strUsuario = p_strUsuario
+        blnCaptura = p_blnCaptura
+        blnUnico = p_blnUnico
+        Text = "Consulta de Fornecedores"
+        StartPosition = FormStartPosition.CenterScreen
+        Size = New Size(760, 480)
+        KeyPreview = True
+        cmbPessoa.Items.AddRange({"Todas", "Física", "Jurídica"})
+        cmbPessoa.SelectedIndex = 0
+        grdFornecedores.MultiSelect = p_blnCaptura AndAlso Not p_blnUnico
+        grdFornecedores.Columns.Add(New DataGridViewTextBoxColumn With {.HeaderText = "Código", .DataPropertyName = "Codforn", .Width = 60})
+        grdFornecedores.Columns.Add(New DataGridViewTextBoxColumn With {.HeaderText = "Razão Social", .DataPropertyName = "Razsocial", .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill})
+        grdFornecedores.Columns.Add(New DataGridViewTextBoxColumn With {.HeaderText = "Nome Fantasia", .DataPropertyName = "Nomefant", .Width = 150})
+        grdFornecedores.Columns.Add(New DataGridViewTextBoxColumn With {.HeaderText = "CPF/CNPJ", .DataPropertyName = "Cgccpf", .Width = 110})
+        grdFornecedores.Columns.Add(New DataGridViewTextBoxColumn With {.HeaderText = "Cidade", .DataPropertyName = "Cidade", .Width = 110})
+        grdFornecedores.Columns.Add(New DataGridViewTextBoxColumn With {.HeaderText = "UF", .DataPropertyName = "Uf", .Width = 30})
+        Dim pnlFiltros As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 30}
+        pnlFiltros.Controls.AddRange({New Label With {.Text = "Razão Social", .AutoSize = True}, txtRazaoSocial,
+                                      New Label With {.Text = "Fantasia", .AutoSize = True}, txtNomeFantasia,
+                                      New Label With {.Text = "CPF/CNPJ", .AutoSize = True}, txtCPFCNPJ, cmbPessoa, btnPesquisar})
+        Dim pnlBotoes As New Panel With {.Dock = DockStyle.Bottom, .Height = 30}
+        pnlBotoes.Controls.Add(btnSelecionar)
+        pnlBotoes.Controls.Add(btnSair)
+        btnSelecionar.Visible = p_blnCaptura
+        Controls.Add(grdFornecedores)
+        Controls.Add(pnlFiltros)
+        Controls.Add(pnlBotoes)
+        AcceptButton = btnPesquisar
+        CancelButton = btnSair
+    End Sub
+
+    ''' <summary>The suppliers chosen when the screen closed by Selecionar; Nothing otherwise.</summary>
+    Public ReadOnly Property FornecedoresSelecionados As List(Of basTBFOR)
+        Get
+            Return lstSelecionados
+        End Get
+    End Property
+
+    ''' <summary>The first supplier chosen, or Nothing.</summary>
+    Public ReadOnly Property FornecedorSelecionado As basTBFOR
+        Get
+            If lstSelecionados Is Nothing Then Return Nothing
+            Return lstSelecionados.FirstOrDefault
+        End Get
+    End Property
+
+    Private Sub frmConsultaFornecedor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Try
+            objNegocio = New negFornecedor(intEmpresa, strUsuario)
+            sbPesquisar()
+        Catch ex As Exception
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, strUsuario)
+        End Try
+    End Sub
+
+    Private Sub btnPesquisar_Click(sender As Object, e As EventArgs) Handles btnPesquisar.Click
+        Try
+            sbPesquisar()
+        Catch ex As Exception
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, strUsuario)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Lists the company's suppliers that match the filters typed (a filter left blank is not applied).
+    ''' </summary>
+    Private Sub sbPesquisar()
+        Dim objFiltros As New basFiltrosFornecedor
+        objFiltros.NomeRazaoSocial = txtRazaoSocial.Text.Trim
+        objFiltros.ApelidoNomeFantasia = txtNomeFantasia.Text.Trim
+        objFiltros.CPFCNPJ = sa_glo_FuncoesGlobais.Globais.fnRetiraMascara(txtCPFCNPJ.Text).Trim
+        objFiltros.Pessoa = cmbPessoa.Text
+        grdFornecedores.DataSource = objNegocio.fnConsultaFiltros(intEmpresa, objFiltros)
+    End Sub
+
+    Private Function fnFornecedoresMarcados() As List(Of basTBFOR)
+        If blnUnico OrElse grdFornecedores.SelectedRows.Count = 0 Then
+            If grdFornecedores.CurrentRow Is Nothing Then Return New List(Of basTBFOR)
+            Return New List(Of basTBFOR) From {CType(grdFornecedores.CurrentRow.DataBoundItem, basTBFOR)}
+        End If
+        Return grdFornecedores.SelectedRows.Cast(Of DataGridViewRow).OrderBy(Function(Linha) Linha.Index).Select(Function(Linha) CType(Linha.DataBoundItem, basTBFOR)).ToList
+    End Function
+
+    Private Sub sbSelecionar()
+        lstSelecionados = fnFornecedoresMarcados()
+        DialogResult = DialogResult.OK
+    End Sub
+
+    Private Sub btnSelecionar_Click(sender As Object, e As EventArgs) Handles btnSelecionar.Click
+        Try
+            sbSelecionar()
+        Catch ex As Exception
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, strUsuario)
+        End Try
+    End Sub
+
+    Private Sub grdFornecedores_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdFornecedores.CellDoubleClick
+        Try
+            If e.RowIndex < 0 Then Exit Sub
+            If blnCaptura Then
+                sbSelecionar()
+            Else
+                negFornecedor.sbChamaTelaManutencao(intEmpresa, strUsuario, CType(grdFornecedores.Rows(e.RowIndex).DataBoundItem, basTBFOR))
+                sbPesquisar()
+            End If
+        Catch ex As Exception
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, strUsuario)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,133 @@
+Imports System.IO
+Imports Configuracao
+Imports sa_cad_fornecedor
+
+''' <summary>
+''' The supplier register of 007 on the SQL Server stand-in, in a database of its own created from database/ and
+''' brought to the last version by the 015 update, as at the program's start. Screens open under Xvfb.
+''' </summary>
+Public Class negFornecedorTests
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "sa_cad_fornecedor.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "Elroro"
+        Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
+    End Sub
+
+    Private Shared Function fnFornecedor(ByVal p_strCNPJ As String, ByVal p_strRazaoSocial As String) As basTBFORExtendido
+        Dim objFornecedor As New basTBFORExtendido With {.Empresa = 1, .Fisjurid = "J", .Razsocial = p_strRazaoSocial, .Nomefant = p_strRazaoSocial,
+                                                         .Cgccpf = p_strCNPJ, .Endereco = "RUA A", .Numero = "10", .Bairro = "CENTRO",
+                                                         .Cidade = "SAO PAULO", .Uf = "SP", .Pais = "BRASIL", .Cep = "01001000"}
+        objFornecedor.DadosComplementares.Email1 = "compras@" & p_strCNPJ & ".com.br"
+        Return objFornecedor
+    End Function
+
+    ''' <summary>
+    ''' Runs p_sbPasso on each tick of a timer of the screen's own message loop while p_sbAbre shows it.
+    ''' </summary>
+    Private Shared Sub sbNaTela(ByVal p_sbAbre As Action, ByVal p_sbPasso As Action)
+        Dim objTimer As New Timer With {.Interval = 300}
+        AddHandler objTimer.Tick, Sub() p_sbPasso()
+        objTimer.Start()
+        Try
+            p_sbAbre()
+        Finally
+            objTimer.Dispose()
+        End Try
+    End Sub
+
+    Private Shared Function fnControle(Of T As Control)(ByVal p_frmTela As Form, ByVal p_strNome As String) As T
+        Return CType(p_frmTela.Controls.Find(p_strNome, True).Single, T)
+    End Function
+
+    <Fact>
+    Public Sub Grava_o_fornecedor_com_codigo_novo_e_complemento_e_o_acha_pelo_CNPJ()
+        Dim objNegocio As New negFornecedor(1, "ADMIN")
+        Dim objFornecedor As basTBFORExtendido = fnFornecedor("11444777000161", "FORNECEDOR GRAVADO")
+        objFornecedor.Codforn = objNegocio.fnPegaCodFor()
+        objNegocio.sbPersistir(objFornecedor)
+
+        Dim objLido As basTBFOR = objNegocio.fnConsultarFornecedor(1, "11.444.777/0001-61")
+        Assert.Equal(objFornecedor.Codforn, objLido.Codforn)
+        Assert.Equal("FORNECEDOR GRAVADO", objLido.Razsocial.Trim)
+        Assert.Equal("compras@11444777000161.com.br", objNegocio.fnConsultaCPFCNPJ("11444777000161").DadosComplementares.Email1)
+
+        ' Saved again, the same code is updated: no second supplier.
+        objFornecedor.Razsocial = "FORNECEDOR ALTERADO"
+        objFornecedor.DadosComplementares.Email1 = "novo@fornecedor.com.br"
+        objNegocio.sbPersistir(objFornecedor)
+        Assert.Single(objNegocio.fnConsultarTodos(1).Where(Function(f) f.Cgccpf.Trim = "11444777000161"))
+        Assert.Equal("FORNECEDOR ALTERADO", objNegocio.fnConsultarFornecedor(1, objFornecedor.Codforn).Razsocial.Trim)
+        Assert.Equal("novo@fornecedor.com.br", objNegocio.fnConsultaCPFCNPJ("11444777000161").DadosComplementares.Email1)
+    End Sub
+
+    <Fact>
+    Public Sub Inserir_fornecedor_de_outra_parte_toma_o_codigo_seguinte_da_empresa()
+        Dim objNegocio As New negFornecedor(1, "ADMIN")
+        Dim intPrimeiro As Integer = objNegocio.fnInserirFornecedor(New basTBFOR(fnFornecedor("22333444000102", "FORNECEDOR DA NOTA")))
+        Dim intSegundo As Integer = objNegocio.fnInserirFornecedor(New basTBFOR(fnFornecedor("33444555000103", "OUTRO DA NOTA")))
+        Assert.Equal(intPrimeiro + 1, intSegundo)
+        Assert.Equal("OUTRO DA NOTA", objNegocio.fnConsultarFornecedor(1, intSegundo).Razsocial.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub Consulta_do_menu_lista_e_filtra_os_fornecedores_da_empresa()
+        Dim objNegocio As New negFornecedor(1, "ADMIN")
+        objNegocio.fnInserirFornecedor(New basTBFOR(fnFornecedor("44555666000104", "ALFA CONSULTA")))
+        objNegocio.fnInserirFornecedor(New basTBFOR(fnFornecedor("55666777000105", "BETA CONSULTA")))
+        Dim intTodos As Integer = -1
+        Dim lstFiltrados As New List(Of String)
+        sbNaTela(Sub() negFornecedor.sbChamaTelaConsulta(1, "ADMIN"),
+                 Sub()
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of frmConsultaFornecedor).FirstOrDefault
+                     If frmTela Is Nothing Then Exit Sub
+                     Dim grdFornecedores As DataGridView = fnControle(Of DataGridView)(frmTela, "grdFornecedores")
+                     If intTodos < 0 Then
+                         intTodos = grdFornecedores.Rows.Count
+                         fnControle(Of TextBox)(frmTela, "txtRazaoSocial").Text = "beta"
+                         fnControle(Of Button)(frmTela, "btnPesquisar").PerformClick()
+                     Else
+                         lstFiltrados = grdFornecedores.Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, basTBFOR).Razsocial.Trim).ToList
+                         frmTela.Close()
+                     End If
+                 End Sub)
+        Assert.True(intTodos >= 2)
+        Assert.Equal({"BETA CONSULTA"}, lstFiltrados)
+    End Sub
+
+    <Fact>
+    Public Sub Captura_unica_devolve_o_fornecedor_escolhido()
+        Dim objNegocio As New negFornecedor(1, "ADMIN")
+        Dim intCodigo As Integer = objNegocio.fnInserirFornecedor(New basTBFOR(fnFornecedor("66777888000106", "GAMA CAPTURA")))
+        Dim objEscolhido As basTBFOR = Nothing
+        sbNaTela(Sub() objEscolhido = negFornecedor.fnChamaTelaCapturaUnica(1, "ADMIN"),
+                 Sub()
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of frmConsultaFornecedor).FirstOrDefault
+                     If frmTela Is Nothing Then Exit Sub
+                     Dim grdFornecedores As DataGridView = fnControle(Of DataGridView)(frmTela, "grdFornecedores")
+                     Dim objLinha As DataGridViewRow = grdFornecedores.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, basTBFOR).Codforn = intCodigo)
+                     grdFornecedores.CurrentCell = objLinha.Cells(0)
+                     fnControle(Of Button)(frmTela, "btnSelecionar").PerformClick()
+                 End Sub)
+        Assert.Equal(intCodigo, objEscolhido.Codforn)
+        Assert.Equal("GAMA CAPTURA", objEscolhido.Razsocial.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub Manutencao_abre_o_fornecedor_e_navega_ate_o_ultimo()
+        Dim objNegocio As New negFornecedor(1, "ADMIN")
+        Dim intCodigo As Integer = objNegocio.fnInserirFornecedor(New basTBFOR(fnFornecedor("77888999000107", "DELTA MANUTENCAO")))
+        Dim strRazaoSocial As String = Nothing
+        sbNaTela(Sub() negFornecedor.sbChamaTelaManutencao(1, "ADMIN", objNegocio.fnConsultarFornecedor(1, intCodigo)),
+                 Sub()
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of fnChamaTelaCapturaUnico).FirstOrDefault
+                     If frmTela Is Nothing Then Exit Sub
+                     strRazaoSocial = fnControle(Of TextBox)(frmTela, "txtRazaoSocial").Text
+                     frmTela.Close()
+                 End Sub)
+        Assert.Equal("DELTA MANUTENCAO", strRazaoSocial.Trim)
+        Assert.Equal(objNegocio.fnConsultarTodos(1).Max(Function(f) f.Codforn), objNegocio.fnConsultaUltimoRegistro(1).Codforn)
+    End Sub
+
+End Class
