@@ -66,7 +66,7 @@ Public Class NegGrupoTests
     End Function
 
     <Fact>
-    Public Sub Inclui_grupo_pela_tela_do_menu_so_com_nivel_existente()
+    Public Sub Tela_do_menu_inclui_so_com_nivel_existente_altera_e_exclui()
         Dim objNegNivel As New negNivel(1, "ADMIN")
         objNegNivel.sbInserir(fnNivel(2, 1))
         Dim lstMensagens As New List(Of String)
@@ -88,45 +88,99 @@ Public Class NegGrupoTests
                          Case 2
                              fnControle(frmTela, "txtNivel").Text = "1"
                              sbClica(frmTela, "btnIncluir")
+                         Case 3
+                             Dim objGrupo As basGrupo = New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01").Single
+                             lstMensagens.Add(objGrupo.Dscgrp & " " & objGrupo.Nivel)
+                             fnControle(frmTela, "txtNome").Text = "TELA ALTERADA"
+                             sbClica(frmTela, "btnAlterar")
+                         Case 4
+                             lstMensagens.Add(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01").Single.Dscgrp)
+                             sbClica(frmTela, "btnExcluir")
                          Case Else
                              objTimer.Stop()
                              frmTela.Close()
                      End Select
                  End Sub)
 
-        Assert.Equal(2, lstMensagens.Count)
-        Assert.Contains("Nível de Grupo inexistente.", lstMensagens(0))
-        Assert.Contains("Grupo incluído com sucesso.", lstMensagens(1))
-        Dim objGrupo As basGrupo = New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01").Single
-        Assert.Equal("TELA", objGrupo.Dscgrp)
-        Assert.Equal("1", objGrupo.Nivel)
+        Assert.Equal({"Nível de Grupo inexistente.", "Grupo incluído com sucesso.", "TELA 1", "Grupo alterado com sucesso.", "TELA ALTERADA", "Grupo excluído com sucesso."}, lstMensagens.ToArray)
+        Assert.Empty(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01"))
     End Sub
 
     <Fact>
-    Public Sub Persiste_altera_e_exclui_grupo()
+    Public Sub Estrutura_de_niveis_inclui_recusa_repetido_altera_e_exclui()
+        Dim lstMensagens As New List(Of String)
+        Dim intPasso As Integer = 0
+        sbNaTela(Sub() Call New negNivel(1, "ADMIN").sbAbreTelaEstruturaDeNiveis(1, "ADMIN"),
+                 Sub(objTimer)
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of frmEstruturaDosNiveis).FirstOrDefault
+                     If frmTela Is Nothing Then Exit Sub
+                     Dim strMensagem As String = fnFechaMensagem()
+                     If strMensagem <> "" Then lstMensagens.Add(strMensagem) : Exit Sub
+                     intPasso += 1
+                     Select Case intPasso
+                         Case 1
+                             CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 4
+                             fnControle(frmTela, "txtCodigo").Text = "1"
+                             fnControle(frmTela, "txtTamanho").Text = "2"
+                             fnControle(frmTela, "txtDescricao").Text = "NIVEL TELA"
+                             sbClica(frmTela, "btnIncluir")
+                         Case 2
+                             sbClica(frmTela, "btnIncluir")
+                         Case 3
+                             fnControle(frmTela, "txtDescricao").Text = "NIVEL ALTERADO"
+                             sbClica(frmTela, "btnAlterar")
+                         Case 4
+                             lstMensagens.Add(New negNivel(1, "ADMIN").fnConsulta01(1, 4, 1).Single.Dscgrp)
+                             sbClica(frmTela, "btnExcluir")
+                         Case Else
+                             objTimer.Stop()
+                             frmTela.Close()
+                     End Select
+                 End Sub)
+
+        Assert.Equal({"Nível incluído com sucesso.", "Código de Nível já existente.", "Nível alterado com sucesso.", "NIVEL ALTERADO", "Nível excluído com sucesso."}, lstMensagens.ToArray)
+        Assert.Empty(New negNivel(1, "ADMIN").fnConsulta01(1, 4, 1))
+    End Sub
+
+    <Fact>
+    Public Sub Relatorio_por_nivel_valida_a_faixa_e_visualiza()
         Dim objNeg As New NegGrupo(1, "ADMIN")
-        ' sbPersistir inserts when the update finds no row (code 23), and updates when it does.
-        objNeg.sbPersistir(fnGrupo("G01", 1, "1"))
-        Dim objGrupo As basGrupo = objNeg.fnConsulta01(1, 1, "G01").Single
-        objGrupo.Dscgrp = "GRUPO ALTERADO"
-        objNeg.sbPersistir(objGrupo)
-        Assert.Equal("GRUPO ALTERADO", objNeg.fnConsulta01(1, 1, "G01").Single.Dscgrp)
-        objNeg.sbExcluir(objGrupo)
-        Assert.Empty(objNeg.fnConsulta01(1, 1, "G01"))
-    End Sub
+        For Each strNivel As String In {"1", "2", "3"}
+            objNeg.sbInserir(fnGrupo("R" & strNivel, 3, strNivel))
+        Next
+        Dim lstMensagens As New List(Of String)
+        Dim intPasso As Integer = 0
+        sbNaTela(Sub() objNeg.sbAbreTelaRelatorioGrupo(1, "ADMIN"),
+                 Sub(objTimer)
+                     Dim frmVisualizacao As PrintPreviewDialog = Application.OpenForms.OfType(Of PrintPreviewDialog).FirstOrDefault
+                     If frmVisualizacao IsNot Nothing Then
+                         lstMensagens.Add("Visualização")
+                         frmVisualizacao.Close()
+                         Exit Sub
+                     End If
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of frmRelatorioGrupo).FirstOrDefault
+                     If frmTela Is Nothing Then Exit Sub
+                     Dim strMensagem As String = fnFechaMensagem()
+                     If strMensagem <> "" Then lstMensagens.Add(strMensagem) : Exit Sub
+                     intPasso += 1
+                     Select Case intPasso
+                         Case 1
+                             CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 3
+                             fnControle(frmTela, "txtInicial").Text = "2"
+                             fnControle(frmTela, "txtFinal").Text = "1"
+                             sbClica(frmTela, "btnImprimir")
+                         Case 2
+                             fnControle(frmTela, "txtInicial").Text = "1"
+                             fnControle(frmTela, "txtFinal").Text = "2"
+                             sbClica(frmTela, "btnImprimir")
+                         Case Else
+                             objTimer.Stop()
+                             frmTela.Close()
+                     End Select
+                 End Sub)
 
-    <Fact>
-    Public Sub Niveis_incluir_alterar_e_excluir()
-        Dim objNeg As New negNivel(1, "ADMIN")
-        objNeg.sbInserir(fnNivel(3, 1))
-        Dim objNivel As basNivel = objNeg.fnConsulta01(1, 3, 1).Single
-        Assert.Equal("PENDENTE", objNivel.Statuscalces)
-        objNivel.Dscgrp = "NIVEL ALTERADO"
-        objNeg.sbPersistir(objNivel)
-        objNeg.sbPersistir(fnNivel(3, 2))
-        Assert.Equal({"NIVEL ALTERADO", "NIVEL 2"}, objNeg.fnConsultaTodos.Where(Function(n) n.Tipo = 3).OrderBy(Function(n) n.Codigo).Select(Function(n) n.Dscgrp).ToArray)
-        objNeg.sbExcluir(objNivel)
-        Assert.Empty(objNeg.fnConsulta01(1, 3, 1))
+        ' "Print" is the print dialog, answered with OK before the preview.
+        Assert.Equal({"Nível inicial maior que Nível final.", "Print", "Visualização"}, lstMensagens.ToArray)
     End Sub
 
 End Class
