@@ -8,12 +8,12 @@ Public Class basMovimentacaoCaixa
     '
     Public TipoTransacao As Int64
     ''' <summary>
-    ''' TipoTransacao, this field and TotalATransportar are public Int64 fields that are never
+    ''' TipoTransacao, this field and TotalATransportar are public fields that are never
     ''' written to XML. The XML constructor and Clone leave them at 0, while Json.NET does include
     ''' them in the JSON.
     ''' </summary>
-    Public TotalLiquido As Int64
-    Public TotalATransportar As Int64
+    Public TotalLiquido As Double
+    Public TotalATransportar As Double
 
     Dim strDescicao As String
     ''' <summary>
@@ -82,7 +82,7 @@ Public Class basMovimentacaoCaixa
     ''' Clona o objeto
     ''' </summary>
     Public Function Clone() As basMovimentacaoCaixa
-        ' The copy keeps only Descicao (trimmed) and Valor. The three Int64 fields come back as 0.
+        ' The copy keeps only Descicao (trimmed) and Valor. The three public fields come back as 0.
         Try
             '
             Return New basMovimentacaoCaixa(fnToXml)

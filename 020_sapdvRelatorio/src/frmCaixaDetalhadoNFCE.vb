@@ -17,23 +17,23 @@ Public Class frmCaixaDetalhadoNFCE
     Private objNegCaixaDetalhadoNFCE As negCaixaDetalhadoNFCE
     Private objCaixaDetalhadoNFCE As List(Of basCaixaDetalhadoNFCE)
 
-    Private ReadOnly dtpDataInicial As New DateTimePicker With {.Format = DateTimePickerFormat.Short, .Width = 100}
-    Private ReadOnly dtpDataFinal As New DateTimePicker With {.Format = DateTimePickerFormat.Short, .Width = 100}
-    Private ReadOnly txtPdvInicial As New TextBox With {.Width = 50}
-    Private ReadOnly txtPdvFinal As New TextBox With {.Width = 50}
-    Private ReadOnly txtTurnoInicial As New TextBox With {.Width = 50}
-    Private ReadOnly txtTurnoFinal As New TextBox With {.Width = 50}
-    Private ReadOnly txtValorInicial As New TextBox With {.Width = 70}
-    Private ReadOnly txtValorFinal As New TextBox With {.Width = 70}
-    Private ReadOnly cbxVendedor As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 220}
-    Private ReadOnly chkExibirDevolucoes As New CheckBox With {.Text = "Exibir devoluções", .AutoSize = True}
-    Private ReadOnly chkQuebraPagina As New CheckBox With {.Text = "Quebrar página por descrição", .AutoSize = True}
-    Private ReadOnly grdCaixa As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False,
+    Private ReadOnly dtpDataInicial As New DateTimePicker With {.Name = "dtpDataInicial", .Format = DateTimePickerFormat.Short, .Width = 100}
+    Private ReadOnly dtpDataFinal As New DateTimePicker With {.Name = "dtpDataFinal", .Format = DateTimePickerFormat.Short, .Width = 100}
+    Private ReadOnly txtPdvInicial As New TextBox With {.Name = "txtPdvInicial", .Width = 50}
+    Private ReadOnly txtPdvFinal As New TextBox With {.Name = "txtPdvFinal", .Width = 50}
+    Private ReadOnly txtTurnoInicial As New TextBox With {.Name = "txtTurnoInicial", .Width = 50}
+    Private ReadOnly txtTurnoFinal As New TextBox With {.Name = "txtTurnoFinal", .Width = 50}
+    Private ReadOnly txtValorInicial As New TextBox With {.Name = "txtValorInicial", .Width = 70}
+    Private ReadOnly txtValorFinal As New TextBox With {.Name = "txtValorFinal", .Width = 70}
+    Private ReadOnly cbxVendedor As New ComboBox With {.Name = "cbxVendedor", .DropDownStyle = ComboBoxStyle.DropDownList, .Width = 220}
+    Private ReadOnly chkExibirDevolucoes As New CheckBox With {.Name = "chkExibirDevolucoes", .Text = "Exibir devoluções", .AutoSize = True}
+    Private ReadOnly chkQuebraPagina As New CheckBox With {.Name = "chkQuebraPagina", .Text = "Quebrar página por descrição", .AutoSize = True}
+    Private ReadOnly grdCaixa As New DataGridView With {.Name = "grdCaixa", .Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False,
                                                         .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .RowHeadersVisible = False,
                                                         .AutoGenerateColumns = False}
-    Private WithEvents btnPesquisar As New Botao With {.Texto = "Pesquisar", .Width = 100, .Height = 30}
-    Private WithEvents btnImprimir As New Botao With {.Texto = "Imprimir", .Width = 100, .Height = 30}
-    Private WithEvents btnSair As New Botao With {.Texto = "Sair", .Width = 100, .Height = 30}
+    Private WithEvents btnPesquisar As New Botao With {.Name = "btnPesquisar", .Texto = "Pesquisar", .Width = 100, .Height = 30}
+    Private WithEvents btnImprimir As New Botao With {.Name = "btnImprimir", .Texto = "Imprimir", .Width = 100, .Height = 30}
+    Private WithEvents btnSair As New Botao With {.Name = "btnSair", .Texto = "Sair", .Width = 100, .Height = 30}
 
     Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String)
         Try

@@ -10,9 +10,9 @@ Public Class frmMovimentacaoCaixas
     Private objFiltroCaixa As basFiltroCaixa
     Private objNegMovimentacaoCaixa As negMovimentacaoCaixa
     Private objBinding As BindingSource
-    Private lgnTotalLiquido As Long
-    Private lgnSangria As Long
-    Private lgnValorATransportar As Long
+    Private lgnTotalLiquido As Double
+    Private lgnSangria As Double
+    Private lgnValorATransportar As Double
     Public Sub New(ByVal p_Empresa As Integer,
                    ByVal objUsuario As String)
 

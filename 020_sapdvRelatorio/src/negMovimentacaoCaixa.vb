@@ -38,7 +38,7 @@ Public Class negMovimentacaoCaixa
         End Try
     End Function
 
-    Public Function fnConsultaSangria(p_filtroCaixa As basFiltroCaixa) As Long
+    Public Function fnConsultaSangria(p_filtroCaixa As basFiltroCaixa) As Double
         Try
             Return objRepositorio.fnConsultaSangria(p_filtroCaixa)
         Catch ex As Exception

@@ -148,8 +148,8 @@ Public Class repMovimentacaoCaixa
         ''' Sums change given back (TipoTransacao '3') over the same status and document-model rules
         ''' as the non-cash totals. Returns 0 when nothing matches.
         ''' </summary>
-        Public Function fnConsultaConsultaTroco(ByVal p_objFiltro As basFiltroCaixa) As Int64 Implements IMovimentacaoCaixa.fnConsultaConsultaTroco
-            Dim dblValorTroco As Int64
+        Public Function fnConsultaConsultaTroco(ByVal p_objFiltro As basFiltroCaixa) As Double Implements IMovimentacaoCaixa.fnConsultaConsultaTroco
+            Dim dblValorTroco As Double
 
             Dim strComando As String = " Select " & vbCrLf
             strComando &= " " & vbTab & "'Troco' as DESCRICAO, " & vbCrLf
@@ -238,11 +238,11 @@ Public Class repMovimentacaoCaixa
         ''' <summary>
         ''' Returns cash received minus change given back for the same filters.
         ''' </summary>
-        Public Function fnConsultaDinherioLiquido(ByVal p_objFiltro As basFiltroCaixa) As Int64 Implements IMovimentacaoCaixa.fnConsultaDinherioLiquido
+        Public Function fnConsultaDinherioLiquido(ByVal p_objFiltro As basFiltroCaixa) As Double Implements IMovimentacaoCaixa.fnConsultaDinherioLiquido
             '****************************************************************************************
             'Declaração de Variáveis
             '****************************************************************************************
-            Dim lngValor As Int64
+            Dim lngValor As Double
 
             '****************************************************************************************
             'Montagem do Select
@@ -339,10 +339,10 @@ Public Class repMovimentacaoCaixa
             '****************************************************************************************
             'Declaração de Variáveis
             '****************************************************************************************
-            Dim lngValorSangria As Int64
-            Dim lngValorCancelamento As Int64
-            Dim lngValorVenda As Int64
-            Dim lngValorDesconto As Int64
+            Dim lngValorSangria As Double
+            Dim lngValorCancelamento As Double
+            Dim lngValorVenda As Double
+            Dim lngValorDesconto As Double
             '****************************************************************************************
             'RETORNO
             '****************************************************************************************
@@ -620,11 +620,11 @@ Public Class repMovimentacaoCaixa
             Return objRegistro
         End Function
 
-        Public Function fnConsultaSangria(ByVal p_objFiltro As basFiltroCaixa) As Int64 Implements IMovimentacaoCaixa.fnConsultaSangria
+        Public Function fnConsultaSangria(ByVal p_objFiltro As basFiltroCaixa) As Double Implements IMovimentacaoCaixa.fnConsultaSangria
             '****************************************************************************************
             'Declaração de Variáveis
             '****************************************************************************************
-            Dim lngValor As Int64
+            Dim lngValor As Double
 
             '****************************************************************************************
             'Montagem do Select
@@ -638,10 +638,7 @@ Public Class repMovimentacaoCaixa
             comando &= " from"
             comando &= " SATBPDV_CAIXA C"
             comando &= " where"
-            ' Rows are always limited to company 7. A company filter added below is ANDed with
-            ' this condition, so a range that leaves out 7 returns zero.
-            comando &= " C.empresa = 7"
-            comando &= " and C.OPERACAO = 'C'"
+            comando &= " C.OPERACAO = 'C'"
             comando &= " and C.CODIGOTRANSACAO >= 900"
 
 
