@@ -1,0 +1,179 @@
+Imports System.IO
+Imports System.Globalization
+Imports System.Threading
+Imports BancoDados
+Imports Configuracao
+Imports sa_pdv_Relatorio
+
+''' <summary>
+''' The point-of-sale reports of 020 on the SQL Server stand-in (a database of its own, created from database/ and
+''' brought up to date by 015 as at the start, which creates the SATBPDV_* tables and the view savw_pdv_CaixaNFCE).
+''' Printouts go to the CUPS PDF printer (.ci/printers.sh); the menu call needs the DLLs laid out (.ci/layout).
+''' </summary>
+Public Class RelatorioPdvTests
+
+    Private Const PASTA_PDF As String = "/var/spool/cups-pdf/ANONYMOUS"
+    Private Shared ReadOnly strHoje As String = Date.Today.ToString("yyyyMMdd")
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "sa_pdv_Relatorio.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "Elroro"
+        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("pt-BR")
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+        Config.Empresa = 1
+        Config.Usuario = "ADMIN"
+        Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, NFEMISS) Values (1, '50', '65')", False)
+        objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME, DEPTO) Values (1, 5, 'VENDEDOR CINCO', '')", False)
+        ' Receipts: (id, PDV, NFC-e, status, cash id, seller, total, discount); status 3 authorised, 4 cancelled, 9 returned.
+        For Each objNota In {New Object() {1, 1, "101", 3, 10, 5, 144.75, 0}, New Object() {2, 2, "102", 3, 11, 0, 55.25, 4.75},
+                             New Object() {3, 1, "103", 4, 12, 5, 999, 0}, New Object() {4, 1, "104", 9, 13, 5, 20, 0}}
+            objDados.sbExecutaComando("Insert Into SATBPDV_NFCE (EMPRESA, ID, NUMEROPDV, NUMNFCE, TURNO, DATA, HORA, DATAINICIO, HORAINICIO, STATUS, ID_CAIXA, VENDEDOR, TIPOMOVIMENTO, " &
+                                      "VALORPRODUTOS, VALORTOTAL, VALORDESCONTO, VALORACRESCIMO, SEQDOC, SERIENFCE, CHAVENFCE, CLIENTE, CARTAOFIDELIDADE, CARTAODESCONTO, OPERADOR, STATUSVERTIS, STATUSCALCES) " &
+                                      "Values (1, @ID, @PDV, @NFCE, 1, @DATA, '101500', @DATA, '101500', @STATUS, @CAIXA, @VEND, 50, @TOTAL + @DESC, @TOTAL, @DESC, 0, @ID, '1', '', 0, '', '', 'ADMIN', '', '')",
+                                      New Dictionary(Of String, Object) From {{"@ID", objNota(0)}, {"@PDV", objNota(1)}, {"@NFCE", objNota(2)}, {"@DATA", strHoje}, {"@STATUS", objNota(3)},
+                                                                              {"@CAIXA", objNota(4)}, {"@VEND", objNota(5)}, {"@TOTAL", objNota(6)}, {"@DESC", objNota(7)}})
+        Next
+        ' Their payments: (cash id, PDV, type, description, value, instalments, NSU, operation, transaction code).
+        For Each objPagamento In {New Object() {10, 1, "1", "DINHEIRO", 155.25, 0, "", "D", 1}, New Object() {10, 1, "3", "TROCO", 10.5, 0, "", "C", 3},
+                                  New Object() {11, 2, "4", "CARTAO CREDITO", 55.25, 2, "123456", "D", 4}, New Object() {12, 1, "1", "DINHEIRO", 999, 0, "", "D", 1},
+                                  New Object() {13, 1, "1", "DINHEIRO", 20, 0, "", "D", 1}, New Object() {14, 1, "1", "SANGRIA", 30.4, 0, "", "C", 900}}
+            objDados.sbExecutaComando("Insert Into SATBPDV_CAIXA (EMPRESA, ID, NUMEROPDV, SEQUENCIAL, TURNO, DATA, HORA, TIPOTRANSACAO, DESCRICAO, VALORTRANSACAO, QTDPARCELAS, NSU, NUMEROCHEQUE, OPERACAO, CODIGOTRANSACAO, " &
+                                      "CODIGOADM, CODIGOPLANO, EMPRESADEVOLUCAO, NUMEROPDVDEVOLUCAO, NUMERODEVOLUCAO, REDECARTAO, TIPOTRANSACAOCARTAO, TIPOFINANCIAMENTO, BANCO, AGENCIA, CONTA, DATACHEQUE, ORDEMDEFRETE, OPERADOR, STATUSCALCES, STATUSVERTIS) " &
+                                      "Values (1, @ID, @PDV, @CODIGO, 1, @DATA, '101500', @TIPO, @DESCRICAO, @VALOR, @PARCELAS, @NSU, '', @OPERACAO, @CODIGO, '', 0, 0, 0, 0, '', '', '', '', '', '', '', '', 'ADMIN', '', '')",
+                                      New Dictionary(Of String, Object) From {{"@ID", objPagamento(0)}, {"@PDV", objPagamento(1)}, {"@DATA", strHoje}, {"@TIPO", objPagamento(2)},
+                                                                              {"@DESCRICAO", objPagamento(3)}, {"@VALOR", objPagamento(4)}, {"@PARCELAS", objPagamento(5)},
+                                                                              {"@NSU", objPagamento(6)}, {"@OPERACAO", objPagamento(7)}, {"@CODIGO", objPagamento(8)}})
+        Next
+        objDados.sbFazCommit()
+        objDados.sbFechaBanco()
+    End Sub
+
+    ''' <summary>
+    ''' Runs p_acao while a timer hands each form that opens meanwhile to p_sbTela (once per form), and accepts the
+    ''' print dialog the reports show; returns the type names of the forms seen.
+    ''' </summary>
+    Private Shared Function fnNaTela(p_acao As Action, p_sbTela As Action(Of Form)) As List(Of String)
+        Dim lstTelas As New List(Of String)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If lstTelas.Contains(frmTela.GetType.FullName) Then Continue For
+                                         lstTelas.Add(frmTela.GetType.FullName)
+                                         If frmTela.AcceptButton IsNot Nothing AndAlso Not frmTela.GetType.FullName.StartsWith("sa_pdv_Relatorio") Then
+                                             CType(frmTela.AcceptButton, Button).PerformClick()
+                                         Else
+                                             Dim frmAberta As Form = frmTela
+                                             ' Posted, so that the tick ends and the timer goes on while the form shows what it opens.
+                                             frmTela.BeginInvoke(Sub() p_sbTela(frmAberta))
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Try
+            p_acao()
+        Finally
+            tmrTela.Stop()
+            tmrTela.Dispose()
+        End Try
+        Return lstTelas
+    End Function
+
+    ''' <summary>The text of the first PDF printed since p_dtmInicio that holds p_strMarca.</summary>
+    Private Shared Function fnTextoImpresso(p_dtmInicio As Date, p_strMarca As String) As String
+        For i = 1 To 120
+            Dim strTexto As String = Directory.GetFiles(PASTA_PDF, "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio).
+                Select(Function(f) fnTextoDoPdf(f)).FirstOrDefault(Function(t) t.Contains(p_strMarca))
+            If strTexto IsNot Nothing Then Return strTexto
+            Thread.Sleep(500)
+        Next
+        Return ""
+    End Function
+
+    Private Shared Function fnTextoDoPdf(p_strPdf As String) As String
+        Dim strTexto As String = Path.GetTempFileName()
+        Process.Start("pdftotext", "-layout """ & p_strPdf & """ """ & strTexto & """").WaitForExit()
+        Return File.ReadAllText(strTexto)
+    End Function
+
+    <Fact>
+    Public Sub Menu_caixa_detalhado_pesquisa_e_imprime_as_transacoes()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+        Dim intLinhas As Integer = -1
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+
+        Dim lstTelas As List(Of String) = fnNaTela(Sub() objNegocio.sbChamaMenu("MNU_CAIXADETALHADO"),
+                                                   Sub(frmTela)
+                                                       If frmTela.GetType.FullName <> "sa_pdv_Relatorio.frmCaixaDetalhadoNFCE" Then Exit Sub
+                                                       CType(frmTela.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
+                                                       intLinhas = CType(frmTela.Controls.Find("grdCaixa", True).First, DataGridView).Rows.Count
+                                                       CType(frmTela.Controls.Find("btnImprimir", True).First, Button).PerformClick()
+                                                       frmTela.Close()
+                                                   End Sub)
+
+        Assert.Contains("sa_pdv_Relatorio.frmCaixaDetalhadoNFCE", lstTelas)
+        ' The authorised receipts' three payments; the cancelled and the returned receipt stay out.
+        Assert.Equal(3, intLinhas)
+        ' Sales 155,25 + 55,25 less the change (type 3) 10,50.
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "CAIXA DETALHADO NFCE")
+        Assert.Contains("CARTAO CREDITO", strTexto)
+        Assert.Contains("123456", strTexto)
+        Assert.Matches("VALOR TROCO\s+10,50", strTexto)
+        Assert.Matches("VALOR LÍQUIDO\s+200,00", strTexto)
+    End Sub
+
+    <Fact>
+    Public Sub Caixa_detalhado_filtra_devolucoes_vendedor_pdv_e_valor()
+        Dim objNegocio As New negCaixaDetalhadoNFCE(1, "ADMIN")
+        Dim fnNotas = Function(p_strPdvInicial As String, p_strPdvFinal As String, p_strValorInicial As String, p_strValorFinal As String, p_blnDevolucoes As Boolean, p_intVendedor As Integer) _
+                          objNegocio.fnConsultaCaixaDetalhadoNFCE(1, p_strPdvInicial, p_strPdvFinal, "", "", strHoje, strHoje, p_strValorInicial, p_strValorFinal,
+                                                                  New List(Of Integer), 3, p_blnDevolucoes, p_intVendedor).Select(Function(c) c.Numeronfce & ":" & c.Descricaotransacao).ToArray
+
+        Assert.Equal({"101:DINHEIRO", "101:TROCO", "102:CARTAO CREDITO", "104:DINHEIRO"}, fnNotas("", "", "", "", True, 0).OrderBy(Function(n) n).ToArray)
+        Assert.Equal({"101:DINHEIRO", "101:TROCO"}, fnNotas("", "", "", "", False, 5).OrderBy(Function(n) n).ToArray)
+        Assert.Equal({"102:CARTAO CREDITO"}, fnNotas("2", "2", "", "", False, 0))
+        ' A range needs both ends: with one, it is left out.
+        Assert.Equal({"102:CARTAO CREDITO"}, fnNotas("", "", "50", "100", False, 0))
+        Assert.Equal(3, fnNotas("2", "", "", "", False, 0).Length)
+        Assert.Empty(objNegocio.fnConsultaCaixaDetalhadoNFCE(1, "", "", "", "", "20000101", "20000101", "", "", New List(Of Integer), 3, True, 0))
+    End Sub
+
+    <Fact>
+    Public Sub Movimentacao_de_caixa_totaliza_e_imprime_o_fechamento()
+        Dim lstFormas As New List(Of String)
+        Dim strLiquido As String = ""
+        Dim strATransportar As String = ""
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+
+        fnNaTela(Sub() negMovimentacaoCaixa.sbAbreTelaMovimentacaoCaixa(1, "ADMIN"),
+                 Sub(frmTela)
+                     Select Case frmTela.GetType.FullName
+                         Case "sa_pdv_Relatorio.frmFiltroCaixas"
+                             frmTela.Controls.Find("txtEmpresaInicial", True).First.Text = "1"
+                             CType(frmTela.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
+                         Case "sa_pdv_Relatorio.frmMovimentacaoCaixas"
+                             CType(frmTela.Controls.Find("btnPesquisarMovimentos", True).First, Button).PerformClick()
+                             For Each objLinha As DataGridViewRow In CType(frmTela.Controls.Find("grdMovimentacaoCaixas", True).First, DataGridView).Rows
+                                 lstFormas.Add(CType(objLinha.DataBoundItem, basMovimentacaoCaixa).Descicao & " " & CType(objLinha.DataBoundItem, basMovimentacaoCaixa).Valor)
+                             Next
+                             strLiquido = frmTela.Controls.Find("txtTotalValorLiquido", True).First.Text
+                             strATransportar = frmTela.Controls.Find("txtTotalValorATransportar", True).First.Text
+                             CType(frmTela.Controls.Find("btnImprimir", True).First, Button).PerformClick()
+                             frmTela.Close()
+                     End Select
+                 End Sub)
+
+        ' Cash is what came in as cash less the change; the withdrawal (sangria) leaves the amount to carry over.
+        Assert.Equal({"CARTAO CREDITO 55,25", "Dinheiro 144,75"}, lstFormas.ToArray)
+        Assert.Equal("200,00", strLiquido)
+        Assert.Equal("169,60", strATransportar)
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "144,75")
+        For Each strEsperado In {"CARTAO CREDITO", "200,00", "169,60", "30,40", "999,00", "210,50", "4,75"}
+            Assert.Contains(strEsperado, strTexto)
+        Next
+    End Sub
+
+End Class
