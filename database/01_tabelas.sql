@@ -1525,7 +1525,9 @@ GO
 CREATE TABLE TBPLA (
     CODIGO varchar(20) NULL,
     DESCRICAO varchar(100) NULL,
-    EMPRESA smallint NULL
+    EMPRESA smallint NULL,
+    TAXAJUROS numeric(18,4) NULL,
+    DESCONTO numeric(18,4) NULL
 )
 GO
 

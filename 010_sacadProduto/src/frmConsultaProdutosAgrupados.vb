@@ -165,7 +165,7 @@ Public Class frmConsultaProdutosAgrupados
 
                 For Each clItens As basProdutoAgrupadoItensGrid In objListAgrupamentoItens
                     objEquivalencia = New basEquivalencia
-                    objEquivalencia = objNegEquivalencias.fnConsultaCodEquiv(Empresa, clItens.Codequiv.Trim, IN_PrecoVenda)
+                    objEquivalencia = objNegEquivalencias.fnConsultaCodEquiv(Empresa, clItens.Codequiv.Trim, CInt(IN_PrecoVenda))
                     objEquivalencia.Qtdmat = clItens.Qtd * objfrmQtdAgrupamento.Qtd
                     ' The item's quantity comes from the grid row, but the unit quantity scales
                     ' the equivalence's own stored Qtdund. For example, with item Qtd 2,

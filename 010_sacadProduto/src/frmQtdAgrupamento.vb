@@ -31,7 +31,7 @@ Public Class frmQtdAgrupamento
 
             ' The character returned by fnSoValor replaces the typed one before the text box shows
             ' it.
-            e.KeyChar = Globais.fnSoValor(CObj(sender), e.KeyChar, False, False)
+            e.KeyChar = CChar(Globais.fnSoValor(CObj(sender), e.KeyChar, False, False))
 
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)

@@ -423,9 +423,9 @@ Public Class frmTributacaoProduto
             Dim listaProduto = objNegSituacoes.fnConsultaProdutoExtendido(Config.Empresa, "", objProduto.Coditem)
             Dim listaSN = objNegSituacoes.fnConsultaPadraoExtendido("SAI")
 
-            'Remove da lista de produtos as situações já associadas aos produtos
+            'Remove da lista de NCM as situações já associadas ao produto
             For Each SitProduto In listaProduto
-                listaProduto.RemoveAll(Function(Sit) Sit.Id_situacao = SitProduto.Id_situacao)
+                listaNCM.RemoveAll(Function(Sit) Sit.Id_situacao = SitProduto.Id_situacao)
             Next
 
             objSituacoes = New List(Of basSituacaoResumoDetalhado)

@@ -404,21 +404,21 @@ Friend Class repMaterialLote_SqlServer
     fnMontaRetorno.Add(New basMaterialLote)
     ' Null numeric columns become 0 because DBNull.ToString gives an empty string; for example, a
     ' null QTDITBLOQ reads as 0.
-    fnMontaRetorno(iCont).Id = CInt(IIf(p_Entrada.Tables(0).Rows(iCont)("ID").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("ID").ToString, 0))
-    fnMontaRetorno(iCont).Empresa = CInt(IIf(p_Entrada.Tables(0).Rows(iCont)("EMPRESA").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("EMPRESA").ToString, 0))
+    fnMontaRetorno.Item(iCont).Id = CInt(IIf(p_Entrada.Tables(0).Rows(iCont)("ID").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("ID").ToString, 0))
+    fnMontaRetorno.Item(iCont).Empresa = CInt(IIf(p_Entrada.Tables(0).Rows(iCont)("EMPRESA").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("EMPRESA").ToString, 0))
     ' Null text columns become empty strings; dates and times stay as text as returned.
-    fnMontaRetorno(iCont).Coditem = p_Entrada.Tables(0).Rows(iCont)("CODITEM").ToString
-    fnMontaRetorno(iCont).Numlote = p_Entrada.Tables(0).Rows(iCont)("NUMLOTE").ToString
-    fnMontaRetorno(iCont).Serie = p_Entrada.Tables(0).Rows(iCont)("SERIE").ToString
-    fnMontaRetorno(iCont).Datafab = p_Entrada.Tables(0).Rows(iCont)("DATAFAB").ToString
-    fnMontaRetorno(iCont).Dataval = p_Entrada.Tables(0).Rows(iCont)("DATAVAL").ToString
-    fnMontaRetorno(iCont).Qtditatu = CDbl(IIf(p_Entrada.Tables(0).Rows(iCont)("QTDITATU").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("QTDITATU").ToString, 0))
-    fnMontaRetorno(iCont).Qtditbloq = CDbl(IIf(p_Entrada.Tables(0).Rows(iCont)("QTDITBLOQ").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("QTDITBLOQ").ToString, 0))
-    fnMontaRetorno(iCont).Idendereco = CInt(IIf(p_Entrada.Tables(0).Rows(iCont)("IDENDERECO").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("IDENDERECO").ToString, 0))
-    fnMontaRetorno(iCont).Usuario = p_Entrada.Tables(0).Rows(iCont)("USUARIO").ToString
-    fnMontaRetorno(iCont).Data = p_Entrada.Tables(0).Rows(iCont)("DATA").ToString
-    fnMontaRetorno(iCont).Hora = p_Entrada.Tables(0).Rows(iCont)("HORA").ToString
-    fnMontaRetorno(iCont).Status = p_Entrada.Tables(0).Rows(iCont)("STATUS").ToString
+    fnMontaRetorno.Item(iCont).Coditem = p_Entrada.Tables(0).Rows(iCont)("CODITEM").ToString
+    fnMontaRetorno.Item(iCont).Numlote = p_Entrada.Tables(0).Rows(iCont)("NUMLOTE").ToString
+    fnMontaRetorno.Item(iCont).Serie = p_Entrada.Tables(0).Rows(iCont)("SERIE").ToString
+    fnMontaRetorno.Item(iCont).Datafab = p_Entrada.Tables(0).Rows(iCont)("DATAFAB").ToString
+    fnMontaRetorno.Item(iCont).Dataval = p_Entrada.Tables(0).Rows(iCont)("DATAVAL").ToString
+    fnMontaRetorno.Item(iCont).Qtditatu = CDbl(IIf(p_Entrada.Tables(0).Rows(iCont)("QTDITATU").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("QTDITATU").ToString, 0))
+    fnMontaRetorno.Item(iCont).Qtditbloq = CDbl(IIf(p_Entrada.Tables(0).Rows(iCont)("QTDITBLOQ").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("QTDITBLOQ").ToString, 0))
+    fnMontaRetorno.Item(iCont).Idendereco = CInt(IIf(p_Entrada.Tables(0).Rows(iCont)("IDENDERECO").ToString <> "", p_Entrada.Tables(0).Rows(iCont)("IDENDERECO").ToString, 0))
+    fnMontaRetorno.Item(iCont).Usuario = p_Entrada.Tables(0).Rows(iCont)("USUARIO").ToString
+    fnMontaRetorno.Item(iCont).Data = p_Entrada.Tables(0).Rows(iCont)("DATA").ToString
+    fnMontaRetorno.Item(iCont).Hora = p_Entrada.Tables(0).Rows(iCont)("HORA").ToString
+    fnMontaRetorno.Item(iCont).Status = p_Entrada.Tables(0).Rows(iCont)("STATUS").ToString
    Next
   Catch ex As Exception
    Throw ex

@@ -712,7 +712,7 @@ Friend Class repProdutoAgrupado_SqlServer
         Try
 
             '// Carrega as Linhas do DataSet para Lista de Objetos do Retorno
-            Dim query = From row In p_dtsEntrada.Tables(0).Rows
+            Dim query = From row In p_dtsEntrada.Tables(0).Rows.Cast(Of DataRow)
                         Select row
 
             ' A DBNull or empty numeric column reads as "" through ToString, so IIf picks 0.
@@ -757,7 +757,7 @@ Friend Class repProdutoAgrupado_SqlServer
         Try
 
             '// Carrega as Linhas do DataSet para Lista de Objetos do Retorno
-            Dim query = From row In p_dtsEntrada.Tables(0).Rows
+            Dim query = From row In p_dtsEntrada.Tables(0).Rows.Cast(Of DataRow)
                         Select row
 
             ' A DBNull STTR becomes 0 through the same empty-string test used in
@@ -781,7 +781,7 @@ Friend Class repProdutoAgrupado_SqlServer
         Try
 
             '// Carrega as Linhas do DataSet para Lista de Objetos do Retorno
-            Dim query = From row In p_dtsEntrada.Tables(0).Rows
+            Dim query = From row In p_dtsEntrada.Tables(0).Rows.Cast(Of DataRow)
                         Select row
 
             ' DBNull or empty QTD, QTDUND, VALOR, TIPO and STTR become 0. For example, VALOR

@@ -67,7 +67,7 @@ Friend Class repTipoPreco_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch excecao As BancoDados.ExcecaoBancoDados
-            If excecao.Codigo = ComandoSemRetorno Then
+            If excecao.Codigo = RegistroNaoEncontrado Then
                 Retorno = New List(Of basTipoPreco)
             Else
                 Throw New Exception(excecao.Codigo & " - " & excecao.Mensagem)
@@ -107,7 +107,7 @@ Friend Class repTipoPreco_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch excecao As BancoDados.ExcecaoBancoDados
-            If excecao.Codigo = ComandoSemRetorno Then
+            If excecao.Codigo = RegistroNaoEncontrado Then
                 Retorno = New List(Of basTipoPreco)
             Else
                 Throw New Exception(excecao.Codigo & " - " & excecao.Mensagem)
@@ -148,7 +148,7 @@ Friend Class repTipoPreco_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch excecao As BancoDados.ExcecaoBancoDados
-            If excecao.Codigo = ComandoSemRetorno Then
+            If excecao.Codigo = RegistroNaoEncontrado Then
                 Retorno = New List(Of basTipoPreco)
             Else
                 Throw New Exception(excecao.Codigo & " - " & excecao.Mensagem)
@@ -189,7 +189,7 @@ Friend Class repTipoPreco_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch excecao As BancoDados.ExcecaoBancoDados
-            If excecao.Codigo = ComandoSemRetorno Then
+            If excecao.Codigo = RegistroNaoEncontrado Then
                 Retorno = New List(Of basTipoPreco)
             Else
                 Throw New Exception(excecao.Codigo & " - " & excecao.Mensagem)
@@ -232,7 +232,7 @@ Friend Class repTipoPreco_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch excecao As BancoDados.ExcecaoBancoDados
-            If excecao.Codigo = ComandoSemRetorno Then
+            If excecao.Codigo = RegistroNaoEncontrado Then
                 Retorno = New List(Of basTipoPreco)
             Else
                 Throw New Exception(excecao.Codigo & " - " & excecao.Mensagem)
@@ -275,7 +275,7 @@ Friend Class repTipoPreco_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch excecao As BancoDados.ExcecaoBancoDados
-            If excecao.Codigo = ComandoSemRetorno Then
+            If excecao.Codigo = RegistroNaoEncontrado Then
                 Retorno = New List(Of basTipoPreco)
             Else
                 Throw New Exception(excecao.Codigo & " - " & excecao.Mensagem)
@@ -319,7 +319,7 @@ Friend Class repTipoPreco_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
 
         Catch excecao As BancoDados.ExcecaoBancoDados
-            If excecao.Codigo = ComandoSemRetorno Then
+            If excecao.Codigo = RegistroNaoEncontrado Then
                 Retorno = New List(Of basTipoPreco)
             Else
                 Throw New Exception(excecao.Codigo & " - " & excecao.Mensagem)
@@ -363,7 +363,7 @@ Friend Class repTipoPreco_SqlServer
             Catch
             End Try
 
-            If excecao.Codigo <> ComandoSemRetorno Then
+            If excecao.Codigo <> RegistroNaoEncontrado Then
                 Throw New Exception(excecao.Codigo & " - " & excecao.Mensagem)
             End If
         Catch excecao As Exception

@@ -38,7 +38,7 @@ Public Class negPlanoPag
     Public Function fnConsultaEmpresa(ByVal p_intEmpresa As Integer) As List(Of basPlanoPag)
         Dim dicParametros As New Dictionary(Of String, Object)
         dicParametros.Add("@EMPRESA", p_intEmpresa)
-        Return fnConsulta("Select EMPRESA, CODIGO, DESCRICAO From TBPLA Where EMPRESA = @EMPRESA Order By CODIGO", dicParametros)
+        Return fnConsulta("Select EMPRESA, CODIGO, DESCRICAO, TAXAJUROS, DESCONTO From TBPLA Where EMPRESA = @EMPRESA Order By CODIGO", dicParametros)
     End Function
 
     Private Function fnConsulta(ByVal p_strComando As String, ByVal p_dicParametros As Dictionary(Of String, Object)) As List(Of basPlanoPag)
