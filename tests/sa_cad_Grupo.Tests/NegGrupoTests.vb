@@ -183,4 +183,75 @@ Public Class NegGrupoTests
         Assert.Equal({"Nível inicial maior que Nível final.", "Print", "Visualização"}, lstMensagens.ToArray)
     End Sub
 
+    <Fact>
+    Public Sub Bloqueio_de_estoque_negativo_marca_os_produtos_do_grupo()
+        Dim objNeg As New NegGrupo(1, "ADMIN")
+        objNeg.sbInserir(fnGrupo("B01", 4, "1"))
+        objNeg.sbInserir(fnGrupo("B02", 4, "1"))
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, FLAGGRP, STTR) Values (1, 'PB1', 'B01', '0', 0)")
+        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, FLAGGRP, STTR) Values (1, 'PB2', 'B01', '0', 0)")
+        objDados.sbFazCommit()
+        Dim lstMensagens As New List(Of String)
+        Dim intPasso As Integer = 0
+        sbNaTela(Sub() objNeg.sbAbreTelaBloqueiaEstoqueNegativo(1, "ADMIN"),
+                 Sub(objTimer)
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of frmBloqueiaEstoqueNegativo).FirstOrDefault
+                     If frmTela Is Nothing Then Exit Sub
+                     Dim strMensagem As String = fnFechaMensagem()
+                     If strMensagem <> "" Then lstMensagens.Add(strMensagem) : Exit Sub
+                     intPasso += 1
+                     Select Case intPasso
+                         Case 1, 2, 3
+                             fnControle(frmTela, "txtCodigo").Text = {"B99", "B02", "B01"}(intPasso - 1)
+                             sbClica(frmTela, "btnMarcar")
+                         Case Else
+                             objTimer.Stop()
+                             frmTela.Close()
+                     End Select
+                 End Sub)
+
+        Assert.Equal({"Grupo inexistente.", "Não há produtos cadastrados nesse grupo.", "Grupo marcado com sucesso."}, lstMensagens.ToArray)
+        Dim objProdutos As DataTable = objDados.fnExecutaComando("Select FLAGGRP, STTR From TBMAT Where EMPRESA = 1 And GRPITEM = 'B01'").Tables(0)
+        Assert.All(objProdutos.Rows.Cast(Of DataRow), Sub(r) Assert.Equal("1", CStr(r("FLAGGRP"))))
+        Assert.Equal(1, objNeg.fnConsulta01(1, 4, "B01").Single.Sttr)
+        Assert.Equal(5, objNeg.fnConsulta01(1, 4, "B02").Single.Sttr)
+        objDados.sbFechaBanco()
+    End Sub
+
+    <Fact>
+    Public Sub Captura_de_grupo_pesquisa_na_arvore_e_devolve_o_codigo()
+        Dim objNeg As New NegGrupo(1, "ADMIN")
+        Dim objPai As basGrupo = fnGrupo("C1", 1, "1")
+        objPai.Tpnivel = "S"
+        objNeg.sbInserir(objPai)
+        objNeg.sbInserir(fnGrupo("C101", 1, "2"))
+        objNeg.sbInserir(fnGrupo("C102", 1, "2"))
+        Dim intLinhas As Integer = -1
+        Dim intPasso As Integer = 0
+        Dim objCapturado As basGrupo = Nothing
+        sbNaTela(Sub() objCapturado = NegGrupo.fnAbreTelaCaptura(1, "ADMIN", 1),
+                 Sub(objTimer)
+                     Dim frmTela As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "frmConsultaGrupo")
+                     If frmTela Is Nothing Then Exit Sub
+                     intPasso += 1
+                     Select Case intPasso
+                         Case 1
+                             ' The description search starts at the level-1 groups and lists the analytic ones below them.
+                             fnControle(frmTela, "txtPesquisa").Text = "grupo c1"
+                             sbClica(frmTela, "btnPesquisar")
+                         Case 2
+                             intLinhas = CType(fnControle(frmTela, "grdGrupos"), DataGridView).Rows.Count
+                             fnControle(frmTela, "txtGrupo1").Text = "c102"
+                             sbClica(frmTela, "btnCapturar")
+                         Case Else
+                             objTimer.Stop()
+                     End Select
+                 End Sub)
+
+        Assert.Equal(2, intLinhas)
+        Assert.Equal("C102", objCapturado.Codigo)
+        Assert.Equal("GRUPO C102", objCapturado.Dscgrp)
+    End Sub
+
 End Class
