@@ -20,7 +20,7 @@ Public Class NegGrupoTests
         Return New basGrupo() With {.Empresa = 1, .Codigo = p_strCodigo, .Dscgrp = "GRUPO " & p_strCodigo, .Sttr = 5, .Tipo = p_intTipo,
                                     .Tpnivel = "A", .Mpdobem = 1, .ContaCliente = 0, .Nivel = p_strNivel, .Mensagem = "", .Foto = "",
                                     .Dtatu = "20240101", .Hratu = "120000", .Dtinc = "20240101", .Hrinc = "120000",
-                                    .Etapas = "<Dicionario><Chaves></Chaves><Valores></Valores></Dicionario>"}
+                                    .Etapas = ""}
     End Function
 
     Private Shared Function fnNivel(ByVal p_intTipo As Integer, ByVal p_intCodigo As Integer) As basNivel
