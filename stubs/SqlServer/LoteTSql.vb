@@ -139,9 +139,9 @@ Friend Class LoteTSql
         Return lst
     End Function
 
-    ''' <summary>The text of the tokens, with variables written in as literals when p_blnVariaveis.</summary>
-    Public Function fnTexto(ByVal p_lstTokens As IList(Of TokenTSql), Optional ByVal p_blnVariaveis As Boolean = True) As String
-        Return fnJunta(p_lstTokens, If(p_blnVariaveis, Function(t As TokenTSql) If(t.Tipo = "V"c AndAlso dicVariaveis.ContainsKey(t.Texto), fnLiteral(dicVariaveis(t.Texto)), Nothing), Nothing))
+    ''' <summary>The text of the tokens, with the batch's variables written in as literals.</summary>
+    Public Function fnTexto(ByVal p_lstTokens As IList(Of TokenTSql)) As String
+        Return fnJunta(p_lstTokens, Function(t As TokenTSql) If(t.Tipo = "V"c AndAlso dicVariaveis.ContainsKey(t.Texto), fnLiteral(dicVariaveis(t.Texto)), Nothing))
     End Function
 
     ''' <summary>Joins tokens with one blank where the source had a gap; p_fnTroca may replace a token.</summary>
@@ -474,12 +474,6 @@ Friend Class LoteTSql
     Friend ReadOnly Property Executa As Func(Of String, Integer)
         Get
             Return fnExecutaDml
-        End Get
-    End Property
-
-    Friend ReadOnly Property Consulta As Func(Of String, DataTable)
-        Get
-            Return fnConsultaDml
         End Get
     End Property
 
