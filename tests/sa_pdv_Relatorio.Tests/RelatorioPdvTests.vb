@@ -110,6 +110,7 @@ Public Class RelatorioPdvTests
                                                        If frmTela.GetType.FullName <> "sa_pdv_Relatorio.frmCaixaDetalhadoNFCE" Then Exit Sub
                                                        CType(frmTela.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
                                                        intLinhas = CType(frmTela.Controls.Find("grdCaixa", True).First, DataGridView).Rows.Count
+                                                       CType(frmTela.Controls.Find("chkQuebraPagina", True).First, CheckBox).Checked = True
                                                        CType(frmTela.Controls.Find("btnImprimir", True).First, Button).PerformClick()
                                                        frmTela.Close()
                                                    End Sub)
@@ -123,6 +124,8 @@ Public Class RelatorioPdvTests
         Assert.Contains("123456", strTexto)
         Assert.Matches("VALOR TROCO\s+10,50", strTexto)
         Assert.Matches("VALOR LÍQUIDO\s+200,00", strTexto)
+        ' With a page per description, each description closes with its own total.
+        Assert.Equal({"55,25", "155,25", "10,50"}, Text.RegularExpressions.Regex.Matches(strTexto, "VALOR TOTAL\s+(\S+)").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value).ToArray)
     End Sub
 
     <Fact>
