@@ -46,7 +46,7 @@ Public Class Imprimir
             Select Case p_strTipo.Trim.ToUpper
 
                 Case "DIARIO_DE_PERNAMBUCO"
-                    _enmTipo = enm_TipoNotaDp.DIARIO_DE_PERNAMBUCO
+                    _enmTipo = enm_TipoNotaDp.DIARIO_DE_DALRARIA
 
                 Case "TV_CLUBE"
                     _enmTipo = enm_TipoNotaDp.TV_CLUBE
@@ -55,7 +55,7 @@ Public Class Imprimir
                     _enmTipo = enm_TipoNotaDp.TV_CLUBE_PARAIBA
 
                 Case "TV_BORBOREMA"
-                    _enmTipo = enm_TipoNotaDp.TV_BORBOREMA
+                    _enmTipo = enm_TipoNotaDp.TV_QUAVALIA
 
                 Case "ASSOCIACAO_RECREATIVA"
                     _enmTipo = enm_TipoNotaDp.ASSOCIACAO_RECREATIVA
@@ -64,7 +64,7 @@ Public Class Imprimir
                     _enmTipo = enm_TipoNotaDp.DPPAR
 
                 Case "RADIO_BORBOREMA"
-                    _enmTipo = enm_TipoNotaDp.RADIO_BORBOREMA
+                    _enmTipo = enm_TipoNotaDp.RADIO_QUAVALIA
 
                 Case "RADIO_CLUBE"
                     _enmTipo = enm_TipoNotaDp.RADIO_CLUBE
@@ -130,7 +130,7 @@ Public Class Imprimir
             Select Case p_strTipo.Trim.ToUpper
 
                 Case "DIARIO_DE_PERNAMBUCO"
-                    _enmTipo = enm_TipoNotaDp.DIARIO_DE_PERNAMBUCO
+                    _enmTipo = enm_TipoNotaDp.DIARIO_DE_DALRARIA
 
                 Case "TV_CLUBE"
                     _enmTipo = enm_TipoNotaDp.TV_CLUBE
@@ -139,7 +139,7 @@ Public Class Imprimir
                     _enmTipo = enm_TipoNotaDp.TV_CLUBE_PARAIBA
 
                 Case "TV_BORBOREMA"
-                    _enmTipo = enm_TipoNotaDp.TV_BORBOREMA
+                    _enmTipo = enm_TipoNotaDp.TV_QUAVALIA
 
                 Case "ASSOCIACAO_RECREATIVA"
                     _enmTipo = enm_TipoNotaDp.ASSOCIACAO_RECREATIVA
@@ -148,7 +148,7 @@ Public Class Imprimir
                     _enmTipo = enm_TipoNotaDp.DPPAR
 
                 Case "RADIO_BORBOREMA"
-                    _enmTipo = enm_TipoNotaDp.RADIO_BORBOREMA
+                    _enmTipo = enm_TipoNotaDp.RADIO_QUAVALIA
 
                 Case "RADIO_CLUBE"
                     _enmTipo = enm_TipoNotaDp.RADIO_CLUBE
@@ -210,7 +210,7 @@ Public Class Imprimir
             Select Case p_strTipo.Trim.ToUpper
 
                 Case "DIARIO_DE_PERNAMBUCO"
-                    _enmTipo = enm_TipoNotaDp.DIARIO_DE_PERNAMBUCO
+                    _enmTipo = enm_TipoNotaDp.DIARIO_DE_DALRARIA
 
                 Case "TV_CLUBE"
                     _enmTipo = enm_TipoNotaDp.TV_CLUBE
@@ -219,7 +219,7 @@ Public Class Imprimir
                     _enmTipo = enm_TipoNotaDp.TV_CLUBE_PARAIBA
 
                 Case "TV_BORBOREMA"
-                    _enmTipo = enm_TipoNotaDp.TV_BORBOREMA
+                    _enmTipo = enm_TipoNotaDp.TV_QUAVALIA
 
                 Case "ASSOCIACAO_RECREATIVA"
                     _enmTipo = enm_TipoNotaDp.ASSOCIACAO_RECREATIVA
@@ -228,7 +228,7 @@ Public Class Imprimir
                     _enmTipo = enm_TipoNotaDp.DPPAR
 
                 Case "RADIO_BORBOREMA"
-                    _enmTipo = enm_TipoNotaDp.RADIO_BORBOREMA
+                    _enmTipo = enm_TipoNotaDp.RADIO_QUAVALIA
 
                 Case "RADIO_CLUBE"
                     _enmTipo = enm_TipoNotaDp.RADIO_CLUBE

@@ -29,7 +29,7 @@ Friend Class clsDanfe
     ''' <summary>
     ''' Lookup by name ignores case and surrounding spaces. An unknown name throws.
     ''' </summary>
-    Default Public Property Blocos(p_strNomeBloco As String) As IBlocoDanfe
+    Public Property Blocos(p_strNomeBloco As String) As IBlocoDanfe
         Get
             Return fnLocalizaBloco(p_strNomeBloco)
         End Get

@@ -8,7 +8,7 @@ Public Module MostraMsg
 
 #Region "Ok"
     Public Sub sbMsgOk(ByVal strMsg As String,
-                       ByVal strCriador As String,
+                       Optional ByVal strCriador As String = "",
                        Optional ByVal img As ImagemMsg = ImagemMsg.Nenhuma,
                        Optional ByVal imgBotao As ImagemMsg = ImagemMsg.Sucesso)
         MessageBox.Show(strMsg, strCriador, MessageBoxButtons.OK, fnIcone(img))

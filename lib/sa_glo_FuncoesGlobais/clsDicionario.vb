@@ -61,4 +61,11 @@ Public Class clsDicionarioList
         Return dicValores(p_strCampo)
     End Function
 
+    ''' <summary>Forma indexada de Valor (objDados(campo)).</summary>
+    Default Public ReadOnly Property Item(p_strCampo As String) As List(Of String)
+        Get
+            Return dicValores(p_strCampo)
+        End Get
+    End Property
+
 End Class
