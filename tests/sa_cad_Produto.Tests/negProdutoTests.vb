@@ -1,0 +1,127 @@
+Imports System.IO
+Imports System.Globalization
+Imports System.Threading
+Imports BancoDados
+Imports Configuracao
+Imports sa_cad_Produto
+
+''' <summary>
+''' The product register of 010 on the SQL Server stand-in, in a database of its own created from database/ and
+''' brought to the last version by the 015 update, as at the program's start. Screens open under Xvfb.
+''' </summary>
+Public Class negProdutoTests
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "sa_cad_Produto.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "Elroro"
+        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("pt-BR")
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
+        Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
+    End Sub
+
+    Private Shared Sub sbExecuta(ByVal p_strComando As String)
+        Dim objDados As New Dados
+        objDados.sbExecutaComando(p_strComando, False)
+        objDados.sbFechaBanco()
+    End Sub
+
+    Private Shared Function fnValor(ByVal p_strComando As String) As String
+        Dim objDados As New Dados
+        Try
+            Return objDados.fnExecutaComando(p_strComando, False).Tables(0).Rows(0)(0).ToString.Trim
+        Finally
+            objDados.sbFechaBanco()
+        End Try
+    End Function
+
+    Private Shared Sub sbProduto(ByVal p_intEmpresa As Integer, ByVal p_strCodigo As String, ByVal p_dblEstoque As Double, ByVal p_dblVenda As Double, ByVal p_dblCusto As Double)
+        sbExecuta("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, QTDITATU, PRCITEM, PRCITEM4, UNDITEM, DTINC, DTATU, HRATU, DTULTVEND, SITTRIB) Values (" &
+                  p_intEmpresa & ", '" & p_strCodigo & "', 'PRODUTO " & p_strCodigo & "', " & p_dblEstoque.ToString(CultureInfo.InvariantCulture) & ", " &
+                  p_dblVenda.ToString(CultureInfo.InvariantCulture) & ", " & p_dblCusto.ToString(CultureInfo.InvariantCulture) & ", 'UN', '20240101', '20240101', '120000', '', '00')")
+    End Sub
+
+    ''' <summary>Runs p_sbPasso on each tick of a timer of the screen's own message loop while p_sbAbre shows it.</summary>
+    Private Shared Sub sbNaTela(ByVal p_sbAbre As Action, ByVal p_sbPasso As Action(Of Windows.Forms.Timer))
+        Dim objTimer As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler objTimer.Tick, Sub() p_sbPasso(objTimer)
+        objTimer.Start()
+        Try
+            p_sbAbre()
+        Finally
+            objTimer.Dispose()
+            ' The screen's business objects keep the transaction their reads began; the stand-in's connections share
+            ' one SQLite transaction, so it is ended here, before another test's rollback could take this test's rows.
+            Dim objDados As New Dados
+            objDados.fnExecutaComando("Select 1")
+            objDados.sbFazCommit()
+        End Try
+    End Sub
+
+    Private Shared Function fnControle(ByVal p_frmTela As Form, ByVal p_strNome As String) As Control
+        Return p_frmTela.Controls.Find(p_strNome, True).Single
+    End Function
+
+    ''' <summary>
+    ''' Menu Gerencial > Produtos sem movimentação: the screen lists the products of the company with stock and no
+    ''' document item in the period, with stock, sale price, cost (PRCITEM4) and the stock valued at each.
+    ''' </summary>
+    <Fact>
+    Public Sub Tela_do_menu_lista_os_produtos_com_estoque_sem_movimento_no_periodo()
+        sbProduto(3, "100", 5, 10, 4)
+        sbProduto(3, "101", 2, 8, 3)
+        sbProduto(3, "102", 0, 7, 2)
+        sbExecuta("Insert Into TBDOCIT (EMPRESA, CODMAT, CODMAT2, ITEM, SEQ, STATUS, DTEMDOC) Values (3, '101', '101', 1, 1, '1', '20240510')")
+        sbExecuta("Insert Into TBDOCIT (EMPRESA, CODMAT, CODMAT2, ITEM, SEQ, STATUS, DTEMDOC) Values (3, '100', '100', 1, 2, '9', '20240510')")
+
+        Dim lstLinhas As New List(Of String)
+        sbNaTela(Sub() negProduto.sbChamarTelaConsultarRelatorioSemMovimento(3, "TESTE"),
+                 Sub(objTimer)
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of Form).FirstOrDefault(Function(f) f.Name = "frmRelatorioProdutosSemMovimento")
+                     If frmTela Is Nothing Then Exit Sub
+                     objTimer.Stop()
+                     CType(fnControle(frmTela, "dtpInicial"), DateTimePicker).Value = New Date(2024, 5, 1)
+                     CType(fnControle(frmTela, "dtpFinal"), DateTimePicker).Value = New Date(2024, 5, 31)
+                     CType(fnControle(frmTela, "btnConsultar"), Button).PerformClick()
+                     For Each objLinha As DataGridViewRow In CType(fnControle(frmTela, "grdProdutosRelatorio"), DataGridView).Rows
+                         lstLinhas.Add(String.Join("|", objLinha.Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value).Trim)))
+                     Next
+                     frmTela.Close()
+                 End Sub)
+
+        Assert.Equal({"100|PRODUTO 100|5|10|4|20|50"}, lstLinhas.ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' Saving a new product gives it the next code of the company, padded to IN_TamCodigoItem, and counts it in
+    ''' SATBGLO_QTDREGTABELAS; saving it again changes it in place; deleting it removes it and its equivalences
+    ''' and queues both codes in TBMATEX for the integrations.
+    ''' </summary>
+    <Fact>
+    Public Sub Produto_novo_recebe_o_proximo_codigo_altera_e_exclui_com_as_equivalencias()
+        sbProduto(4, "000041", 1, 1, 1)
+        Dim intContagem As Integer = CInt(fnValor("Select QTDREG From SATBGLO_QTDREGTABELAS Where TABELA = 'TBMAT'"))
+        Dim objNegocio As New negProduto(4, "TESTE")
+        Dim objProduto As New basProduto With {.Empresa = 4, .Coditem = "", .Dscitem = "PARAFUSO", .Unditem = "UN", .Prcitem = 2.5,
+                                               .Dtinc = "20240101", .Dtatu = "20240101", .Hratu = "120000"}
+
+        Assert.Equal("000042", objNegocio.fnPersistir(objProduto))
+        Assert.Equal("PARAFUSO", fnValor("Select DSCITEM From TBMAT Where EMPRESA = 4 And CODITEM = '000042'"))
+        Assert.Equal(intContagem + 1, CInt(fnValor("Select QTDREG From SATBGLO_QTDREGTABELAS Where TABELA = 'TBMAT'")))
+
+        objProduto.Dscitem = "PARAFUSO SEXTAVADO"
+        Assert.Equal("000042", objNegocio.fnPersistir(objProduto))
+        Assert.Equal("PARAFUSO SEXTAVADO", objNegocio.fnConsulta01(4, "000042").Single.Dscitem.Trim)
+
+        Dim objNegEquivalencia As New negEquivalencia(4, "TESTE")
+        objNegEquivalencia.sbPersistir(New basEquivalencia With {.Empresa = 4, .Codequiv = "420001", .Tipo = 1, .Coditem = "000042",
+                                                                 .Unditem = "UN", .Qtdund = 1, .Valor = 2.5})
+        Assert.Equal("000042", objNegEquivalencia.fnConsultaCodEquiv(4, "420001", 1).Coditem.Trim)
+
+        objNegocio.sbExcluir(4, "000042")
+        Assert.Equal("0", fnValor("Select Count(*) From TBMAT Where EMPRESA = 4 And CODITEM = '000042'"))
+        Assert.Equal("0", fnValor("Select Count(*) From TBMATEQ Where EMPRESA = 4 And CODITEM = '000042'"))
+        Assert.Equal("2", fnValor("Select Count(*) From TBMATEX Where EMPRESA = 4 And CODITEM = '000042' And STATUSCALCES = 'PENDENTE'"))
+    End Sub
+
+End Class
