@@ -19,42 +19,50 @@ Public Class NegGrupoTests
     Private Shared Function fnGrupo(ByVal p_strCodigo As String, ByVal p_intTipo As Integer, ByVal p_strNivel As String) As basGrupo
         Return New basGrupo() With {.Empresa = 1, .Codigo = p_strCodigo, .Dscgrp = "GRUPO " & p_strCodigo, .Sttr = 5, .Tipo = p_intTipo,
                                     .Tpnivel = "A", .Mpdobem = 1, .ContaCliente = 0, .Nivel = p_strNivel, .Mensagem = "", .Foto = "",
-                                    .Dtatu = "20240101", .Hratu = "120000", .Dtinc = "20240101", .Hrinc = "120000",
-                                    .Etapas = ""}
-    End Function
-
-    Private Shared Function fnNivel(ByVal p_intTipo As Integer, ByVal p_intCodigo As Integer) As basNivel
-        Return New basNivel() With {.Empresa = 1, .Tipo = p_intTipo, .Codigo = p_intCodigo, .Dscgrp = "NIVEL " & p_intCodigo, .Tamgrp = "2",
-                                    .Dtinc = "20240101", .Hrinc = "120000", .Dtatu = "20240101", .Hratu = "120000"}
+                                    .Dtatu = "20240101", .Hratu = "120000", .Dtinc = "20240101", .Hrinc = "120000", .Etapas = ""}
     End Function
 
     ''' <summary>
-    ''' Runs p_sbPasso on each tick of a timer of the screen's own message loop while p_sbAbre shows it. A step
-    ''' that opens a message box clicks through sbClica, after the tick, so that the next ticks answer it.
+    ''' Opens a screen with p_sbAbre and, on the ticks of a timer of its own message loop, answers each message box
+    ''' with OK, closes a print preview, and otherwise runs the next step on the screen named p_strTela; after the
+    ''' last step it closes the screen. Returns the texts of the message boxes and dialogs in order ("Visualização"
+    ''' for a preview). A step clicks through sbClica, after its tick, so that the next ticks answer what it opens.
     ''' </summary>
-    Private Shared Sub sbNaTela(ByVal p_sbAbre As Action, ByVal p_sbPasso As Action(Of Timer))
+    Private Shared Function fnPercorreTela(ByVal p_strTela As String, ByVal p_sbAbre As Action, ByVal ParamArray p_sbPassos() As Action(Of Form)) As List(Of String)
+        Dim lstMensagens As New List(Of String)
+        Dim intPasso As Integer = 0
         Dim objTimer As New Timer With {.Interval = 300}
-        AddHandler objTimer.Tick, Sub() p_sbPasso(objTimer)
+        AddHandler objTimer.Tick,
+            Sub()
+                Dim lstTelas As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList
+                Dim frmTela As Form = lstTelas.FirstOrDefault(Function(f) f.GetType.Name = p_strTela)
+                If frmTela Is Nothing Then Exit Sub
+                Dim frmVisualizacao As Form = lstTelas.OfType(Of PrintPreviewDialog).FirstOrDefault
+                If frmVisualizacao IsNot Nothing Then lstMensagens.Add("Visualização") : frmVisualizacao.Close() : Exit Sub
+                For Each objTela As Form In lstTelas
+                    Dim btnOk As Button = objTela.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "").ToUpper = "OK")
+                    If btnOk Is Nothing Then Continue For
+                    ' Mono's message box draws its text itself, from the field msgbox_text.
+                    Dim objCampo As Reflection.FieldInfo = objTela.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    lstMensagens.Add(If(objCampo Is Nothing, objTela.Text, CStr(objCampo.GetValue(objTela))))
+                    btnOk.PerformClick()
+                    Exit Sub
+                Next
+                If intPasso < p_sbPassos.Length Then
+                    intPasso += 1
+                    p_sbPassos(intPasso - 1)(frmTela)
+                Else
+                    objTimer.Stop()
+                    frmTela.Close()
+                End If
+            End Sub
         objTimer.Start()
         Try
             p_sbAbre()
         Finally
             objTimer.Dispose()
         End Try
-    End Sub
-
-    ''' <summary>Closes an open message box with its OK button and returns its text ("" when none is open).</summary>
-    Private Shared Function fnFechaMensagem() As String
-        For Each objTela As Form In Application.OpenForms.Cast(Of Form).ToList
-            Dim btnOk As Button = objTela.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "").ToUpper = "OK")
-            If btnOk Is Nothing Then Continue For
-            ' Mono's message box draws its text itself, from the field msgbox_text.
-            Dim objCampo As Reflection.FieldInfo = objTela.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            Dim strTexto As String = If(objCampo Is Nothing, objTela.Text, CStr(objCampo.GetValue(objTela)))
-            btnOk.PerformClick()
-            Return strTexto
-        Next
-        Return ""
+        Return lstMensagens
     End Function
 
     Private Shared Sub sbClica(ByVal p_frmTela As Form, ByVal p_strBotao As String)
@@ -67,78 +75,60 @@ Public Class NegGrupoTests
 
     <Fact>
     Public Sub Tela_do_menu_inclui_so_com_nivel_existente_altera_e_exclui()
-        Dim objNegNivel As New negNivel(1, "ADMIN")
-        objNegNivel.sbInserir(fnNivel(2, 1))
-        Dim lstMensagens As New List(Of String)
-        Dim intPasso As Integer = 0
-        sbNaTela(Sub() Call New NegGrupo(1, "ADMIN").sbAbreTelaManutencaoGrupo(1, "ADMIN"),
-                 Sub(objTimer)
-                     Dim frmTela As Form = Application.OpenForms.OfType(Of frmManutencaoGrupo).FirstOrDefault
-                     If frmTela Is Nothing Then Exit Sub
-                     Dim strMensagem As String = fnFechaMensagem()
-                     If strMensagem <> "" Then lstMensagens.Add(strMensagem) : Exit Sub
-                     intPasso += 1
-                     Select Case intPasso
-                         Case 1
-                             CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 2
-                             fnControle(frmTela, "txtCodigo").Text = "T01"
-                             fnControle(frmTela, "txtNome").Text = "TELA"
-                             fnControle(frmTela, "txtNivel").Text = "9"
-                             sbClica(frmTela, "btnIncluir")
-                         Case 2
-                             fnControle(frmTela, "txtNivel").Text = "1"
-                             sbClica(frmTela, "btnIncluir")
-                         Case 3
-                             Dim objGrupo As basGrupo = New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01").Single
-                             lstMensagens.Add(objGrupo.Dscgrp & " " & objGrupo.Nivel)
-                             fnControle(frmTela, "txtNome").Text = "TELA ALTERADA"
-                             sbClica(frmTela, "btnAlterar")
-                         Case 4
-                             lstMensagens.Add(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01").Single.Dscgrp)
-                             sbClica(frmTela, "btnExcluir")
-                         Case Else
-                             objTimer.Stop()
-                             frmTela.Close()
-                     End Select
-                 End Sub)
+        Call New negNivel(1, "ADMIN").sbInserir(New basNivel() With {.Empresa = 1, .Tipo = 2, .Codigo = 1, .Dscgrp = "NIVEL 1", .Tamgrp = "2",
+                                                                     .Dtinc = "20240101", .Hrinc = "120000", .Dtatu = "20240101", .Hratu = "120000"})
+        Dim strGravado As New List(Of String)
+        Dim lstMensagens As List(Of String) = fnPercorreTela("frmManutencaoGrupo", Sub() Call New NegGrupo(1, "ADMIN").sbAbreTelaManutencaoGrupo(1, "ADMIN"),
+            Sub(frmTela)
+                CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 2
+                fnControle(frmTela, "txtCodigo").Text = "T01"
+                fnControle(frmTela, "txtNome").Text = "TELA"
+                fnControle(frmTela, "txtNivel").Text = "9"
+                sbClica(frmTela, "btnIncluir")
+            End Sub,
+            Sub(frmTela)
+                fnControle(frmTela, "txtNivel").Text = "1"
+                sbClica(frmTela, "btnIncluir")
+            End Sub,
+            Sub(frmTela)
+                Dim objGrupo As basGrupo = New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01").Single
+                strGravado.Add(objGrupo.Dscgrp & " " & objGrupo.Nivel)
+                fnControle(frmTela, "txtNome").Text = "TELA ALTERADA"
+                sbClica(frmTela, "btnAlterar")
+            End Sub,
+            Sub(frmTela)
+                strGravado.Add(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01").Single.Dscgrp)
+                sbClica(frmTela, "btnExcluir")
+            End Sub)
 
-        Assert.Equal({"Nível de Grupo inexistente.", "Grupo incluído com sucesso.", "TELA 1", "Grupo alterado com sucesso.", "TELA ALTERADA", "Grupo excluído com sucesso."}, lstMensagens.ToArray)
+        Assert.Equal({"Nível de Grupo inexistente.", "Grupo incluído com sucesso.", "Grupo alterado com sucesso.", "Grupo excluído com sucesso."}, lstMensagens.ToArray)
+        Assert.Equal({"TELA 1", "TELA ALTERADA"}, strGravado.ToArray)
         Assert.Empty(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01"))
     End Sub
 
     <Fact>
     Public Sub Estrutura_de_niveis_inclui_recusa_repetido_altera_e_exclui()
-        Dim lstMensagens As New List(Of String)
-        Dim intPasso As Integer = 0
-        sbNaTela(Sub() Call New negNivel(1, "ADMIN").sbAbreTelaEstruturaDeNiveis(1, "ADMIN"),
-                 Sub(objTimer)
-                     Dim frmTela As Form = Application.OpenForms.OfType(Of frmEstruturaDosNiveis).FirstOrDefault
-                     If frmTela Is Nothing Then Exit Sub
-                     Dim strMensagem As String = fnFechaMensagem()
-                     If strMensagem <> "" Then lstMensagens.Add(strMensagem) : Exit Sub
-                     intPasso += 1
-                     Select Case intPasso
-                         Case 1
-                             CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 4
-                             fnControle(frmTela, "txtCodigo").Text = "1"
-                             fnControle(frmTela, "txtTamanho").Text = "2"
-                             fnControle(frmTela, "txtDescricao").Text = "NIVEL TELA"
-                             sbClica(frmTela, "btnIncluir")
-                         Case 2
-                             sbClica(frmTela, "btnIncluir")
-                         Case 3
-                             fnControle(frmTela, "txtDescricao").Text = "NIVEL ALTERADO"
-                             sbClica(frmTela, "btnAlterar")
-                         Case 4
-                             lstMensagens.Add(New negNivel(1, "ADMIN").fnConsulta01(1, 4, 1).Single.Dscgrp)
-                             sbClica(frmTela, "btnExcluir")
-                         Case Else
-                             objTimer.Stop()
-                             frmTela.Close()
-                     End Select
-                 End Sub)
+        Dim strGravado As String = ""
+        Dim lstMensagens As List(Of String) = fnPercorreTela("frmEstruturaDosNiveis", Sub() Call New negNivel(1, "ADMIN").sbAbreTelaEstruturaDeNiveis(1, "ADMIN"),
+            Sub(frmTela)
+                CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 4
+                fnControle(frmTela, "txtCodigo").Text = "1"
+                fnControle(frmTela, "txtTamanho").Text = "2"
+                fnControle(frmTela, "txtDescricao").Text = "NIVEL TELA"
+                sbClica(frmTela, "btnIncluir")
+            End Sub,
+            Sub(frmTela) sbClica(frmTela, "btnIncluir"),
+            Sub(frmTela)
+                fnControle(frmTela, "txtDescricao").Text = "NIVEL ALTERADO"
+                sbClica(frmTela, "btnAlterar")
+            End Sub,
+            Sub(frmTela)
+                strGravado = New negNivel(1, "ADMIN").fnConsulta01(1, 4, 1).Single.Dscgrp
+                sbClica(frmTela, "btnExcluir")
+            End Sub)
 
-        Assert.Equal({"Nível incluído com sucesso.", "Código de Nível já existente.", "Nível alterado com sucesso.", "NIVEL ALTERADO", "Nível excluído com sucesso."}, lstMensagens.ToArray)
+        Assert.Equal({"Nível incluído com sucesso.", "Código de Nível já existente.", "Nível alterado com sucesso.", "Nível excluído com sucesso."}, lstMensagens.ToArray)
+        Assert.Equal("NIVEL ALTERADO", strGravado)
         Assert.Empty(New negNivel(1, "ADMIN").fnConsulta01(1, 4, 1))
     End Sub
 
@@ -148,36 +138,18 @@ Public Class NegGrupoTests
         For Each strNivel As String In {"1", "2", "3"}
             objNeg.sbInserir(fnGrupo("R" & strNivel, 3, strNivel))
         Next
-        Dim lstMensagens As New List(Of String)
-        Dim intPasso As Integer = 0
-        sbNaTela(Sub() objNeg.sbAbreTelaRelatorioGrupo(1, "ADMIN"),
-                 Sub(objTimer)
-                     Dim frmVisualizacao As PrintPreviewDialog = Application.OpenForms.OfType(Of PrintPreviewDialog).FirstOrDefault
-                     If frmVisualizacao IsNot Nothing Then
-                         lstMensagens.Add("Visualização")
-                         frmVisualizacao.Close()
-                         Exit Sub
-                     End If
-                     Dim frmTela As Form = Application.OpenForms.OfType(Of frmRelatorioGrupo).FirstOrDefault
-                     If frmTela Is Nothing Then Exit Sub
-                     Dim strMensagem As String = fnFechaMensagem()
-                     If strMensagem <> "" Then lstMensagens.Add(strMensagem) : Exit Sub
-                     intPasso += 1
-                     Select Case intPasso
-                         Case 1
-                             CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 3
-                             fnControle(frmTela, "txtInicial").Text = "2"
-                             fnControle(frmTela, "txtFinal").Text = "1"
-                             sbClica(frmTela, "btnImprimir")
-                         Case 2
-                             fnControle(frmTela, "txtInicial").Text = "1"
-                             fnControle(frmTela, "txtFinal").Text = "2"
-                             sbClica(frmTela, "btnImprimir")
-                         Case Else
-                             objTimer.Stop()
-                             frmTela.Close()
-                     End Select
-                 End Sub)
+        Dim lstMensagens As List(Of String) = fnPercorreTela("frmRelatorioGrupo", Sub() objNeg.sbAbreTelaRelatorioGrupo(1, "ADMIN"),
+            Sub(frmTela)
+                CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 3
+                fnControle(frmTela, "txtInicial").Text = "2"
+                fnControle(frmTela, "txtFinal").Text = "1"
+                sbClica(frmTela, "btnImprimir")
+            End Sub,
+            Sub(frmTela)
+                fnControle(frmTela, "txtInicial").Text = "1"
+                fnControle(frmTela, "txtFinal").Text = "2"
+                sbClica(frmTela, "btnImprimir")
+            End Sub)
 
         ' "Print" is the print dialog, answered with OK before the preview.
         Assert.Equal({"Nível inicial maior que Nível final.", "Print", "Visualização"}, lstMensagens.ToArray)
@@ -192,24 +164,12 @@ Public Class NegGrupoTests
         objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, FLAGGRP, STTR) Values (1, 'PB1', 'B01', '0', 0)")
         objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, FLAGGRP, STTR) Values (1, 'PB2', 'B01', '0', 0)")
         objDados.sbFazCommit()
-        Dim lstMensagens As New List(Of String)
-        Dim intPasso As Integer = 0
-        sbNaTela(Sub() objNeg.sbAbreTelaBloqueiaEstoqueNegativo(1, "ADMIN"),
-                 Sub(objTimer)
-                     Dim frmTela As Form = Application.OpenForms.OfType(Of frmBloqueiaEstoqueNegativo).FirstOrDefault
-                     If frmTela Is Nothing Then Exit Sub
-                     Dim strMensagem As String = fnFechaMensagem()
-                     If strMensagem <> "" Then lstMensagens.Add(strMensagem) : Exit Sub
-                     intPasso += 1
-                     Select Case intPasso
-                         Case 1, 2, 3
-                             fnControle(frmTela, "txtCodigo").Text = {"B99", "B02", "B01"}(intPasso - 1)
-                             sbClica(frmTela, "btnMarcar")
-                         Case Else
-                             objTimer.Stop()
-                             frmTela.Close()
-                     End Select
-                 End Sub)
+        Dim sbMarca As Func(Of String, Action(Of Form)) = Function(p_strCodigo) Sub(frmTela)
+                                                                                     fnControle(frmTela, "txtCodigo").Text = p_strCodigo
+                                                                                     sbClica(frmTela, "btnMarcar")
+                                                                                 End Sub
+        Dim lstMensagens As List(Of String) = fnPercorreTela("frmBloqueiaEstoqueNegativo", Sub() objNeg.sbAbreTelaBloqueiaEstoqueNegativo(1, "ADMIN"),
+                                                             sbMarca("B99"), sbMarca("B02"), sbMarca("B01"))
 
         Assert.Equal({"Grupo inexistente.", "Não há produtos cadastrados nesse grupo.", "Grupo marcado com sucesso."}, lstMensagens.ToArray)
         Dim objProdutos As DataTable = objDados.fnExecutaComando("Select FLAGGRP, STTR From TBMAT Where EMPRESA = 1 And GRPITEM = 'B01'").Tables(0)
@@ -228,26 +188,18 @@ Public Class NegGrupoTests
         objNeg.sbInserir(fnGrupo("C101", 1, "2"))
         objNeg.sbInserir(fnGrupo("C102", 1, "2"))
         Dim intLinhas As Integer = -1
-        Dim intPasso As Integer = 0
         Dim objCapturado As basGrupo = Nothing
-        sbNaTela(Sub() objCapturado = NegGrupo.fnAbreTelaCaptura(1, "ADMIN", 1),
-                 Sub(objTimer)
-                     Dim frmTela As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "frmConsultaGrupo")
-                     If frmTela Is Nothing Then Exit Sub
-                     intPasso += 1
-                     Select Case intPasso
-                         Case 1
-                             ' The description search starts at the level-1 groups and lists the analytic ones below them.
-                             fnControle(frmTela, "txtPesquisa").Text = "grupo c1"
-                             sbClica(frmTela, "btnPesquisar")
-                         Case 2
-                             intLinhas = CType(fnControle(frmTela, "grdGrupos"), DataGridView).Rows.Count
-                             fnControle(frmTela, "txtGrupo1").Text = "c102"
-                             sbClica(frmTela, "btnCapturar")
-                         Case Else
-                             objTimer.Stop()
-                     End Select
-                 End Sub)
+        fnPercorreTela("frmConsultaGrupo", Sub() objCapturado = NegGrupo.fnAbreTelaCaptura(1, "ADMIN", 1),
+            Sub(frmTela)
+                ' The description search starts at the level-1 groups and lists the analytic ones below them.
+                fnControle(frmTela, "txtPesquisa").Text = "grupo c1"
+                sbClica(frmTela, "btnPesquisar")
+            End Sub,
+            Sub(frmTela)
+                intLinhas = CType(fnControle(frmTela, "grdGrupos"), DataGridView).Rows.Count
+                fnControle(frmTela, "txtGrupo1").Text = "c102"
+                sbClica(frmTela, "btnCapturar")
+            End Sub)
 
         Assert.Equal(2, intLinhas)
         Assert.Equal("C102", objCapturado.Codigo)
