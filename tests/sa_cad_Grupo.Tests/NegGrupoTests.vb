@@ -81,7 +81,7 @@ Public Class NegGrupoTests
         Dim lstMensagens As List(Of String) = fnPercorreTela("frmManutencaoGrupo", Sub() Call New NegGrupo(1, "ADMIN").sbAbreTelaManutencaoGrupo(1, "ADMIN"),
             Sub(frmTela)
                 CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 2
-                fnControle(frmTela, "txtCodigo").Text = "T01"
+                fnControle(frmTela, "txtCodigo").Text = "901"
                 fnControle(frmTela, "txtNome").Text = "TELA"
                 fnControle(frmTela, "txtNivel").Text = "9"
                 sbClica(frmTela, "btnIncluir")
@@ -91,19 +91,19 @@ Public Class NegGrupoTests
                 sbClica(frmTela, "btnIncluir")
             End Sub,
             Sub(frmTela)
-                Dim objGrupo As basGrupo = New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01").Single
+                Dim objGrupo As basGrupo = New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "901").Single
                 strGravado.Add(objGrupo.Dscgrp & " " & objGrupo.Nivel)
                 fnControle(frmTela, "txtNome").Text = "TELA ALTERADA"
                 sbClica(frmTela, "btnAlterar")
             End Sub,
             Sub(frmTela)
-                strGravado.Add(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01").Single.Dscgrp)
+                strGravado.Add(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "901").Single.Dscgrp)
                 sbClica(frmTela, "btnExcluir")
             End Sub)
 
         Assert.Equal({"Nível de Grupo inexistente.", "Grupo incluído com sucesso.", "Grupo alterado com sucesso.", "Grupo excluído com sucesso."}, lstMensagens.ToArray)
         Assert.Equal({"TELA 1", "TELA ALTERADA"}, strGravado.ToArray)
-        Assert.Empty(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "T01"))
+        Assert.Empty(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "901"))
     End Sub
 
     <Fact>
@@ -136,7 +136,7 @@ Public Class NegGrupoTests
     Public Sub Relatorio_por_nivel_valida_a_faixa_e_visualiza()
         Dim objNeg As New NegGrupo(1, "ADMIN")
         For Each strNivel As String In {"1", "2", "3"}
-            objNeg.sbInserir(fnGrupo("R" & strNivel, 3, strNivel))
+            objNeg.sbInserir(fnGrupo("3" & strNivel, 3, strNivel))
         Next
         Dim lstMensagens As List(Of String) = fnPercorreTela("frmRelatorioGrupo", Sub() objNeg.sbAbreTelaRelatorioGrupo(1, "ADMIN"),
             Sub(frmTela)
@@ -158,52 +158,65 @@ Public Class NegGrupoTests
     <Fact>
     Public Sub Bloqueio_de_estoque_negativo_marca_os_produtos_do_grupo()
         Dim objNeg As New NegGrupo(1, "ADMIN")
-        objNeg.sbInserir(fnGrupo("B01", 4, "1"))
-        objNeg.sbInserir(fnGrupo("B02", 4, "1"))
+        objNeg.sbInserir(fnGrupo("41", 4, "1"))
+        objNeg.sbInserir(fnGrupo("42", 4, "1"))
         Dim objDados As New Dados
-        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, FLAGGRP, STTR) Values (1, 'PB1', 'B01', '0', 0)")
-        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, FLAGGRP, STTR) Values (1, 'PB2', 'B01', '0', 0)")
+        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, FLAGGRP, STTR) Values (1, 'PB1', '41', '0', 0)")
+        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, FLAGGRP, STTR) Values (1, 'PB2', '41', '0', 0)")
         objDados.sbFazCommit()
         Dim sbMarca As Func(Of String, Action(Of Form)) = Function(p_strCodigo) Sub(frmTela)
                                                                                      fnControle(frmTela, "txtCodigo").Text = p_strCodigo
                                                                                      sbClica(frmTela, "btnMarcar")
                                                                                  End Sub
         Dim lstMensagens As List(Of String) = fnPercorreTela("frmBloqueiaEstoqueNegativo", Sub() objNeg.sbAbreTelaBloqueiaEstoqueNegativo(1, "ADMIN"),
-                                                             sbMarca("B99"), sbMarca("B02"), sbMarca("B01"))
+                                                             sbMarca("49"), sbMarca("42"), sbMarca("41"))
 
         Assert.Equal({"Grupo inexistente.", "Não há produtos cadastrados nesse grupo.", "Grupo marcado com sucesso."}, lstMensagens.ToArray)
-        Dim objProdutos As DataTable = objDados.fnExecutaComando("Select FLAGGRP, STTR From TBMAT Where EMPRESA = 1 And GRPITEM = 'B01'").Tables(0)
+        Dim objProdutos As DataTable = objDados.fnExecutaComando("Select FLAGGRP, STTR From TBMAT Where EMPRESA = 1 And GRPITEM = '41'").Tables(0)
         Assert.All(objProdutos.Rows.Cast(Of DataRow), Sub(r) Assert.Equal("1", CStr(r("FLAGGRP"))))
-        Assert.Equal(1, objNeg.fnConsulta01(1, 4, "B01").Single.Sttr)
-        Assert.Equal(5, objNeg.fnConsulta01(1, 4, "B02").Single.Sttr)
+        Assert.Equal(1, objNeg.fnConsulta01(1, 4, "41").Single.Sttr)
+        Assert.Equal(5, objNeg.fnConsulta01(1, 4, "42").Single.Sttr)
         objDados.sbFechaBanco()
     End Sub
 
     <Fact>
     Public Sub Captura_de_grupo_pesquisa_na_arvore_e_devolve_o_codigo()
         Dim objNeg As New NegGrupo(1, "ADMIN")
-        Dim objPai As basGrupo = fnGrupo("C1", 1, "1")
+        Dim objPai As basGrupo = fnGrupo("1", 1, "1")
         objPai.Tpnivel = "S"
         objNeg.sbInserir(objPai)
-        objNeg.sbInserir(fnGrupo("C101", 1, "2"))
-        objNeg.sbInserir(fnGrupo("C102", 1, "2"))
+        objNeg.sbInserir(fnGrupo("101", 1, "2"))
+        objNeg.sbInserir(fnGrupo("102", 1, "2"))
         Dim intLinhas As Integer = -1
         Dim objCapturado As basGrupo = Nothing
         fnPercorreTela("frmConsultaGrupo", Sub() objCapturado = NegGrupo.fnAbreTelaCaptura(1, "ADMIN", 1),
             Sub(frmTela)
                 ' The description search starts at the level-1 groups and lists the analytic ones below them.
-                fnControle(frmTela, "txtPesquisa").Text = "grupo c1"
+                fnControle(frmTela, "txtPesquisa").Text = "grupo 1"
                 sbClica(frmTela, "btnPesquisar")
             End Sub,
             Sub(frmTela)
                 intLinhas = CType(fnControle(frmTela, "grdGrupos"), DataGridView).Rows.Count
-                fnControle(frmTela, "txtGrupo1").Text = "c102"
+                fnControle(frmTela, "txtGrupo1").Text = "102"
                 sbClica(frmTela, "btnCapturar")
             End Sub)
 
         Assert.Equal(2, intLinhas)
-        Assert.Equal("C102", objCapturado.Codigo)
-        Assert.Equal("GRUPO C102", objCapturado.Dscgrp)
+        Assert.Equal("102", objCapturado.Codigo)
+        Assert.Equal("GRUPO 102", objCapturado.Dscgrp)
+    End Sub
+
+    <Fact>
+    Public Sub Captura_multipla_devolve_os_grupos_selecionados_do_tipo()
+        Dim objNeg As New NegGrupo(1, "ADMIN")
+        objNeg.sbInserir(fnGrupo("34", 3, "1"))
+        Dim lstCapturados As List(Of basGrupo) = Nothing
+        fnPercorreTela("frmConsultaMultiplaGrupo", Sub() lstCapturados = NegGrupo.fnAbreTelaCapturaMultipla(1, "ADMIN", 3),
+            Sub(frmTela) sbClica(frmTela, "btnSelecionarTodos"),
+            Sub(frmTela) sbClica(frmTela, "btnFinalizar"))
+
+        Assert.Equal(objNeg.fnConsultaTipo(1, 3).Select(Function(g) g.Codigo).OrderBy(Function(c) c), lstCapturados.Select(Function(g) g.Codigo).OrderBy(Function(c) c))
+        Assert.All(lstCapturados, Sub(g) Assert.Equal(3, g.Tipo))
     End Sub
 
 End Class
