@@ -4,7 +4,7 @@
 Public Class basAtividade
 
     Public Property Empresa As Integer
-    Public Property Codigo As String = ""
+    Public Property Codigo As Integer
     Public Property Descricao As String = ""
 
 End Class

@@ -34,7 +34,7 @@ Public Class negAtividade
             Dim dicParametros As New Dictionary(Of String, Object)
             dicParametros.Add("@EMPRESA", p_intEmpresa)
             For Each drwRegistro As DataRow In objDados.fnExecutaComando("Select EMPRESA, CODIGO, DESCRICAO From TBATV Where EMPRESA = @EMPRESA Order By CODIGO", dicParametros).Tables(0).Rows
-                objRetorno.Add(New basAtividade With {.Empresa = CInt(drwRegistro("EMPRESA")), .Codigo = drwRegistro("CODIGO").ToString.Trim, .Descricao = drwRegistro("DESCRICAO").ToString})
+                objRetorno.Add(New basAtividade With {.Empresa = CInt(drwRegistro("EMPRESA")), .Codigo = CInt(Val(drwRegistro("CODIGO").ToString)), .Descricao = drwRegistro("DESCRICAO").ToString})
             Next
         Catch ex As BancoDados.ExcecaoBancoDados
             If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then

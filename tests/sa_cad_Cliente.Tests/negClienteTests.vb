@@ -1,0 +1,70 @@
+Imports System.IO
+Imports Configuracao
+
+''' <summary>
+''' The client register on the SQL Server stand-in, in a database of its own created from database/ and
+''' brought up to date by 015 (which creates the badge and financial-sheet views).
+''' </summary>
+Public Class negClienteTests
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "sa_cad_Cliente.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "Elroro"
+        Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
+    End Sub
+
+    ''' <summary>A client as the maintenance screen builds it before saving.</summary>
+    Private Shared Function fnNovoCliente(ByVal p_strCgccpf As String, ByVal p_strRazsocial As String) As basCliente
+        Return New basCliente With {.Empresa = 1, .Fisjurid = "J", .Cgccpf = p_strCgccpf, .Razsocial = p_strRazsocial,
+                                    .Nomefant = p_strRazsocial, .Uf = "SP", .Cidade = "SAO PAULO", .Sitcli = "0",
+                                    .STATUSCALCES = "PENDENTE", .STATUSVertis = "PENDENTE", .Dtatcli = sa_glo_FuncoesGlobais.Globais.fnConverterData(Date.Now)}
+    End Function
+
+    <Fact>
+    Public Sub Cliente_gravado_com_complemento_e_cobranca_e_alterado()
+        Dim objNegocio As New negCliente(1, "ADMIN")
+        Dim objCliente As basCliente = fnNovoCliente("11222333000181", "MERCADO BOM PRECO")
+        Dim objCAD As New basCAD With {.Empresa = 1, .Tipo = 1, .Email1 = "compras@bompreco.com.br"}
+        Dim objCB As New basClienteCB With {.Empresa = 1, .Endereco = "RUA DAS FLORES, 10", .Cidade = "SAO PAULO", .Uf = "SP"}
+
+        ' As the maintenance screen saves: no row to change, so the client is inserted with the next code,
+        ' and its complement (TBCAD) and billing address (TBCLICB) with it.
+        objNegocio.sbPersistir(objCliente, objCAD, objCB)
+        Assert.NotEqual(0, objCliente.Codcliente)
+        Assert.Equal("compras@bompreco.com.br", New negCAD(1, "ADMIN").fnConsulta01(1, 1, objCliente.Codcliente).Single.Email1.Trim)
+        Assert.Equal("RUA DAS FLORES, 10", New negClienteCB(1, "ADMIN").fnConsulta01(1, objCliente.Codcliente).Single.Endereco.Trim)
+
+        ' Saved again: the same rows change.
+        objCliente.Razsocial = "MERCADO BOM PRECO LTDA"
+        objCAD.Email1 = "financeiro@bompreco.com.br"
+        objNegocio.sbPersistir(objCliente, objCAD, objCB)
+        Assert.Equal("MERCADO BOM PRECO LTDA", objNegocio.fnConsultaUnico(1, objCliente.Codcliente.ToString).Razsocial.Trim)
+        Assert.Single(objNegocio.fnConsultaCPFCNPJ(1, "11222333000181"))
+        Assert.Equal("financeiro@bompreco.com.br", New negCAD(1, "ADMIN").fnConsulta01(1, 1, objCliente.Codcliente).Single.Email1.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub Consulta_do_menu_lista_os_clientes()
+        Dim objNegocio As New negCliente(1, "ADMIN")
+        objNegocio.sbPersistir(fnNovoCliente("44555666000172", "PADARIA CENTRAL"))
+        Config.IN_CodEmpresa = 1
+
+        Dim intLinhas As Integer = -1
+        Dim tmrLe As New Timer With {.Interval = 500}
+        AddHandler tmrLe.Tick, Sub()
+                                   For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                       Dim grdClientes As DataGridView = frmTela.Controls.Find("grdClientes", True).OfType(Of DataGridView).FirstOrDefault
+                                       If grdClientes IsNot Nothing AndAlso intLinhas = -1 Then
+                                           intLinhas = grdClientes.Rows.Cast(Of DataGridViewRow).Count(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) c.FormattedValue IsNot Nothing AndAlso c.FormattedValue.ToString.Contains("PADARIA CENTRAL")))
+                                       End If
+                                       frmTela.Close()
+                                   Next
+                               End Sub
+        tmrLe.Start()
+        negCliente.sbChamarTelaConsulta()
+        tmrLe.Stop()
+        Assert.Equal(1, intLinhas)
+    End Sub
+
+End Class
