@@ -1,8 +1,25 @@
 ''' <summary>
-''' The queries of the receivables screen: the client's receivables (TBDUP, TPDUP 1) in the chosen due-date or
+''' The queries of the receivables screen: the client's receivables (TBDUP, TPDUP 1; a supplier's payables, TPDUP 2) in the chosen due-date or
 ''' payment-date range and situations, as fnValidaDados leaves them in the DUP_* fields.
 ''' </summary>
 Partial Class frmDuplicatas
+
+    ''' <summary>Set when the screen lists a supplier's payables (TPDUP 2) instead of a client's receivables.</summary>
+    Private objFornecedor As sa_cad_fornecedor.basTBFORExtendido
+
+    ''' <summary>
+    ''' The same screen for a supplier, as the supplier register opens it: its code and company stand in the
+    ''' client record the queries read.
+    ''' </summary>
+    Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_objFornecedor As sa_cad_fornecedor.basTBFORExtendido)
+        Try
+            InitializeComponent()
+            objFornecedor = p_objFornecedor
+            objCliente = New basCliente With {.Empresa = p_objFornecedor.Empresa, .Codcliente = p_objFornecedor.Codforn, .Razsocial = p_objFornecedor.Razsocial}
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
 
     ''' <summary>
     ''' Shows the count and the totals of the selected receivables.
@@ -48,7 +65,7 @@ Partial Class frmDuplicatas
                                    " Where EMPRESA = @EMPRESA And CODIGO = @CODIGO And TPDUP = @TPDUP"
         dicParametros.Add("@EMPRESA", objCliente.Empresa)
         dicParametros.Add("@CODIGO", DUP_Codigo)
-        dicParametros.Add("@TPDUP", If(DUP_PagRec = "R", 1, 2))
+        dicParametros.Add("@TPDUP", If(objFornecedor Is Nothing AndAlso DUP_PagRec = "R", 1, 2))
         If DUP_DtVencI <> "" Then
             strComando &= " And DTVENCTO Between @INICIAL And @FINAL"
             dicParametros.Add("@INICIAL", DUP_DtVencI)
