@@ -142,21 +142,21 @@ Friend Class repSELLOUT_SqlServer : Implements ISELLOUT
                 ' per row in order.
                 fnMontaRetorno.Add(New basSELLOUT_R)
 
-                fnMontaRetorno(iLoop).CodigoLoja = p_Entrada.Tables(0).Rows(iLoop).Item("CGC").ToString.Trim
-                fnMontaRetorno(iLoop).CodigoFabricante = p_Entrada.Tables(0).Rows(iLoop).Item("CGCCPF").ToString.Trim
-                fnMontaRetorno(iLoop).NumCodBarra = p_Entrada.Tables(0).Rows(iLoop).Item("CODMAT").ToString.Trim
-                fnMontaRetorno(iLoop).Quantidade = p_Entrada.Tables(0).Rows(iLoop).Item("Quantidade").ToString.Trim
-                fnMontaRetorno(iLoop).ValLiqTotal = p_Entrada.Tables(0).Rows(iLoop).Item("ValLiquidoTotal").ToString.Trim
-                fnMontaRetorno(iLoop).IdTransacao = p_Entrada.Tables(0).Rows(iLoop).Item("NumNf").ToString.Trim
-                fnMontaRetorno(iLoop).DataTransacao = p_Entrada.Tables(0).Rows(iLoop).Item("DtEsDoc").ToString.Trim
-                fnMontaRetorno(iLoop).TipoTransacao = p_Entrada.Tables(0).Rows(iLoop).Item("TipoTransacao").ToString.Trim
-                fnMontaRetorno(iLoop).TipoCliente = p_Entrada.Tables(0).Rows(iLoop).Item("TipoPessoa").ToString.Trim
+                fnMontaRetorno.Item(iLoop).CodigoLoja = p_Entrada.Tables(0).Rows(iLoop).Item("CGC").ToString.Trim
+                fnMontaRetorno.Item(iLoop).CodigoFabricante = p_Entrada.Tables(0).Rows(iLoop).Item("CGCCPF").ToString.Trim
+                fnMontaRetorno.Item(iLoop).NumCodBarra = p_Entrada.Tables(0).Rows(iLoop).Item("CODMAT").ToString.Trim
+                fnMontaRetorno.Item(iLoop).Quantidade = p_Entrada.Tables(0).Rows(iLoop).Item("Quantidade").ToString.Trim
+                fnMontaRetorno.Item(iLoop).ValLiqTotal = p_Entrada.Tables(0).Rows(iLoop).Item("ValLiquidoTotal").ToString.Trim
+                fnMontaRetorno.Item(iLoop).IdTransacao = p_Entrada.Tables(0).Rows(iLoop).Item("NumNf").ToString.Trim
+                fnMontaRetorno.Item(iLoop).DataTransacao = p_Entrada.Tables(0).Rows(iLoop).Item("DtEsDoc").ToString.Trim
+                fnMontaRetorno.Item(iLoop).TipoTransacao = p_Entrada.Tables(0).Rows(iLoop).Item("TipoTransacao").ToString.Trim
+                fnMontaRetorno.Item(iLoop).TipoCliente = p_Entrada.Tables(0).Rows(iLoop).Item("TipoPessoa").ToString.Trim
                 ' An empty customer document, including a NULL one because DBNull converts to "",
                 ' is sent as a fixed placeholder.
-                fnMontaRetorno(iLoop).IdentificadorCliente = IIf(p_Entrada.Tables(0).Rows(iLoop).Item("CGCCPF_CLI").ToString.Trim = "", "00000000000001", p_Entrada.Tables(0).Rows(iLoop).Item("CGCCPF_CLI").ToString.Trim)
-                fnMontaRetorno(iLoop).DescCliente = p_Entrada.Tables(0).Rows(iLoop).Item("RazSocial").ToString.Trim
-                fnMontaRetorno(iLoop).CEPCliente = p_Entrada.Tables(0).Rows(iLoop).Item("CEP").ToString.Trim
-                fnMontaRetorno(iLoop).NomeVendedor = p_Entrada.Tables(0).Rows(iLoop).Item("NomeVendedor").ToString.Trim
+                fnMontaRetorno.Item(iLoop).IdentificadorCliente = IIf(p_Entrada.Tables(0).Rows(iLoop).Item("CGCCPF_CLI").ToString.Trim = "", "00000000000001", p_Entrada.Tables(0).Rows(iLoop).Item("CGCCPF_CLI").ToString.Trim)
+                fnMontaRetorno.Item(iLoop).DescCliente = p_Entrada.Tables(0).Rows(iLoop).Item("RazSocial").ToString.Trim
+                fnMontaRetorno.Item(iLoop).CEPCliente = p_Entrada.Tables(0).Rows(iLoop).Item("CEP").ToString.Trim
+                fnMontaRetorno.Item(iLoop).NomeVendedor = p_Entrada.Tables(0).Rows(iLoop).Item("NomeVendedor").ToString.Trim
 
             Next
 

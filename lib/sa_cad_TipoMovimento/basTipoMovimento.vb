@@ -2,6 +2,18 @@
 ''' A movement type (table TBPNF): its code and the flags the parts read.
 ''' </summary>
 Public Class basTipoMovimento
+    Inherits absTipoMovimento
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal p_xmlEntrada As XDocument)
+        sbMontaPorXml(p_xmlEntrada)
+    End Sub
+
+    Public Function Clone() As basTipoMovimento
+        Return New basTipoMovimento(fnToXml)
+    End Function
 
     Public Property Codigo As String = ""
     ''' <summary>"2" for an exit (sale) type; any other value is an entry.</summary>

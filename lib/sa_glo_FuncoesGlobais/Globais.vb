@@ -53,6 +53,11 @@ Public Module Globais
         Return fnFormataValorMonetario(p_objValor, 2, p_blnSeparadorMilhar, p_blnCifrao)
     End Function
 
+    ''' <summary>Valor monetário com 2 casas e separador de milhar, sem "R$ ".</summary>
+    Public Function fnFormataValorMonetario(p_objValor As Object) As String
+        Return fnFormataValorMonetario(p_objValor, True, False)
+    End Function
+
     Public Function fnFormataValorMonetario(p_objValor As Object, p_intCasas As Integer, p_blnSeparadorMilhar As Boolean, p_blnCifrao As Boolean) As String
         Dim strValor As String = Math.Round(fnToDbl(p_objValor), p_intCasas, MidpointRounding.AwayFromZero).ToString(If(p_blnSeparadorMilhar, "N", "F") & p_intCasas, CultureInfo.CurrentCulture)
         Return If(p_blnCifrao, "R$ ", "") & strValor
