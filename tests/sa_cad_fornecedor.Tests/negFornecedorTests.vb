@@ -41,6 +41,58 @@ Public Class negFornecedorTests
         Return CType(p_frmTela.Controls.Find(p_strNome, True).Single, T)
     End Function
 
+    ''' <summary>Closes an open message box with its OK button and returns its text ("" when none is open).</summary>
+    Private Shared Function fnFechaMensagem() As String
+        For Each objTela As Form In Application.OpenForms.Cast(Of Form).ToList
+            Dim btnOk As Button = objTela.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "").ToUpper = "OK")
+            If btnOk Is Nothing Then Continue For
+            ' Mono's message box draws its text itself, from the field msgbox_text.
+            Dim objCampo As Reflection.FieldInfo = objTela.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim strTexto As String = If(objCampo Is Nothing, objTela.Text, CStr(objCampo.GetValue(objTela)))
+            btnOk.PerformClick()
+            Return strTexto
+        Next
+        Return ""
+    End Function
+
+    <Fact>
+    Public Sub Manutencao_do_menu_inclui_o_fornecedor_digitado()
+        Dim lstMensagens As New List(Of String)
+        Dim blnDigitado As Boolean = False
+        sbNaTela(Sub() negFornecedor.sbChamaTelaManutencao(1, "ADMIN"),
+                 Sub()
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of fnChamaTelaCapturaUnico).FirstOrDefault
+                     If frmTela Is Nothing Then Exit Sub
+                     Dim strMensagem As String = fnFechaMensagem()
+                     If strMensagem <> "" Then
+                         lstMensagens.Add(strMensagem)
+                         frmTela.Close()
+                         Exit Sub
+                     End If
+                     If blnDigitado Then Exit Sub
+                     blnDigitado = True
+                     fnControle(Of ComboBox)(frmTela, "cmbPessoa").SelectedIndex = 1
+                     fnControle(Of Control)(frmTela, "txtCNPJCPF").Text = "88999000000198"
+                     fnControle(Of Control)(frmTela, "txtRazaoSocial").Text = "EPSILON DIGITADO"
+                     fnControle(Of Control)(frmTela, "txtNome").Text = "EPSILON"
+                     fnControle(Of Control)(frmTela, "txtCep").Text = "26570000"
+                     fnControle(Of Control)(frmTela, "txtEndereco").Text = "RUA B"
+                     fnControle(Of Control)(frmTela, "txtNumero").Text = "20"
+                     fnControle(Of Control)(frmTela, "txtBairro").Text = "CENTRO"
+                     Dim cmbUF As ComboBox = fnControle(Of ComboBox)(frmTela, "cmbUF")
+                     cmbUF.SelectedItem = cmbUF.Items.Cast(Of sa_glo_PaisesCidades.basEstado).First(Function(e) e.Sigla = "RJ")
+                     fnControle(Of ComboBox)(frmTela, "cmbCidade").SelectedIndex = 0
+                     fnControle(Of ComboBox)(frmTela, "cmbTipoInscricao").SelectedIndex = 2
+                     fnControle(Of Control)(frmTela, "txtDDD1").Text = "21"
+                     fnControle(Of Control)(frmTela, "txtTelefone1").Text = "12345678"
+                     frmTela.BeginInvoke(New Action(Sub() fnControle(Of sa_glo_Componentes.Botao)(frmTela, "btnSalvar").PerformClick()))
+                 End Sub)
+        Assert.Equal({"Informações Salvas com sucesso!"}, lstMensagens)
+        Dim objGravado As basTBFOR = New negFornecedor(1, "ADMIN").fnConsultarFornecedor(1, "88999000000198")
+        Assert.Equal("EPSILON DIGITADO", objGravado.Razsocial.Trim)
+        Assert.Equal("RJ", objGravado.Uf.Trim)
+    End Sub
+
     <Fact>
     Public Sub Grava_o_fornecedor_com_codigo_novo_e_complemento_e_o_acha_pelo_CNPJ()
         Dim objNegocio As New negFornecedor(1, "ADMIN")
