@@ -171,4 +171,61 @@ Public Class DanfeTests
         Assert.StartsWith("Erro na impressão", objRetorno.<RETORNO>.<MENSAGEM>.Value)
     End Sub
 
+    ''' <summary>Servidor SMTP mínimo numa porta livre desta máquina: responde ao diálogo e devolve a mensagem recebida.</summary>
+    Private Shared Function fnSmtpLocal(ByRef p_intPorta As Integer) As Task(Of String)
+        Dim objServidor As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        objServidor.Start()
+        p_intPorta = CType(objServidor.LocalEndpoint, Net.IPEndPoint).Port
+        Return Task.Run(Function()
+                            Using objCliente = objServidor.AcceptTcpClient(), objFluxo = objCliente.GetStream(),
+                                  objLeitor As New StreamReader(objFluxo), objEscritor As New StreamWriter(objFluxo) With {.AutoFlush = True, .NewLine = vbCrLf}
+                                objEscritor.WriteLine("220 localhost")
+                                Dim strMensagem As New Text.StringBuilder
+                                Do
+                                    Dim strLinha As String = objLeitor.ReadLine()
+                                    If strLinha Is Nothing OrElse strLinha.StartsWith("QUIT") Then Exit Do
+                                    If strLinha.StartsWith("DATA") Then
+                                        objEscritor.WriteLine("354 fim com .")
+                                        strLinha = objLeitor.ReadLine()
+                                        Do Until strLinha = "."
+                                            strMensagem.AppendLine(strLinha)
+                                            strLinha = objLeitor.ReadLine()
+                                        Loop
+                                    End If
+                                    objEscritor.WriteLine("250 ok")
+                                Loop
+                                objEscritor.WriteLine("221 fim")
+                                objServidor.Stop()
+                                Return strMensagem.ToString
+                            End Using
+                        End Function)
+    End Function
+
+    <Fact>
+    Public Sub EmailEnviadoChegaAoServidorSmtp()
+        Dim intPorta As Integer
+        Dim tskMensagem As Task(Of String) = fnSmtpLocal(intPorta)
+        Dim objEntrada As XElement = <ENTRADA><DADOS>
+                                         <SMTP><Servidor>127.0.0.1</Servidor><Porta><%= intPorta %></Porta><SSL>NAO</SSL><Autenticacao>SIM</Autenticacao><Usuario>nfe</Usuario><Senha>segredo</Senha></SMTP>
+                                         <Origem><Email>nfe@emissora.com.br</Email><Nome>Emissora</Nome></Origem>
+                                         <Destino><Email>compras@cliente.com.br</Email><Nome>Cliente</Nome></Destino>
+                                         <Assunto>Carta de correcao 4711</Assunto><TipoHTML>NAO</TipoHTML><CorpoEmail>Segue a carta de correcao da nota 4711.</CorpoEmail>
+                                     </DADOS></ENTRADA>
+
+        Dim objRetorno As XDocument = XDocument.Parse(New Email().fnEnviarEmail(objEntrada.ToString))
+
+        Assert.Equal("00", objRetorno.<RETORNO>.<SITUACAO>.Value)
+        Assert.True(tskMensagem.Wait(30000))
+        Assert.Contains("Subject: Carta de correcao 4711", tskMensagem.Result)
+        Assert.Contains("compras@cliente.com.br", tskMensagem.Result)
+        Assert.Contains("Segue a carta de correcao da nota 4711.", tskMensagem.Result)
+    End Sub
+
+    <Fact>
+    Public Sub EmailSemServidorRespondeNoventaENove()
+        Dim objRetorno As XDocument = XDocument.Parse(New Email().fnEnviarEmail("<ENTRADA><DADOS><SMTP><Porta>25</Porta></SMTP></DADOS></ENTRADA>"))
+
+        Assert.Equal("99", objRetorno.<RETORNO>.<SITUACAO>.Value)
+    End Sub
+
 End Class
