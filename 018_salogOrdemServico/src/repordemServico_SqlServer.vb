@@ -500,7 +500,7 @@ Friend Class repordemServico_SqlServer
             'Alteração feita 05/09/2022
             Comando &= "CCUSTO, "
             Comando &= "OSorigem "
-            Comando &= "FROM SATBLOG_ORDEMSERVICO ORDER BY idordemservico DESC"
+            Comando &= "FROM SATBLOG_ORDEMSERVICO where idordemservico = " & p_intIdordemservico & " ORDER BY idordemservico DESC"
             lstRetorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
             If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then

@@ -27,7 +27,7 @@ Public Class negordemServicoTests
     End Sub
 
     Private Shared Function fnNovaOrdem(ByVal p_strProblema As String) As basordemServico
-        Return New basordemServico With {.Codcli = 10, .Retorno = "NAO", .Categoria = "AVULSO", .Problema = p_strProblema,
+        Return New basordemServico With {.Empresa = 1, .Codcli = 10, .Retorno = "NAO", .Categoria = "AVULSO", .Problema = p_strProblema,
                                          .Material = "CABO", .Status = "PENDENTE", .Dtabertura = "20261201", .Hrabertura = "080000",
                                          .Dtatu = "", .Hratu = "", .PrevisaoEntrega = 48, .CodAtendente = 1, .CodVendedor = 2}
     End Function
@@ -52,6 +52,86 @@ Public Class negordemServicoTests
         Assert.Equal("CLIENTE DE TESTE", objOrdem.RazSocial.Trim)
         Assert.Equal(2, objOrdem.CodVendedor)
         Assert.Equal("SER-2", New negordemServicoItm(1, "TESTE").fnConsultaItemOs(intSegunda).Single.Numeroserie.Trim)
+    End Sub
+
+    ''' <summary>Alterar: o novo status fica na ordem e a informação vira histórico; um item gravado pela tela de itens entra
+    ''' na primeira vez (a alteração não acha a linha: 23) e muda a quantidade na segunda.</summary>
+    <Fact>
+    Public Sub Ordem_alterada_com_historico_e_itens()
+        Dim objNegocio As New negordemServico(1, "TESTE")
+        Dim objOrdem As basordemServico = fnNovaOrdem("BALANCA SEM PESO")
+        Dim intId As Integer = CInt(objNegocio.fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-9")}))
+
+        objOrdem.Status = "EM AVALIACAO"
+        objNegocio.sbAlterar(objOrdem, New List(Of basordemServicoItm))
+        Dim objHistorico As New negordemServicoHistorico(1, "TESTE")
+        objHistorico.sbInserir(New basordemServicoHistorico With {.Idordemservico = intId, .Status = "EM AVALIACAO", .Descricao = "CELULA TROCADA",
+                                                                  .Dtatu = "", .Hratu = ""})
+        objNegocio.sbCarergarOrdemServico(intId)
+        Assert.Equal("EM AVALIACAO", objNegocio.objOrdemServico.Status.Trim)
+        Dim objEntrada As basordemServicoHistorico = Assert.Single(objHistorico.fnConsultaHistorico(intId))
+        Assert.Equal("CELULA TROCADA", objEntrada.Descricao.Trim)
+        Assert.Equal("TESTE", objEntrada.Usuario.Trim)
+
+        Dim objItens As New negordemServicoItm(1, "TESTE")
+        Dim objPeca As New basordemServicoItm With {.Idordemservico = intId, .Coditem = "000123", .Descricao = "CELULA DE CARGA", .Numeroserie = "",
+                                                    .Situacaolacre = "REGULAR", .Situacaoserie = "", .Quantidade = 1, .Dtinc = "20261201",
+                                                    .Hrinc = "090000", .Dtatu = "", .Hratu = "", .Usuario = "TESTE", .Utilizado = "NAO"}
+        objItens.sbPersistir(objPeca)
+        objPeca.Quantidade = 3
+        objItens.sbPersistir(objPeca)
+        Dim objGravado As basordemServicoItm = objItens.fnConsultaItem(intId).Single(Function(i) i.Coditem.Trim = "000123")
+        Assert.Equal(3, objGravado.Quantidade)
+        Assert.Equal(2, objItens.fnConsultaItem(intId).Count)
+    End Sub
+
+    ''' <summary>Oficina: a ordem finalizada com pendência dá a nova ordem com os dados dela, não os da última ordem gravada.</summary>
+    <Fact>
+    Public Sub Finalizada_com_pendencia_copia_a_propria_ordem()
+        Dim objNegocio As New negordemServico(1, "TESTE")
+        Dim intId As Integer = CInt(objNegocio.fnInserir(fnNovaOrdem("PENDENCIA"), New List(Of basordemServicoItm) From {fnEquipamento("SER-5")}))
+        objNegocio.fnInserir(fnNovaOrdem("OUTRA"), New List(Of basordemServicoItm) From {fnEquipamento("SER-6")})
+
+        Dim objOrigem As basordemServico = objNegocio.fnFinalizadoComPendencia(intId).First
+        Assert.Equal(intId, objOrigem.Idordemservico)
+        Assert.Equal("PENDENCIA", objOrigem.Problema.Trim)
+    End Sub
+
+    ''' <summary>Menu Configuração: a tela grava a oficina e a declaração de entrega nas configurações.</summary>
+    <Fact>
+    Public Sub Menu_configuracao_grava_oficina_e_declaracao()
+        Dim strOficina As String = Config.GLO_ConfiguracaoOS.OficinaSelecionada
+        Dim strDeclaracao As String = Config.GLO_ConfiguracaoOS.DeclaracaoEntrega
+        Dim lstTelas As New List(Of String)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If frmTela.GetType.Name = "frmConfiguracaoOS" AndAlso Not lstTelas.Contains(frmTela.GetType.Name) Then
+                                             lstTelas.Add(frmTela.GetType.Name)
+                                             CType(frmTela.Controls.Find("cbxOficina", True)(0), CheckBox).Checked = True
+                                             frmTela.Controls.Find("txtDeclaracaoEntrega", True)(0).Text = "Recebi o equipamento em ordem."
+                                             Dim btnSalvar As Button = CType(frmTela.Controls.Find("btnSalvar", True)(0), Button)
+                                             frmTela.BeginInvoke(New Action(AddressOf btnSalvar.PerformClick))
+                                         Else
+                                             lstTelas.Add(frmTela.GetType.Name)
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negordemServico.fnChamarTelaConfiguracao(1, "TESTE")
+        Finally
+            tmrTela.Stop()
+        End Try
+        Try
+            Assert.Contains("frmConfiguracaoOS", lstTelas)
+            Assert.Equal("SIM", Config.GLO_ConfiguracaoOS.OficinaSelecionada)
+            Assert.Equal("Recebi o equipamento em ordem.", Config.GLO_ConfiguracaoOS.DeclaracaoEntrega)
+        Finally
+            Config.GLO_ConfiguracaoOS.OficinaSelecionada = strOficina
+            Config.GLO_ConfiguracaoOS.DeclaracaoEntrega = strDeclaracao
+        End Try
     End Sub
 
 End Class
