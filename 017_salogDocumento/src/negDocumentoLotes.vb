@@ -26,7 +26,7 @@ Public Class negDocumentoLotes
         End Try
     End Sub
     ''' <summary>
-    ''' Connects to an Oracle database with explicit credentials and does not touch the shared
+    ''' Connects to the given SQL Server and database with explicit credentials and does not touch the shared
     ''' configuration lock.
     ''' </summary>
     Sub New(ByVal p_intEmpresa As Integer,
@@ -38,7 +38,7 @@ Public Class negDocumentoLotes
                 ByVal p_intIdConexao As Integer)
         Try
             intIdConexao = p_intIdConexao
-            objRepositorio = facDocumentoLotes.fnConstruir(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenha, p_intIdConexao, Dados.enmTipoBanco.Oracle)
+            objRepositorio = facDocumentoLotes.fnConstruir(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenha, p_intIdConexao, Dados.enmTipoBanco.SqlServer)
         Catch ex As Exception
             Throw ex
         End Try

@@ -26,7 +26,7 @@ Public Class negDuplicata
         End Try
     End Sub
     ''' <summary>
-    ''' Connects to an Oracle database with explicit credentials and does not touch the shared
+    ''' Connects to the given SQL Server and database with explicit credentials and does not touch the shared
     ''' configuration lock.
     ''' </summary>
     Sub New(ByVal p_intEmpresa As Integer,
@@ -38,7 +38,7 @@ Public Class negDuplicata
                 ByVal p_intIdConexao As Integer)
         Try
             intIdConexao = p_intIdConexao
-            objRepositorio = facDuplicata.fnConstruir(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenha, p_intIdConexao, Dados.enmTipoBanco.Oracle)
+            objRepositorio = facDuplicata.fnConstruir(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenha, p_intIdConexao, Dados.enmTipoBanco.SqlServer)
         Catch ex As Exception
             Throw ex
         End Try

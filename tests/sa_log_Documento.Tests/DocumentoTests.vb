@@ -1,0 +1,85 @@
+Imports System.IO
+Imports BancoDados
+Imports Configuracao
+Imports sa_log_Documento
+
+''' <summary>
+''' The document services other parts call (NF number counters, lot rows, stored NF-e XML, NF-e rows of a document)
+''' through their neg* classes on the SQL Server stand-in: a database created from database/ and brought up to date
+''' by 015's update.
+''' </summary>
+Public Class DocumentoTests
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "sa_log_Documento.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "Documento"
+        Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
+    End Sub
+
+    Private Shared Function fnValor(ByVal p_strComando As String) As Object
+        Return New Dados().fnExecutaComando(p_strComando).Tables(0).Rows(0)(0)
+    End Function
+
+    <Fact>
+    Public Sub Numero_da_nota_e_entregue_em_sequencia_e_o_contador_fica_um_passo_a_frente()
+        Dim objNegocio As New negHeaderNotaFiscal(1, "TESTE")
+        Assert.Equal(1, CInt(objNegocio.sbAtualizaHeader(1, 501).Numnf))
+        Assert.Equal(2, CInt(objNegocio.sbAtualizaHeader(1, 501).Numnf))
+        Assert.Equal(3, CInt(fnValor("Select NUMNF From TBHNF Where EMPRESA = 1 And TPMOV = 501")))
+    End Sub
+
+    <Fact>
+    Public Sub Numero_de_contingencia_comeca_em_1_na_serie_900_e_avanca()
+        Dim objNegocio As New negHeaderNotaFiscal(1, "TESTE")
+        Dim objPrimeiro = objNegocio.sbAtualizaContigencia(1, 502)
+        Assert.Equal(1, CInt(objPrimeiro.Numnfscan))
+        Assert.Equal("900", objPrimeiro.Serienfscan.Trim)
+        Assert.Equal(2, CInt(objNegocio.sbAtualizaContigencia(1, 502).Numnfscan))
+    End Sub
+
+    <Fact>
+    Public Sub Lote_do_documento_e_inserido_e_depois_alterado_no_lugar()
+        Dim objNegocio As New negDocumentoLotes(1, "TESTE")
+        Dim objLote As New basDocumentoLotes With {.Empresa = 1, .Tipoped = 2, .Numped = 77, .Item = 1, .Lote = "L1", .Serie = "S1", .Qtditem = 3}
+        objNegocio.sbPersistir(objLote)
+        objLote.Qtditem = 5
+        objNegocio.sbPersistir(objLote)
+
+        Dim lstLotes = objNegocio.fnConsulta01(1, 2, 77)
+        Assert.Single(lstLotes)
+        Assert.Equal(5.0, lstLotes(0).Qtditem)
+        Assert.Equal("L1", lstLotes(0).Lote.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub Xml_da_nota_guardado_e_lido_pelo_seq_so_enquanto_ativo()
+        Dim objNegocio As New negXmlNFE(1, "TESTE")
+        Dim objXml As New basXmlNFE With {.Empresa = 1, .Chvnfe = "35261200000000000000550010000000011000000011", .Numped = 9, .Seq = 900,
+                                          .Numnf = "1", .Serienf = "1", .Status = "0", .Tpmov = 501, .Tipofc = "1", .Codfc = 1,
+                                          .Xmlnfe = XDocument.Parse("<nfeProc><NFe/></nfeProc>"), .Conciliacao = XDocument.Parse("<Conciliacao/>")}
+        objNegocio.sbPersistir(objXml)
+        Assert.Equal("35261200000000000000550010000000011000000011", objNegocio.fnConsultaUnico(1, 900).Chvnfe.Trim)
+
+        objXml.Status = "1"
+        objNegocio.sbPersistir(objXml)
+        Assert.Null(objNegocio.fnConsultaUnico(1, 900))
+    End Sub
+
+    <Fact>
+    Public Sub Dados_da_NFe_do_documento_sao_gravados_alterados_e_lidos_pelo_seq()
+        Dim objNegocio As New negNotaFiscalEletronicaDocumento(1, "TESTE")
+        Assert.Null(objNegocio.fnConsultaUnico(1, 910))
+        Dim objNFe As New basNotaFiscalEletronicaDocumento With {.Empresa = 1, .Seq = 910, .Tpmov = 501, .Serienf = "1", .Numnf = "15",
+                                                                 .Numnfe = "35261200000000000000550010000000151000000151", .Sttrnfe = 1}
+        objNegocio.sbPersistir(objNFe)
+        objNFe.Sttrnfe = 12
+        objNegocio.sbPersistir(objNFe)
+
+        Dim objLido = objNegocio.fnConsultaUnico(1, 910)
+        Assert.Equal(12, objLido.Sttrnfe)
+        Assert.Equal("35261200000000000000550010000000151000000151", objLido.Numnfe.Trim)
+        Assert.Equal(1, CInt(fnValor("Select Count(*) From TBDOCNE Where EMPRESA = 1 And SEQ = 910")))
+    End Sub
+
+End Class
