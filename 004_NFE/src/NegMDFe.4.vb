@@ -4,7 +4,7 @@ Imports System.Xml
 Imports System.Xml.Serialization
 Imports System.Security.Cryptography.X509Certificates
 Imports System.Xml.Schema
-Imports sa_glo_FuncoesGlobais.NegGeral
+Imports NFE.NegGeral
 Imports sa_log_Documento.NegLog
 Imports BancoDados
 Imports sa_glo_FuncoesGlobais

@@ -143,12 +143,12 @@ Partial Public Class NegMDFe
                 p_enmMetodo <> NegGeral.enm_MetodoMDFe.InclusaoCondutor And
                 p_enmMetodo <> NegGeral.enm_MetodoMDFe.RecepcaoEvento Then
 
-                variable = objEnderecos.fnEndPoint(strUF, p_enmAmbiente, p_enmMetodo.ToString, strVersao, strContingencia)
+                variable = objEnderecos.URL(strUF, p_enmAmbiente, p_enmMetodo.ToString, strVersao, strContingencia)
 
                 NegLog.sbGravaLog("", "Endereço Url:" & variable & "   ;UF: " & strUF & "   Ambiente: " & p_enmAmbiente & "   EnumMetodo:" & p_enmMetodo.ToString & "   Versao: " & strVersao, "", "MDFe", "sbInicializaEndPoint", False, 0)
 
             Else
-                variable = objEnderecos.fnEndPoint(strUF, p_enmAmbiente, NegGeral.enm_MetodoMDFe.RecepcaoEvento.ToString, strVersao, strContingencia)
+                variable = objEnderecos.URL(strUF, p_enmAmbiente, NegGeral.enm_MetodoMDFe.RecepcaoEvento.ToString, strVersao, strContingencia)
 
                 NegLog.sbGravaLog("", "Endereço Url:" & variable & "   ;UF: " & strUF & "   Ambiente: " & p_enmAmbiente & "   EnumMetodo: RecepcaoEvento       Versao: " & strVersao & "   Contingencia:" & strContingencia, "", "NFE", "sbInicializaEndPoint", False, 0)
 

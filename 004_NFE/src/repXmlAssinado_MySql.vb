@@ -2,6 +2,7 @@
 ''' Both constructors throw, so MySql is unsupported and no instance exists.
 ''' </summary>
 Class repXmlAssinado_MySql
+	Inherits repXmlAssinado_SqlServer
 
 	Public Sub New()
 

@@ -2,6 +2,7 @@
 ''' Both constructors throw, so Oracle is unsupported and no instance exists.
 ''' </summary>
 Class repXmlAssinado_Oracle
+	Inherits repXmlAssinado_SqlServer
 
 	Public Sub New()
 

@@ -237,8 +237,7 @@ Class repXmlAssinado_SqlServer
 		Try
 
 			' Only the first table of the returned DataSet is read.
-			Return (From Registro In p_dtsEntrada.Tables(0).Rows
-						 Select CType(Registro, DataRow)
+			Return (From Registro In p_dtsEntrada.Tables(0).Rows.Cast(Of DataRow)()
 						 Select New basXmlAssinado With {
 							 .Chavenfe = Registro("CHAVENFE").ToString,
 							 .Nlote = CDbl(IIf(Registro("NLOTE").ToString <> "", Registro("NLOTE").ToString, 0)),

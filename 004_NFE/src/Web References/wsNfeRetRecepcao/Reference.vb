@@ -1,0 +1,45 @@
+'------------------------------------------------------------------------------
+' Web service client of the SEFAZ service NfeRetRecepcao2 (http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetRecepcao2),
+' as the Web Reference wsNfeRetRecepcao generates it from the service WSDL.
+'------------------------------------------------------------------------------
+Option Strict Off
+Option Explicit On
+
+Imports System.Web.Services
+Imports System.Web.Services.Protocols
+Imports System.Xml.Serialization
+
+Namespace wsNfeRetRecepcao
+
+    <System.ComponentModel.DesignerCategoryAttribute("code"), _
+     WebServiceBindingAttribute(Name:="NfeRetRecepcao2Soap", [Namespace]:="http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetRecepcao2")> _
+    Partial Public Class NfeRetRecepcao2
+        Inherits SoapHttpClientProtocol
+
+        Public nfeCabecMsgValue As nfeCabecMsg
+
+        Public Sub New()
+            MyBase.New()
+            Me.Url = Global.NFE.My.MySettings.Default.NFE_wsNfeRetRecepcao_NfeRetRecepcao2
+        End Sub
+
+        <SoapHeaderAttribute("nfeCabecMsgValue", Direction:=SoapHeaderDirection.InOut)> _
+        <SoapDocumentMethodAttribute("http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetRecepcao2/nfeRetRecepcao2", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Bare)> _
+        Public Function nfeRetRecepcao2(<XmlElementAttribute([Namespace]:="http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetRecepcao2")> ByVal nfeDadosMsg As System.Xml.XmlNode) As <XmlElementAttribute("nfeRetRecepcao2Result", [Namespace]:="http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetRecepcao2")> System.Xml.XmlNode
+            Dim results() As Object = Me.Invoke("nfeRetRecepcao2", New Object() {nfeDadosMsg})
+            Return CType(results(0), System.Xml.XmlNode)
+        End Function
+
+    End Class
+
+    <XmlTypeAttribute([Namespace]:="http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetRecepcao2"), _
+     XmlRootAttribute([Namespace]:="http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetRecepcao2", IsNullable:=False)> _
+    Partial Public Class nfeCabecMsg
+        Inherits SoapHeader
+
+        Public cUF As String
+        Public versaoDados As String
+
+    End Class
+
+End Namespace
