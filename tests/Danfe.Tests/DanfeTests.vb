@@ -27,8 +27,8 @@ Public Class DanfeTests
         Return strTexto
     End Function
 
-    ''' <summary>Roda p_acao aceitando o diálogo de impressão que se abrir nesse meio tempo.</summary>
-    Private Shared Sub sbAceitandoDialogo(p_acao As Action)
+    ''' <summary>Roda p_acao aceitando o diálogo (de impressão, de pasta) que se abrir nesse meio tempo.</summary>
+    Friend Shared Sub sbAceitandoDialogo(p_acao As Action)
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler tmrTela.Tick, Sub()
                                      For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
