@@ -160,7 +160,7 @@ Friend Class frmConsulta
             dtpDtatuIni.Enabled = False
             dtpDtincFim.Enabled = False
             dtpDtIncINI.Enabled = False
-            dtpDtincFim.Enabled = False
+            dtpDtAtuFim.Enabled = False
         Catch ex As Exception
             Throw New Exception("Erro ao carregar Tela.", ex)
         End Try

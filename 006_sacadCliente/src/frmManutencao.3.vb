@@ -183,7 +183,7 @@ Partial Friend Class frmManutencao
             ' This reads the company and user from the global configuration, not from the values
             ' passed to the constructor.
             Dim objNegAtividade = New negAtividade(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
-            objAtividades = objNegAtividade.fnConsulta01(1)
+            objAtividades = objNegAtividade.fnConsulta01(Configuracao.Config.Empresa)
             ' The sort ignores case and surrounding spaces, so " agro" and "AGRO" compare as equal
             ' and the list reads alphabetically whatever the stored spacing.
             objAtividades.Sort(Function(Atv1 As basAtividade, Atv2 As basAtividade) Atv1.Descricao.Trim.ToUpper.CompareTo(Atv2.Descricao.Trim.ToUpper))

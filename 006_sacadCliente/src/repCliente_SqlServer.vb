@@ -2587,6 +2587,7 @@ Friend Class repCliente_SqlServer
         Comando &= " cliente.STRDATAVENCIMENTOCREDITO," & vbCrLf
         Comando &= " cliente.STATUSCALCES," & vbCrLf
         Comando &= " cliente.STATUSVertis," & vbCrLf
+        Comando &= " cliente.TIPOINSCRICAO," & vbCrLf
         Comando &= " cliente.ID_ZONA," & vbCrLf
         Comando &= " cliente.DTINCCLI," & vbCrLf
         Comando &= " cliente.RETEMIMPOSTO" & vbCrLf

@@ -67,4 +67,54 @@ Public Class negClienteTests
         Assert.Equal(1, intLinhas)
     End Sub
 
+    <Fact>
+    Public Sub Manutencao_do_menu_grava_o_cliente_digitado()
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("Insert Into TBIBGE (CODIBGE, CEP, CIDADE, UF, CODCIDADE) Values (3550308, '01000000', 'SAO PAULO', 'SP', 3550308)")
+        objDados.sbFazCommit()
+        Config.IN_CodEmpresa = 1
+
+        ' The user fills the screen the menu opens and saves; each message is answered.
+        Dim lstMensagens As New List(Of String)
+        Dim blnSalvou As Boolean = False
+        Dim tmrTela As New Timer With {.Interval = 700}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If frmTela.GetType.Name = "frmManutencao" AndAlso Not blnSalvou Then
+                                             blnSalvou = True
+                                             Dim fnControle = Function(strNome As String) frmTela.Controls.Find(strNome, True).First
+                                             CType(fnControle("cmbPessoa"), ComboBox).SelectedIndex = 1
+                                             fnControle("txtRazSocial").Text = "ATACADO DO NORTE"
+                                             ' Mono's MaskedTextBox keeps the mask's literals in Text whatever TextMaskFormat says: the
+                                             ' box gets the digits alone, as the mask hands them over on Windows.
+                                             CType(fnControle("txtCPFCNPJ"), MaskedTextBox).Mask = ""
+                                             fnControle("txtCPFCNPJ").Text = "11444777000161"
+                                             fnControle("txtCEP").Text = "01001000"
+                                             fnControle("txtLogradouro").Text = "PRACA DA SE"
+                                             fnControle("txtNumero").Text = "100"
+                                             fnControle("txtBairro").Text = "SE"
+                                             fnControle("txtDDD1").Text = "11"
+                                             fnControle("txtTelefone1").Text = "32223333"
+                                             For Each strCombo As String In {"cmbPais", "cmbUF", "cmbCidade"}
+                                                 Dim cmbLista As ComboBox = CType(fnControle(strCombo), ComboBox)
+                                                 cmbLista.SelectedIndex = cmbLista.Items.Count - 1
+                                             Next
+                                             frmTela.BeginInvoke(New Action(AddressOf CType(fnControle("btnSalvar"), Button).PerformClick))
+                                         ElseIf blnSalvou Then
+                                             If frmTela.GetType.Name <> "frmManutencao" Then lstMensagens.Add(frmTela.Text)
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        negCliente.sbChamarTelaManutencao(1, "ADMIN")
+        tmrTela.Stop()
+
+        Assert.Contains("Sucesso", lstMensagens)
+        Assert.DoesNotContain("Atenção", lstMensagens)
+        Dim objCliente As basCliente = New negCliente(1, "ADMIN").fnConsultaCPFCNPJ(1, "11444777000161").Single
+        Assert.Equal("ATACADO DO NORTE", objCliente.Razsocial.Trim)
+        Assert.Equal("SP", objCliente.Uf.Trim)
+    End Sub
+
 End Class
