@@ -18,6 +18,7 @@ Public Class negordemServicoTests
         Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
         Config.Empresa = 1
         Config.Usuario = "TESTE"
+        Config.GLO_ConfiguracaoOS.OficinaSelecionada = "NAO"
         ' As tabelas da ordem de serviço vêm das atualizações do 015, como na partida.
         Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
         Dim objDados As New Dados
@@ -133,5 +134,56 @@ Public Class negordemServicoTests
             Config.GLO_ConfiguracaoOS.DeclaracaoEntrega = strDeclaracao
         End Try
     End Sub
+
+    ''' <summary>Impressão de entrada: o recibo da ordem vai à impressora escolhida no diálogo (a PDF do CUPS) com o cliente,
+    ''' o atendente e o defeito.</summary>
+    <Fact>
+    Public Sub Recibo_de_entrada_impresso()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 7, 'ATENDENTE SETE')", False)
+        objDados.sbFechaBanco()
+        Dim objNegocio As New negordemServico(1, "TESTE")
+        Dim objOrdem As basordemServico = fnNovaOrdem("DISPLAY QUEIMADO")
+        objOrdem.CodAtendente = 7
+        Dim intId As Integer = CInt(objNegocio.fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-77")}))
+        Dim objCompleta As basOrdemServicoCompleta = objNegocio.fnConsultaOS("Codigo da O.S.", CStr(intId)).Single
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+
+        Dim lstTelas As New List(Of String)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If Not lstTelas.Contains(frmTela.GetType.FullName) AndAlso frmTela.AcceptButton IsNot Nothing Then
+                                             lstTelas.Add(frmTela.GetType.FullName)
+                                             frmTela.BeginInvoke(New Action(AddressOf frmTela.AcceptButton.PerformClick))
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Try
+            objNegocio.sbImprimirOsEntrada(objCompleta, "")
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Dim strTexto As String = Nothing
+        For i = 1 To 120
+            Threading.Thread.Sleep(500)
+            strTexto = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
+                Select(Function(f) fnTextoDoPdf(f)).FirstOrDefault(Function(t) t.Contains("SER-77"))
+            If strTexto IsNot Nothing Then Exit For
+        Next
+        Assert.NotNull(strTexto)
+        Assert.Contains("CLIENTE DE TESTE", strTexto)
+        Assert.Contains("ATENDENTE SETE", strTexto)
+        Assert.Contains("QUEIMADO", strTexto)
+        Assert.Contains("Nº de Série", strTexto)
+    End Sub
+
+    Private Shared Function fnTextoDoPdf(p_strPdf As String) As String
+        Dim strTexto As String = Path.GetTempFileName()
+        Process.Start("pdftotext", """" & p_strPdf & """ """ & strTexto & """").WaitForExit()
+        Return File.ReadAllText(strTexto)
+    End Function
 
 End Class
