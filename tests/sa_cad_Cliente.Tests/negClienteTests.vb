@@ -117,4 +117,28 @@ Public Class negClienteTests
         Assert.Equal("SP", objCliente.Uf.Trim)
     End Sub
 
+    <Fact>
+    Public Sub Captura_devolve_o_cliente_escolhido()
+        Dim objNegocio As New negCliente(1, "ADMIN")
+        objNegocio.sbPersistir(fnNovoCliente("22333444000105", "LOJA DA ESQUINA"))
+
+        ' The picker other parts open: the user picks the row and captures it.
+        Dim tmrTela As New Timer With {.Interval = 700}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         Dim grdClientes As DataGridView = frmTela.Controls.Find("grdClientes", True).OfType(Of DataGridView).FirstOrDefault
+                                         If grdClientes Is Nothing Then Continue For
+                                         Dim drwLinha As DataGridViewRow = grdClientes.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) c.FormattedValue IsNot Nothing AndAlso c.FormattedValue.ToString.Contains("LOJA DA ESQUINA")))
+                                         grdClientes.CurrentCell = drwLinha.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                                         drwLinha.Selected = True
+                                         Dim mnuCapturar As ToolStripMenuItem = CType(frmTela.GetType.GetField("_CapturarToolStripMenuItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmTela), ToolStripMenuItem)
+                                         tmrTela.Stop()
+                                         mnuCapturar.PerformClick()
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Dim objEscolhido As basCliente = negCliente.fnChamarTelaCaptura()
+        Assert.Equal("LOJA DA ESQUINA", objEscolhido.Razsocial.Trim)
+    End Sub
+
 End Class
