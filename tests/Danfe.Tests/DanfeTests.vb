@@ -228,4 +228,36 @@ Public Class DanfeTests
         Assert.Equal("99", objRetorno.<RETORNO>.<SITUACAO>.Value)
     End Sub
 
+    ''' <summary>A visualização genérica: a impressão chega como XML, abre na tela, e o botão de imprimir a manda à impressora.</summary>
+    <Fact>
+    Public Sub VisualizacaoImprimeOQueMostra()
+        Dim objImpressao As New Impressao.basImpressao
+        objImpressao.Configuracao.Tamanho.Altura = 297
+        objImpressao.Configuracao.Tamanho.Largura = 210
+        objImpressao.Estrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 20, 20)
+        objImpressao.Estrutura.Textos.Last.sbAdicionaValor("VISUALIZACAO_IMPRESSA")
+        objImpressao.Dados.Add(New Impressao.basDadoPagina)
+        Dim lstTelas As New List(Of String)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If lstTelas.Contains(frmTela.GetType.Name) OrElse Not frmTela.Visible Then Continue For
+                                         lstTelas.Add(frmTela.GetType.Name)
+                                         Dim frmAberta As Form = frmTela
+                                         frmTela.BeginInvoke(Sub()
+                                                                 CType(frmAberta.Controls.Find("btnImprimir", True).First, Button).PerformClick()
+                                                                 CType(frmAberta.Controls.Find("btnSair", True).First, Button).PerformClick()
+                                                             End Sub)
+                                     Next
+                                 End Sub
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+        tmrTela.Start()
+        Dim strRetorno As String = New Visualizacao().fnVisualizar(objImpressao.fnToXml.ToString)
+        tmrTela.Stop()
+
+        Assert.Equal("00", XDocument.Parse(strRetorno).<RETORNO>.<SITUACAO>.Value)
+        Assert.Contains("frmVisualizar", lstTelas)
+        Assert.NotNull(fnPdfImpresso(dtmInicio, "VISUALIZACAO_IMPRESSA"))
+    End Sub
+
 End Class
