@@ -1557,7 +1557,8 @@ CREATE TABLE TBPNF (
     EMITE varchar(20) NULL,
     FLGDUP varchar(20) NULL,
     FLGFC varchar(20) NULL,
-    TIPOPEDIDO varchar(20) NULL
+    TIPOPEDIDO varchar(20) NULL,
+    DEVOLUCAO varchar(3) NULL
 )
 GO
 
@@ -1649,5 +1650,29 @@ CREATE TABLE TBVEN (
     EMPRESA smallint NULL,
     NOME varchar(200) NULL,
     PERCOMIS4 numeric(18,4) NULL
+)
+GO
+
+CREATE TABLE TBSNF (
+    EMPRESA smallint NOT NULL,
+    TPMOV int NOT NULL,
+    NUMNF varchar(20) NOT NULL,
+    SERIENF varchar(3) NOT NULL,
+    TMHNF int NULL,
+    NUMSL varchar(20) NULL,
+    SERSELO varchar(10) NULL,
+    VALORNF numeric(18,2) NULL,
+    DTPROC varchar(8) NULL,
+    NUMDOC int NULL,
+    PRIMITEM int NULL,
+    ULTITEM int NULL,
+    QTDITENS int NULL,
+    TAMDESCR int NULL,
+    STATUS varchar(10) NULL,
+    DTINC varchar(8) NULL,
+    HRINC varchar(6) NULL,
+    DTATU varchar(8) NULL,
+    HRATU varchar(6) NULL,
+    CONSTRAINT PK_TBSNF PRIMARY KEY (EMPRESA, TPMOV, NUMNF, SERIENF)
 )
 GO

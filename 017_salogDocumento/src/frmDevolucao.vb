@@ -331,7 +331,7 @@ Public Class frmDevolucao
                                           True, False, 4, AddressOf fnCapturarCFOP)
                     End If
                     While Not fnValidarCFOPDevolucao(strCFOP, CInt(IIf(blnEntrada = False,
-                                                                                 negCFOP.enm_TipoCFOP.Saída,
+                                                                                 negCFOP.enm_TipoCFOP.Saida,
                                                                                  negCFOP.enm_TipoCFOP.Entrada)))
                         ' An empty CFOP leaves the method at once. The grids are rebound only
                         ' after the loop completes.
@@ -1063,7 +1063,7 @@ Public Class frmDevolucao
                     strCFOP = sbMsgPrompt("Insira o CFOP do item " & objItemDevolvido.Item & ": ", negDocumento.NomeDaAplicacao,
                                          True, False, 4, AddressOf fnCapturarCFOP)
                     While Not fnValidarCFOPDevolucao(strCFOP, CInt(IIf(blnEntrada = False,
-                                                                                negCFOP.enm_TipoCFOP.Saída,
+                                                                                negCFOP.enm_TipoCFOP.Saida,
                                                                                 negCFOP.enm_TipoCFOP.Entrada)))
                         If strCFOP = "" Then
                             Exit Sub
@@ -1222,13 +1222,13 @@ Public Class frmDevolucao
             If strUf.Trim.ToUpper <> "EX" Then
                 objCFOP = negCFOP.sbAbreTelaCapturaDevolucao(Config.Empresa, Config.Usuario,
                                                          CInt(IIf(blnEntrada = False,
-                                                                  negCFOP.enm_TipoCFOP.Saída,
+                                                                  negCFOP.enm_TipoCFOP.Saida,
                                                                   negCFOP.enm_TipoCFOP.Entrada)),
                                                       blnInterestadual)
             Else
                 objCFOP = negCFOP.sbAbreTelaCapturaDevolucao(Config.Empresa, Config.Usuario,
                                                          CInt(IIf(blnEntrada = False,
-                                                                  negCFOP.enm_TipoCFOP.Saída,
+                                                                  negCFOP.enm_TipoCFOP.Saida,
                                                                   negCFOP.enm_TipoCFOP.Entrada)))
 
             End If

@@ -11,6 +11,11 @@ Public Class basTipoMovimento
         sbMontaPorXml(p_xmlEntrada)
     End Sub
 
+    ''' <summary>A copy of the type given (an empty type for Nothing).</summary>
+    Public Sub New(ByVal p_objTipoMovimento As basTipoMovimento)
+        If p_objTipoMovimento IsNot Nothing Then sbMontaPorXml(p_objTipoMovimento.fnToXml)
+    End Sub
+
     Public Function Clone() As basTipoMovimento
         Return New basTipoMovimento(fnToXml)
     End Function

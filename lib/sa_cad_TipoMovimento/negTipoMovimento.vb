@@ -13,6 +13,16 @@ Public Class negTipoMovimento
         strUsuario = p_strUsuario
     End Sub
 
+    ''' <summary>On a given server: the lookups still go through the configured connection.</summary>
+    Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_strServidor As String, ByVal p_strBanco As String,
+                   ByVal p_strUsuarioBanco As String, ByVal p_strSenha As String, ByVal p_intIdConexao As Integer)
+        Me.New(p_intEmpresa, p_strUsuario)
+    End Sub
+
+    ''' <summary>Each lookup opens and closes its own connection, so there is nothing to release.</summary>
+    Public Sub Dispose()
+    End Sub
+
     ''' <summary>
     ''' The company's movement types: entry types (FLGES other than "2") when p_blnEntrada, exit types
     ''' (FLGES "2") when p_blnSaida; all of them when both or neither are asked. Ordered by code.
@@ -29,6 +39,48 @@ Public Class negTipoMovimento
     ''' </summary>
     Public Function fnConsulta01(ByVal p_intEmpresa As Integer, ByVal p_strCodigo As String) As List(Of basTipoMovimento)
         Return fnConsulta(" and CODIGO = @Codigo", New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}, {"@Codigo", p_strCodigo.Trim}})
+    End Function
+
+    ''' <summary>
+    ''' The company's movement type with the code and the CFOPs tied to it (active rows of SATBGLD_REL_TPMOV_CFOP), or
+    ''' Nothing when there is no such type.
+    ''' </summary>
+    Public Function fnConsultaTipoMovimentoExtendido(ByVal p_intEmpresa As Integer, ByVal p_intTpmov As Integer) As basTipoMovimentoExtendido
+        Dim objTipo As basTipoMovimento = fnConsulta01(p_intEmpresa, p_intTpmov.ToString).FirstOrDefault
+        If objTipo Is Nothing Then Return Nothing
+        Dim objRetorno As New basTipoMovimentoExtendido(objTipo)
+        Dim objDados As New Dados()
+        Try
+            For Each objLinha As DataRow In objDados.fnExecutaComando("Select CFOP From SATBGLD_REL_TPMOV_CFOP Where EMPRESA = @Empresa And TPMOV = @Tpmov And IsNull(STATUS, 0) = 0",
+                                                                       New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}, {"@Tpmov", p_intTpmov}}).Tables(0).Rows
+                objRetorno.CFOP.Add(New basTipoMovimentoCFOP With {.Cfop = CInt(objLinha("CFOP"))})
+            Next
+        Catch ex As ExcecaoBancoDados
+            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw
+        Finally
+            objDados.sbFechaBanco()
+        End Try
+        Return objRetorno
+    End Function
+
+    ''' <summary>
+    ''' The company's return movement types (DEVOLUCAO "SIM"): exit types (FLGES "2") when p_blnSaida, entry types
+    ''' otherwise. Ordered by code.
+    ''' </summary>
+    Public Function fnConsultaDevolucao(ByVal p_intEmpresa As Integer, ByVal p_blnSaida As Boolean) As List(Of basTipoMovimento)
+        Return fnConsulta(" and DEVOLUCAO = 'SIM' and " & If(p_blnSaida, "FLGES = '2'", "isnull(FLGES,'') <> '2'") & " Order by CODIGO",
+                          New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}})
+    End Function
+
+    ''' <summary>
+    ''' Opens the picking screen over the company's return types (exit types when p_blnSaida); returns the type chosen,
+    ''' or Nothing when the user leaves without choosing.
+    ''' </summary>
+    Public Shared Function fnAbreTelaCapturaDevolucao(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_blnSaida As Boolean) As basTipoMovimento
+        Using frmTela As New frmCapturaTipoMovimento(New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaDevolucao(p_intEmpresa, p_blnSaida))
+            If frmTela.ShowDialog() <> DialogResult.OK Then Return Nothing
+            Return frmTela.TipoMovimento
+        End Using
     End Function
 
     ''' <summary>The TBPNF rows of @Empresa that the rest of the WHERE clause (p_strFiltro) keeps.</summary>

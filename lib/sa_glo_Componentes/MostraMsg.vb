@@ -113,6 +113,12 @@ Public Module MostraMsg
             Return ""
         End Using
     End Function
+
+    ''' <summary>The same prompt with the search button, and no length limit.</summary>
+    Public Function sbMsgPrompt(ByVal strMsg As String, ByVal strCriador As String, ByVal p_blnNumerico As Boolean,
+                                ByVal p_blnTexto As Boolean, ByVal p_fnPesquisa As Func(Of String)) As String
+        Return sbMsgPrompt(strMsg, strCriador, p_blnNumerico, p_blnTexto, 0, p_fnPesquisa)
+    End Function
 #End Region
 
 #Region "Mensagem de espera"
