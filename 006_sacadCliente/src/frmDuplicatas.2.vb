@@ -64,7 +64,7 @@ Partial Class frmDuplicatas
         Dim strComando As String = "Select NUMDUP, SITDUP, DTEMISS, DTVENCTO, DTPGTO, VALDUP, VALTOTAL From TBDUP" &
                                    " Where EMPRESA = @EMPRESA And CODIGO = @CODIGO And TPDUP = @TPDUP"
         dicParametros.Add("@EMPRESA", objCliente.Empresa)
-        dicParametros.Add("@CODIGO", DUP_Codigo)
+        dicParametros.Add("@CODIGO", DUP_Codigo.ToString)
         dicParametros.Add("@TPDUP", If(objFornecedor Is Nothing AndAlso DUP_PagRec = "R", 1, 2))
         If DUP_DtVencI <> "" Then
             strComando &= " And DTVENCTO Between @INICIAL And @FINAL"

@@ -141,4 +141,41 @@ Public Class negClienteTests
         Assert.Equal("LOJA DA ESQUINA", objEscolhido.Razsocial.Trim)
     End Sub
 
+    <Fact>
+    Public Sub Duplicatas_do_cliente_na_situacao_e_periodo_escolhidos()
+        Dim objCliente As basCliente = fnNovoCliente("33444555000190", "EMPORIO SAO JOSE")
+        Dim objNegocio As New negCliente(1, "ADMIN")
+        objNegocio.sbPersistir(objCliente)
+        Dim objDados As New BancoDados.Dados
+        For Each strDuplicata As String In {"'D1', 1, '0', '20260110'", "'D2', 1, '2', '20260115'", "'D3', 1, '0', '20270101'", "'D4', 2, '0', '20260110'"}
+            objDados.sbExecutaComando("Insert Into TBDUP (EMPRESA, DTEMISS, NUMDUP, TPCODIGO, CODIGO, TPDUP, SITDUP, DTVENCTO, VALDUP, VALTOTAL) Values (1, '20260101', " &
+                                      strDuplicata.Split(","c)(0) & ", 1, '" & objCliente.Codcliente & "'," & strDuplicata.Substring(strDuplicata.IndexOf(","c) + 1) & ", 100, 100)")
+        Next
+        objDados.sbFazCommit()
+
+        ' Open receivables due in January 2026: D1 only (D2 is settled, D3 due later, D4 a payable).
+        Dim intLinhas As Integer = -1
+        Dim blnConsultou As Boolean = False
+        Dim tmrTela As New Timer With {.Interval = 700}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If frmTela.GetType.Name = "frmDuplicatas" AndAlso Not blnConsultou Then
+                                             blnConsultou = True
+                                             CType(frmTela.Controls.Find("dtpDataVencInicial", True).First, DateTimePicker).Value = New Date(2026, 1, 1)
+                                             CType(frmTela.Controls.Find("dtpDataVencFinal", True).First, DateTimePicker).Value = New Date(2026, 1, 31)
+                                             CType(frmTela.Controls.Find("chkAberta", True).First, CheckBox).Checked = True
+                                             frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnConsulta", True).First, Button).PerformClick))
+                                         ElseIf blnConsultou Then
+                                             Dim grdLista As DataGridView = frmTela.Controls.OfType(Of DataGridView).FirstOrDefault
+                                             If grdLista IsNot Nothing Then intLinhas = grdLista.Rows.Count
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Call New frmDuplicatas(1, "ADMIN", objCliente).ShowDialog()
+        tmrTela.Stop()
+        Assert.Equal(1, intLinhas)
+    End Sub
+
 End Class
