@@ -111,7 +111,7 @@ Partial Public Class negDanfe
 
                         objNFE = New NFE.NegNFE(Config.Empresa, Config.Usuario, True)
 
-                        docRetorno1 = objNFE.fnExecutarNfe(xml, NFE.NegGeral.enm_MetodoNfe.nfe_Consultar)
+                        docRetorno1 = objNFE.fnExecutarNfe(xml, NFE.NegGeral.enm_MetodoNfe.NfeConsultaProtocolo)
 
                         If docRetorno1.Elements("RETORNO").Elements("SITUACAO").Value = "00" Then
 

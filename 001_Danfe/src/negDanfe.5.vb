@@ -1351,7 +1351,7 @@ Partial Public Class negDanfe
             '-
             '- Envia xml ao webservice
             xmlReturn = New NFE.NegNFE(Config.Empresa, Config.Usuario, False).
-                fnExecutarNfe(xmlReturn, NegGeral.enm_MetodoNfe.Emissao)
+                fnExecutarNfe(xmlReturn, NegGeral.enm_MetodoNfe.NFeAutorizacao)
 
             '-
             '- Verifica o retorno

@@ -98,7 +98,7 @@ Partial Public Class negDanfe
                                            )
                                     )
 
-            Dim xmlDoc As XDocument = New NFE.NegNFE(Config.Empresa, Config.Usuario, True).fnExecutarNfe(xml, NFE.NegGeral.enm_MetodoNfe.retornoStatusServico)
+            Dim xmlDoc As XDocument = New NFE.NegNFE(Config.Empresa, Config.Usuario, True).fnExecutarNfe(xml, NFE.NegGeral.enm_MetodoNfe.NfeStatusServico)
 
             ' True only when the local call reports "00" and the authority answers cStat 107, the
             ' status for a running service. If RETORNOSEFAZ is missing, First throws.

@@ -9,7 +9,7 @@ Public Class DanfeTests
 
     Private Const PASTA_PDF As String = "/var/spool/cups-pdf/ANONYMOUS"
 
-    Private Shared Function fnTextoDoPdf(p_strPdf As String) As String
+    Friend Shared Function fnTextoDoPdf(p_strPdf As String) As String
         Dim strTexto As String = Path.GetTempFileName()
         Process.Start("pdftotext", "-layout """ & p_strPdf & """ """ & strTexto & """").WaitForExit()
         Return File.ReadAllText(strTexto)
