@@ -186,4 +186,75 @@ Public Class negordemServicoTests
         Return File.ReadAllText(strTexto)
     End Function
 
+    ''' <summary>Menu Digitação e Consulta: as telas abrem, e a consulta já traz as ordens abertas nos últimos 7 dias.</summary>
+    <Fact>
+    Public Sub Menu_abre_digitacao_e_consulta_com_as_ordens_da_semana()
+        Dim objNegocio As New negordemServico(1, "TESTE")
+        Dim objOrdem As basordemServico = fnNovaOrdem("ABERTA HOJE")
+        objOrdem.Dtabertura = Format(Now, "yyyyMMdd")
+        Dim strId As String = objNegocio.fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-H")})
+
+        Dim lstTelas As New List(Of String)
+        Dim lstLinhas As New List(Of String)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 500}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         lstTelas.Add(frmTela.GetType.Name)
+                                         If frmTela.GetType.Name = "frmConsultarOrdemServico" Then
+                                             For Each objLinha As DataGridViewRow In CType(frmTela.Controls.Find("grdConsulta", True)(0), DataGridView).Rows
+                                                 lstLinhas.Add(String.Join("|", objLinha.Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value).Trim)))
+                                             Next
+                                         End If
+                                         frmTela.Close()
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negordemServico.fnChamarTelaConsulta(1, "TESTE")
+            negordemServico.fnChamarTelaCadastro(1, "TESTE")
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Assert.Equal({"frmConsultarOrdemServico", "frmOrdemServico"}, lstTelas.Where(Function(t) t.StartsWith("frm")).ToArray)
+        Assert.Contains(lstLinhas, Function(l) l.Split("|"c).Contains(strId) AndAlso l.Contains("ABERTA HOJE"))
+    End Sub
+
+    ''' <summary>Centro de custo (seta para a direita na tela): a lista dos analíticos da empresa com o sintético pai; Ctrl+C
+    ''' devolve a linha escolhida.</summary>
+    <Fact>
+    Public Sub Centro_de_custo_capturado_na_lista()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into SATBCTB_CCUSTO (CCUSTO, GRPEMPRESA, DESCRICAO, TIPO, CCUSTOPAI, NIVEL, STATUS) Values ('1', 1, 'PRODUCAO', 1, '', '1', '1')", False)
+        objDados.sbExecutaComando("Insert Into SATBCTB_CCUSTO (CCUSTO, GRPEMPRESA, DESCRICAO, TIPO, CCUSTOPAI, NIVEL, STATUS) Values ('101', 1, 'OFICINA', 2, '1', '2', '1')", False)
+        objDados.sbExecutaComando("Insert Into SATBCTB_CCUSTO_REL (CCUSTO, EMPRESA) Values ('1', 1)", False)
+        objDados.sbExecutaComando("Insert Into SATBCTB_CCUSTO_REL (CCUSTO, EMPRESA) Values ('101', 1)", False)
+        objDados.sbFechaBanco()
+
+        Dim lstLinhas As New List(Of String)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 500}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If frmTela.GetType.Name = "frmCentrodeCusto" AndAlso lstLinhas.Count = 0 Then
+                                             For Each objLinha As DataGridViewRow In CType(frmTela.Controls.Find("grdAnalitica", True)(0), DataGridView).Rows
+                                                 lstLinhas.Add(String.Join("|", objLinha.Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value))))
+                                             Next
+                                             Dim objTecla As New KeyEventArgs(Keys.Control Or Keys.C)
+                                             frmTela.BeginInvoke(New Action(Sub() GetType(Form).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmTela, {objTecla})))
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Dim objEscolhido As basCentroCusto
+        Try
+            objEscolhido = New negCentroCusto(1, "TESTE").fnChamaCaptura()
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Assert.Equal({"101|OFICINA|PRODUCAO"}, lstLinhas.ToArray)
+        Assert.Equal("101", objEscolhido.Ccusto.Trim)
+        Assert.Equal("OFICINA", objEscolhido.Descricao.Trim)
+    End Sub
+
 End Class
