@@ -178,4 +178,43 @@ Public Class negClienteTests
         Assert.Equal(1, intLinhas)
     End Sub
 
+    <Fact>
+    Public Sub Agenda_do_cliente_grava_o_compromisso()
+        Dim objCliente As basCliente = fnNovoCliente("55666777000142", "FARMACIA POPULAR")
+        Call New negCliente(1, "ADMIN").sbPersistir(objCliente)
+
+        ' The user types an appointment on the client's agenda and saves; the grid shows it.
+        Dim lstMensagens As New List(Of String)
+        Dim intLinhas As Integer = -1
+        Dim intEtapa As Integer = 0
+        Dim tmrTela As New Timer With {.Interval = 700}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If frmTela.GetType.Name <> "frmAgenda" Then
+                                             lstMensagens.Add(frmTela.Text)
+                                             frmTela.Close()
+                                         ElseIf intEtapa = 0 Then
+                                             intEtapa = 1
+                                             ' Leaving each box writes it to the record bound to it.
+                                             For Each strCampo As String() In {({"txtResponsavel", "JOAO"}), ({"txtAgenda", "VISITA PARA APRESENTAR A TABELA NOVA"})}
+                                                 Dim txtCampo As Control = frmTela.Controls.Find(strCampo(0), True).First
+                                                 txtCampo.Text = strCampo(1)
+                                                 txtCampo.DataBindings("Text").WriteValue()
+                                             Next
+                                             frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnSalvar", True).First, Button).PerformClick))
+                                         ElseIf lstMensagens.Count > 0 Then
+                                             intLinhas = CType(frmTela.Controls.Find("grdAgenda", True).First, DataGridView).Rows.Count
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        negCliente.sbChamarTelaAgenda(1, "ADMIN", objCliente)
+        tmrTela.Stop()
+
+        Assert.Equal({"Cliente - Agenda"}, lstMensagens.ToArray)
+        Assert.Equal(1, intLinhas)
+        Assert.Equal("JOAO", New negAgenda(1, "ADMIN").fnConsultaTodos.Single(Function(a) a.Codcliente = objCliente.Codcliente).Nomeresp.Trim)
+    End Sub
+
 End Class
