@@ -24,6 +24,7 @@ Public Class negordemServicoTests
         Dim objDados As New Dados
         objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, ENDERECO, NUMERO, BAIRRO, CIDADE, UF, CEP, CGCCPF) " &
                                   "Values (1, 10, 'F', 'CLIENTE DE TESTE', 'RUA DAS FLORES', 100, 'CENTRO', 'SAO PAULO', 'SP', '01001000', '12345678909')", False)
+        objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 7, 'ATENDENTE SETE')", False)
         objDados.sbFechaBanco()
     End Sub
 
@@ -139,46 +140,48 @@ Public Class negordemServicoTests
     ''' o atendente e o defeito.</summary>
     <Fact>
     Public Sub Recibo_de_entrada_impresso()
-        Dim objDados As New Dados
-        objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 7, 'ATENDENTE SETE')", False)
-        objDados.sbFechaBanco()
         Dim objNegocio As New negordemServico(1, "TESTE")
         Dim objOrdem As basordemServico = fnNovaOrdem("DISPLAY QUEIMADO")
         objOrdem.CodAtendente = 7
         Dim intId As Integer = CInt(objNegocio.fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-77")}))
         Dim objCompleta As basOrdemServicoCompleta = objNegocio.fnConsultaOS("Codigo da O.S.", CStr(intId)).Single
-        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
-
-        Dim lstTelas As New List(Of String)
-        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
-        AddHandler tmrTela.Tick, Sub()
-                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
-                                         If Not lstTelas.Contains(frmTela.GetType.FullName) AndAlso frmTela.AcceptButton IsNot Nothing Then
-                                             lstTelas.Add(frmTela.GetType.FullName)
-                                             frmTela.BeginInvoke(New Action(AddressOf frmTela.AcceptButton.PerformClick))
-                                         End If
-                                     Next
-                                 End Sub
-        tmrTela.Start()
-        Try
-            objNegocio.sbImprimirOsEntrada(objCompleta, "")
-        Finally
-            tmrTela.Stop()
-        End Try
-
-        Dim strTexto As String = Nothing
-        For i = 1 To 120
-            Threading.Thread.Sleep(500)
-            strTexto = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
-                Select(Function(f) fnTextoDoPdf(f)).FirstOrDefault(Function(t) t.Contains("SER-77"))
-            If strTexto IsNot Nothing Then Exit For
-        Next
+        Dim strTexto As String = fnImprimeNoPdf(Sub() objNegocio.sbImprimirOsEntrada(objCompleta, ""), "SER-77")
         Assert.NotNull(strTexto)
         Assert.Contains("CLIENTE DE TESTE", strTexto)
         Assert.Contains("ATENDENTE SETE", strTexto)
         Assert.Contains("QUEIMADO", strTexto)
         Assert.Contains("Nº de Série", strTexto)
     End Sub
+
+    ''' <summary>Runs the printout, confirming the print dialog (the PDF printer is the default), and returns the text of the
+    ''' PDF that holds p_strMarca.</summary>
+    Private Shared Function fnImprimeNoPdf(p_acao As Action, p_strMarca As String) As String
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+        Dim lstTelas As New List(Of Form)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If Not lstTelas.Contains(frmTela) AndAlso frmTela.AcceptButton IsNot Nothing Then
+                                             lstTelas.Add(frmTela)
+                                             frmTela.BeginInvoke(New Action(AddressOf frmTela.AcceptButton.PerformClick))
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Try
+            p_acao()
+        Finally
+            tmrTela.Stop()
+        End Try
+        Dim strTexto As String = Nothing
+        For i = 1 To 120
+            Threading.Thread.Sleep(500)
+            strTexto = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
+                Select(Function(f) fnTextoDoPdf(f)).FirstOrDefault(Function(t) t.Contains(p_strMarca))
+            If strTexto IsNot Nothing Then Exit For
+        Next
+        Return strTexto
+    End Function
 
     Private Shared Function fnTextoDoPdf(p_strPdf As String) As String
         Dim strTexto As String = Path.GetTempFileName()
@@ -255,6 +258,32 @@ Public Class negordemServicoTests
         Assert.Equal({"101|OFICINA|PRODUCAO"}, lstLinhas.ToArray)
         Assert.Equal("101", objEscolhido.Ccusto.Trim)
         Assert.Equal("OFICINA", objEscolhido.Descricao.Trim)
+    End Sub
+
+    ''' <summary>Impressão de saída: o recibo de entrega traz a solução (a última alteração para FINALIZADA) e a declaração de
+    ''' entrega da configuração.</summary>
+    <Fact>
+    Public Sub Recibo_de_saida_com_solucao_e_declaracao()
+        Dim strDeclaracao As String = Config.GLO_ConfiguracaoOS.DeclaracaoEntrega
+        Config.GLO_ConfiguracaoOS.DeclaracaoEntrega = "DECLARO TER RECEBIDO O EQUIPAMENTO"
+        Try
+            Dim objNegocio As New negordemServico(1, "TESTE")
+            Dim objOrdem As basordemServico = fnNovaOrdem("NAO PESA")
+            objOrdem.CodAtendente = 7
+            Dim intId As Integer = CInt(objNegocio.fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-88")}))
+            objOrdem.Status = "FINALIZADA"
+            objNegocio.sbAlterar(objOrdem, New List(Of basordemServicoItm))
+            Call New negordemServicoHistorico(1, "TESTE").sbInserir(New basordemServicoHistorico With {.Idordemservico = intId, .Status = "FINALIZADA",
+                                                                     .Descricao = "TROCADA A CELULA DE CARGA", .Dtatu = "", .Hratu = ""})
+            Dim objCompleta As basOrdemServicoCompleta = objNegocio.fnConsultaOS("Codigo da O.S.", CStr(intId)).Single
+
+            Dim strTexto As String = fnImprimeNoPdf(Sub() objNegocio.sbImprimirOsSaida(objCompleta, ""), "SER-88")
+            Assert.NotNull(strTexto)
+            Assert.Contains("TROCADA A CELULA DE CARGA", strTexto)
+            Assert.Contains("DECLARO TER RECEBIDO O EQUIPAMENTO", strTexto)
+        Finally
+            Config.GLO_ConfiguracaoOS.DeclaracaoEntrega = strDeclaracao
+        End Try
     End Sub
 
 End Class
