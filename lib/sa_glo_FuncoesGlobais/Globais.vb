@@ -49,7 +49,7 @@ Public Module Globais
     End Function
 
     ''' <summary>Valor monetário com 2 casas, separador de milhar se pedido e "R$ " se pedido.</summary>
-    Public Function fnFormataValorMonetario(p_objValor As Object, p_blnSeparadorMilhar As Boolean, p_blnCifrao As Boolean) As String
+    Public Function fnFormataValorMonetario(p_objValor As Object, p_blnSeparadorMilhar As Boolean, Optional p_blnCifrao As Boolean = False) As String
         Return fnFormataValorMonetario(p_objValor, 2, p_blnSeparadorMilhar, p_blnCifrao)
     End Function
 
