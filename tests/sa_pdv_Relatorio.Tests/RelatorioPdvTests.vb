@@ -35,6 +35,12 @@ Public Class RelatorioPdvTests
                                       "Values (1, @ID, @PDV, @NFCE, 1, @DATA, '101500', @DATA, '101500', @STATUS, @CAIXA, @VEND, 50, @TOTAL + @DESC, @TOTAL, @DESC, 0, @ID, '1', '', 0, '', '', 'ADMIN', '', '')",
                                       New Dictionary(Of String, Object) From {{"@ID", objNota(0)}, {"@PDV", objNota(1)}, {"@NFCE", objNota(2)}, {"@DATA", strHoje}, {"@STATUS", objNota(3)},
                                                                               {"@CAIXA", objNota(4)}, {"@VEND", objNota(5)}, {"@TOTAL", objNota(6)}, {"@DESC", objNota(7)}})
+            objDados.sbExecutaComando("Insert Into TBDOC (EMPRESA, SEQ, NUMPED) Values (1, @ID, 0)", New Dictionary(Of String, Object) From {{"@ID", objNota(0)}})
+            For intItem = 1 To 2
+                objDados.sbExecutaComando("Insert Into SATBPDV_NFCE_ITEM (EMPRESA, ID_NFCE, NUMEROPDV, SEQUENCIA, STATUS, CFOP, CODEQUIV, CODMAT, DESCRICAO, UNIDADE, QTDUNIDADE, QUANTIDADE, " &
+                                          "VALORUNITARIO, VALORTOTAL, VALORACRESCIMOS, VALORDESCONTO, VALORFINAL, TIPOPRECO) Values (1, @ID, @PDV, @SEQ, '', '5102', 'P1', 'P1', 'PRODUTO', 'UN', 1, 1, 1, 1, 0, 0, 1, 0)",
+                                          New Dictionary(Of String, Object) From {{"@ID", objNota(0)}, {"@PDV", objNota(1)}, {"@SEQ", intItem}})
+            Next
         Next
         ' Their payments: (cash id, PDV, type, description, value, instalments, NSU, operation, transaction code).
         For Each objPagamento In {New Object() {10, 1, "1", "DINHEIRO", 155.25, 0, "", "D", 1}, New Object() {10, 1, "3", "TROCO", 10.5, 0, "", "C", 3},
@@ -57,10 +63,12 @@ Public Class RelatorioPdvTests
     ''' </summary>
     Private Shared Function fnNaTela(p_acao As Action, p_sbTela As Action(Of Form)) As List(Of String)
         Dim lstTelas As New List(Of String)
+        Dim lstVistas As New List(Of Form)
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler tmrTela.Tick, Sub()
                                      For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
-                                         If lstTelas.Contains(frmTela.GetType.FullName) Then Continue For
+                                         If lstVistas.Contains(frmTela) Then Continue For
+                                         lstVistas.Add(frmTela)
                                          lstTelas.Add(frmTela.GetType.FullName)
                                          If frmTela.AcceptButton IsNot Nothing AndAlso Not frmTela.GetType.FullName.StartsWith("sa_pdv_Relatorio") Then
                                              CType(frmTela.AcceptButton, Button).PerformClick()
@@ -177,6 +185,41 @@ Public Class RelatorioPdvTests
         For Each strEsperado In {"CARTAO CREDITO", "200,00", "169,60", "30,40", "999,00", "210,50", "4,75"}
             Assert.Contains(strEsperado, strTexto)
         Next
+    End Sub
+
+    <Fact(Skip:="The billing screen is out of 020's build until 017 builds negDocumento (see 020's project file).")>
+    Public Sub Menu_faturamento_pesquisa_e_imprime_os_relatorios()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+        Dim lstNotas As New List(Of String)
+        Dim strLiquido As String = ""
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+
+        fnNaTela(Sub() objNegocio.sbChamaMenu("MNU_FATURAMENTONFCE"),
+                 Sub(frmTela)
+                     Select Case frmTela.GetType.FullName
+                         Case "sa_pdv_Relatorio.frmFiltros"
+                             CType(frmTela.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
+                         Case "sa_pdv_Relatorio.frmFaturamento"
+                             CType(frmTela.Controls.Find("btnPesquisarMovimentos", True).First, Button).PerformClick()
+                             For Each objLinha As DataGridViewRow In CType(frmTela.Controls.Find("grdFaturamento", True).First, DataGridView).Rows
+                                 lstNotas.Add(CStr(objLinha.Cells(2).FormattedValue) & " " & CStr(objLinha.Cells(3).FormattedValue))
+                             Next
+                             strLiquido = frmTela.Controls.Find("lblTotalLiquido", True).First.Text
+                             CType(frmTela.Controls.Find("btnImprimir", True).First, Button).PerformClick()
+                             ' The title bar's menu: Imprimir > Relatório Faturamento por Data.
+                             CType(CType(frmTela.Controls.Find("Titulo1", True).First, sa_glo_Componentes.Titulo).Menu.Items(0), ToolStripMenuItem).DropDownItems.
+                                 Cast(Of ToolStripItem).First(Function(i) i.Text.EndsWith("por Data")).PerformClick()
+                             frmTela.Close()
+                     End Select
+                 End Sub)
+
+        ' The filter's default: active receipts (authorised), NFC-e.
+        Assert.Equal({"101 OK", "102 OK"}, lstNotas.ToArray)
+        Assert.Equal("200,00", strLiquido)
+        Assert.Contains("Total líquido: 200,00", fnTextoImpresso(dtmInicio, "RELATÓRIO FATURAMENTO NFCE"))
+        ' By date: the products' value before discount, 144,75 + 60,00.
+        Assert.Matches("TOTAL ARRECADADO\s+204,75", fnTextoImpresso(dtmInicio, "FATURAMENTO POR DATA"))
     End Sub
 
 End Class
