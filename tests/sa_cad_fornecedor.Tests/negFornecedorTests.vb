@@ -94,6 +94,38 @@ Public Class negFornecedorTests
     End Sub
 
     <Fact>
+    Public Sub Comprador_escolhido_na_tela_de_vendedores_vai_para_o_fornecedor()
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 7, 'COMPRADOR SETE')")
+        objDados.sbFazCommit()
+        objDados.sbFechaBanco()
+        Dim objNegocio As New negFornecedor(1, "ADMIN")
+        Dim intCodigo As Integer = objNegocio.fnInserirFornecedor(New basTBFOR(fnFornecedor("22333444000181", "ZETA COMPRADOR")))
+        Dim blnPediu As Boolean = False
+        Dim blnEscolheu As Boolean = False
+        Dim strComprador As String = Nothing
+        sbNaTela(Sub() negFornecedor.sbChamaTelaManutencao(1, "ADMIN", objNegocio.fnConsultarFornecedor(1, intCodigo)),
+                 Sub()
+                     Dim frmVendedores As Form = Application.OpenForms.OfType(Of sa_cad_Vendedor.frmConsultaVendedor).FirstOrDefault
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of fnChamaTelaCapturaUnico).FirstOrDefault
+                     If frmVendedores IsNot Nothing Then
+                         Dim grdVendedores As DataGridView = frmVendedores.Controls.OfType(Of DataGridView).Single
+                         grdVendedores.CurrentCell = grdVendedores.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, sa_cad_Vendedor.basVendedor).Codvend = 7).Cells(0)
+                         blnEscolheu = True
+                         frmVendedores.Controls.OfType(Of Panel).SelectMany(Function(p) p.Controls.OfType(Of Button)).First(Function(b) b.Text = "OK").PerformClick()
+                     ElseIf frmTela IsNot Nothing AndAlso Not blnPediu Then
+                         blnPediu = True
+                         Dim txtComprador As Control = fnControle(Of Control)(frmTela, "txtCodigoComprador")
+                         frmTela.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(txtComprador, {New KeyEventArgs(Keys.Right)})))
+                     ElseIf frmTela IsNot Nothing AndAlso blnEscolheu Then
+                         strComprador = fnControle(Of Control)(frmTela, "txtCodigoComprador").Text & " " & fnControle(Of Control)(frmTela, "txtNomeComprador").Text
+                         frmTela.Close()
+                     End If
+                 End Sub)
+        Assert.Equal("7 COMPRADOR SETE", strComprador)
+    End Sub
+
+    <Fact>
     Public Sub Grava_o_fornecedor_com_codigo_novo_e_complemento_e_o_acha_pelo_CNPJ()
         Dim objNegocio As New negFornecedor(1, "ADMIN")
         Dim objFornecedor As basTBFORExtendido = fnFornecedor("11444777000161", "FORNECEDOR GRAVADO")
