@@ -654,10 +654,10 @@ Friend Class frmConsulta
             objDados.BairroCli = objCliente.Bairro.Trim()
             objDados.PaisCli = objCliente.Pais.Trim()
             objDados.CaixaPostalCli = objCliente.Cxapostal.Trim()
-            ' Substring(0, 2) keeps the first two characters of Ddd1 and Ddd2 and throws if either
-            ' holds fewer. Ddd3 and Ddd4 are trimmed whole instead.
-            objDados.Fone = Globais.fnFormataTelefone(objCliente.Ddd1.Substring(0, 2) + objCliente.Telefone1)
-            objDados.Fone2 = Globais.fnFormataTelefone(objCliente.Ddd2.Substring(0, 2) + objCliente.Telefone2)
+            ' Strings.Left keeps the first two characters of Ddd1 and Ddd2, or fewer when they hold fewer.
+            ' Ddd3 and Ddd4 are trimmed whole instead.
+            objDados.Fone = Globais.fnFormataTelefone(Strings.Left(objCliente.Ddd1, 2) + objCliente.Telefone1)
+            objDados.Fone2 = Globais.fnFormataTelefone(Strings.Left(objCliente.Ddd2, 2) + objCliente.Telefone2)
             objDados.Fone3 = Globais.fnFormataTelefone(objCliente.Ddd3.Trim + objCliente.Telefone3.Trim)
             objDados.Fone4 = Globais.fnFormataTelefone(objCliente.Ddd4.Trim + objCliente.Telefone4.Trim)
             objDados.Ramal = objCliente.Ramal1.Trim()
@@ -823,7 +823,7 @@ Friend Class frmConsulta
                                                                     .Codigo = Cliente.Codcliente,
                                                                     .RazaoSocial = Cliente.Razsocial,
                                                                     .CNPJCPF = If(Cliente.Cgccpf.Trim() <> "", Globais.fnFormataCPFouCNPJ(Cliente.Cgccpf.Trim()), ""),
-                                                                    .Telefone = Globais.fnFormataTelefone(Cliente.Ddd1.Substring(0, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
+                                                                    .Telefone = Globais.fnFormataTelefone(Strings.Left(Cliente.Ddd1, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
                                                                    }).ToList()
 
             objRelatorioTodosClientes.sbImprimir(objImpressao, True)
@@ -872,7 +872,7 @@ Friend Class frmConsulta
                            .Cidade = Cliente.Cidade.ToUpper(),
                            .Bairro = Cliente.Bairro.ToUpper(),
                            .CEP = Globais.fnFormataCEP(Cliente.Cep),
-                           .Telefone = Globais.fnFormataTelefone(Cliente.Ddd1.Substring(0, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
+                           .Telefone = Globais.fnFormataTelefone(Strings.Left(Cliente.Ddd1, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
                    }).ToList()
 
             objRelatorioClientePorVendedor.sbImprimir(objImpressao, True)
@@ -917,7 +917,7 @@ Friend Class frmConsulta
                            .Cidade = Cliente.Cidade.ToUpper(),
                            .Bairro = Cliente.Bairro.ToUpper(),
                            .CEP = Globais.fnFormataCEP(Cliente.Cep),
-                           .Telefone = Globais.fnFormataTelefone(Cliente.Ddd1.Substring(0, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
+                           .Telefone = Globais.fnFormataTelefone(Strings.Left(Cliente.Ddd1, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
                    }).ToList()
 
             objRelatorioClientePorRepComercial.sbImprimir(objImpressao, True)
@@ -960,7 +960,7 @@ Friend Class frmConsulta
                                     .Cidade = Cliente.Cidade.ToUpper(),
                                     .Bairro = Cliente.Bairro.ToUpper(),
                                     .CEP = Globais.fnFormataCEP(Cliente.Cep),
-                                    .Telefone = Globais.fnFormataTelefone(Cliente.Ddd1.Substring(0, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
+                                    .Telefone = Globais.fnFormataTelefone(Strings.Left(Cliente.Ddd1, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
                            }).ToList()
 
             objRepClientePorAtividade.sbImprimir(objImpressao, True)
@@ -991,7 +991,7 @@ Friend Class frmConsulta
                                                         ' CENTRO, SALA 2".
                                                         dadosMalaDireta.NumeroBairroComp = "Nº " & Cliente.Numero.Trim & ", " & If(Cliente.Complemento.Trim = "", Cliente.Bairro.Trim.ToUpper, (Cliente.Bairro.Trim.ToUpper & ", " & Cliente.Complemento.Trim.ToUpper))
                                                         dadosMalaDireta.UFCidadeCEP = Cliente.Uf.ToUpper & " / " & Cliente.Cidade.Trim.ToUpper & ", CEP: " & Globais.fnFormataCEP(Cliente.Cep)
-                                                        dadosMalaDireta.Fone = Globais.fnFormataTelefone(Cliente.Ddd1.Substring(0, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
+                                                        dadosMalaDireta.Fone = Globais.fnFormataTelefone(Strings.Left(Cliente.Ddd1, 2) & Cliente.Telefone1.Trim.Replace(" ", ""))
                                                         Return dadosMalaDireta
                                                     End Function).ToList()
 

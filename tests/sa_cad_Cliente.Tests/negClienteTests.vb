@@ -217,4 +217,51 @@ Public Class negClienteTests
         Assert.Equal("JOAO", New negAgenda(1, "ADMIN").fnConsultaTodos.Single(Function(a) a.Codcliente = objCliente.Codcliente).Nomeresp.Trim)
     End Sub
 
+    <Fact>
+    Public Sub Relacao_de_clientes_impressa_da_consulta()
+        Dim objCliente As basCliente = fnNovoCliente("66777888000130", "DISTRIBUIDORA RELACAO")
+        objCliente.Ddd1 = "11"
+        objCliente.Telefone1 = "40041234"
+        Call New negCliente(1, "ADMIN").sbPersistir(objCliente)
+        Config.IN_CodEmpresa = 1
+
+        ' Menu Imprimir > Todos os clientes of the search screen, printed on the CUPS PDF printer (.ci/printers.sh).
+        Dim dtmInicio As Date = Now.AddSeconds(-1)
+        Dim lstVistas As New List(Of Form)
+        Dim tmrTela As New Timer With {.Interval = 500}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If lstVistas.Contains(frmTela) Then Continue For
+                                         lstVistas.Add(frmTela)
+                                         If frmTela.GetType.Name = "frmConsulta" Then
+                                             Dim frmConsulta As Form = frmTela
+                                             Dim mnuTodos As ToolStripMenuItem = CType(frmTela.GetType.GetField("_TodosOsClientesToolStripMenuItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmTela), ToolStripMenuItem)
+                                             frmTela.BeginInvoke(Sub()
+                                                                     mnuTodos.PerformClick()
+                                                                     frmConsulta.Close()
+                                                                 End Sub)
+                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
+                                             CType(frmTela.AcceptButton, Button).PerformClick()
+                                         Else
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        negCliente.sbChamarTelaConsulta()
+        tmrTela.Stop()
+
+        Dim strTexto As String = ""
+        For intTentativa As Integer = 1 To 120
+            For Each strPdf As String In Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio)
+                Dim strArquivo As String = Path.GetTempFileName
+                Process.Start("pdftotext", "-layout """ & strPdf & """ """ & strArquivo & """").WaitForExit()
+                If File.ReadAllText(strArquivo).Contains("DISTRIBUIDORA RELACAO") Then strTexto = File.ReadAllText(strArquivo)
+            Next
+            If strTexto <> "" Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Contains("(11) 4004-1234", strTexto)
+    End Sub
+
 End Class
