@@ -188,12 +188,13 @@ Partial Class repDocumento_SqlServer
         Return fnConsultaDocumentos(strFiltro & " Order By T1.SEQ Desc", dicParametros, top)
     End Function
 
-    ''' <summary>The duplicatas of the document with their bank, for the goods receipt.</summary>
+    ''' <summary>The duplicatas of the document (TBDUP.ACCDOC) with their bank and boleto number, for the goods receipt.</summary>
     Public Function fnConsultaComprovanteDeMercadoria(p_intEmpresa As Integer, p_Seq As Integer) As List(Of basComprovanteMercadoriaItens) Implements IDocumento.fnConsultaComprovanteDeMercadoria
         Try
-            Comando = "Select T1.EMPRESA, T1.SEQ, T2.DTEMISS, T2.DTVENCTO, T3.NOMBCO, T2.NOSSONUM, T2.NUMDUP, T1.NUMNF, T2.VALDUP" &
-                      " From TBDOC T1 Inner Join TBDUP T2 On T2.EMPRESA = T1.EMPRESA And T2.SEQ = T1.SEQ" &
-                      " Left Join TBBAN T3 On T3.CODBCO = T2.CODBCO" &
+            Comando = "Select T1.EMPRESA, T1.SEQ, T2.DTEMISS, T2.DTVENCTO, T2.NUMDUP, T1.NUMNF, T2.VALDUP," &
+                      " (Select Max(T3.NOMBCO) From TBBAN T3 Where T3.EMPRESA = T2.EMPRESA And T3.CODBCO = T2.CODBCO And T3.CODAGE = T2.CODAGE) As NOMBCO," &
+                      " (Select Max(T4.NOSSONUM) From SATBFIN_BOLETO T4 Where T4.EMPRESA = T2.EMPRESA And T4.NUMDUP = T2.NUMDUP And T4.DTEMISS = T2.DTEMISS) As NOSSONUM" &
+                      " From TBDOC T1 Inner Join TBDUP T2 On T2.EMPRESA = T1.EMPRESA And T2.ACCDOC = T1.SEQ" &
                       " Where T1.EMPRESA = @EMPRESA And T1.SEQ = @SEQ Order By T2.NUMDUP"
             Return fnMontaRetornoComprovanteMercadoria(objDados.fnExecutaComando(Comando, fnParametros("@EMPRESA", p_intEmpresa, "@SEQ", p_Seq)))
         Catch exBanco As ExcecaoBancoDados
