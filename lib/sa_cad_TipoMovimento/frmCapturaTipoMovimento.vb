@@ -18,6 +18,22 @@ Public Class frmCapturaTipoMovimento
         End Get
     End Property
 
+    ''' <summary>The types on the selected rows, in list order (several rows when MultiplaSelecao).</summary>
+    Public ReadOnly Property TiposMovimento As List(Of basTipoMovimento)
+        Get
+            Return grdTipos.SelectedRows.Cast(Of DataGridViewRow).OrderBy(Function(Linha) Linha.Index).Select(Function(Linha) CType(Linha.DataBoundItem, basTipoMovimento)).ToList
+        End Get
+    End Property
+
+    Public Property MultiplaSelecao As Boolean
+        Get
+            Return grdTipos.MultiSelect
+        End Get
+        Set(value As Boolean)
+            grdTipos.MultiSelect = value
+        End Set
+    End Property
+
     Public Sub New(ByVal p_lstTipos As List(Of basTipoMovimento))
         Text = "Tipos de Movimento"
         StartPosition = FormStartPosition.CenterParent

@@ -127,4 +127,18 @@ Public Class negTipoMovimento
         End Try
     End Function
 
+    ''' <summary>The picking screen with several rows selectable; returns the types chosen, an empty list when the user leaves.</summary>
+    Public Shared Function fnAbreTelaCapturaMultipla(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String,
+                                                     ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean) As List(Of basTipoMovimento)
+        Try
+            Dim lstTipos As List(Of basTipoMovimento) = New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaCaptura(p_blnEntrada, p_blnSaida)
+            Using frmTela As New frmCapturaTipoMovimento(lstTipos) With {.MultiplaSelecao = True}
+                If frmTela.ShowDialog() <> DialogResult.OK Then Return New List(Of basTipoMovimento)
+                Return frmTela.TiposMovimento
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Function
+
 End Class
