@@ -126,6 +126,24 @@ Public Class negFornecedorTests
     End Sub
 
     <Fact>
+    Public Sub Cadastro_rapido_traz_os_dados_do_cliente()
+        Dim objCliente As New sa_cad_Cliente.basCliente With {.Empresa = 1, .Fisjurid = "J", .Razsocial = "CLIENTE QUE VENDE", .Nomefant = "CLIENTE",
+                                                               .Cgccpf = "11444777000161", .Cidade = "MESQUITA", .Uf = "RJ", .Pais = "BRASIL"}
+        Dim strRazaoSocial As String = Nothing
+        Dim strCNPJ As String = Nothing
+        sbNaTela(Sub() negFornecedor.sbChamaTelaManutencao(1, "ADMIN", objCliente),
+                 Sub()
+                     Dim frmTela As Form = Application.OpenForms.OfType(Of fnChamaTelaCapturaUnico).FirstOrDefault
+                     If frmTela Is Nothing Then Exit Sub
+                     strRazaoSocial = fnControle(Of Control)(frmTela, "txtRazaoSocial").Text
+                     strCNPJ = sa_glo_FuncoesGlobais.Globais.fnRetiraMascara(fnControle(Of Control)(frmTela, "txtCNPJCPF").Text)
+                     frmTela.Close()
+                 End Sub)
+        Assert.Equal("CLIENTE QUE VENDE", strRazaoSocial.Trim)
+        Assert.Equal("11444777000161", strCNPJ)
+    End Sub
+
+    <Fact>
     Public Sub Grava_o_fornecedor_com_codigo_novo_e_complemento_e_o_acha_pelo_CNPJ()
         Dim objNegocio As New negFornecedor(1, "ADMIN")
         Dim objFornecedor As basTBFORExtendido = fnFornecedor("11444777000161", "FORNECEDOR GRAVADO")
