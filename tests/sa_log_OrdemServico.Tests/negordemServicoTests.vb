@@ -286,4 +286,43 @@ Public Class negordemServicoTests
         End Try
     End Sub
 
+    ''' <summary>Histórico: a lista da ordem, e o duplo clique numa linha abre a entrada com a descrição inteira.</summary>
+    <Fact>
+    Public Sub Historico_abre_a_entrada_escolhida()
+        Dim objNegocio As New negordemServico(1, "TESTE")
+        Dim intId As Integer = CInt(objNegocio.fnInserir(fnNovaOrdem("SEM DISPLAY"), New List(Of basordemServicoItm) From {fnEquipamento("SER-H2")}))
+        Call New negordemServicoHistorico(1, "TESTE").sbInserir(New basordemServicoHistorico With {.Idordemservico = intId, .Status = "EM AVALIACAO",
+                                                                 .Descricao = "AGUARDANDO A PECA DO FORNECEDOR", .Dtatu = "", .Hratu = ""})
+
+        Dim strDetalhe As String = Nothing
+        Dim blnPedido As Boolean = False
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If TypeOf frmTela Is frmInfoHistorico Then
+                                             strDetalhe = String.Join("|", frmTela.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                                             frmTela.Close()
+                                         ElseIf TypeOf frmTela Is frmHistorico AndAlso strDetalhe Is Nothing Then
+                                             Dim grdHistorico As DataGridView = CType(frmTela.Controls.Find("grdHistorico", True)(0), DataGridView)
+                                             If grdHistorico.Rows.Count = 1 AndAlso Not blnPedido Then
+                                                 blnPedido = True
+                                                 frmTela.BeginInvoke(New Action(Sub() CType(frmTela, frmHistorico).sbChamaTelaInfoHistorico(0)))
+                                             End If
+                                         ElseIf TypeOf frmTela Is frmHistorico Then
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Try
+            Call New frmHistorico(CStr(intId)).ShowDialog()
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Assert.NotNull(strDetalhe)
+        Assert.Contains("AGUARDANDO A PECA DO FORNECEDOR", strDetalhe)
+        Assert.Contains("EM AVALIACAO", strDetalhe)
+    End Sub
+
 End Class
