@@ -264,4 +264,42 @@ Public Class negClienteTests
         Assert.Contains("(11) 4004-1234", strTexto)
     End Sub
 
+    <Fact>
+    Public Sub Representante_escolhido_no_seletor_vai_para_o_cliente()
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("Insert Into TBREP (CODREPCOM, EMPRESA, RAZSOCIAL) Values (7, 1, 'REPRESENTACOES PAULISTA')")
+        objDados.sbFazCommit()
+        Config.IN_CodEmpresa = 1
+
+        ' Right arrow in the representative code opens the legacy picker (stubs/zolerep); the user takes the row.
+        Dim strCodigo As String = Nothing
+        Dim strNome As String = Nothing
+        Dim blnAbriu As Boolean = False
+        Dim tmrTela As New Timer With {.Interval = 700}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If frmTela.GetType.Name = "frmManutencao" AndAlso Not blnAbriu Then
+                                             blnAbriu = True
+                                             Dim frmManutencao As Form = frmTela
+                                             Dim txtCodigo As Control = frmTela.Controls.Find("txtCodRepresentanteCom", True).First
+                                             frmTela.BeginInvoke(Sub()
+                                                                     frmManutencao.GetType.GetMethod("txtCodRepresentanteCom_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                                                         Invoke(frmManutencao, {txtCodigo, New KeyEventArgs(Keys.Right)})
+                                                                     strCodigo = txtCodigo.Text
+                                                                     strNome = frmManutencao.Controls.Find("txtNomeRepresentante", True).First.Text
+                                                                     frmManutencao.Close()
+                                                                 End Sub)
+                                         ElseIf frmTela.GetType.Name = "frmConsultaRepComercial" Then
+                                             CType(frmTela.AcceptButton, Button).PerformClick()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        negCliente.sbChamarTelaManutencao(1, "ADMIN")
+        tmrTela.Stop()
+
+        Assert.Equal("7", strCodigo)
+        Assert.Equal("REPRESENTACOES PAULISTA", strNome)
+    End Sub
+
 End Class
