@@ -1,6 +1,9 @@
 Imports System.IO
 Imports Danfe
 
+' The tests answer the dialogs that open on the screen meanwhile, so they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Entradas públicas de Danfe que as outras partes chamam (Imprimir, NegImprimirDanfe de 004), impressas na
 ''' impressora PDF padrão do CUPS (/var/spool/cups-pdf/ANONYMOUS) ou num PDF pedido.
@@ -241,7 +244,7 @@ Public Class DanfeTests
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler tmrTela.Tick, Sub()
                                      For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
-                                         If lstTelas.Contains(frmTela.GetType.Name) OrElse Not frmTela.Visible Then Continue For
+                                         If lstTelas.Contains(frmTela.GetType.Name) OrElse Not frmTela.Visible OrElse frmTela.GetType.Name <> "frmVisualizar" Then Continue For
                                          lstTelas.Add(frmTela.GetType.Name)
                                          Dim frmAberta As Form = frmTela
                                          frmTela.BeginInvoke(Sub()
