@@ -27,29 +27,29 @@ Public Class NegAssinar
         Try
 
             'Criar diretorio c:\Elroro\Nfe se não existir
-            If Not Directory.Exists(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\") Then
-                ' The root of the Windows folder's path is used, e.g. "D:\Windows" gives
+            If Not Directory.Exists(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\") Then
+                ' The root of the drive the program starts from is used, e.g. "D:\Elroro\Dll" gives
                 ' "D:\Elroro\Nfe\".
-                Directory.CreateDirectory(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\")
+                Directory.CreateDirectory(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\")
             End If
-            If Not Directory.Exists(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\") Then
-                Directory.CreateDirectory(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\")
+            If Not Directory.Exists(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\") Then
+                Directory.CreateDirectory(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\")
             End If
 
             Dim Serie As String
             Dim oCertificado As X509Certificates.X509Certificate2
             ' The Nfe file takes precedence over the Config file. Only the first line is read, and
             ' it must hold a subject distinguished name as written below.
-            If System.IO.File.Exists(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\Cert.cr") Then
+            If System.IO.File.Exists(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\Cert.cr") Then
 
-                Dim sr As New System.IO.StreamReader(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\Cert.cr")
+                Dim sr As New System.IO.StreamReader(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\Cert.cr")
 
                 Serie = sr.ReadLine()
                 sr.Close()
 
-            ElseIf System.IO.File.Exists(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\Cert.cr") Then
+            ElseIf System.IO.File.Exists(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\Cert.cr") Then
 
-                Dim sr As New System.IO.StreamReader(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\Cert.cr")
+                Dim sr As New System.IO.StreamReader(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\Cert.cr")
 
                 Serie = sr.ReadLine()
                 sr.Close()
@@ -67,7 +67,7 @@ Public Class NegAssinar
                     Serie = oCertificado.Subject.ToString()
 
                     ' The file is overwritten, not appended, so later calls skip the dialog.
-                    Dim sw As New System.IO.StreamWriter(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\Cert.cr", False)
+                    Dim sw As New System.IO.StreamWriter(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\Cert.cr", False)
                     sw.WriteLine(Serie)
 
                     sw.Close()
@@ -86,8 +86,8 @@ Public Class NegAssinar
                 ' Any failure removes the remembered certificate in the Nfe folder, so the next
                 ' call opens the selection dialog again. A file in the Config folder is left in
                 ' place and will still be read.
-                If System.IO.File.Exists(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\Cert.cr") Then
-                    System.IO.File.Delete(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\Cert.cr")
+                If System.IO.File.Exists(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\Cert.cr") Then
+                    System.IO.File.Delete(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\Cert.cr")
                 End If
 
             Catch axEx As Exception
@@ -146,11 +146,14 @@ Public Class NegAssinar
 
             Dim signedXml As SignedXml = New SignedXml(xmlDoc)
             signedXml.SigningKey = oCertificado.PrivateKey
+            ' The fiscal authorities take RSA-SHA1 signatures only; the framework's default is SHA-256.
+            signedXml.SignedInfo.SignatureMethod = SignedXml.XmlDsigRSASHA1Url
 
             Dim reference As Reference = New Reference()
             ' An empty Uri references the whole document. It is replaced by "#" plus the Id
             ' attribute when the signed element has one, e.g. Id="A1" gives "#A1".
             reference.Uri = ""
+            reference.DigestMethod = SignedXml.XmlDsigSHA1Url
 
             Dim entradaXmlAttrColl As XmlAttributeCollection = xmlDoc.GetElementsByTagName(p_RefUri).Item(0).Attributes
             Dim x As XmlAttribute
@@ -218,24 +221,24 @@ Public Class NegAssinar
         Try
 
             'Criar diretorio c:\Elroro\Nfe se não existir
-            If Not Directory.Exists(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\") Then
-                Directory.CreateDirectory(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\")
+            If Not Directory.Exists(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\") Then
+                Directory.CreateDirectory(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\")
             End If
-            If Not Directory.Exists(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\") Then
-                Directory.CreateDirectory(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\")
+            If Not Directory.Exists(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\") Then
+                Directory.CreateDirectory(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\")
             End If
 
             Dim Serie As String
-            If System.IO.File.Exists(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\Cert.cr") Then
+            If System.IO.File.Exists(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\Cert.cr") Then
 
-                Dim sr As Object = New System.IO.StreamReader(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\Cert.cr")
+                Dim sr As Object = New System.IO.StreamReader(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\Cert.cr")
 
                 Serie = sr.ReadLine()
                 sr.Close()
 
-            ElseIf System.IO.File.Exists(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\Cert.cr") Then
+            ElseIf System.IO.File.Exists(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\Cert.cr") Then
 
-                Dim sr As Object = New System.IO.StreamReader(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Config\Cert.cr")
+                Dim sr As Object = New System.IO.StreamReader(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\Cert.cr")
 
                 Serie = sr.ReadLine()
                 sr.Close()
@@ -250,7 +253,7 @@ Public Class NegAssinar
                 If Not oCertificado Is Nothing Then
                     Serie = oCertificado.Subject.ToString()
 
-                    sw = New System.IO.StreamWriter(System.IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\Nfe\Cert.cr", False)
+                    sw = New System.IO.StreamWriter(System.IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Nfe\Cert.cr", False)
                     sw.WriteLine(Serie)
 
                     sw.Close()
@@ -298,7 +301,7 @@ Public Class NegAssinar
 
     ''' <summary>
     ''' Uses a separate remembered file under the user's application data folder, not the files
-    ''' under the Windows drive root. Returns Nothing when the dialog is cancelled.
+    ''' under the program's drive root. Returns Nothing when the dialog is cancelled.
     ''' </summary>
     Public Function BuscarCertificado(ByVal snome As String) As X509Certificates.X509Certificate
 
@@ -306,7 +309,7 @@ Public Class NegAssinar
         Dim ocertificado2 As X509Certificates.X509Certificate = New X509Certificates.X509Certificate
 
         Try
-            Dim store As X509Certificates.X509Store = New X509Certificates.X509Store("My", X509Certificates.StoreLocation.CurrentUser)
+            Dim store As X509Certificates.X509Store = New X509Certificates.X509Store("MY", X509Certificates.StoreLocation.CurrentUser)
             store.Open(X509Certificates.OpenFlags.ReadOnly)
             Dim pcollection As X509Certificates.X509Certificate2Collection = CType(store.Certificates, X509Certificates.X509Certificate2Collection)
             Dim pcollection1 As X509Certificates.X509Certificate2Collection = pcollection.Find(X509Certificates.X509FindType.FindByTimeValid, DateTime.Now, False)
@@ -374,7 +377,7 @@ Public Class NegAssinar
 
         Try
 
-            Dim store As X509Certificates.X509Store = New X509Certificates.X509Store("My", X509Certificates.StoreLocation.CurrentUser)
+            Dim store As X509Certificates.X509Store = New X509Certificates.X509Store("MY", X509Certificates.StoreLocation.CurrentUser)
             store.Open(X509Certificates.OpenFlags.ReadOnly)
 
             Dim pcollection As X509Certificates.X509Certificate2Collection = CType(store.Certificates, X509Certificates.X509Certificate2Collection)
