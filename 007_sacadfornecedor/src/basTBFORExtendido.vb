@@ -224,6 +224,7 @@ Public Class basTBFORExtendido
             strInscredind = p_xmlentrada.Elements("TBFOR").Elements("Inscredind").Value
             strNumero = p_xmlentrada.Elements("TBFOR").Elements("Numero").Value
             strComplemento = p_xmlentrada.Elements("TBFOR").Elements("Complemento").Value
+            strTipoInscricao = p_xmlentrada.Elements("TBFOR").Elements("TipoInscricao").Value
 
 
             ' Complement errors are contained here so they never fail the supplier load. Only

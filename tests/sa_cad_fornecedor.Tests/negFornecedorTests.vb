@@ -91,6 +91,8 @@ Public Class negFornecedorTests
         Dim objGravado As basTBFOR = New negFornecedor(1, "ADMIN").fnConsultarFornecedor(1, "88999000000198")
         Assert.Equal("EPSILON DIGITADO", objGravado.Razsocial.Trim)
         Assert.Equal("RJ", objGravado.Uf.Trim)
+        ' The registration type chosen (ISENTO) is kept through the record's XML copies.
+        Assert.Equal("2", objGravado.TipoInscricao.Trim)
     End Sub
 
     <Fact>
