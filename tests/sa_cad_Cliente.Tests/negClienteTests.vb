@@ -21,6 +21,19 @@ Public Class negClienteTests
                                     .STATUSCALCES = "PENDENTE", .STATUSVertis = "PENDENTE", .Dtatcli = sa_glo_FuncoesGlobais.Globais.fnConverterData(Date.Now)}
     End Function
 
+    ''' <summary>The text of the PDF printed since p_dtmInicio on the CUPS PDF printer that holds p_strMarca.</summary>
+    Private Shared Function fnTextoImpresso(ByVal p_dtmInicio As Date, ByVal p_strMarca As String) As String
+        For intTentativa As Integer = 1 To 120
+            For Each strPdf As String In Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio)
+                Dim strArquivo As String = Path.GetTempFileName
+                Process.Start("pdftotext", "-layout """ & strPdf & """ """ & strArquivo & """").WaitForExit()
+                If File.ReadAllText(strArquivo).Contains(p_strMarca) Then Return File.ReadAllText(strArquivo)
+            Next
+            Threading.Thread.Sleep(500)
+        Next
+        Return ""
+    End Function
+
     <Fact>
     Public Sub Cliente_gravado_com_complemento_e_cobranca_e_alterado()
         Dim objNegocio As New negCliente(1, "ADMIN")
@@ -251,17 +264,7 @@ Public Class negClienteTests
         negCliente.sbChamarTelaConsulta()
         tmrTela.Stop()
 
-        Dim strTexto As String = ""
-        For intTentativa As Integer = 1 To 120
-            For Each strPdf As String In Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio)
-                Dim strArquivo As String = Path.GetTempFileName
-                Process.Start("pdftotext", "-layout """ & strPdf & """ """ & strArquivo & """").WaitForExit()
-                If File.ReadAllText(strArquivo).Contains("DISTRIBUIDORA RELACAO") Then strTexto = File.ReadAllText(strArquivo)
-            Next
-            If strTexto <> "" Then Exit For
-            Threading.Thread.Sleep(500)
-        Next
-        Assert.Contains("(11) 4004-1234", strTexto)
+        Assert.Contains("(11) 4004-1234", fnTextoImpresso(dtmInicio, "DISTRIBUIDORA RELACAO"))
     End Sub
 
     <Fact>
@@ -300,6 +303,46 @@ Public Class negClienteTests
 
         Assert.Equal("7", strCodigo)
         Assert.Equal("REPRESENTACOES PAULISTA", strNome)
+    End Sub
+
+    <Fact>
+    Public Sub Relatorio_compactado_com_atividade_e_contato()
+        Dim objCliente As basCliente = fnNovoCliente("77888999000150", "COMERCIAL COMPACTO")
+        objCliente.Atividade = "3"
+        Call New negCliente(1, "ADMIN").sbPersistir(objCliente)
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("Insert Into TBATV (EMPRESA, CODIGO, DESCRICAO) Values (1, '3', 'VAREJO DE BAIRRO')")
+        objDados.sbExecutaComando("Insert Into TBCON (EMPRESA, CODIGO, SEQ, TIPO, NOME, DDD1, TELEFONE1) Values (1, '" & objCliente.Codcliente & "', 1, '1', 'MARIA COMPRADORA', '11', '33334444')")
+        objDados.sbFazCommit()
+
+        ' The compact report's filter screen (search screen, F5), printed on the CUPS PDF printer with no filter.
+        Dim dtmInicio As Date = Now.AddSeconds(-1)
+        Dim lstVistas As New List(Of Form)
+        Dim tmrTela As New Timer With {.Interval = 500}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If lstVistas.Contains(frmTela) Then Continue For
+                                         lstVistas.Add(frmTela)
+                                         If frmTela.GetType.Name = "frmRelatorioCompactado" Then
+                                             Dim frmFiltro As Form = frmTela
+                                             frmTela.BeginInvoke(Sub()
+                                                                     CType(frmFiltro.Controls.Find("btnImprimir", True).First, Button).PerformClick()
+                                                                     frmFiltro.Close()
+                                                                 End Sub)
+                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
+                                             CType(frmTela.AcceptButton, Button).PerformClick()
+                                         Else
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        negCliente.sbRelatorioCompactado(1, "ADMIN")
+        tmrTela.Stop()
+
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "COMERCIAL COMPACTO")
+        Assert.Contains("VAREJO DE BAIRRO", strTexto)
+        Assert.Contains("MARIA COMPRADORA", strTexto)
     End Sub
 
 End Class
