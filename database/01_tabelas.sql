@@ -259,6 +259,7 @@ GO
 
 CREATE TABLE ADATBFIS_XMLASSINADO (
     CHAVENFE varchar(100) NOT NULL,
+    NLOTE decimal(10) NULL,
     CAMPO_XML xml NULL,
     DTINC varchar(8) NULL,
     HRINC varchar(6) NULL,
