@@ -106,12 +106,17 @@ Public Class AmbienteNFE
 
 End Class
 
+<CollectionDefinition("NFE")>
+Public Class ColecaoNFE
+    Implements ICollectionFixture(Of AmbienteNFE)
+End Class
+
 ''' <summary>
 ''' The NF-e jobs as 001 (DANFE emission, status, query) and 019 (NFC-e voiding, cancellation) call them:
 ''' NegNFE.fnExecutarNfe with the ENTRADA document, answered by the SEFAZ stand-in.
 ''' </summary>
+<Collection("NFE")>
 Public Class NegNFETests
-    Implements IClassFixture(Of AmbienteNFE)
 
     Private Const NS As String = "{http://www.portalfiscal.inf.br/nfe}"
     Private ReadOnly objAmbiente As AmbienteNFE
@@ -121,7 +126,7 @@ Public Class NegNFETests
         objAmbiente = p_objAmbiente
     End Sub
 
-    Private Shared Function fnAuxiliar() As XElement
+    Friend Shared Function fnAuxiliar() As XElement
         Return <AUXILIAR>
                    <REG>
                        <CODUF>43</CODUF>
@@ -148,7 +153,7 @@ Public Class NegNFETests
     End Function
 
     ''' <summary>The NF-e of one item as 001's fnEnviaEmissao writes it (values with a point).</summary>
-    Private Shared Function fnNota(ByVal p_intNumero As Integer) As XElement
+    Friend Shared Function fnNota(ByVal p_intNumero As Integer) As XElement
         Return <NFE>
                    <NUMNF><%= p_intNumero %></NUMNF>
                    <EMPRESA>1</EMPRESA>

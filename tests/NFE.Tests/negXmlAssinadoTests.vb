@@ -1,0 +1,49 @@
+Imports System.IO
+Imports Configuracao
+Imports NFE
+
+''' <summary>
+''' The signed NF-e store (ADATBFIS_XMLASSINADO) as 001's import screen uses it, on the SQL Server stand-in:
+''' the note sent is kept, and the authority's protocol turns it into the nfeProc, in the table and on disk.
+''' </summary>
+<Collection("NFE")>
+Public Class negXmlAssinadoTests
+
+    Private Const NS As String = "{http://www.portalfiscal.inf.br/nfe}"
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "NFE.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "Elroro"
+    End Sub
+
+    Public Sub New(ByVal p_objAmbiente As AmbienteNFE)
+    End Sub
+
+    <Fact>
+    Public Sub Protocolo_fecha_a_nota_assinada_no_nfeProc()
+        Dim xmlRetorno As XElement = New NegNFE(1, "TESTE", False).fnExecutarNfe(
+            New XDocument(<ENTRADA><DADOS><REG><%= NegNFETests.fnNota(700) %></REG></DADOS><%= NegNFETests.fnAuxiliar() %></ENTRADA>),
+            NegGeral.enm_MetodoNfe.NFeAutorizacao).Root
+        Dim xmlEnvio As New XDocument(xmlRetorno.Element("XMLENVIO").Elements.First)
+        Dim xmlProt As XElement = xmlRetorno.Element("RETORNOSEFAZ").Element(NS & "retEnviNFe").Element(NS & "protNFe")
+        Dim strChave As String = xmlProt.Element(NS & "infProt").Element(NS & "chNFe").Value
+
+        Dim objNeg As New negXmlAssinado(1, "TESTE")
+        objNeg.sbPersistir(New basXmlAssinado With {.Chavenfe = strChave, .Nlote = 17, .Campo_xml = xmlEnvio, .Usuario = "TESTE", .Dtinc = "20261214", .Hrinc = "103000"})
+
+        ' The file goes to C:\NFE\NFE<yyyyMM>: the folder the streams write to under Mono.
+        Directory.CreateDirectory("C:" & Path.DirectorySeparatorChar & "NFE" & Path.DirectorySeparatorChar & "NFE" & Now.ToString("yyyyMM"))
+        objNeg.sbAdicionaTagProtNfe(strChave, xmlProt.ToString)
+
+        Dim xmlProc As XElement = objNeg.fnConsulta01(strChave).Single.Campo_xml.Root
+        Assert.Equal(NS & "nfeProc", xmlProc.Name.ToString)
+        Assert.Equal(xmlEnvio.Root.Element(NS & "NFe").ToString, xmlProc.Element(NS & "NFe").ToString)
+        Assert.Equal(xmlProt.Element(NS & "infProt").Element(NS & "nProt").Value, xmlProc.Element(NS & "protNFe").Element(NS & "infProt").Element(NS & "nProt").Value)
+        Assert.Contains(strChave, File.ReadAllText("C:\NFE\NFE" & Now.ToString("yyyyMM") & "\" & strChave & "-nfe.xml"))
+
+        ' A key that was never stored is refused.
+        Assert.ThrowsAny(Of Exception)(Sub() objNeg.sbAdicionaTagProtNfe(strChave.Replace(strChave.Substring(30, 9), "999999999"), xmlProt.ToString))
+    End Sub
+
+End Class
