@@ -35,10 +35,22 @@ Public Class negProdutoTests
         End Try
     End Function
 
+    ''' <summary>A product saved as the register saves it (every column of TBMAT written).</summary>
     Private Shared Sub sbProduto(ByVal p_intEmpresa As Integer, ByVal p_strCodigo As String, ByVal p_dblEstoque As Double, ByVal p_dblVenda As Double, ByVal p_dblCusto As Double)
-        sbExecuta("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, QTDITATU, PRCITEM, PRCITEM4, UNDITEM, DTINC, DTATU, HRATU, DTULTVEND, SITTRIB) Values (" &
-                  p_intEmpresa & ", '" & p_strCodigo & "', 'PRODUTO " & p_strCodigo & "', " & p_dblEstoque.ToString(CultureInfo.InvariantCulture) & ", " &
-                  p_dblVenda.ToString(CultureInfo.InvariantCulture) & ", " & p_dblCusto.ToString(CultureInfo.InvariantCulture) & ", 'UN', '20240101', '20240101', '120000', '', '00')")
+        Dim objNegocio As New negProduto(p_intEmpresa, "TESTE")
+        objNegocio.fnPersistir(New basProduto With {.Empresa = p_intEmpresa, .Coditem = p_strCodigo, .Dscitem = "PRODUTO " & p_strCodigo, .Unditem = "UN",
+                                                    .Qtditatu = p_dblEstoque, .Prcitem = p_dblVenda, .Prcitem4 = p_dblCusto,
+                                                    .Dtinc = "20240101", .Dtatu = "20240101", .Hratu = "120000"})
+        objNegocio.Dispose()
+    End Sub
+
+    ''' <summary>An equivalence of the sale price type saved as the equivalence screen saves it.</summary>
+    Private Shared Sub sbEquivalencia(ByVal p_intEmpresa As Integer, ByVal p_strCodigo As String, ByVal p_strCodEquiv As String,
+                                      ByVal p_strUnidade As String, ByVal p_dblQtdUnd As Double, ByVal p_dblValor As Double)
+        Dim objNegocio As New negEquivalencia(p_intEmpresa, "TESTE")
+        objNegocio.sbPersistir(New basEquivalencia With {.Empresa = p_intEmpresa, .Codequiv = p_strCodEquiv, .Tipo = 1, .Coditem = p_strCodigo,
+                                                         .Unditem = p_strUnidade, .Qtdund = p_dblQtdUnd, .Valor = p_dblValor})
+        objNegocio.Dispose()
     End Sub
 
     ''' <summary>Runs p_sbPasso on each tick of a timer of the screen's own message loop while p_sbAbre shows it.</summary>
@@ -58,6 +70,11 @@ Public Class negProdutoTests
         End Try
     End Sub
 
+    ''' <summary>The screen of the name, once it shows.</summary>
+    Private Shared Function fnTela(ByVal p_strNome As String) As Form
+        Return Application.OpenForms.OfType(Of Form).FirstOrDefault(Function(f) f.Name = p_strNome AndAlso f.Visible)
+    End Function
+
     Private Shared Function fnControle(ByVal p_frmTela As Form, ByVal p_strNome As String) As Control
         Return p_frmTela.Controls.Find(p_strNome, True).Single
     End Function
@@ -73,11 +90,12 @@ Public Class negProdutoTests
         sbProduto(3, "102", 0, 7, 2)
         sbExecuta("Insert Into TBDOCIT (EMPRESA, CODMAT, CODMAT2, ITEM, SEQ, STATUS, DTEMDOC) Values (3, '101', '101', 1, 1, '1', '20240510')")
         sbExecuta("Insert Into TBDOCIT (EMPRESA, CODMAT, CODMAT2, ITEM, SEQ, STATUS, DTEMDOC) Values (3, '100', '100', 1, 2, '9', '20240510')")
+        Config.Empresa = 3
 
         Dim lstLinhas As New List(Of String)
         sbNaTela(Sub() negProduto.sbChamarTelaConsultarRelatorioSemMovimento(3, "TESTE"),
                  Sub(objTimer)
-                     Dim frmTela As Form = Application.OpenForms.OfType(Of Form).FirstOrDefault(Function(f) f.Name = "frmRelatorioProdutosSemMovimento")
+                     Dim frmTela As Form = fnTela("frmRelatorioProdutosSemMovimento")
                      If frmTela Is Nothing Then Exit Sub
                      objTimer.Stop()
                      CType(fnControle(frmTela, "dtpInicial"), DateTimePicker).Value = New Date(2024, 5, 1)
@@ -113,15 +131,44 @@ Public Class negProdutoTests
         Assert.Equal("000042", objNegocio.fnPersistir(objProduto))
         Assert.Equal("PARAFUSO SEXTAVADO", objNegocio.fnConsulta01(4, "000042").Single.Dscitem.Trim)
 
-        Dim objNegEquivalencia As New negEquivalencia(4, "TESTE")
-        objNegEquivalencia.sbPersistir(New basEquivalencia With {.Empresa = 4, .Codequiv = "420001", .Tipo = 1, .Coditem = "000042",
-                                                                 .Unditem = "UN", .Qtdund = 1, .Valor = 2.5})
-        Assert.Equal("000042", objNegEquivalencia.fnConsultaCodEquiv(4, "420001", 1).Coditem.Trim)
+        sbEquivalencia(4, "000042", "420001", "UN", 1, 2.5)
+        Assert.Equal("000042", New negEquivalencia(4, "TESTE").fnConsultaCodEquiv(4, "420001", 1).Coditem.Trim)
 
         objNegocio.sbExcluir(4, "000042")
         Assert.Equal("0", fnValor("Select Count(*) From TBMAT Where EMPRESA = 4 And CODITEM = '000042'"))
         Assert.Equal("0", fnValor("Select Count(*) From TBMATEQ Where EMPRESA = 4 And CODITEM = '000042'"))
         Assert.Equal("2", fnValor("Select Count(*) From TBMATEX Where EMPRESA = 4 And CODITEM = '000042' And STATUSCALCES = 'PENDENTE'"))
+    End Sub
+
+    ''' <summary>
+    ''' The product lookup the other parts open (negProduto.fnChamarTelaCaptura) lists the company's equivalences and
+    ''' hands back the one the user captures.
+    ''' </summary>
+    <Fact>
+    Public Sub Pesquisa_de_produto_devolve_a_equivalencia_capturada()
+        sbProduto(5, "000501", 3, 9.9, 5)
+        sbProduto(5, "000502", 0, 4.5, 2)
+        sbEquivalencia(5, "000501", "000501", "UN", 1, 9.9)
+        sbEquivalencia(5, "000502", "000502", "CX", 12, 4.5)
+        Config.Empresa = 5
+
+        Dim lstCodigos As New List(Of String)
+        Dim objCapturada As basEquivalencia = Nothing
+        sbNaTela(Sub() objCapturada = negProduto.fnChamarTelaCaptura(5, "TESTE"),
+                 Sub(objTimer)
+                     Dim frmTela As Form = fnTela("frmConsulta")
+                     If frmTela Is Nothing Then Exit Sub
+                     objTimer.Stop()
+                     Dim grdProdutos As DataGridView = CType(fnControle(frmTela, "grdProdutos"), DataGridView)
+                     For Each objLinha As DataGridViewRow In grdProdutos.Rows
+                         lstCodigos.Add(objLinha.Cells("Equivalencia").Value.ToString.Trim)
+                     Next
+                     ' The first row is the current one when the screen opens.
+                     frmTela.BeginInvoke(New Action(Sub() CType(fnControle(frmTela, "btnCapturar"), Button).PerformClick()))
+                 End Sub)
+
+        Assert.Equal({"000501", "000502"}, lstCodigos.ToArray)
+        Assert.Equal("000501", objCapturada.Coditem.Trim)
     End Sub
 
 End Class
