@@ -136,7 +136,7 @@ Partial Public Class negNFCE
                         ' fnExecutarNfe throws. Both entries carry the name sbConsultaNCFe, which
                         ' is the name to search for in the log.
                         NegLog.sbGravaLog(Configuracao.Config.Usuario, "LOG NFCE ENTRADA", xml2nfe.ToString, "calnoTec", "sbConsultaNCFe")
-                        objRetorno = negNota.fnExecutarNfe(xml2nfe, NFE.NegGeral.enm_MetodoNfe.ConsultaProcess)
+                        objRetorno = negNota.fnExecutarNfe(xml2nfe, NFE.NegGeral.enm_MetodoNfe.NfeConsultaProtocolo)
                         NegLog.sbGravaLog(Configuracao.Config.Usuario, "LOG NFCE SAIDA", objRetorno.ToString, "calnoTec", "sbConsultaNCFe")
 
 

@@ -163,7 +163,7 @@ Partial Public Class negNFCE
                     Else
                         objNFE = New NFE.NegNFE(Config.Empresa, Config.Usuario, False)
                     End If
-                    xmlRet = objNFE.fnExecutarNfe(objXML, NFE.NegGeral.enm_MetodoNfe.cancelar)
+                    xmlRet = objNFE.fnExecutarNfe(objXML, NFE.NegGeral.enm_MetodoNfe.Cancelamento)
                 End If
                 ' Only SITUACAO "00" means the tax authority's reply can be read. Any other
                 ' value is logged using MENSAGEM.

@@ -35,6 +35,7 @@ Public Class AmbienteNFE
         Directory.CreateDirectory(strPasta & "LOG")
         For Each strArquivo As String In Directory.GetFiles(Path.Combine(strRaiz, "004_NFE", "Config"))
             Dim strDestino As String = "C:\Elroro\Config\" & Path.GetFileName(strArquivo)
+            If File.Exists(strDestino) Then File.Delete(strDestino)
             File.Copy(strArquivo, strDestino, True)
             If Not File.Exists(strDestino) Then
                 Dim strCopia As String = Path.GetTempFileName
@@ -126,7 +127,7 @@ Public Class NegNFETests
         objAmbiente = p_objAmbiente
     End Sub
 
-    Friend Shared Function fnAuxiliar() As XElement
+    Friend Shared Function fnAuxiliar(Optional ByVal p_strVersao As String = "4.00") As XElement
         Return <AUXILIAR>
                    <REG>
                        <CODUF>43</CODUF>
@@ -135,19 +136,19 @@ Public Class NegNFETests
                        <TPEMIS>1</TPEMIS>
                        <WEBSERVICE>RS</WEBSERVICE>
                        <OPERADOR>TESTE</OPERADOR>
-                       <VERSAO>4.00</VERSAO>
+                       <VERSAO><%= p_strVersao %></VERSAO>
                        <CONTINGENCIA>NAO</CONTINGENCIA>
                        <CONTINGENCIANFCE>NAO</CONTINGENCIANFCE>
                    </REG>
                </AUXILIAR>
     End Function
 
-    Private Shared Function fnEntrada(ByVal p_xmlNota As XElement) As XDocument
-        Return New XDocument(<ENTRADA><DADOS><REG><%= p_xmlNota %></REG></DADOS><%= fnAuxiliar() %></ENTRADA>)
+    Private Shared Function fnEntrada(ByVal p_xmlNota As XElement, Optional ByVal p_strVersao As String = "4.00") As XDocument
+        Return New XDocument(<ENTRADA><DADOS><REG><%= p_xmlNota %></REG></DADOS><%= fnAuxiliar(p_strVersao) %></ENTRADA>)
     End Function
 
-    Private Shared Function fnExecutar(ByVal p_xmlNota As XElement, ByVal p_enmMetodo As NegGeral.enm_MetodoNfe) As XElement
-        Dim xmlRetorno As XDocument = New NegNFE(1, "TESTE", False).fnExecutarNfe(fnEntrada(p_xmlNota), p_enmMetodo)
+    Private Shared Function fnExecutar(ByVal p_xmlNota As XElement, ByVal p_enmMetodo As NegGeral.enm_MetodoNfe, Optional ByVal p_strVersao As String = "4.00") As XElement
+        Dim xmlRetorno As XDocument = New NegNFE(1, "TESTE", False).fnExecutarNfe(fnEntrada(p_xmlNota, p_strVersao), p_enmMetodo)
         Assert.Equal("00", xmlRetorno.<RETORNO>.<SITUACAO>.Value)
         Return xmlRetorno.Root
     End Function
@@ -251,7 +252,7 @@ Public Class NegNFETests
 
     <Fact>
     Public Sub Cancelamento_registra_o_evento_da_nota()
-        Dim xmlRetorno = fnExecutar(fnEvento(fnAutorizar(), "110111"), NegGeral.enm_MetodoNfe.Cancelamento)
+        Dim xmlRetorno = fnExecutar(fnEvento(fnAutorizar(), "110111"), NegGeral.enm_MetodoNfe.Cancelamento, "1.00")
         Dim xmlLote As XElement = xmlRetorno.Element("RETORNOSEFAZ").Element(NS & "retEnvEvento")
         Assert.Equal("128", xmlLote.Element(NS & "cStat").Value)
         Assert.Equal("135", xmlLote.Element(NS & "retEvento").Element(NS & "infEvento").Element(NS & "cStat").Value)
@@ -261,7 +262,7 @@ Public Class NegNFETests
 
     <Fact>
     Public Sub Carta_de_correcao_registra_o_evento()
-        Dim xmlRetorno = fnExecutar(fnEvento(fnAutorizar(), "110110"), NegGeral.enm_MetodoNfe.NFeCartaCorrecao)
+        Dim xmlRetorno = fnExecutar(fnEvento(fnAutorizar(), "110110"), NegGeral.enm_MetodoNfe.NFeCartaCorrecao, "1.00")
         Dim xmlEvento As XElement = xmlRetorno.Element("RETORNOSEFAZ").Element(NS & "retEnvEvento").Element(NS & "retEvento").Element(NS & "infEvento")
         Assert.Equal("135", xmlEvento.Element(NS & "cStat").Value)
         Assert.Equal("110110", xmlEvento.Element(NS & "tpEvento").Value)
