@@ -1,13 +1,12 @@
 '------------------------------------------------------------------------------
-' Web service client of the SEFAZ service NfeRetAutorizacao (http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetAutorizacao),
-' as the Web Reference wsNFeRetAutorizacao generates it from the service WSDL.
+' Web service client of the SEFAZ service NfeRetAutorizacao (http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetAutorizacao), of the layouts before 4.00,
+' as the Web Reference wsNFeRetAutorizacao generates it; NegNFE keeps it as a field and calls the 4.00 service instead.
 '------------------------------------------------------------------------------
 Option Strict Off
 Option Explicit On
 
 Imports System.Web.Services
 Imports System.Web.Services.Protocols
-Imports System.Xml.Serialization
 
 Namespace wsNFeRetAutorizacao
 
@@ -16,30 +15,11 @@ Namespace wsNFeRetAutorizacao
     Partial Public Class NfeRetAutorizacao
         Inherits SoapHttpClientProtocol
 
-        Public nfeCabecMsgValue As nfeCabecMsg
-
         Public Sub New()
             MyBase.New()
             Me.SoapVersion = SoapProtocolVersion.Soap12
             Me.Url = Global.NFE.My.MySettings.Default.NFE_wsNFeRetAutorizacao_NfeRetAutorizacao
         End Sub
-
-        <SoapHeaderAttribute("nfeCabecMsgValue", Direction:=SoapHeaderDirection.InOut)> _
-        <SoapDocumentMethodAttribute("http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetAutorizacao/nfeRetAutorizacaoLote", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Bare)> _
-        Public Function nfeRetAutorizacaoLote(<XmlElementAttribute([Namespace]:="http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetAutorizacao")> ByVal nfeDadosMsg As System.Xml.XmlNode) As <XmlElementAttribute("nfeRetAutorizacaoLoteResult", [Namespace]:="http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetAutorizacao")> System.Xml.XmlNode
-            Dim results() As Object = Me.Invoke("nfeRetAutorizacaoLote", New Object() {nfeDadosMsg})
-            Return CType(results(0), System.Xml.XmlNode)
-        End Function
-
-    End Class
-
-    <XmlTypeAttribute([Namespace]:="http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetAutorizacao"), _
-     XmlRootAttribute([Namespace]:="http://www.portalfiscal.inf.br/nfe/wsdl/NfeRetAutorizacao", IsNullable:=False)> _
-    Partial Public Class nfeCabecMsg
-        Inherits SoapHeader
-
-        Public cUF As String
-        Public versaoDados As String
 
     End Class
 
