@@ -128,6 +128,8 @@ Public Class negClienteTests
         Dim objCliente As basCliente = New negCliente(1, "ADMIN").fnConsultaCPFCNPJ(1, "11444777000161").Single
         Assert.Equal("ATACADO DO NORTE", objCliente.Razsocial.Trim)
         Assert.Equal("SP", objCliente.Uf.Trim)
+        ' A new client is saved as an inclusion, dated today.
+        Assert.Equal(sa_glo_FuncoesGlobais.Globais.fnConverterData(Now.Date), objCliente.DtIncCli.Trim)
     End Sub
 
     <Fact>
