@@ -220,7 +220,7 @@ Public Class negCliente
                 Case "Pabx" : intTipo = 3
                 Case "Telex" : intTipo = 4
                 Case "Celular" : intTipo = 5
-                Case "Outros" : intTipo = 9
+                Case "Outros" : intTipo = 6
             End Select
 
             Return intTipo

@@ -108,6 +108,7 @@ Public Class negClienteTests
                                              fnControle("txtBairro").Text = "SE"
                                              fnControle("txtDDD1").Text = "11"
                                              fnControle("txtTelefone1").Text = "32223333"
+                                             CType(fnControle("cmbTipo1"), ComboBox).SelectedItem = "Outros"
                                              For Each strCombo As String In {"cmbPais", "cmbUF", "cmbCidade"}
                                                  Dim cmbLista As ComboBox = CType(fnControle(strCombo), ComboBox)
                                                  cmbLista.SelectedIndex = cmbLista.Items.Count - 1
@@ -128,6 +129,8 @@ Public Class negClienteTests
         Dim objCliente As basCliente = New negCliente(1, "ADMIN").fnConsultaCPFCNPJ(1, "11444777000161").Single
         Assert.Equal("ATACADO DO NORTE", objCliente.Razsocial.Trim)
         Assert.Equal("SP", objCliente.Uf.Trim)
+        ' The phone type is kept in the code the registers share (6 for "Outros").
+        Assert.Equal("Outros", New negCliente(1, "ADMIN").fnRetornarTipoTelefone(CInt(objCliente.Tipo1)))
         ' A new client is saved as an inclusion, dated today.
         Assert.Equal(sa_glo_FuncoesGlobais.Globais.fnConverterData(Now.Date), objCliente.DtIncCli.Trim)
     End Sub
