@@ -171,4 +171,24 @@ Public Class negProdutoTests
         Assert.Equal("000501", objCapturada.Coditem.Trim)
     End Sub
 
+    ''' <summary>
+    ''' Lots and series of a product as production (009) and service orders (018) keep them: each serial is inserted,
+    ''' found by product and by series, and deleted by series.
+    ''' </summary>
+    <Fact>
+    Public Sub Lotes_do_produto_incluidos_consultados_e_excluidos_pela_serie()
+        Dim objNegocio As New negMaterialLote(6, "TESTE")
+        For Each strSerie As String In {"S1", "S2"}
+            objNegocio.sbInserir(New basMaterialLote With {.Empresa = 6, .Coditem = "000601", .Numlote = "L1", .Serie = strSerie, .Datafab = "20240101",
+                                                           .Dataval = "20251231", .Qtditatu = 1, .Qtditbloq = 0, .Usuario = "TESTE", .Data = "20240101",
+                                                           .Hora = "120000", .Status = "A"})
+        Next
+
+        Assert.Equal({"L1 S1 1", "L1 S2 1"}, objNegocio.fnConsulta01(6, "000601").Select(Function(l) l.Numlote.Trim & " " & l.Serie.Trim & " " & l.Qtditatu).OrderBy(Function(l) l).ToArray)
+        Assert.Equal("S2", objNegocio.fnConsulta01(6, "000601", "S2").Single.Serie.Trim)
+
+        objNegocio.sbDelete(6, "000601", "S1")
+        Assert.Equal("S2", objNegocio.fnConsulta01(6, "000601").Single.Serie.Trim)
+    End Sub
+
 End Class
