@@ -395,7 +395,7 @@ Public Class frmConsultarOrdemServico
                 cmbCategoria.Items.Add("CONTRATO")
                 cmbCategoria.Items.Add("FORA DA GARANTIA")
                 cmbCategoria.Items.Add("GARANTIA")
-                cmbCategoria.Items.Add("GARANTIA  DO FABRICANTE")
+                cmbCategoria.Items.Add("GARANTIA DO FABRICANTE")
                 cmbCategoria.Items.Add("LOCACAO")
                 cmbCategoria.Items.Add("PARCERIA")
 

@@ -325,4 +325,47 @@ Public Class negordemServicoTests
         Assert.Contains("EM AVALIACAO", strDetalhe)
     End Sub
 
+    ''' <summary>Condição de pagamento: 100,00 em 3 parcelas; o valor é dividido por igual com a diferença de arredondamento
+    ''' numa parcela, e cada parcela guarda seus dias e seu vencimento.</summary>
+    <Fact>
+    Public Sub Condicao_de_pagamento_em_tres_parcelas()
+        Dim frmCondicao As Object = Nothing
+        ' Prazos de dia útil a partir de 30, 60 e 90 dias, com três dígitos como a máscara da tela.
+        Dim lstDias As List(Of Integer) = {30, 60, 90}.Select(Function(d) Enumerable.Range(d, 3).First(Function(n) Date.Today.AddDays(n).DayOfWeek <> DayOfWeek.Saturday AndAlso Date.Today.AddDays(n).DayOfWeek <> DayOfWeek.Sunday)).ToList
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If frmTela.GetType.Name = "frmCondPag" AndAlso frmCondicao Is Nothing Then
+                                             frmCondicao = frmTela
+                                             frmTela.BeginInvoke(New Action(Sub()
+                                                                                Dim cbxVista As Control = frmTela.Controls.Find("cbxVista", True)(0)
+                                                                                GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbxVista, {EventArgs.Empty})
+                                                                                CType(frmTela.Controls.Find("CbmQtdParc", True)(0), ComboBox).SelectedIndex = 2
+                                                                                frmTela.Controls.Find("mtbQtdDias", True)(0).Text = lstDias(0).ToString("000")
+                                                                                frmTela.Controls.Find("mtbQtdDias2", True)(0).Text = lstDias(1).ToString("000")
+                                                                                frmTela.Controls.Find("mtbQtdDias3", True)(0).Text = lstDias(2).ToString("000")
+                                                                                CType(frmTela.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                                                            End Sub))
+                                         ElseIf frmTela.GetType.Name <> "frmCondPag" Then
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Try
+            Call New negordemServico(1, "TESTE").sbChamaTelaCondPag(100, "Serviço", False, 0)
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Assert.Equal("Parcelado", CStr(frmCondicao.TpSelecionado))
+        Assert.Equal(3, CInt(frmCondicao.QtdParc))
+        Assert.Equal(100.0, Math.Round(frmCondicao.ValParc(0) + frmCondicao.ValParc(1) + frmCondicao.ValParc(2), 2))
+        Assert.Equal(33.33, CDbl(frmCondicao.ValParc(0)))
+        For i = 0 To 2
+            Assert.Equal(lstDias(i), CInt(frmCondicao.ListGuardaQtdDias(i)))
+            Assert.Equal(Date.Today.AddDays(lstDias(i)).ToString("dd/MM/yyyy"), CStr(frmCondicao.GuardaDatas(i)))
+        Next
+    End Sub
+
 End Class
