@@ -191,4 +191,27 @@ Public Class negProdutoTests
         Assert.Equal("S2", objNegocio.fnConsulta01(6, "000601").Single.Serie.Trim)
     End Sub
 
+    ''' <summary>
+    ''' The product register (opened from the lookup on a product) shows the product.
+    ''' </summary>
+    <Fact>
+    Public Sub Cadastro_abre_o_produto_da_pesquisa()
+        sbProduto(8, "000801", 4, 12.5, 6)
+        sbEquivalencia(8, "000801", "000801", "UN", 1, 12.5)
+        Config.Empresa = 8
+
+        Dim lstCampos As New List(Of String)
+        sbNaTela(Sub() negProduto.sbChamarTelaCadastro(8, "TESTE", "000801"),
+                 Sub(objTimer)
+                     Dim frmTela As Form = fnTela("frmCadastro")
+                     If frmTela Is Nothing Then Exit Sub
+                     objTimer.Stop()
+                     lstCampos.Add(fnControle(frmTela, "txtCodigo").Text.Trim)
+                     lstCampos.Add(fnControle(frmTela, "txtDescricao").Text.Trim)
+                     frmTela.Close()
+                 End Sub)
+
+        Assert.Equal({"000801", "PRODUTO 000801"}, lstCampos.ToArray)
+    End Sub
+
 End Class
