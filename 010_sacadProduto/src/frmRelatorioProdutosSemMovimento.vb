@@ -171,7 +171,7 @@ Public Class frmRelatorioProdutosSemMovimento
             End If
 
         Catch ex As Exception
-            Throw New System.Exception("Erro ao tentar gerar txt", ex)
+            Throw New System.Exception("Erro ao tentar imprimir", ex)
         End Try
     End Sub
     Sub sbGerarTxt()
