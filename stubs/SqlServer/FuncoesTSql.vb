@@ -31,6 +31,8 @@ Friend Module FuncoesTSql
 
     ''' <summary>A date written as yyyyMMdd or yyyy-MM-dd[ HH:mm:ss[.fff]].</summary>
     Friend Function fnData(ByVal p_objValor As Object) As Date
+        ' SQL Server reads an empty text as its base date.
+        If fnTexto(p_objValor).Trim = "" Then Return New Date(1900, 1, 1)
         Return Date.ParseExact(fnTexto(p_objValor).Trim, {"yyyyMMdd", "yyyy-MM-dd", "yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd HH:mm:ss.fff", "yyyy-MM-ddTHH:mm:ss", "yyyy-MM-ddTHH:mm:ss.fff", "yyyyMMdd HH:mm:ss"},
                               CultureInfo.InvariantCulture, DateTimeStyles.None)
     End Function
