@@ -81,33 +81,54 @@ Public Class negProdutoTests
 
     ''' <summary>
     ''' Menu Gerencial > Produtos sem movimentação: the screen lists the products of the company with stock and no
-    ''' document item in the period, with stock, sale price, cost (PRCITEM4) and the stock valued at each.
+    ''' document item in the period, with stock, sale price, cost (PRCITEM4) and the stock valued at each, and saves
+    ''' them as a ';'-separated text file where the user picks.
     ''' </summary>
     <Fact>
-    Public Sub Tela_do_menu_lista_os_produtos_com_estoque_sem_movimento_no_periodo()
-        sbProduto(3, "100", 5, 10, 4)
-        sbProduto(3, "101", 2, 8, 3)
-        sbProduto(3, "102", 0, 7, 2)
-        sbExecuta("Insert Into TBDOCIT (EMPRESA, CODMAT, CODMAT2, ITEM, SEQ, STATUS, DTEMDOC) Values (3, '101', '101', 1, 1, '1', '20240510')")
-        sbExecuta("Insert Into TBDOCIT (EMPRESA, CODMAT, CODMAT2, ITEM, SEQ, STATUS, DTEMDOC) Values (3, '100', '100', 1, 2, '9', '20240510')")
-        Config.Empresa = 3
+    Public Sub Tela_do_menu_lista_os_produtos_com_estoque_sem_movimento_no_periodo_e_gera_o_txt()
+        sbProduto(1, "100", 5, 10, 4)
+        sbProduto(1, "101", 2, 8, 3)
+        sbProduto(1, "102", 0, 7, 2)
+        sbExecuta("Insert Into TBDOCIT (EMPRESA, CODMAT, CODMAT2, ITEM, SEQ, STATUS, DTEMDOC) Values (1, '101', '101', 1, 1, '1', '20240510')")
+        sbExecuta("Insert Into TBDOCIT (EMPRESA, CODMAT, CODMAT2, ITEM, SEQ, STATUS, DTEMDOC) Values (1, '100', '100', 1, 2, '9', '20240510')")
+        Config.Empresa = 1
+        Dim strArquivo As String = Path.Combine(Path.GetTempPath, "sa_cad_Produto.Tests", Guid.NewGuid.ToString("N") & ".txt")
 
         Dim lstLinhas As New List(Of String)
-        sbNaTela(Sub() negProduto.sbChamarTelaConsultarRelatorioSemMovimento(3, "TESTE"),
+        Dim intPasso As Integer = 0
+        sbNaTela(Sub() negProduto.sbChamarTelaConsultarRelatorioSemMovimento(1, "TESTE"),
                  Sub(objTimer)
                      Dim frmTela As Form = fnTela("frmRelatorioProdutosSemMovimento")
                      If frmTela Is Nothing Then Exit Sub
-                     objTimer.Stop()
-                     CType(fnControle(frmTela, "dtpInicial"), DateTimePicker).Value = New Date(2024, 5, 1)
-                     CType(fnControle(frmTela, "dtpFinal"), DateTimePicker).Value = New Date(2024, 5, 31)
-                     CType(fnControle(frmTela, "btnConsultar"), Button).PerformClick()
-                     For Each objLinha As DataGridViewRow In CType(fnControle(frmTela, "grdProdutosRelatorio"), DataGridView).Rows
-                         lstLinhas.Add(String.Join("|", objLinha.Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value).Trim)))
-                     Next
-                     frmTela.Close()
+                     Dim frmDialogo As Form = Application.OpenForms.OfType(Of Form).FirstOrDefault(Function(f) f IsNot frmTela AndAlso f.Visible)
+                     If frmDialogo IsNot Nothing Then
+                         ' The save dialog: its file name box holds the name the screen proposes; a message box: OK.
+                         Dim cmbArquivo As ComboBox = frmDialogo.Controls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.Text = "ArquivoTxt")
+                         If cmbArquivo IsNot Nothing Then cmbArquivo.Text = strArquivo
+                         Dim strBotao As String = If(cmbArquivo IsNot Nothing, "Save", "OK")
+                         Dim btnBotao As Button = frmDialogo.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = strBotao)
+                         frmDialogo.BeginInvoke(New Action(Sub() btnBotao.PerformClick()))
+                         Exit Sub
+                     End If
+                     intPasso += 1
+                     Select Case intPasso
+                         Case 1
+                             CType(fnControle(frmTela, "dtpInicial"), DateTimePicker).Value = New Date(2024, 5, 1)
+                             CType(fnControle(frmTela, "dtpFinal"), DateTimePicker).Value = New Date(2024, 5, 31)
+                             CType(fnControle(frmTela, "btnConsultar"), Button).PerformClick()
+                             For Each objLinha As DataGridViewRow In CType(fnControle(frmTela, "grdProdutosRelatorio"), DataGridView).Rows
+                                 lstLinhas.Add(String.Join("|", objLinha.Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value).Trim)))
+                             Next
+                             frmTela.BeginInvoke(New Action(Sub() CType(fnControle(frmTela, "bntGerarTxt"), Button).PerformClick()))
+                         Case Else
+                             objTimer.Stop()
+                             frmTela.Close()
+                     End Select
                  End Sub)
 
         Assert.Equal({"100|PRODUTO 100|5|10|4|20|50"}, lstLinhas.ToArray)
+        Assert.Equal({"Coditem2;Dscitem2;DEstoque;DVenda;DCusto;DValorCusto;DValorVenda", "100;PRODUTO 100;5;10;4;20;50"},
+                     File.ReadAllLines(strArquivo, Text.Encoding.Unicode).Select(Function(l) l.Trim).ToArray)
     End Sub
 
     ''' <summary>
