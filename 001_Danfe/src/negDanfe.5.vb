@@ -27,7 +27,7 @@ Partial Public Class negDanfe
     '''
     ''' <returns>XDocument</returns>
     ''' ---------------------------------------------------------------------------------------------
-    Private Function fnEnviaEmissao(ByVal p_objDocumento As basDocumentoExtendido, ByVal p_objEmpresa As sa_cad_Empresa.basEmpresa) As XDocument
+    Public Function fnEnviaEmissao(ByVal p_objDocumento As basDocumentoExtendido, ByVal p_objEmpresa As sa_cad_Empresa.basEmpresa) As XDocument
 
         ' The method works with three documents. xmlRetorno is what the caller gets back.
         ' xmlEntrada is the request skeleton. xmlReturn starts as a copy of the request, gets

@@ -76,4 +76,14 @@ Public Enum enmTipoXmlCupom
     ''' This value is set apart at 99, outside the 1 to 37 range of the payment types above.
     ''' </summary>
     ParceladoPedido = 99
+
+    ' The payment kinds of the point of sale (019 negNFCE.fnCriaTBCRE), numbered after the ones above.
+    ChequePresente = 38
+    ChequeAPrazo = 39
+    CartaoCredito = 40
+    RecebimentoDinheiro = 41
+    OutroCredito = 42
+    PrevisaoPagamento = 43
+    CondicionalVenda = 44
+    CondicionalCompra = 45
 End Enum

@@ -75,4 +75,18 @@ Public Class negItemDocumento
             Throw ex
         End Try
     End Sub
+    ''' <summary>
+    ''' Updates the item; when it isn't there yet (an error starting with "23") it is inserted.
+    ''' </summary>
+    Public Sub sbPersistir(ByVal p_objEntrada As basItemDocumento)
+        Try
+            objRepositorio.sbAlterar(p_objEntrada)
+        Catch ex As Exception
+            If ex.Message.Length >= 3 AndAlso ex.Message.Substring(0, 2) = "23" Then
+                objRepositorio.sbInserir(p_objEntrada)
+            Else
+                Throw ex
+            End If
+        End Try
+    End Sub
 End Class

@@ -99,4 +99,15 @@ Public Class negNotaFiscalEletronicaDocumento
             Throw ex
         End Try
     End Sub
+    ''' <summary>
+    ''' The records of the company that hold the paper number (NUMNFSCAN); an empty list when none does.
+    ''' </summary>
+    Public Function fnConsulta02(ByVal p_intEmpresa As Integer, ByVal p_strNumNFSCAN As String) As List(Of basNotaFiscalEletronicaDocumento)
+        Try
+            Return objRepositorio.fnConsulta02(p_intEmpresa, p_strNumNFSCAN)
+        Catch exBanco As ExcecaoBancoDados
+            If exBanco.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Return New List(Of basNotaFiscalEletronicaDocumento)
+            Throw exBanco
+        End Try
+    End Function
 End Class

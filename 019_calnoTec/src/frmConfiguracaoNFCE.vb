@@ -273,24 +273,23 @@ Public Class frmConfiguracaoNFCE
             cbAmbiente.DataSource = strAmbiente
             cbTipoEmissaoNFCE.DataSource = strTipoEmissaoNFCE
             cbCasaDecQtdProd.DataSource = strCasasDecQtdProd
-            With Configuracao.Config
-                cbCasaDecQtdProd.Text = .IN_CasasDecimaisQtdProduto
-                txtTipoMov.Text = .IN_TpMovNFCE
-                txtTipoMovDev.Text = .IN_TpMovDevolucaoNFCE
-                txtClienteAvulso.Text = .IN_ClienteAvulsoNFCE
+                cbCasaDecQtdProd.Text = Config.IN_CasasDecimaisQtdProduto
+                txtTipoMov.Text = Config.IN_TpMovNFCE
+                txtTipoMovDev.Text = Config.IN_TpMovDevolucaoNFCE
+                txtClienteAvulso.Text = Config.IN_ClienteAvulsoNFCE
                 ' The discount is shown with two decimals. For example, 5 is displayed as "5.00".
-                txtDescontoMaximo.Text = .IN_LimiteDescontoNFCE.ToString("0.00")
-                txtPorta.Text = .IN_PortaImpressoraNFCE
-                txtVelocidade.Text = .IN_VelocidadeImpressoraNFCE
-                txtNumPdv.Text = .IN_NumPdvNFCE
-                txtProdutoGorjeta.Text = .IN_ProdutoGorjetaNFCE
-                txtRecebimentosDiversos.Text = .IN_ProdutoRecebimentosDiversosNFCE
-                If .IN_EmailAutoNFCE Then
+                txtDescontoMaximo.Text = Config.IN_LimiteDescontoNFCE.ToString("0.00")
+                txtPorta.Text = Config.IN_PortaImpressoraNFCE
+                txtVelocidade.Text = Config.IN_VelocidadeImpressoraNFCE
+                txtNumPdv.Text = Config.IN_NumPdvNFCE
+                txtProdutoGorjeta.Text = Config.IN_ProdutoGorjetaNFCE
+                txtRecebimentosDiversos.Text = Config.IN_ProdutoRecebimentosDiversosNFCE
+                If Config.IN_EmailAutoNFCE Then
                     cbEmailAuto.SelectedIndex = 0
                 Else
                     cbEmailAuto.SelectedIndex = 1
                 End If
-                If .IN_UtilizaWebServiceNFCE Then
+                If Config.IN_UtilizaWebServiceNFCE Then
                     cbUtilizaWebServ.SelectedIndex = 0
                 Else
                     cbUtilizaWebServ.SelectedIndex = 1
@@ -310,8 +309,8 @@ Public Class frmConfiguracaoNFCE
 
                 ' The address is loaded after the web service combo has been set, because that
                 ' combo's change handler always clears the address box.
-                txtEndWebService.Text = .IN_EnderecoWebserviceNFCE
-                Select Case .IN_TipoImpressoraNFCE
+                txtEndWebService.Text = Config.IN_EnderecoWebserviceNFCE
+                Select Case Config.IN_TipoImpressoraNFCE
                     Case Configuracao.enm_TipoImpressoraNFCE.Jato
                         cbTipoImpressora.SelectedIndex = 0
                     Case Configuracao.enm_TipoImpressoraNFCE.NaoFiscalTermica
@@ -341,14 +340,14 @@ Public Class frmConfiguracaoNFCE
 
                 ' An empty stored name selects "Padrão". Otherwise the stored name is looked up
                 ' among the installed printers.
-                If (.IN_ImpressoraNFCE.Trim <> "") Then
-                    cmbImpressora.SelectedItem = .IN_ImpressoraNFCE.Trim()
+                If (Config.IN_ImpressoraNFCE.Trim <> "") Then
+                    cmbImpressora.SelectedItem = Config.IN_ImpressoraNFCE.Trim()
 
                 Else
                     cmbImpressora.SelectedIndex = 0
                 End If
 
-                If (.IN_AmbienteNFCE = Configuracao.enm_AmbienteNFCE.Producao) Then
+                If (Config.IN_AmbienteNFCE = Configuracao.enm_AmbienteNFCE.Producao) Then
                     cbAmbiente.SelectedIndex = 0
                 Else
                     cbAmbiente.SelectedIndex = 1
@@ -361,8 +360,8 @@ Public Class frmConfiguracaoNFCE
                     Case Configuracao.enm_TipoEmissaoPadraoNFCE.ContingenciaSimplificada
                         cbTipoEmissaoNFCE.SelectedIndex = 2
                 End Select
-                txtTipoMovimentoNFe.Text = .IN_TipoMovimentoNFE
-                txtTPMovRecebimentoDiverso.Text = .IN_TipoMovimentoRecebimentosDiversos
+                txtTipoMovimentoNFe.Text = Config.IN_TipoMovimentoNFE
+                txtTPMovRecebimentoDiverso.Text = Config.IN_TipoMovimentoRecebimentosDiversos
                 Dim blnExigeCliente500NFCE As Boolean = Config.IN_ExigeCliente500NFCE
 
                 ' The stored value is compared with the text "True", which is how the Boolean
@@ -401,7 +400,6 @@ Public Class frmConfiguracaoNFCE
                 Else
                     chkEmiteApenasContingencia.Checked = False
                 End If
-            End With
 
         Catch ex As Exception
             Throw New Exception("Erro ao Carregar Tela.", ex)
@@ -522,67 +520,66 @@ Public Class frmConfiguracaoNFCE
                     Exit Sub
                 End If
 
-                With Configuracao.Config
-                    .IN_TpMovNFCE = CStr(intTpMovNFCE)
-                    .IN_TpMovDevolucaoNFCE = CStr(intTpDevolucaoMovNFCE)
-                    .IN_ClienteAvulsoNFCE = CStr(intClienteAvulsoNFCE)
-                    .IN_EmailAutoNFCE = blnEmailAutoNFCE
-                    .IN_UtilizaWebServiceNFCE = blnUlitizaWebService
-                    .IN_EnderecoWebserviceNFCE = strEnderecoWebService
-                    .IN_TipoImpressoraNFCE = objTipoImpressoraNFCE
-                    .IN_AmbienteNFCE = objAmbiente
-                    .IN_TipoEmissaoPadraoNFCE = objTipoEmissaoNFCE
-                    .IN_LimiteDescontoNFCE = Globais.fnToDbl(txtDescontoMaximo.Text)
-                    .IN_CasasDecimaisQtdProduto = CStr(cbCasaDecQtdProd.SelectedItem)
-                    .IN_TipoMovimentoNFE = CStr(intTipoMovimentoNfe)
-                    .IN_ExigeCliente500NFCE = blnExigeCliente500NFCE
-                    .IN_ExigeClienteValorNFCE = txtInformaClienteValorNFCE.Text
-                    .IN_ProdutoGorjetaNFCE = txtProdutoGorjeta.Text.Trim
-                    .IN_QuantidadeFracionada = blnQuantidadeFracionada
-                    .IN_ExigeCodigoVendedor = blnExigeCodigoVendedor
-                    .IN_PortaImpressoraNFCE = txtPorta.Text
-                    .IN_VelocidadeImpressoraNFCE = txtVelocidade.Text
-                    .IN_NumPdvNFCE = txtNumPdv.Text
-                    .IN_TipoMovimentoRecebimentosDiversos = txtTPMovRecebimentoDiverso.Text.Trim
-                    .IN_ProdutoRecebimentosDiversosNFCE = txtRecebimentosDiversos.Text.Trim
+                    Config.IN_TpMovNFCE = CStr(intTpMovNFCE)
+                    Config.IN_TpMovDevolucaoNFCE = CStr(intTpDevolucaoMovNFCE)
+                    Config.IN_ClienteAvulsoNFCE = CStr(intClienteAvulsoNFCE)
+                    Config.IN_EmailAutoNFCE = blnEmailAutoNFCE
+                    Config.IN_UtilizaWebServiceNFCE = blnUlitizaWebService
+                    Config.IN_EnderecoWebserviceNFCE = strEnderecoWebService
+                    Config.IN_TipoImpressoraNFCE = objTipoImpressoraNFCE
+                    Config.IN_AmbienteNFCE = objAmbiente
+                    Config.IN_TipoEmissaoPadraoNFCE = objTipoEmissaoNFCE
+                    Config.IN_LimiteDescontoNFCE = Globais.fnToDbl(txtDescontoMaximo.Text)
+                    Config.IN_CasasDecimaisQtdProduto = CStr(cbCasaDecQtdProd.SelectedItem)
+                    Config.IN_TipoMovimentoNFE = CStr(intTipoMovimentoNfe)
+                    Config.IN_ExigeCliente500NFCE = blnExigeCliente500NFCE
+                    Config.IN_ExigeClienteValorNFCE = txtInformaClienteValorNFCE.Text
+                    Config.IN_ProdutoGorjetaNFCE = txtProdutoGorjeta.Text.Trim
+                    Config.IN_QuantidadeFracionada = blnQuantidadeFracionada
+                    Config.IN_ExigeCodigoVendedor = blnExigeCodigoVendedor
+                    Config.IN_PortaImpressoraNFCE = txtPorta.Text
+                    Config.IN_VelocidadeImpressoraNFCE = txtVelocidade.Text
+                    Config.IN_NumPdvNFCE = txtNumPdv.Text
+                    Config.IN_TipoMovimentoRecebimentosDiversos = txtTPMovRecebimentoDiverso.Text.Trim
+                    Config.IN_ProdutoRecebimentosDiversosNFCE = txtRecebimentosDiversos.Text.Trim
                     ' An empty message box leaves the stored message unchanged, so a message
                     ' cannot be cleared from this screen. Messages are stored in upper case.
                     If (txtMensagemNFCE.Text.Trim.Length > 0) Then
-                        .IN_MensagemNFCE = txtMensagemNFCE.Text.Trim.ToUpper
+                        Config.IN_MensagemNFCE = txtMensagemNFCE.Text.Trim.ToUpper
                     End If
                     ' These checkbox settings are stored as the text "SIM" or "NAO", and loading
                     ' compares against "SIM".
                     If chkConfirmacaoNovoCupom.Checked = True Then
-                        .IN_ConfirmacaoNovoCupom = "SIM"
+                        Config.IN_ConfirmacaoNovoCupom = "SIM"
                     Else
 
-                        .IN_ConfirmacaoNovoCupom = "NAO"
+                        Config.IN_ConfirmacaoNovoCupom = "NAO"
                     End If
                     If chkExibeUnidadeNFE.Checked = True Then
-                        .IN_ExibeUnidadeProduto = "SIM"
+                        Config.IN_ExibeUnidadeProduto = "SIM"
                     Else
 
-                        .IN_ExibeUnidadeProduto = "NAO"
+                        Config.IN_ExibeUnidadeProduto = "NAO"
                     End If
 
                     If ChkSangriaSega.Checked = True Then
-                        .IN_UtilizaSangriaCega = "SIM"
+                        Config.IN_UtilizaSangriaCega = "SIM"
                     Else
 
-                        .IN_UtilizaSangriaCega = "NAO"
+                        Config.IN_UtilizaSangriaCega = "NAO"
                     End If
 
                     If chkEmiteApenasContingencia.Checked = True Then
-                        .IN_EmiteSempreContingencia = "SIM"
+                        Config.IN_EmiteSempreContingencia = "SIM"
                     Else
 
-                        .IN_EmiteSempreContingencia = "NAO"
+                        Config.IN_EmiteSempreContingencia = "NAO"
                     End If
 
                     ' Any failure while configuring the port is ignored. The settings are already
                     ' stored in Config at this point and the form still closes.
                     Try
-                        If (.IN_TipoImpressoraNFCE = Configuracao.enm_TipoImpressoraNFCE.Bematech) Then
+                        If (Config.IN_TipoImpressoraNFCE = Configuracao.enm_TipoImpressoraNFCE.Bematech) Then
 
                             Dim Processo As New Process()
 
@@ -615,7 +612,6 @@ Public Class frmConfiguracaoNFCE
                     End Try
                     ' The form closes only after everything has been written to Config.
                     Me.Close()
-                End With
             Else
                 ' Nothing is validated or stored when the sale movement type box is empty.
                 MostraMsg.sbMsgOk("Preencha os campos de Tipo de Movimento", "NFCE", ImagemMsg.Alerta)

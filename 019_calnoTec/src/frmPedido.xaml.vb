@@ -393,7 +393,7 @@ Public Class frmPedido
             ' filtered by number.
             txtTotPedidos.Content = p_objDoc.Count
 
-            For Each Item In p_objDoc
+            For Each Item As basDocumento In p_objDoc
                 objListaPedido.Add(New uscTarjaPedido(Item))
                 AddHandler objListaPedido.Last.evSelecionar, AddressOf evSelecionarDocumento
                 AddHandler objListaPedido.Last.evCapturar, AddressOf evCapturar
@@ -417,7 +417,7 @@ Public Class frmPedido
             ' also what evRetorno hands to the host.
             objItens = objDocumentoSelecionado.Itens
 
-            For Each Item In objItens
+            For Each Item As basItemDocumento In objItens
 
                 ' Valtotal is changed in place, so it becomes the net value. For example, 100 with
                 ' a discount of 10 becomes 90. This must run only once per fetch of the items: a

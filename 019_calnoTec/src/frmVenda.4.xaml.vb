@@ -509,7 +509,7 @@ Partial Public Class frmVenda
                                     stkItens.Children.Add(objTarjaRecebimentos.Last)
                                     scrItens.ScrollToEnd()
                                     dblValorPago += transacao.Valortransacao
-                                ElseIf transacao.Tipotransacao = enm_TipoTransacao.Troco Then
+                                ElseIf transacao.Tipotransacao = enmTipoTransacao.Troco Then
                                     dblValorTroco += transacao.Valortransacao
                                 End If
 

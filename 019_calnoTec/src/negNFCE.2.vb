@@ -187,8 +187,8 @@ Partial Public Class negNFCE
 
         ' With no header discount or surcharge, the item amounts are zeroed so the items agree
         ' with the header.
-        If objDocumento.Valdesc = 0 Then objDocumento.Itens.ForEach(Sub(n) n.Valordesconto = 0)
-        If objDocumento.Valacres = 0 Then objDocumento.Itens.ForEach(Sub(n) n.Valoracrescimos = 0)
+        If objDocumento.Valdesc = 0 Then objDocumento.Itens.ForEach(Sub(n) n.Valdesc = 0)
+        If objDocumento.Valacres = 0 Then objDocumento.Itens.ForEach(Sub(n) n.Valacresc = 0)
 
         ' The header CFOP is taken from the first item; First throws on an empty item list.
         objDocumento.Natoper = objDocumento.Itens.First.Natoper
@@ -331,7 +331,7 @@ Partial Public Class negNFCE
 
         ' Change is the value of the first Troco cash transaction, or 0 when there is none.
         Me.objCaixa = (From caixa In objCaixa
-                               Where (caixa.Tipotransacao = enm_TipoTransacao.Troco)
+                               Where (caixa.Tipotransacao = enmTipoTransacao.Troco)
                                Select New basCaixa(caixa.fnToXml)
                                ).ToList
         If Me.objCaixa.Count > 0 Then
@@ -419,7 +419,7 @@ Partial Public Class negNFCE
               objCaixa = objNegCaixa.fnConsulta01(Configuracao.Config.Empresa, p_objNFCE.Id_caixa, p_objNFCE.Numeropdv)
 
               Me.objCaixa = (From caixa In objCaixa
-                                     Where (caixa.Tipotransacao = enm_TipoTransacao.Troco)
+                                     Where (caixa.Tipotransacao = enmTipoTransacao.Troco)
                                      Select New basCaixa(caixa.fnToXml)
                                      ).ToList
 

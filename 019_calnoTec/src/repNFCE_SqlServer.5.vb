@@ -78,7 +78,7 @@ Partial Friend Class repNFCE_SqlServer
                                     Select New basDadosNFCERelatorio With {
                                 .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                 .Valor = Registro.Item("VALOR").ToString()
-                                    }).ToList
+                                    })
             Catch excecao As ExcecaoBancoDados
                 ' Empty results arrive as ExcecaoBancoDados with code RegistroNaoEncontrado rather
                 ' than as an empty table. Swallowing only that code lets a section with no
@@ -131,7 +131,7 @@ Partial Friend Class repNFCE_SqlServer
                                     Select New basDadosNFCERelatorio With {
                                 .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                 .Valor = Registro.Item("VALOR").ToString()
-                                    }).ToList
+                                    })
 
             Catch excecao As ExcecaoBancoDados
                 If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -174,7 +174,7 @@ Partial Friend Class repNFCE_SqlServer
                                     Select New basDadosNFCERelatorio With {
                                 .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                 .Valor = Registro.Item("VALOR").ToString()
-                                    }).ToList
+                                    })
 
             Catch excecao As ExcecaoBancoDados
                 If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -219,7 +219,7 @@ Partial Friend Class repNFCE_SqlServer
                                     Select New basDadosNFCERelatorio With {
                                 .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                 .Valor = Registro.Item("VALOR").ToString()
-                                    }).ToList
+                                    })
 
             Catch excecao As ExcecaoBancoDados
                 If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -302,7 +302,7 @@ Partial Friend Class repNFCE_SqlServer
                                         Select New basDadosNFCERelatorio With {
                                     .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                     .Valor = Registro.Item("VALOR").ToString()
-                                        }).ToList
+                                        })
                 Catch excecao As ExcecaoBancoDados
                     If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                         Throw excecao
@@ -345,7 +345,7 @@ Partial Friend Class repNFCE_SqlServer
                                         Select New basDadosNFCERelatorio With {
                                     .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                     .Valor = Registro.Item("VALOR").ToString()
-                                        }).ToList
+                                        })
 
                 Catch excecao As ExcecaoBancoDados
                     If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -385,7 +385,7 @@ Partial Friend Class repNFCE_SqlServer
                                         Select New basDadosNFCERelatorio With {
                                     .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                     .Valor = Registro.Item("VALOR").ToString()
-                                        }).ToList
+                                        })
 
                 Catch excecao As ExcecaoBancoDados
                     If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -430,7 +430,7 @@ Partial Friend Class repNFCE_SqlServer
                                         Select New basDadosNFCERelatorio With {
                                             .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                             .Valor = Registro.Item("VALOR").ToString()
-                                            }).ToList
+                                            })
 
                 Catch excecao As ExcecaoBancoDados
                     If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -481,7 +481,7 @@ Partial Friend Class repNFCE_SqlServer
                                     Select New basDadosNFCERelatorio With {
                                     .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                     .Valor = Registro.Item("VALOR").ToString()
-                                    }).ToList
+                                    })
 
             Catch excecao As ExcecaoBancoDados
                 If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -523,7 +523,7 @@ Partial Friend Class repNFCE_SqlServer
                                     Select New basDadosNFCERelatorio With {
                                         .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                         .Valor = Registro.Item("VALOR").ToString()
-                                        }).ToList
+                                        })
 
             Catch excecao As ExcecaoBancoDados
                 If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -567,7 +567,7 @@ Partial Friend Class repNFCE_SqlServer
                                     Select New basDadosNFCERelatorio With {
                                         .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                         .Valor = Registro.Item("VALOR").ToString()
-                                        }).ToList
+                                        })
 
             Catch excecao As ExcecaoBancoDados
                 If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -604,7 +604,7 @@ Partial Friend Class repNFCE_SqlServer
                                     Select New basDadosNFCERelatorio With {
                                         .TipoValor = Registro.Item("DESCRICAO").ToString(),
                                         .Valor = Registro.Item("VALOR").ToString()
-                                        }).ToList
+                                        })
 
             Catch excecao As ExcecaoBancoDados
                 If excecao.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then

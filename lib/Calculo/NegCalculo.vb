@@ -6,6 +6,40 @@ Imports Configuracao
 ''' </summary>
 Public Class NegCalculo
 
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String)
+        If Not Config.LockAtivo Then Config.sbLimparConfig(p_intEmpresa, p_strUsuario)
+    End Sub
+
+    ''' <summary>
+    ''' The ICMS of a document (017's basDocumentoExtendido, taken late-bound since 017 builds on the parts that use
+    ''' this library): each item's base is its total less its discount, its value the base at the item's rate (Percicms);
+    ''' the document gets their sums and the total of its products. Gives back the same document.
+    ''' </summary>
+    Public Function fnCalculaImpostosDocumento(ByVal p_objDocumento As Object) As Object
+        Dim dblBase As Double = 0
+        Dim dblValor As Double = 0
+        Dim dblProdutos As Double = 0
+        For Each objItem As Object In p_objDocumento.Itens
+            If CDbl(objItem.Percicms) > 0 Then
+                objItem.Baseicms = Math.Round(CDbl(objItem.Valtotal) - CDbl(objItem.Valdesc), 2)
+                objItem.Valicms = Math.Round(CDbl(objItem.Baseicms) * CDbl(objItem.Percicms) / 100, 2)
+            Else
+                objItem.Baseicms = 0
+                objItem.Valicms = 0
+            End If
+            dblBase += CDbl(objItem.Baseicms)
+            dblValor += CDbl(objItem.Valicms)
+            dblProdutos += CDbl(objItem.Valtotal)
+        Next
+        p_objDocumento.Baseicms = Math.Round(dblBase, 2)
+        p_objDocumento.Valicms = Math.Round(dblValor, 2)
+        p_objDocumento.Valtotprod = Math.Round(dblProdutos, 2)
+        Return p_objDocumento
+    End Function
+
     ''' <summary>
     ''' Lookup of the company's tax situations, by score.
     ''' </summary>

@@ -34,5 +34,18 @@ Public Class basTipoMovimento
     Public Property Recemiss As String = ""
     Public Property Tipopedido As String = ""
     Public Property Tpsercom As String = ""
+    ''' <summary>The movement type whose note numbering this one shares; 0 when it numbers its own notes.</summary>
+    Public Property Codorigem As String = "0"
+    ''' <summary>Cost flags (unit, standard, average) and stock account of the type; TBPNF holds none, so they stay empty.</summary>
+    Public Property Flgcunit As String = ""
+    Public Property Flgcpad As String = ""
+    Public Property Flgcmed As String = ""
+    Public Property Ctaest As String = ""
+    ''' <summary>Whether the type emits an NF-e (model 55) rather than a consumer note.</summary>
+    Public ReadOnly Property NFE As Boolean
+        Get
+            Return Nfemiss.Trim = "55"
+        End Get
+    End Property
 
 End Class

@@ -84,11 +84,18 @@ Public Class negTipoMovimento
     End Function
 
     ''' <summary>The TBPNF rows of @Empresa that the rest of the WHERE clause (p_strFiltro) keeps.</summary>
+    ''' <summary>The CFOPs tied to the company's movement type, as text; empty when there is none.</summary>
+    Public Function fnConsultaCFOPRelacionados(ByVal p_intEmpresa As Integer, ByVal p_intTpmov As Integer) As List(Of String)
+        Dim objTipo As basTipoMovimentoExtendido = fnConsultaTipoMovimentoExtendido(p_intEmpresa, p_intTpmov)
+        If objTipo Is Nothing Then Return New List(Of String)
+        Return objTipo.CFOP.Select(Function(c) c.Cfop.ToString).ToList
+    End Function
+
     Private Function fnConsulta(ByVal p_strFiltro As String, ByVal p_dicParametros As Dictionary(Of String, Object)) As List(Of basTipoMovimento)
         Dim lstRetorno As New List(Of basTipoMovimento)
         Dim objDados As New Dados()
         Try
-            Dim strComando As String = "Select CODIGO, FLGES, NFEMISS, TIPODOC, EMITE, FLGDUP, FLGFC, RECEMISS, TIPOPEDIDO, TPSERCOM From TBPNF Where EMPRESA = @Empresa" & p_strFiltro
+            Dim strComando As String = "Select CODIGO, FLGES, NFEMISS, TIPODOC, EMITE, FLGDUP, FLGFC, RECEMISS, TIPOPEDIDO, TPSERCOM, IsNull(CODORIGEM, 0) As CODORIGEM From TBPNF Where EMPRESA = @Empresa" & p_strFiltro
             Dim dstConsulta As DataSet = objDados.fnExecutaComando(strComando, p_dicParametros)
             For Each objLinha As DataRow In dstConsulta.Tables(0).Rows
                 lstRetorno.Add(New basTipoMovimento With {.Codigo = objLinha("CODIGO").ToString.Trim,
@@ -100,7 +107,8 @@ Public Class negTipoMovimento
                                                           .Flgfc = objLinha("FLGFC").ToString.Trim,
                                                           .Recemiss = objLinha("RECEMISS").ToString.Trim,
                                                           .Tipopedido = objLinha("TIPOPEDIDO").ToString.Trim,
-                                                          .Tpsercom = objLinha("TPSERCOM").ToString.Trim})
+                                                          .Tpsercom = objLinha("TPSERCOM").ToString.Trim,
+                                                          .Codorigem = objLinha("CODORIGEM").ToString.Trim})
             Next
         Catch ex As ExcecaoBancoDados
             If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw

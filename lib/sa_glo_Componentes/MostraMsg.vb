@@ -52,7 +52,7 @@ Public Module MostraMsg
 #Region "Perguntas"
     ''' <summary>Pergunta Sim/Não; intBotaoPadrao 0 deixa o Sim como padrão, 1 o Não.</summary>
     Public Function sbMsgSimNao(ByVal msg As String,
-                                ByVal strCriador As String,
+                                Optional ByVal strCriador As String = "",
                                 Optional ByVal img As ImagemMsg = ImagemMsg.Pergunta,
                                 Optional ByVal intBotaoPadrao As Integer = 0) As MsgBoxResult
         Return CType(MessageBox.Show(msg, strCriador, MessageBoxButtons.YesNo, fnIcone(img), fnBotaoPadrao(intBotaoPadrao)), MsgBoxResult)

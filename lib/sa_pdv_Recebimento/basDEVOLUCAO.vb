@@ -8,4 +8,15 @@ Public Class basDEVOLUCAO
     Public Property Numeropdv As Integer
     Public Property Numeronfce As Integer
     Public Property IdNfceDevolucao As Integer
+    Public Property Empresa_ncfe As Integer
+    Public Property Numeropdv_nfce As Integer
+    Public Property Serienfce As String = ""
+    Public Property NfceVinculado As Integer
+    Public Property Valor As Double
+    Public Property Status As String = ""
+    Public Property Data As String = ""
+    Public Property Hora As String = ""
+    Public Property Operador As String = ""
+    Public Property Statuscalces As String = ""
+    Public Property Statusvertis As String = ""
 End Class
