@@ -79,7 +79,7 @@ Partial Public Class NegXmlNfe
     ''' missing or the issuer is unregistered or has a divergent IE.
     ''' </summary>
     Public Function fnCriaPedido(p_EntradaXml As XDocument, p_CodComp As Integer, p_Depto As Integer,
-                                 p_UsoConsumo As Boolean, p_objPedidosConc() As PedidoCompra.clsPedidoCompra, p_blnVerificaDescontos As Boolean,
+                                 p_UsoConsumo As Boolean, p_objPedidosConc() As clsPedidoCompra, p_blnVerificaDescontos As Boolean,
                                  p_pedidos As String, p_intTipoMovimento As Integer) As clsPedidoCompra
 
         Try

@@ -73,6 +73,8 @@ Public Class clsItemAssociado
             sCodigoMaterial = value
         End Set
     End Property
+    ''' <summary>The supplier (TBMATFO.CODFORN) whose item code the association came from.</summary>
+    Public Property CodigoFornecedor As Integer
     Public Property Descricao() As String
         Get
             Return sDescricao

@@ -299,7 +299,7 @@ Partial Class frmImportarXml
                 ' Both 0 and -1 mean the supplier was not found.
                 If p_CodFor = 0 Or p_CodFor = -1 Then
                     If MostraMsg.sbMsgSimNao("Fornecedor não encontrado, deseja incluí-lo com os dados da NF-e?", "Importador de NF-e") = MsgBoxResult.Yes Then
-                        If Config.IN_EmpresaGera = "S" Then
+                        If Config.IN_EmpresaGera.Count > 0 Then
                             p_CodFor = fnAdicionarFornecedor(oXml)
                         Else
                             p_CodFor = fnAdicionarFornecedor(oXml)
@@ -391,7 +391,7 @@ Partial Class frmImportarXml
 
     Private Sub sbCarregaTela()
         Try
-            Titulo1.Versao = IO.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileVersion.ToString
+            Titulo1.Versao = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).FileVersion.ToString
             Titulo1.Usuario = Config.Usuario
             Titulo1.Empresa = Config.Empresa
 

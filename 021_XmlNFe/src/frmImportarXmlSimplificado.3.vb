@@ -67,7 +67,7 @@ Partial Friend Class frmImportarXmlSimplificado
             ' Buyer code, buyer existence and movement type are all required before the file
             ' dialog opens.
             If txComprador.Text.Trim <> "" Then
-                If fnBuscaNomeComprador(txComprador.Text.Trim).Trim <> "" Then
+                If Negocio.fnBuscaNomeComprador(txComprador.Text.Trim).Trim <> "" Then
                     If txTipoMovimento.Text.Trim <> "" Then
                         Dim objOpenDialog As New OpenFileDialog
 
@@ -124,8 +124,8 @@ Partial Friend Class frmImportarXmlSimplificado
             xNFe = XDocument.Parse(My.Computer.FileSystem.ReadAllText(p_Caminho).Replace("�", ""))
             strCaminhoArquivo = strCaminho
 
-            If fnVerificaEmpresa(xNFe) Then
-                lngCodigoFornecedor = fnVerificaFornecedor(xNFe)
+            If Negocio.fnVerificaEmpresa(xNFe) Then
+                lngCodigoFornecedor = Negocio.fnVerificaFornecedor(xNFe)
 
                 ' Both 0 and -1 mean the supplier was not found.
                 If lngCodigoFornecedor = 0 Or lngCodigoFornecedor = -1 Then
@@ -186,11 +186,11 @@ Partial Friend Class frmImportarXmlSimplificado
                 End If
 
                 ' CInt throws if the buyer or department field is not numeric.
-                oPedidoCompra = fnCriaPedido(xNFe, CInt(txComprador.Text.Trim), CInt(txDepartamento.Text.Trim), chkUsoConsumo.Checked, objListaPedidosConcilia, chkVerificaDescontos.Checked, strNumPedidos, intCodigoTipoMovimento)
+                oPedidoCompra = Negocio.fnCriaPedido(xNFe, CInt(txComprador.Text.Trim), CInt(txDepartamento.Text.Trim), chkUsoConsumo.Checked, objListaPedidosConcilia, chkVerificaDescontos.Checked, strNumPedidos, intCodigoTipoMovimento)
 
                 ' The access key is the duplicate check. A non-blank order number means this NF-e
                 ' was already imported.
-                scNumeroPedido = fnConsultaPedido(oPedidoCompra.XmlNfe.Chvnfe)
+                scNumeroPedido = Negocio.fnConsultaPedido(oPedidoCompra.XmlNfe.Chvnfe)
 
                 If scNumeroPedido.Trim = "" Then
 
@@ -508,7 +508,7 @@ Partial Friend Class frmImportarXmlSimplificado
                 Dim strNome As String
                 strNome = ""
 
-                strNome = fnBuscaNomeComprador(txComprador.Text.Trim)
+                strNome = Negocio.fnBuscaNomeComprador(txComprador.Text.Trim)
 
                 ' A blank name means the buyer does not exist. The code is cleared so sbAbrirXml
                 ' refuses to continue.
@@ -517,7 +517,7 @@ Partial Friend Class frmImportarXmlSimplificado
                     txComprador.Text = ""
                 Else
                     txNomeComprador.Text = strNome.Trim
-                    txDepartamento.Text = fnBuscaDepartamento(txComprador.Text.Trim)
+                    txDepartamento.Text = Negocio.fnBuscaDepartamento(txComprador.Text.Trim)
                 End If
             End If
         Catch ERR As Exception

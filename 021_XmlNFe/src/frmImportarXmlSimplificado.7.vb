@@ -21,14 +21,14 @@ Partial Friend Class frmImportarXmlSimplificado
                 ' The CFOP selected on screen is sent for every item.
                 Dim tributacao = New XElement() {New XElement("ENTRADATRIBUTACAO", New XElement("OPERACAO", "ENT"), New XElement("CUPOM", "NAO"), New XElement("TIPOPARTICIPANTE", "FOR"),
                   New XElement("CODIGOPARTICIPANTE", oPedidoCompra.Pedido.Codfor),
-                  New XElement("CODIGOPRODUTO", oPedidoCompra.Itens.Item(aux).Codmat2),
+                  New XElement("CODIGOPRODUTO", oPedidoCompra.Itens(aux).Codmat2),
                   New XElement("VALORES", New XComment("Apenas valores"),
-                       New XElement("VALORUNITARIO", oPedidoCompra.Itens.Item(aux).Valunit),
-                       New XElement("QUANTIDADE", oPedidoCompra.Itens.Item(aux).Qtdmat),
-                       New XElement("FRETE", oPedidoCompra.Itens.Item(aux).Frete),
-                       New XElement("SEGURO", oPedidoCompra.Itens.Item(aux).Seguro),
-                       New XElement("DESCONTO", oPedidoCompra.Itens.Item(aux).Valdesc),
-                       New XElement("ACRESCIMO", oPedidoCompra.Itens.Item(aux).Acrescimo)),
+                       New XElement("VALORUNITARIO", oPedidoCompra.Itens(aux).Valunit),
+                       New XElement("QUANTIDADE", oPedidoCompra.Itens(aux).Qtdmat),
+                       New XElement("FRETE", oPedidoCompra.Itens(aux).Frete),
+                       New XElement("SEGURO", oPedidoCompra.Itens(aux).Seguro),
+                       New XElement("DESCONTO", oPedidoCompra.Itens(aux).Valdesc),
+                       New XElement("ACRESCIMO", oPedidoCompra.Itens(aux).Acrescimo)),
                   New XElement("CFOP", cbCFOPItem.SelectedItem)
                )
                 }
@@ -84,7 +84,7 @@ Partial Friend Class frmImportarXmlSimplificado
 
                 Dim auxSittrib As Object
                 auxSittrib = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<SITTRIB>.Value.ToString
-                oPedidoCompra.Itens.Item(vlAuxIndice).Sittrib = auxSittrib
+                oPedidoCompra.Itens(vlAuxIndice).Sittrib = auxSittrib
 
                 ' Each value is read as text, its dots turned into commas, and then implicitly
                 ' converted to Double using the current culture. This assumes the service answers
@@ -93,75 +93,75 @@ Partial Friend Class frmImportarXmlSimplificado
                 ' and ToString throws. For repeated elements, the descendant axis reads the first
                 ' match.
                 vlAuxValUNItem = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<VALORUNITARIO>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).Valunit = vlAuxValUNItem
-                txValUnitItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Valunit
+                oPedidoCompra.Itens(vlAuxIndice).Valunit = vlAuxValUNItem
+                txValUnitItem.Text = oPedidoCompra.Itens(vlAuxIndice).Valunit
 
                 ' Quantity is not taken from the response; the item's existing quantity is only
                 ' displayed.
-                txQuantidadeItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Qtdmat
+                txQuantidadeItem.Text = oPedidoCompra.Itens(vlAuxIndice).Qtdmat
 
                 vlAuxValTotalItem = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<VALORTOTAL>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).ValTotal = vlAuxValTotalItem
-                txValorTotalItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).ValTotal
+                oPedidoCompra.Itens(vlAuxIndice).ValTotal = vlAuxValTotalItem
+                txValorTotalItem.Text = oPedidoCompra.Itens(vlAuxIndice).ValTotal
 
                 vlAuxAliquotaICMS = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<ALIQUOTAICMS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).Percicms = vlAuxAliquotaICMS
-                txAliquotaIcmsItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Percicms
+                oPedidoCompra.Itens(vlAuxIndice).Percicms = vlAuxAliquotaICMS
+                txAliquotaIcmsItem.Text = oPedidoCompra.Itens(vlAuxIndice).Percicms
 
                 vlAuxBase = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<BASEICMS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).Baseicms = vlAuxBase
-                txBaseICMSItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Baseicms
+                oPedidoCompra.Itens(vlAuxIndice).Baseicms = vlAuxBase
+                txBaseICMSItem.Text = oPedidoCompra.Itens(vlAuxIndice).Baseicms
 
                 vlAuxIcms = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<VALORICMS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).Valicms = vlAuxIcms
-                txValorICMSItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Valicms
+                oPedidoCompra.Itens(vlAuxIndice).Valicms = vlAuxIcms
+                txValorICMSItem.Text = oPedidoCompra.Itens(vlAuxIndice).Valicms
 
                 vlAuxBaseSub = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<BASEICMSS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).Baseicmssub = vlAuxBaseSub
-                txBaseICMSSItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Baseicmssub
+                oPedidoCompra.Itens(vlAuxIndice).Baseicmssub = vlAuxBaseSub
+                txBaseICMSSItem.Text = oPedidoCompra.Itens(vlAuxIndice).Baseicmssub
 
                 vlAuxIcmsSub = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<VALORICMSS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).Valsub = vlAuxIcmsSub
-                txValorICMSSItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Valsub
+                oPedidoCompra.Itens(vlAuxIndice).Valsub = vlAuxIcmsSub
+                txValorICMSSItem.Text = oPedidoCompra.Itens(vlAuxIndice).Valsub
 
                 vlAuxAliquotaIPI = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<ALIQUOTAIPI>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).Percipi = vlAuxAliquotaIPI
-                txAliquotaIPIItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Percipi
+                oPedidoCompra.Itens(vlAuxIndice).Percipi = vlAuxAliquotaIPI
+                txAliquotaIPIItem.Text = oPedidoCompra.Itens(vlAuxIndice).Percipi
 
                 vlAuxBaseIPI = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<BASEIPI>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).Baseipi = vlAuxBaseIPI
-                txBaseIPIItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Baseipi
+                oPedidoCompra.Itens(vlAuxIndice).Baseipi = vlAuxBaseIPI
+                txBaseIPIItem.Text = oPedidoCompra.Itens(vlAuxIndice).Baseipi
 
                 vlAuxIPI = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<VALORIPI>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).Valipi = vlAuxIPI
-                txValorIPIItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Valipi
+                oPedidoCompra.Itens(vlAuxIndice).Valipi = vlAuxIPI
+                txValorIPIItem.Text = oPedidoCompra.Itens(vlAuxIndice).Valipi
 
                 vlAuxAliquotaPis = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<ALIQUOTAPIS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).AliquotaPis = vlAuxAliquotaPis
-                txAliquotaPISItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).AliquotaPis
+                oPedidoCompra.Itens(vlAuxIndice).AliquotaPis = vlAuxAliquotaPis
+                txAliquotaPISItem.Text = oPedidoCompra.Itens(vlAuxIndice).AliquotaPis
 
                 vlAuxBasePis = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<BASEPIS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).BasePis = vlAuxBasePis
-                txBasePISItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).BasePis
+                oPedidoCompra.Itens(vlAuxIndice).BasePis = vlAuxBasePis
+                txBasePISItem.Text = oPedidoCompra.Itens(vlAuxIndice).BasePis
 
                 vlAuxPis = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<VALORPIS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).ValPis = vlAuxPis
-                txValorPISItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).ValPis
+                oPedidoCompra.Itens(vlAuxIndice).ValPis = vlAuxPis
+                txValorPISItem.Text = oPedidoCompra.Itens(vlAuxIndice).ValPis
 
                 vlAuxAliquotaCofins = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<ALIQUOTACOFINS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).AliquotaCofins = vlAuxAliquotaCofins
-                txAliquotaCofinsItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).AliquotaCofins
+                oPedidoCompra.Itens(vlAuxIndice).AliquotaCofins = vlAuxAliquotaCofins
+                txAliquotaCofinsItem.Text = oPedidoCompra.Itens(vlAuxIndice).AliquotaCofins
 
                 vlAuxBaseCOfins = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<BASECOFINS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).BaseCofins = vlAuxBaseCOfins
-                txBaseCofinsItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).BaseCofins
+                oPedidoCompra.Itens(vlAuxIndice).BaseCofins = vlAuxBaseCOfins
+                txBaseCofinsItem.Text = oPedidoCompra.Itens(vlAuxIndice).BaseCofins
 
                 vlAuxCOfins = p_xmlEntrada.<RETORNO>...<DADOS>...<SAIDATRIBUTACAO>...<VALORES>...<VALORCOFINS>.Value.ToString.Replace(".", ",")
-                oPedidoCompra.Itens.Item(vlAuxIndice).ValCofins = vlAuxCOfins
-                txValorCofinsItem.Text = oPedidoCompra.Itens.Item(vlAuxIndice).ValCofins
+                oPedidoCompra.Itens(vlAuxIndice).ValCofins = vlAuxCOfins
+                txValorCofinsItem.Text = oPedidoCompra.Itens(vlAuxIndice).ValCofins
 
                 ' The discount shown comes from the order item, not from the response.
-                txValDescPecit.Text = oPedidoCompra.Itens.Item(vlAuxIndice).Valdesc
+                txValDescPecit.Text = oPedidoCompra.Itens(vlAuxIndice).Valdesc
 
                 ' Formatting must run before the grid copy below, because the grid cells take the
                 ' formatted text from the item fields.
@@ -212,22 +212,22 @@ Partial Friend Class frmImportarXmlSimplificado
 
                 For i As Integer = 0 To oPedidoCompra.Itens.Length - 1
 
-                    vlAuxBaseIcms += oPedidoCompra.Itens.Item(i).Baseicms
-                    vlAuxvalIcms += oPedidoCompra.Itens.Item(i).Valicms
-                    vlAuxBaseIcmsSub += oPedidoCompra.Itens.Item(i).Baseicmssub
-                    vlAuxValIcmsSub += oPedidoCompra.Itens.Item(i).Valsub
-                    vlAuxBaseIpiNota += oPedidoCompra.Itens.Item(i).Baseipi
-                    vlAuxValIpi += oPedidoCompra.Itens.Item(i).Valipi
-                    vlAuxValPisNota += oPedidoCompra.Itens.Item(i).ValPis
-                    vlAuxValorCofinsNota += oPedidoCompra.Itens.Item(i).ValCofins
-                    vlAuxFrete += oPedidoCompra.Itens.Item(i).Frete
-                    vlAuxSeguro += oPedidoCompra.Itens.Item(i).Seguro
-                    vlAuxValDesc += oPedidoCompra.Itens.Item(i).Valdesc
-                    vlAuxAcrescimo += oPedidoCompra.Itens.Item(i).Acrescimo
+                    vlAuxBaseIcms += oPedidoCompra.Itens(i).Baseicms
+                    vlAuxvalIcms += oPedidoCompra.Itens(i).Valicms
+                    vlAuxBaseIcmsSub += oPedidoCompra.Itens(i).Baseicmssub
+                    vlAuxValIcmsSub += oPedidoCompra.Itens(i).Valsub
+                    vlAuxBaseIpiNota += oPedidoCompra.Itens(i).Baseipi
+                    vlAuxValIpi += oPedidoCompra.Itens(i).Valipi
+                    vlAuxValPisNota += oPedidoCompra.Itens(i).ValPis
+                    vlAuxValorCofinsNota += oPedidoCompra.Itens(i).ValCofins
+                    vlAuxFrete += oPedidoCompra.Itens(i).Frete
+                    vlAuxSeguro += oPedidoCompra.Itens(i).Seguro
+                    vlAuxValDesc += oPedidoCompra.Itens(i).Valdesc
+                    vlAuxAcrescimo += oPedidoCompra.Itens(i).Acrescimo
                     ' The order total adds freight, insurance and surcharge to each item's total
                     ' and subtracts its discount. For example, 100 + 10 + 5 + 2 - 7 = 110. Tax
                     ' values are summed separately and are not added to this total.
-                    vlAuxValorTotalNota = vlAuxValorTotalNota + oPedidoCompra.Itens.Item(i).ValTotal + oPedidoCompra.Itens.Item(i).Frete + oPedidoCompra.Itens.Item(i).Seguro + oPedidoCompra.Itens.Item(i).Acrescimo - oPedidoCompra.Itens.Item(i).Valdesc
+                    vlAuxValorTotalNota = vlAuxValorTotalNota + oPedidoCompra.Itens(i).ValTotal + oPedidoCompra.Itens(i).Frete + oPedidoCompra.Itens(i).Seguro + oPedidoCompra.Itens(i).Acrescimo - oPedidoCompra.Itens(i).Valdesc
 
 
                 Next
