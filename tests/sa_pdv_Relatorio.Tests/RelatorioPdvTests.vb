@@ -181,13 +181,13 @@ Public Class RelatorioPdvTests
         Assert.Equal({"CARTAO CREDITO 55,25", "Dinheiro 144,75"}, lstFormas.ToArray)
         Assert.Equal("200,00", strLiquido)
         Assert.Equal("169,60", strATransportar)
-        Dim strTexto As String = fnTextoImpresso(dtmInicio, "144,75")
-        For Each strEsperado In {"CARTAO CREDITO", "200,00", "169,60", "30,40", "999,00", "210,50", "4,75"}
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "RELATÓRIO DE CAIXAS")
+        For Each strEsperado In {"CARTAO CREDITO", "144,75", "200,00", "169,60", "30,40", "999,00", "210,50", "4,75"}
             Assert.Contains(strEsperado, strTexto)
         Next
     End Sub
 
-    <Fact(Skip:="The billing screen is out of 020's build until 017 builds negDocumento (see 020's project file).")>
+    <Fact>
     Public Sub Menu_faturamento_pesquisa_e_imprime_os_relatorios()
         Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
         objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
