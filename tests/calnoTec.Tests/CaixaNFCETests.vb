@@ -1,0 +1,79 @@
+Imports System.IO
+Imports BancoDados
+Imports Configuracao
+Imports sa_pdv_Recebimento
+
+''' <summary>
+''' The point of sale's jobs that run without its WPF screens, on the SQL Server stand-in: the till's balance that the
+''' supply and withdrawal screens work from, the terminal a machine takes, and the NFC-e a sale opens and its items.
+''' </summary>
+Public Class CaixaNFCETests
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "calnoTec.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "PDV"
+        Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
+    End Sub
+
+    Private Shared Function fnMovimento(ByVal p_intPdv As Integer, ByVal p_intCodigo As Integer, ByVal p_strTipo As String, ByVal p_strOperacao As String, ByVal p_dblValor As Double) As basCaixa
+        Return New basCaixa With {.Empresa = 1, .Numeropdv = p_intPdv, .Sequencial = 1, .Turno = 1, .Descricao = "MOV " & p_intCodigo, .Codigotransacao = p_intCodigo,
+                                  .Tipotransacao = p_strTipo, .Operacao = p_strOperacao, .Valortransacao = p_dblValor, .Data = "20261215", .Hora = "100000"}
+    End Function
+
+    <Fact>
+    Public Sub Saldo_do_caixa_soma_entradas_e_desconta_sangrias_do_mesmo_tipo()
+        Dim objNegCaixa As New negCAIXA(1, "TESTE")
+        Dim intSuprimento As Integer = objNegCaixa.fnInserir(fnMovimento(7, 800, "5", "D", 100))
+        Assert.NotEqual(objNegCaixa.fnInserir(fnMovimento(7, 800, "5", "D", 50)), intSuprimento)
+        objNegCaixa.fnInserir(fnMovimento(7, 4, "4", "D", 30))
+        ' A withdrawal is written as "9" and the code it takes from (frmSangria).
+        objNegCaixa.fnPersistir(fnMovimento(7, 9800, "5", "C", 120))
+
+        Dim lstSaldos = objNegCaixa.fnConsultaValorAtualCaixa(1, 7, "20261215", 1)
+        Assert.Equal(2, lstSaldos.Count)
+        Assert.Equal(30.0, lstSaldos.Find(Function(Saldo) Saldo.Codigotransacao = 800).Valortransacao)
+        Assert.Equal(30.0, lstSaldos.Find(Function(Saldo) Saldo.Codigotransacao = 4).Valortransacao)
+        ' Another day holds nothing.
+        Assert.Empty(objNegCaixa.fnConsultaValorAtualCaixa(1, 7, "20261216", 1))
+    End Sub
+
+    <Fact>
+    Public Sub Nota_aberta_no_pdv_guarda_seus_itens_e_e_lida_de_volta()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into SATBPDV_PDV (EMPRESA, NUMEROPDV, DESCRICAO, STATUS, ULTIMAATIVIDADE, MENSAGEM, DATAINCLUSAO, HORAINCLUSAO, OPERADOR, TURNO, STATUS_TURNO)" &
+                                  " Values (1, 3, 'PDV 3', 'INATIVO', GETDATE(), '', '20261215', '100000', 'TESTE', 2, 'ABERTO')", False)
+
+        Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+        Dim objNota As calnoTec.basNFCEExtendida = objNegocio.fnIniciaNota(3)
+        Assert.NotEqual(0, objNota.Id)
+        Assert.Equal(2, objNota.Turno)
+
+        objNota.Itens = New List(Of calnoTec.basNFCEITEM) From {
+            New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 3, .Sequencia = 1, .Codequiv = "P1", .Codmat = "P1", .Descricao = "PRODUTO 1",
+                                            .Quantidade = 2, .Valorunitario = 5, .Valortotal = 10, .Valorfinal = 10, .Status = "OK"}}
+        objNota.Valortotal = 10
+        objNegocio.fnPersistir(objNota)
+
+        Dim objLida As calnoTec.basNFCEExtendida = objNegocio.fnConsultaExtendido(1, objNota.Id, 3)
+        Assert.Equal(10.0, objLida.Valortotal)
+        Assert.Single(objLida.Itens)
+        Assert.Equal("PRODUTO 1", objLida.Itens(0).Descricao.Trim)
+        Assert.Equal(calnoTec.enm_StatusNFCE.Aberto, objLida.Status)
+    End Sub
+
+    <Fact>
+    Public Sub Pdv_tomado_por_uma_maquina_sai_da_lista_dos_livres_e_e_recusado_depois()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into SATBPDV_PDV (EMPRESA, NUMEROPDV, DESCRICAO, STATUS, ULTIMAATIVIDADE, MENSAGEM, DATAINCLUSAO, HORAINCLUSAO, OPERADOR, TURNO, STATUS_TURNO)" &
+                                  " Values (1, 5, 'PDV 5', 'INATIVO', GETDATE(), '', '20261215', '100000', 'TESTE', 1, 'ABERTO')", False)
+
+        Dim objNegPdv As New sa_pdv_PDV.negPDV(1, "TESTE")
+        Assert.Contains(objNegPdv.fnBuscaPDVSInativos(), Function(Pdv) Pdv.Numeropdv = 5)
+        Assert.True(objNegPdv.fnDefinePDV(5))
+        Assert.Equal(5, objNegPdv.PdvSelecionado.Numeropdv)
+        Assert.DoesNotContain(objNegPdv.fnBuscaPDVSInativos(), Function(Pdv) Pdv.Numeropdv = 5)
+        Assert.False(New sa_pdv_PDV.negPDV(1, "OUTRO").fnDefinePDV(5))
+    End Sub
+
+End Class
