@@ -76,4 +76,26 @@ Public Class CaixaNFCETests
         Assert.False(New sa_pdv_PDV.negPDV(1, "OUTRO").fnDefinePDV(5))
     End Sub
 
+    <Fact>
+    Public Sub Pendentes_de_contingencia_sao_as_notas_em_contingencia_ainda_nao_autorizadas_do_pdv()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, NFEMISS) Values (1, 650, '65')", False)
+
+        Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+        Dim fnNota = Function(p_intPdv As Integer, p_enmStatus As calnoTec.enm_StatusNFCE, p_strContingencia As String) _
+                         CInt(objNegocio.fnInserir(New calnoTec.basNFCE With {.Empresa = 1, .Numeropdv = p_intPdv, .Turno = 1, .Status = p_enmStatus, .Tipomovimento = 650,
+                                                                                .Contingencia = p_strContingencia, .Datainicio = "20261215", .Horainicio = "100000",
+                                                                                .Data = "20261215", .Hora = "100000", .Operador = "TESTE"}))
+        Dim intPendente As Integer = fnNota(9, calnoTec.enm_StatusNFCE.Contingencia, "SIM")
+        Dim intErro As Integer = fnNota(9, calnoTec.enm_StatusNFCE.Erro, "SIM")
+        fnNota(9, calnoTec.enm_StatusNFCE.Ok, "SIM")
+        fnNota(9, calnoTec.enm_StatusNFCE.Erro, "NAO")
+        fnNota(8, calnoTec.enm_StatusNFCE.Contingencia, "SIM")
+
+        Dim lstPendentes = objNegocio.fnConsultaPendencias(1, 9)
+        Assert.Equal({intPendente, intErro}.OrderBy(Function(Id) Id), lstPendentes.Select(Function(Nota) Nota.Id).OrderBy(Function(Id) Id))
+        Assert.True(objNegocio.fnVerificaExisteNotasContingencia(1, 9))
+        Assert.Equal(3, objNegocio.fnConsultaPendencias(1, 0).Count)
+    End Sub
+
 End Class
