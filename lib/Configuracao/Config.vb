@@ -26,8 +26,9 @@ Partial Public Module Config
     ''' </summary>
     Public Sub sbLimparConfig(p_intEmpresa As Integer, Optional p_strUsuario As String = Nothing)
         Try
-            Empresa = p_intEmpresa
-            If p_strUsuario IsNot Nothing Then Usuario = p_strUsuario
+            ' Company 0 and user "" (a screen opened while another holds the lock) keep the company and user in use.
+            If p_intEmpresa <> 0 Then Empresa = p_intEmpresa
+            If Not String.IsNullOrEmpty(p_strUsuario) Then Usuario = p_strUsuario
             SyncLock dicConfig
                 dicConfig.Clear()
             End SyncLock

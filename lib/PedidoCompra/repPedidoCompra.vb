@@ -16,9 +16,13 @@ Friend Module repPedidoCompra
 
     Friend Sub sbInserir(ByVal p_strTabela As String, ByVal p_objRegistro As Object, ByVal p_strColunas() As String)
         Dim objDados As New Dados
-        objDados.sbExecutaComando("INSERT INTO " & p_strTabela & " (" & String.Join(", ", p_strColunas) & ") VALUES (@" &
-                                  String.Join(", @", p_strColunas) & ")", fnParametros(p_objRegistro, p_strColunas))
-        objDados.sbFazCommit()
+        Try
+            objDados.sbExecutaComando("INSERT INTO " & p_strTabela & " (" & String.Join(", ", p_strColunas) & ") VALUES (@" &
+                                      String.Join(", @", p_strColunas) & ")", fnParametros(p_objRegistro, p_strColunas))
+            objDados.sbFazCommit()
+        Finally
+            objDados.sbFechaBanco()
+        End Try
     End Sub
 
     ''' <summary>Updates every column of the row found by p_strChave (columns of the record).</summary>
@@ -27,17 +31,24 @@ Friend Module repPedidoCompra
         Dim strSql As String = "UPDATE " & p_strTabela & " SET " &
             String.Join(", ", p_strColunas.Where(Function(c) Not p_strChave.Contains(c)).Select(Function(c) c & " = @" & c)) &
             " WHERE " & String.Join(" AND ", p_strChave.Select(Function(c) c & " = @" & c))
-        objDados.sbExecutaComando(strSql, fnParametros(p_objRegistro, p_strColunas))
-        objDados.sbFazCommit()
+        Try
+            objDados.sbExecutaComando(strSql, fnParametros(p_objRegistro, p_strColunas))
+            objDados.sbFazCommit()
+        Finally
+            objDados.sbFechaBanco()
+        End Try
     End Sub
 
     ''' <summary>The rows as records, Nothing when there is none.</summary>
     Friend Function fnConsulta(Of T As New)(ByVal p_strSql As String, ByVal p_dicParametros As Dictionary(Of String, Object), ByVal p_strColunas() As String) As T()
         Dim dsRetorno As DataSet
+        Dim objDados As New Dados
         Try
-            dsRetorno = New Dados().fnExecutaComando(p_strSql, p_dicParametros)
+            dsRetorno = objDados.fnExecutaComando(p_strSql, p_dicParametros)
         Catch ex As ExcecaoBancoDados When ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
             Return Nothing
+        Finally
+            objDados.sbFechaBanco()
         End Try
         Dim lstRegistros As New List(Of T)
         For Each dtrLinha As DataRow In dsRetorno.Tables(0).Rows

@@ -1,0 +1,100 @@
+Imports System.IO
+Imports BancoDados
+Imports Configuracao
+Imports XmlNFe
+
+''' <summary>
+''' The import of a supplier's NF-e XML of 021 on the SQL Server stand-in, in a database of its own created from
+''' database/ and brought to the last version by the 015 update, as at the program's start: the steps the importer
+''' screen's Confirmar runs through NegXmlNfe.
+''' </summary>
+Public Class NegXmlNfeTests
+
+    Private Const CHAVE As String = "35240199888777000166550010000012341000012345"
+
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "XmlNFe.Tests", Guid.NewGuid.ToString("N")))
+        Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
+        Config.IN_Banco = "Elroro"
+        Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
+        ' The validator reads its schemas from C:\Elroro\Schemas: here a schema that takes any nfeProc content. Mono looks
+        ' for that path by its literal name in the working folder (Exists) and reads it as C:/Elroro/Schemas (Load).
+        Dim strEsquema As String = "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema"" targetNamespace=""http://www.portalfiscal.inf.br/nfe"" elementFormDefault=""qualified"">{0}</xs:schema>"
+        Dim dicEsquemas As New Dictionary(Of String, String) From {{"leiauteNFe_v4.00.xsd", ""}, {"nfe_v4.00.xsd", ""},
+            {"procNFe_v4.00.xsd", "<xs:element name=""nfeProc""><xs:complexType><xs:sequence><xs:any processContents=""skip"" minOccurs=""0"" maxOccurs=""unbounded""/></xs:sequence><xs:attribute name=""versao"" type=""xs:string""/></xs:complexType></xs:element>"}}
+        Directory.CreateDirectory("C:\Elroro\Schemas\")
+        Directory.CreateDirectory("C:/Elroro/Schemas")
+        For Each objEsquema In dicEsquemas
+            File.WriteAllText("C:/Elroro/Schemas/" & objEsquema.Key, String.Format(strEsquema, objEsquema.Value))
+            If Path.DirectorySeparatorChar = "/"c AndAlso Not File.Exists("C:\Elroro\Schemas\" & objEsquema.Key) Then
+                File.Copy("C:/Elroro/Schemas/" & objEsquema.Key, "esquema.tmp", True)
+                File.Move("esquema.tmp", "C:\Elroro\Schemas\" & objEsquema.Key)
+            End If
+        Next
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("INSERT INTO TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF, INSCESTAD, UF) VALUES (1, 77, 'FORNECEDOR TESTE LTDA', '99888777000166', '111222333444', 'SP')")
+        ' The product 000123 of the company, which the supplier sells as its item F-100 (the association the screen keeps).
+        objDados.sbExecutaComando("INSERT INTO TBMAT (EMPRESA, CODITEM, DSCITEM, UNDITEM, GRPITEM, SITTRIB, PERCPRC2, PERCISEN, CODICMSS, CSTENTRADAPIS, CSTENTRADACOFINS) VALUES (1, '000123', 'PARAFUSO 10MM', 'UN', '01', 0, 0, 0, 0, '50', '50')")
+        objDados.sbExecutaComando("INSERT INTO TBMATEQ (EMPRESA, CODEQUIV, CODITEM, DSCITEM, UNDITEM, GRPITEM, QTDUND, TIPO, CODREF) VALUES (1, '000123', '000123', 'PARAFUSO 10MM', 'UN', '01', 1, 1, '')")
+        objDados.sbExecutaComando("INSERT INTO TBMATFO (EMPRESA, CODITEM, CODFORN, CODITEMFORN, CODEQUIVCOMP, UNIDADE, QTDUND) VALUES (1, '000123', 77, 'F-100', '000123', 'UN', 1)")
+        objDados.sbFazCommit()
+    End Sub
+
+    ''' <summary>A supplier's authorised NF-e with one item, sent to company 1 (CNPJ 11222333000181).</summary>
+    Private Shared Function fnNFe() As XDocument
+        Return XDocument.Parse(
+            "<nfeProc xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""4.00""><NFe><infNFe Id=""NFe" & CHAVE & """ versao=""4.00"">" &
+            "<ide><cUF>35</cUF><natOp>VENDA</natOp><mod>55</mod><serie>1</serie><nNF>1234</nNF><dhEmi>2024-01-15T10:00:00-03:00</dhEmi><tpNF>1</tpNF></ide>" &
+            "<emit><CNPJ>99888777000166</CNPJ><xNome>FORNECEDOR TESTE LTDA</xNome><enderEmit><xLgr>RUA B</xLgr><nro>1</nro><xBairro>CENTRO</xBairro><cMun>3550308</cMun><xMun>SAO PAULO</xMun><UF>SP</UF><CEP>01001000</CEP></enderEmit><IE>111222333444</IE><CRT>3</CRT></emit>" &
+            "<dest><CNPJ>11222333000181</CNPJ><xNome>EMPRESA EXEMPLO LTDA</xNome></dest>" &
+            "<det nItem=""1""><prod><cProd>F-100</cProd><cEAN>SEM GTIN</cEAN><xProd>PARAFUSO 10MM</xProd><NCM>73181500</NCM><CFOP>5102</CFOP><uCom>UN</uCom><qCom>10.0000</qCom><vUnCom>2.5000</vUnCom><vProd>25.00</vProd><cEANTrib>SEM GTIN</cEANTrib><uTrib>UN</uTrib><qTrib>10.0000</qTrib><vUnTrib>2.5000</vUnTrib></prod>" &
+            "<imposto><ICMS><ICMS00><orig>0</orig><CST>00</CST><modBC>3</modBC><vBC>25.00</vBC><pICMS>18.00</pICMS><vICMS>4.50</vICMS></ICMS00></ICMS><IPI><cEnq>999</cEnq><IPINT><CST>53</CST></IPINT></IPI>" &
+            "<PIS><PISAliq><CST>01</CST><vBC>25.00</vBC><pPIS>1.65</pPIS><vPIS>0.41</vPIS></PISAliq></PIS><COFINS><COFINSAliq><CST>01</CST><vBC>25.00</vBC><pCOFINS>7.60</pCOFINS><vCOFINS>1.90</vCOFINS></COFINSAliq></COFINS></imposto></det>" &
+            "<total><ICMSTot><vBC>25.00</vBC><vICMS>4.50</vICMS><vBCST>0.00</vBCST><vST>0.00</vST><vProd>25.00</vProd><vFrete>0.00</vFrete><vSeg>0.00</vSeg><vDesc>0.00</vDesc><vII>0.00</vII><vIPI>0.00</vIPI><vPIS>0.41</vPIS><vCOFINS>1.90</vCOFINS><vOutro>0.00</vOutro><vNF>25.00</vNF></ICMSTot></total>" &
+            "<transp><modFrete>9</modFrete></transp><cobr><dup><nDup>001</nDup><dVenc>2024-02-15</dVenc><vDup>25.00</vDup></dup></cobr></infNFe></NFe>" &
+            "<protNFe versao=""4.00""><infProt><tpAmb>1</tpAmb><chNFe>" & CHAVE & "</chNFe><dhRecbto>2024-01-15T10:05:00-03:00</dhRecbto><nProt>135240000000001</nProt><cStat>100</cStat></infProt></protNFe></nfeProc>")
+    End Function
+
+    <Fact>
+    Public Sub Importar_xml_grava_pedido_documento_e_xml_da_nota()
+        Dim objNegocio As New NegXmlNfe(1, "ADMIN")
+        Dim xmlNFe As XDocument = fnNFe()
+        Assert.True(objNegocio.fnVerificaEmpresa(xmlNFe))
+        Assert.Equal(77L, objNegocio.fnVerificaFornecedor(xmlNFe))
+        Dim objPedido As clsPedidoCompra = objNegocio.fnCriaPedido(xmlNFe, 1, 1, False, Nothing, False, "", 1)
+        ' Confirmar first shows the instalments screen, which gives back the instalments and their day counts.
+        ' (frmDuplicatas is Friend to the part, so it is created by its name).
+        Using frmParcelas As Form = CType(Activator.CreateInstance(GetType(NegXmlNfe).Assembly.GetType("XmlNFe.frmDuplicatas"),
+                                          1, "ADMIN", objPedido.Duplicatas, objPedido.Pedido.Valped, New Date(2024, 1, 15), objPedido.DuplicatasDt), Form)
+            Dim objTimer As New Timer With {.Interval = 300}
+            AddHandler objTimer.Tick, Sub()
+                                          objTimer.Stop()
+                                          CType(frmParcelas.Controls.Find("btSair", True).Single, Object).PerformClick()
+                                      End Sub
+            objTimer.Start()
+            frmParcelas.ShowDialog()
+            objTimer.Dispose()
+            objPedido.Duplicatas = CType(frmParcelas, Object).Duplicatas
+            objPedido.DuplicatasDt = CType(frmParcelas, Object).DuplicatasDt
+        End Using
+        Dim strRetorno As String = objNegocio.fnCriaPedidoDeCompra(objPedido, 0, Nothing)
+
+        Dim strNumPed As String = strRetorno.Split(","c)(0)
+        Dim objDados As New Dados
+        Dim dtrXml As DataRow = objDados.fnExecutaComando("SELECT NUMPED, SEQ, NUMNF, CODFC, STATUS FROM TBXMLNFE WHERE EMPRESA = 1 AND CHVNFE = '" & CHAVE & "'").Tables(0).Rows(0)
+        Assert.Equal(strNumPed, dtrXml("NUMPED").ToString)
+        Assert.Equal("1234", dtrXml("NUMNF").ToString.Trim)
+        Assert.Equal("77", dtrXml("CODFC").ToString)
+        Assert.Equal("0", dtrXml("STATUS").ToString.Trim)
+        Dim dtrItem As DataRow = objDados.fnExecutaComando("SELECT QTDMAT, VALUNIT, DSCMAT FROM TBPECIT WHERE EMPRESA = 1 AND NUMPED = " & strNumPed).Tables(0).Rows(0)
+        Assert.Equal(10.0, CDbl(dtrItem("QTDMAT")))
+        Assert.Equal(2.5, CDbl(dtrItem("VALUNIT")))
+        Dim dtrDoc As DataRow = objDados.fnExecutaComando("SELECT CODFC, NUMNF FROM TBDOC WHERE EMPRESA = 1 AND SEQ = " & dtrXml("SEQ").ToString).Tables(0).Rows(0)
+        Assert.Equal("77", dtrDoc("CODFC").ToString)
+        Dim dtrParcela As DataRow = objDados.fnExecutaComando("SELECT DATAPARC, VALPARC FROM TBCRE WHERE EMPRESA = 1 AND NUMPED = " & strNumPed).Tables(0).Rows(0)
+        Assert.Equal("20240215", dtrParcela("DATAPARC").ToString.Trim)
+        Assert.Equal(25.0, CDbl(dtrParcela("VALPARC")))
+        Assert.Equal(objNegocio.fnConsultaPedido(CHAVE).Trim, strNumPed)
+    End Sub
+
+End Class
