@@ -16,12 +16,18 @@ Public Class negProducaoLoteTests
         Config.IN_Banco = "Producao"
         Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
         Dim objDados As New Dados
-        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, OBRIGALOTE) Values (1, 'PC01', 'COMPUTADOR MONTADO', 0)")
-        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, OBRIGALOTE) Values (1, 'MEM01', 'MEMORIA 8GB', 0)")
-        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, OBRIGALOTE) Values (1, 'HD01', 'DISCO 1TB', 1)")
+        For Each objProduto In {Tuple.Create("PC01", "COMPUTADOR MONTADO", 0), Tuple.Create("MEM01", "MEMORIA 8GB", 0), Tuple.Create("HD01", "DISCO 1TB", 1)}
+            objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, OBRIGALOTE) Values (1, @CODITEM, @DSCITEM, @OBRIGALOTE)",
+                New Dictionary(Of String, Object) From {{"@CODITEM", fnCodigo(objProduto.Item1)}, {"@DSCITEM", objProduto.Item2}, {"@OBRIGALOTE", objProduto.Item3}})
+        Next
         objDados.sbFazCommit()
         objDados.sbFechaBanco()
     End Sub
+
+    ''' <summary>The code as 010's product register stores it: padded with zeros to IN_TamCodigoItem when IN_ZeroCodigoItem is "SIM".</summary>
+    Private Shared Function fnCodigo(ByVal p_strCodigo As String) As String
+        Return If(Config.IN_ZeroCodigoItem = "SIM", p_strCodigo.PadLeft(Config.IN_TamCodigoItem, "0"c), p_strCodigo)
+    End Function
 
     Private Shared Function fnValor(ByVal p_strComando As String) As Object
         Return New Dados().fnExecutaComando(p_strComando).Tables(0).Rows(0)(0)
@@ -66,9 +72,9 @@ Public Class negProducaoLoteTests
         Dim objRecarregado As New negProducaoLote(1, "TESTE")
         objRecarregado.sbCarregarLote(intLote)
         Dim objItens = objRecarregado.LoteCarregado.Itens.OrderBy(Function(i) i.Iditem).ToList
-        Assert.Equal({"HD01", "MEM01", "MEM01"}, objItens(0).Perifericos.Select(Function(p) p.Codmat.Trim).OrderBy(Function(c) c).ToArray)
-        Assert.Equal({"HD01", "MEM01"}, objItens(1).Perifericos.Select(Function(p) p.Codmat.Trim).OrderBy(Function(c) c).ToArray)
-        Assert.Equal("SIM", objItens(1).Perifericos.First(Function(p) p.Codmat.Trim = "HD01").Serializa.Trim)
+        Assert.Equal({fnCodigo("HD01"), fnCodigo("MEM01"), fnCodigo("MEM01")}, objItens(0).Perifericos.Select(Function(p) p.Codmat.Trim).OrderBy(Function(c) c).ToArray)
+        Assert.Equal({fnCodigo("HD01"), fnCodigo("MEM01")}, objItens(1).Perifericos.Select(Function(p) p.Codmat.Trim).OrderBy(Function(c) c).ToArray)
+        Assert.Equal("SIM", objItens(1).Perifericos.First(Function(p) p.Codmat.Trim = fnCodigo("HD01")).Serializa.Trim)
         Assert.Equal(2, objRecarregado.LoteCarregado.NaoDistribuidos.Count)
     End Sub
 
@@ -147,7 +153,7 @@ Public Class negProducaoLoteTests
         Dim strEtiquetas = Directory.GetFiles(strPasta).OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f)).ToList
         Assert.Equal(2, strEtiquetas.Count)
         For I = 0 To 1
-            Assert.Contains("^FDPC01^FS", strEtiquetas(I))
+            Assert.Contains("^FD" & fnCodigo("PC01") & "^FS", strEtiquetas(I))
             Assert.Contains("^FDDISCO 1TB^FS", strEtiquetas(I))
             Assert.Contains("^FDSN-000" & (I + 1) & "^FS", strEtiquetas(I))
         Next
