@@ -95,6 +95,22 @@ Public Class NegXmlNfeTests
         Assert.Equal("20240215", dtrParcela("DATAPARC").ToString.Trim)
         Assert.Equal(25.0, CDbl(dtrParcela("VALPARC")))
         Assert.Equal(objNegocio.fnConsultaPedido(CHAVE).Trim, strNumPed)
+
+        ' The search of imported notes (frmConsultaXml) finds it among the last year's notes in order.
+        Dim objAchados() As clsXmlNfeExibicao = objNegocio.fnBuscaXmlNfeExibicao(Format(Now.AddYears(-1), "yyyyMMdd"), Format(Now, "yyyyMMdd"),
+                                                                                 "", "", "", "", "", "", True, False, "", "")
+        Assert.Contains(objAchados, Function(x) x.Chave = CHAVE AndAlso x.NumPed.ToString = strNumPed AndAlso x.Status = "OK")
+    End Sub
+
+    <Fact>
+    Public Sub Nota_de_outro_destinatario_ou_de_fornecedor_nao_cadastrado_e_recusada()
+        Dim objNegocio As New NegXmlNfe(1, "ADMIN")
+        Dim xmlOutraEmpresa As XDocument = XDocument.Parse(fnNFe().ToString.Replace("<CNPJ>11222333000181</CNPJ>", "<CNPJ>55444333000122</CNPJ>"))
+        Assert.False(objNegocio.fnVerificaEmpresa(xmlOutraEmpresa))
+        Dim xmlOutroFornecedor As XDocument = XDocument.Parse(fnNFe().ToString.Replace("<CNPJ>99888777000166</CNPJ>", "<CNPJ>12345678000195</CNPJ>"))
+        Assert.Equal(0L, objNegocio.fnVerificaFornecedor(xmlOutroFornecedor))
+        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() objNegocio.fnCriaPedido(xmlOutroFornecedor, 1, 1, False, Nothing, False, "", 1))
+        Assert.Contains("Fornecedor não cadastrado", ex.Message)
     End Sub
 
 End Class
