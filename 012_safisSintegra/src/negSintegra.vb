@@ -30,11 +30,14 @@ Public Class negSintegra
     Public Sub New(ByVal p_Empresa As Integer, ByVal p_Usuario As String)
         Try
             ' The configuration is shared. Only when no lock is active does this instance reset it
-            ' for the given company and user and take the lock; otherwise it keeps the locked one.
+            ' for the given company and user and take the lock. Otherwise it clears it with
+            ' company 0 and an empty user.
             If Configuracao.Config.LockAtivo = False Then
                 Call Configuracao.Config.sbLimparConfig(p_Empresa, p_Usuario)
                 ' The returned lock value is kept in LockConfig.
                 LockConfig = Configuracao.Config.fnAtivarLock()
+            Else
+                Call Configuracao.Config.sbLimparConfig(0, "")
             End If
         Catch ex As Exception
             Throw ex
