@@ -98,8 +98,8 @@ Public Class negCFOP
     End Sub
 
     Private Shared Function fnEscolher(ByVal p_lstCFOPs As List(Of basCFOP)) As basCFOP
-        Using frmTela As New frmCapturaCFOP(p_lstCFOPs)
-            If frmTela.ShowDialog = DialogResult.OK Then Return frmTela.CFOP
+        Using frmTela As New sa_glo_Componentes.frmCapturaLista("CFOP", p_lstCFOPs, sa_glo_Componentes.frmCapturaLista.fnColuna("CFOP", "Codigo"), sa_glo_Componentes.frmCapturaLista.fnColuna("Descrição", "Descricao", True))
+            If frmTela.ShowDialog = DialogResult.OK Then Return CType(frmTela.ItemSelecionado, basCFOP)
         End Using
         Return Nothing
     End Function

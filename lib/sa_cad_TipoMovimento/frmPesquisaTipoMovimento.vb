@@ -3,17 +3,17 @@
 ''' or Nothing when the user leaves without choosing.
 ''' </summary>
 Public Class frmPesquisaTipoMovimento
-    Inherits frmCapturaTipoMovimento
+    Inherits sa_glo_Componentes.frmCapturaLista
 
     Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_blnCaptura As Boolean,
                    ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean)
-        MyBase.New(New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaCaptura(p_blnEntrada, p_blnSaida))
+        MyBase.New("Tipos de Movimento", New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaCaptura(p_blnEntrada, p_blnSaida), negTipoMovimento.fnColunasCaptura)
     End Sub
 
     Public ReadOnly Property TipoSelecionado As basTipoMovimento
         Get
             If DialogResult <> DialogResult.OK Then Return Nothing
-            Return TipoMovimento
+            Return CType(ItemSelecionado, basTipoMovimento)
         End Get
     End Property
 

@@ -77,9 +77,9 @@ Public Class negTipoMovimento
     ''' or Nothing when the user leaves without choosing.
     ''' </summary>
     Public Shared Function fnAbreTelaCapturaDevolucao(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_blnSaida As Boolean) As basTipoMovimento
-        Using frmTela As New frmCapturaTipoMovimento(New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaDevolucao(p_intEmpresa, p_blnSaida))
+        Using frmTela As sa_glo_Componentes.frmCapturaLista = fnTelaCaptura(New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaDevolucao(p_intEmpresa, p_blnSaida))
             If frmTela.ShowDialog() <> DialogResult.OK Then Return Nothing
-            Return frmTela.TipoMovimento
+            Return CType(frmTela.ItemSelecionado, basTipoMovimento)
         End Using
     End Function
 
@@ -126,9 +126,9 @@ Public Class negTipoMovimento
                                              ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean) As basTipoMovimento
         Try
             Dim lstTipos As List(Of basTipoMovimento) = New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaCaptura(p_blnEntrada, p_blnSaida)
-            Using frmTela As New frmCapturaTipoMovimento(lstTipos)
+            Using frmTela As sa_glo_Componentes.frmCapturaLista = fnTelaCaptura(lstTipos)
                 If frmTela.ShowDialog() <> DialogResult.OK Then Return Nothing
-                Return frmTela.TipoMovimento
+                Return CType(frmTela.ItemSelecionado, basTipoMovimento)
             End Using
         Catch ex As Exception
             Throw ex
@@ -140,13 +140,24 @@ Public Class negTipoMovimento
                                                      ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean) As List(Of basTipoMovimento)
         Try
             Dim lstTipos As List(Of basTipoMovimento) = New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaCaptura(p_blnEntrada, p_blnSaida)
-            Using frmTela As New frmCapturaTipoMovimento(lstTipos) With {.MultiplaSelecao = True}
+            Using frmTela As sa_glo_Componentes.frmCapturaLista = fnTelaCaptura(lstTipos)
+                frmTela.MultiplaSelecao = True
                 If frmTela.ShowDialog() <> DialogResult.OK Then Return New List(Of basTipoMovimento)
-                Return frmTela.TiposMovimento
+                Return frmTela.ItensSelecionados.Cast(Of basTipoMovimento).ToList
             End Using
         Catch ex As Exception
             Throw ex
         End Try
+    End Function
+
+    ''' <summary>The columns of the screen where the user picks movement types (double click, Enter or OK).</summary>
+    Friend Shared Function fnColunasCaptura() As DataGridViewColumn()
+        Return {sa_glo_Componentes.frmCapturaLista.fnColuna("Código", "Codigo"), sa_glo_Componentes.frmCapturaLista.fnColuna("E/S", "Flges"),
+                sa_glo_Componentes.frmCapturaLista.fnColuna("Modelo", "Nfemiss"), sa_glo_Componentes.frmCapturaLista.fnColuna("Tipo Doc.", "Tipodoc")}
+    End Function
+
+    Private Shared Function fnTelaCaptura(ByVal p_lstTipos As List(Of basTipoMovimento)) As sa_glo_Componentes.frmCapturaLista
+        Return New sa_glo_Componentes.frmCapturaLista("Tipos de Movimento", p_lstTipos, fnColunasCaptura)
     End Function
 
 End Class

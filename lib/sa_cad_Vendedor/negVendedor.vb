@@ -73,8 +73,8 @@ Public Class negVendedor
         Dim objNegocio As negVendedor = Nothing
         Try
             objNegocio = New negVendedor(p_intEmpresa, p_strUsuario)
-            Using frmTela As New frmConsultaVendedor(objNegocio.fnConsulta01(p_intEmpresa, 0))
-                If frmTela.ShowDialog = DialogResult.OK Then Return frmTela.Vendedor
+            Using frmTela As sa_glo_Componentes.frmCapturaLista = fnTelaConsulta(objNegocio.fnConsulta01(p_intEmpresa, 0))
+                If frmTela.ShowDialog = DialogResult.OK Then Return CType(frmTela.ItemSelecionado, basVendedor)
             End Using
             Return Nothing
         Catch ex As Exception
@@ -82,6 +82,11 @@ Public Class negVendedor
         Finally
             If objNegocio IsNot Nothing Then objNegocio.Dispose()
         End Try
+    End Function
+
+    ''' <summary>The screen where the user picks one seller from the list (double click, Enter or OK).</summary>
+    Public Shared Function fnTelaConsulta(ByVal p_lstVendedores As List(Of basVendedor)) As sa_glo_Componentes.frmCapturaLista
+        Return New sa_glo_Componentes.frmCapturaLista("Vendedores", p_lstVendedores, sa_glo_Componentes.frmCapturaLista.fnColuna("Código", "Codvend"), sa_glo_Componentes.frmCapturaLista.fnColuna("Nome", "Nome", True))
     End Function
 
 End Class

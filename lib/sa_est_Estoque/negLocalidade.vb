@@ -61,8 +61,9 @@ Public Class negLocalidade
         Dim objRepositorio As repLocalidade_SqlServer = Nothing
         Try
             objRepositorio = New repLocalidade_SqlServer
-            Using frmTela As New frmCapturaLocalidade(objRepositorio.fnConsulta(Config.Empresa, "", Nothing))
-                If frmTela.ShowDialog = DialogResult.OK Then Return frmTela.Localidade
+            Using frmTela As New sa_glo_Componentes.frmCapturaLista("Localidades", objRepositorio.fnConsulta(Config.Empresa, "", Nothing),
+                                                sa_glo_Componentes.frmCapturaLista.fnColuna("Código", "Codigo"), sa_glo_Componentes.frmCapturaLista.fnColuna("Descrição", "Descricao", True))
+                If frmTela.ShowDialog = DialogResult.OK Then Return CType(frmTela.ItemSelecionado, basLocalidade)
             End Using
             Return Nothing
         Catch ex As Exception

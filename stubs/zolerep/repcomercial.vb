@@ -17,10 +17,12 @@ Public Class repcomercial
             p_strNomeRepresentante = ""
             Dim lstRepresentantes As List(Of sa_cad_RepComercial.basRepComercial) = New sa_cad_RepComercial.negRepComercial(p_intEmpresa, p_strUsuario).
                 fnConsultaTodos().FindAll(Function(objRepresentante) objRepresentante.Empresa = p_intEmpresa)
-            Using frmTela As New frmConsultaRepComercial(lstRepresentantes)
-                If frmTela.ShowDialog() = DialogResult.OK AndAlso frmTela.Representante IsNot Nothing Then
-                    p_intCodRepresentante = frmTela.Representante.Codrepcom
-                    p_strNomeRepresentante = frmTela.Representante.Razsocial
+            Using frmTela As New sa_glo_Componentes.frmCapturaLista("Representantes comerciais", lstRepresentantes,
+                                                sa_glo_Componentes.frmCapturaLista.fnColuna("Código", "Codrepcom"), sa_glo_Componentes.frmCapturaLista.fnColuna("Razão social", "Razsocial", True))
+                If frmTela.ShowDialog() = DialogResult.OK AndAlso frmTela.ItemSelecionado IsNot Nothing Then
+                    Dim objRepresentante As sa_cad_RepComercial.basRepComercial = CType(frmTela.ItemSelecionado, sa_cad_RepComercial.basRepComercial)
+                    p_intCodRepresentante = objRepresentante.Codrepcom
+                    p_strNomeRepresentante = objRepresentante.Razsocial
                 End If
             End Using
         Catch ex As Exception

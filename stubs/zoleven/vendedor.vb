@@ -16,10 +16,11 @@ Public Class vendedor
             p_strNomeVendedor = ""
             p_intRetorno = 0
             Dim lstVendedores As List(Of sa_cad_Vendedor.basVendedor) = New sa_cad_Vendedor.negVendedor(p_intEmpresa, p_strUsuario).fnConsulta01(p_intEmpresa)
-            Using frmTela As New sa_cad_Vendedor.frmConsultaVendedor(lstVendedores)
-                If frmTela.ShowDialog() = DialogResult.OK AndAlso frmTela.Vendedor IsNot Nothing Then
-                    p_intCodVendedor = frmTela.Vendedor.Codvend
-                    p_strNomeVendedor = frmTela.Vendedor.Nome
+            Using frmTela As sa_glo_Componentes.frmCapturaLista = sa_cad_Vendedor.negVendedor.fnTelaConsulta(lstVendedores)
+                If frmTela.ShowDialog() = DialogResult.OK AndAlso frmTela.ItemSelecionado IsNot Nothing Then
+                    Dim objVendedor As sa_cad_Vendedor.basVendedor = CType(frmTela.ItemSelecionado, sa_cad_Vendedor.basVendedor)
+                    p_intCodVendedor = objVendedor.Codvend
+                    p_strNomeVendedor = objVendedor.Nome
                 End If
             End Using
         Catch ex As Exception

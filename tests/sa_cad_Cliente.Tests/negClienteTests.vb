@@ -297,7 +297,7 @@ Public Class negClienteTests
                                                                      strNome = frmManutencao.Controls.Find("txtNomeRepresentante", True).First.Text
                                                                      frmManutencao.Close()
                                                                  End Sub)
-                                         ElseIf frmTela.GetType.Name = "frmConsultaRepComercial" Then
+                                         ElseIf frmTela.GetType.Name = "frmCapturaLista" Then
                                              CType(frmTela.AcceptButton, Button).PerformClick()
                                          End If
                                      Next

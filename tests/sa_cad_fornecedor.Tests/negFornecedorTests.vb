@@ -108,7 +108,7 @@ Public Class negFornecedorTests
         Dim strComprador As String = Nothing
         sbNaTela(Sub() negFornecedor.sbChamaTelaManutencao(1, "ADMIN", objNegocio.fnConsultarFornecedor(1, intCodigo)),
                  Sub()
-                     Dim frmVendedores As Form = Application.OpenForms.OfType(Of sa_cad_Vendedor.frmConsultaVendedor).FirstOrDefault
+                     Dim frmVendedores As Form = Application.OpenForms.OfType(Of sa_glo_Componentes.frmCapturaLista).FirstOrDefault
                      Dim frmTela As Form = Application.OpenForms.OfType(Of fnChamaTelaCapturaUnico).FirstOrDefault
                      If frmVendedores IsNot Nothing Then
                          Dim grdVendedores As DataGridView = frmVendedores.Controls.OfType(Of DataGridView).Single
