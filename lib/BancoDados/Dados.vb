@@ -176,14 +176,7 @@ Public Class Dados
     Public Sub sbExecutaComando(ByVal p_strComando As String, ByVal p_dicParametros As Dictionary(Of String, Object))
         Try
             sbAbreTransacao()
-            Dim objComando As DbCommand = fnComando(p_strComando, objSubConexao.Conexao, objSubConexao.Transacao)
-            For Each objValor As KeyValuePair(Of String, Object) In p_dicParametros
-                Dim objParametro As DbParameter = objComando.CreateParameter
-                objParametro.ParameterName = objValor.Key
-                objParametro.Value = If(objValor.Value, DBNull.Value)
-                objComando.Parameters.Add(objParametro)
-            Next
-            objComando.ExecuteNonQuery()
+            fnComando(p_strComando, objSubConexao.Conexao, objSubConexao.Transacao, p_dicParametros).ExecuteNonQuery()
         Catch ex As Exception
             Throw fnExcecao(ex)
         End Try
@@ -195,13 +188,7 @@ Public Class Dados
         Try
             sbAbreTransacao()
             Dim objAdaptador As DbDataAdapter = objFabrica.CreateDataAdapter
-            objAdaptador.SelectCommand = fnComando(p_strComando, objSubConexao.Conexao, objSubConexao.Transacao)
-            For Each objValor As KeyValuePair(Of String, Object) In p_dicParametros
-                Dim objParametro As DbParameter = objAdaptador.SelectCommand.CreateParameter
-                objParametro.ParameterName = objValor.Key
-                objParametro.Value = If(objValor.Value, DBNull.Value)
-                objAdaptador.SelectCommand.Parameters.Add(objParametro)
-            Next
+            objAdaptador.SelectCommand = fnComando(p_strComando, objSubConexao.Conexao, objSubConexao.Transacao, p_dicParametros)
             objAdaptador.Fill(dsRetorno)
         Catch ex As Exception
             Throw fnExcecao(ex)
@@ -212,10 +199,20 @@ Public Class Dados
         Return dsRetorno
     End Function
 
-    Private Function fnComando(ByVal p_strComando As String, ByVal p_objConexao As DbConnection, ByVal p_objTransacao As DbTransaction) As DbCommand
+    ''' <summary>The command on the connection and transaction given, with the values as parameters (name: @X).</summary>
+    Private Function fnComando(ByVal p_strComando As String, ByVal p_objConexao As DbConnection, ByVal p_objTransacao As DbTransaction,
+                               Optional ByVal p_dicParametros As Dictionary(Of String, Object) = Nothing) As DbCommand
         Dim objComando As DbCommand = p_objConexao.CreateCommand
         objComando.CommandText = p_strComando
         objComando.Transaction = p_objTransacao
+        If p_dicParametros IsNot Nothing Then
+            For Each objValor As KeyValuePair(Of String, Object) In p_dicParametros
+                Dim objParametro As DbParameter = objComando.CreateParameter
+                objParametro.ParameterName = objValor.Key
+                objParametro.Value = If(objValor.Value, DBNull.Value)
+                objComando.Parameters.Add(objParametro)
+            Next
+        End If
         Return objComando
     End Function
 
