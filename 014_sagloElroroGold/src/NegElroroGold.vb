@@ -609,6 +609,8 @@ Public Class negElroroGold
                     Call fnChamaDll("sa_pdv_Relatorio", "negCaixaDetalhadoNFCE", "sbAbreTelaCaixaDetalhadoNFCE").sbAbreTelaCaixaDetalhadoNFCE(Empresa, Usuario)
                 Case "MNU_FATURAMENTONFCE"
                     Call fnChamaDll("sa_pdv_Relatorio", "negFaturamento", "sbAbreTelaRelatorios", False).sbAbreTelaRelatorios(Empresa, Usuario)
+                Case "MNU_MOVIMENTACAOCAIXA"
+                    Call fnChamaDll("sa_pdv_Relatorio", "negMovimentacaoCaixa", "sbAbreTelaMovimentacaoCaixa", False).sbAbreTelaMovimentacaoCaixa(Empresa, Usuario)
                 Case "MNU_RELMAPARESUMO"
                     Call fnChamaDll("sa_pdv_ReducaoZCupom", "negRelatorioMapaResumo", "sbAbreTelaRelatorioMapaResumo").sbAbreTelaRelatorioMapaResumo(Empresa, Usuario)
                 Case "MNU_RELATORIODINAMICO"

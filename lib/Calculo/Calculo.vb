@@ -1,7 +1,9 @@
 ''' <summary>
 ''' The tax calculation of one item sent as an ENTRADATRIBUTACAO XML. It works out the item's values (unit value
-''' and total: value x quantity + freight + insurance + addition - discount) and the taxes of the company's
-''' first taxation (SATBFIS_TRIBUTACAO); with none the taxes are zero.
+''' and total: value x quantity + freight + insurance + addition - discount) and the taxes of the taxation
+''' (SATBFIS_TRIBUTACAO) of the item's situation: of the situations of the operation bound to the product whose
+''' CFOPs hold the item's CFOP (or that name none), the one of highest score; else the operation's default
+''' situation. With no taxation the taxes are zero.
 ''' </summary>
 Public Class Calculo
 
@@ -16,7 +18,14 @@ Public Class Calculo
                           End Function
             Dim decUnitario As Decimal = fnValor("VALORUNITARIO")
             Dim decTotal As Decimal = Math.Round(decUnitario * fnValor("QUANTIDADE") + fnValor("FRETE") + fnValor("SEGURO") + fnValor("ACRESCIMO") - fnValor("DESCONTO"), 2)
-            Dim objTributacao As basTributacao = New negTributacao().fnConsultaEmpresa(p_intEmpresa).FirstOrDefault
+            Dim strOperacao As String = If(xmlEntrada.Root.Element("OPERACAO")?.Value, "").Trim
+            Dim strCfop As String = New String(If(xmlEntrada.Root.Element("CFOP")?.Value, "").Where(Function(c) Char.IsDigit(c)).ToArray)
+            Dim objNegocioSituacao As negSituacao = negSituacao.fnCriarInstancia(p_intEmpresa, p_strUsuario)
+            Dim objSituacao As basSituacaoExtendido = (From Situacao In objNegocioSituacao.fnConsultaProdutoExtendido(p_intEmpresa, strOperacao, If(xmlEntrada.Root.Element("CODIGOPRODUTO")?.Value, ""))
+                                                       Where Situacao.Cfops = "" OrElse Situacao.Cfops.Replace(".", "").Split(","c).Contains(strCfop)
+                                                       Order By Situacao.Pontuacao Descending).FirstOrDefault
+            If objSituacao Is Nothing Then objSituacao = objNegocioSituacao.fnConsultaPadraoExtendido(strOperacao)
+            Dim objTributacao As basTributacao = New negTributacao().fnConsultaEmpresa(p_intEmpresa).FirstOrDefault(Function(Tributacao) Tributacao.Id_tributacao = objSituacao.Id_tributacao)
             If objTributacao Is Nothing Then objTributacao = New basTributacao
             Dim fnImposto = Function(p_decAliquota As Decimal) Math.Round(decTotal * p_decAliquota / 100, 2)
             Dim fnTexto = Function(p_decValor As Decimal) p_decValor.ToString(Globalization.CultureInfo.InvariantCulture)

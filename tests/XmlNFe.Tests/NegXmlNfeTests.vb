@@ -113,4 +113,30 @@ Public Class NegXmlNfeTests
         Assert.Contains("Fornecedor não cadastrado", ex.Message)
     End Sub
 
+    <Fact>
+    Public Sub Calculo_do_item_usa_a_tributacao_da_situacao_do_produto_e_do_cfop()
+        Dim objDados As New Dados
+        ' Taxations with ICMS 12, 18 and 7%; situations (id, taxation, default, score, CFOP): 1 is the entries' default,
+        ' 2 (CFOP 1102) and 3 (any CFOP) are bound to the product 000123.
+        For Each objLinha In {New Object() {1, 12}, New Object() {2, 18}, New Object() {3, 7}}
+            objDados.sbExecutaComando("INSERT INTO SATBFIS_TRIBUTACAO (EMPRESA, ID_TRIBUTACAO, DESCRICAO, TIPO, ALIQUOTA_ICMS) VALUES (1, @ID, 'ICMS', 'ENT', @ICMS)",
+                                      New Dictionary(Of String, Object) From {{"@ID", objLinha(0)}, {"@ICMS", objLinha(1)}})
+        Next
+        For Each objLinha In {New Object() {1, 1, "SIM", 0, ""}, New Object() {2, 2, "NAO", 5, "1102"}, New Object() {3, 3, "NAO", 1, ""}}
+            Dim dicSituacao As New Dictionary(Of String, Object) From {{"@ID", objLinha(0)}, {"@TRIB", objLinha(1)}, {"@PADRAO", objLinha(2)}, {"@PONTOS", objLinha(3)}, {"@CFOP", objLinha(4)}}
+            objDados.sbExecutaComando("INSERT INTO SATBFIS_SITUACAO (EMPRESA, ID_SITUACAO, ID_TRIBUTACAO, DESCRICAO, OPERACAO, PADRAO, PONTUACAO) VALUES (1, @ID, @TRIB, 'ENTRADA', 'ENT', @PADRAO, @PONTOS)", dicSituacao)
+            If objLinha(0) > 1 Then objDados.sbExecutaComando("INSERT INTO SATBFIS_MATERIAL_SITUACAO (EMPRESA, ID_SITUACAO, CODPRODUTO, NCM) VALUES (1, @ID, '000123', '')", dicSituacao)
+            If objLinha(4) <> "" Then objDados.sbExecutaComando("INSERT INTO SATBFIS_CFOP_SITUACAO (EMPRESA, ID_SITUACAO, CFOP, TIPO) VALUES (1, @ID, @CFOP, 1)", dicSituacao)
+        Next
+        objDados.sbFazCommit()
+        Dim fnIcms = Function(p_strProduto As String, p_strCfop As String) Decimal.Parse(XDocument.Parse(New Calculo.Calculo().fnCalc_Tributacao(1, "ADMIN",
+            <ENTRADATRIBUTACAO><OPERACAO>ENT</OPERACAO><CODIGOPRODUTO><%= p_strProduto %></CODIGOPRODUTO><VALORES><VALORUNITARIO>2.5</VALORUNITARIO><QUANTIDADE>10</QUANTIDADE></VALORES><CFOP><%= p_strCfop %></CFOP></ENTRADATRIBUTACAO>.ToString)).
+            Descendants("VALORICMS").Single.Value, Globalization.CultureInfo.InvariantCulture)
+
+        ' The item's 25,00 at the rate of the product's situation of highest score that takes its CFOP, else the default.
+        Assert.Equal(4.5D, fnIcms("000123", "1.102"))
+        Assert.Equal(1.75D, fnIcms("000123", "5949"))
+        Assert.Equal(3D, fnIcms("000999", "1102"))
+    End Sub
+
 End Class

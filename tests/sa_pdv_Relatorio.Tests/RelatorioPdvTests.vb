@@ -153,13 +153,15 @@ Public Class RelatorioPdvTests
     End Sub
 
     <Fact>
-    Public Sub Movimentacao_de_caixa_totaliza_e_imprime_o_fechamento()
+    Public Sub Menu_movimentacao_de_caixa_totaliza_e_imprime_o_fechamento()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
         Dim lstFormas As New List(Of String)
         Dim strLiquido As String = ""
         Dim strATransportar As String = ""
         Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
 
-        fnNaTela(Sub() negMovimentacaoCaixa.sbAbreTelaMovimentacaoCaixa(1, "ADMIN"),
+        fnNaTela(Sub() objNegocio.sbChamaMenu("MNU_MOVIMENTACAOCAIXA"),
                  Sub(frmTela)
                      Select Case frmTela.GetType.FullName
                          Case "sa_pdv_Relatorio.frmFiltroCaixas"
@@ -168,7 +170,7 @@ Public Class RelatorioPdvTests
                          Case "sa_pdv_Relatorio.frmMovimentacaoCaixas"
                              CType(frmTela.Controls.Find("btnPesquisarMovimentos", True).First, Button).PerformClick()
                              For Each objLinha As DataGridViewRow In CType(frmTela.Controls.Find("grdMovimentacaoCaixas", True).First, DataGridView).Rows
-                                 lstFormas.Add(CType(objLinha.DataBoundItem, basMovimentacaoCaixa).Descicao & " " & CType(objLinha.DataBoundItem, basMovimentacaoCaixa).Valor)
+                                 lstFormas.Add(objLinha.DataBoundItem.Descicao & " " & objLinha.DataBoundItem.Valor)
                              Next
                              strLiquido = frmTela.Controls.Find("txtTotalValorLiquido", True).First.Text
                              strATransportar = frmTela.Controls.Find("txtTotalValorATransportar", True).First.Text
