@@ -25,8 +25,7 @@ Public Class Calculo
                                                        Where Situacao.Cfops = "" OrElse Situacao.Cfops.Replace(".", "").Split(","c).Contains(strCfop)
                                                        Order By Situacao.Pontuacao Descending).FirstOrDefault
             If objSituacao Is Nothing Then objSituacao = objNegocioSituacao.fnConsultaPadraoExtendido(strOperacao)
-            Dim objTributacao As basTributacao = New negTributacao().fnConsultaEmpresa(p_intEmpresa).FirstOrDefault(Function(Tributacao) Tributacao.Id_tributacao = objSituacao.Id_tributacao)
-            If objTributacao Is Nothing Then objTributacao = New basTributacao
+            Dim objTributacao As basTributacao = objNegocioSituacao.NegocioTributacao.fnConsultaUnico(p_intEmpresa, objSituacao.Id_tributacao)
             Dim fnImposto = Function(p_decAliquota As Decimal) Math.Round(decTotal * p_decAliquota / 100, 2)
             Dim fnTexto = Function(p_decValor As Decimal) p_decValor.ToString(Globalization.CultureInfo.InvariantCulture)
             Dim xmlSaida As New XDocument(
