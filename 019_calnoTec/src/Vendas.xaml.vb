@@ -29,7 +29,6 @@ Partial Public Class frmVenda
 
 
 #Region "Variáveis"
-    Private negSeguranca As negSeguranca
     Dim StrCaminhoLogo As String
     Private objNegRecebimento As negRecebimento
     Private enmModoTela As enm_ModoTela
@@ -181,7 +180,7 @@ Partial Public Class frmVenda
 
 #Region "TELaCupom"
 
-            telaDevolucao = sa_log_Documento.negDocumento.fnAbreTelaDevolucao(Configuracao.Config.Empresa, Configuracao.Config.Usuario, blnMensagem:=False, blnConsultaItens:=True)
+            telaDevolucao = sa_log_Documento.negDocumento.fnAbreTelaDevolucao(Configuracao.Config.Empresa, Configuracao.Config.Usuario, blnEntrada:=False, p_telaNfce:=True)
 
             objFor = objNegFOr.fnConsultarFornecedor(Configuracao.Config.Empresa, telaDevolucao.Codfc)
 

@@ -14,17 +14,9 @@ Imports sa_pdv_Recebimento
 Partial Public Class frmVenda
     Inherits UserControl
 
-#Region "Controles"
-    Friend WithEvents grdDescricao As System.Windows.Controls.Grid
-    Friend WithEvents grdDivisoriaCentral As System.Windows.Controls.Grid
-    Friend WithEvents lblCliente As System.Windows.Controls.Label
-    Friend WithEvents stkItens As System.Windows.Controls.StackPanel
-#End Region
 
 #Region "Atributos privados"
-    Private Property objNegocio As negNFCE
-    Private Property objTelaRecebimento As sa_pdv_Recebimento.frmRecebimento
-    Private Property objTelaPedido As calnoTec.d
+    Private WithEvents objTelaRecebimento As sa_pdv_Recebimento.frmRecebimento
     Private objTotalTroco As uscTotalTroco
     Private objTarjaRecebimentoLinha As uscTarjaVazia
     Private objTarjaRecebimentos As List(Of uscTarjaPagamento)
@@ -214,7 +206,7 @@ Partial Public Class frmVenda
                 ' The change row takes the sequence after the last cash transaction, so the list
                 ' must not be empty here. It is recorded as operation "C", with the rounded change
                 ' as its value.
-                objNota.Transacoes.Add(New basCaixa() With {.Empresa = objNota.Empresa, .Numeropdv = objNota.Numeropdv, .Turno = objNota.Turno, .Sequencial = objNota.Transacoes.Last.Sequencial + 1, .Data = Globais.fnConverterData(Now), .Hora = Globais.fnConverterHora(Now), .Id = objNota.Id_caixa, .Tipotransacao = TiposRecebimento.Dinheiro, .Valortransacao = Globais.fnArredondar(p_objRecebimento.Troco), .Descricao = "TROCO", .Operacao = "C", .Codigotransacao = 0})
+                objNota.Transacoes.Add(New basCaixa() With {.Empresa = objNota.Empresa, .Numeropdv = objNota.Numeropdv, .Turno = objNota.Turno, .Sequencial = objNota.Transacoes.Last.Sequencial + 1, .Data = Globais.fnConverterData(Now), .Hora = Globais.fnConverterHora(Now), .Id = objNota.Id_caixa, .Tipotransacao = enmTipoTransacao.Troco, .Valortransacao = Globais.fnArredondar(p_objRecebimento.Troco), .Descricao = "TROCO", .Operacao = "C", .Codigotransacao = 0})
                 objCaixa.fnPersistir(objNota.Transacoes.Last)
             End If
 
@@ -300,7 +292,7 @@ Partial Public Class frmVenda
             If blnCarregarPedido Then
                 sbMudaModoTela(enm_ModoTela.Espera, True)
 
-                objTelaPedido = New calnoTec.d(Config.Empresa, Config.Usuario, True)
+                objTelaPedido = New frmPedido(Config.Empresa, Config.Usuario, True)
                 objTelaPedido.Margin = New Thickness(2)
                 objTelaPedido.SetValue(Grid.ColumnProperty, 0)
 

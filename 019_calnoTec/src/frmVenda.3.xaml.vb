@@ -25,10 +25,7 @@ Partial Public Class frmVenda
     Inherits System.Windows.Controls.UserControl
 
 #Region "Propriedades Globais"
-    Private Property objNegocio As negNFCE
-    Private Property objTelaPedido As frmPesquisaPedido
-    Private Property objListaItens As List(Of uscTarjaProduto)
-    Private Property objListaDescontos As List(Of uscTarjaDesconto)
+    Private WithEvents objTelaPedido As frmPedido
     Dim blnPrecoSolicitado As Boolean
     ''' <summary>
     ''' This holds the product captured in price-edit mode until blnSetaProduto says it must be
@@ -37,15 +34,6 @@ Partial Public Class frmVenda
     Dim objAuxProduto As basProdutoCompleto
     Private objNegTipoMovimento As negTipoMovimento
     Private objNegocioProduto As negProduto
-
-    Friend WithEvents grdCodigoProduto As System.Windows.Controls.Grid
-
-    Friend WithEvents grdValorProduto As System.Windows.Controls.Grid
-
-    Friend WithEvents lblVendedor As System.Windows.Controls.Label
-
-    Friend WithEvents scrItens As System.Windows.Controls.ScrollViewer
-
 #End Region
 #Region "Seq;enciamento"
     Private Sub sbCapturarPedido()

@@ -48,9 +48,6 @@ Partial Public Class frmVenda
 
 #Region " Objetos "
 
-    Private Property objNegocio As negNFCE
-    Private Property objListaItens As List(Of uscTarjaProduto)
-    Private Property objListaDescontos As List(Of uscTarjaDesconto)
 #End Region
 
 #Region " Metodos Privados "

@@ -60,18 +60,6 @@ Partial Public Class frmVenda
 
     Dim blnSetaProduto As Boolean
 
-    Friend WithEvents stkBotoes As System.Windows.Controls.WrapPanel
-
-    Friend WithEvents txtDescricao As System.Windows.Controls.TextBlock
-
-    Friend WithEvents txtCodigo As System.Windows.Controls.TextBox
-
-    Friend WithEvents txtQuantidade As System.Windows.Controls.TextBox
-
-    Friend WithEvents txtValor As System.Windows.Controls.TextBox
-
-    Friend WithEvents imgProduto As System.Windows.Controls.Image
-
 #End Region
 
 #Region "Eventos"
@@ -542,7 +530,7 @@ Partial Public Class frmVenda
 
     End Function
 
-    Public Delegate Sub evStatusServicoEventHandler(p_enmStatusServico As enm_statusServico)
+    Public Delegate Sub evStatusServicoEventHandler(sender As Object, p_blnServicoAtivo As Boolean, p_blnContingencia As Boolean)
 
     Private Sub sbInformarCpfCnpf()
 

@@ -6,6 +6,7 @@ Public Class basTipoMovimentoExtendido
     Inherits basTipoMovimento
 
     Public Property CFOP As New List(Of basTipoMovimentoCFOP)
+    Public Property Observacoes As New List(Of basTipoMovimentoObservacao)
 
     Public Sub New()
     End Sub

@@ -42,7 +42,7 @@ Public Class negTipoMovimento
     End Function
 
     ''' <summary>
-    ''' The company's movement type with the code and the CFOPs tied to it (active rows of SATBGLD_REL_TPMOV_CFOP), or
+    ''' The company's movement type with the code and the CFOPs tied to it (active rows of SATBGLD_REL_TPMOV_CFOP) and its active observations (TBOBS), or
     ''' Nothing when there is no such type.
     ''' </summary>
     Public Function fnConsultaTipoMovimentoExtendido(ByVal p_intEmpresa As Integer, ByVal p_intTpmov As Integer) As basTipoMovimentoExtendido
@@ -54,6 +54,14 @@ Public Class negTipoMovimento
             For Each objLinha As DataRow In objDados.fnExecutaComando("Select CFOP From SATBGLD_REL_TPMOV_CFOP Where EMPRESA = @Empresa And TPMOV = @Tpmov And IsNull(STATUS, 0) = 0",
                                                                        New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}, {"@Tpmov", p_intTpmov}}).Tables(0).Rows
                 objRetorno.CFOP.Add(New basTipoMovimentoCFOP With {.Cfop = CInt(objLinha("CFOP"))})
+            Next
+        Catch ex As ExcecaoBancoDados
+            If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw
+        End Try
+        Try
+            For Each objLinha As DataRow In objDados.fnExecutaComando("Select OBS From TBOBS Where EMPRESA = @Empresa And TPMOV = @Tpmov And IsNull(STATUS, 0) = 0 Order By CODIGO",
+                                                                       New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}, {"@Tpmov", p_intTpmov.ToString}}).Tables(0).Rows
+                objRetorno.Observacoes.Add(New basTipoMovimentoObservacao With {.Obs = objLinha("OBS").ToString})
             Next
         Catch ex As ExcecaoBancoDados
             If ex.Codigo <> ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw

@@ -74,6 +74,11 @@ Public Module Globais
         Return CDbl(Math.Round(CDec(fnToDbl(p_objValor)), p_intCasas, MidpointRounding.AwayFromZero))
     End Function
 
+    ''' <summary>A altura que mantém a proporção de uma imagem de p_dblLargura por p_dblAltura mostrada com p_dblNovaLargura.</summary>
+    Public Function fnAlturaProprocional(p_dblLargura As Double, p_dblNovaLargura As Double, p_dblAltura As Double) As Double
+        Return p_dblAltura * p_dblNovaLargura / p_dblLargura
+    End Function
+
 #End Region
 
 #Region "Datas e horas"
