@@ -3,8 +3,8 @@ Imports System.Windows.Controls
 
 ''' <summary>
 ''' The window of the point of sale (negNFCE.sbAbreTelaNFCE): it takes a terminal for this machine (frmPDV) and hosts
-''' the sale screen in its frame. The sale screen (frmVenda) is not built yet (see calnoTec.vbproj), so the frame shows
-''' the terminal taken and its shift.
+''' the sale screen (frmVenda) of that terminal in its frame; the title tells the terminal, its shift and the state of
+''' the NFC-e service the sale screen reports.
 ''' </summary>
 Public Class frmPrincipal
     Inherits Window
@@ -34,12 +34,31 @@ Public Class frmPrincipal
                 Close()
                 Exit Sub
             End If
-            grdConteudo.Children.Add(New TextBlock With {.Text = "PDV " & objNegPdv.PdvSelecionado.Numeropdv & " - Turno " & objNegPdv.PdvSelecionado.Turno,
-                                                         .HorizontalAlignment = HorizontalAlignment.Center, .VerticalAlignment = VerticalAlignment.Center, .FontSize = 24})
+            Title = "NFC-e - PDV " & objNegPdv.PdvSelecionado.Numeropdv & " - Turno " & objNegPdv.PdvSelecionado.Turno
+            Dim objVenda As New frmVenda(objNegPdv)
+            AddHandler objVenda.evBtnSair, AddressOf Close
+            AddHandler objVenda.evStatusServico, AddressOf objVenda_evStatusServico
+            AddHandler objVenda.Loaded, AddressOf objVenda_Loaded
+            grdConteudo.Children.Add(objVenda)
         Catch ex As Exception
             sa_glo_Componentes.MostraMsg.sbMsgErro("Erro ao abrir o PDV.", ex, Configuracao.Config.Usuario)
             Close()
         End Try
+    End Sub
+
+    Private Sub objVenda_Loaded(sender As Object, e As RoutedEventArgs)
+        Try
+            RemoveHandler CType(sender, frmVenda).Loaded, AddressOf objVenda_Loaded
+            CType(sender, frmVenda).sbCarregaTela()
+        Catch ex As Exception
+            sa_glo_Componentes.MostraMsg.sbMsgErro("Erro ao abrir o PDV.", ex, Configuracao.Config.Usuario)
+            Close()
+        End Try
+    End Sub
+
+    Private Sub objVenda_evStatusServico(sender As Object, p_blnServicoAtivo As Boolean, p_blnContingencia As Boolean)
+        Title = "NFC-e - PDV " & objNegPdv.PdvSelecionado.Numeropdv & " - Turno " & objNegPdv.PdvSelecionado.Turno &
+                If(p_blnContingencia, " - Contingência", If(p_blnServicoAtivo, " - Serviço online", " - Serviço offline"))
     End Sub
 
 End Class
