@@ -5,7 +5,8 @@ Imports sa_pdv_Recebimento
 
 ''' <summary>
 ''' The point of sale's jobs that run without its WPF screens, on the SQL Server stand-in: the till's balance that the
-''' supply and withdrawal screens work from, the terminal a machine takes, and the NFC-e a sale opens and its items.
+''' supply and withdrawal screens work from, the terminal a machine takes, and a sale as the sale screen rings it up
+''' (items by code, discount, cancelled item, payment with change).
 ''' </summary>
 Public Class CaixaNFCETests
 
@@ -39,27 +40,79 @@ Public Class CaixaNFCETests
     End Sub
 
     <Fact>
-    Public Sub Nota_aberta_no_pdv_guarda_seus_itens_e_e_lida_de_volta()
+    Public Sub Venda_no_pdv_inclui_itens_por_codigo_da_desconto_cancela_item_e_e_paga_com_troco()
         Dim objDados As New Dados
         objDados.sbExecutaComando("Insert Into SATBPDV_PDV (EMPRESA, NUMEROPDV, DESCRICAO, STATUS, ULTIMAATIVIDADE, MENSAGEM, DATAINCLUSAO, HORAINCLUSAO, OPERADOR, TURNO, STATUS_TURNO)" &
                                   " Values (1, 3, 'PDV 3', 'INATIVO', GETDATE(), '', '20261215', '100000', 'TESTE', 2, 'ABERTO')", False)
+        For Each strCodigo As String In {"000077", "000078"}
+            objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, UNDITEM, QTDITATU, PRCITEM, SITTRIB, NATUREZAPROD) Values (1, '" & strCodigo & "', 'PRODUTO " & strCodigo & "', 'UN', 50, 2.5, '0', 0)", False)
+            objDados.sbExecutaComando("Insert Into TBMATEQ (EMPRESA, CODEQUIV, CODITEM, TIPO, UNDITEM, QTDUND, VALOR, DSCITEM, DISPON, DTIPROM, DTFPROM, PRCPROM, QTDATACADO, PERCVALATACADO)" &
+                                      " Values (1, '" & strCodigo & "', '" & strCodigo & "', 1, 'UN', 1, 2.5, 'PRODUTO " & strCodigo & "', 0, '', '', 0, 0, 0)", False)
+        Next
 
+        ' As the sale screen does: the product of the code typed (padded to the code size), the note opened for the
+        ' first item, each item added as it is rung up (sbIncluirProduto), then a discount and a cancelled item.
         Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
         Dim objNota As calnoTec.basNFCEExtendida = objNegocio.fnIniciaNota(3)
         Assert.NotEqual(0, objNota.Id)
         Assert.Equal(2, objNota.Turno)
+        For Each strCodigo As String In {"77", "78"}
+            Dim objProduto = objNegocio.fnBuscaEquivalencia(strCodigo)
+            objNota.Itens.Add(New calnoTec.basNFCEITEM With {.Empresa = 1, .Id_nfce = objNota.Id, .Numeropdv = 3, .Sequencia = objNota.Itens.Count + 1, .Status = "OK",
+                                                             .Codmat = objProduto.Equivalencias.First.Coditem, .Codequiv = objProduto.Equivalencias.First.Codequiv,
+                                                             .Descricao = objProduto.Equivalencias.First.Dscitem, .Unidade = objProduto.Equivalencias.First.Unditem,
+                                                             .Quantidade = 4, .Valorunitario = objProduto.Equivalencias.First.Valor, .Valortotal = 10, .Valorfinal = 10,
+                                                             .CFOP = objNegocio.fnVerificaCFOPItem(objProduto)})
+            objNegocio.sbAdicionaItem(objNota.Itens.Last)
+        Next
+        objNota.Itens(0).Valordesconto = 1.5
+        objNota.Itens(0).Valorfinal = 8.5
+        objNegocio.sbAtualizaItem(objNota.Itens(0))
+        objNota.Itens(1).Status = "CANC"
+        objNegocio.sbAtualizaItem(objNota.Itens(1))
+        objNota.Valorprodutos = 10
+        objNota.Valordesconto = 1.5
+        objNota.Valortotal = 8.5
+        objNegocio.sbAlterar(objNota)
 
-        objNota.Itens = New List(Of calnoTec.basNFCEITEM) From {
-            New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 3, .Sequencia = 1, .Codequiv = "P1", .Codmat = "P1", .Descricao = "PRODUTO 1",
-                                            .Quantidade = 2, .Valorunitario = 5, .Valortotal = 10, .Valorfinal = 10, .Status = "OK"}}
-        objNota.Valortotal = 10
+        ' Paid with 20 in cash: the payment screen writes it to the till under the note, and the change comes back.
+        Dim objRetorno As clsRecebimentoRetorno = New negRecebimento(1).fnReceber(3, objNota.Id, 8.5, True,
+            New List(Of basCaixa) From {New basCaixa With {.Tipotransacao = "5", .Descricao = "DINHEIRO", .Valortransacao = 20}})
+        Assert.Equal(11.5, objRetorno.Troco)
+        objNota.Id_caixa = objRetorno.IdCaixa
+        objNota.Transacoes = objRetorno.Transacoes
+        objNota.Status = calnoTec.enm_StatusNFCE.PagamentoConfirmado
+        Dim objCaixa As New negCAIXA(1, "TESTE")
+        objNota.Transacoes.Add(New basCaixa With {.Empresa = 1, .Numeropdv = 3, .Turno = 2, .Sequencial = objNota.Transacoes.Last.Sequencial + 1, .Id = objNota.Id_caixa,
+                                                  .Tipotransacao = basCaixa.enmTipoTransacao.Troco, .Valortransacao = objRetorno.Troco, .Descricao = "TROCO", .Operacao = "C",
+                                                  .Data = "20261215", .Hora = "100000"})
+        objCaixa.fnPersistir(objNota.Transacoes.Last)
         objNegocio.fnPersistir(objNota)
 
         Dim objLida As calnoTec.basNFCEExtendida = objNegocio.fnConsultaExtendido(1, objNota.Id, 3)
-        Assert.Equal(10.0, objLida.Valortotal)
-        Assert.Single(objLida.Itens)
-        Assert.Equal("PRODUTO 1", objLida.Itens(0).Descricao.Trim)
-        Assert.Equal(calnoTec.enm_StatusNFCE.Aberto, objLida.Status)
+        Assert.Equal(calnoTec.enm_StatusNFCE.PagamentoConfirmado, objLida.Status)
+        Assert.Equal(8.5, objLida.Valortotal)
+        Assert.Equal({"OK", "CANC"}, objLida.Itens.OrderBy(Function(Item) Item.Sequencia).Select(Function(Item) Item.Status.Trim))
+        Assert.Equal(8.5, objLida.Itens.Find(Function(Item) Item.Sequencia = 1).Valorfinal)
+        Dim lstMovimentos = objCaixa.fnConsulta01(1, objNota.Id, 3)
+        Assert.Equal({"D|5|20", "C|3|11.5"}, lstMovimentos.OrderBy(Function(Movimento) Movimento.Sequencial).Select(Function(Movimento) Movimento.Operacao & "|" & Movimento.Tipotransacao.Trim & "|" & Movimento.Valortransacao.ToString(Globalization.CultureInfo.InvariantCulture)))
+        Assert.All(lstMovimentos, Sub(Movimento) Assert.Equal(2, Movimento.Turno))
+    End Sub
+
+    <Fact>
+    Public Sub Pagamento_que_nao_cobre_a_nota_ou_da_troco_sem_dinheiro_e_recusado_e_nada_vai_ao_caixa()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into SATBPDV_PDV (EMPRESA, NUMEROPDV, DESCRICAO, STATUS, ULTIMAATIVIDADE, MENSAGEM, DATAINCLUSAO, HORAINCLUSAO, OPERADOR, TURNO, STATUS_TURNO)" &
+                                  " Values (1, 6, 'PDV 6', 'INATIVO', GETDATE(), '', '20261215', '100000', 'TESTE', 1, 'ABERTO')", False)
+        Dim objRecebimento As New negRecebimento(1)
+        Dim fnPagamento = Function(p_strTipo As String, p_dblValor As Double) New List(Of basCaixa) From {New basCaixa With {.Tipotransacao = p_strTipo, .Descricao = "PAGAMENTO", .Valortransacao = p_dblValor}}
+
+        Assert.Throws(Of Exception)(Function() objRecebimento.fnReceber(6, 901, 30, True, fnPagamento("5", 29.99)))
+        Assert.Throws(Of Exception)(Function() objRecebimento.fnReceber(6, 902, 30, True, fnPagamento("4", 40)))
+        Assert.Throws(Of Exception)(Function() objRecebimento.fnReceber(6, 903, 30, False, fnPagamento("5", 40)))
+        Assert.Empty(New negCAIXA(1, "TESTE").fnConsultaValorAtualCaixa(1, 6, sa_glo_FuncoesGlobais.Globais.fnConverterData(Now), 1))
+        ' Paid exactly by card: no change.
+        Assert.Equal(0.0, objRecebimento.fnReceber(6, 904, 30, False, fnPagamento("4", 30)).Troco)
     End Sub
 
     <Fact>
