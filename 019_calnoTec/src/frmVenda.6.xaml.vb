@@ -29,6 +29,8 @@ Partial Public Class frmVenda
             objNegPdv = p_objNegPdv
             objNegocio = New negNFCE(Config.Empresa, Config.Usuario)
             objNegocioProduto = New negProduto(Config.Empresa, Config.Usuario)
+            ' A note reopened already paid ends its card transactions on emission without passing through the payment.
+            objNegRecebimento = New negRecebimento(1)
             StrCaminhoLogo = ""
             Dim strLogotipo As String = New sa_cad_Empresa.negEmpresa(Config.Empresa, Config.Usuario).fnConsultaLogotipo(Config.Empresa)
             If strLogotipo <> "" Then
