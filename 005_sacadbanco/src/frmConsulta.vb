@@ -303,10 +303,10 @@ Friend Class frmConsulta
 					' blocks the delete silently, with no message here.
 					objDuplicata = objNegocio.fnVerificarDuplicata(objBancoSelecionado.Codbco, objBancoSelecionado.Codage, objBancoSelecionado.Empresa)
 					If objDuplicata.Count = 0 Then
-						' Deletion is keyed by bank, branch and company; the account number is not
-						' passed. Codbco and Codage must convert with CInt, or the exception is
-						' shown by the inner handler below and not rethrown.
-						objNegocio.sbExcluir(CInt(objBancoSelecionado.Codbco), CInt(objBancoSelecionado.Codage), objBancoSelecionado.Empresa)
+						' Deletion is keyed by bank, branch, account and company. Codbco and Codage must
+						' convert with CInt, or the exception is shown by the inner handler below and
+						' not rethrown.
+						objNegocio.sbExcluir(CInt(objBancoSelecionado.Codbco), CInt(objBancoSelecionado.Codage), objBancoSelecionado.Empresa, objBancoSelecionado.Codcta)
 						Call sbAtualizarGrid()
 					End If
 

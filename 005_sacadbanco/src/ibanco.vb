@@ -28,7 +28,7 @@ Friend Interface Ibanco
     ''' </summary>
     Function fnVerificarDuplicata(p_CODBCO As String, p_CODAGE As String, p_intEmpresa As Integer) As List(Of String)
 
-    Sub sbExcluir(p_CODBCO As Integer, p_CODAGE As Integer, p_EMPRESA As Integer)
+    Sub sbExcluir(p_CODBCO As Integer, p_CODAGE As Integer, p_EMPRESA As Integer, p_CODCTA As String)
 
     Sub sbAlterar(p_banco As basbanco)
 

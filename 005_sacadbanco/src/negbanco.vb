@@ -298,11 +298,11 @@ Public Class negbanco
 
     ''' <summary>
     ''' Deletes by bank, branch and company as integers, while the queries take these codes as
-    ''' strings.
+    ''' strings, and by the account.
     ''' </summary>
-    Sub sbExcluir(p_CODBCO As Integer, p_CODAGE As Integer, p_EMPRESA As Integer)
+    Sub sbExcluir(p_CODBCO As Integer, p_CODAGE As Integer, p_EMPRESA As Integer, p_CODCTA As String)
         Try
-            objRepositorio.sbExcluir(p_CODBCO, p_CODAGE, p_EMPRESA)
+            objRepositorio.sbExcluir(p_CODBCO, p_CODAGE, p_EMPRESA, p_CODCTA)
         Catch ex As Exception
             Throw ex
         End Try

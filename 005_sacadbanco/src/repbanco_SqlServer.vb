@@ -772,16 +772,16 @@ Friend Class repbanco_SqlServer
     End Function
 
     ''' <summary>
-    ''' The filter has no CODCTA, so every account of the company with this bank and agency code
-    ''' is deleted. Codes are compared as unquoted numbers here, unlike the quoted string
+    ''' Bank and agency codes are compared as unquoted numbers here, unlike the quoted string
     ''' lookups in the rest of the class.
     ''' </summary>
-    Public Sub sbExcluir(p_CODBCO As Integer, p_CODAGE As Integer, p_EMPRESA As Integer) Implements Ibanco.sbExcluir
+    Public Sub sbExcluir(p_CODBCO As Integer, p_CODAGE As Integer, p_EMPRESA As Integer, p_CODCTA As String) Implements Ibanco.sbExcluir
         'excluimos o banco pelos tres parametros
         Comando = " Delete from  TBBAN where"
         Comando &= " CODBCO = " & p_CODBCO
         Comando &= " AND  CODAGE = " & p_CODAGE
         Comando &= " AND EMPRESA = " & p_EMPRESA
+        Comando &= " AND CODCTA = '" & fnTexto(p_CODCTA) & "'"
         Try
             objDados.sbExecutaComando(Comando, False)
         Catch ex As BancoDados.ExcecaoBancoDados
