@@ -21,6 +21,7 @@ Partial Class frmManutencao
                         ' anything changed.
                         objCliente.STATUSCALCES = "PENDENTE"
                         objCliente.STATUSVertis = "PENDENTE"
+                        If objClienteCB Is Nothing AndAlso objCliente.Codcliente > 0 Then objClienteCB = objNegocioCB.fnConsulta01(Configuracao.Config.Empresa, objCliente.Codcliente).FirstOrDefault
                         'realiza a migração automática de dados de cliente para client cobrança
                         If objClienteCB IsNot Nothing Then
                             objClienteCB.Empresa = objCliente.Empresa
@@ -127,7 +128,7 @@ Partial Class frmManutencao
             objCliente.Cep = txtCEP.Text.Replace("-", "").Trim
             objCliente.Complemento = txtComplemento.Text.Trim
             objCliente.Ctacontab = txtContaContabil.Text.Trim
-            objCliente.Cgccpf = txtCPFCNPJ.Text.Trim
+            objCliente.Cgccpf = txtCPFCNPJ.Text.Replace(".", "").Replace("/", "").Replace("-", "").Trim
             ' Both branches give the trimmed upper-case text, e.g. " isento " becomes "ISENTO" and
             ' "12ab" becomes "12AB".
             objCliente.Inscestad = IIf(txtInscricaoEstadual.Text.Trim.ToUpper = "ISENTO",
