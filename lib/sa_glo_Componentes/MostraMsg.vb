@@ -11,6 +11,7 @@ Public Module MostraMsg
                        Optional ByVal strCriador As String = "",
                        Optional ByVal img As ImagemMsg = ImagemMsg.Nenhuma,
                        Optional ByVal imgBotao As ImagemMsg = ImagemMsg.Sucesso)
+        sbFinalizaMsgAguarde()
         MessageBox.Show(strMsg, strCriador, MessageBoxButtons.OK, fnIcone(img))
     End Sub
 #End Region
@@ -19,11 +20,13 @@ Public Module MostraMsg
     ''' <summary>Mostra o erro e o grava no log (NegLog) com o usuário.</summary>
     Public Sub sbMsgErro(ByVal ex As Exception, ByVal strUsuario As String)
         NegLog.sbGravaLog(strUsuario, ex)
+        sbFinalizaMsgAguarde()
         MessageBox.Show(ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
     Public Sub sbMsgErro(ByVal strMsg As String, ByVal strCriador As String, Optional ByVal strUsuario As String = "")
         NegLog.sbGravaLog(strUsuario, strMsg, "", strCriador, "", True)
+        sbFinalizaMsgAguarde()
         MessageBox.Show(strMsg, strCriador, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
@@ -33,6 +36,7 @@ Public Module MostraMsg
 
     Public Sub sbMsgErro(ByVal strMsg As String, ByVal strCriador As String, ByVal ex As Exception, Optional ByVal strUsuario As String = "")
         NegLog.sbGravaLog(strUsuario, strMsg, strCriador, ex)
+        sbFinalizaMsgAguarde()
         MessageBox.Show(strMsg & vbNewLine & ex.Message, strCriador, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
@@ -45,6 +49,7 @@ Public Module MostraMsg
                          Optional ByVal lngCodigo As Long = 0,
                          Optional ByVal strProjeto As String = "")
         NegLog.sbGravaLog(strUsuario, strMsg, strDetalhe, If(strProjeto = "", strCriador, strProjeto), strRotina, True, lngCodigo)
+        sbFinalizaMsgAguarde()
         MessageBox.Show(strMsg & If(strDetalhe = "", "", vbNewLine & strDetalhe), strCriador, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 #End Region
@@ -55,6 +60,7 @@ Public Module MostraMsg
                                 Optional ByVal strCriador As String = "",
                                 Optional ByVal img As ImagemMsg = ImagemMsg.Pergunta,
                                 Optional ByVal intBotaoPadrao As Integer = 0) As MsgBoxResult
+        sbFinalizaMsgAguarde()
         Return CType(MessageBox.Show(msg, strCriador, MessageBoxButtons.YesNo, fnIcone(img), fnBotaoPadrao(intBotaoPadrao)), MsgBoxResult)
     End Function
 
@@ -66,6 +72,7 @@ Public Module MostraMsg
                                   ByVal strCriador As String,
                                   Optional ByVal img As ImagemMsg = ImagemMsg.Pergunta,
                                   Optional ByVal imgBotao As ImagemMsg = ImagemMsg.Sucesso) As MsgBoxResult
+        sbFinalizaMsgAguarde()
         Return CType(MessageBox.Show(msg, strCriador, MessageBoxButtons.OKCancel, fnIcone(img)), MsgBoxResult)
     End Function
 
@@ -109,6 +116,7 @@ Public Module MostraMsg
                 objTela.Controls.Add(btnPesquisa)
             End If
 
+            sbFinalizaMsgAguarde()
             If objTela.ShowDialog() = DialogResult.OK Then Return txtResposta.Text
             Return ""
         End Using
@@ -122,7 +130,7 @@ Public Module MostraMsg
 #End Region
 
 #Region "Mensagem de espera"
-    ''' <summary>Mostra a mensagem de espera na posição dada (-1: centro da tela) até sbFinalizaMsgAguarde.</summary>
+    ''' <summary>Mostra a mensagem de espera na posição dada (-1: centro da tela) até sbFinalizaMsgAguarde ou a próxima mensagem.</summary>
     Public Sub sbIniciaMsgAguarde(Optional ByVal intX As Integer = -1,
                                   Optional ByVal intY As Integer = -1,
                                   Optional ByVal strMensagem As String = "")
