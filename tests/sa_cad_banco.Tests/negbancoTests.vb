@@ -90,4 +90,34 @@ Public Class negbancoTests
         Assert.Equal("33334444", drwContato.Item("TELEFONE1"))
     End Sub
 
+    <Fact>
+    Public Sub Exclusao_na_consulta_apaga_so_a_conta_escolhida()
+        ' Two accounts of one branch, in company 2 so that the other tests' lists don't change.
+        Dim objNegocio As New negbanco(2, "ADMIN")
+        For Each strConta As String In {"11111", "22222"}
+            objNegocio.sbPersistir(New basbanco With {.Empresa = 2, .Codbco = "237", .Codage = "1234", .Codcta = strConta, .Nombco = "BRADESCO"})
+        Next
+
+        ' The lookup screen: a click on the row of 22222, then Excluir.
+        Dim tmrTela As New Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         Dim grdBancos As DataGridView = frmTela.Controls.Find("grdBancos", True).OfType(Of DataGridView).FirstOrDefault
+                                         If grdBancos Is Nothing Then Continue For
+                                         tmrTela.Stop()
+                                         Dim intLinha As Integer = grdBancos.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(2).Value).Trim = "22222").Index
+                                         frmTela.GetType.GetMethod("grdBancos_CellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                             Invoke(frmTela, {grdBancos, New DataGridViewCellEventArgs(0, intLinha)})
+                                         CType(frmTela.Controls.Find("btnExcluir", True).First, Object).PerformClick()
+                                         frmTela.Close()
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        negbanco.sbAbriTelaConsulta(2, "ADMIN")
+        tmrTela.Stop()
+
+        Assert.Empty(objNegocio.fnConsulta01(2, "237", "1234", "22222"))
+        Assert.Single(objNegocio.fnConsulta01(2, "237", "1234", "11111"))
+    End Sub
+
 End Class
