@@ -80,14 +80,11 @@ Public Class negClienteTests
         Assert.Equal(1, intLinhas)
     End Sub
 
-    <Fact>
-    Public Sub Manutencao_do_menu_grava_o_cliente_digitado()
-        Dim objDados As New BancoDados.Dados
-        objDados.sbExecutaComando("Insert Into TBIBGE (CODIBGE, CEP, CIDADE, UF, CODCIDADE) Values (3550308, '01000000', 'SAO PAULO', 'SP', 3550308)")
-        objDados.sbFazCommit()
-        Config.IN_CodEmpresa = 1
-
-        ' The user fills the screen the menu opens and saves; each message is answered.
+    ''' <summary>
+    ''' Opens the maintenance screen with p_sbAbre, lets p_sbPreenche fill it (by control name) and saves; answers each
+    ''' message and returns its title, marked " (Aguarde)" when the wait message is still on screen with it.
+    ''' </summary>
+    Private Shared Function fnSalvaNaTela(ByVal p_sbAbre As Action, ByVal p_sbPreenche As Action(Of Func(Of String, Control))) As List(Of String)
         Dim lstMensagens As New List(Of String)
         Dim blnSalvou As Boolean = False
         Dim tmrTela As New Timer With {.Interval = 700}
@@ -95,37 +92,63 @@ Public Class negClienteTests
                                      For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
                                          If frmTela.GetType.Name = "frmManutencao" AndAlso Not blnSalvou Then
                                              blnSalvou = True
-                                             Dim fnControle = Function(strNome As String) frmTela.Controls.Find(strNome, True).First
-                                             CType(fnControle("cmbPessoa"), ComboBox).SelectedIndex = 1
-                                             fnControle("txtRazSocial").Text = "ATACADO DO NORTE"
-                                             ' Mono's MaskedTextBox keeps the mask's literals in Text whatever TextMaskFormat says: the
-                                             ' box gets the digits alone, as the mask hands them over on Windows.
-                                             CType(fnControle("txtCPFCNPJ"), MaskedTextBox).Mask = ""
-                                             fnControle("txtCPFCNPJ").Text = "11444777000161"
-                                             fnControle("txtCEP").Text = "01001000"
-                                             fnControle("txtLogradouro").Text = "PRACA DA SE"
-                                             fnControle("txtNumero").Text = "100"
-                                             fnControle("txtBairro").Text = "SE"
-                                             fnControle("txtDDD1").Text = "11"
-                                             fnControle("txtTelefone1").Text = "32223333"
-                                             CType(fnControle("cmbTipo1"), ComboBox).SelectedItem = "Outros"
-                                             For Each strCombo As String In {"cmbPais", "cmbUF", "cmbCidade"}
-                                                 Dim cmbLista As ComboBox = CType(fnControle(strCombo), ComboBox)
-                                                 cmbLista.SelectedIndex = cmbLista.Items.Count - 1
-                                             Next
-                                             frmTela.BeginInvoke(New Action(AddressOf CType(fnControle("btnSalvar"), Button).PerformClick))
-                                         ElseIf blnSalvou Then
-                                             If frmTela.GetType.Name <> "frmManutencao" Then lstMensagens.Add(frmTela.Text)
+                                             Dim frmManutencao As Form = frmTela
+                                             p_sbPreenche(Function(strNome As String) frmManutencao.Controls.Find(strNome, True).First)
+                                             ' Clicked as a user does: the focus goes to the button first.
+                                             Dim btnSalvar As Button = CType(frmTela.Controls.Find("btnSalvar", True).First, Button)
+                                             frmTela.BeginInvoke(Sub()
+                                                                     btnSalvar.Focus()
+                                                                     btnSalvar.PerformClick()
+                                                                 End Sub)
+                                         ElseIf frmTela.GetType.Name = "frmManutencao" Then
+                                             If lstMensagens.Count > 0 Then frmTela.Close()
+                                         ElseIf frmTela.Text <> "" Then
+                                             lstMensagens.Add(frmTela.Text & If(Application.OpenForms.Cast(Of Form).Any(Function(f) f.Text = ""), " (Aguarde)", ""))
                                              frmTela.Close()
                                          End If
                                      Next
                                  End Sub
         tmrTela.Start()
-        negCliente.sbChamarTelaManutencao(1, "ADMIN")
+        p_sbAbre()
         tmrTela.Stop()
+        Return lstMensagens
+    End Function
 
+    ''' <summary>The user fills a company client on the screen the menu opens and saves it.</summary>
+    Private Shared Function fnDigitaCliente(ByVal p_strCNPJ As String, ByVal p_strRazsocial As String) As List(Of String)
+        Return fnSalvaNaTela(Sub() negCliente.sbChamarTelaManutencao(1, "ADMIN"),
+                             Sub(fnControle)
+                                 CType(fnControle("cmbPessoa"), ComboBox).SelectedIndex = 1
+                                 fnControle("txtRazSocial").Text = p_strRazsocial
+                                 fnControle("txtCPFCNPJ").Text = p_strCNPJ
+                                 fnControle("txtCEP").Text = "01001000"
+                                 fnControle("txtLogradouro").Text = "PRACA DA SE"
+                                 fnControle("txtNumero").Text = "100"
+                                 fnControle("txtBairro").Text = "SE"
+                                 fnControle("txtDDD1").Text = "11"
+                                 fnControle("txtTelefone1").Text = "32223333"
+                                 CType(fnControle("cmbTipo1"), ComboBox).SelectedItem = "Outros"
+                                 For Each strCombo As String In {"cmbPais", "cmbUF", "cmbCidade"}
+                                     Dim cmbLista As ComboBox = CType(fnControle(strCombo), ComboBox)
+                                     cmbLista.SelectedIndex = cmbLista.Items.Count - 1
+                                 Next
+                             End Sub)
+    End Function
+
+    <Fact>
+    Public Sub Manutencao_do_menu_grava_o_cliente_digitado()
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("Insert Into TBIBGE (CODIBGE, CEP, CIDADE, UF, CODCIDADE) Values (3550308, '01000000', 'SAO PAULO', 'SP', 3550308)")
+        objDados.sbFazCommit()
+        Config.IN_CodEmpresa = 1
+
+        ' The CNPJ is typed into its masked box; each message is answered.
+        Dim lstMensagens As List(Of String) = fnDigitaCliente("11444777000161", "ATACADO DO NORTE")
+
+        ' The result shows once the wait message is gone.
         Assert.Contains("Sucesso", lstMensagens)
         Assert.DoesNotContain("Atenção", lstMensagens)
+        ' Stored as its digits, the client is found by its CNPJ.
         Dim objCliente As basCliente = New negCliente(1, "ADMIN").fnConsultaCPFCNPJ(1, "11444777000161").Single
         Assert.Equal("ATACADO DO NORTE", objCliente.Razsocial.Trim)
         Assert.Equal("SP", objCliente.Uf.Trim)
@@ -133,6 +156,31 @@ Public Class negClienteTests
         Assert.Equal("Outros", New negCliente(1, "ADMIN").fnRetornarTipoTelefone(CInt(objCliente.Tipo1)))
         ' A new client is saved as an inclusion, dated today.
         Assert.Equal(sa_glo_FuncoesGlobais.Globais.fnConverterData(Now.Date), objCliente.DtIncCli.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub Alteracao_do_cliente_mantem_o_banco_de_cobranca()
+        Config.IN_CodEmpresa = 1
+        Assert.Contains("Sucesso", fnDigitaCliente("11999000000163", "MERCEARIA COBRADA"))
+        Dim objNegocio As New negCliente(1, "ADMIN")
+        Dim objCliente As basCliente = objNegocio.fnConsultaCPFCNPJ(1, "11999000000163").Single
+        ' The billing bank and agency, as the Cobrança screen stores them.
+        Dim objNegocioCB As New negClienteCB(1, "ADMIN")
+        Dim objCB As basClienteCB = objNegocioCB.fnConsulta01(1, objCliente.Codcliente).Single
+        objCB.Codbco = "341"
+        objCB.Codage = "0001"
+        objCB.Endereco = "CAIXA POSTAL DA COBRANCA"
+        objNegocio.sbPersistir(objCliente, Nothing, objCB)
+
+        ' Opened from the lookup (double click on its row) and saved again with a new name.
+        Dim lstMensagens As List(Of String) = fnSalvaNaTela(Sub() objNegocio.sbChamarTelaManutencao(objCliente, New List(Of basClienteResumo), 0),
+                                                            Sub(fnControle) fnControle("txtRazSocial").Text = "MERCEARIA COBRADA LTDA")
+        Assert.Contains("Sucesso", lstMensagens)
+        Assert.Equal("MERCEARIA COBRADA LTDA", objNegocio.fnConsultaUnico(1, objCliente.Codcliente.ToString).Razsocial.Trim)
+        objCB = objNegocioCB.fnConsulta01(1, objCliente.Codcliente).Single
+        Assert.Equal("341", objCB.Codbco.Trim)
+        Assert.Equal("0001", objCB.Codage.Trim)
+        Assert.Equal("CAIXA POSTAL DA COBRANCA", objCB.Endereco.Trim)
     End Sub
 
     <Fact>
