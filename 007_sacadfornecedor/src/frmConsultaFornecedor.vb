@@ -151,7 +151,7 @@ Public Class frmConsultaFornecedor
     Private Sub mnuFornecedorSelecionado_Click(sender As Object, e As EventArgs) Handles mnuFornecedorSelecionado.Click
         Try
             If grdFornecedores.CurrentRow Is Nothing Then Exit Sub
-            Dim objFornecedor As basTBFOR = objNegocio.fnConsultarFornecedor(intEmpresa, CType(grdFornecedores.CurrentRow.DataBoundItem, basTBFOR).Codforn)
+            Dim objFornecedor As basTBFORExtendido = objNegocio.fnConsultaCPFCNPJ(CType(grdFornecedores.CurrentRow.DataBoundItem, basTBFOR).Cgccpf)
             Dim objEmpresa As sa_cad_Empresa.basEmpresa = New sa_cad_Empresa.negEmpresa(intEmpresa, strUsuario).fnConsulta(intEmpresa)
             Dim objRelatorio As New basRelatorioFornecedorSelecionado
             objRelatorio.Cabecalho = New basCabecalhoRelatorioFornecedorSelecionado With {

@@ -234,4 +234,62 @@ Public Class negFornecedorTests
         Assert.Equal(objNegocio.fnConsultarTodos(1).Max(Function(f) f.Codforn), objNegocio.fnConsultaUltimoRegistro(1).Codforn)
     End Sub
 
+    ''' <summary>The text of the PDF printed since p_dtmInicio on the CUPS PDF printer that holds p_strMarca.</summary>
+    Private Shared Function fnTextoImpresso(ByVal p_dtmInicio As Date, ByVal p_strMarca As String) As String
+        For intTentativa As Integer = 1 To 120
+            For Each strPdf As String In Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio)
+                Dim strArquivo As String = Path.GetTempFileName
+                Process.Start("pdftotext", "-layout """ & strPdf & """ """ & strArquivo & """").WaitForExit()
+                If File.ReadAllText(strArquivo).Contains(p_strMarca) Then Return File.ReadAllText(strArquivo)
+            Next
+            Threading.Thread.Sleep(500)
+        Next
+        Return ""
+    End Function
+
+    <Fact>
+    Public Sub Consulta_imprime_o_fornecedor_selecionado_e_o_relatorio_compactado()
+        Dim objNegocio As New negFornecedor(1, "ADMIN")
+        Dim intCodigo As Integer = 0
+        For Each strFornecedor As String() In {({"99000111000109", "OMEGA IMPRESSO"}), ({"99000222000108", "SIGMA IMPRESSO"})}
+            Dim objFornecedor As basTBFORExtendido = fnFornecedor(strFornecedor(0), strFornecedor(1))
+            objFornecedor.Codforn = objNegocio.fnPegaCodFor()
+            objNegocio.sbPersistir(objFornecedor)
+            If intCodigo = 0 Then intCodigo = objFornecedor.Codforn
+        Next
+
+        ' The lookup the menu opens: the row of OMEGA, then each entry of its Imprimir menu, printed on the CUPS PDF printer.
+        Dim dtmInicio As Date = Now.AddSeconds(-1)
+        Dim lstVistas As New List(Of Form)
+        sbNaTela(Sub() negFornecedor.sbChamaTelaConsulta(1, "ADMIN"),
+                 Sub()
+                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                         If lstVistas.Contains(frmTela) Then Continue For
+                         lstVistas.Add(frmTela)
+                         If TypeOf frmTela Is frmConsultaFornecedor Then
+                             Dim frmConsulta As Form = frmTela
+                             Dim grdFornecedores As DataGridView = fnControle(Of DataGridView)(frmTela, "grdFornecedores")
+                             grdFornecedores.CurrentCell = grdFornecedores.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.DataBoundItem, basTBFOR).Codforn = intCodigo).Cells(0)
+                             Dim mnuImprimir As ToolStripMenuItem = CType(frmTela.Controls.OfType(Of MenuStrip).Single.Items(0), ToolStripMenuItem)
+                             frmTela.BeginInvoke(Sub()
+                                                     For Each mnuItem As ToolStripItem In mnuImprimir.DropDownItems
+                                                         mnuItem.PerformClick()
+                                                     Next
+                                                     frmConsulta.Close()
+                                                 End Sub)
+                         ElseIf frmTela.AcceptButton IsNot Nothing Then
+                             CType(frmTela.AcceptButton, Button).PerformClick()
+                         Else
+                             frmTela.Close()
+                         End If
+                     Next
+                 End Sub)
+
+        ' The data sheet of OMEGA, with its complement; the compact report of the rows listed.
+        Assert.Contains("99.000.111/0001-09", fnTextoImpresso(dtmInicio, "compras@99000111000109.com.br"))
+        Dim strCompactado As String = fnTextoImpresso(dtmInicio, "SIGMA IMPRESSO")
+        Assert.Contains("OMEGA IMPRESSO", strCompactado)
+        Assert.Contains("99.000.222/0001-08", strCompactado)
+    End Sub
+
 End Class
