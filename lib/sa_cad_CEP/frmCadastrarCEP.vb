@@ -12,7 +12,7 @@ Public Class frmCadastrarCEP
     Private ReadOnly txtLogradouro As New TextBox With {.Name = "txtLogradouro", .Width = 300}
     Private ReadOnly txtBairro As New TextBox With {.Name = "txtBairro", .Width = 200}
     Private ReadOnly txtCidade As New TextBox With {.Name = "txtCidade", .Width = 200}
-    Private ReadOnly txtUF As New TextBox With {.Name = "txtUF", .MaxLength = 2, .Width = 40, .CharacterCasing = CharacterCasing.Upper}
+    Private ReadOnly txtUF As New TextBox With {.Name = "txtUF", .MaxLength = 2, .Width = 40}
     Private WithEvents btnSalvar As New Button With {.Name = "btnSalvar", .Text = "Salvar"}
     Private ReadOnly btnSair As New Button With {.Name = "btnSair", .Text = "Sair", .DialogResult = DialogResult.Cancel}
 
@@ -59,7 +59,7 @@ Public Class frmCadastrarCEP
     ''' <summary>Changes the CEP's row when fnConsultaCEP finds it, else inserts it.</summary>
     Private Sub sbGravar(ByVal p_strCEP As String)
         Dim strSituacao As String = XDocument.Parse(New sa_glo_PaisesCidades.CEP().fnConsultaCEP(intEmpresa, strUsuario, p_strCEP)).<RETORNO>.<SITUACAO>.Value
-        Dim dicParametros As New Dictionary(Of String, Object) From {{"@CEP", p_strCEP}, {"@UF", txtUF.Text.Trim}, {"@LOGRADOURO", txtLogradouro.Text.Trim},
+        Dim dicParametros As New Dictionary(Of String, Object) From {{"@CEP", p_strCEP}, {"@UF", txtUF.Text.Trim.ToUpper}, {"@LOGRADOURO", txtLogradouro.Text.Trim},
                                                                      {"@CIDADE", txtCidade.Text.Trim}, {"@BAIRRO", txtBairro.Text.Trim}}
         Dim objDados As New BancoDados.Dados
         Try

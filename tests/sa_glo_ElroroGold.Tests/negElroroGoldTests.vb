@@ -148,4 +148,66 @@ Public Class negElroroGoldTests
         Assert.Equal("06.04.45.00", objNegocio.fnVerificaVersao(objNegocio.fnVerificaForce()))
     End Sub
 
+    <Fact>
+    Public Sub Menu_cadastra_e_consulta_o_CEP()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        ' The start brings the database to the last version (015 creates SATBGLO_CEP); both entries are on the menu.
+        objNegocio.fnVerificaVersao(objNegocio.fnVerificaForce())
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+        Dim objMenu As clsMenu = New negMenuElroro(1, "ADMIN").fnMontaMenu("ADMIN")
+        Assert.Single(objMenu.fnBuscaChamada("MNU_CAD_CEP"))
+        Assert.Single(objMenu.fnBuscaChamada("MNU_CON_CEP"))
+
+        ' Register: the user types the CEP and its address and saves; the message is answered.
+        Dim lstMensagens As New List(Of String)
+        Dim blnDigitou As Boolean = False
+        Dim tmrCadastro As New Timer With {.Interval = 500}
+        AddHandler tmrCadastro.Tick, Sub()
+                                         For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                             Dim frmAtual As Form = frmTela
+                                             If frmTela.GetType.Name <> "frmCadastrarCEP" Then
+                                                 lstMensagens.Add(frmTela.Text)
+                                                 frmTela.Close()
+                                             ElseIf Not blnDigitou Then
+                                                 blnDigitou = True
+                                                 For Each strCampo As String() In {({"txtCEP", "20040-020"}), ({"txtLogradouro", "AVENIDA RIO BRANCO"}), ({"txtBairro", "CENTRO"}),
+                                                                                   ({"txtCidade", "RIO DE JANEIRO"}), ({"txtUF", "rj"})}
+                                                     frmTela.Controls.Find(strCampo(0), True).First.Text = strCampo(1)
+                                                 Next
+                                                 frmTela.BeginInvoke(Sub() CType(frmAtual.AcceptButton, Button).PerformClick())
+                                             ElseIf lstMensagens.Count > 0 Then
+                                                 frmTela.Close()
+                                             End If
+                                         Next
+                                     End Sub
+        tmrCadastro.Start()
+        objNegocio.sbChamaMenu("MNU_CAD_CEP")
+        tmrCadastro.Stop()
+        Assert.Equal({"CEP"}, lstMensagens)
+
+        ' Lookup: the CEP typed shows its address.
+        Dim strEndereco As String = Nothing
+        Dim blnConsultou As Boolean = False
+        Dim tmrConsulta As New Timer With {.Interval = 500}
+        AddHandler tmrConsulta.Tick, Sub()
+                                         For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                             Dim frmAtual As Form = frmTela
+                                             If frmTela.GetType.Name <> "frmConsultaCEP" Then
+                                                 frmTela.Close()
+                                             ElseIf Not blnConsultou Then
+                                                 blnConsultou = True
+                                                 frmTela.Controls.Find("txtCEP", True).First.Text = "20040020"
+                                                 frmTela.BeginInvoke(Sub() CType(frmAtual.AcceptButton, Button).PerformClick())
+                                             Else
+                                                 strEndereco = String.Join("|", {"txtLogradouro", "txtBairro", "txtCidade", "txtUF"}.Select(Function(strNome) frmAtual.Controls.Find(strNome, True).First.Text))
+                                                 frmTela.Close()
+                                             End If
+                                         Next
+                                     End Sub
+        tmrConsulta.Start()
+        objNegocio.sbChamaMenu("MNU_CON_CEP")
+        tmrConsulta.Stop()
+        Assert.Equal("AVENIDA RIO BRANCO|CENTRO|RIO DE JANEIRO|RJ", strEndereco)
+    End Sub
+
 End Class
