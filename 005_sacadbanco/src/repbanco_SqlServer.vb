@@ -776,7 +776,7 @@ Friend Class repbanco_SqlServer
     ''' lookups in the rest of the class.
     ''' </summary>
     Public Sub sbExcluir(p_CODBCO As Integer, p_CODAGE As Integer, p_EMPRESA As Integer, p_CODCTA As String) Implements Ibanco.sbExcluir
-        'excluimos o banco pelos tres parametros
+        'excluimos o banco pelos quatro parametros
         Comando = " Delete from  TBBAN where"
         Comando &= " CODBCO = " & p_CODBCO
         Comando &= " AND  CODAGE = " & p_CODAGE
