@@ -196,9 +196,7 @@ Public Class clsBancoBradesco
             _strParte25 = Right("0000" & _objBoleto.Agencia, 4)
             _strParte25 += Right("00" & _objBoleto.Carteira, 2)
             _strParte25 += Strings.Format(CLng(_objBoleto.NossoNumero), "00000000000")
-            ' Left pads the account on the right, so "123" becomes "1230000", matching
-            ' fnFormatarDados.
-            _strParte25 += Left(_objBoleto.Conta & "0000000", 7)
+            _strParte25 += Right("0000000" & _objBoleto.Conta, 7)
             _strParte25 += "0"
 
 
@@ -267,8 +265,7 @@ Public Class clsBancoBradesco
             _objBoleto.Agencia = Right("0000" & _objBoleto.Agencia.Trim(), 4)      'Completo com zeros a esquerda para 04 dígitos.
             _objBoleto.Carteira = Right("00" & _objBoleto.Carteira.Trim(), 2)      'Completo com zeros a esquerda para 02 dígitos.
             _objBoleto.NossoNumero = String.Format("{0:00000000000}", CLng(_objBoleto.NossoNumero.Trim()))
-            ' Padded on the right and cut to 7, like the bar-code field.
-            _objBoleto.Conta = Left(_objBoleto.Conta.Trim() + "0000000", 7)
+            _objBoleto.Conta = Right("0000000" & _objBoleto.Conta.Trim(), 7)     'Completo com zeros a esquerda para 07 dígitos.
             _objBoleto.DigitoConta = "0"
             ' Separators are stripped, not parsed, so the amount must carry two decimals:
             ' "1.234,56" becomes "0000123456". Right keeps only the last 10 digits of a longer
