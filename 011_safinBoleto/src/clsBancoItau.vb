@@ -83,7 +83,7 @@ Public Class clsBancoItau
                     .Usuario = Configuracao.Config.Usuario,
                     .Dtimpressao = objBoletoImp.DataImpressao,
                     .Hrimpressao = objBoletoImp.HoraImpressao,
-                    .Nossonum = objBoletoImp.NossoNumero,
+                    .Nossonum = objBoleto.NossoNumero,
                     .Linhadig = objBoletoImp.LinhaDigitavel,
                     .Codbarra = objBoletoImp.CodigoDeBarra
                 }
