@@ -400,15 +400,15 @@ Public Class clsBancoDoBrasil
             objStrHeader.Append(New String(" ", 7)) 'Branco = (7) brancos
 
 
-            ' The header has 383 fixed characters. That count assumes the name stays 30
-            ' characters after fnLimpaCaracteres and Lote is at most 7. Agency, agency digit,
-            ' account, account digit and CodigoUsuarioRemessa must therefore total exactly 17
-            ' characters, or the length check below throws.
-            objStrHeader.Append("00" & p_objBanco.Agencia.Trim()) 'Agência do Beneficiário = (4 Números ) 
+            ' The header has 391 fixed characters. That count assumes the name stays 30
+            ' characters after fnLimpaCaracteres and Lote is at most 7. Agency digit, account
+            ' digit and CodigoUsuarioRemessa must therefore total exactly 9 characters, or the
+            ' length check below throws.
+            objStrHeader.Append(p_objBanco.Agencia.Trim().PadLeft(4, "0")) 'Agência do Beneficiário = (4 Números ) 
 
             objStrHeader.Append(p_objBanco.DigitoAgencia) 'Dígito Verificador da Agência = (1 alfanumérico)
 
-            objStrHeader.Append("00" & p_objBanco.Conta.Trim()) 'Número da Conta Corrente = Envolver 0 ( (8 Números ) 
+            objStrHeader.Append(p_objBanco.Conta.Trim().PadLeft(8, "0")) 'Número da Conta Corrente = Envolver 0 ( (8 Números ) 
             objStrHeader.Append(p_objBanco.DigitoConta) 'Digito Verificador da Conta Corrente = Digito verificador que envolve os numeros da agencia e conta = (1 alfanumérico)
             objStrHeader.Append("000000".Trim()) 'Fixo "000000" = (6 Números ) 
             objStrHeader.Append(fnLimpaCaracteres(Left(p_objBanco.RazaoSocialDaEmpresa, 30).PadRight(30, " ").ToUpper)) '(1 alfanumérico ) A         
@@ -492,8 +492,7 @@ Public Class clsBancoDoBrasil
                 ' whole.
                 objStrDetalhes.Append(p_objBanco.DigitoAgencia.Trim().PadLeft(1, " "))
 
-                ' The detail zero-pads the account to 8 on the left, while the header prefixes
-                ' "00" to it.
+                ' The detail zero-pads the account to 8 on the left, as the header does.
                 objStrDetalhes.Append(p_objBanco.Conta.Trim().PadLeft(8, "0"))
 
                 objStrDetalhes.Append(p_objBanco.DigitoConta.Trim().PadLeft(1, " "))
