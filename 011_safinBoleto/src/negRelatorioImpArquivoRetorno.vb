@@ -105,7 +105,7 @@ Public Class negRelatorioImpArquivoRetorno
                 With .Configuracao
                     .Preview = p_blnVisualizar
                     .ExibeDialogo = True
-                    .Orientacao = basConfiguracao.enmOrientacao.Retrato
+                    .Orientacao = basConfiguracao.enmOrientacao.Paisagem
                     .Tamanho.Altura = 297 '- Do A4 em mm
                     .Tamanho.Largura = 210 '- Do A4 em mm
                     .BordaEsquerda = CONST_BordaEsquerda
