@@ -363,6 +363,31 @@ CREATE TABLE SATBFIN_TITULO (
 )
 GO
 
+-- Boletos. 015 (06044400) creates this table only when it is missing, without the IDTITULO that
+-- 011 joins the corporate titles on (repFinBoleto.fnConsultaTituloCorporate): the table stood
+-- before the updates, with IDTITULO. 015 widens NossoNum and NumDup.
+CREATE TABLE SATBFIN_BOLETO (
+    Empresa smallint NOT NULL,
+    CodBco varchar(3) NOT NULL,
+    CodAge varchar(5) NOT NULL,
+    CodCta varchar(12) NOT NULL,
+    TpCodigo smallint NULL,
+    NumDup varchar(8) NOT NULL,
+    DtEmiss varchar(8) NOT NULL,
+    DtVenc varchar(8) NOT NULL,
+    Valor decimal(18,2) NOT NULL,
+    ValorLiquido decimal(18,2) NOT NULL,
+    SitBoleto varchar(1) NULL,
+    Usuario varchar(20) NULL,
+    DtImpressao varchar(8) NOT NULL,
+    HrImpressao varchar(6) NOT NULL,
+    NossoNum varchar(17) NOT NULL,
+    LinhaDig varchar(50) NOT NULL,
+    CodBarra varchar(50) NOT NULL,
+    IDTITULO int NULL
+)
+GO
+
 CREATE TABLE SATBGLD_CONTROLE_RPS (
     EMPRESA smallint NOT NULL,
     GRPEMPRESA smallint NOT NULL,
