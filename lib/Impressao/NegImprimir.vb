@@ -49,7 +49,9 @@ Public Class NegImprimir
                     ' recebe o caminho com as barras daqui (o MONO_IOMAP não alcança outro processo).
                     Dim strPostScript As String = Path.GetTempFileName()
                     Try
-                        objDocumento.PrinterSettings.PrintFileName = strPostScript
+                        ' O Mono manda o arquivo também à impressora das PrinterSettings (cupsPrintFile): estas não
+                        ' nomeiam nenhuma, e o CUPS recusa o trabalho; o papel segue nas DefaultPageSettings.
+                        objDocumento.PrinterSettings = New PrinterSettings With {.PrinterName = "", .PrintToFile = True, .PrintFileName = strPostScript}
                         objDocumento.Print()
                         Using objProcesso As Process = Process.Start(New ProcessStartInfo("ps2pdf", """" & strPostScript & """ """ & p_strCaminho.Replace("\"c, Path.DirectorySeparatorChar) & """") With {.UseShellExecute = False, .RedirectStandardError = True})
                             Dim strErro As String = objProcesso.StandardError.ReadToEnd()
