@@ -454,15 +454,24 @@ Public Class Tradutor
         Return p_lst
     End Function
 
-    ''' <summary>A text function compared with a number (SUBSTRING(...) = 1234): SQL Server converts the text to a
-    ''' number, so the function goes through CAST(... AS NUMERIC).</summary>
+    ''' <summary>A text function or a text column compared with a number (SUBSTRING(...) = 1234, b.CodBco = 1): SQL
+    ''' Server converts the text to a number, so the operand goes through CAST(... AS NUMERIC). A column counts
+    ''' only in a condition (after WHERE, ON, AND, OR, NOT, WHEN, HAVING or "("), not as the target of a SET.</summary>
     Private Shared Function fnComparacaoNumerica(ByVal p_lst As List(Of Token), ByVal p_objBanco As BancoArquivo) As List(Of Token)
         For i As Integer = p_lst.Count - 2 To 2 Step -1
-            If Not p_lst(i).fnSimbolo("=") OrElse p_lst(i + 1).Tipo <> enmTipoToken.Numero OrElse Not p_lst(i - 1).fnSimbolo(")") Then Continue For
-            Dim intAbre As Integer = fnAbertura(p_lst, i - 1)
-            If intAbre < 1 OrElse Not fnOperandoEsquerdo(p_lst, i - 1, p_objBanco).GetValueOrDefault Then Continue For
+            If Not p_lst(i).fnSimbolo("=") OrElse p_lst(i + 1).Tipo <> enmTipoToken.Numero Then Continue For
+            Dim intInicio As Integer = i - 1
+            If p_lst(i - 1).fnSimbolo(")") Then
+                intInicio = fnAbertura(p_lst, i - 1) - 1
+            Else
+                Do While intInicio >= 3 AndAlso p_lst(intInicio - 1).fnSimbolo(".") AndAlso p_lst(intInicio - 2).Tipo = enmTipoToken.Palavra
+                    intInicio -= 2
+                Loop
+                If Not (p_lst(intInicio - 1).fnE("WHERE", "ON", "AND", "OR", "NOT", "WHEN", "HAVING") OrElse p_lst(intInicio - 1).fnSimbolo("(")) Then Continue For
+            End If
+            If intInicio < 0 OrElse Not fnOperandoEsquerdo(p_lst, i - 1, p_objBanco).GetValueOrDefault Then Continue For
             p_lst.InsertRange(i, fnTokens("AS NUMERIC)"))
-            p_lst.InsertRange(intAbre - 1, fnTokens("CAST("))
+            p_lst.InsertRange(intInicio, fnTokens("CAST("))
         Next
         Return p_lst
     End Function
