@@ -521,12 +521,11 @@ Public Class frmBoleto
             ' On an empty list nothing is touched, and the labels keep their current text.
             If objListaDuplicatas.Count > 0 Then
 
-                ' Writes go through the "Selecao" column, which comes from the bound item's
-                ' property of that name. The labels below are computed from objListaDuplicatas, so
-                ' when "select all" is on, the selected count and total equal the found count and
-                ' total.
+                ' Writes go through the column bound to the item's Selecao property. The labels
+                ' below are computed from objListaDuplicatas, so when "select all" is on, the
+                ' selected count and total equal the found count and total.
                 For Each item As DataGridViewRow In grdTitulos.Rows
-                    item.Cells.Item("Selecao").Value = chkSelecionaTodos.Checked
+                    item.Cells.Item(grdTitulos.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = "Selecao").Index).Value = chkSelecionaTodos.Checked
                 Next
 
                 If chkSelecionaTodos.Checked Then

@@ -190,7 +190,7 @@ Public Class frmRemessa
                 ' selected labels go back to 0.
                 objBoletos = boletosRemessa.Select(Function(Boleto) New clsBoletoRemessaResumo(Boleto)).ToList()
                 lblQuantidadeEncontrados.Text = "Quantidade Encontrados:  " & objBoletos.Count
-                lblValorTotalEncontrados.Text = "Valor Total Encontrados:  " & fnTruncar(objBoletos.Sum(Function(item) item.ValorLiquido))
+                lblValorTotalEncontrados.Text = "Valor Total Encontrados:  " & fnTruncar(objBoletos.Sum(Function(item) CDbl(item.ValorLiquido)))
                 lblQuantidadeSelecionados.Text = "Quantidade Selecionados:  0"
                 lblValorTotalSelecionados.Text = "Valor Total Selecionados:  0"
                 objDataBind.DataSource = objBoletos
@@ -316,7 +316,7 @@ Public Class frmRemessa
                 Remessas = (From boletos In objBoletos Where boletos.Selecao = True Select New clsBoletoRemessa(boletos)).ToList()
                 Me.objRemessasSelecionadas = Remessas
                 lblQuantidadeSelecionados.Text = "Quantidade Selecionados:  " & objRemessasSelecionadas.Count
-                lblValorTotalSelecionados.Text = "Valor Total Selecionados:  " & fnTruncar(objRemessasSelecionadas.Sum(Function(item) item.ValorLiquido))
+                lblValorTotalSelecionados.Text = "Valor Total Selecionados:  " & fnTruncar(objRemessasSelecionadas.Sum(Function(item) CDbl(item.ValorLiquido)))
             Else
                 objBoletos = Nothing
                 Remessas = (From boletos In objBoletos Select New clsBoletoRemessa(boletos)).ToList()
@@ -334,18 +334,17 @@ Public Class frmRemessa
             ' With no results the grid is left unchanged and the labels are not touched.
             If objBoletos.Count > 0 Then
                 For Each linha As DataGridViewRow In grdBoletos.Rows
-                    ' The "Selecao" column comes from the bound property name. Renaming that
-                    ' property breaks this lookup.
-                    linha.Cells("Selecao").Value = chkSelecionaTodos.Checked
+                    ' The column is found by its bound property, whatever its name.
+                    linha.Cells(grdBoletos.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = "Selecao").Index).Value = chkSelecionaTodos.Checked
                 Next
                 If chkSelecionaTodos.Checked = True Then
                     lblQuantidadeEncontrados.Text = "Quantidade Encontrados:  " & objBoletos.Count
-                    lblValorTotalEncontrados.Text = "Valor Total Encontrados:  " & fnTruncar(objBoletos.Sum(Function(item) item.ValorLiquido))
+                    lblValorTotalEncontrados.Text = "Valor Total Encontrados:  " & fnTruncar(objBoletos.Sum(Function(item) CDbl(item.ValorLiquido)))
                     lblQuantidadeSelecionados.Text = "Quantidade Selecionados:  " & objBoletos.Count
-                    lblValorTotalSelecionados.Text = "Valor Total Selecionados:  " & fnTruncar(objBoletos.Sum(Function(item) item.ValorLiquido))
+                    lblValorTotalSelecionados.Text = "Valor Total Selecionados:  " & fnTruncar(objBoletos.Sum(Function(item) CDbl(item.ValorLiquido)))
                 Else
                     lblQuantidadeEncontrados.Text = "Quantidade Encontrados:  " & objBoletos.Count
-                    lblValorTotalEncontrados.Text = "Valor Total Encontrados:  " & fnTruncar(objBoletos.Sum(Function(item) item.ValorLiquido))
+                    lblValorTotalEncontrados.Text = "Valor Total Encontrados:  " & fnTruncar(objBoletos.Sum(Function(item) CDbl(item.ValorLiquido)))
                     lblQuantidadeSelecionados.Text = "Quantidade Selecionados:  0"
                     lblValorTotalSelecionados.Text = "Valor Total Selecionados:  0"
                 End If
