@@ -474,10 +474,10 @@ Public Class clsBancoItau
                 strLinha.Clear()
                 strLinha.Append("1")
                 strLinha.Append("02")
-                ' The fixed parts of this detail line total 378 characters. CPFCNPJ here and
-                ' CEPDoCliente below are appended without padding, so together they must add
+                ' The fixed parts of this detail line total 378 characters. The company's CNPJ here
+                ' and CEPDoCliente below are appended without padding, so together they must add
                 ' exactly 22 characters (14 + 8) to pass the 400 check.
-                strLinha.Append(Boleto.CPFCNPJ)
+                strLinha.Append(p_objBanco.CnpjDaEmpresa)
                 strLinha.Append(Right("0000" & p_objBanco.Agencia.Trim, 4))
                 strLinha.Append("00")
                 strLinha.Append(Right("00000" & p_objBanco.Conta.Trim, 5))
