@@ -84,7 +84,6 @@ Public Class negDAMDFE
             ' namespace. Only then do the unqualified axis names such as <mdfeProc> match them.
             ' Without this step every .Value read below returns Nothing.
             Dim varXmlMDFE As XDocument = XDocument.Parse(p_xmlMDFE.ToString().Replace("http://www.portalfiscal.inf.br/mdfe", ""))
-            DadosMDFE.Cabecalho.Imagem = IO.Path.Combine(IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)), "Elroro", "imagem", negEmpresa.fnConsultaLogotipo(Configuracao.Config.Empresa))
 
             'Cabeçalho 
             DadosMDFE.Cabecalho = New basCabecalhoDAMDFE With {
@@ -110,6 +109,7 @@ Public Class negDAMDFE
                 .CodigoDeBarras = varXmlMDFE.<mdfeProc>.<protMDFe>.<infProt>.<chMDFe>.Value,
                 .QRCode = varXmlMDFE.<mdfeProc>.<MDFe>.<infMDFeSupl>.<qrCodMDFe>.Value
                 }
+            DadosMDFE.Cabecalho.Imagem = IO.Path.Combine(IO.Path.GetPathRoot(Application.StartupPath), "Elroro", "imagem", negEmpresa.fnConsultaLogotipo(Configuracao.Config.Empresa))
             DadosMDFE.Cabecalho.Observacoes = ""
 
             ' Value on an empty axis sequence returns Nothing. That makes infAdic, infAdFisco and

@@ -72,10 +72,10 @@ Public Class negEventoCartaDeCorrecao
                 ' There is one folder per year and month, and files are named after the access
                 ' key, so a second letter for the same key in the same month overwrites the
                 ' earlier files.
-                caminhoDoPdf = "C:\Elroro\NFe\CCe" & Format(Now, "yyyyMM") & "\" & chaveDeAcesso
+                caminhoDoPdf = IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\NFe\CCe" & Format(Now, "yyyyMM") & "\" & chaveDeAcesso
 
-                If Not System.IO.Directory.Exists("C:\Elroro\NFe\CCe" & Format(Now, "yyyyMM")) Then
-                    System.IO.Directory.CreateDirectory("C:\Elroro\NFe\CCe" & Format(Now, "yyyyMM"))
+                If Not System.IO.Directory.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\NFe\CCe" & Format(Now, "yyyyMM")) Then
+                    System.IO.Directory.CreateDirectory(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\NFe\CCe" & Format(Now, "yyyyMM"))
                 End If
 
                 negCartaCorrecaoEletronica.sbGerarPDF(basBasecartaCorrecaoEletronica, caminhoDoPdf & ".PDF")

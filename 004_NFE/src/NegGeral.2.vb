@@ -18,7 +18,7 @@ Partial Public Class NegGeral
     Public Shared Sub sbValidarXmlNFE(p_XmlEntrada As XDocument, p_strVersao As String)
 
         Try
-            Dim schemaDirectory As String = "C:\Elroro\Schemas\"
+            Dim schemaDirectory As String = IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\"
 
             If Not Directory.Exists(schemaDirectory) Then
                 Throw New Exception("Pasta de schemas de Xml não encontrada (C:\Elroro\Schemas).")
@@ -30,42 +30,42 @@ Partial Public Class NegGeral
 
             ' All three schemas must exist for the given version, or the method throws before any
             ' validation. A version "4.00" gives enviNFe_v4.00.xsd.
-            If File.Exists("C:\Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd") Then
-                xmlConteudoEnviNfe = XDocument.Load("C:\Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd")
+            If File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd") Then
+                xmlConteudoEnviNfe = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd")
 
                 ' The namespace is read from the root of the .xsd itself. A schema without
                 ' targetNamespace is rejected rather than added with no namespace.
                 If Not xmlConteudoEnviNfe.Elements().First.Attribute("targetNamespace") Is Nothing Then
-                    schemaSetEnvioNFe.Add(xmlConteudoEnviNfe.Elements().First.Attribute("targetNamespace").Value.Trim, "C:\Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd")
+                    schemaSetEnvioNFe.Add(xmlConteudoEnviNfe.Elements().First.Attribute("targetNamespace").Value.Trim, IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd")
                 Else
-                    Throw New Exception("Schema do Xml da Nfe inválido (" & "C:\Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd).")
+                    Throw New Exception("Schema do Xml da Nfe inválido (" & IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd).")
                 End If
             Else
-                Throw New Exception("Schema do Xml da Nfe não encontrado (" & "C:\Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd).")
+                Throw New Exception("Schema do Xml da Nfe não encontrado (" & IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\enviNFe_v" & p_strVersao & ".xsd).")
             End If
 
-            If File.Exists("C:\Elroro\Schemas\nfe_v" & p_strVersao & ".xsd") Then
-                xmlConteudoEnviNfe = XDocument.Load("C:\Elroro\Schemas\nfe_v" & p_strVersao & ".xsd")
+            If File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\nfe_v" & p_strVersao & ".xsd") Then
+                xmlConteudoEnviNfe = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\nfe_v" & p_strVersao & ".xsd")
 
                 If Not xmlConteudoEnviNfe.Elements().First.Attribute("targetNamespace") Is Nothing Then
-                    schemaSetEnvioNFe.Add(xmlConteudoEnviNfe.Elements().First.Attribute("targetNamespace").Value.Trim, "C:\Elroro\Schemas\nfe_v" & p_strVersao & ".xsd")
+                    schemaSetEnvioNFe.Add(xmlConteudoEnviNfe.Elements().First.Attribute("targetNamespace").Value.Trim, IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\nfe_v" & p_strVersao & ".xsd")
                 Else
-                    Throw New Exception("Schema do Xml da Nfe inválido (" & "C:\Elroro\Schemas\nfe_v" & p_strVersao & ".xsd).")
+                    Throw New Exception("Schema do Xml da Nfe inválido (" & IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\nfe_v" & p_strVersao & ".xsd).")
                 End If
             Else
-                Throw New Exception("Schema do Xml da Nfe não encontrado (" & "C:\Elroro\Schemas\nfe_v" & p_strVersao & ".xsd).")
+                Throw New Exception("Schema do Xml da Nfe não encontrado (" & IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\nfe_v" & p_strVersao & ".xsd).")
             End If
 
-            If File.Exists("C:\Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd") Then
-                xmlConteudoEnviNfe = XDocument.Load("C:\Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd")
+            If File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd") Then
+                xmlConteudoEnviNfe = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd")
 
                 If Not xmlConteudoEnviNfe.Elements().First.Attribute("targetNamespace") Is Nothing Then
-                    schemaSetEnvioNFe.Add(xmlConteudoEnviNfe.Elements().First.Attribute("targetNamespace").Value.Trim, "C:\Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd")
+                    schemaSetEnvioNFe.Add(xmlConteudoEnviNfe.Elements().First.Attribute("targetNamespace").Value.Trim, IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd")
                 Else
-                    Throw New Exception("Schema do Xml da Nfe inválido (" & "C:\Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd).")
+                    Throw New Exception("Schema do Xml da Nfe inválido (" & IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd).")
                 End If
             Else
-                Throw New Exception("Schema do Xml da Nfe não encontrado (" & "C:\Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd).")
+                Throw New Exception("Schema do Xml da Nfe não encontrado (" & IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procNFe_v" & p_strVersao & ".xsd).")
             End If
 
             p_XmlEntrada.Validate(schemaSetEnvioNFe, AddressOf sbHandlerValidacao)
@@ -82,7 +82,7 @@ Partial Public Class NegGeral
         Dim l_nomeArquivo As String
         Dim l_DiretorioXML As String
 
-        Dim l_PastaPadraoGravacao As String = "C:\NFE"
+        Dim l_PastaPadraoGravacao As String = IO.Path.GetPathRoot(Application.StartupPath) & "NFE"
 
         Try
 

@@ -77,7 +77,7 @@ Partial Public Class NegGeral
     Public Shared Sub sbValidarXmlMDFe(ByVal p_XmlEntrada As XDocument, ByVal p_strVersao As String)
         Try
             '--> Carrega o Schemas correto para o MDF-e
-            If Not System.IO.Directory.Exists("C:\Elroro\Schemas\") Then
+            If Not System.IO.Directory.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\") Then
                 Throw New Exception("Pasta de schemas de Xml não encontrada (C:\Elroro\Schemas).")
             End If
 
@@ -89,13 +89,13 @@ Partial Public Class NegGeral
 
             ' The version is concatenated into each file name. For example, "3.00" looks for
             ' enviMDFe_v3.00.xsd.
-            If System.IO.File.Exists("C:\Elroro\Schemas\enviMDFe_v" & p_strVersao & ".xsd") Then
-                xDoc = XDocument.Load("C:\Elroro\Schemas\enviMDFe_v" & p_strVersao & ".xsd")
+            If System.IO.File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\enviMDFe_v" & p_strVersao & ".xsd") Then
+                xDoc = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\enviMDFe_v" & p_strVersao & ".xsd")
                 ' The schema is registered under the targetNamespace read from its own root
                 ' element, trimmed. A file without that attribute is rejected instead of being
                 ' added with no namespace.
                 If xDoc.Elements.First.Attribute(XName.Get("targetNamespace")) IsNot Nothing Then
-                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, "C:\Elroro\Schemas\enviMDFe_v" & p_strVersao & ".xsd")
+                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\enviMDFe_v" & p_strVersao & ".xsd")
                 Else
                     Throw New Exception("Schema do Xml da MDFe inválido (C:\Elroro\Schemas\enviMDFe_v" & p_strVersao & ".xsd).")
                 End If
@@ -103,10 +103,10 @@ Partial Public Class NegGeral
                 Throw New Exception("Schema do Xml da MDFe não encontrado (C:\Elroro\Schemas\enviMDFe_v" & p_strVersao & ".xsd).")
             End If
 
-            If System.IO.File.Exists("C:\Elroro\Schemas\mdfe_v" & p_strVersao & ".xsd") Then
-                xDoc = XDocument.Load("C:\Elroro\Schemas\mdfe_v" & p_strVersao & ".xsd")
+            If System.IO.File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfe_v" & p_strVersao & ".xsd") Then
+                xDoc = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfe_v" & p_strVersao & ".xsd")
                 If xDoc.Elements.First.Attribute(XName.Get("targetNamespace")) IsNot Nothing Then
-                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, "C:\Elroro\Schemas\mdfe_v" & p_strVersao & ".xsd")
+                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfe_v" & p_strVersao & ".xsd")
                 Else
                     Throw New Exception("Schema do Xml da Nfe inválido (C:\Elroro\Schemas\mdfe_v" & p_strVersao & ".xsd).")
                 End If
@@ -114,10 +114,10 @@ Partial Public Class NegGeral
                 Throw New Exception("Schema do Xml da MDFe não encontrado (C:\Elroro\Schemas\mdfe_v" & p_strVersao & ".xsd).")
             End If
 
-            If System.IO.File.Exists("C:\Elroro\Schemas\procMDFe_v" & p_strVersao & ".xsd") Then
-                xDoc = XDocument.Load("C:\Elroro\Schemas\procMDFe_v" & p_strVersao & ".xsd")
+            If System.IO.File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procMDFe_v" & p_strVersao & ".xsd") Then
+                xDoc = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procMDFe_v" & p_strVersao & ".xsd")
                 If xDoc.Elements.First.Attribute(XName.Get("targetNamespace")) IsNot Nothing Then
-                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, "C:\Elroro\Schemas\procMDFe_v" & p_strVersao & ".xsd")
+                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procMDFe_v" & p_strVersao & ".xsd")
                 Else
                     Throw New Exception("Schema do Xml da Nfe inválido (C:\Elroro\Schemas\procMDFe_v" & p_strVersao & ".xsd).")
                 End If
@@ -125,10 +125,10 @@ Partial Public Class NegGeral
                 Throw New Exception("Schema do Xml da Nfe não encontrado (C:\Elroro\Schemas\procMDFe_v" & p_strVersao & ".xsd).")
             End If
 
-            If System.IO.File.Exists("C:\Elroro\Schemas\mdfeModalRodoviario_v" & p_strVersao & ".xsd") Then
-                xDoc = XDocument.Load("C:\Elroro\Schemas\mdfeModalRodoviario_v" & p_strVersao & ".xsd")
+            If System.IO.File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfeModalRodoviario_v" & p_strVersao & ".xsd") Then
+                xDoc = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfeModalRodoviario_v" & p_strVersao & ".xsd")
                 If xDoc.Elements.First.Attribute(XName.Get("targetNamespace")) IsNot Nothing Then
-                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, "C:\Elroro\Schemas\mdfeModalRodoviario_v" & p_strVersao & ".xsd")
+                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfeModalRodoviario_v" & p_strVersao & ".xsd")
                 Else
                     Throw New Exception("Schema do Xml da Nfe inválido (C:\Elroro\Schemas\mdfeModalRodoviario_v" & p_strVersao & ".xsd).")
                 End If
@@ -136,10 +136,10 @@ Partial Public Class NegGeral
                 Throw New Exception("Schema do Xml da Nfe não encontrado (C:\Elroro\Schemas\mdfeModalRodoviario_v" & p_strVersao & ".xsd).")
             End If
 
-            If System.IO.File.Exists("C:\Elroro\Schemas\mdfeConsultaDFe_v" & p_strVersao & ".xsd") Then
-                xDoc = XDocument.Load("C:\Elroro\Schemas\mdfeConsultaDFe_v" & p_strVersao & ".xsd")
+            If System.IO.File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfeConsultaDFe_v" & p_strVersao & ".xsd") Then
+                xDoc = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfeConsultaDFe_v" & p_strVersao & ".xsd")
                 If xDoc.Elements.First.Attribute(XName.Get("targetNamespace")) IsNot Nothing Then
-                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, "C:\Elroro\Schemas\mdfeConsultaDFe_v" & p_strVersao & ".xsd")
+                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfeConsultaDFe_v" & p_strVersao & ".xsd")
                 Else
                     Throw New Exception("Schema do Xml da Nfe inválido (C:\Elroro\Schemas\mdfeConsultaDFe_v" & p_strVersao & ".xsd).")
                 End If
@@ -147,10 +147,10 @@ Partial Public Class NegGeral
                 Throw New Exception("Schema do Xml da Nfe não encontrado (C:\Elroro\Schemas\mdfeConsultaDFe_v" & p_strVersao & ".xsd).")
             End If
 
-            If System.IO.File.Exists("C:\Elroro\Schemas\mdfeConsultaDFeTiposBasico_v" & p_strVersao & ".xsd") Then
-                xDoc = XDocument.Load("C:\Elroro\Schemas\mdfeConsultaDFeTiposBasico_v" & p_strVersao & ".xsd")
+            If System.IO.File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfeConsultaDFeTiposBasico_v" & p_strVersao & ".xsd") Then
+                xDoc = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfeConsultaDFeTiposBasico_v" & p_strVersao & ".xsd")
                 If xDoc.Elements.First.Attribute(XName.Get("targetNamespace")) IsNot Nothing Then
-                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, "C:\Elroro\Schemas\mdfeConsultaDFeTiposBasico_v" & p_strVersao & ".xsd")
+                    xmlEsquema.Add(xDoc.Elements.First.Attribute(XName.Get("targetNamespace")).Value.Trim, IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\mdfeConsultaDFeTiposBasico_v" & p_strVersao & ".xsd")
                 Else
                     Throw New Exception("Schema do Xml da Nfe inválido (C:\Elroro\Schemas\mdfeConsultaDFeTiposBasico_v" & p_strVersao & ".xsd).")
                 End If

@@ -9,7 +9,7 @@ Partial Public Class NegGeral
 
 #Region " -SALVA LOG- "
     ''' <summary>
-    ''' Appends one line per call to C:\Elroro\LOG\NFE_F.log; pErro only changes the label before
+    ''' Appends one line per call to \Elroro\LOG\NFE_F.log on the program's drive; pErro only changes the label before
     ''' the message.
     ''' </summary>
     Public Shared Sub Grava_Log(pMENSAGEM As String, Optional pProjeto As String = "", Optional pRotina As String = "", Optional pErro As Boolean = False)
@@ -30,18 +30,18 @@ Partial Public Class NegGeral
         End If
 
         Try
-            If Dir("C:\Elroro\LOG") = "" Then
+            If Dir(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\LOG") = "" Then
                 Try
                     ' A failure here is ignored, so any real problem with the folder surfaces when
                     ' the file is opened below.
-                    MkDir("C:\Elroro\LOG")
+                    MkDir(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\LOG")
                 Catch ex As Exception
                 End Try
             End If
 
             ' True opens in append mode, so earlier entries are kept and a missing file is
             ' created.
-            Dim objWriter As New StreamWriter("C:\Elroro\LOG\NFE_F.log", True)
+            Dim objWriter As New StreamWriter(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\LOG\NFE_F.log", True)
             objWriter.WriteLine(pLinha)
             objWriter.Close()
         Catch e As Exception
@@ -71,7 +71,7 @@ Partial Public Class NegGeral
         Try
             Dim v_NomeArq As String
 
-            ' Each document type has its own address file under C:\Elroro\Config.
+            ' Each document type has its own address file under \Elroro\Config on the program's drive.
             Select Case p_tipo
                 Case enm_TipoEnderecos.NFe
                     v_NomeArq = "EnderecosNFE.xml"
@@ -83,9 +83,9 @@ Partial Public Class NegGeral
                     Throw New Exception("Tipo inválido.")
             End Select
 
-            If Not File.Exists("C:\Elroro\Config\" & v_NomeArq) Then Throw New Exception("Arquivo de configuração das URLs da nota fiscal não encontado (" & v_NomeArq & ")")
+            If Not File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\" & v_NomeArq) Then Throw New Exception("Arquivo de configuração das URLs da nota fiscal não encontado (" & v_NomeArq & ")")
 
-            Return New clsEnderecosNFE(New XDocument(XDocument.Load("C:\Elroro\Config\" & v_NomeArq)))
+            Return New clsEnderecosNFE(New XDocument(XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\" & v_NomeArq)))
         Catch ex As Exception
             Throw ex
         End Try

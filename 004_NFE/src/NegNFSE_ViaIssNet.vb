@@ -222,11 +222,11 @@ Public Class NegNFSE_ViaIssNet
                 ' The file name uses the RPS number plus the current date and time, so two saves
                 ' within the same time stamp overwrite each other.
                 Try
-                    If Not System.IO.Directory.Exists("C:\elroro\NFe") Then
-                        System.IO.Directory.CreateDirectory("C:\elroro\NFe")
+                    If Not System.IO.Directory.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\NFe") Then
+                        System.IO.Directory.CreateDirectory(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\NFe")
                     End If
 
-                    xmlDocNfesFinal.Save("C:\elroro\NFe\" & "NFSE_IssNET_" & CInt(p_xmlEntrada.Elements("ENTRADA").Elements("DADOS").Elements("ListaRPS").Elements("RPS")(i).Elements("IdentificacaoRps").Elements("Numero").Value.ToString.Trim()) & "_" & Globais.fnConverterData(Now) & "_" & Globais.fnConverterHora(Now) & ".xml")
+                    xmlDocNfesFinal.Save(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\NFe\" & "NFSE_IssNET_" & CInt(p_xmlEntrada.Elements("ENTRADA").Elements("DADOS").Elements("ListaRPS").Elements("RPS")(i).Elements("IdentificacaoRps").Elements("Numero").Value.ToString.Trim()) & "_" & Globais.fnConverterData(Now) & "_" & Globais.fnConverterHora(Now) & ".xml")
                 Catch ex As Exception
                     sa_glo_Componentes.NegLog.sbGravaLog(Configuracao.Config.Usuario, "Erro ao gravar o xml de envio.", ex.Message, "NFE", "NegNFSEViaIssNet.fnEnviar", True)
                 End Try
@@ -400,13 +400,13 @@ Public Class NegNFSE_ViaIssNet
                     ' NumeroNota fills both Numero and CodVerificacao in the returned NFSE.
                     strNumeroNota = xmlNotasRetorno.Elements("nfdok").Elements("NewDataSet").Elements("NOTA_FISCAL").Elements("NumeroNota").Value.ToString.Trim
                     Try
-                        If Not System.IO.Directory.Exists("C:\elroro\NFe") Then
-                            System.IO.Directory.CreateDirectory("C:\elroro\NFe")
+                        If Not System.IO.Directory.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\NFe") Then
+                            System.IO.Directory.CreateDirectory(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\NFe")
                         End If
 
                         ' As on submission, a failure to save a returned note is only logged, and
                         ' each note still goes into the list.
-                        xmlNotasRetorno.Save("C:\elroro\NFe\" & "RETORNO_NFSE_IssNET_" & strNumeroNota & "_" & Globais.fnConverterData(Now) & "_" & Globais.fnConverterHora(Now) & ".xml")
+                        xmlNotasRetorno.Save(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\NFe\" & "RETORNO_NFSE_IssNET_" & strNumeroNota & "_" & Globais.fnConverterData(Now) & "_" & Globais.fnConverterHora(Now) & ".xml")
                     Catch ex As Exception
                         sa_glo_Componentes.NegLog.sbGravaLog(Configuracao.Config.Usuario, "Erro ao gravar o xml de retorno nfse.", ex.Message, "NFE", "NegNFSEViaIssNet.fnBuscaLoteNFSE", True)
                     End Try

@@ -13,7 +13,7 @@ Public Class NegValidarXmlNfe
     ''' </summary>
     Public Shared Sub sbValidarXmlEntrada(ByVal p_XmlEntrada As XDocument, ByVal p_blnXmlOnline As Boolean)
         Try
-            If System.IO.Directory.Exists("C:\Elroro\Schemas\") = False Then
+            If System.IO.Directory.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\") = False Then
                 Throw New Exception("Pasta de schemas de Xml não encontrada (C:\Elroro\Schemas).")
             End If
 
@@ -32,14 +32,14 @@ Public Class NegValidarXmlNfe
 
             ' The version is part of each file name. For example, versao "4.00" needs
             ' leiauteNFe_v4.00.xsd, nfe_v4.00.xsd and procNFe_v4.00.xsd.
-            If System.IO.File.Exists("C:\Elroro\Schemas\leiauteNFe_v" & strVerNfe & ".xsd") = True Then
+            If System.IO.File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\leiauteNFe_v" & strVerNfe & ".xsd") = True Then
 
-                xmlDoc = XDocument.Load("C:\Elroro\Schemas\leiauteNFe_v" & strVerNfe & ".xsd")
+                xmlDoc = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\leiauteNFe_v" & strVerNfe & ".xsd")
 
                 ' The schema is loaded here only to read its targetNamespace. Add then receives
                 ' that namespace and the same file path.
                 If xmlDoc.Elements().First().Attribute("targetNamespace") IsNot Nothing Then
-                    objXmlSchemas.Add(xmlDoc.Elements().First().Attribute("targetNamespace").Value.Trim(), "C:\Elroro\Schemas\leiauteNFe_v" & strVerNfe & ".xsd")
+                    objXmlSchemas.Add(xmlDoc.Elements().First().Attribute("targetNamespace").Value.Trim(), IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\leiauteNFe_v" & strVerNfe & ".xsd")
                 Else
                     Throw New Exception("Schema do Xml da Nfe inválido (C:\Elroro\Schemas\leiauteNFe_v" & strVerNfe & ".xsd).")
                 End If
@@ -48,12 +48,12 @@ Public Class NegValidarXmlNfe
                 Throw New Exception("Schema do Xml da Nfe não encontrado (C:\Elroro\Schemas\leiauteNFe_v" & strVerNfe & ".xsd).")
             End If
 
-            If System.IO.File.Exists("C:\Elroro\Schemas\nfe_v" & strVerNfe & ".xsd") = True Then
+            If System.IO.File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\nfe_v" & strVerNfe & ".xsd") = True Then
 
-                xmlDoc = XDocument.Load("C:\Elroro\Schemas\nfe_v" & strVerNfe & ".xsd")
+                xmlDoc = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\nfe_v" & strVerNfe & ".xsd")
 
                 If xmlDoc.Elements().First().Attribute("targetNamespace") IsNot Nothing Then
-                    objXmlSchemas.Add(xmlDoc.Elements().First().Attribute("targetNamespace").Value.Trim(), "C:\Elroro\Schemas\nfe_v" & strVerNfe & ".xsd")
+                    objXmlSchemas.Add(xmlDoc.Elements().First().Attribute("targetNamespace").Value.Trim(), IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\nfe_v" & strVerNfe & ".xsd")
                 Else
                     Throw New Exception("Schema do Xml da Nfe inválido (C:\Elroro\Schemas\nfe_v" & strVerNfe & ".xsd).")
                 End If
@@ -62,12 +62,12 @@ Public Class NegValidarXmlNfe
                 Throw New Exception("Schema do Xml da Nfe não encontrado (C:\Elroro\Schemas\nfe_v" & strVerNfe & ".xsd).")
             End If
 
-            If System.IO.File.Exists("C:\Elroro\Schemas\procNFe_v" & strVerNfe & ".xsd") = True Then
+            If System.IO.File.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procNFe_v" & strVerNfe & ".xsd") = True Then
 
-                xmlDoc = XDocument.Load("C:\Elroro\Schemas\procNFe_v" & strVerNfe & ".xsd")
+                xmlDoc = XDocument.Load(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procNFe_v" & strVerNfe & ".xsd")
 
                 If xmlDoc.Elements().First().Attribute("targetNamespace") IsNot Nothing Then
-                    objXmlSchemas.Add(xmlDoc.Elements().First().Attribute("targetNamespace").Value.Trim(), "C:\Elroro\Schemas\procNFe_v" & strVerNfe & ".xsd")
+                    objXmlSchemas.Add(xmlDoc.Elements().First().Attribute("targetNamespace").Value.Trim(), IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Schemas\procNFe_v" & strVerNfe & ".xsd")
                 Else
                     Throw New Exception("Schema do Xml da Nfe inválido (C:\Elroro\Schemas\procNFe_v" & strVerNfe & ".xsd).")
                 End If

@@ -1,108 +1,26 @@
 Imports System.Globalization
 Imports System.IO
 Imports System.Threading
-Imports System.Security.Cryptography
-Imports System.Security.Cryptography.X509Certificates
 Imports NFE
 
 ''' <summary>
-''' The environment the NF-e jobs run in: the endpoint lists of 004_NFE/Config at the path the code reads them
-''' from (C:\Elroro\Config on Windows, a file of that name in the working folder under Mono), a self-signed certificate in the
-''' user's store named by the Cert.cr files the signing reads, and the SEFAZ stand-in on the addresses
-''' of those lists.
+''' The environment the NF-e jobs run in: the program's folders as .ci/layout lays them out (the endpoint lists in
+''' \Elroro\Config, the schemas, the test certificate named by \Elroro\Nfe\Cert.cr), and the SEFAZ stand-in on the
+''' addresses of those lists.
 ''' </summary>
 Public Class AmbienteNFE
     Implements IDisposable
 
     Public ReadOnly Sefaz As Sefaz.ServidorSefaz
-    Private ReadOnly objCertificado As X509Certificate2
-    Private ReadOnly objChave As RSACryptoServiceProvider
-    Private ReadOnly strArquivosCert As String()
 
     Public Sub New()
         CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("pt-BR")
         Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
-
-        Dim strRaiz As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until Directory.Exists(Path.Combine(strRaiz, "004_NFE"))
-            strRaiz = Path.GetDirectoryName(strRaiz.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        ' Written to the very path the code reads. Under Mono (MONO_IOMAP=all) File.Exists takes a path with a
-        ' drive letter as it is written, while file streams map its backslashes to folders: there the file goes in
-        ' both places, and the log folder the streams write to is made.
-        Dim strPasta As String = "C:" & Path.DirectorySeparatorChar & "Elroro" & Path.DirectorySeparatorChar
-        Directory.CreateDirectory(strPasta & "Config")
-        Directory.CreateDirectory(strPasta & "LOG")
-        For Each strArquivo As String In Directory.GetFiles(Path.Combine(strRaiz, "004_NFE", "Config"))
-            Dim strDestino As String = "C:\Elroro\Config\" & Path.GetFileName(strArquivo)
-            If File.Exists(strDestino) Then File.Delete(strDestino)
-            File.Copy(strArquivo, strDestino, True)
-            If Not File.Exists(strDestino) Then
-                Dim strCopia As String = Path.GetTempFileName
-                File.Copy(strArquivo, strCopia, True)
-                File.Move(strCopia, strDestino)
-            End If
-        Next
-
-        ' Self-signed certificate (X.509 v1, RSA/SHA-1) written out in DER; its key is kept in the key
-        ' container the store looks the private key up by.
-        Using objRsa As New RSACryptoServiceProvider(2048)
-            Dim objParametros As RSAParameters = objRsa.ExportParameters(False)
-            Dim bytAlgoritmo As Byte() = fnDer(&H30, New Byte() {6, 9, &H2A, &H86, &H48, &H86, &HF7, &HD, 1, 1, 5}, New Byte() {5, 0})
-            Dim bytNome As Byte() = fnDer(&H30, fnDer(&H31, fnDer(&H30, New Byte() {6, 3, &H55, 4, 3}, fnDer(&HC, Text.Encoding.UTF8.GetBytes("ELRORO TESTE NFE:11222333000181")))))
-            Dim bytValidade As Byte() = fnDer(&H30, fnDer(&H17, Text.Encoding.ASCII.GetBytes(Date.UtcNow.AddDays(-1).ToString("yyMMddHHmmss") & "Z")),
-                                              fnDer(&H17, Text.Encoding.ASCII.GetBytes(Date.UtcNow.AddDays(30).ToString("yyMMddHHmmss") & "Z")))
-            Dim bytChavePublica As Byte() = fnDer(&H30, fnDer(&H30, New Byte() {6, 9, &H2A, &H86, &H48, &H86, &HF7, &HD, 1, 1, 1}, New Byte() {5, 0}),
-                                                  fnDer(3, New Byte() {0}, fnDer(&H30, fnInteiro(objParametros.Modulus), fnInteiro(objParametros.Exponent))))
-            Dim bytTbs As Byte() = fnDer(&H30, fnInteiro(BitConverter.GetBytes(Date.Now.Ticks)), bytAlgoritmo, bytNome, bytValidade, bytNome, bytChavePublica)
-            Dim bytAssinatura As Byte() = objRsa.SignData(bytTbs, "SHA1")
-            objCertificado = New X509Certificate2(fnDer(&H30, bytTbs, bytAlgoritmo, fnDer(3, New Byte() {0}, bytAssinatura)))
-
-            Dim strContainer As String = BitConverter.ToString(SHA1.Create.ComputeHash(bytTbs)).Replace("-", "")
-            objChave = New RSACryptoServiceProvider(New CspParameters With {.KeyContainerName = strContainer})
-            objChave.ImportParameters(objRsa.ExportParameters(True))
-            objChave.PersistKeyInCsp = True
-        End Using
-        ' The store the signature and the transport open as "MY" (the signature only when it exists).
-        Using objStore As New X509Store("MY", StoreLocation.CurrentUser)
-            objStore.Open(OpenFlags.ReadWrite)
-            objStore.Add(objCertificado)
-        End Using
-
-        ' The signature reads \Elroro\Nfe\Cert.cr at the program's drive root, the transport the user's own.
-        strArquivosCert = {Path.Combine(Path.GetPathRoot(strRaiz), "Elroro", "Nfe", "Cert.cr"),
-                           Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Elroro", "Cert.cr")}
-        For Each strArquivo As String In strArquivosCert
-            Directory.CreateDirectory(Path.GetDirectoryName(strArquivo))
-            File.WriteAllText(strArquivo, objCertificado.Subject & Environment.NewLine)
-        Next
-
         Sefaz = New Sefaz.ServidorSefaz("http://127.0.0.1:18914/")
     End Sub
 
-    Private Shared Function fnDer(ByVal p_bytTipo As Byte, ByVal ParamArray p_bytPartes As Byte()()) As Byte()
-        Dim bytConteudo As Byte() = p_bytPartes.SelectMany(Function(b) b).ToArray
-        Dim intTamanho As Integer = bytConteudo.Length
-        Dim bytTamanho As Byte() = If(intTamanho < 128, New Byte() {CByte(intTamanho)},
-                                      If(intTamanho < 256, New Byte() {&H81, CByte(intTamanho)}, New Byte() {&H82, CByte(intTamanho >> 8), CByte(intTamanho And 255)}))
-        Return New Byte() {p_bytTipo}.Concat(bytTamanho).Concat(bytConteudo).ToArray
-    End Function
-
-    Private Shared Function fnInteiro(ByVal p_bytValor As Byte()) As Byte()
-        Return fnDer(2, If(p_bytValor(0) >= &H80, New Byte() {0}.Concat(p_bytValor).ToArray, p_bytValor))
-    End Function
-
     Public Sub Dispose() Implements IDisposable.Dispose
         Sefaz.Dispose()
-        Using objStore As New X509Store("MY", StoreLocation.CurrentUser)
-            objStore.Open(OpenFlags.ReadWrite)
-            objStore.Remove(objCertificado)
-        End Using
-        objChave.PersistKeyInCsp = False
-        objChave.Clear()
-        For Each strArquivo As String In strArquivosCert
-            File.Delete(strArquivo)
-        Next
     End Sub
 
 End Class

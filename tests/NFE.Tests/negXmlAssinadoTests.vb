@@ -32,15 +32,13 @@ Public Class negXmlAssinadoTests
         Dim objNeg As New negXmlAssinado(1, "TESTE")
         objNeg.sbPersistir(New basXmlAssinado With {.Chavenfe = strChave, .Nlote = 17, .Campo_xml = xmlEnvio, .Usuario = "TESTE", .Dtinc = "20261214", .Hrinc = "103000"})
 
-        ' The file goes to C:\NFE\NFE<yyyyMM>: the folder the streams write to under Mono.
-        Directory.CreateDirectory("C:" & Path.DirectorySeparatorChar & "NFE" & Path.DirectorySeparatorChar & "NFE" & Now.ToString("yyyyMM"))
         objNeg.sbAdicionaTagProtNfe(strChave, xmlProt.ToString)
 
         Dim xmlProc As XElement = objNeg.fnConsulta01(strChave).Single.Campo_xml.Root
         Assert.Equal(NS & "nfeProc", xmlProc.Name.ToString)
         Assert.Equal(xmlEnvio.Root.Element(NS & "NFe").ToString, xmlProc.Element(NS & "NFe").ToString)
         Assert.Equal(xmlProt.Element(NS & "infProt").Element(NS & "nProt").Value, xmlProc.Element(NS & "protNFe").Element(NS & "infProt").Element(NS & "nProt").Value)
-        Assert.Contains(strChave, File.ReadAllText("C:\NFE\NFE" & Now.ToString("yyyyMM") & "\" & strChave & "-nfe.xml"))
+        Assert.Contains(strChave, File.ReadAllText(Path.Combine(Path.GetPathRoot(Windows.Forms.Application.StartupPath), "NFE", "NFE" & Now.ToString("yyyyMM"), strChave & "-nfe.xml")))
 
         ' A key that was never stored is refused.
         Assert.ThrowsAny(Of Exception)(Sub() objNeg.sbAdicionaTagProtNfe(strChave.Replace(strChave.Substring(30, 9), "999999999"), xmlProt.ToString))
