@@ -17,20 +17,6 @@ Public Class NegXmlNfeTests
         Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
         Config.IN_Banco = "Elroro"
         Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
-        ' The validator reads its schemas from C:\Elroro\Schemas: here a schema that takes any nfeProc content. Mono looks
-        ' for that path by its literal name in the working folder (Exists) and reads it as C:/Elroro/Schemas (Load).
-        Dim strEsquema As String = "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema"" targetNamespace=""http://www.portalfiscal.inf.br/nfe"" elementFormDefault=""qualified"">{0}</xs:schema>"
-        Dim dicEsquemas As New Dictionary(Of String, String) From {{"leiauteNFe_v4.00.xsd", ""}, {"nfe_v4.00.xsd", ""},
-            {"procNFe_v4.00.xsd", "<xs:element name=""nfeProc""><xs:complexType><xs:sequence><xs:any processContents=""skip"" minOccurs=""0"" maxOccurs=""unbounded""/></xs:sequence><xs:attribute name=""versao"" type=""xs:string""/></xs:complexType></xs:element>"}}
-        Directory.CreateDirectory("C:\Elroro\Schemas\")
-        Directory.CreateDirectory("C:/Elroro/Schemas")
-        For Each objEsquema In dicEsquemas
-            File.WriteAllText("C:/Elroro/Schemas/" & objEsquema.Key, String.Format(strEsquema, objEsquema.Value))
-            If Path.DirectorySeparatorChar = "/"c AndAlso Not File.Exists("C:\Elroro\Schemas\" & objEsquema.Key) Then
-                File.Copy("C:/Elroro/Schemas/" & objEsquema.Key, "esquema.tmp", True)
-                File.Move("esquema.tmp", "C:\Elroro\Schemas\" & objEsquema.Key)
-            End If
-        Next
         Dim objDados As New Dados
         objDados.sbExecutaComando("INSERT INTO TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF, INSCESTAD, UF) VALUES (1, 77, 'FORNECEDOR TESTE LTDA', '99888777000166', '111222333444', 'SP')")
         ' The product 000123 of the company, which the supplier sells as its item F-100 (the association the screen keeps).
@@ -52,7 +38,7 @@ Public Class NegXmlNfeTests
             "<PIS><PISAliq><CST>01</CST><vBC>25.00</vBC><pPIS>1.65</pPIS><vPIS>0.41</vPIS></PISAliq></PIS><COFINS><COFINSAliq><CST>01</CST><vBC>25.00</vBC><pCOFINS>7.60</pCOFINS><vCOFINS>1.90</vCOFINS></COFINSAliq></COFINS></imposto></det>" &
             "<total><ICMSTot><vBC>25.00</vBC><vICMS>4.50</vICMS><vBCST>0.00</vBCST><vST>0.00</vST><vProd>25.00</vProd><vFrete>0.00</vFrete><vSeg>0.00</vSeg><vDesc>0.00</vDesc><vII>0.00</vII><vIPI>0.00</vIPI><vPIS>0.41</vPIS><vCOFINS>1.90</vCOFINS><vOutro>0.00</vOutro><vNF>25.00</vNF></ICMSTot></total>" &
             "<transp><modFrete>9</modFrete></transp><cobr><dup><nDup>001</nDup><dVenc>2024-02-15</dVenc><vDup>25.00</vDup></dup></cobr></infNFe></NFe>" &
-            "<protNFe versao=""4.00""><infProt><tpAmb>1</tpAmb><chNFe>" & CHAVE & "</chNFe><dhRecbto>2024-01-15T10:05:00-03:00</dhRecbto><nProt>135240000000001</nProt><cStat>100</cStat></infProt></protNFe></nfeProc>")
+            "<protNFe versao=""4.00""><infProt><tpAmb>1</tpAmb><verAplic>SP_NFE_PL009</verAplic><chNFe>" & CHAVE & "</chNFe><dhRecbto>2024-01-15T10:05:00-03:00</dhRecbto><nProt>135240000000001</nProt><cStat>100</cStat><xMotivo>Autorizado o uso da NF-e</xMotivo></infProt></protNFe></nfeProc>")
     End Function
 
     <Fact>
