@@ -53,6 +53,7 @@ Friend Class clsDanfe
                 objRetorno.Icones.AddRange(objBloco.SaidaBloco.Icones)
                 objRetorno.Imagens.AddRange(objBloco.SaidaBloco.Imagens)
                 objRetorno.CodigosDeBarras.AddRange(objBloco.SaidaBloco.CodigosDeBarras)
+                objRetorno.Colunas.AddRange(objBloco.SaidaBloco.Colunas)
             Next
             Return objRetorno
         Catch ex As Exception

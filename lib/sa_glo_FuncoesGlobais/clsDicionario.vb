@@ -1,5 +1,5 @@
 ''' <summary>
-''' Campos nomeados de um bloco (nome -> texto). Os nomes vêm do construtor ou de sbAdicionar; ler um nome que não
+''' Campos nomeados de um bloco (nome -> texto), sem distinguir maiúsculas, como os campos do banco que lhes dão nome. Os nomes vêm do construtor ou de sbAdicionar; ler um nome que não
 ''' existe lança KeyNotFoundException. get_Valor/set_Valor são as formas de chamada de Valor que os blocos usam.
 ''' </summary>
 Public Class clsDicionario
@@ -30,7 +30,7 @@ End Class
 
 Public MustInherit Class absDicionario
 
-    Protected dicValores As New Dictionary(Of String, String)
+    Protected dicValores As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
     Public Property Valor(p_strCampo As String) As String
         Get
