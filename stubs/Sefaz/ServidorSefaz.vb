@@ -1,9 +1,11 @@
 '------------------------------------------------------------------------------
 ' Stand-in for the SEFAZ NF-e/NFC-e web services (status, authorisation, batch result, protocol query,
-' events - cancellation and correction letter - and number voiding), a local SOAP 1.1/1.2 server on
-' HttpListener. It answers each request from what it carries: the signature of infNFe, infEvento and
-' infInut is checked against the certificate in KeyInfo, the access key against the fields of the NF-e,
-' and the notes it authorised are kept (by key, with their protocol) for the queries and events that follow.
+' events - cancellation and correction letter - and number voiding) and MDF-e web services (status, batch,
+' batch result, query, manifests not closed, events - cancellation, closing, added driver), a local SOAP
+' 1.1/1.2 server on HttpListener. It answers each request from what it carries: the signature of infNFe,
+' infMDFe, infEvento and infInut is checked against the certificate in KeyInfo, the access key against the
+' fields of the document, and the documents it authorised are kept (by key, with their protocol) for the
+' queries and events that follow.
 '------------------------------------------------------------------------------
 Imports System.Net
 Imports System.IO
@@ -15,9 +17,11 @@ Public Class ServidorSefaz
     Implements IDisposable
 
     Private Const NS_NFE As String = "http://www.portalfiscal.inf.br/nfe"
+    Private Const NS_MDFE As String = "http://www.portalfiscal.inf.br/mdfe"
 
     Private objListener As HttpListener
     Private objNotas As New Dictionary(Of String, String)       ' access key -> authorisation protocol
+    Private objManifestos As New Dictionary(Of String, String)  ' MDF-e access key -> protocol, while not closed or cancelled
     Private objRecibos As New Dictionary(Of String, List(Of XElement))
     Private lngProtocolo As Long = 100000000000000
     Private strTpAmb As String = "2"
@@ -25,9 +29,11 @@ Public Class ServidorSefaz
     ''' <summary>Requests received, in order (the root element of each message).</summary>
     Public ReadOnly Property Recebidos As New List(Of XElement)
 
-    Public Sub New(ByVal p_strPrefixo As String)
+    Public Sub New(ByVal ParamArray p_strPrefixos As String())
         objListener = New HttpListener
-        objListener.Prefixes.Add(p_strPrefixo)
+        For Each strPrefixo As String In p_strPrefixos
+            objListener.Prefixes.Add(strPrefixo)
+        Next
         objListener.Start()
         objListener.BeginGetContext(AddressOf sbAtender, Nothing)
     End Sub
@@ -66,7 +72,7 @@ Public Class ServidorSefaz
             ' Result element: nfeResultMsg in the 4.00 services, <operation>Result in the earlier ones.
             Dim strWsdl As String = xmlDados.Name.NamespaceName
             Dim strResultado As String = "nfeResultMsg"
-            If Not strWsdl.EndsWith("4") Then
+            If Not strWsdl.EndsWith("4") OrElse strWsdl.Contains("/mdfe/") Then
                 Dim strAcao As String = If(objContexto.Request.Headers("SOAPAction"), strTipo)
                 strResultado = strAcao.Split("/"c).Last.Trim(""""c, " "c).Split(""""c)(0) & "Result"
             End If
@@ -97,7 +103,7 @@ Public Class ServidorSefaz
     End Function
 
     Private Function fnValor(ByVal p_xmlGrupo As XElement, ByVal p_strNome As String) As String
-        Dim xmlCampo = p_xmlGrupo.Descendants(N(p_strNome)).FirstOrDefault
+        Dim xmlCampo = p_xmlGrupo.Descendants(XName.Get(p_strNome, p_xmlGrupo.Name.NamespaceName)).FirstOrDefault
         Return If(xmlCampo Is Nothing, "", xmlCampo.Value.Trim)
     End Function
 
@@ -112,6 +118,7 @@ Public Class ServidorSefaz
 
     Private Function fnResponder(ByVal p_xmlPedido As XElement) As XElement
         strTpAmb = If(fnValor(p_xmlPedido, "tpAmb") = "", strTpAmb, fnValor(p_xmlPedido, "tpAmb"))
+        If p_xmlPedido.Name.NamespaceName = NS_MDFE Then Return fnResponderMDFe(p_xmlPedido)
         Select Case p_xmlPedido.Name.LocalName
             Case "consStatServ"
                 Return New XElement(N("retConsStatServ"), New XAttribute("versao", p_xmlPedido.@versao),
@@ -280,5 +287,105 @@ Public Class ServidorSefaz
         Next
         Return xmlRetorno
     End Function
+
+#Region "MDF-e"
+
+    Private Function M(ByVal p_strNome As String) As XName
+        Return XName.Get(p_strNome, NS_MDFE)
+    End Function
+
+    Private Function fnResponderMDFe(ByVal p_xmlPedido As XElement) As XElement
+        Dim strVersao As String = If(p_xmlPedido.@versao, "3.00")
+        Dim xmlCabecalho As New List(Of XElement) From {New XElement(M("tpAmb"), strTpAmb), New XElement(M("verAplic"), "SEFAZ-LOCAL")}
+        Select Case p_xmlPedido.Name.LocalName
+            Case "consStatServMDFe"
+                Return New XElement(M("retConsStatServMDFe"), New XAttribute("versao", strVersao), xmlCabecalho,
+                    New XElement(M("cStat"), "107"), New XElement(M("xMotivo"), "Servico em Operacao"), New XElement(M("dhRecbto"), fnAgora), New XElement(M("tMed"), "1"))
+            Case "enviMDFe"
+                Dim strRecibo As String = fnNovoProtocolo()
+                objRecibos(strRecibo) = p_xmlPedido.Elements(M("MDFe")).Select(Function(x) fnProtocolarManifesto(x)).ToList
+                Return New XElement(M("retEnviMDFe"), New XAttribute("versao", strVersao), xmlCabecalho,
+                    New XElement(M("cStat"), "103"), New XElement(M("xMotivo"), "Arquivo recebido com sucesso"),
+                    New XElement(M("infRec"), New XElement(M("nRec"), strRecibo), New XElement(M("dhRecbto"), fnAgora), New XElement(M("tMed"), "1")))
+            Case "consReciMDFe"
+                Dim strRecibo As String = fnValor(p_xmlPedido, "nRec")
+                Dim blnExiste As Boolean = objRecibos.ContainsKey(strRecibo)
+                Return New XElement(M("retConsReciMDFe"), New XAttribute("versao", strVersao), xmlCabecalho, New XElement(M("nRec"), strRecibo),
+                    New XElement(M("cStat"), If(blnExiste, "104", "106")), New XElement(M("xMotivo"), If(blnExiste, "Lote processado", "Lote nao localizado")),
+                    If(blnExiste, objRecibos(strRecibo), Nothing))
+            Case "consSitMDFe", "mdfeConsultaDFe"
+                Dim strChave As String = fnValor(p_xmlPedido, "chMDFe")
+                Dim blnExiste As Boolean = objManifestos.ContainsKey(strChave)
+                Return New XElement(M("retConsSitMDFe"), New XAttribute("versao", strVersao), xmlCabecalho,
+                    New XElement(M("cStat"), If(blnExiste, "100", "217")), New XElement(M("xMotivo"), If(blnExiste, "Autorizado o uso do MDF-e", "Rejeicao: MDF-e nao consta na base de dados da SEFAZ")),
+                    New XElement(M("cUF"), strChave.Substring(0, Math.Min(2, strChave.Length))),
+                    If(blnExiste, fnProtocoloMDFe(strChave, objManifestos(strChave), Nothing, "100", "Autorizado o uso do MDF-e"), Nothing))
+            Case "consMDFeNaoEnc"
+                Dim strCnpj As String = fnValor(p_xmlPedido, "CNPJ")
+                Dim lstAbertos = objManifestos.Where(Function(k) k.Key.Substring(6, 14) = strCnpj).ToList
+                Return New XElement(M("retConsMDFeNaoEnc"), New XAttribute("versao", strVersao), xmlCabecalho,
+                    New XElement(M("cStat"), If(lstAbertos.Count > 0, "111", "112")),
+                    New XElement(M("xMotivo"), If(lstAbertos.Count > 0, "Consulta nao encerrados localizou MDF-e", "Consulta nao encerrados nao localizou MDF-e")),
+                    New XElement(M("cUF"), "91"), lstAbertos.Select(Function(k) New XElement(M("infMDFe"), New XElement(M("chMDFe"), k.Key), New XElement(M("nProt"), k.Value))))
+            Case "eventoMDFe"
+                Return fnRegistrarEventoMDFe(p_xmlPedido)
+            Case Else
+                Throw New Exception("Mensagem não reconhecida: " & p_xmlPedido.Name.LocalName)
+        End Select
+    End Function
+
+    Private Function fnProtocoloMDFe(ByVal p_strChave As String, ByVal p_strProtocolo As String, ByVal p_strDigest As String, ByVal p_strStat As String, ByVal p_strMotivo As String) As XElement
+        Return New XElement(M("protMDFe"), New XAttribute("versao", "3.00"),
+            New XElement(M("infProt"),
+                New XElement(M("tpAmb"), strTpAmb), New XElement(M("verAplic"), "SEFAZ-LOCAL"), New XElement(M("chMDFe"), p_strChave),
+                New XElement(M("dhRecbto"), fnAgora), If(p_strProtocolo Is Nothing, Nothing, New XElement(M("nProt"), p_strProtocolo)),
+                If(p_strDigest Is Nothing, Nothing, New XElement(M("digVal"), p_strDigest)),
+                New XElement(M("cStat"), p_strStat), New XElement(M("xMotivo"), p_strMotivo)))
+    End Function
+
+    ''' <summary>Authorises one MDF-e of a batch: its signature and its key (from ide and emit) are checked.</summary>
+    Private Function fnProtocolarManifesto(ByVal p_xmlMDFe As XElement) As XElement
+        Dim xmlInf As XElement = p_xmlMDFe.Element(M("infMDFe"))
+        Dim strChave As String = If(xmlInf.@Id, "").Replace("MDFe", "")
+        Dim xmlIde As XElement = xmlInf.Element(M("ide"))
+        Dim strCalculada As String = fnValor(xmlIde, "cUF") & If(strChave.Length = 44, strChave.Substring(2, 4), "") & fnValor(xmlInf.Element(M("emit")), "CNPJ").PadLeft(14, "0"c) &
+                                     fnValor(xmlIde, "mod") & fnValor(xmlIde, "serie").PadLeft(3, "0"c) & fnValor(xmlIde, "nMDF").PadLeft(9, "0"c) & fnValor(xmlIde, "tpEmis") & fnValor(xmlIde, "cMDF")
+        Dim strDigest As String = fnVerificarAssinatura(p_xmlMDFe)
+        If strDigest Is Nothing Then Return fnProtocoloMDFe(strChave, Nothing, Nothing, "297", "Rejeicao: Assinatura difere do calculado")
+        If strChave.Length <> 44 OrElse strCalculada <> strChave.Substring(0, 43) OrElse fnDigitoChave(strCalculada) & "" <> strChave.Substring(43) OrElse fnValor(xmlIde, "cDV") <> strChave.Substring(43) Then
+            Return fnProtocoloMDFe(strChave, Nothing, strDigest, "252", "Rejeicao: Chave de Acesso difere da cadastrada")
+        End If
+        If objManifestos.ContainsKey(strChave) Then Return fnProtocoloMDFe(strChave, Nothing, strDigest, "204", "Rejeicao: Duplicidade de MDF-e")
+        objManifestos(strChave) = fnNovoProtocolo()
+        Return fnProtocoloMDFe(strChave, objManifestos(strChave), strDigest, "100", "Autorizado o uso do MDF-e")
+    End Function
+
+    ''' <summary>Cancellation (110111, by the protocol), closing (110112) and an added driver (110114) of an authorised MDF-e.</summary>
+    Private Function fnRegistrarEventoMDFe(ByVal p_xmlPedido As XElement) As XElement
+        Dim xmlInf As XElement = p_xmlPedido.Element(M("infEvento"))
+        Dim strChave As String = fnValor(xmlInf, "chMDFe")
+        Dim strTipo As String = fnValor(xmlInf, "tpEvento")
+        Dim strStat As String, strMotivo As String
+        If fnVerificarAssinatura(p_xmlPedido) Is Nothing Then
+            strStat = "297" : strMotivo = "Rejeicao: Assinatura difere do calculado"
+        ElseIf Not objManifestos.ContainsKey(strChave) Then
+            strStat = "217" : strMotivo = "Rejeicao: MDF-e nao consta na base de dados da SEFAZ"
+        ElseIf strTipo = "110111" AndAlso fnValor(xmlInf, "nProt") <> objManifestos(strChave) Then
+            strStat = "222" : strMotivo = "Rejeicao: Protocolo de Autorizacao de Uso difere do cadastrado"
+        ElseIf strTipo = "110111" OrElse strTipo = "110112" OrElse strTipo = "110114" Then
+            strStat = "135" : strMotivo = "Evento registrado e vinculado a MDF-e"
+            If strTipo <> "110114" Then objManifestos.Remove(strChave)
+        Else
+            strStat = "490" : strMotivo = "Rejeicao: Tipo de evento nao reconhecido"
+        End If
+        Return New XElement(M("retEventoMDFe"), New XAttribute("versao", If(p_xmlPedido.@versao, "3.00")),
+            New XElement(M("infEvento"),
+                New XElement(M("tpAmb"), strTpAmb), New XElement(M("verAplic"), "SEFAZ-LOCAL"), New XElement(M("cOrgao"), fnValor(xmlInf, "cOrgao")),
+                New XElement(M("cStat"), strStat), New XElement(M("xMotivo"), strMotivo), New XElement(M("chMDFe"), strChave),
+                New XElement(M("tpEvento"), strTipo), New XElement(M("nSeqEvento"), fnValor(xmlInf, "nSeqEvento")),
+                New XElement(M("dhRegEvento"), fnAgora), If(strStat = "135", New XElement(M("nProt"), fnNovoProtocolo()), Nothing)))
+    End Function
+
+#End Region
 
 End Class
