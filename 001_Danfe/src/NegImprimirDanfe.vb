@@ -159,6 +159,18 @@ Public Class NegImprimirDanfe
 
 
     ''' <summary>
+    ''' Writes the text with its point at (X, Y) in millimetres: the point goes through the transform, because
+    ''' libgdiplus takes the coordinates of DrawString as device units, whatever the page unit, while the
+    ''' boxes follow it.
+    ''' </summary>
+    Private Sub sbEscreve(g As Graphics, p_strTexto As String, p_objFonte As Font, p_objPincel As Brush, p_sngX As Single, p_sngY As Single, Optional p_objFormato As StringFormat = Nothing)
+        Dim objEstado = g.Save()
+        g.TranslateTransform(p_sngX, p_sngY)
+        g.DrawString(p_strTexto, p_objFonte, p_objPincel, 0, 0, p_objFormato)
+        g.Restore(objEstado)
+    End Sub
+
+    ''' <summary>
     ''' Draws one Nfse per page: the one at index iNFSE in ListaNfse. Each call repeats the fixed
     ''' frame and labels and then fills in that invoice's data. All coordinates are in millimetres
     ''' on an A4-width layout running from x = 16 to x = 187.
@@ -217,60 +229,60 @@ Public Class NegImprimirDanfe
                 .Graphics.DrawRectangle(Caneta.Grossa, 102, 10 + AumentoDePagina + 145, 43, 7)
                 .Graphics.DrawRectangle(Caneta.Grossa, 145, 10 + AumentoDePagina + 145, 42, 7)
 
-                .Graphics.DrawString("Número da Nota", Fonte.TextoPequeno, Brushes.Black, 145, 10)
-                .Graphics.DrawString("Data e Hora de Emissão", Fonte.TextoPequeno, Brushes.Black, 145, 17)
-                .Graphics.DrawString("Código de Verificação", Fonte.TextoPequeno, Brushes.Black, 145, 24)
+                sbEscreve(.Graphics, "Número da Nota", Fonte.TextoPequeno, Brushes.Black, 145, 10)
+                sbEscreve(.Graphics, "Data e Hora de Emissão", Fonte.TextoPequeno, Brushes.Black, 145, 17)
+                sbEscreve(.Graphics, "Código de Verificação", Fonte.TextoPequeno, Brushes.Black, 145, 24)
 
-                .Graphics.DrawString("PRESTADOR DE SERVIÇOS", Fonte.TextoPequenoBold, Brushes.Black, 101, 33, Alinhar.Centro)
+                sbEscreve(.Graphics, "PRESTADOR DE SERVIÇOS", Fonte.TextoPequenoBold, Brushes.Black, 101, 33, Alinhar.Centro)
 
-                .Graphics.DrawString("Nome/Razão Social:", Fonte.TextoPequeno, Brushes.Black, 36, 35)
-                .Graphics.DrawString("Tel.:", Fonte.TextoPequeno, Brushes.Black, 146, 35)
+                sbEscreve(.Graphics, "Nome/Razão Social:", Fonte.TextoPequeno, Brushes.Black, 36, 35)
+                sbEscreve(.Graphics, "Tel.:", Fonte.TextoPequeno, Brushes.Black, 146, 35)
 
-                .Graphics.DrawString("CPF/CNPJ:", Fonte.TextoPequeno, Brushes.Black, 36, 39)
-                .Graphics.DrawString("Incrição Municipal:", Fonte.TextoPequeno, Brushes.Black, 111, 39)
+                sbEscreve(.Graphics, "CPF/CNPJ:", Fonte.TextoPequeno, Brushes.Black, 36, 39)
+                sbEscreve(.Graphics, "Incrição Municipal:", Fonte.TextoPequeno, Brushes.Black, 111, 39)
 
-                .Graphics.DrawString("Endereço:", Fonte.TextoPequeno, Brushes.Black, 36, 43)
+                sbEscreve(.Graphics, "Endereço:", Fonte.TextoPequeno, Brushes.Black, 36, 43)
 
-                .Graphics.DrawString("Município:", Fonte.TextoPequeno, Brushes.Black, 36, 47)
-                .Graphics.DrawString("UF:", Fonte.TextoPequeno, Brushes.Black, 111, 47)
-                .Graphics.DrawString("E-mail:", Fonte.TextoPequeno, Brushes.Black, 146, 47)
+                sbEscreve(.Graphics, "Município:", Fonte.TextoPequeno, Brushes.Black, 36, 47)
+                sbEscreve(.Graphics, "UF:", Fonte.TextoPequeno, Brushes.Black, 111, 47)
+                sbEscreve(.Graphics, "E-mail:", Fonte.TextoPequeno, Brushes.Black, 146, 47)
 
-                .Graphics.DrawString("TOMADOR DE SERVIÇOS", Fonte.TextoPequenoBold, Brushes.Black, 101, 53, Alinhar.Centro)
-                .Graphics.DrawString("Nome/Razão Social:", Fonte.TextoPequeno, Brushes.Black, 17, 55)
-                .Graphics.DrawString("Tel.:", Fonte.TextoPequeno, Brushes.Black, 146, 55)
+                sbEscreve(.Graphics, "TOMADOR DE SERVIÇOS", Fonte.TextoPequenoBold, Brushes.Black, 101, 53, Alinhar.Centro)
+                sbEscreve(.Graphics, "Nome/Razão Social:", Fonte.TextoPequeno, Brushes.Black, 17, 55)
+                sbEscreve(.Graphics, "Tel.:", Fonte.TextoPequeno, Brushes.Black, 146, 55)
 
-                .Graphics.DrawString("CPF/CNPJ:", Fonte.TextoPequeno, Brushes.Black, 17, 58)
+                sbEscreve(.Graphics, "CPF/CNPJ:", Fonte.TextoPequeno, Brushes.Black, 17, 58)
 
-                .Graphics.DrawString("Endereço:", Fonte.TextoPequeno, Brushes.Black, 17, 61)
+                sbEscreve(.Graphics, "Endereço:", Fonte.TextoPequeno, Brushes.Black, 17, 61)
 
-                .Graphics.DrawString("Município:", Fonte.TextoPequeno, Brushes.Black, 17, 64)
-                .Graphics.DrawString("UF:", Fonte.TextoPequeno, Brushes.Black, 111, 64)
-                .Graphics.DrawString("E-mail:", Fonte.TextoPequeno, Brushes.Black, 146, 64)
+                sbEscreve(.Graphics, "Município:", Fonte.TextoPequeno, Brushes.Black, 17, 64)
+                sbEscreve(.Graphics, "UF:", Fonte.TextoPequeno, Brushes.Black, 111, 64)
+                sbEscreve(.Graphics, "E-mail:", Fonte.TextoPequeno, Brushes.Black, 146, 64)
 
-                .Graphics.DrawString("DISCRIMINAÇÃO DOS SERVIÇOS", Fonte.TextoPequenoBold, Brushes.Black, 101, 69, Alinhar.Centro)
-                .Graphics.DrawString("Tributável", Fonte.TextoPequenoBold, Brushes.Black, 16, 71)
-                .Graphics.DrawString("Item", Fonte.TextoPequenoBold, Brushes.Black, 30, 71)
-                .Graphics.DrawString("Qtde.", Fonte.TextoPequenoBold, Brushes.Black, 150, 71)
-                .Graphics.DrawString("Unitário R$", Fonte.TextoPequenoBold, Brushes.Black, 159, 71)
-                .Graphics.DrawString("Total R$", Fonte.TextoPequenoBold, Brushes.Black, 173, 71)
+                sbEscreve(.Graphics, "DISCRIMINAÇÃO DOS SERVIÇOS", Fonte.TextoPequenoBold, Brushes.Black, 101, 69, Alinhar.Centro)
+                sbEscreve(.Graphics, "Tributável", Fonte.TextoPequenoBold, Brushes.Black, 16, 71)
+                sbEscreve(.Graphics, "Item", Fonte.TextoPequenoBold, Brushes.Black, 30, 71)
+                sbEscreve(.Graphics, "Qtde.", Fonte.TextoPequenoBold, Brushes.Black, 150, 71)
+                sbEscreve(.Graphics, "Unitário R$", Fonte.TextoPequenoBold, Brushes.Black, 159, 71)
+                sbEscreve(.Graphics, "Total R$", Fonte.TextoPequenoBold, Brushes.Black, 173, 71)
 
-                .Graphics.DrawString("Valor Total das Deduções:", Fonte.TextoPequeno, Brushes.Black, 16, 10 + AumentoDePagina + 146)
-                .Graphics.DrawString("Base de Cálculo:", Fonte.TextoPequeno, Brushes.Black, 59, 10 + AumentoDePagina + 146)
-                .Graphics.DrawString("Aliquota:", Fonte.TextoPequeno, Brushes.Black, 102, 10 + AumentoDePagina + 146)
-                .Graphics.DrawString("Valor do ISS:", Fonte.TextoPequeno, Brushes.Black, 145, 10 + AumentoDePagina + 146)
+                sbEscreve(.Graphics, "Valor Total das Deduções:", Fonte.TextoPequeno, Brushes.Black, 16, 10 + AumentoDePagina + 146)
+                sbEscreve(.Graphics, "Base de Cálculo:", Fonte.TextoPequeno, Brushes.Black, 59, 10 + AumentoDePagina + 146)
+                sbEscreve(.Graphics, "Aliquota:", Fonte.TextoPequeno, Brushes.Black, 102, 10 + AumentoDePagina + 146)
+                sbEscreve(.Graphics, "Valor do ISS:", Fonte.TextoPequeno, Brushes.Black, 145, 10 + AumentoDePagina + 146)
 
-                .Graphics.DrawString("OUTRAS INFORMAÇÕES", Fonte.TextoPequenoBold, Brushes.Black, 101, 10 + AumentoDePagina + 154, Alinhar.Centro)
-                .Graphics.DrawString("Mês de Competência da Nota Fiscal:", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 155)
-                .Graphics.DrawString("Local da Prestação do serviço:", Fonte.TextoPequeno, Brushes.Black, 96, 10 + AumentoDePagina + 155)
+                sbEscreve(.Graphics, "OUTRAS INFORMAÇÕES", Fonte.TextoPequenoBold, Brushes.Black, 101, 10 + AumentoDePagina + 154, Alinhar.Centro)
+                sbEscreve(.Graphics, "Mês de Competência da Nota Fiscal:", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 155)
+                sbEscreve(.Graphics, "Local da Prestação do serviço:", Fonte.TextoPequeno, Brushes.Black, 96, 10 + AumentoDePagina + 155)
 
-                .Graphics.DrawString("Recolhimento:", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 158)
-                .Graphics.DrawString("Tributação:", Fonte.TextoPequeno, Brushes.Black, 96, 10 + AumentoDePagina + 158)
+                sbEscreve(.Graphics, "Recolhimento:", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 158)
+                sbEscreve(.Graphics, "Tributação:", Fonte.TextoPequeno, Brushes.Black, 96, 10 + AumentoDePagina + 158)
 
-                .Graphics.DrawString("RPS/SÉRIE:", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 161)
-                .Graphics.DrawString("CNAE:", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 164)
-                .Graphics.DrawString("Descrição da Atividade:", Fonte.TextoPequeno, Brushes.Black, 96, 10 + AumentoDePagina + 164)
+                sbEscreve(.Graphics, "RPS/SÉRIE:", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 161)
+                sbEscreve(.Graphics, "CNAE:", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 164)
+                sbEscreve(.Graphics, "Descrição da Atividade:", Fonte.TextoPequeno, Brushes.Black, 96, 10 + AumentoDePagina + 164)
 
-                .Graphics.DrawString("DANFE Impresso pelo Sistema Exemplo   Tel.: (00)0000-0000", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 168)
+                sbEscreve(.Graphics, "DANFE Impresso pelo Sistema Exemplo   Tel.: (00)0000-0000", Fonte.TextoPequeno, Brushes.Black, 17, 10 + AumentoDePagina + 168)
 
                 If XmlEntrada.<ENTRADA>.<CONFIGURACAO>.<CABECALHOPREFEITURA>.<LOGOPREFEITURA>.Value IsNot Nothing AndAlso File.Exists(XmlEntrada.<ENTRADA>.<CONFIGURACAO>.<CABECALHOPREFEITURA>.<LOGOPREFEITURA>.Value) Then
                     imagem = Image.FromFile(XmlEntrada.<ENTRADA>.<CONFIGURACAO>.<CABECALHOPREFEITURA>.<LOGOPREFEITURA>.Value)
@@ -303,18 +315,18 @@ Public Class NegImprimirDanfe
                 texto = XmlEntrada.<ENTRADA>.<CONFIGURACAO>.<CABECALHOPREFEITURA>.<LINHA1>.Value.ToString.Trim
                 ' The three header lines are centred at x = 91, between the logo and the boxes at
                 ' x = 145.
-                .Graphics.DrawString(texto, Fonte.TextoBold, Brushes.Black, 91, 14, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoBold, Brushes.Black, 91, 14, Alinhar.Centro)
                 texto = XmlEntrada.<ENTRADA>.<CONFIGURACAO>.<CABECALHOPREFEITURA>.<LINHA2>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoBold, Brushes.Black, 91, 20, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoBold, Brushes.Black, 91, 20, Alinhar.Centro)
                 texto = XmlEntrada.<ENTRADA>.<CONFIGURACAO>.<CABECALHOPREFEITURA>.<LINHA3>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoBold, Brushes.Black, 91, 26, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoBold, Brushes.Black, 91, 26, Alinhar.Centro)
 
                 ' A number of up to 8 characters is zero-padded to 8 digits, so "123" prints as
                 ' "00000123". CLng throws if those characters are not numeric. Longer numbers
                 ' print as given.
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<IdentificacaoNfse>.<Numero>.Value.ToString.Trim
                 If texto.Length <= 8 Then texto = Format(CLng(texto), "00000000")
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 165, 15, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 165, 15, Alinhar.Centro)
 
                 ' dtData is set only here, and only when the emission date parses as a date. The
                 ' competence month and the RPS date further down reuse it. If parsing fails, the
@@ -325,10 +337,10 @@ Public Class NegImprimirDanfe
                     texto = Format(dtData.Day, "00") & "/" & Format(dtData.Month, "00") & "/" & Format(dtData.Year, "0000")
                     texto &= " " & Format(dtData.Hour, "00") & ":" & Format(dtData.Minute, "00") & ":" & Format(dtData.Second, "00")
                 End If
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 165, 22, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 165, 22, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<IdentificacaoNfse>.<CodigoVerificacao>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 165, 29, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 165, 29, Alinhar.Centro)
 
                 ' The provider logo is sized with the same rule as the city logo, but placed at
                 ' (18, 35) inside the provider block.
@@ -356,10 +368,10 @@ Public Class NegImprimirDanfe
                 End If
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<RazaoSocial>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 57, 35)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 57, 35)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<Contato>.<Telefone>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 152, 35)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 152, 35)
 
                 ' Separators are stripped and the CNPJ mask 2.3.3/4-2 is applied, so
                 ' "12345678000199" becomes "12.345.678/0001-99". Substring throws unless at least
@@ -367,32 +379,32 @@ Public Class NegImprimirDanfe
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<IdentificacaoPrestador>.<Cnpj>.Value.ToString.Trim
                 texto = texto.Replace("-", "").Replace("/", "").Replace(".", "")
                 texto = texto.Substring(0, 2) & "." & texto.Substring(2, 3) & "." & texto.Substring(5, 3) & "/" & texto.Substring(8, 4) & "-" & texto.Substring(12, 2)
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 48, 39)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 48, 39)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<IdentificacaoPrestador>.<InscricaoMunicipal>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 130, 39)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 130, 39)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<Endereco>.<Endereco>.Value.ToString.Trim
                 texto &= ", Nº " & XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<Endereco>.<Numero>.Value.ToString.Trim
                 texto &= " - " & XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<Endereco>.<Complemento>.Value.ToString.Trim
                 texto &= " - Bairro: " & XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<Endereco>.<Bairro>.Value.ToString.Trim
                 texto &= " - CEP: " & XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<Endereco>.<Cep>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 47, 43)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 47, 43)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<Endereco>.<Cidade>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 47, 47)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 47, 47)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<Endereco>.<Estado>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 116, 47)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 116, 47)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<PrestadorServico>.<Contato>.<Email>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 154, 47)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 154, 47)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<RazaoSocial>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 38, 55)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 38, 55)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<Contato>.<Telefone>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 152, 55)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 152, 55)
 
                 ' The schema choice allows exactly one of Cnpj or Cpf, so when Cnpj is absent Cpf
                 ' is present.
@@ -407,23 +419,23 @@ Public Class NegImprimirDanfe
                     ' 11 characters must remain after stripping.
                     texto = texto.Substring(0, 3) & "." & texto.Substring(3, 3) & "." & texto.Substring(6, 3) & "-" & texto.Substring(9, 2)
                 End If
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 29, 58)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 29, 58)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<Endereco>.<Endereco>.Value.ToString.Trim
                 texto &= ", Nº " & XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<Endereco>.<Numero>.Value.ToString.Trim
                 texto &= " - " & XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<Endereco>.<Complemento>.Value.ToString.Trim
                 texto &= " - Bairro: " & XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<Endereco>.<Bairro>.Value.ToString.Trim
                 texto &= " - CEP: " & XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<Endereco>.<Cep>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 28, 61)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 28, 61)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<Endereco>.<Cidade>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 28, 64)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 28, 64)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<Endereco>.<Estado>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 116, 64)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 116, 64)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<TomadorServico>.<Contato>.<Email>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 154, 64)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 154, 64)
 
 
                 Dim i As Integer = 0
@@ -447,7 +459,7 @@ Public Class NegImprimirDanfe
 
                     If Not bDivide Then
                         texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Servicos>.<Servico>(ix).<Tributavel>.Value.ToString.Trim.ToUpper
-                        .Graphics.DrawString(texto, Fonte.TextoCorpo, Brushes.Black, 18, 74 + ((ix + i) * 2))
+                        sbEscreve(.Graphics, texto, Fonte.TextoCorpo, Brushes.Black, 18, 74 + ((ix + i) * 2))
                     End If
 
                     ' The description is split on line feeds first, and each source line is then
@@ -466,7 +478,7 @@ Public Class NegImprimirDanfe
                             ' row of its own.
                             If (sTexto & " " & aux(i3)).Length > 91 Then
                                 texto = sTexto
-                                .Graphics.DrawString(texto, Fonte.TextoCorpo, Brushes.Black, 30, 74 + ((ix + i) * 2))
+                                sbEscreve(.Graphics, texto, Fonte.TextoCorpo, Brushes.Black, 30, 74 + ((ix + i) * 2))
                                 i += 1
                                 sTexto = aux(i3)
                             Else
@@ -477,7 +489,7 @@ Public Class NegImprimirDanfe
                         ' row.
                         If sTexto.Trim <> "" Then
                             texto = sTexto
-                            .Graphics.DrawString(texto, Fonte.TextoCorpo, Brushes.Black, 30, 74 + ((ix + i) * 2))
+                            sbEscreve(.Graphics, texto, Fonte.TextoCorpo, Brushes.Black, 30, 74 + ((ix + i) * 2))
                             i += 1
                         End If
                     Next
@@ -487,15 +499,15 @@ Public Class NegImprimirDanfe
                     If Not bDivide Then
                         texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Servicos>.<Servico>(ix).<Quantidade>.Value.ToString.Trim
                         texto = Format(CDbl(texto.Replace(".", ",")), "0.000")
-                        .Graphics.DrawString(texto, Fonte.TextoCorpo, Brushes.Black, 159, 74 + ((ix + i) * 2), Alinhar.Direita)
+                        sbEscreve(.Graphics, texto, Fonte.TextoCorpo, Brushes.Black, 159, 74 + ((ix + i) * 2), Alinhar.Direita)
 
                         texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Servicos>.<Servico>(ix).<ValorUnitario>.Value.ToString.Trim
                         texto = Format(CDbl(texto.Replace(".", ",")), "0.00")
-                        .Graphics.DrawString(texto, Fonte.TextoCorpo, Brushes.Black, 173, 74 + ((ix + i) * 2), Alinhar.Direita)
+                        sbEscreve(.Graphics, texto, Fonte.TextoCorpo, Brushes.Black, 173, 74 + ((ix + i) * 2), Alinhar.Direita)
 
                         texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Servicos>.<Servico>(ix).<ValorTotal>.Value.ToString.Trim
                         texto = Format(CDbl(texto.Replace(".", ",")), "0.00")
-                        .Graphics.DrawString(texto, Fonte.TextoCorpo, Brushes.Black, 187, 74 + ((ix + i) * 2), Alinhar.Direita)
+                        sbEscreve(.Graphics, texto, Fonte.TextoCorpo, Brushes.Black, 187, 74 + ((ix + i) * 2), Alinhar.Direita)
                     End If
                 Next
 
@@ -507,84 +519,84 @@ Public Class NegImprimirDanfe
                 Else : texto = 0
                 End If
                 texto = Format(CDbl(texto.Replace(".", ",")), "0.00") & "%"
-                .Graphics.DrawString("ISS Ret.(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 30.25, 10 + AumentoDePagina + 136, Alinhar.Centro)
+                sbEscreve(.Graphics, "ISS Ret.(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 30.25, 10 + AumentoDePagina + 136, Alinhar.Centro)
 
                 If XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<ValorISSRetido>.Value IsNot Nothing Then
                     texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<ValorISSRetido>.Value.ToString.Trim
                 Else : texto = 0
                 End If
                 texto = "R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 30.25, 10 + AumentoDePagina + 139, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 30.25, 10 + AumentoDePagina + 139, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<AliquotaPis>.Value.ToString.Trim
                 texto = Format(CDbl(texto.Replace(".", ",")), "0.00") & "%"
-                .Graphics.DrawString("PIS(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 58.75, 10 + AumentoDePagina + 136, Alinhar.Centro)
+                sbEscreve(.Graphics, "PIS(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 58.75, 10 + AumentoDePagina + 136, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<Pis>.Value.ToString.Trim
                 texto = "R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 58.75, 10 + AumentoDePagina + 139, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 58.75, 10 + AumentoDePagina + 139, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<AliquotaCofins>.Value.ToString.Trim
                 texto = Format(CDbl(texto.Replace(".", ",")), "0.00") & "%"
-                .Graphics.DrawString("COFINS(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 87.25, 10 + AumentoDePagina + 136, Alinhar.Centro)
+                sbEscreve(.Graphics, "COFINS(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 87.25, 10 + AumentoDePagina + 136, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<Cofins>.Value.ToString.Trim
                 texto = "R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 87.25, 10 + AumentoDePagina + 139, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 87.25, 10 + AumentoDePagina + 139, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<AliquotaINSS>.Value.ToString.Trim
                 texto = Format(CDbl(texto.Replace(".", ",")), "0.00") & "%"
-                .Graphics.DrawString("INSS(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 115.75, 10 + AumentoDePagina + 136, Alinhar.Centro)
+                sbEscreve(.Graphics, "INSS(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 115.75, 10 + AumentoDePagina + 136, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<INSS>.Value.ToString.Trim
                 texto = "R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 115.75, 10 + AumentoDePagina + 139, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 115.75, 10 + AumentoDePagina + 139, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<AliquotaIR>.Value.ToString.Trim
                 texto = Format(CDbl(texto.Replace(".", ",")), "0.00") & "%"
-                .Graphics.DrawString("IR(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 144.25, 10 + AumentoDePagina + 136, Alinhar.Centro)
+                sbEscreve(.Graphics, "IR(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 144.25, 10 + AumentoDePagina + 136, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<IR>.Value.ToString.Trim
                 texto = "R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 144.25, 10 + AumentoDePagina + 139, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 144.25, 10 + AumentoDePagina + 139, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<AliquotaCSLL>.Value.ToString.Trim
                 texto = Format(CDbl(texto.Replace(".", ",")), "0.00") & "%"
-                .Graphics.DrawString("CSLL(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 172.75, 10 + AumentoDePagina + 136, Alinhar.Centro)
+                sbEscreve(.Graphics, "CSLL(" & texto & "):", Fonte.TextoPequeno, Brushes.Black, 172.75, 10 + AumentoDePagina + 136, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<CSLL>.Value.ToString.Trim
                 texto = "R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 172.75, 10 + AumentoDePagina + 139, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 172.75, 10 + AumentoDePagina + 139, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<ValorServicos>.Value.ToString.Trim
                 texto = "VALOR TOTAL DA NOTA = R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
-                .Graphics.DrawString(texto, Fonte.TextoBold, Brushes.Black, 101, 10 + AumentoDePagina + 143, Alinhar.Centro)
+                sbEscreve(.Graphics, texto, Fonte.TextoBold, Brushes.Black, 101, 10 + AumentoDePagina + 143, Alinhar.Centro)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<Deducoes>.Value.ToString.Trim
                 texto = "R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
                 ' The summary values are right-aligned 1 mm inside the right edge of their boxes:
                 ' 58, 101, 143 and 186.
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 58, 10 + AumentoDePagina + 149, Alinhar.Direita)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 58, 10 + AumentoDePagina + 149, Alinhar.Direita)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<ValorServicos>.Value.ToString.Trim
                 texto = "R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 101, 10 + AumentoDePagina + 149, Alinhar.Direita)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 101, 10 + AumentoDePagina + 149, Alinhar.Direita)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<Aliquota>.Value.ToString.Trim
                 texto = Format(CDbl(texto.Replace(".", ",")), "0.00") & "%"
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 143, 10 + AumentoDePagina + 149, Alinhar.Direita)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 143, 10 + AumentoDePagina + 149, Alinhar.Direita)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<ValorIss>.Value.ToString.Trim
                 texto = "R$ " & Format(CDbl(texto.Replace(".", ",")), "0.00")
-                .Graphics.DrawString(texto, Fonte.TextoPequenoBold, Brushes.Black, 186, 10 + AumentoDePagina + 149, Alinhar.Direita)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequenoBold, Brushes.Black, 186, 10 + AumentoDePagina + 149, Alinhar.Direita)
 
                 ' The competence is the month and year of DataEmissao, taken from dtData. The
                 ' Competencia element is not read.
                 texto = Format(dtData.Month, "00") & "/" & Format(dtData.Year, "0000")
-                .Graphics.DrawString(texto, Fonte.TextoPequeno, Brushes.Black, 53, 10 + AumentoDePagina + 155)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequeno, Brushes.Black, 53, 10 + AumentoDePagina + 155)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Servicos>.<CodLocalPrestacao>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequeno, Brushes.Black, 127, 10 + AumentoDePagina + 155)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequeno, Brushes.Black, 127, 10 + AumentoDePagina + 155)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<IssRetido>.Value.ToString.Trim
                 ' Only "2" prints "A Recolher". Any other IssRetido value prints "Retido".
@@ -592,7 +604,7 @@ Public Class NegImprimirDanfe
                     texto = "A Recolher"
                 Else : texto = "Retido"
                 End If
-                .Graphics.DrawString(texto, Fonte.TextoPequeno, Brushes.Black, 32, 10 + AumentoDePagina + 158)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequeno, Brushes.Black, 32, 10 + AumentoDePagina + 158)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<Valores>.<Aliquota>.Value.ToString.Trim
                 ' The rate is rounded to two decimals before the test, so 0.004 becomes 0.00 and
@@ -601,18 +613,18 @@ Public Class NegImprimirDanfe
                     texto = "TRIBUTÁVEL"
                 Else : texto = "NÃO TRIBUTÁVEL"
                 End If
-                .Graphics.DrawString(texto, Fonte.TextoPequeno, Brushes.Black, 108, 10 + AumentoDePagina + 158)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequeno, Brushes.Black, 108, 10 + AumentoDePagina + 158)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<IdentificacaoRps>.<Numero>.Value.ToString.Trim
                 texto &= "/" & XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<IdentificacaoRps>.<Serie>.Value.ToString.Trim
                 texto &= " (" & Format(dtData.Day, "00") & "/" & Format(dtData.Month, "00") & "/" & Format(dtData.Year, "0000") & ")"
-                .Graphics.DrawString(texto, Fonte.TextoPequeno, Brushes.Black, 30, 10 + AumentoDePagina + 161)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequeno, Brushes.Black, 30, 10 + AumentoDePagina + 161)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<CodigoTributacaoMunicipio>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequeno, Brushes.Black, 25, 10 + AumentoDePagina + 164)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequeno, Brushes.Black, 25, 10 + AumentoDePagina + 164)
 
                 texto = XmlEntrada.<ENTRADA>.<DADOS>.<ListaNfse>.<Nfse>(iNFSE).<DescricaoAtividade>.Value.ToString.Trim
-                .Graphics.DrawString(texto, Fonte.TextoPequeno, Brushes.Black, 125, 10 + AumentoDePagina + 164)
+                sbEscreve(.Graphics, texto, Fonte.TextoPequeno, Brushes.Black, 125, 10 + AumentoDePagina + 164)
 
                 ' iNFSE moves to the next Nfse only while more remain, so the page count equals
                 ' the number of Nfse elements. The last page leaves iNFSE at the final index until

@@ -12,9 +12,9 @@ Public Class DanfeTests
 
     Private Const PASTA_PDF As String = "/var/spool/cups-pdf/ANONYMOUS"
 
-    Friend Shared Function fnTextoDoPdf(p_strPdf As String) As String
+    Friend Shared Function fnTextoDoPdf(p_strPdf As String, Optional p_strModo As String = "-layout") As String
         Dim strTexto As String = Path.GetTempFileName()
-        Process.Start("pdftotext", "-layout """ & p_strPdf & """ """ & strTexto & """").WaitForExit()
+        Process.Start("pdftotext", p_strModo & " """ & p_strPdf & """ """ & strTexto & """").WaitForExit()
         Return File.ReadAllText(strTexto)
     End Function
 
@@ -161,6 +161,10 @@ Public Class DanfeTests
         Dim strTexto As String = fnPdfImpresso(dtmInicio, "TOMADOR_NFSE_IMPRESSORA")
         Assert.Contains("PRESTADORA", strTexto)
         Assert.Contains("MANUTENCAO DE SISTEMA", strTexto)
+        ' The text stands on the boxes' scale: the label of the note's number at x = 145 mm (411 pt).
+        Dim strPdf As String = Directory.GetFiles(PASTA_PDF, "*.pdf").First(Function(f) File.GetLastWriteTime(f) >= dtmInicio AndAlso fnTextoDoPdf(f).Contains("TOMADOR_NFSE_IMPRESSORA"))
+        Dim objPalavra = Text.RegularExpressions.Regex.Match(fnTextoDoPdf(strPdf, "-bbox"), "xMin=""([0-9.]+)""[^>]*>Número<")
+        Assert.InRange(Double.Parse(objPalavra.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), 405, 418)
     End Sub
 
     <Fact>
@@ -174,54 +178,25 @@ Public Class DanfeTests
         Assert.StartsWith("Erro na impressão", objRetorno.<RETORNO>.<MENSAGEM>.Value)
     End Sub
 
-    ''' <summary>Servidor SMTP mínimo numa porta livre desta máquina: responde ao diálogo e devolve a mensagem recebida.</summary>
-    Private Shared Function fnSmtpLocal(ByRef p_intPorta As Integer) As Task(Of String)
-        Dim objServidor As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        objServidor.Start()
-        p_intPorta = CType(objServidor.LocalEndpoint, Net.IPEndPoint).Port
-        Return Task.Run(Function()
-                            Using objCliente = objServidor.AcceptTcpClient(), objFluxo = objCliente.GetStream(),
-                                  objLeitor As New StreamReader(objFluxo), objEscritor As New StreamWriter(objFluxo) With {.AutoFlush = True, .NewLine = vbCrLf}
-                                objEscritor.WriteLine("220 localhost")
-                                Dim strMensagem As New Text.StringBuilder
-                                Do
-                                    Dim strLinha As String = objLeitor.ReadLine()
-                                    If strLinha Is Nothing OrElse strLinha.StartsWith("QUIT") Then Exit Do
-                                    If strLinha.StartsWith("DATA") Then
-                                        objEscritor.WriteLine("354 fim com .")
-                                        strLinha = objLeitor.ReadLine()
-                                        Do Until strLinha = "."
-                                            strMensagem.AppendLine(strLinha)
-                                            strLinha = objLeitor.ReadLine()
-                                        Loop
-                                    End If
-                                    objEscritor.WriteLine("250 ok")
-                                Loop
-                                objEscritor.WriteLine("221 fim")
-                                objServidor.Stop()
-                                Return strMensagem.ToString
-                            End Using
-                        End Function)
-    End Function
-
     <Fact>
     Public Sub EmailEnviadoChegaAoServidorSmtp()
-        Dim intPorta As Integer
-        Dim tskMensagem As Task(Of String) = fnSmtpLocal(intPorta)
-        Dim objEntrada As XElement = <ENTRADA><DADOS>
-                                         <SMTP><Servidor>127.0.0.1</Servidor><Porta><%= intPorta %></Porta><SSL>NAO</SSL><Autenticacao>SIM</Autenticacao><Usuario>nfe</Usuario><Senha>segredo</Senha></SMTP>
-                                         <Origem><Email>nfe@emissora.com.br</Email><Nome>Emissora</Nome></Origem>
-                                         <Destino><Email>compras@cliente.com.br</Email><Nome>Cliente</Nome></Destino>
-                                         <Assunto>Carta de correcao 4711</Assunto><TipoHTML>NAO</TipoHTML><CorpoEmail>Segue a carta de correcao da nota 4711.</CorpoEmail>
-                                     </DADOS></ENTRADA>
+        Dim strPasta As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))
+        Using objSmtp As New Smtp.ServidorSmtp(0, strPasta)
+            Dim objEntrada As XElement = <ENTRADA><DADOS>
+                                             <SMTP><Servidor>127.0.0.1</Servidor><Porta><%= objSmtp.Porta %></Porta><SSL>NAO</SSL><Autenticacao>SIM</Autenticacao><Usuario>nfe</Usuario><Senha>segredo</Senha></SMTP>
+                                             <Origem><Email>nfe@emissora.com.br</Email><Nome>Emissora</Nome></Origem>
+                                             <Destino><Email>compras@cliente.com.br</Email><Nome>Cliente</Nome></Destino>
+                                             <Assunto>Carta de correcao 4711</Assunto><TipoHTML>NAO</TipoHTML><CorpoEmail>Segue a carta de correcao da nota 4711.</CorpoEmail>
+                                         </DADOS></ENTRADA>
 
-        Dim objRetorno As XDocument = XDocument.Parse(New Email().fnEnviarEmail(objEntrada.ToString))
+            Dim objRetorno As XDocument = XDocument.Parse(New Email().fnEnviarEmail(objEntrada.ToString))
 
-        Assert.Equal("00", objRetorno.<RETORNO>.<SITUACAO>.Value)
-        Assert.True(tskMensagem.Wait(30000))
-        Assert.Contains("Subject: Carta de correcao 4711", tskMensagem.Result)
-        Assert.Contains("compras@cliente.com.br", tskMensagem.Result)
-        Assert.Contains("Segue a carta de correcao da nota 4711.", tskMensagem.Result)
+            Assert.Equal("00", objRetorno.<RETORNO>.<SITUACAO>.Value)
+            Dim strMensagem As String = File.ReadAllText(Assert.Single(Directory.GetFiles(strPasta, "*.eml")))
+            Assert.Contains("Subject: Carta de correcao 4711", strMensagem)
+            Assert.Contains("compras@cliente.com.br", strMensagem)
+            Assert.Contains("Segue a carta de correcao da nota 4711.", strMensagem)
+        End Using
     End Sub
 
     <Fact>
