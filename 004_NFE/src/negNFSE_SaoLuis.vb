@@ -278,7 +278,7 @@ Public Class negNFSE_SaoLuis
                 strLote = strIdNota
                 objxDocCancelamento.Element(XName.Get("ReqCancelamentoNFSe", "http://localhost:8080/WsNFe2/lote")).Elements(XName.Get("Lote")).First.Add(xDocAux.Elements())
             Next
-            objxDocCancelamento.Element(XName.Get("ReqCancelamentoNFSe", "http://localhost:8080/WsNFe2/lote")).Elements(XName.Get("Lote")).First.Attribute("Id").Value = "lote: " & strLote
+            objxDocCancelamento.Element(XName.Get("ReqCancelamentoNFSe", "http://localhost:8080/WsNFe2/lote")).Elements(XName.Get("Lote")).First.Attribute("Id").Value = "lote" & strLote
 
             ' Signed only after every Nota and the Lote Id are in place. Editing the document
             ' after this point would break the signature.
@@ -428,8 +428,8 @@ Public Class negNFSE_SaoLuis
             End With
 
             Dim xDocLote As New XDocument(xDocEnvio)
-            ' The Id is set after construction. The first RPS numbered 1500 gives "lote: 1500".
-            xDocLote.Element(XName.Get("ReqEnvioLoteRPS", "http://localhost:8080/WsNFe2/lote")).Elements(XName.Get("Lote")).First.Attribute("Id").Value = "lote: " & intNumLote
+            ' The Id is set after construction. The first RPS numbered 1500 gives "lote1500": the signature refers to it, so it must be an XML name (no space or colon).
+            xDocLote.Element(XName.Get("ReqEnvioLoteRPS", "http://localhost:8080/WsNFe2/lote")).Elements(XName.Get("Lote")).First.Attribute("Id").Value = "lote" & intNumLote
 
             Dim xDocResumo As New XDocument(New XElement(XName.Get("ListaNumRPS", ""), ""))
             ' The batch totals start at zero and grow only inside the item loop.
