@@ -516,10 +516,10 @@ Public Class RepNFE
             strComando &= " Left Join TBCAD E on"
             strComando &= " E.Empresa = C.empresa"
             strComando &= " and E.Codigo = C.CodCliente "
+            strComando &= " and E.Tipo = 1"
             strComando &= " where "
             strComando &= " N.Empresa = " & Empresa
             strComando &= " and N.seq = " & p_Seq
-            strComando &= " and E.Tipo = 1"
 
             fnBuscaDocumento = banco.fnExecutaComando(strComando)
 
