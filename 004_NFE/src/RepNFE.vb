@@ -607,7 +607,7 @@ Public Class RepNFE
             strComando &= " where "
             strComando &= " Empresa = " & Empresa
             strComando &= " and idLote = " & CLng(p_NumLote)
-            strComando &= " and NumNF = '" & p_NumRPS.Trim.Replace("'", "''") & "'"
+            strComando &= " and NumRPS = '" & p_NumRPS.Trim.Replace("'", "''") & "'"
 
             Dim Ds As DataSet = banco.fnExecutaComando(strComando)
             sa_glo_Componentes.NegLog.sbGravaLog(Configuracao.Config.Usuario, "Consultando a NFE - " & "fnBuscaSeqNFE ", strComando, "NFE", "RepNFEvb.fnBuscaSeqNFE", False, 0)
