@@ -270,6 +270,7 @@ Public Class NegNFSE_FrmImp
                     strLinha += "</Servico>"
                 End If
 
+                strLinha += "<CodLocalPrestacao>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("CodIBGE").ToString.Trim & "</CodLocalPrestacao>"
                 strLinha += "</Servicos>"
 
                 ' strCodServico is cleared just before the item loop, so at this point the code

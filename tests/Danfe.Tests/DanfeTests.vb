@@ -19,7 +19,7 @@ Public Class DanfeTests
     End Function
 
     ''' <summary>Espera o PDF que o CUPS grava para o trabalho que imprime p_strMarca.</summary>
-    Private Shared Function fnPdfImpresso(p_dtmInicio As Date, p_strMarca As String) As String
+    Friend Shared Function fnPdfImpresso(p_dtmInicio As Date, p_strMarca As String) As String
         Dim strTexto As String = Nothing
         For i = 1 To 120
             Threading.Thread.Sleep(500)
