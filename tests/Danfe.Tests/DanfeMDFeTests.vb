@@ -63,6 +63,24 @@ Public Class DanfeMDFeTests
             Assert.Contains(xmlProt.Element(NS + "nProt").Value, strTexto)
             Assert.Contains("IXP4J21", strTexto)
             Assert.Contains("MOTORISTA DAMDFE", strTexto)
+
+            ' The query finds it authorised; the closing is registered, and the manifest is no longer open.
+            Dim strChave As String = xmlProt.Element(NS + "chMDFe").Value
+            Dim xmlAux As XElement = <AUXILIAR><REG><CODUF>43</CODUF><OPERADOR>TESTE</OPERADOR><TPAMBIENTE>2</TPAMBIENTE><TPEMIS>1</TPEMIS><VERSAO>3.00</VERSAO></REG></AUXILIAR>
+            Dim xmlConsulta As XDocument = objMDFe.fnExecutarMDFe(New XDocument(<ENTRADA><DADOS><REG><MDFE><CHAVE><%= strChave %></CHAVE></MDFE></REG></DADOS><%= xmlAux %></ENTRADA>), NFE.NegGeral.enm_MetodoMDFe.MDFeConsulta)
+            Assert.Equal("100", xmlConsulta.Root.Element("RETORNOSEFAZ").Element(NS + "retConsSitMDFe").Element(NS + "cStat").Value)
+            Dim xmlCondutor As XDocument = objMDFe.fnExecutarMDFe(New XDocument(
+                <ENTRADA><DADOS><REG><MDFE><TPAMBIENTE>2</TPAMBIENTE><CHAVE><%= strChave %></CHAVE><NPROTOCOLO><%= xmlProt.Element(NS + "nProt").Value %></NPROTOCOLO><ORGAO>43</ORGAO>
+                    <CNPJ>11222333000181</CNPJ><DATAEMISSAO>20261214</DATAEMISSAO><SEQEVENTO>1</SEQEVENTO><CONDUTOR><NOME>SEGUNDO MOTORISTA</NOME><CPF>98765432100</CPF></CONDUTOR>
+                    <CMDFE>31</CMDFE></MDFE></REG></DADOS><%= xmlAux %></ENTRADA>), NFE.NegGeral.enm_MetodoMDFe.InclusaoCondutor)
+            Assert.Equal("135", xmlCondutor.Root.Element("RETORNOSEFAZ").Element(NS + "retEventoMDFe").Element(NS + "infEvento").Element(NS + "cStat").Value)
+            Dim xmlEncerra As XDocument = objMDFe.fnExecutarMDFe(New XDocument(
+                <ENTRADA><DADOS><REG><MDFE><TPAMBIENTE>2</TPAMBIENTE><CHAVE><%= strChave %></CHAVE><NPROTOCOLO><%= xmlProt.Element(NS + "nProt").Value %></NPROTOCOLO><ORGAO>43</ORGAO>
+                    <CNPJ>11222333000181</CNPJ><DATAEMISSAO>20261214</DATAEMISSAO><SEQEVENTO>1</SEQEVENTO><ENCERRAMENTO><DATA>20261215</DATA><UF>43</UF><CODMUN>4304606</CODMUN></ENCERRAMENTO>
+                    <CMDFE>31</CMDFE></MDFE></REG></DADOS><%= xmlAux %></ENTRADA>), NFE.NegGeral.enm_MetodoMDFe.Encerramento)
+            Assert.Equal("135", xmlEncerra.Root.Element("RETORNOSEFAZ").Element(NS + "retEventoMDFe").Element(NS + "infEvento").Element(NS + "cStat").Value)
+            xmlConsulta = objMDFe.fnExecutarMDFe(New XDocument(<ENTRADA><DADOS><REG><MDFE><CHAVE><%= strChave %></CHAVE></MDFE></REG></DADOS><%= xmlAux %></ENTRADA>), NFE.NegGeral.enm_MetodoMDFe.MDFeConsulta)
+            Assert.Equal("217", xmlConsulta.Root.Element("RETORNOSEFAZ").Element(NS + "retConsSitMDFe").Element(NS + "cStat").Value)
         End Using
     End Sub
 
