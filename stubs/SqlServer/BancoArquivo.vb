@@ -24,6 +24,8 @@ Public Class BancoArquivo
     ''' <summary>Number of the open SQLite transaction (0: none).</summary>
     Private intGeracao As Integer
     Private intUltimaGeracao As Integer
+    ''' <summary>The batches run with no transaction while the SQLite transaction is open (see sbSemTransacao).</summary>
+    Private ReadOnly lstSemTransacao As New List(Of Tuple(Of String, DbParameterCollection))
     ''' <summary>Column name -> True when text in every table that has it, False when in none (cache; Nothing after DDL).</summary>
     Private dicColunasTexto As Dictionary(Of String, Boolean)
 
@@ -108,6 +110,19 @@ Public Class BancoArquivo
             If intGeracao = 0 OrElse p_objTransacao.Geracao <> intGeracao Then Return
             intGeracao = 0
             sbSqlite(If(p_blnConfirmar, "COMMIT", "ROLLBACK"))
+            Dim lstRefazer As List(Of Tuple(Of String, DbParameterCollection)) = If(p_blnConfirmar, New List(Of Tuple(Of String, DbParameterCollection)), lstSemTransacao.ToList)
+            lstSemTransacao.Clear()
+            For Each objLote As Tuple(Of String, DbParameterCollection) In lstRefazer
+                fnExecutar(objLote.Item1, objLote.Item2)
+            Next
+        End SyncLock
+    End Sub
+
+    ''' <summary>A batch run with no transaction commits on its own, as on SQL Server; run while the SQLite transaction
+    ''' is open it lands in it, so it is kept here and a rollback runs it again.</summary>
+    Friend Sub sbSemTransacao(ByVal p_strLote As String, ByVal p_objParametros As DbParameterCollection)
+        SyncLock Me
+            If intGeracao <> 0 AndAlso Not p_strLote.TrimStart.StartsWith("SELECT", StringComparison.OrdinalIgnoreCase) Then lstSemTransacao.Add(Tuple.Create(p_strLote, p_objParametros))
         End SyncLock
     End Sub
 

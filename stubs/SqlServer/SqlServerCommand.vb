@@ -41,7 +41,8 @@ Public Class SqlServerCommand
     End Function
 
     Public Overrides Function ExecuteNonQuery() As Integer
-        Return fnBanco.fnExecutar(CommandText, objParametros)
+        ExecuteNonQuery = fnBanco.fnExecutar(CommandText, objParametros)
+        If DbTransaction Is Nothing Then fnBanco.sbSemTransacao(CommandText, objParametros)
     End Function
 
     Public Overrides Function ExecuteScalar() As Object
@@ -52,7 +53,8 @@ Public Class SqlServerCommand
     End Function
 
     Protected Overrides Function ExecuteDbDataReader(ByVal behavior As CommandBehavior) As DbDataReader
-        Return fnBanco.fnLer(CommandText, objParametros)
+        ExecuteDbDataReader = fnBanco.fnLer(CommandText, objParametros)
+        If DbTransaction Is Nothing Then fnBanco.sbSemTransacao(CommandText, objParametros)
     End Function
 
 End Class

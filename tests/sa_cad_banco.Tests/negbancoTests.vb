@@ -62,6 +62,21 @@ Public Class negbancoTests
     End Sub
 
     <Fact>
+    Public Sub Conta_gravada_fora_da_transacao_resiste_ao_rollback_de_outra_conexao()
+        ' The save runs outside the transaction ("on a connection of its own") and commits on its own, as on SQL Server:
+        ' another connection's rollback, such as a permission check's, leaves the account saved (company 2: the
+        ' lookup above lists company 1's).
+        Dim objOutra As New BancoDados.Dados
+        objOutra.fnExecutaComando("Select SISTEMA From TBADA")
+        Dim objBanco As New basbanco With {.Empresa = 2, .Codbco = "341", .Codage = "4321", .Codcta = "77777", .Nombco = "ITAU"}
+        Dim objNegocio As New negbanco(2, "ADMIN")
+        objNegocio.sbPersistir(objBanco)
+        objOutra.sbFazRollback()
+        objOutra.sbFechaBanco()
+        Assert.Equal("ITAU", objNegocio.fnConsulta01(2, "341", "4321", "77777").Single.Nombco.Trim)
+    End Sub
+
+    <Fact>
     Public Sub Contatos_da_conta_gravados()
         ' The maintenance screen's Contatos button opens them with the key "bank-branch" and type 4.
         Dim tmrContatos As New Timer With {.Interval = 300}
