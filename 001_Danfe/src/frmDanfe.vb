@@ -428,18 +428,18 @@ Friend Class frmDanfe
 
             For Each Item As basDanfePesq In objNotas
                 'Adiciona a notas na grid
-                grdDocumentos.Rows.Add()
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colSel").Value = False
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colSeq").Value = Item.Seq
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colStatus").Value = Item.StatusDoc
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colNumnf").Value = Item.NumeroNota
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colData").Value = sa_glo_FuncoesGlobais.Globais.fnFormatarData(Item.DataEmissao)
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colPart").Value = Item.CodigoParticipante
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colNomePart").Value = Item.NomeParticipante
+                Dim intLinha As Integer = grdDocumentos.Rows.Add()
+                grdDocumentos.Rows(intLinha).Cells("colSel").Value = False
+                grdDocumentos.Rows(intLinha).Cells("colSeq").Value = Item.Seq
+                grdDocumentos.Rows(intLinha).Cells("colStatus").Value = Item.StatusDoc
+                grdDocumentos.Rows(intLinha).Cells("colNumnf").Value = Item.NumeroNota
+                grdDocumentos.Rows(intLinha).Cells("colData").Value = sa_glo_FuncoesGlobais.Globais.fnFormatarData(Item.DataEmissao)
+                grdDocumentos.Rows(intLinha).Cells("colPart").Value = Item.CodigoParticipante
+                grdDocumentos.Rows(intLinha).Cells("colNomePart").Value = Item.NomeParticipante
                 ' Preview, print, PDF, export and correction letters all read the basDanfePesq
                 ' from the row Tag, not from the cells.
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Tag = Item
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colNFEmiss").Value = Item.NFEmiss
+                grdDocumentos.Rows(intLinha).Tag = Item
+                grdDocumentos.Rows(intLinha).Cells("colNFEmiss").Value = Item.NFEmiss
             Next
 
             ' In direct-print mode the search runs once from Load, marks every row found, previews

@@ -154,20 +154,18 @@ Class frmExportaXmlServico
             grdDocumentos.Rows.Clear()
 
             For Each doc As basXmlServico In objXml
-                grdDocumentos.Rows.Add()
-                ' GetLastRow(None) gives the row just added because AllowUserToAddRows is False,
-                ' so there is no empty new-row at the end.
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colSel").Value = False
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colNumero").Value = doc.numero
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colChave").Value = doc.chaveNfe
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colValor").Value = doc.val
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colData").Value = fnFormatarData(doc.dataEmissao)
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colPart").Value = doc.codigo
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colNomePart").Value = doc.nome
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colRps").Value = doc.rps
+                Dim intLinha As Integer = grdDocumentos.Rows.Add()
+                grdDocumentos.Rows(intLinha).Cells("colSel").Value = False
+                grdDocumentos.Rows(intLinha).Cells("colNumero").Value = doc.numero
+                grdDocumentos.Rows(intLinha).Cells("colChave").Value = doc.chaveNfe
+                grdDocumentos.Rows(intLinha).Cells("colValor").Value = doc.val
+                grdDocumentos.Rows(intLinha).Cells("colData").Value = fnFormatarData(doc.dataEmissao)
+                grdDocumentos.Rows(intLinha).Cells("colPart").Value = doc.codigo
+                grdDocumentos.Rows(intLinha).Cells("colNomePart").Value = doc.nome
+                grdDocumentos.Rows(intLinha).Cells("colRps").Value = doc.rps
                 ' The Tag keeps the whole record so that the export can read it back from the
                 ' ticked rows.
-                grdDocumentos.Rows(grdDocumentos.Rows.GetLastRow(DataGridViewElementStates.None)).Tag = doc
+                grdDocumentos.Rows(intLinha).Tag = doc
             Next
 
             If objXml.Count <= 0 Then

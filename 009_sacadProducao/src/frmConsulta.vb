@@ -374,11 +374,7 @@ Friend Class frmConsulta
 
             For Each Lote As basProducaoLote In objLotesCaregados
 
-                grdLotes.Rows.Add()
-
-                ' Because users cannot add rows, there is no placeholder row, so the last row is
-                ' the one just added.
-                intRow = grdLotes.Rows.GetLastRow(DataGridViewElementStates.None)
+                intRow = grdLotes.Rows.Add()
 
                 grdLotes.Rows(intRow).Cells("colIdLote").Value = Lote.Idlote
 
@@ -419,9 +415,7 @@ Friend Class frmConsulta
 
                     For Each objItem As basProducaoItemExtendido In objLoteDetalhe.Itens
 
-                        grdItens.Rows.Add()
-
-                        intRow = grdItens.Rows.GetLastRow(DataGridViewElementStates.None)
+                        intRow = grdItens.Rows.Add()
 
                         grdItens.Rows(intRow).Cells("colIDItem").Value = objItem.Iditem
 

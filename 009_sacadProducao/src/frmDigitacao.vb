@@ -1098,38 +1098,35 @@ Friend Class frmDigitacao
 
             If Not objNegocio.LoteCarregado Is Nothing Then
                 For Each item As basProducaoItemExtendido In objNegocio.LoteCarregado.Itens
-                    grdItens.Rows.Add()
-
-                    ' GetLastRow with None returns the index of the row just added.
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colIDItem").Value = item.Iditem
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colDescricaoItem").Value = objNegocio.LoteCarregado.Descricao.Trim & " (" & item.Iditem & ")"
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colQtdPerifericos").Value = item.Perifericos.Count
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colStatusItem").Value = item.Status
+                    Dim intLinha As Integer = grdItens.Rows.Add()
+                    grdItens.Rows(intLinha).Cells("colIDItem").Value = item.Iditem
+                    grdItens.Rows(intLinha).Cells("colDescricaoItem").Value = objNegocio.LoteCarregado.Descricao.Trim & " (" & item.Iditem & ")"
+                    grdItens.Rows(intLinha).Cells("colQtdPerifericos").Value = item.Perifericos.Count
+                    grdItens.Rows(intLinha).Cells("colStatusItem").Value = item.Status
 
                     If item.Status.Trim.ToUpper = "OK" Then
-                        grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colEditarItem").Value = My.Resources.document_edit
+                        grdItens.Rows(intLinha).Cells("colEditarItem").Value = My.Resources.document_edit
                     Else
-                        grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colEditarItem").Value = My.Resources.document_delete
+                        grdItens.Rows(intLinha).Cells("colEditarItem").Value = My.Resources.document_delete
                     End If
 
                     If item.Status.Trim.ToUpper = "OK" Then
-                        grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colCancelarItem").Value = My.Resources.Cancelar_p
+                        grdItens.Rows(intLinha).Cells("colCancelarItem").Value = My.Resources.Cancelar_p
                     Else
-                        grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colCancelarItem").Value = My.Resources.document_delete
+                        grdItens.Rows(intLinha).Cells("colCancelarItem").Value = My.Resources.document_delete
                     End If
 
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("colRemoverItem").Value = My.Resources.navigate_minus
+                    grdItens.Rows(intLinha).Cells("colRemoverItem").Value = My.Resources.navigate_minus
 
                     ' The row keeps its item object in Tag.
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Tag = item
+                    grdItens.Rows(intLinha).Tag = item
                 Next
 
                 colPerifericos = objNegocio.LoteCarregado.Perifericos
                 For Each periferico As basProducaoPeriferico In colPerifericos
                     intRowIndex = fnVerificaGridPerifericos(periferico.Codmat)
                     If intRowIndex = -1 Then
-                        grdPerifericos.Rows.Add()
-                        intRowIndex = grdPerifericos.Rows.GetLastRow(DataGridViewElementStates.None)
+                        intRowIndex = grdPerifericos.Rows.Add()
 
                         grdPerifericos.Rows(intRowIndex).Cells("colCodMat").Value = periferico.Codmat
                         grdPerifericos.Rows(intRowIndex).Cells("colDescricaoMat").Value = periferico.Descricao.Trim
@@ -1148,8 +1145,7 @@ Friend Class frmDigitacao
                 For Each naodistribuido As basProducaoNaoDistribuidos In objNegocio.LoteCarregado.NaoDistribuidos
                     intRowIndex = fnVerificaGridPerifericos(naodistribuido.Codmat)
                     If intRowIndex = -1 Then
-                        grdPerifericos.Rows.Add()
-                        intRowIndex = grdPerifericos.Rows.GetLastRow(DataGridViewElementStates.None)
+                        intRowIndex = grdPerifericos.Rows.Add()
 
                         grdPerifericos.Rows(intRowIndex).Cells("colCodMat").Value = naodistribuido.Codmat
                         grdPerifericos.Rows(intRowIndex).Cells("colDescricaoMat").Value = naodistribuido.Descricao.Trim

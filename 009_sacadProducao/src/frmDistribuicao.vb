@@ -91,8 +91,7 @@ Friend Class frmDistribuicao
             grdDistribuicao.Rows.Clear()
             For Each Item In objNegocio.LoteCarregado.Itens
                 Dim intNro As Integer
-                grdDistribuicao.Rows.Add()
-                intNro = grdDistribuicao.Rows.GetLastRow(DataGridViewElementStates.None)
+                intNro = grdDistribuicao.Rows.Add()
                 grdDistribuicao.Rows(intNro).Cells("colItem").Value = Item.Iditem
                 grdDistribuicao.Rows(intNro).Cells("colQuantidade").Value = Item.Perifericos.FindAll(Function(ByVal Per As basProducaoPeriferico) Per.Codmat.Trim.ToUpper = strCodPeriferico.Trim.ToUpper).Count
                 grdDistribuicao.Rows(intNro).Cells("colAdicionar").Value = My.Resources.navigate_plus

@@ -299,10 +299,7 @@ Friend Class frmEditarItem
                     intIndice = fnVerificaGridPerifericos(objPer.Codmat)
 
                     If intIndice = -1 Then
-                        grdPerifericos.Rows.Add()
-                        ' The grid does not allow user-added rows, so the last row is always the
-                        ' one just added.
-                        intIndice = grdPerifericos.Rows.GetLastRow(DataGridViewElementStates.None)
+                        intIndice = grdPerifericos.Rows.Add()
                         grdPerifericos.Rows(intIndice).Cells("colCodMat").Value = objPer.Codmat
                         grdPerifericos.Rows(intIndice).Cells("colDescricaoMat").Value = objPer.Descricao.Trim
                         grdPerifericos.Rows(intIndice).Cells("colQuantidadeMat").Value = 1

@@ -159,30 +159,30 @@ Friend Class frmImprimeSolicitacao
                     arrProdAdd.Add(peri.Codmat.Trim.ToUpper)
 
                     'Adiciona uma nova linha
-                    grdItens.Rows.Add()
+                    Dim intLinha As Integer = grdItens.Rows.Add()
 
                     'Monta Grid
                     lstProd = negProd.fnConsulta01(Config.Empresa, peri.Codmat.Trim.ToUpper)
 
                     'Cabeçalho Código
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("cod").Value = peri.Codmat
+                    grdItens.Rows(intLinha).Cells("cod").Value = peri.Codmat
 
                     'Cabeçalho Descrição
                     If peri.Descricao.Trim.Length > 55 Then
                         ' Descriptions longer than 55 characters are cut to 55 after trimming.
-                        grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("desc").Value = peri.Descricao.Trim.Substring(0, 55)
+                        grdItens.Rows(intLinha).Cells("desc").Value = peri.Descricao.Trim.Substring(0, 55)
                     Else
-                        grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("desc").Value = peri.Descricao.Trim
+                        grdItens.Rows(intLinha).Cells("desc").Value = peri.Descricao.Trim
                     End If
 
                     'Cabeçalho Qtd. Solicitada
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("qtd").Value = 1
+                    grdItens.Rows(intLinha).Cells("qtd").Value = 1
 
                     'Cabeçalho Qtd. Total
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("qtd2").Value = 1
+                    grdItens.Rows(intLinha).Cells("qtd2").Value = 1
 
                     'Codigo de Referência
-                    grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("ref").Value = lstProd.First.Codequiv
+                    grdItens.Rows(intLinha).Cells("ref").Value = lstProd.First.Codequiv
 
                 Else
                     ' A repeated part adds 1 to both quantities on its first row. For example,

@@ -88,10 +88,8 @@ Friend Class frmImprimir
                     ' Only items whose trimmed, upper-cased status is "OK" get a row, so the grid
                     ' can hold fewer rows than the list.
                     If item.Status.Trim.ToUpper = "OK" Then
-                        grdItens.Rows.Add()
-                        ' AllowUserToAddRows is False, so the last row is always the row just
-                        ' added.
-                        grdItens.Rows(grdItens.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("etiqueta").Value = item.Etiqueta
+                        Dim intLinha As Integer = grdItens.Rows.Add()
+                        grdItens.Rows(intLinha).Cells("etiqueta").Value = item.Etiqueta
                     End If
                 Next
             End If

@@ -103,11 +103,10 @@ Friend Class frmSerializacao
 
             For Each objPeriferico In objPerifericos
                 If objPeriferico.Serializa.Trim.ToUpper = "SIM" Then
-                    grdSerie.Rows.Add()
-                    ' Rows cannot be added by the user, so the last row is the one just added.
-                    grdSerie.Rows(grdSerie.Rows.GetLastRow(DataGridViewElementStates.None)).Cells(0).Value = objPeriferico.Serie
-                    If grdSerie.Rows(grdSerie.Rows.GetLastRow(DataGridViewElementStates.None)).Cells(0).Value Is Nothing Then
-                        grdSerie.Rows(grdSerie.Rows.GetLastRow(DataGridViewElementStates.None)).Cells(0).Value = ""
+                    Dim intLinha As Integer = grdSerie.Rows.Add()
+                    grdSerie.Rows(intLinha).Cells(0).Value = objPeriferico.Serie
+                    If grdSerie.Rows(intLinha).Cells(0).Value Is Nothing Then
+                        grdSerie.Rows(intLinha).Cells(0).Value = ""
                     End If
                 End If
             Next

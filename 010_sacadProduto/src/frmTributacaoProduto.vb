@@ -251,131 +251,129 @@ Public Class frmTributacaoProduto
             ' Clears the rows of the previous selection. Without this, each click would append
             ' another full set.
             grdTributacao.Rows.Clear()
-            grdTributacao.Rows.Add()
-            ' GetLastRow returns the row just added only because AllowUserToAddRows is False. If
-            ' the blank new-row placeholder were enabled, it would return that placeholder
-            ' instead. Columns 0, 1 and 2 are colCategoria, colCampo and colValor.
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "CST"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Cst_icms
+            Dim intLinha As Integer = grdTributacao.Rows.Add()
+            ' Columns 0, 1 and 2 are colCategoria, colCampo and colValor.
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "CST"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Cst_icms
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "CSOSN"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Csosn
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "CSOSN"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Csosn
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_icms
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "Alíquota"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_icms
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota Sub."
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_icmss
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "Alíquota Sub."
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_icmss
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "MVA"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Mva_icmss
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "MVA"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Mva_icmss
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Redução Base"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Reducaobase_icms
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "Redução Base"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Reducaobase_icms
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Redução Alíquota"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Reducaoaliquota_icms
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "Redução Alíquota"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Reducaoaliquota_icms
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota Frete"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_icmsfrete
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "Alíquota Frete"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_icmsfrete
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Frete Para Base"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Frete_para_base_icms
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "Frete Para Base"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Frete_para_base_icms
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ICMS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Incentivo"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Incentivo_icms
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ICMS"
+            grdTributacao(1, intLinha).Value = "Incentivo"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Incentivo_icms
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ISS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "CST"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Cst_iss
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ISS"
+            grdTributacao(1, intLinha).Value = "CST"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Cst_iss
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "ISS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_iss
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "ISS"
+            grdTributacao(1, intLinha).Value = "Alíquota"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_iss
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "IPI"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "CST"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Cst_ipi
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "IPI"
+            grdTributacao(1, intLinha).Value = "CST"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Cst_ipi
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "IPI"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Enquadramento"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Enquadramento_ipi
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "IPI"
+            grdTributacao(1, intLinha).Value = "Enquadramento"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Enquadramento_ipi
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "IPI"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_ipi
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "IPI"
+            grdTributacao(1, intLinha).Value = "Alíquota"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_ipi
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "IPI"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "IPI Para Base de ICMS"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.IPI_para_base_icms
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "IPI"
+            grdTributacao(1, intLinha).Value = "IPI Para Base de ICMS"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.IPI_para_base_icms
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Importação"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_importacao
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "Importação"
+            grdTributacao(1, intLinha).Value = "Alíquota"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_importacao
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "PIS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "CST"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Cst_pis
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "PIS"
+            grdTributacao(1, intLinha).Value = "CST"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Cst_pis
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "PIS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_pis
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "PIS"
+            grdTributacao(1, intLinha).Value = "Alíquota"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_pis
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "PIS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota Sub."
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_pis_sub
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "PIS"
+            grdTributacao(1, intLinha).Value = "Alíquota Sub."
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_pis_sub
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "COFINS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "CST"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Cst_cofins
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "COFINS"
+            grdTributacao(1, intLinha).Value = "CST"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Cst_cofins
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "COFINS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota"
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_cofins
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "COFINS"
+            grdTributacao(1, intLinha).Value = "Alíquota"
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_cofins
 
-            grdTributacao.Rows.Add()
-            grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "COFINS"
-            grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Alíquota Sub."
-            grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = objTributacaoSelecionada.Aliquota_cofins_sub
+            intLinha = grdTributacao.Rows.Add()
+            grdTributacao(0, intLinha).Value = "COFINS"
+            grdTributacao(1, intLinha).Value = "Alíquota Sub."
+            grdTributacao(2, intLinha).Value = objTributacaoSelecionada.Aliquota_cofins_sub
 
             ' Custom calculations follow the fixed rows, one row per entry, showing its
             ' description and expression.
             For Each calculo As clsCalculoTrib In objTributacaoSelecionada.Calculos
-                grdTributacao.Rows.Add()
-                grdTributacao(0, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = "Cálculo Customizado"
-                grdTributacao(1, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = calculo.Descricao
-                grdTributacao(2, grdTributacao.Rows.GetLastRow(DataGridViewElementStates.None)).Value = calculo.Expressao
+                intLinha = grdTributacao.Rows.Add()
+                grdTributacao(0, intLinha).Value = "Cálculo Customizado"
+                grdTributacao(1, intLinha).Value = calculo.Descricao
+                grdTributacao(2, intLinha).Value = calculo.Expressao
             Next
 
             grdTributacao.AutoResizeColumns()

@@ -139,17 +139,15 @@ Public Class frmAnaliseFaturamento
                     strStatus = "Erro"
                 End If
 
-                grdNotasAnalise.Rows.Add()
-                ' AllowUserToAddRows is False, so there is no new-row placeholder and the last row
-                ' is the one just added.
-                grdNotasAnalise.Rows(grdNotasAnalise.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("nota").Value = item.Numnfce
-                grdNotasAnalise.Rows(grdNotasAnalise.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("status").Value = strStatus
-                grdNotasAnalise.Rows(grdNotasAnalise.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("pdv").Value = item.Numeropdv
-                grdNotasAnalise.Rows(grdNotasAnalise.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("valor").Value = Globais.fnFormataValorMonetario(item.Valortotal, 2, True, False)
-                grdNotasAnalise.Rows(grdNotasAnalise.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("data").Value = Globais.fnFormatarData(item.Datainicio)
-                grdNotasAnalise.Rows(grdNotasAnalise.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("hora").Value = Globais.fnFormatarHora(item.Horainicio)
-                grdNotasAnalise.Rows(grdNotasAnalise.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("cpfcnpj").Value = item.CPFCNPJ
-                grdNotasAnalise.Rows(grdNotasAnalise.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("mensagem").Value = item.Mensagem
+                Dim intLinha As Integer = grdNotasAnalise.Rows.Add()
+                grdNotasAnalise.Rows(intLinha).Cells("nota").Value = item.Numnfce
+                grdNotasAnalise.Rows(intLinha).Cells("status").Value = strStatus
+                grdNotasAnalise.Rows(intLinha).Cells("pdv").Value = item.Numeropdv
+                grdNotasAnalise.Rows(intLinha).Cells("valor").Value = Globais.fnFormataValorMonetario(item.Valortotal, 2, True, False)
+                grdNotasAnalise.Rows(intLinha).Cells("data").Value = Globais.fnFormatarData(item.Datainicio)
+                grdNotasAnalise.Rows(intLinha).Cells("hora").Value = Globais.fnFormatarHora(item.Horainicio)
+                grdNotasAnalise.Rows(intLinha).Cells("cpfcnpj").Value = item.CPFCNPJ
+                grdNotasAnalise.Rows(intLinha).Cells("mensagem").Value = item.Mensagem
             Next
 
             grdNotasAnalise.AutoResizeColumns()

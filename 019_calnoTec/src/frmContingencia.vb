@@ -104,22 +104,20 @@ Public Class frmContingencia
 
             lblQtdNotas.Text = objBasNFCE.Count
             For Each objNota In objBasNFCE
-                grdContingencia.Rows.Add()
-                ' AllowUserToAddRows is False, so the last row is always the one just added by
-                ' Rows.Add.
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("Sel").Value = False
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("pdv").Value = objNota.Numeropdv
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("operador").Value = objNota.Operador
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("nota").Value = objNota.Numnfce
+                Dim intLinha As Integer = grdContingencia.Rows.Add()
+                grdContingencia.Rows(intLinha).Cells("Sel").Value = False
+                grdContingencia.Rows(intLinha).Cells("pdv").Value = objNota.Numeropdv
+                grdContingencia.Rows(intLinha).Cells("operador").Value = objNota.Operador
+                grdContingencia.Rows(intLinha).Cells("nota").Value = objNota.Numnfce
                 ' Only pending cancellations show "Can./Inu."; every other status shows "Cont.".
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("Status").Value = If(objNota.Status = enm_StatusNFCE.CancelamentoPendente, "Can./Inu.", "Cont.")
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("valor").Value = objNota.Valortotal
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("data").Value = sa_glo_FuncoesGlobais.Globais.fnFormatarData(objNota.Datainicio)
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("hora").Value = sa_glo_FuncoesGlobais.Globais.fnFormatarHora(objNota.Horainicio)
+                grdContingencia.Rows(intLinha).Cells("Status").Value = If(objNota.Status = enm_StatusNFCE.CancelamentoPendente, "Can./Inu.", "Cont.")
+                grdContingencia.Rows(intLinha).Cells("valor").Value = objNota.Valortotal
+                grdContingencia.Rows(intLinha).Cells("data").Value = sa_glo_FuncoesGlobais.Globais.fnFormatarData(objNota.Datainicio)
+                grdContingencia.Rows(intLinha).Cells("hora").Value = sa_glo_FuncoesGlobais.Globais.fnFormatarHora(objNota.Horainicio)
                 ' The note object is kept on the hidden cell's Tag so that processing can read it
                 ' back later.
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("obj").Tag = objNota
-                grdContingencia.Rows(grdContingencia.Rows.GetLastRow(DataGridViewElementStates.None)).Cells("mensagem").Value = objNota.Mensagem
+                grdContingencia.Rows(intLinha).Cells("obj").Tag = objNota
+                grdContingencia.Rows(intLinha).Cells("mensagem").Value = objNota.Mensagem
             Next
         Catch ex As Exception
             Throw ex

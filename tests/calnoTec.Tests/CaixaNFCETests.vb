@@ -98,4 +98,29 @@ Public Class CaixaNFCETests
         Assert.Equal(3, objNegocio.fnConsultaPendencias(1, 0).Count)
     End Sub
 
+    <Fact>
+    Public Sub Tela_de_contingencia_lista_as_notas_pendentes_na_grade()
+        ' The screen fills its grid row by row, at the row Rows.Add gives (a note with no client and no CPF/CNPJ is left out).
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, NFEMISS) Values (1, 651, '65')", False)
+        Config.Empresa = 1
+        Call New calnoTec.negNFCE(1, "TESTE").fnInserir(New calnoTec.basNFCE With {.Empresa = 1, .Numeropdv = 7, .Turno = 1, .Status = calnoTec.enm_StatusNFCE.Contingencia,
+                                                                                 .Tipomovimento = 651, .Contingencia = "SIM", .Numnfce = 777, .CPFCNPJ = "12345678909",
+                                                                                 .Datainicio = "20261215", .Horainicio = "100000", .Data = "20261215", .Hora = "100000", .Operador = "TESTE"})
+        Dim lstNotas As New List(Of String)
+        Dim tmrTela As New Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         For Each objLinha As DataGridViewRow In CType(frmTela.Controls.Find("grdContingencia", True).First, DataGridView).Rows
+                                             lstNotas.Add(objLinha.Cells("pdv").Value & "/" & objLinha.Cells("nota").Value)
+                                         Next
+                                         frmTela.Close()
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        calnoTec.negNFCE.sbAbreTelaContingencia(1, "TESTE")
+        tmrTela.Stop()
+        Assert.Equal({"7/777"}, lstNotas.ToArray)
+    End Sub
+
 End Class
