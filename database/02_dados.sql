@@ -161,3 +161,7 @@ VALUES (1, '<Menu><ID>0</ID><Numero>0</Numero><Nome>ROOT</Nome><Atalho></Atalho>
 </SubMenus><Classes></Classes></Menu>
 ', '20260101', '000000', '20260101', '000000', 'ADMIN')
 GO
+
+-- The city of company 1 (TBPAR.CODCIDADE), which the company's data for the NF-e and NFS-e joins on.
+INSERT INTO TBIBGE (CODIBGE, CEP, CIDADE, UF, CODCIDADE) VALUES (3550308, '01001000', 'SAO PAULO', 'SP', 3550308)
+GO

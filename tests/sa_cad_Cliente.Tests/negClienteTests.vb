@@ -82,9 +82,6 @@ Public Class negClienteTests
 
     <Fact>
     Public Sub Manutencao_do_menu_grava_o_cliente_digitado()
-        Dim objDados As New BancoDados.Dados
-        objDados.sbExecutaComando("Insert Into TBIBGE (CODIBGE, CEP, CIDADE, UF, CODCIDADE) Values (3550308, '01000000', 'SAO PAULO', 'SP', 3550308)")
-        objDados.sbFazCommit()
         Config.IN_CodEmpresa = 1
 
         ' The user fills the screen the menu opens and saves; each message is answered.
