@@ -207,43 +207,43 @@ Public Class negRelatorioRelatorioFaturamentoNFCE
                 .sbAdicionaTexto(Color.Black, "ARIAL", 12, 145, 25, FontStyle.Bold)
                 .Textos.Last.sbAdicionaValor("RELATÓRIO FATURAMENTO NFCE")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 1, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 1, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Docum.")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 5, 14, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, )
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 5, 14, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, )
                 .Textos.Last.sbAdicionaValor("Filtros:")
 
                 .sbAdicionaTexto(Color.Black, "ARIAL", 10, 22, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("PDV")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 31, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 31, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("NumNFCE")
 
                 .sbAdicionaTexto(Color.Black, "ARIAL", 10, 93, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Chave da nota")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 136, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 136, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Situa.")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 153, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 153, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Data")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 170, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 170, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Hora")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 183, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 183, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Qtd.")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 193, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 193, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Acrésci.")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 209, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 209, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Descont.")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 225, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 225, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Valor total")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 244, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 244, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Vendedor")
 
                 .sbAdicionaTexto(Color.Black, "ARIAL", 10, 280, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
@@ -252,13 +252,13 @@ Public Class negRelatorioRelatorioFaturamentoNFCE
                 .sbAdicionaTexto(Color.Black, "ARIAL", 10, 287, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Turno")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 5, 7, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, )
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 5, 7, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, )
                 ' The header text and the filter values come from Cabecalho, so Cabecalho must be
                 ' set before printing. The labels at Y 14 and 19 line up with "Filtros:" at Y 14.
                 .Textos.Last.sbAdicionaValor(p_objRelatorioFaturamentoNFCE.Cabecalho.dadosCabecario)
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 18, 14, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 18, 14, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor(p_objRelatorioFaturamentoNFCE.Cabecalho.filtro01)
-                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 18, 19, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 9, 18, 19, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor(p_objRelatorioFaturamentoNFCE.Cabecalho.filtro02)
 
             End With
@@ -357,7 +357,7 @@ Public Class negRelatorioRelatorioFaturamentoNFCE
             With objDadoPagina
                 ' The page label sits at Y 19, on the same line as the second filter in the page
                 ' frame.
-                .sbAdicionaColuna("PAGINA", Color.Black, "ARIAL", 9, 272, 19, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, )
+                .sbAdicionaColuna("PAGINA", Color.Black, "ARIAL", 9, 272, 19, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, )
                 ' All row columns start at Y 42, just below the title band that closes at Y 37.
                 .sbAdicionaColuna("PDV", Color.Black, "ARIAL", 9, 24, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, )
                 .sbAdicionaColuna("CHAVEDANOTA", Color.Black, "ARIAL", 9, 93, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
@@ -376,11 +376,11 @@ Public Class negRelatorioRelatorioFaturamentoNFCE
 
 
                 ' Totals are set at Y 203, below the line at Y 198 drawn in fnMontaEstrutura.
-                .sbAdicionaColuna("TOTALVENDABRUTA", Color.Black, "ARIAL", 10, 5, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
-                .sbAdicionaColuna("TOTALDESCONTO", Color.Black, "ARIAL", 10, 68, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
-                .sbAdicionaColuna("TOTALACRESCIMO", Color.Black, "ARIAL", 10, 120, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
-                .sbAdicionaColuna("TOTALCANCELAMENTO", Color.Black, "ARIAL", 10, 180, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
-                .sbAdicionaColuna("TOTALLIQUIDO", Color.Black, "ARIAL", 10, 236, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
+                .sbAdicionaColuna("TOTALVENDABRUTA", Color.Black, "ARIAL", 10, 5, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
+                .sbAdicionaColuna("TOTALDESCONTO", Color.Black, "ARIAL", 10, 68, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
+                .sbAdicionaColuna("TOTALACRESCIMO", Color.Black, "ARIAL", 10, 120, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
+                .sbAdicionaColuna("TOTALCANCELAMENTO", Color.Black, "ARIAL", 10, 180, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
+                .sbAdicionaColuna("TOTALLIQUIDO", Color.Black, "ARIAL", 10, 236, 203, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
             End With
 
             Return objDadoPagina

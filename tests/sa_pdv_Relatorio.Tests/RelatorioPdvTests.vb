@@ -219,7 +219,11 @@ Public Class RelatorioPdvTests
         ' The filter's default: active receipts (authorised), NFC-e.
         Assert.Equal({"101 OK", "102 OK"}, lstNotas.ToArray)
         Assert.Equal("200,00", strLiquido)
-        Assert.Contains("Total líquido: 200,00", fnTextoImpresso(dtmInicio, "RELATÓRIO FATURAMENTO NFCE"))
+        Dim strFaturamento As String = fnTextoImpresso(dtmInicio, "RELATÓRIO FATURAMENTO NFCE")
+        Assert.Contains("Total líquido: 200,00", strFaturamento)
+        ' The texts placed from a few millimetres off the left edge stand whole inside the page (the PDF's text beyond it is not read).
+        Assert.Matches("Filtros:\s+Intervalo de Datas", strFaturamento)
+        Assert.Matches("Total Venda bruta: 204,75\s+Total desconto: 4,75", strFaturamento)
         ' By date: the products' value before discount, 144,75 + 60,00.
         Assert.Matches("TOTAL ARRECADADO\s+204,75", fnTextoImpresso(dtmInicio, "FATURAMENTO POR DATA"))
     End Sub
