@@ -225,23 +225,23 @@ Public Class negRelatorioImpressaoOsIpem
             ' entry just added. Inserting another text between the pair, or swapping the pair,
             ' puts a caption on the wrong entry. Only fixed captions live here; per-record values
             ' are columns in fnMontaPagina.
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 20, 10, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 20, 10, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("ORDEM DE SERVIÇO – REPARO E MANUTENÇÃO EM BALANÇAS  Nº OS.:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 20, 20, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 11, 20, 20, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("DADOS DO CLIENTE:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 27, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 27, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CLIENTE:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 35, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 35, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("ENDEREÇO:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 50, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 50, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CNPJ / CPF :")
 
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 60, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 60, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             ' The spaces inside this caption decide where its two "(     )" marks fall.
             ' LOCALIZACAOSERVICOCLIENTE and LOCALIZACAOSERVICOOFICINA are placed at x 88 and 128
             ' on this row, so editing the caption text moves the parentheses away from those
@@ -249,86 +249,86 @@ Public Class negRelatorioImpressaoOsIpem
             objEstrutura.Textos.Last.sbAdicionaValor("LOCAL DA REALIZAÇÃO DO SERVIÇO: (     ) CLIENTE                (     ) OFICINA TECNOVAL")
 
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 75, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 75, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("IDENTIFICAÇÃO DA BALANÇA:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 85, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 85, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("INVENTÁRIO:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 120, 85, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 120, 85, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("FABRICANTE:")
 
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 95, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 95, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("MODELO:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 120, 95, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 120, 95, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("NÚMERO DE SÉRIE:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 105, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 105, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("NÚMERO DA PORTARIA DE APROVAÇÃO DO MODELO DA BALANÇA:")
 
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 115, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 115, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CONDIÇÃO DA BALANÇA NO MOMENTO DO RECEBIMENTO:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 145, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 145, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("DESCRIÇÃO DO SERVIÇO EFETUADO:")
 
             ' The section splits into two sides. Captions at x 20 list the marks removed, and
             ' captions at x 110 list those affixed, on rows 185, 195 and 205. fnMontaPagina places
             ' the removed values at x 35–42 and the affixed ones at x 125–132 on the same rows.
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 175, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 175, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("MARCAS DE SELAGEM RETIRADAS:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 110, 175, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 110, 175, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("MARCAS DE SELAGEM AFIXADAS:")
 
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 185, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 185, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("ETIQUETAS:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 110, 185, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 110, 185, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("ETIQUETAS:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 195, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 195, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("LACRE:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 205, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 205, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("LACRE:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 110, 195, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 110, 195, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("LACRE:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 110, 205, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 110, 205, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("LACRE:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 220, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 220, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("TÉCNICO RESPONSÁVEL:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 225, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 225, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("RG.:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 80, 225, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 80, 225, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("ASSINATURA:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 235, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 235, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("CLIENTE:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 240, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 240, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("RG.:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 80, 240, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 80, 240, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("ASSINATURA:")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 250, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 20, 250, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             ' Both copies print the same page. No data column falls in these boxes, so the data
             ' never marks which copy a page is.
             objEstrutura.Textos.Last.sbAdicionaValor("1ª VIA (   ) CLIENTE   -      2ªVIA (   ) OFICINA- ARQUIVO")
 
             ' Though added last, this caption sits on the y 20 row beside "DADOS DO CLIENTE:". Its
             ' value, DATADATADOREPARO, is placed at x 155 on that same row.
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 120, 20, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 120, 20, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("DATA DO REPARO:")
 
 
@@ -457,48 +457,48 @@ Public Class negRelatorioImpressaoOsIpem
             ' Each column name is a key that fnMontaDados fills. A value is placed to the right of
             ' its caption from fnMontaEstrutura on the same row. For example, the "CLIENTE:"
             ' caption sits at x 20, y 27, and this value at x 37, y 27.
-            objDadoPagina.sbAdicionaColuna("CLIENTENOME", Color.Black, "ARIAL", 10, 37, 27, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("CLIENTEENDERECO", Color.Black, "ARIAL", 10, 42, 35, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("BALANCAIVENTARIO", Color.Black, "ARIAL", 10, 43, 85, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("BALANCAFABRICANTE", Color.Black, "ARIAL", 10, 144, 85, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("BALANCANUMEROSERIE", Color.Black, "ARIAL", 10, 155, 95, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("ETIQUETASRETIRADAS", Color.Black, "ARIAL", 10, 42, 185, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("BALANCANUMEROPORTARIA", Color.Black, "ARIAL", 10, 138, 105, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("ETIQUETASFIXADAS", Color.Black, "ARIAL", 10, 132, 185, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("LACRE01RETIRADAS", Color.Black, "ARIAL", 10, 35, 195, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("LACRE01FIXADAS", Color.Black, "ARIAL", 10, 125, 195, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("LACRE02RETIRADAS", Color.Black, "ARIAL", 10, 35, 205, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("LACRE02FIXADAS", Color.Black, "ARIAL", 10, 125, 205, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("TECNICORESPONSAVEL", Color.Black, "ARIAL", 10, 66, 220, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("RGRESPONSAVEL", Color.Black, "ARIAL", 10, 30, 230, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
+            objDadoPagina.sbAdicionaColuna("CLIENTENOME", Color.Black, "ARIAL", 10, 37, 27, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("CLIENTEENDERECO", Color.Black, "ARIAL", 10, 42, 35, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("BALANCAIVENTARIO", Color.Black, "ARIAL", 10, 43, 85, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("BALANCAFABRICANTE", Color.Black, "ARIAL", 10, 144, 85, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("BALANCANUMEROSERIE", Color.Black, "ARIAL", 10, 155, 95, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("ETIQUETASRETIRADAS", Color.Black, "ARIAL", 10, 42, 185, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("BALANCANUMEROPORTARIA", Color.Black, "ARIAL", 10, 138, 105, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("ETIQUETASFIXADAS", Color.Black, "ARIAL", 10, 132, 185, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("LACRE01RETIRADAS", Color.Black, "ARIAL", 10, 35, 195, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("LACRE01FIXADAS", Color.Black, "ARIAL", 10, 125, 195, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("LACRE02RETIRADAS", Color.Black, "ARIAL", 10, 35, 205, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("LACRE02FIXADAS", Color.Black, "ARIAL", 10, 125, 205, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("TECNICORESPONSAVEL", Color.Black, "ARIAL", 10, 66, 220, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("RGRESPONSAVEL", Color.Black, "ARIAL", 10, 30, 230, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' The four footer columns use 9 pt at y 265, 270, 275 and 280. They have no captions
             ' in the structure, so their whole content comes from the data.
-            objDadoPagina.sbAdicionaColuna("RODAPE01", Color.Black, "ARIAL", 9, 20, 265, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("RODAPE02", Color.Black, "ARIAL", 9, 20, 270, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("RODAPE03", Color.Black, "ARIAL", 9, 20, 275, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("RODAPE04", Color.Black, "ARIAL", 9, 20, 280, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("CLIENTECPF", Color.Black, "ARIAL", 10, 43, 50, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("BALANCAMODELO", Color.Black, "ARIAL", 10, 38, 95, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("DATADATADOREPARO", Color.Black, "ARIAL", 10, 155, 20, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
+            objDadoPagina.sbAdicionaColuna("RODAPE01", Color.Black, "ARIAL", 9, 20, 265, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("RODAPE02", Color.Black, "ARIAL", 9, 20, 270, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("RODAPE03", Color.Black, "ARIAL", 9, 20, 275, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("RODAPE04", Color.Black, "ARIAL", 9, 20, 280, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("CLIENTECPF", Color.Black, "ARIAL", 10, 43, 50, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("BALANCAMODELO", Color.Black, "ARIAL", 10, 38, 95, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("DATADATADOREPARO", Color.Black, "ARIAL", 10, 155, 20, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' The order number matches the title's 11 pt bold and starts at x 163 on the title row
             ' at y 10, right after the "Nº OS.:" text.
-            objDadoPagina.sbAdicionaColuna("NUMEROOS", Color.Black, "ARIAL", 11, 163, 10, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
+            objDadoPagina.sbAdicionaColuna("NUMEROOS", Color.Black, "ARIAL", 11, 163, 10, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' This is a second address line at y 40, just under CLIENTEENDERECO at y 35. It has no
             ' caption of its own.
-            objDadoPagina.sbAdicionaColuna("CLIENTEENDERECO02", Color.Black, "ARIAL", 10, 42, 40, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
+            objDadoPagina.sbAdicionaColuna("CLIENTEENDERECO02", Color.Black, "ARIAL", 10, 42, 40, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' These two columns are the only 12 pt values and sit on the y 60 row of the
             ' service-location caption. Their x positions depend on the spacing inside that
             ' caption string in fnMontaEstrutura.
-            objDadoPagina.sbAdicionaColuna("LOCALIZACAOSERVICOCLIENTE", Color.Black, "ARIAL", 12, 88, 60, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("LOCALIZACAOSERVICOOFICINA", Color.Black, "ARIAL", 12, 128, 60, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("CONDICAORECEBIMENTO", Color.Black, "ARIAL", 10, 22, 122, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("CONDICAORECEBIMENTO02", Color.Black, "ARIAL", 10, 22, 127, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("CONDICAORECEBIMENTO03", Color.Black, "ARIAL", 10, 22, 132, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("CONDICAORECEBIMENTO04", Color.Black, "ARIAL", 10, 22, 137, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("SERVICOEFETUADO", Color.Black, "ARIAL", 10, 22, 152, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("SERVICOEFETUADO02", Color.Black, "ARIAL", 10, 22, 157, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("SERVICOEFETUADO03", Color.Black, "ARIAL", 10, 22, 162, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
-            objDadoPagina.sbAdicionaColuna("SERVICOEFETUADO04", Color.Black, "ARIAL", 10, 22, 167, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Direita, 0)
+            objDadoPagina.sbAdicionaColuna("LOCALIZACAOSERVICOCLIENTE", Color.Black, "ARIAL", 12, 88, 60, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("LOCALIZACAOSERVICOOFICINA", Color.Black, "ARIAL", 12, 128, 60, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("CONDICAORECEBIMENTO", Color.Black, "ARIAL", 10, 22, 122, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("CONDICAORECEBIMENTO02", Color.Black, "ARIAL", 10, 22, 127, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("CONDICAORECEBIMENTO03", Color.Black, "ARIAL", 10, 22, 132, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("CONDICAORECEBIMENTO04", Color.Black, "ARIAL", 10, 22, 137, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("SERVICOEFETUADO", Color.Black, "ARIAL", 10, 22, 152, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("SERVICOEFETUADO02", Color.Black, "ARIAL", 10, 22, 157, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("SERVICOEFETUADO03", Color.Black, "ARIAL", 10, 22, 162, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("SERVICOEFETUADO04", Color.Black, "ARIAL", 10, 22, 167, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             Return objDadoPagina
         Catch ex As Exception

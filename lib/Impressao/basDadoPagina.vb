@@ -16,7 +16,7 @@ Public Class basDadoPagina
                                 Optional enm_AlinHorizontal As basAlinhamento.enmAlinHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda,
                                 Optional LargurePapel As Double = 0)
         Try
-            ' Declared again at the same place (once per row, as 019's cash reports do), it is the same column: its values go on below.
+            ' Declarada de novo no mesmo lugar (a cada linha, como nos relatórios de caixa do 019), é a mesma coluna: os valores seguem abaixo.
             If Colunas.Any(Function(c) String.Equals(c.Nome, p_strNome, StringComparison.OrdinalIgnoreCase) AndAlso c.Formato.Posicao.X = Left AndAlso c.Formato.Posicao.Y = Top) Then Exit Sub
             Dim objColuna As New basColuna
             objColuna.Nome = p_strNome
