@@ -73,8 +73,11 @@ Friend Class repPririLio
 
         Try
             Dim dicParametros As New Dictionary(Of String, Object) From {{"@VERSAO", p_strVersao}}
-            objDados.sbExecutaComando("UPDATE TBADA SET VERSAO = @VERSAO WHERE UPPER(RTRIM(LTRIM(SISTEMA))) = 'BANCO_C'", dicParametros)
-            objDados.sbExecutaComando("INSERT INTO TBADA (SISTEMA, VERSAO) SELECT 'BANCO_C', @VERSAO WHERE NOT EXISTS (SELECT 1 FROM TBADA WHERE UPPER(RTRIM(LTRIM(SISTEMA))) = 'BANCO_C')", dicParametros)
+            Try
+                objDados.sbExecutaComando("UPDATE TBADA SET VERSAO = @VERSAO WHERE UPPER(RTRIM(LTRIM(SISTEMA))) = 'BANCO_C'", dicParametros)
+            Catch ex As ExcecaoBancoDados When ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
+                objDados.sbExecutaComando("INSERT INTO TBADA (SISTEMA, VERSAO) SELECT 'BANCO_C', @VERSAO WHERE NOT EXISTS (SELECT 1 FROM TBADA WHERE UPPER(RTRIM(LTRIM(SISTEMA))) = 'BANCO_C')", dicParametros)
+            End Try
             objDados.sbFazCommit()
         Catch ex As Exception
             Try

@@ -241,13 +241,20 @@ Partial Class repDocumento_SqlServer
         End Try
     End Sub
 
-    ''' <summary>The status of the document's invoice rows (TBDOCNF) and of its invoice status row (TBSNF, by NUMDOC).</summary>
+    ''' <summary>The status of the document's invoice rows (TBDOCNF) and of its invoice status row (TBSNF, by NUMDOC); a document
+    ''' without such rows is left as it is.</summary>
     Public Sub sbAtualizarStatusAcesorios(p_intEmpresa As Integer, p_intSeqDoc As Integer, p_intStatusTBDOCNF As Integer, p_strStatusTBSNF As String) Implements IDocumento.sbAtualizarStatusAcesorios
         Try
-            objDados.sbExecutaComando("Update TBDOCNF Set STATUS = @STATUS Where EMPRESA = @EMPRESA And SEQ = @SEQ",
-                                      fnParametros("@STATUS", p_intStatusTBDOCNF, "@EMPRESA", p_intEmpresa, "@SEQ", p_intSeqDoc))
-            objDados.sbExecutaComando("Update TBSNF Set STATUS = @STATUS Where EMPRESA = @EMPRESA And NUMDOC = @SEQ",
-                                      fnParametros("@STATUS", p_strStatusTBSNF, "@EMPRESA", p_intEmpresa, "@SEQ", p_intSeqDoc))
+            Try
+                objDados.sbExecutaComando("Update TBDOCNF Set STATUS = @STATUS Where EMPRESA = @EMPRESA And SEQ = @SEQ",
+                                          fnParametros("@STATUS", p_intStatusTBDOCNF, "@EMPRESA", p_intEmpresa, "@SEQ", p_intSeqDoc))
+            Catch exBanco As ExcecaoBancoDados When exBanco.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
+            End Try
+            Try
+                objDados.sbExecutaComando("Update TBSNF Set STATUS = @STATUS Where EMPRESA = @EMPRESA And NUMDOC = @SEQ",
+                                          fnParametros("@STATUS", p_strStatusTBSNF, "@EMPRESA", p_intEmpresa, "@SEQ", p_intSeqDoc))
+            Catch exBanco As ExcecaoBancoDados When exBanco.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
+            End Try
             objDados.sbFazCommit()
         Catch ex As Exception
             objDados.sbFazRollback()

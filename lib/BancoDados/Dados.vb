@@ -172,14 +172,19 @@ Public Class Dados
         End If
     End Sub
 
-    ''' <summary>Runs an INSERT/UPDATE/DELETE inside the transaction with its values as parameters (name: @X).</summary>
+    ''' <summary>Runs an INSERT/UPDATE/DELETE inside the transaction with its values as parameters (name: @X). One that
+    ''' touches no row: ExcecaoBancoDados 23.</summary>
     Public Sub sbExecutaComando(ByVal p_strComando As String, ByVal p_dicParametros As Dictionary(Of String, Object))
+        Dim intLinhas As Integer
         Try
             sbAbreTransacao()
-            fnComando(p_strComando, objSubConexao.Conexao, objSubConexao.Transacao, p_dicParametros).ExecuteNonQuery()
+            intLinhas = fnComando(p_strComando, objSubConexao.Conexao, objSubConexao.Transacao, p_dicParametros).ExecuteNonQuery()
         Catch ex As Exception
             Throw fnExcecao(ex)
         End Try
+        If intLinhas = 0 Then
+            Throw New ExcecaoBancoDados(ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado, "Nenhum registro afetado.")
+        End If
     End Sub
 
     ''' <summary>Runs a query inside the transaction with its values as parameters (name: @X). No row: ExcecaoBancoDados 23.</summary>

@@ -58,7 +58,10 @@ Friend Class repContato_SqlServer
     ''' </summary>
     Public Sub sbGravar(p_intEmpresa As Integer, p_strTipo As String, p_strCodigo As String, p_dtbContatos As DataTable)
         Try
-            objDados.sbExecutaComando("Delete From TBCON Where EMPRESA = @EMPRESA And TIPO = @TIPO And CODIGO = @CODIGO", fnChave(p_intEmpresa, p_strTipo, p_strCodigo))
+            Try
+                objDados.sbExecutaComando("Delete From TBCON Where EMPRESA = @EMPRESA And TIPO = @TIPO And CODIGO = @CODIGO", fnChave(p_intEmpresa, p_strTipo, p_strCodigo))
+            Catch ex As BancoDados.ExcecaoBancoDados When ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
+            End Try
 
             Dim intSeq As Integer = 0
             For Each drwContato As DataRow In p_dtbContatos.Rows

@@ -72,13 +72,14 @@ Friend Class repAtendimentoCliente_SqlServer
 
     ''' <summary>
     ''' Runs an UPDATE/DELETE of the order p_intNumped of the company (values @EMPRESA and @NUMPED, plus p_objValor as
-    ''' @VALOR when given) and commits.
+    ''' @VALOR when given) and commits; one that finds no row does nothing.
     ''' </summary>
     Public Sub sbAtualizar(p_strComando As String, p_intEmpresa As Integer, p_intNumped As Integer, Optional p_objValor As Object = Nothing)
         Try
             Dim dicParametros As New Dictionary(Of String, Object) From {{"@EMPRESA", p_intEmpresa}, {"@NUMPED", p_intNumped}}
             If p_objValor IsNot Nothing Then dicParametros.Add("@VALOR", p_objValor)
             sbExecuta(p_strComando, dicParametros)
+        Catch ex As BancoDados.ExcecaoBancoDados When ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
         Catch ex As Exception
             Throw ex
         End Try

@@ -32,6 +32,7 @@ Public Class DadosTests
         objDados.sbExecutaComando("Update TBADA Set VERSAO = '2' Where SISTEMA = 'teste_ins'")
         Assert.Equal(23, CInt(fnCodigo(Sub() objDados.sbExecutaComando("Update TBADA Set VERSAO = '2' Where SISTEMA = 'NENHUM'"))))
         Assert.Equal(23, CInt(fnCodigo(Sub() objDados.sbExecutaComando("Delete TBADA Where SISTEMA = 'NENHUM'"))))
+        Assert.Equal(23, CInt(fnCodigo(Sub() objDados.sbExecutaComando("Update TBADA Set VERSAO = @VERSAO Where SISTEMA = 'NENHUM'", New Dictionary(Of String, Object) From {{"@VERSAO", "2"}}))))
         Assert.Equal(ExcecaoBancoDados.enmCodigoExecao.ComandoInserirRegistroExistente, fnCodigo(Sub() objDados.sbExecutaComando("Insert Into TBADA (SISTEMA, VERSAO) Values ('TESTE_INS', '3')")))
         objDados.sbFazCommit()
         Assert.Equal("2", New Dados().fnExecutaComando("Select VERSAO From TBADA Where SISTEMA = 'TESTE_INS'").Tables(0).Rows(0)(0))
