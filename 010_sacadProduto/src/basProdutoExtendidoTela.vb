@@ -345,7 +345,8 @@ Public Class basProdutoExtendidoTela
         Get
 
             ' Joins the configured photo folder, with doubled backslashes collapsed, to the stored
-            ' file name.
+            ' file name; a product without a photo has no path.
+            If String.IsNullOrWhiteSpace(MyBase.Foto) Then Return ""
             Return Configuracao.Config.IN_NomeFoto.Replace("\\", "\") & "\" & MyBase.Foto
         End Get
         Set(ByVal value As String)

@@ -567,15 +567,15 @@ Partial Public Class frmCadastro
     End Sub
 
     ''' <summary>
-    ''' Returns True only when the delete in other companies was attempted and
-    ''' fnDeletarProdutoEmpresas returned True. No target companies, a "no" answer or a cancelled
-    ''' dialog all give False.
+    ''' Returns False only when the delete in other companies was attempted and
+    ''' fnDeletarProdutoEmpresas returned False. No target companies, a "no" answer or a cancelled
+    ''' dialog all give True, so the product is still deleted in the current company.
     ''' </summary>
     Private Function fnReplicarExclusaoParaEmpresas(ByVal p_blnMostraMensagem As Boolean, ByVal p_strUsuarioLiberacao As String) As Boolean
 
         Try
 
-            Dim blnRetorno As Boolean = False
+            Dim blnRetorno As Boolean = True
 
             If Config.IN_EmpresaGera.Count > 0 Then
                 Dim Empresas As New List(Of Integer)
@@ -675,7 +675,31 @@ Partial Public Class frmCadastro
 
     End Sub
 
+    ''' <summary>
+    ''' The groups captured in 008's group lookup become the product's: type 1 is its group (Grpitem), types 2 to 4
+    ''' fill Grpitem2 to Grpitem4.
+    ''' </summary>
     Private Sub sbCapturaGrupo()
+
+        Try
+            Dim objGrupos As List(Of basGrupo) = NegGrupo.fnAbreTelaCaptura(Config.Empresa, Config.Usuario)
+            If objGrupos Is Nothing Then Exit Sub
+            For Each objGrupo As basGrupo In objGrupos
+                Select Case objGrupo.Tipo
+                    Case 1
+                        objProdutoTela.Grupo = objGrupo
+                        objProdutoTela.Grpitem = objGrupo.Codigo
+                    Case 2
+                        objProdutoTela.Grpitem2 = objGrupo.Codigo
+                    Case 3
+                        objProdutoTela.Grpitem3 = objGrupo.Codigo
+                    Case 4
+                        objProdutoTela.Grpitem4 = objGrupo.Codigo
+                End Select
+            Next
+        Catch ex As Exception
+            Throw New Exception("Erro ao capturar o grupo.", ex)
+        End Try
 
     End Sub
 

@@ -292,8 +292,8 @@ Public Class frmConsulta
                 sbMontarGrid(intLimitador)
                 sbFormatarGrid()
                 ' Rebuilds the first page from scratch and makes a new loader from its last item
-                ' code. This needs a non-empty list.
-                objCarga = New clsCargaEquivalencia(Config.Empresa, objProdutoEstoqueResumo.Last.CodigoItem)
+                ' code (none for an empty list).
+                objCarga = New clsCargaEquivalencia(Config.Empresa, objProdutoEstoqueResumo.LastOrDefault?.CodigoItem)
             ElseIf strEstoque = "" Then
                 sbConsultarProduto()
             End If
@@ -755,10 +755,9 @@ Public Class frmConsulta
             sbMontarGrid(intLimitador)
             sbFormatarGrid()
             'Inicia carga de produtos
-            objCarga = New clsCargaEquivalencia(Config.Empresa, objProdutoEstoqueResumo.Last.CodigoItem)
-            ' The loader is built from the code of the last item of the first batch, so the list
-            ' must not be empty here, since Last throws on an empty sequence. sbIniciar then
-            ' starts the background load.
+            objCarga = New clsCargaEquivalencia(Config.Empresa, objProdutoEstoqueResumo.LastOrDefault?.CodigoItem)
+            ' The loader is built from the code of the last item of the first batch (none for an
+            ' empty list). sbIniciar then starts the background load.
             objCarga.sbIniciar()
         Catch ex As Exception
             Throw New Exception("Erro ao carregar Tela.", ex)

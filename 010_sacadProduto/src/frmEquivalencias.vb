@@ -840,10 +840,9 @@ Public Class frmEquivalencias
                             End If
 
                             If strLogin <> "" Then
-                                ' The local record is deleted only when the other-branch delete
-                                ' returns True. Answering No, cancelling the branch dialog, or
-                                ' having no other branch configured all return False and lead to
-                                ' the cancel message.
+                                ' The local record is deleted unless the other-branch delete
+                                ' returns False. Answering No, cancelling the branch dialog, or
+                                ' having no other branch configured all return True.
                                 If fnReplicarExclusaoParaEmpresas(True, strLogin) Then
 
                                     Dim objEquivalencia As basEquivalencia
@@ -953,7 +952,7 @@ Public Class frmEquivalencias
 
     Private Function fnReplicarExclusaoParaEmpresas(p_blnMostraMensagem As Boolean, p_strUsuarioLiberacao As String) As Boolean
         Try
-            Dim blnProcessado As Boolean = False
+            Dim blnProcessado As Boolean = True
             If Config.IN_EmpresaGera.Count > 0 Then
                 Dim objEmpresas As New List(Of Integer)
                 ' Same filtering as in sbReplicarParaEmpresas.
@@ -992,7 +991,7 @@ Public Class frmEquivalencias
                 MostraMsg.sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.Erro)
             End If
 
-            ' Stays False unless fnDeletarEquivalenciaEmpresas ran and returned True.
+            ' Stays True unless fnDeletarEquivalenciaEmpresas ran and returned False.
             Return blnProcessado
         Catch ex As Exception
             Throw New Exception("Erro ao replicar.", ex)

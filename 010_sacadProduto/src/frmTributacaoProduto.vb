@@ -178,6 +178,27 @@ Public Class frmTributacaoProduto
     End Sub
 
     ''' <summary>
+    ''' The Right arrow key opens the NCM lookup (where new NCMs are registered too); the NCM captured becomes the
+    ''' product's.
+    ''' </summary>
+    Private Sub txtNCM_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtNCM.KeyDown
+        Try
+            If e.KeyCode = Keys.Right Then
+                Dim objNegNCM As New negNCM(Config.Empresa, Config.Usuario)
+                Dim objNCM As basNCM = objNegNCM.fnChamaTelaNCMCaptura()
+                objNegNCM.Dispose()
+                If objNCM IsNot Nothing Then
+                    objProduto.Nbm = objNCM.Ncm
+                    objDataBidingProduto.ResetBindings(False)
+                    sbAtualiza()
+                End If
+            End If
+        Catch ex As Exception
+            MostraMsg.sbMsgErro(ex, Config.Usuario)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Every BindingSource must exist before sbAtualiza runs at the end. It replaces
     ''' objDataBidingLista's data source and, through sbSelecionaTributacao, uses the tributação and
     ''' associated-list sources.

@@ -392,8 +392,7 @@ Public Class negEquivalencia
         Try
             Dim _listaRetorno As New List(Of basEquivalenciaEstoqueResumo)()
 
-            ' CInt throws if p_strEstoque is not numeric.
-            Dim _Cons = fnConsultaLimitadorComEstoque(p_intEMPRESA, CStr(p_intLimite), CInt(p_strEstoque))
+            Dim _Cons = objRepositorio.fnConsultaLimitadorEstoque(p_intEMPRESA, CStr(p_intLimite), p_strEstoque)
 
             Return _Cons.Select(Function(Produto)
                                     Return New basEquivalenciaEstoqueResumo(Produto)

@@ -2838,22 +2838,22 @@ Friend Class repEquivalencia_SqlServer
                 Retorno(intCont).Unidcompra = p_Entrada.Tables(0).Rows(intCont)("UNIDCOMPRA").ToString
                 Retorno(intCont).Valreduzido = IIf(p_Entrada.Tables(0).Rows(intCont)("VALREDUZIDO").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("VALREDUZIDO").ToString, 0)
                 Retorno(intCont).Chavereg = p_Entrada.Tables(0).Rows(intCont)("CHAVEREG").ToString
-                Retorno(intCont).QtdEstoqueDisponivel = CInt(p_Entrada.Tables(0).Rows(intCont)("EstoqueDisponivel").ToString)
-                Retorno(intCont).QuantidadeEstoque = CInt(p_Entrada.Tables(0).Rows(intCont)("Estoque").ToString)
+                Retorno(intCont).QtdEstoqueDisponivel = CInt(IIf(p_Entrada.Tables(0).Rows(intCont)("EstoqueDisponivel").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("EstoqueDisponivel").ToString, 0))
+                Retorno(intCont).QuantidadeEstoque = CInt(IIf(p_Entrada.Tables(0).Rows(intCont)("Estoque").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("Estoque").ToString, 0))
 
-                Retorno(intCont).PRECOCUSTO = CDbl(p_Entrada.Tables(0).Rows(intCont)("PRECOCUSTO").ToString)
-                Retorno(intCont).CUSTOMEDIO = CDbl(p_Entrada.Tables(0).Rows(intCont)("CUSTOMEDIO").ToString)
-                Retorno(intCont).ULTIMOPRECO = CDbl(p_Entrada.Tables(0).Rows(intCont)("ULTIMOPRECO").ToString)
+                Retorno(intCont).PRECOCUSTO = CDbl(IIf(p_Entrada.Tables(0).Rows(intCont)("PRECOCUSTO").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("PRECOCUSTO").ToString, 0))
+                Retorno(intCont).CUSTOMEDIO = CDbl(IIf(p_Entrada.Tables(0).Rows(intCont)("CUSTOMEDIO").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("CUSTOMEDIO").ToString, 0))
+                Retorno(intCont).ULTIMOPRECO = CDbl(IIf(p_Entrada.Tables(0).Rows(intCont)("ULTIMOPRECO").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("ULTIMOPRECO").ToString, 0))
 
-                Retorno(intCont).QtdItemBloquiado = CInt(p_Entrada.Tables(0).Rows(intCont)("QtdItBloq"))
-                Retorno(intCont).QtdItAtu = CInt(p_Entrada.Tables(0).Rows(intCont)("QtdItAtu"))
-                Retorno(intCont).Razfornec = CStr(p_Entrada.Tables(0).Rows(intCont)("RazFornec"))
-                Retorno(intCont).Grpitem = CStr(p_Entrada.Tables(0).Rows(intCont)("Grpitem"))
-                Retorno(intCont).Grpitem2 = CStr(p_Entrada.Tables(0).Rows(intCont)("Grpitem2"))
-                Retorno(intCont).Grpitem3 = CStr(p_Entrada.Tables(0).Rows(intCont)("Grpitem3"))
-                Retorno(intCont).Grpitem4 = CStr(p_Entrada.Tables(0).Rows(intCont)("Grpitem4"))
-                Retorno(intCont).Ipi = CDbl(p_Entrada.Tables(0).Rows(intCont)("IPI"))
-                Retorno(intCont).Dtfprom = CStr(p_Entrada.Tables(0).Rows(intCont)("Dtfprom"))
+                Retorno(intCont).QtdItemBloquiado = CInt(IIf(p_Entrada.Tables(0).Rows(intCont)("QtdItBloq").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("QtdItBloq").ToString, 0))
+                Retorno(intCont).QtdItAtu = CInt(IIf(p_Entrada.Tables(0).Rows(intCont)("QtdItAtu").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("QtdItAtu").ToString, 0))
+                Retorno(intCont).Razfornec = p_Entrada.Tables(0).Rows(intCont)("RazFornec").ToString
+                Retorno(intCont).Grpitem = p_Entrada.Tables(0).Rows(intCont)("Grpitem").ToString
+                Retorno(intCont).Grpitem2 = p_Entrada.Tables(0).Rows(intCont)("Grpitem2").ToString
+                Retorno(intCont).Grpitem3 = p_Entrada.Tables(0).Rows(intCont)("Grpitem3").ToString
+                Retorno(intCont).Grpitem4 = p_Entrada.Tables(0).Rows(intCont)("Grpitem4").ToString
+                Retorno(intCont).Ipi = CDbl(IIf(p_Entrada.Tables(0).Rows(intCont)("IPI").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("IPI").ToString, 0))
+                Retorno(intCont).Dtfprom = p_Entrada.Tables(0).Rows(intCont)("Dtfprom").ToString
 
             Next
         Catch ex As Exception
@@ -2912,22 +2912,22 @@ Friend Class repEquivalencia_SqlServer
                 Retorno(intCont).Unidcompra = p_Entrada.Tables(0).Rows(intCont)("UNIDCOMPRA").ToString
                 Retorno(intCont).Valreduzido = IIf(p_Entrada.Tables(0).Rows(intCont)("VALREDUZIDO").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("VALREDUZIDO").ToString, 0)
                 Retorno(intCont).Chavereg = p_Entrada.Tables(0).Rows(intCont)("CHAVEREG").ToString
-                Retorno(intCont).QtdEstoqueDisponivel = CInt(p_Entrada.Tables(0).Rows(intCont)("EstoqueDisponivel").ToString)
-                Retorno(intCont).QuantidadeEstoque = CInt(p_Entrada.Tables(0).Rows(intCont)("Estoque").ToString)
+                Retorno(intCont).QtdEstoqueDisponivel = CInt(IIf(p_Entrada.Tables(0).Rows(intCont)("EstoqueDisponivel").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("EstoqueDisponivel").ToString, 0))
+                Retorno(intCont).QuantidadeEstoque = CInt(IIf(p_Entrada.Tables(0).Rows(intCont)("Estoque").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("Estoque").ToString, 0))
 
-                Retorno(intCont).PRECOCUSTO = CDbl(p_Entrada.Tables(0).Rows(intCont)("PRECOCUSTO").ToString)
-                Retorno(intCont).CUSTOMEDIO = CDbl(p_Entrada.Tables(0).Rows(intCont)("CUSTOMEDIO").ToString)
-                Retorno(intCont).ULTIMOPRECO = CDbl(p_Entrada.Tables(0).Rows(intCont)("ULTIMOPRECO").ToString)
+                Retorno(intCont).PRECOCUSTO = CDbl(IIf(p_Entrada.Tables(0).Rows(intCont)("PRECOCUSTO").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("PRECOCUSTO").ToString, 0))
+                Retorno(intCont).CUSTOMEDIO = CDbl(IIf(p_Entrada.Tables(0).Rows(intCont)("CUSTOMEDIO").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("CUSTOMEDIO").ToString, 0))
+                Retorno(intCont).ULTIMOPRECO = CDbl(IIf(p_Entrada.Tables(0).Rows(intCont)("ULTIMOPRECO").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("ULTIMOPRECO").ToString, 0))
 
-                Retorno(intCont).QtdItemBloquiado = CInt(p_Entrada.Tables(0).Rows(intCont)("QtdItBloq"))
-                Retorno(intCont).QtdItAtu = CInt(p_Entrada.Tables(0).Rows(intCont)("QtdItAtu"))
-                Retorno(intCont).Razfornec = CStr(p_Entrada.Tables(0).Rows(intCont)("RazFornec"))
-                Retorno(intCont).Grpitem = CStr(p_Entrada.Tables(0).Rows(intCont)("Grpitem"))
-                Retorno(intCont).Grpitem2 = CStr(p_Entrada.Tables(0).Rows(intCont)("Grpitem2"))
-                Retorno(intCont).Grpitem3 = CStr(p_Entrada.Tables(0).Rows(intCont)("Grpitem3"))
-                Retorno(intCont).Grpitem4 = CStr(p_Entrada.Tables(0).Rows(intCont)("Grpitem4"))
-                Retorno(intCont).Ipi = CDbl(p_Entrada.Tables(0).Rows(intCont)("IPI"))
-                Retorno(intCont).Dtfprom = CStr(p_Entrada.Tables(0).Rows(intCont)("Dtfprom"))
+                Retorno(intCont).QtdItemBloquiado = CInt(IIf(p_Entrada.Tables(0).Rows(intCont)("QtdItBloq").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("QtdItBloq").ToString, 0))
+                Retorno(intCont).QtdItAtu = CInt(IIf(p_Entrada.Tables(0).Rows(intCont)("QtdItAtu").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("QtdItAtu").ToString, 0))
+                Retorno(intCont).Razfornec = p_Entrada.Tables(0).Rows(intCont)("RazFornec").ToString
+                Retorno(intCont).Grpitem = p_Entrada.Tables(0).Rows(intCont)("Grpitem").ToString
+                Retorno(intCont).Grpitem2 = p_Entrada.Tables(0).Rows(intCont)("Grpitem2").ToString
+                Retorno(intCont).Grpitem3 = p_Entrada.Tables(0).Rows(intCont)("Grpitem3").ToString
+                Retorno(intCont).Grpitem4 = p_Entrada.Tables(0).Rows(intCont)("Grpitem4").ToString
+                Retorno(intCont).Ipi = CDbl(IIf(p_Entrada.Tables(0).Rows(intCont)("IPI").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("IPI").ToString, 0))
+                Retorno(intCont).Dtfprom = p_Entrada.Tables(0).Rows(intCont)("Dtfprom").ToString
                 Retorno(intCont).ItemProducao = IIf(p_Entrada.Tables(0).Rows(intCont)("ItemProducao").ToString <> "", p_Entrada.Tables(0).Rows(intCont)("ItemProducao").ToString, 0)
 
             Next

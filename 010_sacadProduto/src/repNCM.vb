@@ -219,11 +219,8 @@ Friend Class repNCM_SqlServer
 
             End Try
 
-            ' RegistroNaoEncontrado is rolled back but not rethrown, so the update ends without an
-            ' error. Other codes are rethrown.
-            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
-                Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
-            End If
+            ' RegistroNaoEncontrado ("23 - ...") tells negNCM.sbPersistir to insert the NCM instead.
+            Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
         Catch ex As Exception
             Throw ex
         End Try
