@@ -35,6 +35,7 @@ Public Class frmManutencaoGrupo
         objBindingFiltros = New BindingSource()
         objBinding = New BindingSource()
         objGrupos = New List(Of basGrupo)
+        objFiltroGruposResumo = New List(Of basFiltrosGrupoResumo)
         objGrupoSelecionado = New basGrupo
         objNegNivel = New negNivel(p_intEmpresa, p_strUsuario)
     End Sub

@@ -106,6 +106,44 @@ Public Class NegGrupoTests
         Assert.Empty(New NegGrupo(1, "ADMIN").fnConsulta01(1, 2, "901"))
     End Sub
 
+    ''' <summary>The maintenance grid lists the groups of the type; a click on a row picks the group that is altered or deleted.</summary>
+    <Fact>
+    Public Sub Tela_do_menu_altera_e_exclui_o_grupo_clicado_na_grade()
+        Call New negNivel(1, "ADMIN").sbInserir(New basNivel() With {.Empresa = 1, .Tipo = 3, .Codigo = 5, .Dscgrp = "NIVEL 5", .Tamgrp = "4",
+                                                                     .Dtinc = "20240101", .Hrinc = "120000", .Dtatu = "20240101", .Hratu = "120000"})
+        Dim objNeg As New NegGrupo(1, "ADMIN")
+        For Each strCodigo As String In {"3001", "3002", "3003"}
+            objNeg.sbInserir(fnGrupo(strCodigo, 3, "5"))
+        Next
+        Dim intLinhas As Integer = -1
+        ' A click on the row of the code, as the mouse gives it to the grid.
+        Dim sbClicaLinha = Sub(p_frmTela As Form, p_strCodigo As String)
+                               Dim grdGrupos As DataGridView = CType(fnControle(p_frmTela, "grdGrupos"), DataGridView)
+                               For Each objLinha As DataGridViewRow In grdGrupos.Rows
+                                   If CStr(objLinha.Cells("Codigo").Value).Trim <> p_strCodigo Then Continue For
+                                   GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grdGrupos, {New DataGridViewCellEventArgs(0, objLinha.Index)})
+                               Next
+                           End Sub
+        Dim lstMensagens As List(Of String) = fnPercorreTela("frmManutencaoGrupo", Sub() objNeg.sbAbreTelaManutencaoGrupo(1, "ADMIN"),
+            Sub(frmTela)
+                CType(fnControle(frmTela, "cbGrupo"), ComboBox).SelectedItem = 3
+                intLinhas = CType(fnControle(frmTela, "grdGrupos"), DataGridView).Rows.Count
+                sbClicaLinha(frmTela, "3002")
+                fnControle(frmTela, "txtNome").Text = "GRUPO ESCOLHIDO"
+                sbClica(frmTela, "btnAlterar")
+            End Sub,
+            Sub(frmTela)
+                sbClicaLinha(frmTela, "3003")
+                sbClica(frmTela, "btnExcluir")
+            End Sub)
+
+        Assert.Equal({"Grupo alterado com sucesso.", "Grupo excluído com sucesso."}, lstMensagens.ToArray)
+        Assert.Equal(objNeg.fnConsultaTipo(1, 3).Count + 1, intLinhas)
+        Assert.Equal("GRUPO ESCOLHIDO", objNeg.fnConsulta01(1, 3, "3002").Single.Dscgrp)
+        Assert.Equal("GRUPO 3001", objNeg.fnConsulta01(1, 3, "3001").Single.Dscgrp)
+        Assert.Empty(objNeg.fnConsulta01(1, 3, "3003"))
+    End Sub
+
     <Fact>
     Public Sub Estrutura_de_niveis_inclui_recusa_repetido_altera_e_exclui()
         Dim strGravado As String = ""
