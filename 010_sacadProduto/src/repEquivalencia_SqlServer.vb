@@ -789,7 +789,7 @@ Friend Class repEquivalencia_SqlServer
         Comando += " t1.EMPRESA = " & p_intEMPRESA & vbCrLf
         Comando += " and t1.TIPO = " & Configuracao.Config.IN_PrecoVenda & vbCrLf
         Comando += " AND t1.Dispon = 0" & vbCrLf
-        Comando += " AND CODITEM IN ( " & strSubEstoque & ") " & vbCrLf
+        Comando += " AND t1.CODITEM IN ( " & strSubEstoque & ") " & vbCrLf
         Comando += " order by t1.CODITEM" & vbCrLf
 
         Try

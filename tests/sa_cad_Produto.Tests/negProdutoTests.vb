@@ -80,6 +80,48 @@ Public Class negProdutoTests
     End Function
 
     ''' <summary>
+    ''' Opens a screen with p_sbAbre and, on the ticks of a timer of its own message loop, answers each message box with
+    ''' Yes or OK and otherwise runs the next step on the screen shown last (the screens it opens, too); after the last
+    ''' step it closes the screens. Returns the texts of the message boxes in order.
+    ''' </summary>
+    Private Shared Function fnPercorreTelas(ByVal p_sbAbre As Action, ByVal ParamArray p_sbPassos() As Action(Of Form)) As List(Of String)
+        Dim lstMensagens As New List(Of String)
+        Dim intPasso As Integer = 0
+        sbNaTela(p_sbAbre,
+                 Sub(objTimer)
+                     Dim lstTelas As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList
+                     If lstTelas.Count = 0 Then Exit Sub
+                     Dim frmTela As Form = lstTelas.Last
+                     ' Mono's message box draws its text itself, from the field msgbox_text.
+                     Dim objTexto As Reflection.FieldInfo = frmTela.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                     If objTexto IsNot Nothing Then
+                         lstMensagens.Add(CStr(objTexto.GetValue(frmTela)))
+                         Dim btnResposta As Button = frmTela.Controls.OfType(Of Button).First(Function(b) {"YES", "SIM", "OK"}.Contains(b.Text.Replace("&", "").ToUpper))
+                         frmTela.BeginInvoke(New Action(Sub() btnResposta.PerformClick()))
+                     ElseIf intPasso < p_sbPassos.Length Then
+                         intPasso += 1
+                         p_sbPassos(intPasso - 1)(frmTela)
+                     Else
+                         objTimer.Stop()
+                         lstTelas.Reverse()
+                         lstTelas.ForEach(Sub(f) f.Close())
+                     End If
+                 End Sub)
+        Return lstMensagens
+    End Function
+
+    ''' <summary>A click on the screen's button, after the tick, so that the next ticks answer what it opens.</summary>
+    Private Shared Sub sbClica(ByVal p_frmTela As Form, ByVal p_strBotao As String)
+        p_frmTela.BeginInvoke(New Action(Sub() CType(fnControle(p_frmTela, p_strBotao), Button).PerformClick()))
+    End Sub
+
+    ''' <summary>Types the text in the box and leaves it, so that its binding takes the value.</summary>
+    Private Shared Sub sbDigita(ByVal p_frmTela As Form, ByVal p_strCaixa As String, ByVal p_strTexto As String)
+        fnControle(p_frmTela, p_strCaixa).Text = p_strTexto
+        p_frmTela.ValidateChildren()
+    End Sub
+
+    ''' <summary>
     ''' Menu Gerencial > Produtos sem movimentação: the screen lists the products of the company with stock and no
     ''' document item in the period, with stock, sale price, cost (PRCITEM4) and the stock valued at each, and saves
     ''' them as a ';'-separated text file where the user picks.
@@ -233,6 +275,141 @@ Public Class negProdutoTests
                  End Sub)
 
         Assert.Equal({"000801", "PRODUTO 000801"}, lstCampos.ToArray)
+    End Sub
+
+    ''' <summary>A key pressed on the control, as the keyboard gives it, after the tick.</summary>
+    Private Shared Sub sbTecla(ByVal p_objControle As Control, ByVal p_enmTecla As Keys)
+        p_objControle.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p_objControle, {New KeyEventArgs(p_enmTecla)})))
+    End Sub
+
+    ''' <summary>
+    ''' The product register on a company with no other to replicate to: a new product takes its group from 008's lookup
+    ''' (the group button) and its NCM from the lookup of the taxation screen's NCM field, and is saved under a new code;
+    ''' a product whose StatusCalces and StatusVertis are NULL (saved before update 06044301 added them) is altered and
+    ''' deleted.
+    ''' </summary>
+    <Fact>
+    Public Sub Cadastro_inclui_altera_e_exclui_produto_na_empresa_unica()
+        Config.Empresa = 1
+        Config.Usuario = "ADMIN"
+        Call New sa_cad_Grupo.NegGrupo(1, "ADMIN").sbInserir(New sa_cad_Grupo.basGrupo With {.Empresa = 1, .Codigo = "91", .Dscgrp = "FERRAGENS", .Tipo = 1,
+            .Tpnivel = "A", .Nivel = "1", .Mensagem = "", .Foto = "", .Etapas = "", .Dtatu = "20240101", .Hratu = "120000", .Dtinc = "20240101", .Hrinc = "120000"})
+        Call New negNCM(1, "ADMIN").sbPersistir(New basNCM With {.Ncm = "73181500", .Descricao = "PARAFUSOS", .Classificacao = "73", .Unidade = "UN"})
+
+        Dim strNCM As String = ""
+        Dim lstInclusao As List(Of String) = fnPercorreTelas(Sub() negProduto.sbChamarTelaCadastro(1, "ADMIN"),
+            Sub(frmTela)
+                sbDigita(frmTela, "txtDescricao", "PARAFUSO TELA")
+                sbClica(frmTela, "btnGrupo")
+            End Sub,
+            Sub(frmGrupo)
+                fnControle(frmGrupo, "txtGrupo1").Text = "91"
+                sbClica(frmGrupo, "btnCapturar")
+            End Sub,
+            Sub(frmTela) sbClica(frmTela, "bntTributacoes"),
+            Sub(frmTributacao) sbTecla(fnControle(frmTributacao, "txtNCM"), Keys.Right),
+            Sub(frmNCM)
+                fnControle(frmNCM, "txtPesquisa").Text = "73181500"
+                sbClica(frmNCM, "btnPesquisar")
+            End Sub,
+            Sub(frmNCM) sbClica(frmNCM, "btnCapturar"),
+            Sub(frmTributacao)
+                strNCM = fnControle(frmTributacao, "txtNCM").Text
+                frmTributacao.BeginInvoke(New Action(AddressOf frmTributacao.Close))
+            End Sub,
+            Sub(frmTela) sbClica(frmTela, "btnSalvar"))
+
+        Assert.Equal("73181500", strNCM)
+        ' The taxation screen's own grid (filled through Rows.GetLastRow, which Mono answers -1) may add its load errors first.
+        Assert.Equal({"Código do produto não informado, deseja que o mesmo seja criado automaticamente?", "Não há empresas configuradas para replicação.",
+                      "Produto salvo com sucesso."}, lstInclusao.Except({"Erro ao carregar Tela.", "Erro ao atualizar."}).ToArray)
+        Dim strCodigo As String = fnValor("Select CODITEM From TBMAT Where EMPRESA = 1 And DSCITEM = 'PARAFUSO TELA'")
+        Assert.Equal("91 73181500", fnValor("Select GRPITEM + ' ' + NBM From TBMAT Where EMPRESA = 1 And CODITEM = '" & strCodigo & "'"))
+
+        sbExecuta("Update TBMAT Set StatusCalces = NULL, StatusVertis = NULL Where EMPRESA = 1 And CODITEM = '" & strCodigo & "'")
+        Dim strAlterado As String = ""
+        Dim lstAlteracao As List(Of String) = fnPercorreTelas(Sub() negProduto.sbChamarTelaCadastro(1, "ADMIN", strCodigo),
+            Sub(frmTela)
+                sbDigita(frmTela, "txtDescricao", "PARAFUSO SEXTAVADO")
+                sbClica(frmTela, "btnSalvar")
+            End Sub,
+            Sub(frmTela)
+                strAlterado = fnValor("Select DSCITEM + ' ' + StatusCalces From TBMAT Where EMPRESA = 1 And CODITEM = '" & strCodigo & "'")
+                sbTecla(frmTela, Keys.Control Or Keys.E)
+            End Sub)
+
+        Assert.Equal("PARAFUSO SEXTAVADO PENDENTE", strAlterado)
+        Assert.Equal({"Não há empresas configuradas para replicação.", "Produto salvo com sucesso.", "Deseja realmente excluir este produto?",
+                      "Não há empresas configuradas para a exclusão.", "Produto excluido com sucesso."}, lstAlteracao.ToArray)
+        Assert.Equal("0", fnValor("Select Count(*) From TBMAT Where EMPRESA = 1 And CODITEM = '" & strCodigo & "'"))
+    End Sub
+
+    ''' <summary>The NCM lookup (negNCM's capture, opened by the taxation screen's NCM field): an NCM registered from it is stored and found.</summary>
+    <Fact>
+    Public Sub Ncm_cadastrado_na_pesquisa_e_gravado_e_encontrado()
+        Config.Empresa = 1
+        Dim objNegocio As New negNCM(1, "ADMIN")
+        Dim objCapturado As basNCM = Nothing
+        Dim lstMensagens As List(Of String) = fnPercorreTelas(Sub() objCapturado = objNegocio.fnChamaTelaNCMCaptura(),
+            Sub(frmNCM) sbClica(frmNCM, "btnNovo"),
+            Sub(frmCadastroNCM)
+                fnControle(frmCadastroNCM, "txtNCM").Text = "84713012"
+                fnControle(frmCadastroNCM, "txtDescricao").Text = "MAQUINAS PORTATEIS"
+                sbClica(frmCadastroNCM, "btnSalvar")
+            End Sub,
+            Sub(frmCadastroNCM) frmCadastroNCM.Close(),
+            Sub(frmNCM)
+                fnControle(frmNCM, "txtPesquisa").Text = "84713012"
+                sbClica(frmNCM, "btnPesquisar")
+            End Sub,
+            Sub(frmNCM) sbClica(frmNCM, "btnCapturar"))
+
+        Assert.Equal({"NCM salvo com sucesso."}, lstMensagens.ToArray)
+        Assert.Equal("MAQUINAS PORTATEIS 84", objCapturado.Descricao.Trim & " " & objCapturado.Classificacao.Trim)
+        objNegocio.Dispose()
+    End Sub
+
+    ''' <summary>The product lookup of a company without products opens empty, with no error.</summary>
+    <Fact>
+    Public Sub Pesquisa_de_produto_em_empresa_sem_produtos_abre_vazia()
+        Config.Empresa = 12
+        Dim intLinhas As Integer = -1
+        Dim lstMensagens As List(Of String) = fnPercorreTelas(Sub() negProduto.fnChamarTelaCaptura(12, "TESTE"),
+            Sub(frmTela) intLinhas = CType(fnControle(frmTela, "grdProdutos"), DataGridView).Rows.Count)
+
+        Assert.Empty(lstMensagens)
+        Assert.Equal(0, intLinhas)
+    End Sub
+
+    ''' <summary>
+    ''' The product picker with a stock locality (as 009 opens it) lists the products the locality holds, a product row
+    ''' with NULL columns too, and hands back the one captured.
+    ''' </summary>
+    <Fact>
+    Public Sub Pesquisa_de_produto_da_localidade_lista_os_produtos_que_ela_guarda()
+        Config.Empresa = 11
+        sbExecuta("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, QTDITATU) Values (11, '001101', 'PLACA MAE', 3)")
+        sbProduto(11, "001102", 2, 5, 1)
+        sbEquivalencia(11, "001101", "001101", "UN", 1, 300)
+        sbEquivalencia(11, "001102", "001102", "UN", 1, 5)
+        sbExecuta("Insert Into SATBEST_ESTOQUE (DESCRICAO, EMPRESA, STATUS) Values ('ESTOQUE 11', 11, 'ATIVO')")
+        sbExecuta("Insert Into SATBEST_LOCALIDADE (IDESTOQUE, CODIGO, DESCRICAO, TIPO, STATUS) Select ID, 'MONT', 'MONTAGEM', 'ANALÍTICO', 'ATIVO' From SATBEST_ESTOQUE Where EMPRESA = 11")
+        Dim strLocalidade As String = fnValor("Select L.ID From SATBEST_LOCALIDADE L Inner Join SATBEST_ESTOQUE E On E.ID = L.IDESTOQUE Where E.EMPRESA = 11")
+        sbExecuta("Insert Into SATBEST_LOCALIDADE_MATERIAL (IDLOCALIDADE, CODIGO, QUANTIDADE, TIPO) Values (" & strLocalidade & ", '001101', 3, 'MAT')")
+
+        Dim lstCodigos As New List(Of String)
+        Dim objCapturada As basEquivalencia = Nothing
+        Dim lstMensagens As List(Of String) = fnPercorreTelas(Sub() objCapturada = negProduto.fnChamarTelaCaptura(strLocalidade),
+            Sub(frmTela)
+                For Each objLinha As DataGridViewRow In CType(fnControle(frmTela, "grdProdutos"), DataGridView).Rows
+                    lstCodigos.Add(objLinha.Cells("Equivalencia").Value.ToString.Trim)
+                Next
+                sbClica(frmTela, "btnCapturar")
+            End Sub)
+
+        Assert.Empty(lstMensagens)
+        Assert.Equal({"001101"}, lstCodigos.ToArray)
+        Assert.Equal("001101", objCapturada.Coditem.Trim)
     End Sub
 
 End Class
