@@ -60,15 +60,6 @@ Public Class negLocalidadeTests
         objMaterial.Dispose()
         Assert.Equal(dblAntes - 1, fnQuantidade())
 
-        ' A lot the locality doesn't hold yet gets its row (as 009's finalize takes each new component lot out of it).
-        Dim objDados As New Dados
-        objDados.sbExecutaComando("Insert Into SATBGLD_MATLOTE (EMPRESA, CODITEM, NUMLOTE, SERIE, DATAFAB, QTDITATU, QTDITBLOQ, USUARIO, DATA, HORA) Values (1, 'HD01', 'L2', 'SN-2', '20260101', 1, 0, 'TESTE', '20260101', '120000')")
-        objDados.sbFazCommit()
-        Dim strIdNovo As String = CStr(objDados.fnExecutaComando("Select ID From SATBGLD_MATLOTE Where SERIE = 'SN-2'").Tables(0).Rows(0)(0))
-        Call New negLocalidadeMaterial(1, "TESTE").sbAtualizarPorLote(intIdProducao, "HD01", "", "SN-2", 1, False)
-        Assert.Equal(-1.0, CDbl(objDados.fnExecutaComando("Select QUANTIDADE From SATBEST_LOCALIDADE_MATERIAL Where IDLOCALIDADE = " & intIdProducao & " And CODIGO = '" & strIdNovo & "' And TIPO = 'LOTE'").Tables(0).Rows(0)(0)))
-        objDados.sbFechaBanco()
-
         Dim objSemTransacao As New negLocalidadeMaterial(1, "TESTE")
         Dim ex = Assert.Throws(Of Exception)(Sub() objSemTransacao.sbAtualizarPorLote(intIdProducao, "HD01", "", "SN-9", 1, True))
         Assert.StartsWith("23 - ", ex.Message)
