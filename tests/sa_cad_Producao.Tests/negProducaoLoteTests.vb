@@ -159,4 +159,45 @@ Public Class negProducaoLoteTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' Finalizing a concluded lot (009's settings name the client, the supplier, the movement types and the production
+    ''' locality) posts the exit document of its components and the entry document of its units, and takes each
+    ''' serialized component out of the locality, which gets the component lot's row.
+    ''' </summary>
+    <Fact>
+    Public Sub Finalizar_lote_gera_os_documentos_e_tira_os_componentes_da_localidade()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, RAZSOCIAL, CIDADE, UF) Values (1, 501, 'CLIENTE PRODUCAO', 'SAO PAULO', 'SP')")
+        objDados.sbExecutaComando("Insert Into TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CIDADE, UF) Values (1, 502, 'FORNECEDOR PRODUCAO', 'SAO PAULO', 'SP')")
+        objDados.sbExecutaComando("Insert Into SATBEST_ESTOQUE (DESCRICAO, EMPRESA, STATUS) Values ('ESTOQUE', 1, 'ATIVO')")
+        objDados.sbExecutaComando("Insert Into SATBEST_LOCALIDADE (IDESTOQUE, CODIGO, DESCRICAO, TIPO, STATUS) Select ID, 'PROD', 'PRODUCAO', 'ANALÍTICO', 'ATIVO' From SATBEST_ESTOQUE Where EMPRESA = 1")
+        For Each strCodigo As String In {fnCodigo("PC01"), fnCodigo("HD01")}
+            objDados.sbExecutaComando("Insert Into TBMATEQ (EMPRESA, CODEQUIV, CODITEM, DSCITEM, UNDITEM, QTDUND, VALOR, TIPO, DISPON) Values (1, @CODIGO, @CODIGO, 'ITEM', 'UN', 1, 10, 1, 0)",
+                                      New Dictionary(Of String, Object) From {{"@CODIGO", strCodigo}})
+        Next
+        objDados.sbFazCommit()
+        Dim strLocalidade As String = CStr(objDados.fnExecutaComando("Select ID From SATBEST_LOCALIDADE Where CODIGO = 'PROD'").Tables(0).Rows(0)(0))
+        Config.GLO_ConfiguracaoProducao.Cliente = "501"
+        Config.GLO_ConfiguracaoProducao.Fornecedor = "502"
+        Config.GLO_ConfiguracaoProducao.Idestoque = strLocalidade
+        Config.GLO_ConfiguracaoProducao.Idvendedor = "0"
+        Config.GLO_ConfiguracaoProducao.Tpmovsaida = "2"
+        Config.GLO_ConfiguracaoProducao.Tpmoventrada = "1"
+        Config.GLO_ConfiguracaoProducao.Cfopsaida = "5949"
+        Config.GLO_ConfiguracaoProducao.Cfopentrada = "1949"
+        Dim objNegocio = fnNovoLote(1)
+        objNegocio.sbAdicionarPeriferico("HD01", 1)
+        objNegocio.LoteCarregado.Itens(0).Perifericos(0).Serie = "SN-FINAL"
+        objNegocio.sbConcluirLote()
+
+        Dim strMensagem As String = objNegocio.fnFinalizarLote()
+
+        Assert.StartsWith("Documento de saída: ", strMensagem)
+        Assert.Contains("Documento de entrada: ", strMensagem)
+        Assert.Equal("FINALIZADO", CStr(fnValor("Select STATUS From SATBCAD_PRODUCAO_LOTE Where IDLOTE = " & objNegocio.LoteCarregado.Idlote)).Trim)
+        Assert.Equal(-1.0, CDbl(fnValor("Select M.QUANTIDADE From SATBEST_LOCALIDADE_MATERIAL M Inner Join SATBGLD_MATLOTE L On L.ID = M.CODIGO" &
+                                        " Where M.IDLOCALIDADE = " & strLocalidade & " And M.TIPO = 'LOTE' And L.SERIE = 'SN-FINAL'")))
+        objDados.sbFechaBanco()
+    End Sub
+
 End Class
