@@ -1500,7 +1500,7 @@ Public Class negordemServico
     Private Function fnInsereDoc(ByVal p_objDocumento As basDocumentoExtendido) As Int32
         Try
             Dim intseq_doc As Int32 = 0
-            Dim objDoc As Object = CreateObject("Zalvanex.Estoque")
+            Dim objDoc As Object = CreateObject("zoleest.Estoque")
             objDoc.cNumPed = p_objDocumento.Numped
             objDoc.cEmpresa = p_objDocumento.Empresa
             objDoc.cTpMov = p_objDocumento.Tpmov
@@ -1625,7 +1625,7 @@ Public Class negordemServico
     ''' </summary>
     Private Sub sbAtualizaDoc(ByVal p_intSeqDocumento As Int32)
         Try
-            Dim objDoc As Object = CreateObject("Zalvanex.Estoque")
+            Dim objDoc As Object = CreateObject("zoleest.Estoque")
             Dim intEstabelecimento As Int16
             intEstabelecimento = CInt(Configuracao.Config.Empresa)
             Dim strMsg As String = ""
@@ -1655,7 +1655,7 @@ Public Class negordemServico
     ''' </summary>
     Private Sub sbCancelaDoc(ByVal p_intSeqDocumento As Int32)
         Try
-            Dim objDoc As Object = CreateObject("Zalvanex.Estoque")
+            Dim objDoc As Object = CreateObject("zoleest.Estoque")
             Dim intEstabelecimento As Int16
             intEstabelecimento = CInt(Configuracao.Config.Empresa)
             Dim strMsg As String = ""

@@ -82,4 +82,29 @@ Public Class DocumentoTests
         Assert.Equal(1, CInt(fnValor("Select Count(*) From TBDOCNE Where EMPRESA = 1 And SEQ = 910")))
     End Sub
 
+    <Fact>
+    Public Sub Documento_lancado_pelo_componente_de_estoque_baixa_o_estoque_e_cancelado_devolve()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES) Values (1, 520, '2')", False)
+        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, QTDITATU) Values (1, 'M1', 10)", False)
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+
+        Dim objDocumento As New basDocumentoExtendido With {.Empresa = 1, .Tpmov = 520, .Numnf = 33, .Serienf = "1", .Tipofc = "C", .Codfc = 1,
+                                                            .Status = "4", .Dtemdoc = "20261215", .Valtotnota = 30, .Valtotprod = 30, .Valicms = 5.4}
+        objDocumento.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 1, .Codmat = "M1", .Codmat2 = "M1", .Dscmat = "MATERIAL 1", .Qtdmat = 3,
+                                                          .Valunit = 10, .Valtotal = 30, .Tpmov = 520, .Codsittrib = "000", .Id_trib = 7})
+        Dim objNegocio As New negDocumento(1, "TESTE")
+        Dim intSeq As Integer = objNegocio.fnInsereDoc(objDocumento)
+        Assert.NotEqual(0, intSeq)
+        Assert.Equal(5.4, CDbl(fnValor("Select VALICMS From TBDOC Where EMPRESA = 1 And SEQ = " & intSeq)))
+        Assert.Equal(7, CInt(fnValor("Select ID_TRIB From TBDOCIT Where EMPRESA = 1 And SEQ = " & intSeq)))
+        Assert.Equal(7.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = 'M1'")))
+
+        Assert.True(objNegocio.fnCancelarDoc(intSeq))
+        Assert.Equal("2", CStr(fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & intSeq)).Trim)
+        Assert.Equal(10.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = 'M1'")))
+        ' A document cancelled already is refused.
+        Assert.False(objNegocio.fnCancelarDoc(intSeq))
+    End Sub
+
 End Class
