@@ -782,9 +782,9 @@ Friend NotInheritable Class clsUpdate_06044500
             strSQL += "T1.STATUS AS StatusNFCE" & vbCrLf
             strSQL += "FROM SATBPDV_NFCE AS T1" & vbCrLf
             ' The INNER JOIN leaves out NFCE rows whose ID_CAIXA has no SATBPDV_CAIXA row with the
-            ' same EMPRESA.
+            ' same EMPRESA and terminal.
             strSQL += "INNER JOIN SATBPDV_CAIXA AS T2 ON T1.EMPRESA = T2.EMPRESA" & vbCrLf
-            strSQL += "AND T1.ID_CAIXA = T2.ID"
+            strSQL += "AND T1.ID_CAIXA = T2.ID AND T1.NUMEROPDV = T2.NUMEROPDV"
             objRepositorio.sbExecutar(strSQL)
 
         Catch ex As Exception

@@ -28,7 +28,7 @@ Public Class RelatorioPdvTests
         objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, NFEMISS) Values (1, '50', '65')", False)
         objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME, DEPTO) Values (1, 5, 'VENDEDOR CINCO', '')", False)
         ' Receipts: (id, PDV, NFC-e, status, cash id, seller, total, discount); status 3 authorised, 4 cancelled, 9 returned.
-        For Each objNota In {New Object() {1, 1, "101", 3, 10, 5, 144.75, 0}, New Object() {2, 2, "102", 3, 11, 0, 55.25, 4.75},
+        For Each objNota In {New Object() {1, 1, "101", 3, 10, 5, 144.75, 0}, New Object() {2, 2, "102", 3, 10, 0, 55.25, 4.75},
                              New Object() {3, 1, "103", 4, 12, 5, 999, 0}, New Object() {4, 1, "104", 9, 13, 5, 20, 0}}
             objDados.sbExecutaComando("Insert Into SATBPDV_NFCE (EMPRESA, ID, NUMEROPDV, NUMNFCE, TURNO, DATA, HORA, DATAINICIO, HORAINICIO, STATUS, ID_CAIXA, VENDEDOR, TIPOMOVIMENTO, " &
                                       "VALORPRODUTOS, VALORTOTAL, VALORDESCONTO, VALORACRESCIMO, SEQDOC, SERIENFCE, CHAVENFCE, CLIENTE, CARTAOFIDELIDADE, CARTAODESCONTO, OPERADOR, STATUSVERTIS, STATUSCALCES) " &
@@ -42,9 +42,9 @@ Public Class RelatorioPdvTests
                                           New Dictionary(Of String, Object) From {{"@ID", objNota(0)}, {"@PDV", objNota(1)}, {"@SEQ", intItem}})
             Next
         Next
-        ' Their payments: (cash id, PDV, type, description, value, instalments, NSU, operation, transaction code).
+        ' Their payments (each terminal numbers its cash movements: PDV 1 and 2 both have a 10): (cash id, PDV, type, description, value, instalments, NSU, operation, transaction code).
         For Each objPagamento In {New Object() {10, 1, "1", "DINHEIRO", 155.25, 0, "", "D", 1}, New Object() {10, 1, "3", "TROCO", 10.5, 0, "", "C", 3},
-                                  New Object() {11, 2, "4", "CARTAO CREDITO", 55.25, 2, "123456", "D", 4}, New Object() {12, 1, "1", "DINHEIRO", 999, 0, "", "D", 1},
+                                  New Object() {10, 2, "4", "CARTAO CREDITO", 55.25, 2, "123456", "D", 4}, New Object() {12, 1, "1", "DINHEIRO", 999, 0, "", "D", 1},
                                   New Object() {13, 1, "1", "DINHEIRO", 20, 0, "", "D", 1}, New Object() {14, 1, "1", "SANGRIA", 30.4, 0, "", "C", 900}}
             objDados.sbExecutaComando("Insert Into SATBPDV_CAIXA (EMPRESA, ID, NUMEROPDV, SEQUENCIAL, TURNO, DATA, HORA, TIPOTRANSACAO, DESCRICAO, VALORTRANSACAO, QTDPARCELAS, NSU, NUMEROCHEQUE, OPERACAO, CODIGOTRANSACAO, " &
                                       "CODIGOADM, CODIGOPLANO, EMPRESADEVOLUCAO, NUMEROPDVDEVOLUCAO, NUMERODEVOLUCAO, REDECARTAO, TIPOTRANSACAOCARTAO, TIPOFINANCIAMENTO, BANCO, AGENCIA, CONTA, DATACHEQUE, ORDEMDEFRETE, OPERADOR, STATUSCALCES, STATUSVERTIS) " &
