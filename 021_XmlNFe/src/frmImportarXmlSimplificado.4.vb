@@ -464,7 +464,7 @@ Partial Friend Class frmImportarXmlSimplificado
                 ' The instalments are always copied back from the dialog after it closes,
                 ' whichever way it was closed.
                 oPedidoCompra.Duplicatas = v_tela.Duplicatas
-                oPedidoCompra.DuplicatasDt = oPedidoCompra.DuplicatasDt
+                oPedidoCompra.DuplicatasDt = v_tela.DuplicatasDt
                 v_tela = Nothing
 
             End If

@@ -8,11 +8,11 @@ Partial Friend Class frmImportarXmlSimplificado
     Private Sub sbRecarregarValoresItensParaGrid()
         Try
             For i As Integer = 0 To oPedidoCompra.Itens.Length - 1
-                ' The same typed text goes unparsed into every row.
-                grdItens.Rows(i).Cells(5).Value = txValUnitItem.Text
-                grdItens.Rows(i).Cells(7).Value = txValDescPecit.Text
-                grdItens.Rows(i).Cells(8).Value = txValorTotalItem.Text
-                grdItens.Rows(i).Cells(10).Value = txAliquotaIcmsItem.Text
+                ' Each row gets its own item's values, in the format of the item fields.
+                grdItens.Rows(i).Cells(5).Value = Format(oPedidoCompra.Itens(i).Valunit, "0.00")
+                grdItens.Rows(i).Cells(7).Value = Format(oPedidoCompra.Itens(i).Valdesc, "0.00")
+                grdItens.Rows(i).Cells(8).Value = Format(oPedidoCompra.Itens(i).ValTotal, "0.00")
+                grdItens.Rows(i).Cells(10).Value = Format(oPedidoCompra.Itens(i).Percicms, "0.00")
             Next
         Catch ex As Exception
 

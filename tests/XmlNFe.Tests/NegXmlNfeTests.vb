@@ -16,6 +16,8 @@ Public Class NegXmlNfeTests
         Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "XmlNFe.Tests", Guid.NewGuid.ToString("N")))
         Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
         Config.IN_Banco = "Elroro"
+        ' The company in use, which the main window stores when the user picks it.
+        Config.IN_CodEmpresa = 1
         Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
         ' The validator reads its schemas from C:\Elroro\Schemas: here a schema that takes any nfeProc content. Mono looks
         ' for that path by its literal name in the working folder (Exists) and reads it as C:/Elroro/Schemas (Load).
@@ -137,6 +139,76 @@ Public Class NegXmlNfeTests
         Assert.Equal(4.5D, fnIcms("000123", "1.102"))
         Assert.Equal(1.75D, fnIcms("000123", "5949"))
         Assert.Equal(3D, fnIcms("000999", "1102"))
+    End Sub
+
+    <Fact>
+    Public Sub Importacao_simplificada_mostra_e_grava_cada_item_com_seu_preco()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("INSERT INTO TBMAT (EMPRESA, CODITEM, DSCITEM, UNDITEM, GRPITEM, SITTRIB, PERCPRC2, PERCISEN, CODICMSS, CSTENTRADAPIS, CSTENTRADACOFINS) VALUES (1, '000124', 'PORCA 10MM', 'UN', '01', 0, 0, 0, 0, '50', '50')")
+        objDados.sbExecutaComando("INSERT INTO TBMATEQ (EMPRESA, CODEQUIV, CODITEM, DSCITEM, UNDITEM, GRPITEM, QTDUND, TIPO, CODREF) VALUES (1, '000124', '000124', 'PORCA 10MM', 'UN', '01', 1, 1, '')")
+        objDados.sbExecutaComando("INSERT INTO TBMATFO (EMPRESA, CODITEM, CODFORN, CODITEMFORN, CODEQUIVCOMP, UNIDADE, QTDUND) VALUES (1, '000124', 77, 'F-200', '000124', 'UN', 1)")
+        objDados.sbExecutaComando("INSERT INTO TBVEN (EMPRESA, CODVEND, NOME, DEPTO) VALUES (1, 3, 'COMPRADOR TRES', '2')")
+        objDados.sbExecutaComando("INSERT INTO TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS) VALUES (1, '100', '1', '55')")
+        objDados.sbExecutaComando("INSERT INTO SATBGLD_REL_TPMOV_CFOP (EMPRESA, TPMOV, CFOP, STATUS) VALUES (1, 100, 1102, 0)")
+        objDados.sbFazCommit()
+        ' The note of the first test under another key, with a second item: F-200, 3 at 7,00.
+        Dim strChave As String = CHAVE.Replace("1234", "1235")
+        Dim xmlNFe As XDocument = XDocument.Parse(fnNFe().ToString.Replace(CHAVE, strChave))
+        Dim ns As XNamespace = xmlNFe.Root.Name.Namespace
+        Dim objItem2 As New XElement(xmlNFe.Descendants(ns + "det").First)
+        objItem2.SetAttributeValue("nItem", 2)
+        For Each objValor In {({"cProd", "F-200"}), ({"qCom", "3.0000"}), ({"vUnCom", "7.0000"}), ({"vProd", "21.00"})}
+            objItem2.Descendants(ns + objValor(0)).First.Value = objValor(1)
+        Next
+        xmlNFe.Descendants(ns + "det").First.AddAfterSelf(objItem2)
+        Dim strArquivo As String = Path.Combine(Path.GetTempPath, strChave & ".xml")
+        xmlNFe.Save(strArquivo)
+
+        ' The screen as a user works it: buyer, department and movement type, the file its dialog gives, no purchase
+        ' order to link, Confirmar, the instalments screen, the message with the order number.
+        Dim lstPrecos As New List(Of String)
+        Dim lstMensagens As New List(Of String)
+        Dim lstVistas As New List(Of Form)
+        Dim objTimer As New Timer With {.Interval = 300}
+        AddHandler objTimer.Tick, Sub()
+                                      For Each frmTela As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso Not lstVistas.Contains(f)).ToList
+                                          lstVistas.Add(frmTela)
+                                          Dim fnBotao = Function(p_strNome As String) frmTela.Controls.Cast(Of Control).Concat(frmTela.Controls.Find(p_strNome, True)).OfType(Of IButtonControl).First(Function(b) CType(b, Control).Name = p_strNome OrElse CType(b, Control).Text = p_strNome)
+                                          Select Case frmTela.GetType.Name
+                                              Case "frmImportarXmlSimplificado"
+                                                  Dim frmImportador As Form = frmTela
+                                                  frmTela.Controls.Find("txComprador", True).First.Text = "3"
+                                                  frmTela.Controls.Find("txDepartamento", True).First.Text = "2"
+                                                  frmTela.Controls.Find("txTipoMovimento", True).First.Text = "100"
+                                                  frmTela.BeginInvoke(Sub()
+                                                                          Dim fnChama = Sub(p_strMetodo As String, p_objArgumentos As Object()) frmImportador.GetType.GetMethod(p_strMetodo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmImportador, p_objArgumentos)
+                                                                          fnChama("sbVerificaTipoMovimento", {})
+                                                                          fnChama("sbImportarXML", {strArquivo})
+                                                                          sa_glo_Componentes.MostraMsg.sbFinalizaMsgAguarde()
+                                                                          For Each objLinha As DataGridViewRow In CType(frmImportador.Controls.Find("grdItens", True).First, DataGridView).Rows
+                                                                              lstPrecos.Add(objLinha.Cells(5).Value & " " & objLinha.Cells(8).Value)
+                                                                          Next
+                                                                          fnBotao("btLiberarXml").PerformClick()
+                                                                          frmImportador.Close()
+                                                                      End Sub)
+                                              Case "frmDuplicatas"
+                                                  fnBotao("btSair").PerformClick()
+                                              Case "MessageBoxForm"
+                                                  lstMensagens.Add(CStr(frmTela.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmTela)))
+                                                  fnBotao(If(lstMensagens.Last.StartsWith("Deseja"), "No", "OK")).PerformClick()
+                                          End Select
+                                      Next
+                                  End Sub
+        objTimer.Start()
+        Call New NegXmlNfe(1, "ADMIN").sbAbreTelaImportadorXmlSimlificado(1, "ADMIN")
+        objTimer.Dispose()
+
+        Assert.Equal({"2,50 25,00", "7,00 21,00"}, lstPrecos)
+        Assert.Contains(lstMensagens, Function(m) m.StartsWith("Pedido criado com sucesso."))
+        Dim strNumPed As String = New NegXmlNfe(1, "ADMIN").fnConsultaPedido(strChave).Trim
+        Dim lstItens = objDados.fnExecutaComando("SELECT CODMAT, VALUNIT, QTDMAT FROM TBPECIT WHERE EMPRESA = 1 AND NUMPED = " & strNumPed & " ORDER BY ITEM").Tables(0).Rows.Cast(Of DataRow).
+            Select(Function(r) r("CODMAT").ToString.Trim & " " & CDbl(r("VALUNIT")) & " " & CDbl(r("QTDMAT"))).ToArray
+        Assert.Equal({"000123 2,5 10", "000124 7 3"}, lstItens)
     End Sub
 
 End Class
