@@ -18,13 +18,9 @@ Public Class Calculo
                           End Function
             Dim decUnitario As Decimal = fnValor("VALORUNITARIO")
             Dim decTotal As Decimal = Math.Round(decUnitario * fnValor("QUANTIDADE") + fnValor("FRETE") + fnValor("SEGURO") + fnValor("ACRESCIMO") - fnValor("DESCONTO"), 2)
-            Dim strOperacao As String = If(xmlEntrada.Root.Element("OPERACAO")?.Value, "").Trim
-            Dim strCfop As String = New String(If(xmlEntrada.Root.Element("CFOP")?.Value, "").Where(Function(c) Char.IsDigit(c)).ToArray)
             Dim objNegocioSituacao As negSituacao = negSituacao.fnCriarInstancia(p_intEmpresa, p_strUsuario)
-            Dim objSituacao As basSituacaoExtendido = (From Situacao In objNegocioSituacao.fnConsultaProdutoExtendido(p_intEmpresa, strOperacao, If(xmlEntrada.Root.Element("CODIGOPRODUTO")?.Value, ""))
-                                                       Where Situacao.Cfops = "" OrElse Situacao.Cfops.Replace(".", "").Split(","c).Contains(strCfop)
-                                                       Order By Situacao.Pontuacao Descending).FirstOrDefault
-            If objSituacao Is Nothing Then objSituacao = objNegocioSituacao.fnConsultaPadraoExtendido(strOperacao)
+            Dim objSituacao As basSituacaoExtendido = objNegocioSituacao.fnConsultaSituacaoProduto(p_intEmpresa, If(xmlEntrada.Root.Element("OPERACAO")?.Value, "").Trim,
+                                                                                                  If(xmlEntrada.Root.Element("CODIGOPRODUTO")?.Value, ""), xmlEntrada.Root.Element("CFOP")?.Value)
             Dim objTributacao As basTributacao = objNegocioSituacao.NegocioTributacao.fnConsultaUnico(p_intEmpresa, objSituacao.Id_tributacao)
             Dim fnImposto = Function(p_decAliquota As Decimal) Math.Round(decTotal * p_decAliquota / 100, 2)
             Dim fnTexto = Function(p_decValor As Decimal) p_decValor.ToString(Globalization.CultureInfo.InvariantCulture)

@@ -56,6 +56,18 @@ Public Class negSituacao
     End Function
 
     ''' <summary>
+    ''' The product's situation for the CFOP: of the situations of the operation bound to the product whose CFOPs hold
+    ''' the CFOP (or that name none), the one of highest score; else the operation's default situation.
+    ''' </summary>
+    Public Function fnConsultaSituacaoProduto(ByVal p_intEmpresa As Integer, ByVal p_strOperacao As String, ByVal p_strCodProduto As String, ByVal p_strCfop As String) As basSituacaoExtendido
+        Dim strCfop As String = New String(If(p_strCfop, "").Where(Function(c) Char.IsDigit(c)).ToArray)
+        Dim objSituacao As basSituacaoExtendido = (From Situacao In fnConsultaProdutoExtendido(p_intEmpresa, p_strOperacao, p_strCodProduto)
+                                                   Where Situacao.Cfops = "" OrElse Situacao.Cfops.Replace(".", "").Split(","c).Contains(strCfop)
+                                                   Order By Situacao.Pontuacao Descending).FirstOrDefault
+        Return If(objSituacao, fnConsultaPadraoExtendido(p_strOperacao))
+    End Function
+
+    ''' <summary>
     ''' The default situation of the operation (PADRAO = 'SIM'); a company without one gets an empty situation of
     ''' that operation.
     ''' </summary>
