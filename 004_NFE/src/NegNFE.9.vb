@@ -85,7 +85,7 @@ Partial Public Class NegNFE
         Dim xmlEmit As XElement = xmlNota.<EMITENTE>.First
         Dim xmlDest As XElement = xmlNota.<DESTINATARIO>.FirstOrDefault
         Dim xmlTot As XElement = xmlNota.<TOTAIS>.FirstOrDefault
-        Dim dtmEmissao As Date = CDate(xmlNota.<DTEMISSAO>.Value)
+        Dim dtmEmissao As Date = Globais.fnConverterData(xmlNota.<DTEMISSAO>.Value)
         Dim strModelo As String = xmlNota.<MODELO>.Value.Trim
         Dim strTpEmis As String = fnCampo(xmlNota, "TPEMIS", "1")
         Dim strCNF As String = Right(xmlNota.<CNF>.Value.Trim.PadLeft(8, "0"c), 8)

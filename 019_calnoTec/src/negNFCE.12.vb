@@ -33,15 +33,22 @@ Partial Public Class negNFCE
 
             Dim xmlRetorno As XDocument = New Danfe.negDanfe(Config.Empresa, Config.Usuario).fnEnviaEmissao(p_objDocumento, objEmpresa)
 
-            ' The routine keeps the service's XMLENVIO (the nfeProc) inside XMLNFE; the callers read the nfeProc there.
+            ' The routine keeps inside XMLNFE the request sent (XMLENVIO, the enviNFe) and the service's answer
+            ' (RETORNOSEFAZ); the callers read the nfeProc, the note with its protocol, in XMLNFE and the answer in
+            ' DADOS/RETORNOSEFAZ. A note the service didn't authorise (no protocol of status 100 or 150) comes back
+            ' with the service's status and reason.
+            Dim ns As XNamespace = "http://www.portalfiscal.inf.br/nfe"
             Dim xmlNFE As XElement = xmlRetorno.<RETORNO>.<DADOS>.<XMLNFE>.First
-            Dim xmlEnvio As XElement = xmlNFE.Element("XMLENVIO")
-            If xmlEnvio IsNot Nothing Then
-                xmlEnvio.Remove()
-                xmlNFE.Add(xmlEnvio.Elements)
-            End If
-            If xmlRetorno.<RETORNO>.<DADOS>.<RETORNOSEFAZ>.FirstOrDefault Is Nothing Then
-                xmlRetorno.<RETORNO>.<DADOS>.First.Add(New XElement("RETORNOSEFAZ", xmlNFE.Elements.Select(Function(Elemento) New XElement(Elemento))))
+            Dim xmlResposta As XElement = If(xmlNFE.Element("RETORNOSEFAZ"), New XElement("RETORNOSEFAZ"))
+            Dim xmlProtocolo As XElement = xmlResposta.Descendants(ns + "protNFe").FirstOrDefault
+            Dim strStatus As String = If(xmlProtocolo?.Descendants(ns + "cStat").FirstOrDefault, xmlResposta.Descendants(ns + "cStat").FirstOrDefault)?.Value
+            xmlRetorno.<RETORNO>.<DADOS>.First.Add(New XElement("RETORNOSEFAZ", xmlResposta.Elements))
+            If strStatus = "100" OrElse strStatus = "150" Then
+                xmlNFE.ReplaceNodes(New XElement(ns + "nfeProc", New XAttribute("versao", "4.00"), xmlNFE.Descendants(ns + "NFe").First, xmlProtocolo))
+            ElseIf xmlRetorno.<RETORNO>.<SITUACAO>.Value = "00" Then
+                xmlNFE.RemoveNodes()
+                xmlRetorno.<RETORNO>.<SITUACAO>.Value = If(strStatus, "99")
+                xmlRetorno.<RETORNO>.<MENSAGEM>.Value = If(If(xmlProtocolo, xmlResposta).Descendants(ns + "xMotivo").FirstOrDefault?.Value, "")
             End If
             Return xmlRetorno
         Catch ex As Exception
