@@ -45,6 +45,13 @@ Partial Public Class negNFCE
             xmlRetorno.<RETORNO>.<DADOS>.First.Add(New XElement("RETORNOSEFAZ", xmlResposta.Elements))
             If strStatus = "100" OrElse strStatus = "150" Then
                 xmlNFE.ReplaceNodes(New XElement(ns + "nfeProc", New XAttribute("versao", "4.00"), xmlNFE.Descendants(ns + "NFe").First, xmlProtocolo))
+                ' The document's NF-e record takes the key, the protocol and the time of the authorisation, which the
+                ' cancellation and the queries read.
+                Dim xmlInfProt As XElement = xmlProtocolo.Element(ns + "infProt")
+                Dim dtmRecebimento As Date = DateTimeOffset.Parse(xmlInfProt.Element(ns + "dhRecbto").Value, Globalization.CultureInfo.InvariantCulture).DateTime
+                fnAtualizaTBDOCNFE(p_objDocumento, "", xmlInfProt.Element(ns + "chNFe").Value, CStr(enm_RespostaSefaz.Autorizada), CInt(strStatus),
+                                   sa_glo_FuncoesGlobais.Globais.fnConverterData(dtmRecebimento), sa_glo_FuncoesGlobais.Globais.fnConverterHora(dtmRecebimento), xmlInfProt.Element(ns + "nProt").Value, 0,
+                                   xmlInfProt.Element(ns + "xMotivo").Value)
             ElseIf xmlRetorno.<RETORNO>.<SITUACAO>.Value = "00" Then
                 xmlNFE.RemoveNodes()
                 xmlRetorno.<RETORNO>.<SITUACAO>.Value = If(strStatus, "99")
