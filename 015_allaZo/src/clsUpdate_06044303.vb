@@ -747,7 +747,7 @@ Friend NotInheritable Class clsUpdate_06044303
             ' WITH CHECK validates the rows already in the table. Every existing order must
             ' already hold one of the listed statuses, or the ADD fails after the DROP above has
             ' already run.
-            strComando += " ALTER TABLE [dbo].[SATBLOG_ORDEMSERVICO] WITH CHECK ADD CONSTRAINT [CNS_SATBLOG_ORDEMSERVICO_STATUS2] CHECK (([status]='PENDENTE DE PECAS' OR [status]='EM AVALIACAO' OR [status]='ENVIAR ORCAMENTO' OR [status]='EM ANDAMENTO' OR [status]='AGUARDANDO APROVACAO' OR [status]='FINALIZADA' OR [status]='CANCELADA' OR [status]='PENDENTE' OR [status]='ENTREGUE' OR [status]='PENDENTE' OR [status]='ORCAMENTO APROVADO' OR [status]='ORCAMENTO CANCELADO'))"
+            strComando += " ALTER TABLE [dbo].[SATBLOG_ORDEMSERVICO] WITH CHECK ADD CONSTRAINT [CNS_SATBLOG_ORDEMSERVICO_STATUS2] CHECK (([status]='PENDENTE DE PECAS' OR [status]='EM AVALIACAO' OR [status]='ENVIAR ORCAMENTO' OR [status]='EM ANDAMENTO' OR [status]='AGUARDANDO APROVACAO' OR [status]='FINALIZADA' OR [status]='CANCELADA' OR [status]='PENDENTE' OR [status]='ENTREGUE' OR [status]='PENDENTE' OR [status]='ORCAMENTO APROVADO' OR [status]='ORCAMENTO CANCELADO' OR [status]='FINALIZADA COM PENDENCIA' OR [status]='ENTREGUE CONCLUIDO' OR [status]='ENTREGUE CANCELADO'))"
             strComando += " End"
             objRepositorio.sbExecutar(strComando)
 

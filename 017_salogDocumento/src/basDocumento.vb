@@ -18,7 +18,7 @@ Public Class basDocumento
     Inherits absDocumento
 
     ''' <summary>
-    ''' Sets no property itself; strings stay unset until assigned.
+    ''' Sets no property itself; the base constructor gives every field its empty value.
     ''' </summary>
     Public Sub New()
 
@@ -69,7 +69,6 @@ Public Class basDocumento
     End Function
 
 
-    Private intEmpresa As Integer
     Public Property Empresa As Integer
         Get
             Return intEmpresa
@@ -79,7 +78,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intSeq As Integer
     Public Property Seq As Integer
         Get
             Return intSeq
@@ -89,7 +87,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intTpmov As Integer
     Public Property Tpmov As Integer
         Get
             Return intTpmov
@@ -99,7 +96,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intSeqmov As Integer
     Public Property Seqmov As Integer
         Get
             Return intSeqmov
@@ -109,7 +105,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strNumnf As String
     Public Property Numnf As String
         Get
             Return strNumnf
@@ -128,7 +123,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strSerienf As String
     Public Property Serienf As String
         Get
             Return strSerienf
@@ -144,7 +138,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strTipofc As String
     Public Property Tipofc As String
         Get
             Return strTipofc
@@ -161,7 +154,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intCodfc As Integer
     Public Property Codfc As Integer
         Get
             Return intCodfc
@@ -171,7 +163,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intNumped As Integer
     Public Property Numped As Integer
         Get
             Return intNumped
@@ -181,7 +172,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strEndereco As String
     Public Property Endereco As String
         Get
             Return strEndereco
@@ -195,7 +185,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strBairro As String
     Public Property Bairro As String
         Get
             Return strBairro
@@ -209,7 +198,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strCidade As String
     Public Property Cidade As String
         Get
             Return strCidade
@@ -224,7 +212,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strUf As String
     Public Property Uf As String
         Get
             Return strUf
@@ -240,7 +227,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strPais As String
     Public Property Pais As String
         Get
             Return strPais
@@ -254,7 +240,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strCep As String
     Public Property Cep As String
         Get
             Return strCep
@@ -271,7 +256,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strCxapostal As String
     Public Property Cxapostal As String
         Get
             Return strCxapostal
@@ -285,7 +269,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intCodtransp As Integer
     Public Property Codtransp As Integer
         Get
             Return intCodtransp
@@ -295,7 +278,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intDepto As Integer
     Public Property Depto As Integer
         Get
             Return intDepto
@@ -305,7 +287,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intVendedor As Integer
     Public Property Vendedor As Integer
         Get
             Return intVendedor
@@ -315,7 +296,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intNatoper As Integer
     Public Property Natoper As Integer
         Get
             Return intNatoper
@@ -325,7 +305,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strResfrete As String
     Public Property Resfrete As String
         Get
             Return strResfrete
@@ -343,7 +322,6 @@ Public Class basDocumento
     ''' Money fields here are plain Doubles with no rounding or sign check, and a negative freight
     ''' is stored as given. The same holds for every Double property in the class.
     ''' </summary>
-    Private dblValfrete As Double
     Public Property Valfrete As Double
         Get
             Return dblValfrete
@@ -353,7 +331,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValseguro As Double
     Public Property Valseguro As Double
         Get
             Return dblValseguro
@@ -363,7 +340,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValacres As Double
     Public Property Valacres As Double
         Get
             Return dblValacres
@@ -373,7 +349,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValdesc As Double
     Public Property Valdesc As Double
         Get
             Return dblValdesc
@@ -383,7 +358,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblIr As Double
     Public Property Ir As Double
         Get
             Return dblIr
@@ -393,7 +367,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblBaseicms As Double
     Public Property Baseicms As Double
         Get
             Return dblBaseicms
@@ -403,7 +376,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValicms As Double
     Public Property Valicms As Double
         Get
             Return dblValicms
@@ -413,7 +385,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblBaseicmssub As Double
     Public Property Baseicmssub As Double
         Get
             Return dblBaseicmssub
@@ -423,7 +394,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValicmssub As Double
     Public Property Valicmssub As Double
         Get
             Return dblValicmssub
@@ -433,7 +403,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValipi As Double
     Public Property Valipi As Double
         Get
             Return dblValipi
@@ -443,7 +412,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValtotprod As Double
     Public Property Valtotprod As Double
         Get
             Return dblValtotprod
@@ -457,7 +425,6 @@ Public Class basDocumento
     ''' Not derived from Valtotprod, Valfrete, Valdesc or the tax fields; changing those leaves this
     ''' total as it was. Whoever sets the parts must also set the total.
     ''' </summary>
-    Private dblValtotnota As Double
     Public Property Valtotnota As Double
         Get
             Return dblValtotnota
@@ -470,7 +437,6 @@ Public Class basDocumento
     ''' <summary>
     ''' A plain count set by the caller; nothing in this class ties it to an item list.
     ''' </summary>
-    Private intTotitens As Integer
     Public Property Totitens As Integer
         Get
             Return intTotitens
@@ -480,7 +446,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intTotdup As Integer
     Public Property Totdup As Integer
         Get
             Return intTotdup
@@ -490,7 +455,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strDtatdoc As String
     Public Property Dtatdoc As String
         Get
             Return strDtatdoc
@@ -506,7 +470,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strHratdoc As String
     Public Property Hratdoc As String
         Get
             Return strHratdoc
@@ -520,7 +483,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strDtemdoc As String
     Public Property Dtemdoc As String
         Get
             Return strDtemdoc
@@ -536,7 +498,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strDtesdoc As String
     Public Property Dtesdoc As String
         Get
             Return strDtesdoc
@@ -551,7 +512,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strStatus As String
     Public Property Status As String
         Get
             Return strStatus
@@ -565,7 +525,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strNomefc As String
     Public Property Nomefc As String
         Get
             Return strNomefc
@@ -581,7 +540,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strNumpedfc As String
     Public Property Numpedfc As String
         Get
             Return strNumpedfc
@@ -597,7 +555,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strObs As String
     Public Property Obs As String
         Get
             Return strObs
@@ -613,7 +570,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strLocalicms As String
     Public Property Localicms As String
         Get
             Return strLocalicms
@@ -627,7 +583,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intCodrep As Integer
     Public Property Codrep As Integer
         Get
             Return intCodrep
@@ -637,7 +592,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValiss As Double
     Public Property Valiss As Double
         Get
             Return dblValiss
@@ -647,7 +601,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intCodtipodup As Integer
     Public Property Codtipodup As Integer
         Get
             Return intCodtipodup
@@ -657,7 +610,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intStatusimp As Integer
     Public Property Statusimp As Integer
         Get
             Return intStatusimp
@@ -667,7 +619,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strNomenop As String
     Public Property Nomenop As String
         Get
             Return strNomenop
@@ -681,7 +632,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intLanatu As Integer
     Public Property Lanatu As Integer
         Get
             Return intLanatu
@@ -691,7 +641,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strTipocre As String
     Public Property Tipocre As String
         Get
             Return strTipocre
@@ -705,7 +654,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strDtcanc As String
     Public Property Dtcanc As String
         Get
             Return strDtcanc
@@ -720,7 +668,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strCodbco As String
     Public Property Codbco As String
         Get
             Return strCodbco
@@ -734,7 +681,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strCodage As String
     Public Property Codage As String
         Get
             Return strCodage
@@ -748,7 +694,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strCodcta As String
     Public Property Codcta As String
         Get
             Return strCodcta
@@ -762,7 +707,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intStatu As Integer
     Public Property Statu As Integer
         Get
             Return intStatu
@@ -772,7 +716,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intStimp As Integer
     Public Property Stimp As Integer
         Get
             Return intStimp
@@ -782,7 +725,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intStformimp As Integer
     Public Property Stformimp As Integer
         Get
             Return intStformimp
@@ -792,7 +734,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intSttr As Integer
     Public Property Sttr As Integer
         Get
             Return intSttr
@@ -802,7 +743,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strAutorizald As String
     Public Property Autorizald As String
         Get
             Return strAutorizald
@@ -816,7 +756,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intMotcancela As Integer
     Public Property Motcancela As Integer
         Get
             Return intMotcancela
@@ -826,7 +765,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intGeracomiss As Integer
     Public Property Geracomiss As Integer
         Get
             Return intGeracomiss
@@ -836,7 +774,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strNumempenho As String
     Public Property Numempenho As String
         Get
             Return strNumempenho
@@ -850,7 +787,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValdespacess As Double
     Public Property Valdespacess As Double
         Get
             Return dblValdespacess
@@ -860,7 +796,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblImpimposto As Double
     Public Property Impimposto As Double
         Get
             Return dblImpimposto
@@ -870,7 +805,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblImppis As Double
     Public Property Imppis As Double
         Get
             Return dblImppis
@@ -880,7 +814,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblImpcofins As Double
     Public Property Impcofins As Double
         Get
             Return dblImpcofins
@@ -890,7 +823,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblBaseipi As Double
     Public Property Baseipi As Double
         Get
             Return dblBaseipi
@@ -900,7 +832,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValdesczona As Double
     Public Property Valdesczona As Double
         Get
             Return dblValdesczona
@@ -910,7 +841,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValsubsidio As Double
     Public Property Valsubsidio As Double
         Get
             Return dblValsubsidio
@@ -920,7 +850,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intTipoconv As Integer
     Public Property Tipoconv As Integer
         Get
             Return intTipoconv
@@ -930,7 +859,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValdescconv As Double
     Public Property Valdescconv As Double
         Get
             Return dblValdescconv
@@ -940,7 +868,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strTiposervico As String
     Public Property Tiposervico As String
         Get
             Return strTiposervico
@@ -954,7 +881,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intSeqconv As Integer
     Public Property Seqconv As Integer
         Get
             Return intSeqconv
@@ -964,7 +890,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intCodcidade As Integer
     Public Property Codcidade As Integer
         Get
             Return intCodcidade
@@ -974,7 +899,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strSimples As String
     Public Property Simples As String
         Get
             Return strSimples
@@ -988,7 +912,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intSeqrelacionado As Integer
     Public Property Seqrelacionado As Integer
         Get
             Return intSeqrelacionado
@@ -998,7 +921,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intSeqnfereferenciada As Integer
     Public Property Seqnfereferenciada As Integer
         Get
             Return intSeqnfereferenciada
@@ -1008,7 +930,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intNumpdv As Integer
     Public Property Numpdv As Integer
         Get
             Return intNumpdv
@@ -1018,7 +939,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intNumCupom As Integer
     Public Property NumCupom As Integer
         Get
             Return intNumCupom
@@ -1028,7 +948,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strStatusvertis As String
     Public Property Statusvertis As String
         Get
             Return strStatusvertis
@@ -1042,7 +961,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strStatuscalces As String
     Public Property Statuscalces As String
         Get
             Return strStatuscalces
@@ -1056,7 +974,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strMensagemvertis As String
     Public Property Mensagemvertis As String
         Get
             Return strMensagemvertis
@@ -1071,7 +988,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private intCodigovertis As Integer
     Public Property Codigovertis As Integer
         Get
             Return intCodigovertis
@@ -1081,7 +997,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private dblValoricmstotal As Double
     Public Property Valoricmstotal As Double
         Get
             Return dblValoricmstotal
@@ -1091,7 +1006,6 @@ Public Class basDocumento
         End Set
     End Property
 
-    Private strDocneNUMNFE As String
     Public Property DocneNUMNFE As String
         Get
             Return strDocneNUMNFE

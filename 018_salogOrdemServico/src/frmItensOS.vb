@@ -33,6 +33,7 @@ Friend Class frmItensOS
     Private objNegOS As negordemServico
     Private objNegOSItm As negordemServicoItm
     Private intIDOrdemServico As Integer
+    Private blnCarregandoGrid As Boolean
 
     ''' <summary>
     ''' Picks the validation path in sbConsultaProdutodigitado. The serial path also checks the
@@ -241,6 +242,8 @@ Friend Class frmItensOS
 
         Try
 
+            ' Values set while sbCarregaGrdItens fills the grid are the items' own: nothing to write.
+            If blnCarregandoGrid Then Exit Sub
             'verifica se é a linha
             If e.RowIndex >= 0 AndAlso e.ColumnIndex = grdItens.Columns("utilizados").Index Then
 
@@ -540,6 +543,7 @@ Friend Class frmItensOS
     Private Sub sbCarregaGrdItens()
         Try
 
+            blnCarregandoGrid = True
             'limpa grade
             grdItens.Rows.Clear()
             For Each item As basItensOS In listItensOS
@@ -547,8 +551,7 @@ Friend Class frmItensOS
 
                 'verifica se já foi checada antes de fechar o relacionamento
                 If item.Utilizado = "SIM" Then
-                    ' Setting the cell value raises CellValueChanged, so the handler writes this
-                    ' item again while the grid is being rebuilt.
+                    ' Setting the cell value raises CellValueChanged, which blnCarregandoGrid keeps from writing the item again.
                     grdItens.Rows(grdItens.RowCount - 1).Cells("utilizados").Value = True
                 End If
 
@@ -574,6 +577,8 @@ Friend Class frmItensOS
             ' 
         Catch ex As Exception
             Throw New Exception("Erro ao carregar a grid grdItens.", ex)
+        Finally
+            blnCarregandoGrid = False
         End Try
     End Sub
 

@@ -135,6 +135,19 @@ Public Class negTipoMovimento
         End Try
     End Function
 
+    ''' <summary>
+    ''' The picking screen over the company's exit types (entry types when p_blnEntrada) of one kind: "Serviço" keeps the
+    ''' service types (TPSERCOM "1"), any other kind the trade types ("2"). Nothing when the user leaves without choosing.
+    ''' </summary>
+    Public Shared Function fnAbreTelaCaptura(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String,
+                                             ByVal p_strTipo As String, ByVal p_blnEntrada As Boolean) As basTipoMovimento
+        Dim strTpsercom As String = If(p_strTipo = "Serviço", "1", "2")
+        Using frmTela As sa_glo_Componentes.frmCapturaLista = fnTelaCaptura(New negTipoMovimento(p_intEmpresa, p_strUsuario).fnConsultaCaptura(p_blnEntrada, Not p_blnEntrada).FindAll(Function(t) t.Tpsercom = strTpsercom))
+            If frmTela.ShowDialog() <> DialogResult.OK Then Return Nothing
+            Return CType(frmTela.ItemSelecionado, basTipoMovimento)
+        End Using
+    End Function
+
     ''' <summary>The picking screen with several rows selectable; returns the types chosen, an empty list when the user leaves.</summary>
     Public Shared Function fnAbreTelaCapturaMultipla(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String,
                                                      ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean) As List(Of basTipoMovimento)

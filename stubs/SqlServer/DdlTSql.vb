@@ -278,6 +278,8 @@ Friend Class DdlTSql
             While e(k).Texto <> "(" : k += 1 : End While
             Dim intFim As Integer = CatalogoTSql.fnFecha(e, k)
             objRestricao.Definicao = LoteTSql.fnJunta(e.GetRange(k + 1, intFim - k - 1))
+            ' The columns the check names, as SQL Server lists them in INFORMATION_SCHEMA.CONSTRAINT_COLUMN_USAGE.
+            objRestricao.Colunas.AddRange(p_objTabela.Colunas.Where(Function(c) e.GetRange(k + 1, intFim - k - 1).Exists(Function(t) t.Nome.Equals(c.Nome, StringComparison.OrdinalIgnoreCase))).Select(Function(c) c.Nome))
             k = intFim + 1
         Else
             ' FOREIGN KEY (a, b) REFERENCES t (c, d) [ON DELETE ...] / REFERENCES t (c)

@@ -129,7 +129,7 @@ Friend Class FuncaoConvert
                     Case 108 : strTexto = fnData(args(1)).ToString("HH:mm:ss", CultureInfo.InvariantCulture)
                     Case 103 : strTexto = fnData(args(1)).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
                     Case 126, 127 : strTexto = fnData(args(1)).ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)
-                    Case Else : strTexto = fnTexto(args(1))
+                    Case Else : strTexto = If(args.Length > 3, fnNumero(args(1)).ToString("F" & CInt(fnNumero(args(3))), CultureInfo.InvariantCulture), fnTexto(args(1)))
                 End Select
                 Dim intTamanho As Integer = If(strTamanho = "", 30, If(strTamanho = "max", Integer.MaxValue, CInt(strTamanho)))
                 Return If(strTexto.Length > intTamanho, strTexto.Substring(0, intTamanho), strTexto)

@@ -301,6 +301,12 @@ Public Class Tradutor
                 Dim strTipo As String = fnMontar(p_lst.GetRange(i + 2, intVirgula - i - 2))
                 p_lst.RemoveRange(i + 2, intVirgula - i - 2)
                 p_lst.Insert(i + 2, New Token(enmTipoToken.Texto, "'" & strTipo & "'", False))
+                ' A decimal(p,s), summed or not, turned into text keeps its s places as SQL Server writes it ("2.000"): s goes as a fourth argument.
+                Dim intDecimal As Integer = If(p_lst(i + 4).fnE("SUM", "MIN", "MAX"), i + 8, i + 6)
+                If fnTipoTexto(strTipo) AndAlso intDecimal < p_lst.Count AndAlso p_lst(intDecimal - 2).fnE("CONVERT") AndAlso p_lst(intDecimal).Texto.ToLowerInvariant.StartsWith("'decimal(") AndAlso
+                    p_lst(intDecimal).Texto.Contains(",") AndAlso fnSeparador(p_lst, i + 4, fnFechamento(p_lst, i + 1), Function(t) t.fnSimbolo(",")) < 0 Then
+                    p_lst.InsertRange(fnFechamento(p_lst, i + 1), fnTokens(", NULL, " & p_lst(intDecimal).Texto.Split(","c)(1).Trim(" "c, ")"c, "'"c)))
+                End If
             ElseIf p_lst(i).fnE("CAST") Then
                 Dim intAs As Integer = fnSeparador(p_lst, i + 2, intFecha, Function(t) t.fnE("AS"))
                 If intAs < 0 OrElse Not p_lst(intAs + 1).fnE("DECIMAL", "NUMERIC") Then Continue For
