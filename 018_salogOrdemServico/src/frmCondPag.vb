@@ -625,6 +625,9 @@ Partial Friend Class frmCondPag
             objmtbQtdDias.Add(mtbQtdDias8)
             objmtbQtdDias.Add(mtbQtdDias9)
             objmtbQtdDias.Add(mtbQtdDias10)
+            ' Mono's MaskedTextBox gives its Text with the prompt characters ("6__" for 6 days), which CDbl refuses:
+            ' blank prompts leave text that Trim and CDbl read, as Windows gives it.
+            objmtbQtdDias.ForEach(Sub(m) m.PromptChar = " "c)
 
             objtxtValor.Add(txtValor)
             objtxtValor.Add(txtValor2)

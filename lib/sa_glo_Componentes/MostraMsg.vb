@@ -11,6 +11,8 @@ Public Module MostraMsg
                        Optional ByVal strCriador As String = "",
                        Optional ByVal img As ImagemMsg = ImagemMsg.Nenhuma,
                        Optional ByVal imgBotao As ImagemMsg = ImagemMsg.Sucesso)
+        ' A message ends the wait message its caller started (sbIniciaMsgAguarde), as the callers expect.
+        sbFinalizaMsgAguarde()
         MessageBox.Show(strMsg, strCriador, MessageBoxButtons.OK, fnIcone(img))
     End Sub
 #End Region
@@ -19,6 +21,7 @@ Public Module MostraMsg
     ''' <summary>Mostra o erro e o grava no log (NegLog) com o usuário.</summary>
     Public Sub sbMsgErro(ByVal ex As Exception, ByVal strUsuario As String)
         NegLog.sbGravaLog(strUsuario, ex)
+        sbFinalizaMsgAguarde()
         MessageBox.Show(ex.Message, "Erro", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 

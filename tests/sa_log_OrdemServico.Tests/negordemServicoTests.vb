@@ -368,4 +368,97 @@ Public Class negordemServicoTests
         Next
     End Sub
 
+    ''' <summary>Faturamento pela tela: a ordem passa pelos status que a tela oferece (ORCAMENTO APROVADO incluído) até
+    ''' FINALIZADA, e Gerar Doc grava o pedido, o documento do tipo de serviço escolhido e as duas parcelas, com os dias
+    ''' digitados como o usuário os digita (vencimento no fim de semana vai para a segunda-feira).</summary>
+    <Fact>
+    Public Sub Ordem_faturada_pela_tela_com_pedido_documento_e_parcelas()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, UNDITEM, GRPITEM, SITTRIB, PERCPRC2, PERCISEN, CODICMSS) Values (1, '000100', 'CALIBRACAO', 'UN', '01', '4', 0, 0, 0)", False)
+        objDados.sbExecutaComando("Insert Into TBMATEQ (EMPRESA, CODEQUIV, CODITEM, DSCITEM, UNDITEM, GRPITEM, QTDUND, TIPO, VALOR, DISPON, CODREF) Values (1, '000100', '000100', 'CALIBRACAO', 'UN', '01', 1, 1, 150, 0, '')", False)
+        ' Um tipo de serviço (TPSERCOM 1) e um de comércio (2): a tela de serviço só oferece o primeiro.
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, EMITE, FLGDUP, FLGFC, RECEMISS, TIPOPEDIDO, TPSERCOM) Values (1, 500, '2', '1', '2', '00', '1', '2', '1', '1', '1')", False)
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, EMITE, FLGDUP, FLGFC, RECEMISS, TIPOPEDIDO, TPSERCOM) Values (1, 501, '2', '1', '2', '00', '1', '2', '0', '1', '2')", False)
+        objDados.sbFechaBanco()
+        Dim objOrdem As basordemServico = fnNovaOrdem("NAO CALIBRA")
+        objOrdem.CodAtendente = 7
+        objOrdem.CodVendedor = 7
+        Dim intId As Integer = CInt(New negordemServico(1, "TESTE").fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-F")}))
+        Call New negordemServicoItm(1, "TESTE").sbPersistir(New basordemServicoItm With {.Idordemservico = intId, .Coditem = "000100", .Descricao = "CALIBRACAO",
+                                                        .Numeroserie = "", .Situacaolacre = "SEM LACRE", .Situacaoserie = "", .Quantidade = 1, .Dtinc = "20261201",
+                                                        .Hrinc = "080000", .Utilizado = "SIM", .Usuario = "TESTE"})
+        ' A primeira parcela vence num sábado, a segunda num domingo.
+        Dim intSabado As Integer = Enumerable.Range(1, 7).First(Function(n) Date.Today.AddDays(n).DayOfWeek = DayOfWeek.Saturday)
+        Dim lstStatus As New Queue(Of String)({"EM AVALIACAO", "ENVIAR ORCAMENTO", "AGUARDANDO APROVACAO", "ORCAMENTO APROVADO", "EM ANDAMENTO", "FINALIZADA"})
+        Dim lstTipos As New List(Of String)
+        Dim blnGerado As Boolean = False
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     Dim frmTela As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+                                     If frmTela Is Nothing OrElse frmTela.Tag IsNot Nothing Then Return
+                                     frmTela.Tag = "visto"
+                                     Select Case frmTela.GetType.Name
+                                         Case "frmInfoAtu"
+                                             frmTela.Controls.Find("txtInfAtu", True)(0).Text = "MUDANCA DE STATUS"
+                                             frmTela.BeginInvoke(New Action(Sub() CType(frmTela, frmInfoAtu).sbRetorno("OK")))
+                                         Case "frmCapturaLista"
+                                             Dim grdLista As DataGridView = frmTela.Controls.OfType(Of DataGridView).First
+                                             lstTipos.AddRange(grdLista.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+                                             frmTela.DialogResult = DialogResult.OK
+                                         Case "frmCondPag"
+                                             frmTela.BeginInvoke(New Action(Sub()
+                                                                                Dim cbxVista As Control = frmTela.Controls.Find("cbxVista", True)(0)
+                                                                                GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbxVista, {EventArgs.Empty})
+                                                                                CType(frmTela.Controls.Find("CbmQtdParc", True)(0), ComboBox).SelectedIndex = 1
+                                                                                frmTela.Controls.Find("mtbQtdDias", True)(0).Text = CStr(intSabado)
+                                                                                frmTela.Controls.Find("mtbQtdDias2", True)(0).Text = CStr(intSabado + 8)
+                                                                                CType(frmTela.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                                                            End Sub))
+                                         Case "frmOrdemServico"
+                                             frmTela.Tag = Nothing
+                                             Dim cmbStatus As ComboBox = CType(frmTela.Controls.Find("cmbStatus", True)(0), ComboBox)
+                                             If lstStatus.Count > 0 AndAlso cmbStatus.Items.Contains(lstStatus.Peek) Then
+                                                 cmbStatus.SelectedItem = lstStatus.Dequeue
+                                                 frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnAlterar", True)(0), Button).PerformClick))
+                                             ElseIf lstStatus.Count = 0 AndAlso Not blnGerado Then
+                                                 blnGerado = True
+                                                 frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnGeraDoc", True)(0), Button).PerformClick))
+                                             Else
+                                                 frmTela.Close()
+                                             End If
+                                         Case Else
+                                             frmTela.Close()
+                                     End Select
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negordemServico.fnChamarTelaCadastro(1, "TESTE", CStr(intId))
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Assert.Empty(lstStatus)
+        Assert.Equal({"500"}, lstTipos.ToArray)
+        objDados = New Dados
+        Try
+            Dim objOrdemGravada As DataRow = objDados.fnExecutaComando("Select STATUS, NUMPEDSERVICO, SEQDOCSERVICO From SATBLOG_ORDEMSERVICO Where IDORDEMSERVICO = " & intId).Tables(0).Rows(0)
+            Assert.Equal("FINALIZADA", CStr(objOrdemGravada("STATUS")).Trim)
+            Dim objPedido As DataRow = objDados.fnExecutaComando("Select VALPED, TPMOV From TBPEV Where EMPRESA = 1 And NUMPED = " & CInt(objOrdemGravada("NUMPEDSERVICO"))).Tables(0).Rows(0)
+            Assert.Equal({150.0, 500.0}, {CDbl(objPedido("VALPED")), CDbl(objPedido("TPMOV"))})
+            Dim intSeq As Integer = CInt(objOrdemGravada("SEQDOCSERVICO"))
+            Dim objDocumento As DataRow = objDados.fnExecutaComando("Select TPMOV, TOTDUP, CODFC From TBDOC Where EMPRESA = 1 And SEQ = " & intSeq).Tables(0).Rows(0)
+            Assert.Equal({500.0, 2.0, 10.0}, {CDbl(objDocumento("TPMOV")), CDbl(objDocumento("TOTDUP")), CDbl(objDocumento("CODFC"))})
+            Dim objItem As DataRow = objDados.fnExecutaComando("Select CODMAT, VALTOTAL From TBDOCIT Where EMPRESA = 1 And SEQ = " & intSeq).Tables(0).Rows(0)
+            Assert.Equal("000100", CStr(objItem("CODMAT")).Trim)
+            Assert.Equal(150.0, CDbl(objItem("VALTOTAL")))
+            ' Sábado e domingo vão para a segunda-feira seguinte.
+            Assert.Equal({Date.Today.AddDays(intSabado + 2).ToString("yyyyMMdd") & "|75", Date.Today.AddDays(intSabado + 9).ToString("yyyyMMdd") & "|75"},
+                         objDados.fnExecutaComando("Select DATAPARC, VALPARC From TBCRE Where EMPRESA = 1 And SEQ = " & intSeq & " Order By NUMPARC").Tables(0).Rows.Cast(Of DataRow).
+                             Select(Function(r) CStr(r("DATAPARC")).Trim & "|" & CDbl(r("VALPARC"))).ToArray)
+        Finally
+            objDados.sbFechaBanco()
+        End Try
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Visible)
+    End Sub
+
 End Class
