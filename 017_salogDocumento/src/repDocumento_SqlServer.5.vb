@@ -48,6 +48,8 @@ Partial Class repDocumento_SqlServer
         Dim dicRetorno As New Dictionary(Of String, Object)
         For Each strColuna As String In strColunas
             dicRetorno.Add("@" & strColuna, CallByName(p_Documento, strColuna, CallType.Get))
+            ' The transmission statuses stay NULL until a trigger marks them (their CHECK takes no empty text).
+            If strColuna Like "STATUS[CV]*" AndAlso CStr(dicRetorno("@" & strColuna)) = "" Then dicRetorno("@" & strColuna) = DBNull.Value
         Next
         Return dicRetorno
     End Function

@@ -107,4 +107,77 @@ Public Class DocumentoTests
         Assert.False(objNegocio.fnCancelarDoc(intSeq))
     End Sub
 
+    ''' <summary>Devolução de saída (a tela do menu MNUDOC_DEVOLUCAOSAI): a venda achada pelo documento traz os seus dois
+    ''' itens; todos vão para a devolução com o CFOP de devolução, e a confirmação grava o documento de devolução ligado à
+    ''' venda, para o fornecedor do CPF do cliente.</summary>
+    <Fact>
+    Public Sub Venda_devolvida_pela_tela_com_os_seus_itens()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, UF, CGCCPF) Values (1, 10, 'F', 'CLIENTE DE TESTE', 'SP', '12345678909')", False)
+        objDados.sbExecutaComando("Insert Into TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF, UF) Values (1, 30, 'CLIENTE DE TESTE', '12345678909', 'SP')", False)
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 600, '2', '1', '1', 'NAO')", False)
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 610, '2', '1', '1', 'SIM')", False)
+        objDados.sbExecutaComando("Insert Into TBNOP (EMPRESA, CODIGO, DESCRICAO) Values (1, '5202', 'DEVOLUCAO DE COMPRA')", False)
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+        Dim objVenda As New basDocumentoExtendido With {.Empresa = 1, .Tpmov = 600, .Numnf = "2001", .Serienf = "1", .Tipofc = "1", .Codfc = 10, .Uf = "SP",
+                                                        .Status = "4", .Dtemdoc = Format(Now, "yyyyMMdd"), .Valtotnota = 50, .Valtotprod = 50, .Natoper = 5102}
+        objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 1, .Codmat = "000001", .Codmat2 = "000001", .Dscmat = "PARAFUSO", .Qtdmat = 3, .Valunit = 10, .Valtotal = 30, .Tpmov = 600, .Natoper = 5102})
+        objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 2, .Codmat = "000002", .Codmat2 = "000002", .Dscmat = "PORCA", .Qtdmat = 4, .Valunit = 5, .Valtotal = 20, .Tpmov = 600, .Natoper = 5102})
+        Dim intVenda As Integer = New negDocumento(1, "TESTE").fnInsereDoc(objVenda)
+
+        Dim intPasso As Integer = 0
+        Dim intItensAchados As Integer = -1
+        Dim strSucesso As String = ""
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     Dim frmTela As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+                                     If frmTela Is Nothing OrElse frmTela.Tag IsNot Nothing Then Return
+                                     Dim lstBotoes As List(Of Button) = frmTela.Controls.OfType(Of Button).ToList
+                                     If TypeOf frmTela Is frmDevolucao Then
+                                         intPasso += 1
+                                         Select Case intPasso
+                                             Case 1
+                                                 frmTela.Controls.Find("txtSEQ", True)(0).Text = CStr(intVenda)
+                                                 frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnPesquisar", True)(0), Button).PerformClick))
+                                             Case 2
+                                                 intItensAchados = CType(frmTela.Controls.Find("grdItens", True)(0), DataGridView).Rows.Count
+                                                 frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnSelecionarTodosItens", True)(0), Button).PerformClick))
+                                             Case 3
+                                                 frmTela.Controls.Find("txtTpMovDevolucao", True)(0).Text = "610"
+                                                 frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnConfirmar", True)(0), Button).PerformClick))
+                                             Case Else
+                                                 frmTela.Close()
+                                         End Select
+                                     ElseIf frmTela.Controls.OfType(Of TextBox).Any Then
+                                         ' A pergunta do CFOP (sbMsgPrompt).
+                                         frmTela.Tag = "visto"
+                                         frmTela.Controls.OfType(Of TextBox).First.Text = "5202"
+                                         frmTela.DialogResult = DialogResult.OK
+                                     ElseIf lstBotoes.Count > 0 Then
+                                         ' Caixas de mensagem: repete o CFOP para os outros itens e não põe observação.
+                                         frmTela.Tag = "visto"
+                                         Dim strTexto As String = String.Join(" ", frmTela.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                                                                 Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(frmTela))))
+                                         If strTexto.Contains("sucesso") Then strSucesso = strTexto
+                                         Dim btnResposta As Button = lstBotoes.FirstOrDefault(Function(b) b.Text = If(strTexto.Contains("repetir"), "Yes", "No"))
+                                         If btnResposta Is Nothing Then btnResposta = lstBotoes.First
+                                         btnResposta.PerformClick()
+                                     End If
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negDocumento.sbAbreTelaDevolucao(1, "TESTE", False)
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Assert.Equal(2, intItensAchados)
+        Assert.Contains("Devolução realizada com sucesso", strSucesso)
+        Dim objDevolucao As DataRow = New Dados().fnExecutaComando("Select SEQ, TPMOV, TIPOFC, CODFC From TBDOC Where EMPRESA = 1 And SEQRELACIONADO = " & intVenda).Tables(0).Rows(0)
+        Assert.Equal("610|0|30", CInt(objDevolucao("TPMOV")) & "|" & CStr(objDevolucao("TIPOFC")).Trim & "|" & CInt(objDevolucao("CODFC")))
+        Assert.Equal({"1|000001|3|5202|" & intVenda, "2|000002|4|5202|" & intVenda},
+                     New Dados().fnExecutaComando("Select ITEM, CODMAT, QTDMAT, NATOPER, ITEMRELACIONADO From TBDOCIT Where EMPRESA = 1 And SEQ = " & CInt(objDevolucao("SEQ")) & " Order By ITEM").Tables(0).Rows.Cast(Of DataRow).
+                         Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) CStr(v).Trim))).ToArray)
+    End Sub
+
 End Class
