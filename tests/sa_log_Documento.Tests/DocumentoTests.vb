@@ -180,4 +180,71 @@ Public Class DocumentoTests
                          Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) CStr(v).Trim))).ToArray)
     End Sub
 
+    ''' <summary>Relatório ELTARIO (sell-out) impresso pela sua tela: as quantidades e os valores das vendas saem como foram
+    ''' vendidos (2 e 3 unidades, 100,00 e 90,00), não divididos por mil e por cem a mais.</summary>
+    <Fact>
+    Public Sub Relatorio_sellout_impresso_com_as_quantidades_e_valores_vendidos()
+        Dim strHoje As String = Format(Now, "yyyyMMdd")
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, CGCCPF, CEP) Values (1, 40, 'J', 'LOJA DO SELLOUT', '11222333000181', '01001-000')", False)
+        objDados.sbExecutaComando("Insert Into TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF) Values (1, 41, 'FABRICANTE', '44555666000199')", False)
+        objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 42, 'VENDEDOR SELLOUT')", False)
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, RECEMISS, TIPODOC, DEVOLUCAO) Values (1, 620, '2', '0', '1', 'NAO')", False)
+        For Each strItem As String In {"'000021', 'TINTA', 2, 100", "'000022', 'PINCEL', 3, 90"}
+            Dim strValores() As String = strItem.Split(","c)
+            objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, GRPITEM, ULTCFORN) Values (1, " & strValores(0) & ", " & strValores(1) & ", '01', 41)", False)
+        Next
+        objDados.sbExecutaComando("Insert Into TBDOC (EMPRESA, SEQ, TPMOV, NUMNF, SERIENF, TIPOFC, CODFC, VENDEDOR, DTEMDOC, DTESDOC, STATUS) Values (1, 700, 620, '5001', '1', '1', 40, 42, '20261201', '" & strHoje & "', '4')", False)
+        objDados.sbExecutaComando("Insert Into TBDOCIT (EMPRESA, SEQ, ITEM, CODMAT, CODMAT2, QTDUND, QTDMAT, VALTOTAL, NATOPER) Values (1, 700, 1, '7891000000021', '000021', 1, 2, 100, 5102)", False)
+        objDados.sbExecutaComando("Insert Into TBDOCIT (EMPRESA, SEQ, ITEM, CODMAT, CODMAT2, QTDUND, QTDMAT, VALTOTAL, NATOPER) Values (1, 700, 2, '7891000000022', '000022', 1, 3, 90, 5102)", False)
+        objDados.sbFechaBanco()
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+        Dim lstMensagens As New List(Of String)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     Dim frmTela As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+                                     If frmTela Is Nothing OrElse frmTela.Tag IsNot Nothing Then Return
+                                     If TypeOf frmTela Is frmRelatorioEltario Then
+                                         frmTela.Tag = "visto"
+                                         frmTela.BeginInvoke(New Action(Sub()
+                                                                            CType(frmTela.Controls.Find("btnImprimir", True)(0), Button).PerformClick()
+                                                                            frmTela.Close()
+                                                                        End Sub))
+                                     ElseIf frmTela.AcceptButton IsNot Nothing Then
+                                         ' O diálogo de impressão: a impressora padrão é a PDF.
+                                         frmTela.Tag = "visto"
+                                         frmTela.BeginInvoke(New Action(AddressOf frmTela.AcceptButton.PerformClick))
+                                     ElseIf frmTela.GetType.Name.Contains("MessageBox") Then
+                                         lstMensagens.Add(String.Join(" ", frmTela.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                                                             Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(frmTela)))))
+                                         frmTela.Close()
+                                     End If
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negDocumento.sbAbreTelaRelatorioEltario(1, "TESTE")
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Dim strTexto As String = Nothing
+        For i = 1 To 120
+            Threading.Thread.Sleep(500)
+            strTexto = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
+                Select(Function(f)
+                           Dim strSaida As String = Path.GetTempFileName()
+                           Process.Start("pdftotext", "-layout """ & f & """ """ & strSaida & """").WaitForExit()
+                           Return File.ReadAllText(strSaida)
+                       End Function).FirstOrDefault(Function(t) t.Contains("7891000000021"))
+            If strTexto IsNot Nothing OrElse lstMensagens.Count > 0 Then Exit For
+        Next
+        Assert.Empty(lstMensagens)
+        Assert.NotNull(strTexto)
+        Dim lstLinhas As List(Of String) = strTexto.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).ToList
+        Assert.Matches("7891000000021.*\b2,00\b.*\b100,00\b", lstLinhas.First(Function(l) l.Contains("7891000000021")))
+        Assert.Matches("7891000000022.*\b3,00\b.*\b90,00\b", lstLinhas.First(Function(l) l.Contains("7891000000022")))
+    End Sub
+
 End Class
