@@ -1,0 +1,130 @@
+Imports System.IO
+Imports System.Threading
+Imports BancoDados
+Imports Configuracao
+
+' The tests of this part share one database (CaixaNFCETests) and its one transaction: they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The NFC-e of a sale as the point of sale issues it (negNFCE.fnEmitirNFCE) on the database of CaixaNFCETests: its
+''' document posted through 017, its taxes from the product's taxation, signed with the laid-out certificate and
+''' authorised by the SEFAZ stand-in at the address of \Elroro\Config (.ci/layout), stored, its receipt printed on the
+''' PDF printer and on the thermal port (/tmp/ttyTermica, .ci/printers.sh); then cancelled.
+''' </summary>
+Public Class EmissaoNFCETests
+
+    Shared Sub New()
+        Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(CaixaNFCETests).TypeHandle)
+        Dim objDados As New Dados
+        For Each strComando In {"Update TBPAR Set INSCESTAD = '111222333444', CSCNFCE = '1;0123456789ABCDEF' Where EMPRESA = 1",
+                                "Insert Into TBCLI (EMPRESA, CODCLIENTE, RAZSOCIAL, NOMEFANT, CGCCPF, UF, CIDADE, CODCIDADE, ENDERECO, BAIRRO, CEP, PAIS) Values (1, 500, 'CONSUMIDOR FINAL', 'CONSUMIDOR', '', 'SP', 'SAO PAULO', 3550308, 'RUA A', 'CENTRO', '01001000', 'BRASIL')",
+                                "Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, UNDITEM, GRPITEM, SITTRIB, PERCPRC2, PERCISEN, CODICMSS, NBM, NATOPER, QTDITATU) Values (1, '000010', 'PARAFUSO', 'UN', '01', 0, 0, 0, 0, '73181500', 102, 50)",
+                                "Insert Into TBMATEQ (EMPRESA, CODEQUIV, CODITEM, DSCITEM, UNDITEM, GRPITEM, QTDUND, TIPO, CODREF, DISPON) Values (1, '000010', '000010', 'PARAFUSO', 'UN', '01', 1, 1, '', 0)",
+                                "Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS) Values (1, '652', '2', '65')",
+                                "Insert Into SATBFIS_TRIBUTACAO (EMPRESA, ID_TRIBUTACAO, DESCRICAO, TIPO, CSOSN, CST_ICMS, ALIQUOTA_ICMS, CST_PIS, CST_COFINS, CST_IPI) Values (1, 1, 'VENDA', 'SAI', '102', '00', 0, '49', '49', '53')",
+                                "Insert Into SATBFIS_SITUACAO (EMPRESA, ID_SITUACAO, ID_TRIBUTACAO, DESCRICAO, OPERACAO, PADRAO, PONTUACAO, ORIGEMPRODUTO) Values (1, 1, 1, 'VENDA', 'SAI', 'SIM', 0, 0)",
+                                "Insert Into SATBPDV_PDV (EMPRESA, NUMEROPDV, DESCRICAO, STATUS, ULTIMAATIVIDADE, MENSAGEM, DATAINCLUSAO, HORAINCLUSAO, OPERADOR, TURNO, STATUS_TURNO) Values (1, 11, 'PDV 11', 'INATIVO', GETDATE(), '', '20261215', '100000', 'TESTE', 1, 'ABERTO')"}
+            objDados.sbExecutaComando(strComando, False)
+        Next
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+        Config.IN_ClienteAvulsoNFCE = "500"
+        Config.IN_AmbienteNFCE = enm_AmbienteNFCE.Homologacao
+        Config.IN_PortaImpressoraNFCE = "/tmp/ttyTermica"
+    End Sub
+
+    Private Shared Function fnValor(ByVal p_strComando As String) As String
+        Return New Dados().fnExecutaComando(p_strComando).Tables(0).Rows(0)(0).ToString.Trim
+    End Function
+
+    ''' <summary>The SEFAZ stand-in at the address of the endpoint list, once another test run lets its port go.</summary>
+    Private Shared Function fnSefaz() As Sefaz.ServidorSefaz
+        For i = 1 To 120
+            Try
+                Return New Sefaz.ServidorSefaz("http://127.0.0.1:18914/")
+            Catch ex As Exception When i < 120
+                Thread.Sleep(1000)
+            End Try
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>A sale of two screws at 12,50 paid in cash on terminal 11, issued as an NFC-e and its receipt printed.</summary>
+    Private Shared Function fnEmitir(ByVal p_objNegocio As calnoTec.negNFCE, ByRef p_xmlRetorno As XDocument) As calnoTec.basNFCEExtendida
+        Dim objNota As calnoTec.basNFCEExtendida = p_objNegocio.fnIniciaNota(11)
+        objNota.Id_caixa = New sa_pdv_Recebimento.negCAIXA(1, "TESTE").fnInserir(New sa_pdv_Recebimento.basCaixa With {.Empresa = 1, .Numeropdv = 11, .Sequencial = 1, .Turno = 1,
+                                               .Descricao = "DINHEIRO", .Codigotransacao = 1, .Tipotransacao = "1", .Operacao = "D", .Valortransacao = 25, .Data = Now.ToString("yyyyMMdd"), .Hora = "100000", .Operador = "TESTE"})
+        objNota.Itens = New List(Of calnoTec.basNFCEITEM) From {
+            New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 11, .Sequencia = 1, .Codequiv = "000010", .Codmat = "000010", .Descricao = "PARAFUSO", .Unidade = "UN",
+                                           .Qtdunidade = 1, .Quantidade = 2, .Valorunitario = 12.5, .Valortotal = 25, .Valorfinal = 25, .Status = "OK", .CFOP = 5102}}
+        objNota.Tipomovimento = 652
+        objNota.Valorprodutos = 25
+        objNota.Valortotal = 25
+        objNota.contingencia = "NAO"
+        p_objNegocio.fnPersistir(objNota)
+        p_xmlRetorno = p_objNegocio.fnEmitirNFCE(objNota, True, True, "OBRIGADO", "", "", "")
+        Return objNota
+    End Function
+
+    ''' <summary>The text of the first PDF printed since p_dtmInicio that holds p_strMarca.</summary>
+    Private Shared Function fnTextoImpresso(ByVal p_dtmInicio As Date, ByVal p_strMarca As String) As String
+        For i = 1 To 60
+            For Each strPdf In Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio)
+                Dim strTexto As String = Path.GetTempFileName()
+                Process.Start("pdftotext", "-raw """ & strPdf & """ """ & strTexto & """").WaitForExit()
+                If File.ReadAllText(strTexto).Contains(p_strMarca) Then Return File.ReadAllText(strTexto)
+            Next
+            Thread.Sleep(500)
+        Next
+        Return ""
+    End Function
+
+    <Fact>
+    Public Sub Nfce_emitida_autorizada_guardada_e_impressa_no_pdf_e_na_termica()
+        Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
+                Dim dtmInicio As Date = Now.AddSeconds(-1)
+                Dim lngTermica As Long = New FileInfo("/tmp/termica.bin").Length
+                Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+                Config.IN_TipoImpressoraNFCE = enm_TipoImpressoraNFCE.Jato
+                Dim xmlRetorno As XDocument = Nothing
+                Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(objNegocio, xmlRetorno)
+
+                Assert.Equal("00", xmlRetorno.<RETORNO>.<SITUACAO>.Value)
+                Assert.Equal(44, objNota.Chavenfce.Length)
+                Assert.Equal("3", fnValor("Select STATUS From SATBPDV_NFCE Where EMPRESA = 1 And ID = " & objNota.Id & " And NUMEROPDV = 11"))
+                ' The note as authorised, with the item's situation from the product's taxation (CSOSN of the Simples Nacional).
+                Dim xmlGuardado As XDocument = XDocument.Parse(fnValor("Select XMLNFE From TBXMLNFE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+                Dim ns As XNamespace = "http://www.portalfiscal.inf.br/nfe"
+                Assert.Equal(objNota.Chavenfce, xmlGuardado.Descendants(ns + "chNFe").Single.Value)
+                Assert.Equal("102", xmlGuardado.Descendants(ns + "CSOSN").Single.Value)
+                Assert.Equal("102", fnValor("Select CODSITTRIB From TBDOCIT Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+                ' The document posted: its two screws out of stock.
+                Assert.Equal(48.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000010'")))
+                Assert.Contains("PARAFUSO", fnTextoImpresso(dtmInicio, "Protocolo de Autoriza"))
+
+                ' Printed again on the thermal printer.
+                Config.IN_TipoImpressoraNFCE = enm_TipoImpressoraNFCE.TermicaBematech
+                objNegocio.sbImprimir(objNota.Seqdoc, objNota.Numnfce, True, True, False, "", "OBRIGADO", "", "", "VENDEDOR")
+                Thread.Sleep(1000)
+                Dim bytTermica As Byte() = File.ReadAllBytes("/tmp/termica.bin").Skip(CInt(lngTermica)).ToArray
+                Assert.Contains(objNota.Chavenfce, Text.Encoding.ASCII.GetString(bytTermica))
+                Config.IN_TipoImpressoraNFCE = enm_TipoImpressoraNFCE.Jato
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Nfce_cancelada_na_sefaz_cancela_o_documento_e_devolve_o_estoque()
+        Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
+                Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+                Dim dblEstoque As Double = CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000010'"))
+                Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(objNegocio, Nothing)
+
+                Assert.True(objNegocio.fnCancelarNFCESefaz(objNota, "CANCELAMENTO DE TESTE DA NOTA", New Drawing.Bitmap(10, 10), False))
+                Assert.Equal("4", fnValor("Select STATUS From SATBPDV_NFCE Where EMPRESA = 1 And ID = " & objNota.Id & " And NUMEROPDV = 11"))
+                Assert.Equal("2", fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+                Assert.Equal("101", fnValor("Select STTRNFE From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+                Assert.Equal(dblEstoque, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000010'")))
+        End Using
+    End Sub
+
+End Class
