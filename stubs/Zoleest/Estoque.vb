@@ -105,7 +105,11 @@ Public Class Estoque
         Dim strComando As String = "Update TBMAT Set QTDITATU = IsNull(QTDITATU, 0) + @SINAL * (Select Sum(I.QTDMAT) From TBDOCIT I Where I.EMPRESA = @EMPRESA And I.SEQ = @SEQ And I.CODMAT2 = TBMAT.CODITEM)"
         strComando &= " * (Case When (Select Top 1 P.FLGES From TBDOC D Inner Join TBPNF P On P.EMPRESA = D.EMPRESA And P.CODIGO = D.TPMOV Where D.EMPRESA = @EMPRESA And D.SEQ = @SEQ) = '2' Then -1 Else 1 End)"
         strComando &= " Where EMPRESA = @EMPRESA And CODITEM In (Select I.CODMAT2 From TBDOCIT I Where I.EMPRESA = @EMPRESA And I.SEQ = @SEQ)"
-        p_objDados.sbExecutaComando(strComando, dicParametros)
+        Try
+            p_objDados.sbExecutaComando(strComando, dicParametros)
+        Catch ex As ExcecaoBancoDados When ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado
+            ' Lines of items the stock doesn't hold move nothing.
+        End Try
     End Sub
 
     ''' <summary>The fields of the prefix, by the name without it in upper case (cNumNF gives NUMNF).</summary>

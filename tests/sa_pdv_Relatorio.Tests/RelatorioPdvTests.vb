@@ -61,7 +61,7 @@ Public Class RelatorioPdvTests
     ''' Runs p_acao while a timer hands each form that opens meanwhile to p_sbTela (once per form), and accepts the
     ''' print dialog the reports show; returns the type names of the forms seen.
     ''' </summary>
-    Private Shared Function fnNaTela(p_acao As Action, p_sbTela As Action(Of Form)) As List(Of String)
+    Private Shared Function fnNaTela(p_acao As Action, p_sbTela As Action(Of Form), Optional p_sbMensagem As Action(Of Form) = Nothing) As List(Of String)
         Dim lstTelas As New List(Of String)
         Dim lstVistas As New List(Of Form)
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
@@ -70,6 +70,7 @@ Public Class RelatorioPdvTests
                                          If lstVistas.Contains(frmTela) Then Continue For
                                          lstVistas.Add(frmTela)
                                          lstTelas.Add(frmTela.GetType.FullName)
+                                         If p_sbMensagem IsNot Nothing AndAlso frmTela.GetType.Name = "MessageBoxForm" Then p_sbMensagem(frmTela)
                                          If frmTela.AcceptButton IsNot Nothing AndAlso Not frmTela.GetType.FullName.StartsWith("sa_pdv_Relatorio") Then
                                              CType(frmTela.AcceptButton, Button).PerformClick()
                                          Else
@@ -226,6 +227,40 @@ Public Class RelatorioPdvTests
         Assert.Matches("Total Venda bruta: 204,75\s+Total desconto: 4,75", strFaturamento)
         ' By date: the products' value before discount, 144,75 + 60,00.
         Assert.Matches("TOTAL ARRECADADO\s+204,75", fnTextoImpresso(dtmInicio, "FATURAMENTO POR DATA"))
+    End Sub
+
+    <Fact>
+    Public Sub Menu_faturamento_gera_a_nota_da_nfce_selecionada()
+        Dim objDados As New Dados
+        ' The receipt 102's sale document, of client 7 (not the walk-in client), with its item.
+        objDados.sbExecutaComando("Update TBDOC Set CODFC = 7, TIPOFC = '1', TPMOV = 50, NOMEFC = 'CLIENTE SETE', OBS = '' Where EMPRESA = 1 And SEQ = 2", False)
+        objDados.sbExecutaComando("Insert Into TBDOCIT (EMPRESA, SEQ, ITEM, CODMAT, CODMAT2, DSCMAT, QTDMAT, VALUNIT, VALTOTAL, TPMOV) Values (1, 2, 1, 'P1', 'P1', 'PRODUTO', 1, 55.25, 55.25, 50)", False)
+        objDados.sbFazCommit()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+        Dim lstMensagens As New List(Of String)
+
+        fnNaTela(Sub() objNegocio.sbChamaMenu("MNU_FATURAMENTONFCE"),
+                 Sub(frmTela)
+                     Select Case frmTela.GetType.FullName
+                         Case "sa_pdv_Relatorio.frmFiltros"
+                             CType(frmTela.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
+                         Case "sa_pdv_Relatorio.frmFaturamento"
+                             CType(frmTela.Controls.Find("btnPesquisarMovimentos", True).First, Button).PerformClick()
+                             ' The user clicks the receipt 102 and then Nota.
+                             frmTela.GetType.GetMethod("sbCapturar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmTela, {1})
+                             CType(frmTela.Controls.Find("btnNota", True).First, Button).PerformClick()
+                             frmTela.Close()
+                     End Select
+                 End Sub,
+                 Sub(frmMensagem) lstMensagens.Add(CStr(frmMensagem.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(frmMensagem))))
+
+        ' The note's document: the receipt's item, no taxes (the ICMS was collected through the NFC-e), tied to the receipt's document.
+        Dim dtrNota As DataRow = objDados.fnExecutaComando("Select SEQ, CODFC, VALICMS From TBDOC Where EMPRESA = 1 And SEQRELACIONADO = 2").Tables(0).Rows(0)
+        Assert.Equal(7, CInt(dtrNota("CODFC")))
+        Assert.Equal(0.0, CDbl(dtrNota("VALICMS")))
+        Assert.Equal("102", objDados.fnExecutaComando("Select CODSITTRIB From TBDOCIT Where EMPRESA = 1 And SEQ = " & dtrNota("SEQ").ToString).Tables(0).Rows(0)(0).ToString.Trim)
+        Assert.Contains("Documento " & dtrNota("SEQ").ToString & " gerado com sucesso.", lstMensagens)
     End Sub
 
 End Class
