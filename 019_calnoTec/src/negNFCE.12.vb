@@ -16,6 +16,12 @@ Partial Public Class negNFCE
                                     ByVal p_objNFCE As basNFCEExtendida,
                                     ByVal p_strObservacao As String) As XDocument
         Try
+            ' The document's NF-e record stands from the first attempt, with no key yet, so that a note kept in
+            ' contingency or refused can be queried, voided or cancelled later; the authorisation fills it in.
+            If p_objDocumento.NotaFiscalEletronica Is Nothing Then
+                p_objDocumento.NotaFiscalEletronica = fnAtualizaTBDOCNFE(p_objDocumento, "", "", "0", 0, sa_glo_FuncoesGlobais.Globais.fnConverterData(Now),
+                                                                         sa_glo_FuncoesGlobais.Globais.fnConverterHora(Now), "", 0, "")
+            End If
             If p_blnContingencia Then
                 Return New XDocument(<RETORNO>
                                          <DADOS>
