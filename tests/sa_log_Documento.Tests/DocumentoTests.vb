@@ -82,4 +82,169 @@ Public Class DocumentoTests
         Assert.Equal(1, CInt(fnValor("Select Count(*) From TBDOCNE Where EMPRESA = 1 And SEQ = 910")))
     End Sub
 
+    <Fact>
+    Public Sub Documento_lancado_pelo_componente_de_estoque_baixa_o_estoque_e_cancelado_devolve()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES) Values (1, 520, '2')", False)
+        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, QTDITATU) Values (1, 'M1', 10)", False)
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+
+        Dim objDocumento As New basDocumentoExtendido With {.Empresa = 1, .Tpmov = 520, .Numnf = 33, .Serienf = "1", .Tipofc = "C", .Codfc = 1,
+                                                            .Status = "4", .Dtemdoc = "20261215", .Valtotnota = 30, .Valtotprod = 30, .Valicms = 5.4}
+        objDocumento.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 1, .Codmat = "M1", .Codmat2 = "M1", .Dscmat = "MATERIAL 1", .Qtdmat = 3,
+                                                          .Valunit = 10, .Valtotal = 30, .Tpmov = 520, .Codsittrib = "000", .Id_trib = 7})
+        Dim objNegocio As New negDocumento(1, "TESTE")
+        Dim intSeq As Integer = objNegocio.fnInsereDoc(objDocumento)
+        Assert.NotEqual(0, intSeq)
+        Assert.Equal(5.4, CDbl(fnValor("Select VALICMS From TBDOC Where EMPRESA = 1 And SEQ = " & intSeq)))
+        Assert.Equal(7, CInt(fnValor("Select ID_TRIB From TBDOCIT Where EMPRESA = 1 And SEQ = " & intSeq)))
+        Assert.Equal(7.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = 'M1'")))
+
+        Assert.True(objNegocio.fnCancelarDoc(intSeq))
+        Assert.Equal("2", CStr(fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & intSeq)).Trim)
+        Assert.Equal(10.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = 'M1'")))
+        ' A document cancelled already is refused.
+        Assert.False(objNegocio.fnCancelarDoc(intSeq))
+    End Sub
+
+    ''' <summary>Devolução de saída (a tela do menu MNUDOC_DEVOLUCAOSAI): a venda achada pelo documento traz os seus dois
+    ''' itens; todos vão para a devolução com o CFOP de devolução, e a confirmação grava o documento de devolução ligado à
+    ''' venda, para o fornecedor do CPF do cliente.</summary>
+    <Fact>
+    Public Sub Venda_devolvida_pela_tela_com_os_seus_itens()
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, UF, CGCCPF) Values (1, 10, 'F', 'CLIENTE DE TESTE', 'SP', '12345678909')", False)
+        objDados.sbExecutaComando("Insert Into TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF, UF) Values (1, 30, 'CLIENTE DE TESTE', '12345678909', 'SP')", False)
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 600, '2', '1', '1', 'NAO')", False)
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 610, '2', '1', '1', 'SIM')", False)
+        objDados.sbExecutaComando("Insert Into TBNOP (EMPRESA, CODIGO, DESCRICAO) Values (1, '5202', 'DEVOLUCAO DE COMPRA')", False)
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+        Dim objVenda As New basDocumentoExtendido With {.Empresa = 1, .Tpmov = 600, .Numnf = "2001", .Serienf = "1", .Tipofc = "1", .Codfc = 10, .Uf = "SP",
+                                                        .Status = "4", .Dtemdoc = Format(Now, "yyyyMMdd"), .Valtotnota = 50, .Valtotprod = 50, .Natoper = 5102}
+        objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 1, .Codmat = "000001", .Codmat2 = "000001", .Dscmat = "PARAFUSO", .Qtdmat = 3, .Valunit = 10, .Valtotal = 30, .Tpmov = 600, .Natoper = 5102})
+        objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 2, .Codmat = "000002", .Codmat2 = "000002", .Dscmat = "PORCA", .Qtdmat = 4, .Valunit = 5, .Valtotal = 20, .Tpmov = 600, .Natoper = 5102})
+        Dim intVenda As Integer = New negDocumento(1, "TESTE").fnInsereDoc(objVenda)
+
+        Dim intPasso As Integer = 0
+        Dim intItensAchados As Integer = -1
+        Dim strSucesso As String = ""
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     Dim frmTela As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+                                     If frmTela Is Nothing OrElse frmTela.Tag IsNot Nothing Then Return
+                                     Dim lstBotoes As List(Of Button) = frmTela.Controls.OfType(Of Button).ToList
+                                     If TypeOf frmTela Is frmDevolucao Then
+                                         intPasso += 1
+                                         Select Case intPasso
+                                             Case 1
+                                                 frmTela.Controls.Find("txtSEQ", True)(0).Text = CStr(intVenda)
+                                                 frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnPesquisar", True)(0), Button).PerformClick))
+                                             Case 2
+                                                 intItensAchados = CType(frmTela.Controls.Find("grdItens", True)(0), DataGridView).Rows.Count
+                                                 frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnSelecionarTodosItens", True)(0), Button).PerformClick))
+                                             Case 3
+                                                 frmTela.Controls.Find("txtTpMovDevolucao", True)(0).Text = "610"
+                                                 frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnConfirmar", True)(0), Button).PerformClick))
+                                             Case Else
+                                                 frmTela.Close()
+                                         End Select
+                                     ElseIf frmTela.Controls.OfType(Of TextBox).Any Then
+                                         ' A pergunta do CFOP (sbMsgPrompt).
+                                         frmTela.Tag = "visto"
+                                         frmTela.Controls.OfType(Of TextBox).First.Text = "5202"
+                                         frmTela.DialogResult = DialogResult.OK
+                                     ElseIf lstBotoes.Count > 0 Then
+                                         ' Caixas de mensagem: repete o CFOP para os outros itens e não põe observação.
+                                         frmTela.Tag = "visto"
+                                         Dim strTexto As String = String.Join(" ", frmTela.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                                                                 Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(frmTela))))
+                                         If strTexto.Contains("sucesso") Then strSucesso = strTexto
+                                         Dim btnResposta As Button = lstBotoes.FirstOrDefault(Function(b) b.Text = If(strTexto.Contains("repetir"), "Yes", "No"))
+                                         If btnResposta Is Nothing Then btnResposta = lstBotoes.First
+                                         btnResposta.PerformClick()
+                                     End If
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negDocumento.sbAbreTelaDevolucao(1, "TESTE", False)
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Assert.Equal(2, intItensAchados)
+        Assert.Contains("Devolução realizada com sucesso", strSucesso)
+        Dim objDevolucao As DataRow = New Dados().fnExecutaComando("Select SEQ, TPMOV, TIPOFC, CODFC From TBDOC Where EMPRESA = 1 And SEQRELACIONADO = " & intVenda).Tables(0).Rows(0)
+        Assert.Equal("610|0|30", CInt(objDevolucao("TPMOV")) & "|" & CStr(objDevolucao("TIPOFC")).Trim & "|" & CInt(objDevolucao("CODFC")))
+        Assert.Equal({"1|000001|3|5202|" & intVenda, "2|000002|4|5202|" & intVenda},
+                     New Dados().fnExecutaComando("Select ITEM, CODMAT, QTDMAT, NATOPER, ITEMRELACIONADO From TBDOCIT Where EMPRESA = 1 And SEQ = " & CInt(objDevolucao("SEQ")) & " Order By ITEM").Tables(0).Rows.Cast(Of DataRow).
+                         Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) CStr(v).Trim))).ToArray)
+    End Sub
+
+    ''' <summary>Relatório ELTARIO (sell-out) impresso pela sua tela: as quantidades e os valores das vendas saem como foram
+    ''' vendidos (2 e 3 unidades, 100,00 e 90,00), não divididos por mil e por cem a mais.</summary>
+    <Fact>
+    Public Sub Relatorio_sellout_impresso_com_as_quantidades_e_valores_vendidos()
+        Dim strHoje As String = Format(Now, "yyyyMMdd")
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, CGCCPF, CEP) Values (1, 40, 'J', 'LOJA DO SELLOUT', '11222333000181', '01001-000')", False)
+        objDados.sbExecutaComando("Insert Into TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF) Values (1, 41, 'FABRICANTE', '44555666000199')", False)
+        objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 42, 'VENDEDOR SELLOUT')", False)
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, RECEMISS, TIPODOC, DEVOLUCAO) Values (1, 620, '2', '0', '1', 'NAO')", False)
+        For Each strItem As String In {"'000021', 'TINTA', 2, 100", "'000022', 'PINCEL', 3, 90"}
+            Dim strValores() As String = strItem.Split(","c)
+            objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, GRPITEM, ULTCFORN) Values (1, " & strValores(0) & ", " & strValores(1) & ", '01', 41)", False)
+        Next
+        objDados.sbExecutaComando("Insert Into TBDOC (EMPRESA, SEQ, TPMOV, NUMNF, SERIENF, TIPOFC, CODFC, VENDEDOR, DTEMDOC, DTESDOC, STATUS) Values (1, 700, 620, '5001', '1', '1', 40, 42, '20261201', '" & strHoje & "', '4')", False)
+        objDados.sbExecutaComando("Insert Into TBDOCIT (EMPRESA, SEQ, ITEM, CODMAT, CODMAT2, QTDUND, QTDMAT, VALTOTAL, NATOPER) Values (1, 700, 1, '7891000000021', '000021', 1, 2, 100, 5102)", False)
+        objDados.sbExecutaComando("Insert Into TBDOCIT (EMPRESA, SEQ, ITEM, CODMAT, CODMAT2, QTDUND, QTDMAT, VALTOTAL, NATOPER) Values (1, 700, 2, '7891000000022', '000022', 1, 3, 90, 5102)", False)
+        objDados.sbFechaBanco()
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+        Dim lstMensagens As New List(Of String)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     Dim frmTela As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+                                     If frmTela Is Nothing OrElse frmTela.Tag IsNot Nothing Then Return
+                                     If TypeOf frmTela Is frmRelatorioEltario Then
+                                         frmTela.Tag = "visto"
+                                         frmTela.BeginInvoke(New Action(Sub()
+                                                                            CType(frmTela.Controls.Find("btnImprimir", True)(0), Button).PerformClick()
+                                                                            frmTela.Close()
+                                                                        End Sub))
+                                     ElseIf frmTela.AcceptButton IsNot Nothing Then
+                                         ' O diálogo de impressão: a impressora padrão é a PDF.
+                                         frmTela.Tag = "visto"
+                                         frmTela.BeginInvoke(New Action(AddressOf frmTela.AcceptButton.PerformClick))
+                                     ElseIf frmTela.GetType.Name.Contains("MessageBox") Then
+                                         lstMensagens.Add(String.Join(" ", frmTela.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                                                                             Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(frmTela)))))
+                                         frmTela.Close()
+                                     End If
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negDocumento.sbAbreTelaRelatorioEltario(1, "TESTE")
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Dim strTexto As String = Nothing
+        For i = 1 To 120
+            Threading.Thread.Sleep(500)
+            strTexto = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
+                Select(Function(f)
+                           Dim strSaida As String = Path.GetTempFileName()
+                           Process.Start("pdftotext", "-layout """ & f & """ """ & strSaida & """").WaitForExit()
+                           Return File.ReadAllText(strSaida)
+                       End Function).FirstOrDefault(Function(t) t.Contains("7891000000021"))
+            If strTexto IsNot Nothing OrElse lstMensagens.Count > 0 Then Exit For
+        Next
+        Assert.Empty(lstMensagens)
+        Assert.NotNull(strTexto)
+        Dim lstLinhas As List(Of String) = strTexto.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).ToList
+        Assert.Matches("7891000000021.*\b2,00\b.*\b100,00\b", lstLinhas.First(Function(l) l.Contains("7891000000021")))
+        Assert.Matches("7891000000022.*\b3,00\b.*\b90,00\b", lstLinhas.First(Function(l) l.Contains("7891000000022")))
+    End Sub
+
 End Class

@@ -28,7 +28,7 @@ Public Class RelatorioPdvTests
         objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, NFEMISS) Values (1, '50', '65')", False)
         objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME, DEPTO) Values (1, 5, 'VENDEDOR CINCO', '')", False)
         ' Receipts: (id, PDV, NFC-e, status, cash id, seller, total, discount); status 3 authorised, 4 cancelled, 9 returned.
-        For Each objNota In {New Object() {1, 1, "101", 3, 10, 5, 144.75, 0}, New Object() {2, 2, "102", 3, 11, 0, 55.25, 4.75},
+        For Each objNota In {New Object() {1, 1, "101", 3, 10, 5, 144.75, 0}, New Object() {2, 2, "102", 3, 10, 0, 55.25, 4.75},
                              New Object() {3, 1, "103", 4, 12, 5, 999, 0}, New Object() {4, 1, "104", 9, 13, 5, 20, 0}}
             objDados.sbExecutaComando("Insert Into SATBPDV_NFCE (EMPRESA, ID, NUMEROPDV, NUMNFCE, TURNO, DATA, HORA, DATAINICIO, HORAINICIO, STATUS, ID_CAIXA, VENDEDOR, TIPOMOVIMENTO, " &
                                       "VALORPRODUTOS, VALORTOTAL, VALORDESCONTO, VALORACRESCIMO, SEQDOC, SERIENFCE, CHAVENFCE, CLIENTE, CARTAOFIDELIDADE, CARTAODESCONTO, OPERADOR, STATUSVERTIS, STATUSCALCES) " &
@@ -42,9 +42,9 @@ Public Class RelatorioPdvTests
                                           New Dictionary(Of String, Object) From {{"@ID", objNota(0)}, {"@PDV", objNota(1)}, {"@SEQ", intItem}})
             Next
         Next
-        ' Their payments: (cash id, PDV, type, description, value, instalments, NSU, operation, transaction code).
+        ' Their payments (each terminal numbers its cash movements: PDV 1 and 2 both have a 10): (cash id, PDV, type, description, value, instalments, NSU, operation, transaction code).
         For Each objPagamento In {New Object() {10, 1, "1", "DINHEIRO", 155.25, 0, "", "D", 1}, New Object() {10, 1, "3", "TROCO", 10.5, 0, "", "C", 3},
-                                  New Object() {11, 2, "4", "CARTAO CREDITO", 55.25, 2, "123456", "D", 4}, New Object() {12, 1, "1", "DINHEIRO", 999, 0, "", "D", 1},
+                                  New Object() {10, 2, "4", "CARTAO CREDITO", 55.25, 2, "123456", "D", 4}, New Object() {12, 1, "1", "DINHEIRO", 999, 0, "", "D", 1},
                                   New Object() {13, 1, "1", "DINHEIRO", 20, 0, "", "D", 1}, New Object() {14, 1, "1", "SANGRIA", 30.4, 0, "", "C", 900}}
             objDados.sbExecutaComando("Insert Into SATBPDV_CAIXA (EMPRESA, ID, NUMEROPDV, SEQUENCIAL, TURNO, DATA, HORA, TIPOTRANSACAO, DESCRICAO, VALORTRANSACAO, QTDPARCELAS, NSU, NUMEROCHEQUE, OPERACAO, CODIGOTRANSACAO, " &
                                       "CODIGOADM, CODIGOPLANO, EMPRESADEVOLUCAO, NUMEROPDVDEVOLUCAO, NUMERODEVOLUCAO, REDECARTAO, TIPOTRANSACAOCARTAO, TIPOFINANCIAMENTO, BANCO, AGENCIA, CONTA, DATACHEQUE, ORDEMDEFRETE, OPERADOR, STATUSCALCES, STATUSVERTIS) " &
@@ -61,7 +61,7 @@ Public Class RelatorioPdvTests
     ''' Runs p_acao while a timer hands each form that opens meanwhile to p_sbTela (once per form), and accepts the
     ''' print dialog the reports show; returns the type names of the forms seen.
     ''' </summary>
-    Private Shared Function fnNaTela(p_acao As Action, p_sbTela As Action(Of Form)) As List(Of String)
+    Private Shared Function fnNaTela(p_acao As Action, p_sbTela As Action(Of Form), Optional p_sbMensagem As Action(Of Form) = Nothing) As List(Of String)
         Dim lstTelas As New List(Of String)
         Dim lstVistas As New List(Of Form)
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
@@ -70,6 +70,7 @@ Public Class RelatorioPdvTests
                                          If lstVistas.Contains(frmTela) Then Continue For
                                          lstVistas.Add(frmTela)
                                          lstTelas.Add(frmTela.GetType.FullName)
+                                         If p_sbMensagem IsNot Nothing AndAlso frmTela.GetType.Name = "MessageBoxForm" Then p_sbMensagem(frmTela)
                                          If frmTela.AcceptButton IsNot Nothing AndAlso Not frmTela.GetType.FullName.StartsWith("sa_pdv_Relatorio") Then
                                              CType(frmTela.AcceptButton, Button).PerformClick()
                                          Else
@@ -226,6 +227,40 @@ Public Class RelatorioPdvTests
         Assert.Matches("Total Venda bruta: 204,75\s+Total desconto: 4,75", strFaturamento)
         ' By date: the products' value before discount, 144,75 + 60,00.
         Assert.Matches("TOTAL ARRECADADO\s+204,75", fnTextoImpresso(dtmInicio, "FATURAMENTO POR DATA"))
+    End Sub
+
+    <Fact>
+    Public Sub Menu_faturamento_gera_a_nota_da_nfce_selecionada()
+        Dim objDados As New Dados
+        ' The receipt 102's sale document, of client 7 (not the walk-in client), with its item.
+        objDados.sbExecutaComando("Update TBDOC Set CODFC = 7, TIPOFC = '1', TPMOV = 50, NOMEFC = 'CLIENTE SETE', OBS = '' Where EMPRESA = 1 And SEQ = 2", False)
+        objDados.sbExecutaComando("Insert Into TBDOCIT (EMPRESA, SEQ, ITEM, CODMAT, CODMAT2, DSCMAT, QTDMAT, VALUNIT, VALTOTAL, TPMOV) Values (1, 2, 1, 'P1', 'P1', 'PRODUTO', 1, 55.25, 55.25, 50)", False)
+        objDados.sbFazCommit()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+        Dim lstMensagens As New List(Of String)
+
+        fnNaTela(Sub() objNegocio.sbChamaMenu("MNU_FATURAMENTONFCE"),
+                 Sub(frmTela)
+                     Select Case frmTela.GetType.FullName
+                         Case "sa_pdv_Relatorio.frmFiltros"
+                             CType(frmTela.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
+                         Case "sa_pdv_Relatorio.frmFaturamento"
+                             CType(frmTela.Controls.Find("btnPesquisarMovimentos", True).First, Button).PerformClick()
+                             ' The user clicks the receipt 102 and then Nota.
+                             frmTela.GetType.GetMethod("sbCapturar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmTela, {1})
+                             CType(frmTela.Controls.Find("btnNota", True).First, Button).PerformClick()
+                             frmTela.Close()
+                     End Select
+                 End Sub,
+                 Sub(frmMensagem) lstMensagens.Add(CStr(frmMensagem.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(frmMensagem))))
+
+        ' The note's document: the receipt's item, no taxes (the ICMS was collected through the NFC-e), tied to the receipt's document.
+        Dim dtrNota As DataRow = objDados.fnExecutaComando("Select SEQ, CODFC, VALICMS From TBDOC Where EMPRESA = 1 And SEQRELACIONADO = 2").Tables(0).Rows(0)
+        Assert.Equal(7, CInt(dtrNota("CODFC")))
+        Assert.Equal(0.0, CDbl(dtrNota("VALICMS")))
+        Assert.Equal("102", objDados.fnExecutaComando("Select CODSITTRIB From TBDOCIT Where EMPRESA = 1 And SEQ = " & dtrNota("SEQ").ToString).Tables(0).Rows(0)(0).ToString.Trim)
+        Assert.Contains("Documento " & dtrNota("SEQ").ToString & " gerado com sucesso.", lstMensagens)
     End Sub
 
 End Class
