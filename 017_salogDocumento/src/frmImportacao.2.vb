@@ -15,7 +15,7 @@ Partial Public Class frmImportacao
             ' Esta chamada é exigida pelo Windows Form Designer.
             InitializeComponent()
 
-            objDocumento = New basDocumentoTela() With {.Itens = New List(Of basItemDocumento)}
+            objDocumento = New basDocumentoTela() With {.Itens = New List(Of basItemDocumento), .Dtemdoc = Now}
             objItem = New basItemDocumentoTela()
 
             objNegDocumento = New negDocumento(p_intEmpresa, p_strUsuario)
