@@ -159,13 +159,14 @@ Partial Friend Class frmManutencao
         Try
             ' Mask literals are stripped and the rest trimmed, so an empty mask like "   .   .   -
             ' " counts as blank and starts no lookup.
-            If Not blnConsultandoCPFCNPJ And Not String.IsNullOrEmpty(txtCPFCNPJ.Text.Replace(".", "").Replace("/", "").Replace("-", "").Trim()) Then
+            Dim strCPFCNPJ As String = txtCPFCNPJ.Text.Replace(".", "").Replace("/", "").Replace("-", "").Trim()
+            If Not blnConsultandoCPFCNPJ And Not String.IsNullOrEmpty(strCPFCNPJ) Then
                 ' Set before the lookup so the dialogs it may show cannot start it again. It stays
                 ' True until focus enters a field that resets it, so the same number is looked up
                 ' only once per visit.
                 blnConsultandoCPFCNPJ = True
 
-                Dim objClienteConsulta As basCliente = objNegocio.fnConsultaCPFCNPJ(txtCPFCNPJ.Text.Trim(), objClienteCAD, objClienteCB)
+                Dim objClienteConsulta As basCliente = objNegocio.fnConsultaCPFCNPJ(strCPFCNPJ, objClienteCAD, objClienteCB)
                 If objClienteConsulta IsNot Nothing Then
                     ' A record with Codcliente 0 exists as a supplier only. Answering No leaves
                     ' the screen and the current record untouched.

@@ -120,6 +120,7 @@ Public Class negClienteTests
                              Sub(fnControle)
                                  CType(fnControle("cmbPessoa"), ComboBox).SelectedIndex = 1
                                  fnControle("txtRazSocial").Text = p_strRazsocial
+                                 fnControle("txtCPFCNPJ").Focus()
                                  fnControle("txtCPFCNPJ").Text = p_strCNPJ
                                  fnControle("txtCEP").Text = "01001000"
                                  fnControle("txtLogradouro").Text = "PRACA DA SE"
@@ -153,6 +154,15 @@ Public Class negClienteTests
         Assert.Equal("Outros", New negCliente(1, "ADMIN").fnRetornarTipoTelefone(CInt(objCliente.Tipo1)))
         ' A new client is saved as an inclusion, dated today.
         Assert.Equal(sa_glo_FuncoesGlobais.Globais.fnConverterData(Now.Date), objCliente.DtIncCli.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub CNPJ_digitado_carrega_o_cliente_gravado()
+        Config.IN_CodEmpresa = 1
+        Assert.Contains("Sucesso", fnDigitaCliente("22111333000120", "QUITANDA DO BAIRRO"))
+        ' Typed again on a new screen, the CNPJ loads the stored client as its box is left, and the save changes it.
+        Assert.Contains("Sucesso", fnDigitaCliente("22111333000120", "QUITANDA REPETIDA"))
+        Assert.Equal("QUITANDA DO BAIRRO", New negCliente(1, "ADMIN").fnConsultaCPFCNPJ(1, "22111333000120").Single.Razsocial.Trim)
     End Sub
 
     <Fact>
