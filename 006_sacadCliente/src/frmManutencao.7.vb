@@ -158,9 +158,10 @@ Partial Friend Class frmManutencao
     Private Sub txtCPFCNPJ_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCPFCNPJ.LostFocus
         Try
             ' Mask literals are stripped and the rest trimmed, so an empty mask like "   .   .   -
-            ' " counts as blank and starts no lookup.
+            ' " counts as blank and starts no lookup. The number the record already holds (as the
+            ' save's wait message takes the focus) starts none either.
             Dim strCPFCNPJ As String = txtCPFCNPJ.Text.Replace(".", "").Replace("/", "").Replace("-", "").Trim()
-            If Not blnConsultandoCPFCNPJ And Not String.IsNullOrEmpty(strCPFCNPJ) Then
+            If Not blnConsultandoCPFCNPJ And Not String.IsNullOrEmpty(strCPFCNPJ) And (objCliente Is Nothing OrElse strCPFCNPJ <> Trim(objCliente.Cgccpf)) Then
                 ' Set before the lookup so the dialogs it may show cannot start it again. It stays
                 ' True until focus enters a field that resets it, so the same number is looked up
                 ' only once per visit.

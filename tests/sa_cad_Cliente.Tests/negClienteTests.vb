@@ -83,8 +83,9 @@ Public Class negClienteTests
     ''' <summary>
     ''' Opens the maintenance screen with p_sbAbre, lets p_sbPreenche fill it (by control name) and saves; answers each
     ''' message and returns its title, marked " (Aguarde)" when the wait message is still on screen with it.
+    ''' With p_blnCtrlS the save is Ctrl+S pressed where the focus stands, else a click on Salvar.
     ''' </summary>
-    Private Shared Function fnSalvaNaTela(ByVal p_sbAbre As Action, ByVal p_sbPreenche As Action(Of Func(Of String, Control))) As List(Of String)
+    Private Shared Function fnSalvaNaTela(ByVal p_sbAbre As Action, ByVal p_sbPreenche As Action(Of Func(Of String, Control)), Optional ByVal p_blnCtrlS As Boolean = False) As List(Of String)
         Dim lstMensagens As New List(Of String)
         Dim blnSalvou As Boolean = False
         Dim tmrTela As New Timer With {.Interval = 700}
@@ -97,6 +98,10 @@ Public Class negClienteTests
                                              ' Clicked as a user does: the focus goes to the button first.
                                              Dim btnSalvar As Button = CType(frmTela.Controls.Find("btnSalvar", True).First, Button)
                                              frmTela.BeginInvoke(Sub()
+                                                                     If p_blnCtrlS Then
+                                                                         frmManutencao.GetType.GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmManutencao, {New KeyEventArgs(Keys.Control Or Keys.S)})
+                                                                         Return
+                                                                     End If
                                                                      btnSalvar.Focus()
                                                                      btnSalvar.PerformClick()
                                                                  End Sub)
@@ -115,7 +120,7 @@ Public Class negClienteTests
     End Function
 
     ''' <summary>The user fills a company client on the screen the menu opens and saves it.</summary>
-    Private Shared Function fnDigitaCliente(ByVal p_strCNPJ As String, ByVal p_strRazsocial As String) As List(Of String)
+    Private Shared Function fnDigitaCliente(ByVal p_strCNPJ As String, ByVal p_strRazsocial As String, Optional ByVal p_blnCtrlS As Boolean = False) As List(Of String)
         Return fnSalvaNaTela(Sub() negCliente.sbChamarTelaManutencao(1, "ADMIN"),
                              Sub(fnControle)
                                  CType(fnControle("cmbPessoa"), ComboBox).SelectedIndex = 1
@@ -133,7 +138,7 @@ Public Class negClienteTests
                                      Dim cmbLista As ComboBox = CType(fnControle(strCombo), ComboBox)
                                      cmbLista.SelectedIndex = cmbLista.Items.Count - 1
                                  Next
-                             End Sub)
+                             End Sub, p_blnCtrlS)
     End Function
 
     <Fact>
@@ -163,6 +168,15 @@ Public Class negClienteTests
         ' Typed again on a new screen, the CNPJ loads the stored client as its box is left, and the save changes it.
         Assert.Contains("Sucesso", fnDigitaCliente("22111333000120", "QUITANDA REPETIDA"))
         Assert.Equal("QUITANDA DO BAIRRO", New negCliente(1, "ADMIN").fnConsultaCPFCNPJ(1, "22111333000120").Single.Razsocial.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub Salvar_por_CtrlS_no_CNPJ_grava_a_cobranca()
+        Config.IN_CodEmpresa = 1
+        ' The save's wait message takes the focus from the CNPJ box mid-save.
+        Assert.Contains("Sucesso", fnDigitaCliente("77334455000178", "SACOLAO DO POVO", True))
+        Dim objCliente As basCliente = New negCliente(1, "ADMIN").fnConsultaCPFCNPJ(1, "77334455000178").Single
+        Assert.Single(New negClienteCB(1, "ADMIN").fnConsulta01(1, objCliente.Codcliente))
     End Sub
 
     <Fact>
