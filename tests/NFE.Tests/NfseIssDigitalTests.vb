@@ -12,7 +12,7 @@ Public Class NfseIssDigitalTests
     End Sub
 
     ''' <summary>One RPS of the company (CNPJ 11222333000181) as FrmNFSE's fnEnviar writes it.</summary>
-    Private Shared Function fnEntrada() As XDocument
+    Friend Shared Function fnEntrada() As XDocument
         Dim xmlEndereco As XElement = <Endereco><Endereco>RUA GRANDE</Endereco><Numero>10</Numero><Complemento/><Bairro>CENTRO</Bairro><Cidade>SAO LUIS</Cidade>
                                           <CodCidade>2111300</CodCidade><CodSIAFI>0921</CodSIAFI><Estado>MA</Estado><Cep>65010000</Cep></Endereco>
         Return New XDocument(
