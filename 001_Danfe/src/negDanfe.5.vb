@@ -1360,7 +1360,7 @@ Partial Public Class negDanfe
                 '-
                 '- Adiciona tag original e o retorno
                 xmlRetorno.Elements("RETORNO").Elements("DADOS").Elements("XMLNFE").First.
-                    Add(xmlReturn.Elements("RETORNO").Elements("XMLENVIO"), xmlReturn.Elements("RETORNO").Elements("RETORNOSEFAZ"))
+                    Add(xmlReturn.Elements("RETORNO").Elements("XMLENVIO").Elements, xmlReturn.Elements("RETORNO").Elements("RETORNOSEFAZ"))
 
             End If
 
@@ -1368,7 +1368,7 @@ Partial Public Class negDanfe
             '- Devolve retorno
             xmlRetorno.Elements("RETORNO").Elements("SITUACAO").First.Value = xmlReturn.Elements("RETORNO").Elements("SITUACAO").First.Value
 
-            ' SITUACAO and MENSAGEM are copied whatever the outcome. XMLNFE receives the XMLENVIO
+            ' SITUACAO and MENSAGEM are copied whatever the outcome. XMLNFE receives what XMLENVIO holds
             ' and RETORNOSEFAZ copies only when SITUACAO is "00". The response must contain RETORNO with SITUACAO and
             ' MENSAGEM, otherwise First throws InvalidOperationException.
             xmlRetorno.Elements("RETORNO").Elements("MENSAGEM").First.Value = xmlReturn.Elements("RETORNO").Elements("MENSAGEM").First.Value

@@ -156,11 +156,11 @@ Partial Public Class negNFCE
                     Dim l_XmlNFE As New System.Xml.Linq.XDocument(
                                     l_xmlRetorno.<RETORNO>.<XMLENVIO>.Elements)
 
-                    ' The folder sits at the root of the drive that holds Windows, such as
+                    ' The folder sits at the root of the drive the program starts from, such as
                     ' "C:\" plus the subfolder. CreateDirectory also creates the parent folder
                     ' when it is missing.
-                    If Not System.IO.Directory.Exists(String.Concat(System.IO.Path.GetPathRoot(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Windows)), "Elroro\Nfe")) Then
-                        System.IO.Directory.CreateDirectory(String.Concat(System.IO.Path.GetPathRoot(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Windows)), "Elroro\Nfe"))
+                    If Not System.IO.Directory.Exists(String.Concat(System.IO.Path.GetPathRoot(System.Windows.Forms.Application.StartupPath), "Elroro\Nfe")) Then
+                        System.IO.Directory.CreateDirectory(String.Concat(System.IO.Path.GetPathRoot(System.Windows.Forms.Application.StartupPath), "Elroro\Nfe"))
                     End If
 
                     ' The file name joins its parts with no separators: user, timestamp,
@@ -168,11 +168,11 @@ Partial Public Class negNFCE
                     ' number 1234 and series 1 give
                     ' "xmlinutilizacao_op1<yyyyMMdd_HHmmss>51212341.xml". Two voidings with
                     ' the same values in the same second overwrite each other.
-                    l_XmlNFE.Save(String.Concat(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)), "Elroro\Nfe\xmlinutilizacao_", Configuracao.Config.Usuario, DateTime.Now.ToString("yyyyMMdd_HHmmss"), CStr(p_lngSeq), p_strNumeracao, p_strSerieNFCE, ".xml"))
+                    l_XmlNFE.Save(String.Concat(Path.GetPathRoot(System.Windows.Forms.Application.StartupPath), "Elroro\Nfe\xmlinutilizacao_", Configuracao.Config.Usuario, DateTime.Now.ToString("yyyyMMdd_HHmmss"), CStr(p_lngSeq), p_strNumeracao, p_strSerieNFCE, ".xml"))
                     ' Now is read again here, so the response file's timestamp can be one
                     ' second later than the request file's. Any code that pairs the two files
                     ' should not rely on equal timestamps.
-                    l_xmlRetorno.Save(String.Concat(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)), "Elroro\Nfe\xmlretorno", Configuracao.Config.Usuario, DateTime.Now.ToString("yyyyMMdd_HHmmss"), CStr(p_lngSeq), p_strNumeracao, p_strSerieNFCE, ".xml"))
+                    l_xmlRetorno.Save(String.Concat(Path.GetPathRoot(System.Windows.Forms.Application.StartupPath), "Elroro\Nfe\xmlretorno", Configuracao.Config.Usuario, DateTime.Now.ToString("yyyyMMdd_HHmmss"), CStr(p_lngSeq), p_strNumeracao, p_strSerieNFCE, ".xml"))
 
 
                     'definindo a mensagem de retorno

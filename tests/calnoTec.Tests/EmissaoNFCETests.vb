@@ -127,4 +127,28 @@ Public Class EmissaoNFCETests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Numeracao_inutilizada_cancela_o_documento()
+        Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
+                Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+                Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(objNegocio, Nothing)
+
+                Assert.True(objNegocio.fnCancelarDocumento(objNota.Seqdoc, objNota.Numnfce, objNota.Serienfce))
+                Assert.Equal("2", fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+                Assert.Equal("102", fnValor("Select STTRCANINU From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Protocolo_da_nfce_recuperado_pelo_danfe()
+        Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
+                Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(New calnoTec.negNFCE(1, "TESTE"), Nothing)
+                Dim objDocumento = New sa_log_Documento.negDocumento(1, "TESTE").fnConsultaDocumentoCompleto(1, objNota.Seqdoc)
+
+                Dim xmlRetorno As XDocument = New Danfe.negDanfe(1, "TESTE").fnConsultaProtocoloNCFe(objDocumento)
+                Assert.Equal("00", xmlRetorno.<RETORNO>.<SITUACAO>.Value)
+                Assert.Equal("4", fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+        End Using
+    End Sub
+
 End Class
