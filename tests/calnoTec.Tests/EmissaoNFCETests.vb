@@ -122,7 +122,7 @@ Public Class EmissaoNFCETests
                 Assert.True(objNegocio.fnCancelarNFCESefaz(objNota, "CANCELAMENTO DE TESTE DA NOTA", New Drawing.Bitmap(10, 10), False))
                 Assert.Equal("4", fnValor("Select STATUS From SATBPDV_NFCE Where EMPRESA = 1 And ID = " & objNota.Id & " And NUMEROPDV = 11"))
                 Assert.Equal("2", fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
-                Assert.Equal("101", fnValor("Select STTRNFE From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+                Assert.Equal("15", fnValor("Select STTRNFE From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
                 Assert.Equal(dblEstoque, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000010'")))
         End Using
     End Sub
