@@ -52,8 +52,11 @@ Public Class EmissaoNFCETests
     ''' <summary>A sale of two screws at 12,50 paid in cash on terminal 11, issued as an NFC-e and its receipt printed.</summary>
     Private Shared Function fnEmitir(ByVal p_objNegocio As calnoTec.negNFCE, ByRef p_xmlRetorno As XDocument) As calnoTec.basNFCEExtendida
         Dim objNota As calnoTec.basNFCEExtendida = p_objNegocio.fnIniciaNota(11)
-        objNota.Id_caixa = New sa_pdv_Recebimento.negCAIXA(1, "TESTE").fnInserir(New sa_pdv_Recebimento.basCaixa With {.Empresa = 1, .Numeropdv = 11, .Sequencial = 1, .Turno = 1,
-                                               .Descricao = "DINHEIRO", .Codigotransacao = 1, .Tipotransacao = "1", .Operacao = "D", .Valortransacao = 25, .Data = Now.ToString("yyyyMMdd"), .Hora = "100000", .Operador = "TESTE"})
+        ' The payment in cash, handed to the note as the sale screen hands it the payment screen's movements.
+        Dim objDinheiro As New sa_pdv_Recebimento.basCaixa With {.Empresa = 1, .Numeropdv = 11, .Sequencial = 1, .Turno = 1, .Descricao = "DINHEIRO", .Codigotransacao = 1,
+                                               .Tipotransacao = sa_pdv_Recebimento.basCaixa.enmTipoTransacao.rcvMoneyDinheiro, .Operacao = "D", .Valortransacao = 25, .Data = Now.ToString("yyyyMMdd"), .Hora = "100000", .Operador = "TESTE"}
+        objNota.Id_caixa = New sa_pdv_Recebimento.negCAIXA(1, "TESTE").fnInserir(objDinheiro)
+        objNota.Transacoes = New List(Of sa_pdv_Recebimento.basCaixa) From {objDinheiro}
         objNota.Itens = New List(Of calnoTec.basNFCEITEM) From {
             New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 11, .Sequencia = 1, .Codequiv = "000010", .Codmat = "000010", .Descricao = "PARAFUSO", .Unidade = "UN",
                                            .Qtdunidade = 1, .Quantidade = 2, .Valorunitario = 12.5, .Valortotal = 25, .Valorfinal = 25, .Status = "OK", .CFOP = 5102}}
@@ -100,7 +103,9 @@ Public Class EmissaoNFCETests
                 Assert.Equal("102", fnValor("Select CODSITTRIB From TBDOCIT Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
                 ' The document posted: its two screws out of stock.
                 Assert.Equal(48.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000010'")))
-                Assert.Contains("PARAFUSO", fnTextoImpresso(dtmInicio, "Protocolo de Autoriza"))
+                Dim strImpresso As String = fnTextoImpresso(dtmInicio, "Protocolo de Autoriza")
+                Assert.Contains("PARAFUSO", strImpresso)
+                Assert.Contains("Dinheiro", strImpresso)
 
                 ' Printed again on the thermal printer.
                 Config.IN_TipoImpressoraNFCE = enm_TipoImpressoraNFCE.TermicaBematech
