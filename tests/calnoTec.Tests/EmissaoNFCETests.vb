@@ -52,8 +52,11 @@ Public Class EmissaoNFCETests
     ''' <summary>A sale of two screws at 12,50 paid in cash on terminal 11, issued as an NFC-e and its receipt printed.</summary>
     Private Shared Function fnEmitir(ByVal p_objNegocio As calnoTec.negNFCE, ByRef p_xmlRetorno As XDocument) As calnoTec.basNFCEExtendida
         Dim objNota As calnoTec.basNFCEExtendida = p_objNegocio.fnIniciaNota(11)
-        objNota.Id_caixa = New sa_pdv_Recebimento.negCAIXA(1, "TESTE").fnInserir(New sa_pdv_Recebimento.basCaixa With {.Empresa = 1, .Numeropdv = 11, .Sequencial = 1, .Turno = 1,
-                                               .Descricao = "DINHEIRO", .Codigotransacao = 1, .Tipotransacao = "1", .Operacao = "D", .Valortransacao = 25, .Data = Now.ToString("yyyyMMdd"), .Hora = "100000", .Operador = "TESTE"})
+        ' The payment in cash, handed to the note as the sale screen hands it the payment screen's movements.
+        Dim objDinheiro As New sa_pdv_Recebimento.basCaixa With {.Empresa = 1, .Numeropdv = 11, .Sequencial = 1, .Turno = 1, .Descricao = "DINHEIRO", .Codigotransacao = 1,
+                                               .Tipotransacao = sa_pdv_Recebimento.basCaixa.enmTipoTransacao.rcvMoneyDinheiro, .Operacao = "D", .Valortransacao = 25, .Data = Now.ToString("yyyyMMdd"), .Hora = "100000", .Operador = "TESTE"}
+        objNota.Id_caixa = New sa_pdv_Recebimento.negCAIXA(1, "TESTE").fnInserir(objDinheiro)
+        objNota.Transacoes = New List(Of sa_pdv_Recebimento.basCaixa) From {objDinheiro}
         objNota.Itens = New List(Of calnoTec.basNFCEITEM) From {
             New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 11, .Sequencia = 1, .Codequiv = "000010", .Codmat = "000010", .Descricao = "PARAFUSO", .Unidade = "UN",
                                            .Qtdunidade = 1, .Quantidade = 2, .Valorunitario = 12.5, .Valortotal = 25, .Valorfinal = 25, .Status = "OK", .CFOP = 5102}}
@@ -100,7 +103,9 @@ Public Class EmissaoNFCETests
                 Assert.Equal("102", fnValor("Select CODSITTRIB From TBDOCIT Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
                 ' The document posted: its two screws out of stock.
                 Assert.Equal(48.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000010'")))
-                Assert.Contains("PARAFUSO", fnTextoImpresso(dtmInicio, "Protocolo de Autoriza"))
+                Dim strImpresso As String = fnTextoImpresso(dtmInicio, "Protocolo de Autoriza")
+                Assert.Contains("PARAFUSO", strImpresso)
+                Assert.Contains("Dinheiro", strImpresso)
 
                 ' Printed again on the thermal printer.
                 Config.IN_TipoImpressoraNFCE = enm_TipoImpressoraNFCE.TermicaBematech
@@ -122,8 +127,32 @@ Public Class EmissaoNFCETests
                 Assert.True(objNegocio.fnCancelarNFCESefaz(objNota, "CANCELAMENTO DE TESTE DA NOTA", New Drawing.Bitmap(10, 10), False))
                 Assert.Equal("4", fnValor("Select STATUS From SATBPDV_NFCE Where EMPRESA = 1 And ID = " & objNota.Id & " And NUMEROPDV = 11"))
                 Assert.Equal("2", fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
-                Assert.Equal("101", fnValor("Select STTRNFE From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+                Assert.Equal("15", fnValor("Select STTRNFE From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
                 Assert.Equal(dblEstoque, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000010'")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Numeracao_inutilizada_cancela_o_documento()
+        Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
+                Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+                Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(objNegocio, Nothing)
+
+                Assert.True(objNegocio.fnCancelarDocumento(objNota.Seqdoc, objNota.Numnfce, objNota.Serienfce))
+                Assert.Equal("2", fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+                Assert.Equal("102", fnValor("Select STTRCANINU From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Protocolo_da_nfce_recuperado_pelo_danfe()
+        Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
+                Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(New calnoTec.negNFCE(1, "TESTE"), Nothing)
+                Dim objDocumento = New sa_log_Documento.negDocumento(1, "TESTE").fnConsultaDocumentoCompleto(1, objNota.Seqdoc)
+
+                Dim xmlRetorno As XDocument = New Danfe.negDanfe(1, "TESTE").fnConsultaProtocoloNCFe(objDocumento)
+                Assert.Equal("00", xmlRetorno.<RETORNO>.<SITUACAO>.Value)
+                Assert.Equal("4", fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
         End Using
     End Sub
 
