@@ -6,73 +6,26 @@
 ' lists the notes of the batch, the RPS sequence (consultarSequencialRps) gives the last RPS number received from
 ' the provider, and a cancellation (cancelar) cancels the notes whose number and verification code match.
 '------------------------------------------------------------------------------
-Imports System.IO
-Imports System.Net
-Imports System.Text
 Imports System.Globalization
 
 Public Class ServidorIssDigital
-    Implements IDisposable
+    Inherits ServidorSoap
 
     Private Const NS_WS As String = "http://proces.wsnfe2.dsfnet.com.br"
     Private Const NS_LOTE As String = "http://localhost:8080/WsNFe2/lote"
 
-    Private ReadOnly objListener As HttpListener
     Private ReadOnly objLotes As New Dictionary(Of Integer, List(Of XElement))  ' batch number -> its notes
     Private ReadOnly objUltimoRps As New Dictionary(Of String, Integer)        ' provider's CNPJ -> last RPS number
     Private intLote As Integer = 0, intNota As Integer = 0
 
     Public Sub New(ByVal p_strPrefixo As String)
-        objListener = New HttpListener
-        objListener.Prefixes.Add(p_strPrefixo)
-        objListener.Start()
-        objListener.BeginGetContext(AddressOf sbAtender, Nothing)
+        MyBase.New(NS_WS, "Return", "soapenv")
+        sbIniciar(p_strPrefixo)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        objListener.Close()
-    End Sub
-
-    Private Sub sbAtender(ByVal p_objResultado As IAsyncResult)
-        Dim objContexto As HttpListenerContext
-        Try
-            objContexto = objListener.EndGetContext(p_objResultado)
-        Catch
-            Return
-        End Try
-        objListener.BeginGetContext(AddressOf sbAtender, Nothing)
-
-        Dim strSoap As String = "http://schemas.xmlsoap.org/soap/envelope/"
-        Dim xmlResposta As XElement
-        Try
-            Dim xmlEnvelope As XDocument
-            Using objLeitor As New StreamReader(objContexto.Request.InputStream, Encoding.UTF8)
-                xmlEnvelope = XDocument.Parse(objLeitor.ReadToEnd)
-            End Using
-            Dim xmlOperacao As XElement = xmlEnvelope.Root.Elements.First(Function(e) e.Name.LocalName = "Body").Elements.First
-            Dim xmlMensagem As XElement = XDocument.Parse(xmlOperacao.Elements.First.Value).Root
-            Dim strRetorno As String
-            SyncLock objLotes
-                strRetorno = fnResponder(xmlOperacao.Name.LocalName, xmlMensagem).ToString(SaveOptions.DisableFormatting)
-            End SyncLock
-            xmlResposta = New XElement(XName.Get(xmlOperacao.Name.LocalName & "Response", NS_WS),
-                                       New XElement(XName.Get(xmlOperacao.Name.LocalName & "Return", NS_WS), strRetorno))
-            objContexto.Response.StatusCode = 200
-        Catch ex As Exception
-            xmlResposta = New XElement(XName.Get("Fault", strSoap), New XElement("faultcode", "soapenv:Server"), New XElement("faultstring", ex.Message))
-            objContexto.Response.StatusCode = 500
-        End Try
-        Dim bytResposta As Byte() = Encoding.UTF8.GetBytes("<?xml version=""1.0"" encoding=""utf-8""?>" &
-            New XElement(XName.Get("Envelope", strSoap), New XElement(XName.Get("Body", strSoap), xmlResposta)).ToString(SaveOptions.DisableFormatting))
-        objContexto.Response.ContentType = "text/xml; charset=utf-8"
-        objContexto.Response.ContentLength64 = bytResposta.Length
-        objContexto.Response.OutputStream.Write(bytResposta, 0, bytResposta.Length)
-        objContexto.Response.Close()
-    End Sub
-
-    Private Shared Function fnValor(ByVal p_xmlGrupo As XElement, ByVal p_strNome As String) As String
-        Dim xmlCampo As XElement = p_xmlGrupo.Descendants(p_strNome).FirstOrDefault
-        Return If(xmlCampo Is Nothing, "", xmlCampo.Value.Trim)
+    ''' <summary>Each call carries its message as XML text in its first parameter (mensagemXml).</summary>
+    Protected Overrides Function fnResponderOperacao(ByVal p_xmlOperacao As XElement) As String
+        Return fnResponder(p_xmlOperacao.Name.LocalName, XDocument.Parse(p_xmlOperacao.Elements.First.Value).Root).ToString(SaveOptions.DisableFormatting)
     End Function
 
     Private Shared Function fnErro(ByVal p_strCodigo As String, ByVal p_strDescricao As String) As XElement

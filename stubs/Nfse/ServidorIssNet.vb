@@ -6,79 +6,33 @@
 ' nfdok), or nfderro when no batch of the provider matches it. It answers from what it gets: each accepted note is
 ' given the next note number.
 '------------------------------------------------------------------------------
-Imports System.IO
-Imports System.Net
-Imports System.Text
 Imports System.Globalization
 
 Public Class ServidorIssNet
-    Implements IDisposable
+    Inherits ServidorSoap
 
     Private Const NS_NFD As String = "http://www.issnetonline.com.br/webservice/nfd"
 
-    Private ReadOnly objListener As HttpListener
     Private ReadOnly objLotes As New Dictionary(Of String, XElement)      ' receipt code -> its batch (recibo and notes)
     Private ReadOnly objDeclaradas As New HashSet(Of String)              ' provider's registration | RPS number
     Private intRecibo As Integer = 0, intNota As Integer = 0
 
     Public Sub New(ByVal p_strPrefixo As String)
-        objListener = New HttpListener
-        objListener.Prefixes.Add(p_strPrefixo)
-        objListener.Start()
-        objListener.BeginGetContext(AddressOf sbAtender, Nothing)
+        MyBase.New(NS_NFD, "Result", "soap")
+        sbIniciar(p_strPrefixo)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        objListener.Close()
-    End Sub
-
-    Private Sub sbAtender(ByVal p_objResultado As IAsyncResult)
-        Dim objContexto As HttpListenerContext
-        Try
-            objContexto = objListener.EndGetContext(p_objResultado)
-        Catch
-            Return
-        End Try
-        objListener.BeginGetContext(AddressOf sbAtender, Nothing)
-
-        Dim strSoap As String = "http://schemas.xmlsoap.org/soap/envelope/"
-        Dim xmlResposta As XElement
-        Try
-            Dim xmlEnvelope As XDocument
-            Using objLeitor As New StreamReader(objContexto.Request.InputStream, Encoding.UTF8)
-                xmlEnvelope = XDocument.Parse(objLeitor.ReadToEnd)
-            End Using
-            Dim xmlOperacao As XElement = xmlEnvelope.Root.Elements.First(Function(e) e.Name.LocalName = "Body").Elements.First
-            Dim objCampos As Dictionary(Of String, String) = xmlOperacao.Elements.ToDictionary(Function(e) e.Name.LocalName.ToLower, Function(e) e.Value)
-            Dim strRetorno As String
-            SyncLock objLotes
-                Select Case xmlOperacao.Name.LocalName
-                    Case "NfdEntrada"
-                        strRetorno = fnReceberNotas(objCampos).ToString(SaveOptions.DisableFormatting)
-                    Case "NfdSaida"
-                        strRetorno = fnBuscarLote(objCampos).ToString(SaveOptions.DisableFormatting)
-                    Case Else
-                        Throw New Exception("Operacao nao reconhecida: " & xmlOperacao.Name.LocalName)
-                End Select
-            End SyncLock
-            xmlResposta = New XElement(XName.Get(xmlOperacao.Name.LocalName & "Response", NS_NFD),
-                                       New XElement(XName.Get(xmlOperacao.Name.LocalName & "Result", NS_NFD), strRetorno))
-            objContexto.Response.StatusCode = 200
-        Catch ex As Exception
-            xmlResposta = New XElement(XName.Get("Fault", strSoap), New XElement("faultcode", "soap:Server"), New XElement("faultstring", ex.Message))
-            objContexto.Response.StatusCode = 500
-        End Try
-        Dim bytResposta As Byte() = Encoding.UTF8.GetBytes("<?xml version=""1.0"" encoding=""utf-8""?>" &
-            New XElement(XName.Get("Envelope", strSoap), New XElement(XName.Get("Body", strSoap), xmlResposta)).ToString(SaveOptions.DisableFormatting))
-        objContexto.Response.ContentType = "text/xml; charset=utf-8"
-        objContexto.Response.ContentLength64 = bytResposta.Length
-        objContexto.Response.OutputStream.Write(bytResposta, 0, bytResposta.Length)
-        objContexto.Response.Close()
-    End Sub
-
-    Private Shared Function fnValor(ByVal p_xmlGrupo As XElement, ByVal p_strNome As String) As String
-        Dim xmlCampo As XElement = p_xmlGrupo.Descendants(p_strNome).FirstOrDefault
-        Return If(xmlCampo Is Nothing, "", xmlCampo.Value.Trim)
+    ''' <summary>Each call carries its fields as the operation's parameters.</summary>
+    Protected Overrides Function fnResponderOperacao(ByVal p_xmlOperacao As XElement) As String
+        Dim objCampos As Dictionary(Of String, String) = p_xmlOperacao.Elements.ToDictionary(Function(e) e.Name.LocalName.ToLower, Function(e) e.Value)
+        Select Case p_xmlOperacao.Name.LocalName
+            Case "NfdEntrada"
+                Return fnReceberNotas(objCampos).ToString(SaveOptions.DisableFormatting)
+            Case "NfdSaida"
+                Return fnBuscarLote(objCampos).ToString(SaveOptions.DisableFormatting)
+            Case Else
+                Throw New Exception("Operacao nao reconhecida: " & p_xmlOperacao.Name.LocalName)
+        End Select
     End Function
 
     Private Shared Function fnCampo(ByVal p_objCampos As Dictionary(Of String, String), ByVal p_strNome As String) As String
