@@ -195,6 +195,7 @@ Partial Public Class negDanfe
                             <VERSAO>4.00</VERSAO>
                             <CONTINGENCIA>NAO</CONTINGENCIA>
                             <CONTINGENCIANFCE>SIM</CONTINGENCIANFCE>
+                            <CSC><%= p_objEmpresa.CSCNFCE %></CSC>
                         </REG>
                     </AUXILIAR>
                 </ENTRADA>
@@ -1350,7 +1351,7 @@ Partial Public Class negDanfe
 
             '-
             '- Envia xml ao webservice
-            xmlReturn = New NFE.NegNFE(Config.Empresa, Config.Usuario, False).
+            xmlReturn = New NFE.NegNFE(Config.Empresa, Config.Usuario, True).
                 fnExecutarNfe(xmlReturn, NegGeral.enm_MetodoNfe.NFeAutorizacao)
 
             '-

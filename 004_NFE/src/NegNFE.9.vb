@@ -13,7 +13,8 @@ Partial Public Class NegNFE
 
     ''' <summary>
     ''' Builds the NF-e/NFC-e 4.00 of ENTRADA/DADOS/REG/NFE, signs infNFe, adds the NFC-e QR code (model 65,
-    ''' with the CSC "id;code" of AUXILIAR/REG/CSC and the address of the endpoint list under NfeConsultaQR),
+    ''' with the CSC "id;code" of AUXILIAR/REG/CSC and the address of the endpoint list under NfeConsultaQR; the
+    ''' offline form when contingency is allowed and the note is issued in it, tpEmis other than 1),
     ''' sends the batch synchronously and wraps the request sent and the authority's reply in a RETORNO.
     ''' </summary>
     Private Function fnNfeAutorizacao(ByVal pEntradaXml As XDocument, ByVal pAmbiente As enm_AmbienteNfe, ByVal p_blnContingenciaNFCe As Boolean) As XDocument
@@ -21,15 +22,16 @@ Partial Public Class NegNFE
 
             Dim xDocEnvioSefaz As XDocument = fnMontaEnviNFe(pEntradaXml, True)
 
-            Dim xmlNFe As XElement = xDocEnvioSefaz.Root.Element(XName.Get("NFe", "http://www.portalfiscal.inf.br/nfe"))
+            Dim ns As XNamespace = "http://www.portalfiscal.inf.br/nfe"
+            Dim xmlInfNFe As XElement = xDocEnvioSefaz.Root.Element(ns + "NFe").Element(ns + "infNFe")
             Dim strCSC As String = pEntradaXml.<ENTRADA>.<AUXILIAR>.<REG>.<CSC>.Value
 
-            If xmlNFe.<infNFe>.<ide>.<mod>.Value = "65" AndAlso strCSC IsNot Nothing Then
-                Dim strChave As String = xmlNFe.<infNFe>.@Id.Substring(3)
+            If xmlInfNFe.Element(ns + "ide").Element(ns + "mod").Value = "65" AndAlso strCSC IsNot Nothing Then
+                Dim strChave As String = xmlInfNFe.@Id.Substring(3)
                 Dim strURLQRCode As String = objEnderecos(strUF, pAmbiente, "NfeConsultaQR", strVersao, strContingencia)
-                xmlNFe.<infNFe>.First.AddAfterSelf(
+                xmlInfNFe.AddAfterSelf(
                     <infNFeSupl xmlns="http://www.portalfiscal.inf.br/nfe">
-                        <qrCode><%= fnMontaQrCode(strURLQRCode, strCSC, CInt(pAmbiente).ToString, strChave, xDocEnvioSefaz, p_blnContingenciaNFCe) %></qrCode>
+                        <qrCode><%= fnMontaQrCode(strURLQRCode, strCSC, CInt(pAmbiente).ToString, strChave, xDocEnvioSefaz, p_blnContingenciaNFCe AndAlso xmlInfNFe.Element(ns + "ide").Element(ns + "tpEmis").Value <> "1") %></qrCode>
                         <urlChave><%= strURLQRCode %></urlChave>
                     </infNFeSupl>)
             End If
@@ -85,7 +87,8 @@ Partial Public Class NegNFE
         Dim xmlEmit As XElement = xmlNota.<EMITENTE>.First
         Dim xmlDest As XElement = xmlNota.<DESTINATARIO>.FirstOrDefault
         Dim xmlTot As XElement = xmlNota.<TOTAIS>.FirstOrDefault
-        Dim dtmEmissao As Date = Globais.fnConverterData(xmlNota.<DTEMISSAO>.Value)
+        ' The document keeps the day of emission only; the time is the moment the note is built.
+        Dim dtmEmissao As Date = Globais.fnConverterData(xmlNota.<DTEMISSAO>.Value).Date.Add(Now.TimeOfDay)
         Dim strModelo As String = xmlNota.<MODELO>.Value.Trim
         Dim strTpEmis As String = fnCampo(xmlNota, "TPEMIS", "1")
         Dim strCNF As String = Right(xmlNota.<CNF>.Value.Trim.PadLeft(8, "0"c), 8)
@@ -203,6 +206,11 @@ Partial Public Class NegNFE
         Next
         If Not xmlPag.HasElements Then
             xmlPag.Add(New XElement(ns + "detPag", New XElement(ns + "tPag", "90"), New XElement(ns + "vPag", "0.00")))
+        End If
+        ' What is paid beyond the total is the change given back.
+        Dim dblTroco As Double = Math.Round(xmlNota.<PAGAMENTO>.Sum(Function(x) Val(fnValor(x, "VALORPAGAMENTO", 2))) - Val(fnValor(xmlTot, "VALORTOTAL", 2)), 2)
+        If dblTroco > 0 Then
+            xmlPag.Add(New XElement(ns + "vTroco", dblTroco.ToString("F2", CultureInfo.InvariantCulture)))
         End If
         xmlInfNFe.Add(xmlPag)
 

@@ -181,15 +181,15 @@ Partial Public Class negImpNFCE
                 .Dados.Last.sbAdicionaLinha(Color.Black, 0, 0, sngVariante, 76, sngVariante)
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 5)
                 ' Texto DANFE NFC-e
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="DANFE NFC-e Documento Auxiliar")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 5)
                 ' Texto da Nota Fiscal de Consumidor Eletrônica
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="da Nota Fiscal de Consumidor Eletrônica")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 3)
                 ' Texto Nota Fiscal de Consumidor Eletrônica
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=7, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Não permite aproveitamento de créditos de ICMS")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
                 ' Linha
@@ -205,18 +205,18 @@ Partial Public Class negImpNFCE
                     ' Cabecalho descriçao
                     .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Nº")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=29, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=29, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Descrição")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=7, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=7, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Código")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 4, 2)
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=6, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=6, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Qtde.")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=17, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=17, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Und.")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=27, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=27, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Val. Unit.(R$)")
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=50, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=50, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Valor Total(R$)")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 2, 3)
                     ' Linha
@@ -283,7 +283,7 @@ Partial Public Class negImpNFCE
                 ' Pagamento
                 .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=1, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="FORMA DE PAGAMENTO")
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=49, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=49, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Valor Pago (R$)")
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 4)
@@ -533,23 +533,23 @@ Partial Public Class negImpNFCE
 
 
                 ' Numero e serie
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                 ' The # tokens here, in the emission line and in the consumer document line are
                 ' added as literal text. This method does not fill them in.
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Número #NumNF Série #Serie")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 5)
 
                 ' Data emissao
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Emissao #DataHora")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 5, 4)
 
                 ' Texto de consulta pela chave de acesso em
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Consulte Pela Chave de Acesso em")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 10)
                 ' Texto
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=65)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=65)
                 ' Endereco de consulta
                 If objEmpresa.Uf <> "AL" Then
                     ' Addresses over 40 characters are added as two values of the same text: the
@@ -571,10 +571,10 @@ Partial Public Class negImpNFCE
                 ' values.
                 p_objImpressao = fnChecaVariante(p_objImpressao, 10, 4)
                 ' Chave de acesso
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="CHAVE DE ACESSO")
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 3)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=7, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=7, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=p_xmlNFCE.<nfeProc>.<protNFe>.<infProt>.<chNFe>.Value)
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
                 ' Linha
@@ -582,15 +582,15 @@ Partial Public Class negImpNFCE
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 5)
                 ' Consumidor
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.Value IsNot Nothing Then
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="CONSUMIDOR")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 5, 4)
 
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="#TipoDocumento: #NumeroDocumento")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
                     ' Nome consumidor
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                     ' Without xNome, the text is added with no value.
                     If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<xNome>.Value IsNot Nothing Then
                         .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<xNome>.Value)
@@ -603,7 +603,7 @@ Partial Public Class negImpNFCE
 
                     ' Endereço
                     If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.Value IsNot Nothing Then
-                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
+                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                         Dim ln As String = ""
                         If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xLgr>.Value IsNot Nothing AndAlso p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xLgr>.Value <> "" Then
                             ln &= p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xLgr>.Value
@@ -618,7 +618,7 @@ Partial Public Class negImpNFCE
 
                         p_objImpressao = fnChecaVariante(p_objImpressao, 4, 3)
 
-                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda)
+                        .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro)
                         ln = ""
 
                         If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xBairro>.Value IsNot Nothing AndAlso p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<enderDest>.<xBairro>.Value <> "" Then
@@ -635,7 +635,7 @@ Partial Public Class negImpNFCE
                     End If
                 Else
                     ' Nao informacao do consumidor
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
 
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="CONSUMIDOR NÃO INFORMADO")
                 End If
@@ -644,7 +644,7 @@ Partial Public Class negImpNFCE
                 .Dados.Last.sbAdicionaLinha(Color.Black, 0, 0, sngVariante, 76, sngVariante)
                 ' Qrcode
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Consulta Via Leitor ")
                 ' The 54 here and in the call after the QR code go with the 50 x 50 code size.
                 ' Change them together if the size changes.
@@ -653,15 +653,15 @@ Partial Public Class negImpNFCE
                 ' The QR content is built by fnMontaQrCode from the same XML.
                 .Dados.Last.sbAdicionaCodigoDeBarra(basCodigoDeBarra.enmTipoCodigo.QRCode, fnMontaQrCode(p_xmlNFCE), 50, 50, 12, sngVariante, True)
                 p_objImpressao = fnChecaVariante(p_objImpressao, 54, 4)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Protocolo de Autorização:")
 
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                 ' Protocolo
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=p_xmlNFCE.<nfeProc>.<protNFe>.<infProt>.<nProt>.Value)
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
-                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                 ' Protocolo data
                 Dim dtData As Date
                 If p_xmlNFCE.<nfeProc>.<protNFe>.<infProt>.<dhRecbto>.Value IsNot Nothing Then
@@ -681,15 +681,15 @@ Partial Public Class negImpNFCE
                 p_objImpressao = fnChecaVariante(p_objImpressao, 4, IIf(objDadosExtras.Cancelada = True, 4, IIf(objDadosExtras.Reimpressao = True, 3, 0)))
 
                 If objDadosExtras.Cancelada = True Then
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="Protocolo de Cancelamento:")
 
                     p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                     ' Protocolo
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=objDadosExtras.ProtocoloCancelamento)
                     p_objImpressao = fnChecaVariante(p_objImpressao, 4, 4)
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=37, Top:=sngVariante, FontStyle:=FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                     ' Protocolo data
                     dtData = objDadosExtras.DataHoraCancelamento
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=dtData.ToString("dd/MM/yyyy HH:mm:ss zzz"))
@@ -714,7 +714,7 @@ Partial Public Class negImpNFCE
 
                     ' This white text is readable only over the black filled rectangle added just
                     ' before it, so the two must stay together.
-                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.White, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=38, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, LargurePapel:=73)
+                    .Dados.Last.sbAdicionaTexto(ForeColor:=Color.White, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=38, Top:=sngVariante, FontStyle:=FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Centro, LargurePapel:=73)
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="REIMPRESSÃO ")
                     p_objImpressao = fnChecaVariante(p_objImpressao, 8, 0)
                 End If

@@ -33,12 +33,12 @@ Public Class EmissaoNFCETests
         Config.IN_PortaImpressoraNFCE = "/tmp/ttyTermica"
     End Sub
 
-    Private Shared Function fnValor(ByVal p_strComando As String) As String
+    Friend Shared Function fnValor(ByVal p_strComando As String) As String
         Return New Dados().fnExecutaComando(p_strComando).Tables(0).Rows(0)(0).ToString.Trim
     End Function
 
     ''' <summary>The SEFAZ stand-in at the address of the endpoint list, once another test run lets its port go.</summary>
-    Private Shared Function fnSefaz() As Sefaz.ServidorSefaz
+    Friend Shared Function fnSefaz() As Sefaz.ServidorSefaz
         For i = 1 To 120
             Try
                 Return New Sefaz.ServidorSefaz("http://127.0.0.1:18914/")
@@ -70,7 +70,7 @@ Public Class EmissaoNFCETests
     End Function
 
     ''' <summary>The text of the first PDF printed since p_dtmInicio that holds p_strMarca.</summary>
-    Private Shared Function fnTextoImpresso(ByVal p_dtmInicio As Date, ByVal p_strMarca As String) As String
+    Friend Shared Function fnTextoImpresso(ByVal p_dtmInicio As Date, ByVal p_strMarca As String) As String
         For i = 1 To 60
             For Each strPdf In Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio)
                 Dim strTexto As String = Path.GetTempFileName()
