@@ -32,7 +32,7 @@ Partial Public Class NegNFE
                 xmlInfNFe.AddAfterSelf(
                     <infNFeSupl xmlns="http://www.portalfiscal.inf.br/nfe">
                         <qrCode><%= fnMontaQrCode(strURLQRCode, strCSC, CInt(pAmbiente).ToString, strChave, xDocEnvioSefaz, p_blnContingenciaNFCe AndAlso xmlInfNFe.Element(ns + "ide").Element(ns + "tpEmis").Value <> "1") %></qrCode>
-                        <urlChave><%= strURLQRCode %></urlChave>
+                        <urlChave><%= strURLQRCode.TrimEnd("?"c) %></urlChave>
                     </infNFeSupl>)
             End If
 

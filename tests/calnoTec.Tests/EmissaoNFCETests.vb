@@ -103,7 +103,7 @@ Public Class EmissaoNFCETests
                 Assert.Equal("102", fnValor("Select CODSITTRIB From TBDOCIT Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
                 ' The document posted: its two screws out of stock.
                 Assert.Equal(48.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000010'")))
-                Dim strImpresso As String = fnTextoImpresso(dtmInicio, "Protocolo de Autoriza")
+                Dim strImpresso As String = fnTextoImpresso(dtmInicio, objNota.Chavenfce)
                 Assert.Contains("PARAFUSO", strImpresso)
                 Assert.Contains("Dinheiro", strImpresso)
 

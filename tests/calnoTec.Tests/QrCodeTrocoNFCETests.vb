@@ -9,6 +9,10 @@ Public Class QrCodeTrocoNFCETests
 
     Shared Sub New()
         Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(EmissaoNFCETests).TypeHandle)
+        ' A product of its own, so that the stock EmissaoNFCETests counts stays its own.
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, UNDITEM, GRPITEM, SITTRIB, PERCPRC2, PERCISEN, CODICMSS, NBM, NATOPER, QTDITATU) Values (1, '000020', 'PORCA', 'UN', '01', 0, 0, 0, 0, '73181600', 102, 50)", False)
+        objDados.sbExecutaComando("Insert Into TBMATEQ (EMPRESA, CODEQUIV, CODITEM, DSCITEM, UNDITEM, GRPITEM, QTDUND, TIPO, CODREF, DISPON) Values (1, '000020', '000020', 'PORCA', 'UN', '01', 1, 1, '', 0)", False)
     End Sub
 
     <Fact>
@@ -19,7 +23,7 @@ Public Class QrCodeTrocoNFCETests
             Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
             Dim objNota As calnoTec.basNFCEExtendida = objNegocio.fnIniciaNota(11)
             objNota.Itens = New List(Of calnoTec.basNFCEITEM) From {
-                New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 11, .Sequencia = 1, .Codequiv = "000010", .Codmat = "000010", .Descricao = "PARAFUSO", .Unidade = "UN",
+                New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 11, .Sequencia = 1, .Codequiv = "000020", .Codmat = "000020", .Descricao = "PORCA", .Unidade = "UN",
                                                .Qtdunidade = 1, .Quantidade = 2, .Valorunitario = 12.5, .Valortotal = 25, .Valorfinal = 25, .Status = "OK", .CFOP = 5102}}
             objNota.Tipomovimento = 652
             objNota.Valorprodutos = 25
