@@ -1235,7 +1235,7 @@ Public Class clsBancoDoBrasil
                     ' and rebuilt as "20" + yy + MM + dd, so years are always taken as 20yy.
                     ' Valor and ValorPago come in cents.
                     objDetalhe = New clsDadosRetorno With {.Carteira = p_strLinha.Substring(106, 2),
-                                                      .Agencia = p_strLinha.Substring(19, 2),
+                                                      .Agencia = p_strLinha.Substring(17, 4),
                                                       .Conta = p_strLinha.Substring(22, 8),
                                                       .NossoNumero = p_strLinha.Substring(63, 17),
                                                       .Valor = CDbl(p_strLinha.Substring(153, 12)) / 100,

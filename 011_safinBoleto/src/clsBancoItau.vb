@@ -117,8 +117,8 @@ Public Class clsBancoItau
             Dim intLinha As Integer = 0
             Dim objArquivo As IO.StreamWriter
             ' These rows are built before the file is opened. ToList runs the query at once, with
-            ' one fnBuscarSequencialDoExtrato call per slip. Every row gets batch Lote + 1, but
-            ' p_objBanco.Lote itself is not changed here, and Now is read separately for each row.
+            ' one fnBuscarSequencialDoExtrato call per slip. Every row gets the batch in p_objBanco.Lote,
+            ' which the caller has already raised, and Now is read separately for each row.
             Dim lstRemessa As List(Of basRemessa)
 
             'Montando remessa no banco de dados
@@ -131,7 +131,7 @@ Public Class clsBancoItau
                               .Codbco = p_objBanco.Codigo,
                               .Codage = p_objBanco.Agencia,
                               .Codcta = p_objBanco.Conta,
-                              .Lote = p_objBanco.Lote + 1,
+                              .Lote = p_objBanco.Lote,
                               .Dtgeracao = Now.ToString("yyyyMMdd"),
                               .Hrgeracao = Now.ToString("HHmmss"),
                               .Valorpagar = Boleto.ValorDocumento,
