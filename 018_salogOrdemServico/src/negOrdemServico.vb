@@ -1449,6 +1449,8 @@ Public Class negordemServico
             Next
 
             objDoc.Totitens = objDoc.Itens.Count
+            objDoc.Valtotprod = p_objAtendCli.Valproduto
+            objDoc.Valtotnota = p_objAtendCli.Valped
             intseq_doc = fnInsereDoc(objDoc)
 
             If intseq_doc = 0 Then
