@@ -1,5 +1,5 @@
 ''' <summary>
-''' The instalment screen: a grid of instalments (date and value) that must add up to the document's total before
+''' The instalment screen: a grid of instalments (date shown as dd/MM/yyyy, and value) that must add up to the document's total before
 ''' it is confirmed.
 ''' </summary>
 Friend Class frmCredito
@@ -19,7 +19,7 @@ Friend Class frmCredito
         grdParcelas.Columns.Add("Dataparc", "Data")
         grdParcelas.Columns.Add("Valparc", "Valor")
         For Each objCredito As basCredito In p_lstCreditos
-            grdParcelas.Rows.Add(objCredito.Dataparc, objCredito.Valparc.ToString("N2"))
+            grdParcelas.Rows.Add(sa_glo_FuncoesGlobais.Globais.fnFormatarData(objCredito.Dataparc), objCredito.Valparc.ToString("N2"))
         Next
         Controls.Add(grdParcelas)
         Controls.Add(btnOk)
@@ -27,13 +27,14 @@ Friend Class frmCredito
     End Sub
 
     ''' <summary>
-    ''' The rows become instalments numbered in order; they must add up to the total (to the cent).
+    ''' The rows become instalments numbered in order, dated yyyyMMdd as the document's instalments (TBCRE) hold them;
+    ''' they must add up to the total (to the cent).
     ''' </summary>
     Private Sub sbConfirmar(sender As Object, e As EventArgs)
         Dim lstCreditos As New List(Of basCredito)
         For Each objLinha As DataGridViewRow In grdParcelas.Rows
             If objLinha.IsNewRow Then Continue For
-            lstCreditos.Add(New basCredito With {.Empresa = intEmpresa, .Numparc = lstCreditos.Count + 1, .Dataparc = CStr(objLinha.Cells(0).Value),
+            lstCreditos.Add(New basCredito With {.Empresa = intEmpresa, .Numparc = lstCreditos.Count + 1, .Dataparc = sa_glo_FuncoesGlobais.Globais.fnConverterData(sa_glo_FuncoesGlobais.Globais.fnConverterData(CStr(objLinha.Cells(0).Value))),
                                                  .Valparc = sa_glo_FuncoesGlobais.Globais.fnToDbl(objLinha.Cells(1).Value)})
         Next
         If Math.Round(lstCreditos.Sum(Function(c) c.Valparc) - dblValorTotal, 2) <> 0 Then
