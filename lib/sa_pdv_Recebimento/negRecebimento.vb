@@ -3,7 +3,8 @@ Imports sa_glo_FuncoesGlobais
 
 ''' <summary>
 ''' The payment of a note at the point of sale: opens the payment screen and writes the payments to the till
-''' (SATBPDV_CAIXA), under the note's Id, as debit movements of the transaction code the sale gives.
+''' (SATBPDV_CAIXA), under a cash (ID) of their own that the note keeps, as debit movements of the transaction code
+''' the sale gives.
 ''' </summary>
 Public Class negRecebimento
 
@@ -32,8 +33,10 @@ Public Class negRecebimento
 
     ''' <summary>
     ''' Writes the payments (kind, description and value each) of the note p_intIdNFCE: one debit movement ("D") each,
-    ''' in the till's current shift, numbered from 1. They must cover p_dblValor; what exceeds it is change, which only
-    ''' cash can give (never more than the cash paid) and only when p_blnPermiteTroco.
+    ''' in the till's current shift, numbered from 1, in a new cash of the terminal (the next ID, as supplies and
+    ''' withdrawals take theirs), whose ID comes back in IdCaixa; a payment no card terminal answered has the NSU "0",
+    ''' as the sale reads a card without one. They must cover p_dblValor; what exceeds it is change, which only cash can
+    ''' give (never more than the cash paid) and only when p_blnPermiteTroco.
     ''' </summary>
     Public Function fnReceber(ByVal p_intNumeroPdv As Integer, ByVal p_intIdNFCE As Integer, ByVal p_dblValor As Double,
                               ByVal p_blnPermiteTroco As Boolean, ByVal p_objPagamentos As List(Of basCaixa)) As clsRecebimentoRetorno
@@ -49,11 +52,11 @@ Public Class negRecebimento
             End If
 
             Dim intTurno As Integer = New sa_pdv_PDV.negPDV(Config.Empresa, Config.Usuario).fnConsulta01(Config.Empresa, p_intNumeroPdv).First.Turno
-            Dim objRetorno As New clsRecebimentoRetorno With {.IdCaixa = p_intIdNFCE, .Troco = dblTroco}
+            Dim objRetorno As New clsRecebimentoRetorno With {.Troco = dblTroco}
             Using objCaixa As New negCAIXA(Config.Empresa, Config.Usuario)
                 For Each objPagamento As basCaixa In p_objPagamentos
                     objPagamento.Empresa = Config.Empresa
-                    objPagamento.Id = p_intIdNFCE
+                    objPagamento.Id = objRetorno.IdCaixa
                     objPagamento.Numeropdv = p_intNumeroPdv
                     objPagamento.Sequencial = objRetorno.Transacoes.Count + 1
                     objPagamento.Turno = intTurno
@@ -63,7 +66,9 @@ Public Class negRecebimento
                     objPagamento.Hora = Globais.fnConverterHora(Now)
                     objPagamento.Statuscalces = "PENDENTE"
                     objPagamento.Statusvertis = "PENDENTE"
+                    If objPagamento.Nsu.Trim = "" Then objPagamento.Nsu = "0"
                     objCaixa.fnPersistir(objPagamento)
+                    objRetorno.IdCaixa = objPagamento.Id
                     objRetorno.Transacoes.Add(objPagamento)
                 Next
             End Using

@@ -75,7 +75,7 @@ Public Class CaixaNFCETests
         objNota.Valortotal = 8.5
         objNegocio.sbAlterar(objNota)
 
-        ' Paid with 20 in cash: the payment screen writes it to the till under the note, and the change comes back.
+        ' Paid with 20 in cash: the payment screen writes it to the till under a cash of its own, and the change comes back.
         Dim objRetorno As clsRecebimentoRetorno = New negRecebimento(1).fnReceber(3, objNota.Id, 8.5, True,
             New List(Of basCaixa) From {New basCaixa With {.Tipotransacao = "5", .Descricao = "DINHEIRO", .Valortransacao = 20}})
         Assert.Equal(11.5, objRetorno.Troco)
@@ -94,7 +94,7 @@ Public Class CaixaNFCETests
         Assert.Equal(8.5, objLida.Valortotal)
         Assert.Equal({"OK", "CANC"}, objLida.Itens.OrderBy(Function(Item) Item.Sequencia).Select(Function(Item) Item.Status.Trim))
         Assert.Equal(8.5, objLida.Itens.Find(Function(Item) Item.Sequencia = 1).Valorfinal)
-        Dim lstMovimentos = objCaixa.fnConsulta01(1, objNota.Id, 3)
+        Dim lstMovimentos = objCaixa.fnConsulta01(1, objNota.Id_caixa, 3)
         Assert.Equal({"D|5|20", "C|3|11.5"}, lstMovimentos.OrderBy(Function(Movimento) Movimento.Sequencial).Select(Function(Movimento) Movimento.Operacao & "|" & Movimento.Tipotransacao.Trim & "|" & Movimento.Valortransacao.ToString(Globalization.CultureInfo.InvariantCulture)))
         Assert.All(lstMovimentos, Sub(Movimento) Assert.Equal(2, Movimento.Turno))
     End Sub
