@@ -24,10 +24,13 @@ Partial Public Class negDanfe
     ''' 
     ''' <param name="p_objDocumento">Objeto de documento.</param>
     ''' <param name="p_objEmpresa">Objeto da empresa.</param>
+    ''' <param name="p_intTipoEmissao">tpEmis da nota (9: contingência off-line da NFC-e).</param>
+    ''' <param name="p_blnContingencia">Nota emitida em contingência: assinada e devolvida sem ir ao webservice.</param>
     '''
     ''' <returns>XDocument</returns>
     ''' ---------------------------------------------------------------------------------------------
-    Public Function fnEnviaEmissao(ByVal p_objDocumento As basDocumentoExtendido, ByVal p_objEmpresa As sa_cad_Empresa.basEmpresa) As XDocument
+    Public Function fnEnviaEmissao(ByVal p_objDocumento As basDocumentoExtendido, ByVal p_objEmpresa As sa_cad_Empresa.basEmpresa,
+                                   Optional ByVal p_intTipoEmissao As Integer = 1, Optional ByVal p_blnContingencia As Boolean = False) As XDocument
 
         ' The method works with three documents. xmlRetorno is what the caller gets back.
         ' xmlEntrada is the request skeleton. xmlReturn starts as a copy of the request, gets
@@ -154,7 +157,7 @@ Partial Public Class negDanfe
                                 <PROCEMISSAO>0</PROCEMISSAO>
                                 <VERSAOPROCESSO>1</VERSAOPROCESSO>
                                 <TPAMBIENTE><%= CInt(Config.IN_AmbienteNFCE) %></TPAMBIENTE>
-                                <TPEMIS>1</TPEMIS>
+                                <TPEMIS><%= p_intTipoEmissao %></TPEMIS>
                                 <SOBREPOR>TRUE</SOBREPOR>
                                 <EMITENTE>
                                     <CRT><%= IIf(p_objEmpresa.Simples = 1, "1", "3") %></CRT>
@@ -194,7 +197,7 @@ Partial Public Class negDanfe
                             <INTEGRADO><%= IIf(Config.IN_ElroroIntegrado = "SIM", "VERDADEIRO", "FALSO") %></INTEGRADO>
                             <VERSAO>4.00</VERSAO>
                             <CONTINGENCIA>NAO</CONTINGENCIA>
-                            <CONTINGENCIANFCE>SIM</CONTINGENCIANFCE>
+                            <CONTINGENCIANFCE><%= IIf(p_blnContingencia, "SIM", "NAO") %></CONTINGENCIANFCE>
                         </REG>
                     </AUXILIAR>
                 </ENTRADA>

@@ -34,6 +34,9 @@ Partial Public Class NegNFE
                     </infNFeSupl>)
             End If
 
+            ' An NFC-e issued in offline contingency is signed and kept to be sent once the service answers: no answer yet.
+            If p_blnContingenciaNFCe Then Return fnMontaRetorno(xDocEnvioSefaz, New XDocument)
+
             Dim xmlRetorno As XDocument = fnExecutarWebService(xDocEnvioSefaz, enm_MetodoNfe.NFeAutorizacao)
 
             Return fnMontaRetorno(xDocEnvioSefaz, xmlRetorno)

@@ -7,8 +7,9 @@ Partial Public Class negNFCE
     ''' Sends the document as an NFC-e to SEFAZ: the ENTRADA of the NFC-e is built and sent by the same routine that
     ''' 001 (Danfe.negDanfe.fnEnviaEmissao) keeps for it, through 004. The observation given goes into the note's
     ''' additional information. Gives back RETORNO with the authorised nfeProc in DADOS/XMLNFE, the service's answer in
-    ''' DADOS/RETORNOSEFAZ, SITUACAO and MENSAGEM. A note in contingency (p_blnContingencia) is kept to be sent later
-    ''' (SITUACAO "11"), as the pending notes are resent from frmContingencia (fnEnviaContingencia).
+    ''' DADOS/RETORNOSEFAZ, SITUACAO and MENSAGEM. A note in contingency (p_blnContingencia) is built and signed with
+    ''' its tpEmis (p_intTipoEmissao) and not sent: it comes back ("00") with no protocol number, to be sent later from
+    ''' frmContingencia (fnEnviaContingencia).
     ''' </summary>
     Private Function fnEnviaEmissao(ByVal p_objDocumento As basDocumentoExtendido,
                                     ByVal p_blnContingencia As Boolean,
@@ -22,22 +23,11 @@ Partial Public Class negNFCE
                 p_objDocumento.NotaFiscalEletronica = fnAtualizaTBDOCNFE(p_objDocumento, "", "", "0", 0, sa_glo_FuncoesGlobais.Globais.fnConverterData(Now),
                                                                          sa_glo_FuncoesGlobais.Globais.fnConverterHora(Now), "", 0, "")
             End If
-            If p_blnContingencia Then
-                Return New XDocument(<RETORNO>
-                                         <DADOS>
-                                             <XMLNFE></XMLNFE>
-                                             <RETORNOSEFAZ></RETORNOSEFAZ>
-                                         </DADOS>
-                                         <SITUACAO>11</SITUACAO>
-                                         <MENSAGEM>NFC-e em contingência (tpEmis <%= p_intTipoEmissao %>): será enviada quando o serviço voltar.</MENSAGEM>
-                                     </RETORNO>)
-            End If
-
             If p_strObservacao IsNot Nothing AndAlso p_strObservacao.Trim <> "" Then
                 p_objDocumento.Obs = (If(p_objDocumento.Obs, "").Trim & " " & p_strObservacao.Trim).Trim
             End If
 
-            Dim xmlRetorno As XDocument = New Danfe.negDanfe(Config.Empresa, Config.Usuario).fnEnviaEmissao(p_objDocumento, objEmpresa)
+            Dim xmlRetorno As XDocument = New Danfe.negDanfe(Config.Empresa, Config.Usuario).fnEnviaEmissao(p_objDocumento, objEmpresa, p_intTipoEmissao, p_blnContingencia)
 
             ' The routine keeps inside XMLNFE the request sent (XMLENVIO, the enviNFe) and the service's answer
             ' (RETORNOSEFAZ); the callers read the nfeProc, the note with its protocol, in XMLNFE and the answer in
@@ -49,7 +39,16 @@ Partial Public Class negNFCE
             Dim xmlProtocolo As XElement = xmlResposta.Descendants(ns + "protNFe").FirstOrDefault
             Dim strStatus As String = If(xmlProtocolo?.Descendants(ns + "cStat").FirstOrDefault, xmlResposta.Descendants(ns + "cStat").FirstOrDefault)?.Value
             xmlRetorno.<RETORNO>.<DADOS>.First.Add(New XElement("RETORNOSEFAZ", xmlResposta.Elements))
-            If strStatus = "100" OrElse strStatus = "150" Then
+            If p_blnContingencia AndAlso xmlRetorno.<RETORNO>.<SITUACAO>.Value = "00" Then
+                ' Signed and not sent: the note comes back as its nfeProc with a protocol that holds only its key, which
+                ' the receipt prints as issued in contingency (no protocol number) and the protocol recovery fills in.
+                Dim xmlNota As XElement = xmlNFE.Descendants(ns + "NFe").First
+                xmlNFE.ReplaceNodes(New XElement(ns + "nfeProc", New XAttribute("versao", "4.00"), xmlNota,
+                                                 New XElement(ns + "protNFe", New XAttribute("versao", "4.00"),
+                                                              New XElement(ns + "infProt", New XElement(ns + "tpAmb", xmlNota.Descendants(ns + "tpAmb").First.Value),
+                                                                           New XElement(ns + "chNFe", xmlNota.Element(ns + "infNFe").@Id.Substring(3)),
+                                                                           New XElement(ns + "nProt", ""), New XElement(ns + "digVal", "")))))
+            ElseIf strStatus = "100" OrElse strStatus = "150" Then
                 xmlNFE.ReplaceNodes(New XElement(ns + "nfeProc", New XAttribute("versao", "4.00"), xmlNFE.Descendants(ns + "NFe").First, xmlProtocolo))
                 ' The document's NF-e record takes the key, the protocol and the time of the authorisation, which the
                 ' cancellation and the queries read.
