@@ -33,12 +33,12 @@ Public Class EmissaoNFCETests
         Config.IN_PortaImpressoraNFCE = "/tmp/ttyTermica"
     End Sub
 
-    Private Shared Function fnValor(ByVal p_strComando As String) As String
+    Friend Shared Function fnValor(ByVal p_strComando As String) As String
         Return New Dados().fnExecutaComando(p_strComando).Tables(0).Rows(0)(0).ToString.Trim
     End Function
 
     ''' <summary>The SEFAZ stand-in at the address of the endpoint list, once another test run lets its port go.</summary>
-    Private Shared Function fnSefaz() As Sefaz.ServidorSefaz
+    Friend Shared Function fnSefaz() As Sefaz.ServidorSefaz
         For i = 1 To 120
             Try
                 Return New Sefaz.ServidorSefaz("http://127.0.0.1:18914/")
