@@ -102,53 +102,53 @@ Friend Class clsBlocoCabecalho : Inherits absBlocoDanfe
             objSaidaBloco.sbAdicionaRetangulo(Color.Black, 0, 6, 86, 113, PosicaoY + 12)
 
             'TEXTO DANFE
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 95.5, PosicaoY + 3, "DANFE", FontStyle.Bold)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 95.5, PosicaoY + 6, "Documento Auxiliar da")
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 95.5, PosicaoY + 9.5, "Nota Fiscal Eletrônica")
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 95.5, PosicaoY + 3, "DANFE", FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 95.5, PosicaoY + 6, "Documento Auxiliar da", , , , , basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 95.5, PosicaoY + 9.5, "Nota Fiscal Eletrônica", , , , , basAlinhamento.enmAlinHorizontal.Centro)
 
             'ENTRADA / SAÍDA
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 80, PosicaoY + 14, "0 - Entrada", , , , , basAlinhamento.enmAlinHorizontal.Direita)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 80, PosicaoY + 14, "0 - Entrada", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
             ' This legend explains the single digit printed from tpNF in the ENTRADASAIDA
             ' column.
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 80, PosicaoY + 17, "1 - Saída", , , , , basAlinhamento.enmAlinHorizontal.Direita)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 80, PosicaoY + 17, "1 - Saída", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
 
             'NÚMERO SÉRIE
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 80, PosicaoY + 22, "Nº", FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 80, PosicaoY + 25.5, "SERIE:", FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Direita)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 80, PosicaoY + 22, "Nº", FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 8, 80, PosicaoY + 25.5, "SERIE:", FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Esquerda)
 
             'DESCRIÇÃO FISCO
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 113, PosicaoY + 1.75, "CONTROLE DO FISCO", , , , , basAlinhamento.enmAlinHorizontal.Direita)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 113, PosicaoY + 1.75, "CONTROLE DO FISCO", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
 
 
             'CHAVES DE ACESSO
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 114, PosicaoY + 13.5, "CHAVE DE ACESSO", , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 113, PosicaoY + 21.5, "Consulta de autenticidade no portal nacional da NF-e", , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 113, PosicaoY + 25.5, "www.nfe.fazenda.gov.br/portal", , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 113, PosicaoY + 30, "Ou no site da Sefaz Autorizadora", , , , , basAlinhamento.enmAlinHorizontal.Direita)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 114, PosicaoY + 13.5, "CHAVE DE ACESSO", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 113, PosicaoY + 21.5, "Consulta de autenticidade no portal nacional da NF-e", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 113, PosicaoY + 25.5, "www.nfe.fazenda.gov.br/portal", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 113, PosicaoY + 30, "Ou no site da Sefaz Autorizadora", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
 
             'NATUREZA DA OPERAÇÃO
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 33.75, "NATUREZA DA OPERAÇÃO", , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 113, PosicaoY + 33.75, "PROTOCOLO DE AUTORIZAÇÃO DE USO", , , , , basAlinhamento.enmAlinHorizontal.Direita)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 33.75, "NATUREZA DA OPERAÇÃO", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 113, PosicaoY + 33.75, "PROTOCOLO DE AUTORIZAÇÃO DE USO", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
 
             'INSCRIÇÃO ESTADUAL
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 39.75, "INSCRIÇÃO ESTADUAL", , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 58, PosicaoY + 39.75, "INSCRIÇÃO ESTADUAL DO SUBSTITUTO TRIBUTÁRIO", , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 115, PosicaoY + 39.75, "CNPJ", , , , , basAlinhamento.enmAlinHorizontal.Direita)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 1, PosicaoY + 39.75, "INSCRIÇÃO ESTADUAL", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 58, PosicaoY + 39.75, "INSCRIÇÃO ESTADUAL DO SUBSTITUTO TRIBUTÁRIO", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 5, 115, PosicaoY + 39.75, "CNPJ", , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
 
             'NOME DO SISTEMA
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 202, 260, "EXEMPLO - Software Modelo          FONE (00) 0000-0000", , 270, , , basAlinhamento.enmAlinHorizontal.Direita)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 202, 260, "EXEMPLO - Software Modelo          FONE (00) 0000-0000", , 270, , , basAlinhamento.enmAlinHorizontal.Esquerda)
 
             'BD
-            objSaidaBloco.sbAdicionaColuna("ENTRADASAIDA", Color.Black, "TIMES NEW ROMAN", 8, 99, PosicaoY + 15.5, , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaColuna("NUMERONF", Color.Black, "TIMES NEW ROMAN", 10, 85, PosicaoY + 22, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaColuna("SERIENF", Color.Black, "TIMES NEW ROMAN", 8, 91, PosicaoY + 25.5, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaColuna("PAGINA", Color.Black, "TIMES NEW ROMAN", 8, 95.5, PosicaoY + 29.5, FontStyle.Bold)
-            objSaidaBloco.sbAdicionaColuna("CHAVEDEACESSO", Color.Black, "TIMES NEW ROMAN", 8, 156, PosicaoY + 16, FontStyle.Bold)
-            objSaidaBloco.sbAdicionaColuna("NATUREZADAOPERACAO", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 36.5, , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaColuna("PROTOCOLO", Color.Black, "TIMES NEW ROMAN", 8, 156, PosicaoY + 36.5)
-            objSaidaBloco.sbAdicionaColuna("INSCRICAOESTEMISSOR", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 42.25, , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaColuna("INSCRICAOESTSUBEMISSOR", Color.Black, "TIMES NEW ROMAN", 8, 58, PosicaoY + 42.25, , , , , basAlinhamento.enmAlinHorizontal.Direita)
-            objSaidaBloco.sbAdicionaColuna("CNPJEMISSOR", Color.Black, "TIMES NEW ROMAN", 8, 115, PosicaoY + 42.25, , , , , basAlinhamento.enmAlinHorizontal.Direita)
+            objSaidaBloco.sbAdicionaColuna("ENTRADASAIDA", Color.Black, "TIMES NEW ROMAN", 8, 99, PosicaoY + 15.5, , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaColuna("NUMERONF", Color.Black, "TIMES NEW ROMAN", 10, 85, PosicaoY + 22, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaColuna("SERIENF", Color.Black, "TIMES NEW ROMAN", 8, 91, PosicaoY + 25.5, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaColuna("PAGINA", Color.Black, "TIMES NEW ROMAN", 8, 95.5, PosicaoY + 29.5, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaColuna("CHAVEDEACESSO", Color.Black, "TIMES NEW ROMAN", 8, 156, PosicaoY + 16, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaColuna("NATUREZADAOPERACAO", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 36.5, , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaColuna("PROTOCOLO", Color.Black, "TIMES NEW ROMAN", 8, 156, PosicaoY + 36.5, , , , , basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaColuna("INSCRICAOESTEMISSOR", Color.Black, "TIMES NEW ROMAN", 8, 1, PosicaoY + 42.25, , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaColuna("INSCRICAOESTSUBEMISSOR", Color.Black, "TIMES NEW ROMAN", 8, 58, PosicaoY + 42.25, , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
+            objSaidaBloco.sbAdicionaColuna("CNPJEMISSOR", Color.Black, "TIMES NEW ROMAN", 8, 115, PosicaoY + 42.25, , , , , basAlinhamento.enmAlinHorizontal.Esquerda)
 
             'LOGOMARCA
             If imgImagemLogo IsNot Nothing Then
@@ -164,14 +164,14 @@ Friend Class clsBlocoCabecalho : Inherits absBlocoDanfe
             End If
 
             'NOME DO EMISSOR
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 52, PosicaoY + 9, objCampos.Valor("strNomeEmissor"), FontStyle.Bold, , , , , 53)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 10, 52, PosicaoY + 9, objCampos.Valor("strNomeEmissor"), FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Centro, 53)
 
             'ENDEREÇO EMISSOR 1
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 39.5, PosicaoY + 24, objCampos.Valor("strEndereco1Emissor"), , , , , , 100)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 39.5, PosicaoY + 24, objCampos.Valor("strEndereco1Emissor"), , , , , basAlinhamento.enmAlinHorizontal.Centro, 100)
             'ENDEREÇO EMISSOR 2
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 39.5, PosicaoY + 27, objCampos.Valor("strEndereco2Emissor"), , , , , , 100)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 39.5, PosicaoY + 27, objCampos.Valor("strEndereco2Emissor"), , , , , basAlinhamento.enmAlinHorizontal.Centro, 100)
             'ENDEREÇO EMISSOR 3
-            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 39.5, PosicaoY + 30, objCampos.Valor("strEndereco3Emissor"), , , , , , 78)
+            objSaidaBloco.sbAdicionaTexto(Color.Black, "TIMES NEW ROMAN", 7, 39.5, PosicaoY + 30, objCampos.Valor("strEndereco3Emissor"), , , , , basAlinhamento.enmAlinHorizontal.Centro, 78)
 
             'ENTRADASAIDA
             objSaidaBloco.sbAdicionaValorAColuna("ENTRADASAIDA", objCampos.Valor("strEntradaSaida"))

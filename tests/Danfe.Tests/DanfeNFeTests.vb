@@ -70,7 +70,7 @@ Public Class DanfeNFeTests
 
         Assert.Equal("00", XDocument.Parse(strRetorno).<RETORNO>.<SITUACAO>.Value)
         Dim strTexto As String = DanfeTests.fnTextoDoPdf(strPdf)
-        Assert.Contains(CHAVE.Substring(0, 30), strTexto)
+        Assert.Contains(CHAVE, strTexto)
         Assert.Contains("143260000000771", strTexto)
         Assert.Contains("DESTINATARIO DANFE LTDA", strTexto)
         Assert.Contains("PARAFUSO", strTexto)
