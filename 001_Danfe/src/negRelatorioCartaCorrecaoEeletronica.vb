@@ -216,17 +216,17 @@ Public Class negRelatorioCartaCorrecaoEeletronica
             objEstrutura.sbAdicionaLinha(Color.Black, 0.5, 149, 123, 149, 133)
 
             'Cabeçalho
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 14, 105, 11, FontStyle.Bold)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 14, 105, 11, FontStyle.Bold, , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             ' sbAdicionaValor targets Textos.Last, so each value call must come straight after its
             ' own sbAdicionaTexto. Inserting another text between them would attach the value to
             ' the wrong text.
             objEstrutura.Textos.Last.sbAdicionaValor("CARTA DE CORREÇÃO ELETRÔNICA")
 
             ' X 105 is half of the 210 page width.
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 105, 18)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 105, 18, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objEstrutura.Textos.Last.sbAdicionaValor("Não possui valor fiscal, simples representação do evento indicado abaixo.")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 105, 25)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 12, 105, 25, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objEstrutura.Textos.Last.sbAdicionaValor("CONSULTE A AUTENTICIDADE NO SITE DA SEFAZ AUTORIZADORA.")
 
             'Dados NF-e
@@ -438,10 +438,10 @@ Public Class negRelatorioCartaCorrecaoEeletronica
         Try
             Dim objDadosPagina As New Impressao.basDadoPagina
 
-            objDadosPagina.sbAdicionaTexto(Color.Black, "ARIAL", 10, 37, 84, "110110", FontStyle.Regular, , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objDadosPagina.sbAdicionaTexto(Color.Black, "ARIAL", 10, 37, 84, "110110", FontStyle.Regular, , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
             objDadosPagina.sbAdicionaTexto(Color.Black, "ARIAL", 10, 43, 84, "Carta de Correção", FontStyle.Regular, , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
-            objDadosPagina.sbAdicionaTexto(Color.Black, "ARIAL", 10, 201, 84, "1.00", FontStyle.Regular, , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
-            objDadosPagina.sbAdicionaTexto(Color.Black, "ARIAL", 8, 205, 290, "Sistema ELRORO  -  Fornecedor Exemplo   (00) 0000-0000", FontStyle.Regular, , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objDadosPagina.sbAdicionaTexto(Color.Black, "ARIAL", 10, 201, 84, "1.00", FontStyle.Regular, , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
+            objDadosPagina.sbAdicionaTexto(Color.Black, "ARIAL", 8, 205, 290, "Sistema ELRORO  -  Fornecedor Exemplo   (00) 0000-0000", FontStyle.Regular, , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
 
             '                                                                         Posição Y  Alinhamento    Enfaze
             '                                                          Tamanho Fonte Posição X  Vertical  Horizontal Nome Coluna
@@ -449,25 +449,25 @@ Public Class negRelatorioCartaCorrecaoEeletronica
             objDadosPagina.sbAdicionaColuna("DADOSMODELO", Color.Black, "ARIAL", 10, 18, 46, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objDadosPagina.sbAdicionaColuna("DADOSSERIE", Color.Black, "ARIAL", 10, 34, 46, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objDadosPagina.sbAdicionaColuna("DADOSNUMERO", Color.Black, "ARIAL", 10, 76, 46, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
-            objDadosPagina.sbAdicionaColuna("DADOSMESANOEMISSAO", Color.Black, "ARIAL", 10, 116, 46, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
-            objDadosPagina.sbAdicionaColuna("DADOSCHAVEACESSO", Color.Black, "ARIAL", 10, 116, 56, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objDadosPagina.sbAdicionaColuna("DADOSMESANOEMISSAO", Color.Black, "ARIAL", 10, 116, 46, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
+            objDadosPagina.sbAdicionaColuna("DADOSCHAVEACESSO", Color.Black, "ARIAL", 10, 116, 56, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
             ' Values sit 2 units above the bottom of their row (74 for the row 66–76), and labels
             ' 3 units below its top (69). Shifting a row means changing the rectangle, its lines,
             ' its labels and these columns together.
             objDadosPagina.sbAdicionaColuna("DADOSORGAO", Color.Black, "ARIAL", 10, 18, 74, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objDadosPagina.sbAdicionaColuna("DADOSAMBIENTE", Color.Black, "ARIAL", 10, 25, 74, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
-            objDadosPagina.sbAdicionaColuna("DADOSDATAHORAEVENTO", Color.Black, "ARIAL", 10, 200, 74, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objDadosPagina.sbAdicionaColuna("DADOSDATAHORAEVENTO", Color.Black, "ARIAL", 10, 200, 74, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
             objDadosPagina.sbAdicionaColuna("DADOSSEQUENCIADOEVENTO", Color.Black, "ARIAL", 10, 166, 84, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objDadosPagina.sbAdicionaColuna("DADOSSTATUS", Color.Black, "ARIAL", 10, 9, 94, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
-            objDadosPagina.sbAdicionaColuna("DADOSPROTOCOLO", Color.Black, "ARIAL", 10, 145, 94, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
-            objDadosPagina.sbAdicionaColuna("DADOSDATAHORADOREGISTRO", Color.Black, "ARIAL", 10, 201, 94, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objDadosPagina.sbAdicionaColuna("DADOSPROTOCOLO", Color.Black, "ARIAL", 10, 145, 94, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
+            objDadosPagina.sbAdicionaColuna("DADOSDATAHORADOREGISTRO", Color.Black, "ARIAL", 10, 201, 94, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
             objDadosPagina.sbAdicionaColuna("DADOSNOMERAZAOSOCIAL", Color.Black, "ARIAL", 10, 9, 111, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
-            objDadosPagina.sbAdicionaColuna("DADOSCNPJCPF", Color.Black, "ARIAL", 10, 201, 111, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objDadosPagina.sbAdicionaColuna("DADOSCNPJCPF", Color.Black, "ARIAL", 10, 201, 111, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
             objDadosPagina.sbAdicionaColuna("DADOSENDERECO", Color.Black, "ARIAL", 10, 7, 121, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objDadosPagina.sbAdicionaColuna("DADOSBAIRRO", Color.Black, "ARIAL", 10, 106, 121, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objDadosPagina.sbAdicionaColuna("DADOSCEP", Color.Black, "ARIAL", 10, 173, 121, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objDadosPagina.sbAdicionaColuna("DADOSMUNICIPIO", Color.Black, "ARIAL", 10, 7, 131, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
-            objDadosPagina.sbAdicionaColuna("DADOSFONEFAX", Color.Black, "ARIAL", 10, 125, 131, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objDadosPagina.sbAdicionaColuna("DADOSFONEFAX", Color.Black, "ARIAL", 10, 125, 131, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Direita)
             objDadosPagina.sbAdicionaColuna("DADOSESTADO", Color.Black, "ARIAL", 10, 133, 131, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objDadosPagina.sbAdicionaColuna("DADOSINSCRICAOESTADUAL", Color.Black, "ARIAL", 10, 153, 131, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
             objDadosPagina.sbAdicionaColuna("DADOSDATAHORAIMPRESSAO", Color.Black, "ARIAL", 8, 5, 290, , , , , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
