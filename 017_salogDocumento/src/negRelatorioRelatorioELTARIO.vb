@@ -110,7 +110,7 @@ Public Class negRelatorioRelatorioELTARIO
             ' ExibeDialogo is always on.
             objRetorno.Configuracao.Preview = p_blnVisualizar
             objRetorno.Configuracao.ExibeDialogo = True
-            objRetorno.Configuracao.Orientacao = Impressao.basConfiguracao.enmOrientacao.Retrato
+            objRetorno.Configuracao.Orientacao = Impressao.basConfiguracao.enmOrientacao.Paisagem
             ' Height 297 by width 210 is the A4 sheet size.
             objRetorno.Configuracao.Tamanho.Altura = 297
             objRetorno.Configuracao.Tamanho.Largura = 210

@@ -243,7 +243,7 @@ Public Class DocumentoTests
         Assert.Empty(lstMensagens)
         Assert.NotNull(strTexto)
         Dim lstLinhas As List(Of String) = strTexto.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).ToList
-        Assert.Matches("7891000000021.*\b2,00\b.*\b100,00\b", lstLinhas.First(Function(l) l.Contains("7891000000021")))
+        Assert.Matches("7891000000021.*\b2,00\b.*\b100,00\b.*LOJA DO SELLOUT", lstLinhas.First(Function(l) l.Contains("7891000000021")))
         Assert.Matches("7891000000022.*\b3,00\b.*\b90,00\b", lstLinhas.First(Function(l) l.Contains("7891000000022")))
     End Sub
 
