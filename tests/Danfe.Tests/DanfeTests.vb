@@ -161,7 +161,8 @@ Public Class DanfeTests
         Dim strTexto As String = fnPdfImpresso(dtmInicio, "TOMADOR_NFSE_IMPRESSORA")
         Assert.Contains("PRESTADORA", strTexto)
         Assert.Contains("MANUTENCAO DE SISTEMA", strTexto)
-        ' The text stands on the boxes' scale: the label of the note's number at x = 145 mm (411 pt).
+        ' The text stands on the boxes' scale: the captions of the service columns apart, the label of the note's number at x = 145 mm (411 pt).
+        Assert.Matches("Qtde\.\s+Unitário R\$\s+Total R\$", strTexto)
         Dim strPdf As String = Directory.GetFiles(PASTA_PDF, "*.pdf").First(Function(f) File.GetLastWriteTime(f) >= dtmInicio AndAlso fnTextoDoPdf(f).Contains("TOMADOR_NFSE_IMPRESSORA"))
         Dim objPalavra = Text.RegularExpressions.Regex.Match(fnTextoDoPdf(strPdf, "-bbox"), "xMin=""([0-9.]+)""[^>]*>Número<")
         Assert.InRange(Double.Parse(objPalavra.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), 405, 418)
