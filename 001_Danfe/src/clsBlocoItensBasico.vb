@@ -128,28 +128,28 @@ Partial Friend Class clsBlocoItensBasico
 
             objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 7, 1, PosicaoY + 0, "DADOS DO PRODUTOS/SERVIÇOS", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 11, PosicaoY + 4.5, "CÓDIGO", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 46, PosicaoY + 4.5, "DESCRIÇÃO", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 83.75, PosicaoY + 4.5, "NCM/SH", FontStyle.Bold, 0, 0)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 11, PosicaoY + 4.5, "CÓDIGO", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 46, PosicaoY + 4.5, "DESCRIÇÃO", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 83.75, PosicaoY + 4.5, "NCM/SH", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             ' CST and CSOSN share the 7-wide box at 90–97 on two lines. CSOSN uses size 5 so that
             ' it fits.
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 93.5, PosicaoY + 3, "CST", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 5, 93.5, PosicaoY + 5.5, "CSOSN", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 101, PosicaoY + 4.5, "CFOP", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 108, PosicaoY + 4.5, "UN", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 119, PosicaoY + 4.5, "QTD", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 136.5, PosicaoY + 4.5, "VLR UNIT.", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 152.5, PosicaoY + 4.5, "VLR TOTAL", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 167.5, PosicaoY + 4.5, "BC ICMS", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 182.5, PosicaoY + 4.5, "VLR ICMS", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 195.5, PosicaoY + 3, "ALIQ.", FontStyle.Bold, 0, 0)
-            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 195.5, PosicaoY + 5.5, "ICMS", FontStyle.Bold, 0, 0)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 93.5, PosicaoY + 3, "CST", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 5, 93.5, PosicaoY + 5.5, "CSOSN", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 101, PosicaoY + 4.5, "CFOP", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 108, PosicaoY + 4.5, "UN", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 119, PosicaoY + 4.5, "QTD", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 136.5, PosicaoY + 4.5, "VLR UNIT.", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 152.5, PosicaoY + 4.5, "VLR TOTAL", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 167.5, PosicaoY + 4.5, "BC ICMS", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 182.5, PosicaoY + 4.5, "VLR ICMS", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 195.5, PosicaoY + 3, "ALIQ.", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+            objSaidaBloco.sbAdicionaTexto(Drawing.Color.Black, CONS_FONTEITENS, 6, 195.5, PosicaoY + 5.5, "ICMS", FontStyle.Bold, 0, 0, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
 
             '----------------------------------------------------------------------------------------------------------
             'Cria colunas
             objSaidaBloco.sbAdicionaColuna("CODIGO",
                                            Drawing.Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE,
-                                           11, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+                                           11, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
 
             objSaidaBloco.sbAdicionaColuna("DESCRICAO",
                                            Drawing.Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE,
@@ -157,17 +157,17 @@ Partial Friend Class clsBlocoItensBasico
 
             objSaidaBloco.sbAdicionaColuna("NCM",
                                            Drawing.Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE,
-                                           83.75, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+                                           83.75, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
 
             objSaidaBloco.sbAdicionaColuna("CSTCSOSN",
                                            Drawing.Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE,
-                                           93.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+                                           93.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objSaidaBloco.sbAdicionaColuna("CFOP",
                                            Drawing.Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE,
-                                           101, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+                                           101, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objSaidaBloco.sbAdicionaColuna("UNID",
                                            Drawing.Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE,
-                                           108, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+                                           108, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             ' Right-aligned numeric columns are anchored at the right edge of their box: 111 + 16
             ' = 127, then 145, 160, 175, 190 and 200.
             objSaidaBloco.sbAdicionaColuna("QUANTIDADE",
