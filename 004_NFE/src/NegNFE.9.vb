@@ -14,7 +14,7 @@ Partial Public Class NegNFE
     ''' <summary>
     ''' Builds the NF-e/NFC-e 4.00 of ENTRADA/DADOS/REG/NFE, signs infNFe, adds the NFC-e QR code (model 65,
     ''' with the CSC "id;code" of AUXILIAR/REG/CSC and the address of the endpoint list under NfeConsultaQR; the
-    ''' offline form when contingency is allowed and the note is issued in it, tpEmis other than 1),
+    ''' offline form for a note issued in contingency),
     ''' sends the batch synchronously and wraps the request sent and the authority's reply in a RETORNO.
     ''' </summary>
     Private Function fnNfeAutorizacao(ByVal pEntradaXml As XDocument, ByVal pAmbiente As enm_AmbienteNfe, ByVal p_blnContingenciaNFCe As Boolean) As XDocument
@@ -31,10 +31,13 @@ Partial Public Class NegNFE
                 Dim strURLQRCode As String = objEnderecos(strUF, pAmbiente, "NfeConsultaQR", strVersao, strContingencia)
                 xmlInfNFe.AddAfterSelf(
                     <infNFeSupl xmlns="http://www.portalfiscal.inf.br/nfe">
-                        <qrCode><%= fnMontaQrCode(strURLQRCode, strCSC, CInt(pAmbiente).ToString, strChave, xDocEnvioSefaz, p_blnContingenciaNFCe AndAlso xmlInfNFe.Element(ns + "ide").Element(ns + "tpEmis").Value <> "1") %></qrCode>
+                        <qrCode><%= fnMontaQrCode(strURLQRCode, strCSC, CInt(pAmbiente).ToString, strChave, xDocEnvioSefaz, p_blnContingenciaNFCe) %></qrCode>
                         <urlChave><%= strURLQRCode.TrimEnd("?"c) %></urlChave>
                     </infNFeSupl>)
             End If
+
+            ' An NFC-e issued in offline contingency is signed and kept to be sent once the service answers: no answer yet.
+            If p_blnContingenciaNFCe Then Return fnMontaRetorno(xDocEnvioSefaz, New XDocument)
 
             Dim xmlRetorno As XDocument = fnExecutarWebService(xDocEnvioSefaz, enm_MetodoNfe.NFeAutorizacao)
 
