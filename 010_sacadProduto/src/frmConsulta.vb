@@ -995,15 +995,16 @@ Public Class frmConsulta
                 'Esconde todas as colunas
                 For Each col As DataGridViewColumn In grdProdutos.Columns
                     ' Every column is hidden and moved to the front first, so only the listed
-                    ' codes end up visible.
+                    ' codes end up visible. It takes the name of its bound property (Mono names it
+                    ' after its caption), by which the codes below look it up.
                     col.DisplayIndex = 0
                     col.Visible = False
+                    col.Name = col.DataPropertyName
                 Next
 
                 For intContCol As Integer = 0 To lstOrdemGrid.Count - 1
 
-                    ' Columns are looked up by name. Each name must match a column created by the
-                    ' binding, or the lookup returns Nothing and the call fails.
+                    ' Columns are looked up by the name of their bound property.
                     Select Case lstOrdemGrid(intContCol).Trim
                         Case 1
                             grdProdutos.Columns("CodigoItem").DisplayIndex = intContCol

@@ -322,10 +322,11 @@ Partial Public Module Config
         End Get
     End Property
 
-    ''' <summary>Códigos das colunas da consulta de produtos, na ordem de exibição, separados por vírgula.</summary>
+    ''' <summary>Códigos das colunas da consulta de produtos, na ordem de exibição, separados por vírgula; por padrão
+    ''' código do item, equivalência, descrição, unidade, valor e estoque.</summary>
     Public ReadOnly Property IN_OrdemCampos As List(Of String)
         Get
-            Return fnLista(fnLerConfig("OrdemCampos", ""))
+            Return fnLista(fnLerConfig("OrdemCampos", "1,3,2,14,7,21"))
         End Get
     End Property
 
