@@ -223,8 +223,9 @@ Public Class frmTributacaoProduto
             txtNCM.DataBindings.Add("text", objDataBidingProduto, "NBM")
 
             objDataBidingLista = New BindingSource
-            ' objSituacoes is still Nothing here. The grid gets its rows only when sbAtualiza
-            ' assigns the real list.
+            ' An empty list gives the grid its columns (Mono makes none from Nothing). The grid
+            ' gets its rows only when sbAtualiza assigns the real list.
+            objSituacoes = New List(Of basSituacaoResumoDetalhado)
             objDataBidingLista.DataSource = objSituacoes
             grdSituacoes.DataSource = objDataBidingLista
 
