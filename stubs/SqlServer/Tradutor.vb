@@ -19,6 +19,7 @@ Public Class Tradutor
         AddressOf fnInsertColunas,
         AddressOf fnTop,
         AddressOf fnOutput,
+        AddressOf fnBrancoNumerico,
         AddressOf fnCreateTable,
         AddressOf fnConcatenacao,
         AddressOf fnComparacaoNumerica}
@@ -400,6 +401,34 @@ Public Class Tradutor
             lstRetorno(0).EspacoAntes = True
             p_lst.AddRange(lstRetorno)
         End If
+        Return p_lst
+    End Function
+
+    ''' <summary>A blank text ('' or ' ') written to or compared with a column that is a number in every table that has
+    ''' it (SET DISPON = ' ', WHERE DISPON = '', INSERT INTO t (DISPON) VALUES (' ')): SQL Server converts it to 0.</summary>
+    Private Shared Function fnBrancoNumerico(ByVal p_lst As List(Of Token), ByVal p_objBanco As BancoArquivo) As List(Of Token)
+        Dim dicColunas As New Dictionary(Of Integer, Token)
+        For i As Integer = 2 To p_lst.Count - 1
+            If p_lst(i - 1).fnSimbolo("=") Then dicColunas(i) = p_lst(i - 2)
+        Next
+        Dim intValores As Integer = p_lst.FindIndex(Function(t) t.fnE("VALUES"))
+        Dim intAbre As Integer = If(p_lst.Count > 1 AndAlso p_lst(1).fnE("INTO"), 3, 2)
+        If p_lst(0).fnE("INSERT") AndAlso intAbre < intValores AndAlso p_lst(intAbre).fnSimbolo("(") AndAlso p_lst(intValores + 1).fnSimbolo("(") Then
+            Dim lstColunas As List(Of Token) = p_lst.GetRange(intAbre + 1, fnFechamento(p_lst, intAbre) - intAbre - 1).Where(Function(t) Not t.fnSimbolo(",")).ToList
+            Dim intFecha As Integer = fnFechamento(p_lst, intValores + 1)
+            Dim j As Integer = intValores + 2
+            For Each objColuna As Token In lstColunas
+                Dim intItem As Integer = fnSeparador(p_lst, j, intFecha, Function(t) t.fnSimbolo(","))
+                If intItem < 0 Then intItem = intFecha
+                If intItem = j + 1 Then dicColunas(j) = objColuna
+                j = intItem + 1
+            Next
+        End If
+        For Each objPar As KeyValuePair(Of Integer, Token) In dicColunas
+            Dim objValor As Token = p_lst(objPar.Key)
+            If objValor.Tipo = enmTipoToken.Texto AndAlso objValor.Texto.Trim("'"c, " "c) = "" AndAlso objPar.Value.Tipo = enmTipoToken.Palavra AndAlso
+               Not If(fnColuna(objPar.Value, p_objBanco), True) Then p_lst(objPar.Key) = New Token(enmTipoToken.Numero, "0", objValor.EspacoAntes)
+        Next
         Return p_lst
     End Function
 
