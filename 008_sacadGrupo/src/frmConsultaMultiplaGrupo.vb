@@ -176,6 +176,10 @@ Public Class frmConsultaMultiplaGrupo
             objGruposSelecionados.Sort(Function(x, y) CInt(x.Codigo.Trim).CompareTo(CInt(y.Codigo.Trim)))
             objGruposTela.Sort(Function(x, y) CInt(x.Codigo.Trim).CompareTo(CInt(y.Codigo.Trim)))
 
+            ' The positions go to the first row before the lists are replaced (Mono's grid throws
+            ' when the reset finds one past the end of a shorter list).
+            objBindingGruposSelecionados.Position = 0
+            objBindingGrupos.Position = 0
             objBindingGruposSelecionados.DataSource = objGruposTelaSelecionados
             objBindingGrupos.DataSource = objGruposTela
 

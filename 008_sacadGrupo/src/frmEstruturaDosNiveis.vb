@@ -283,6 +283,9 @@ Public Class frmEstruturaDosNiveis
             'Carregamento do DataSource
             objNivelResumo = (From Nivel In objNiveis
                 Select New basNivelResumo(Nivel)).ToList
+            ' The position goes to the first row before the list is replaced (Mono's grid throws
+            ' when the reset finds it past the end of a shorter list).
+            objBinding.Position = 0
             objBinding.DataSource = objNivelResumo
 
             objBinding.ResetBindings(False)

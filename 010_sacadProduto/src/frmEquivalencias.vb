@@ -851,6 +851,9 @@ Public Class frmEquivalencias
 
                                     objNegocio.NegocioEquivalencia.sbExcluir(objEquivalencia.Empresa, objEquivalencia.Codequiv, objEquivalencia.Tipo, objEquivalencia.Coditem, IIf(strLogin <> Usuario, strLogin, ""))
 
+                                    ' The grid's position goes to the first row while the row is still there (Mono's
+                                    ' grid throws when the reset below finds it past the end of the list).
+                                    objDataBidingLista.Position = 0
                                     objEquivalencias.Remove(objEquivalenciaSelecionada)
                                     ' sbNovo rebinds the form to a fresh entry, so
                                     ' objEquivalenciaSelecionada no longer points at the removed
