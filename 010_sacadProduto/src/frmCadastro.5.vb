@@ -54,7 +54,9 @@ Partial Public Class frmCadastro
 #End Region
 
 #Region " Grupos "
+    ''' <summary>008's group maintenance screen, as the menu opens it.</summary>
     Private Sub sbChamaCadastroGrupos()
+        Call New sa_cad_Grupo.NegGrupo(Config.Empresa, Config.Usuario).sbAbreTelaManutencaoGrupo(Config.Empresa, Config.Usuario)
     End Sub
 #End Region
 
