@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The postal-code register (menu MNU_CAD_CEP): a CEP and its street, district, city and UF, stored in
-''' SATBGLO_CEP; a CEP already there has its address changed.
+''' SATBGLO_CEP with the code of that city and UF in TBIBGE; a CEP already there has its address changed.
 ''' </summary>
 Public Class frmCadastrarCEP
     Inherits Form
@@ -61,12 +61,13 @@ Public Class frmCadastrarCEP
         Dim strSituacao As String = XDocument.Parse(New sa_glo_PaisesCidades.CEP().fnConsultaCEP(intEmpresa, strUsuario, p_strCEP)).<RETORNO>.<SITUACAO>.Value
         Dim dicParametros As New Dictionary(Of String, Object) From {{"@CEP", p_strCEP}, {"@UF", txtUF.Text.Trim.ToUpper}, {"@LOGRADOURO", txtLogradouro.Text.Trim},
                                                                      {"@CIDADE", txtCidade.Text.Trim}, {"@BAIRRO", txtBairro.Text.Trim}}
+        Dim strCodCidade As String = "Select CODCIDADE From TBIBGE Where UF = @UF And CIDADE = @CIDADE"
         Dim objDados As New BancoDados.Dados
         Try
             If strSituacao = "00" Then
-                objDados.sbExecutaComando("Update SATBGLO_CEP Set UF = @UF, LOGRADOURO = @LOGRADOURO, CIDADE = @CIDADE, BAIRRO = @BAIRRO Where CEP = @CEP", dicParametros)
+                objDados.sbExecutaComando("Update SATBGLO_CEP Set UF = @UF, LOGRADOURO = @LOGRADOURO, CIDADE = @CIDADE, BAIRRO = @BAIRRO, CODCIDADE = (" & strCodCidade & ") Where CEP = @CEP", dicParametros)
             Else
-                objDados.sbExecutaComando("Insert Into SATBGLO_CEP (CEP, UF, LOGRADOURO, CIDADE, BAIRRO) Values (@CEP, @UF, @LOGRADOURO, @CIDADE, @BAIRRO)", dicParametros)
+                objDados.sbExecutaComando("Insert Into SATBGLO_CEP (CEP, UF, LOGRADOURO, CIDADE, BAIRRO, CODCIDADE) Values (@CEP, @UF, @LOGRADOURO, @CIDADE, @BAIRRO, (" & strCodCidade & "))", dicParametros)
             End If
             objDados.sbFazCommit()
         Finally

@@ -21,7 +21,7 @@ Public Class frmConsultaCEP
         strUsuario = p_strUsuario
         Text = "Consulta de CEP"
         StartPosition = FormStartPosition.CenterScreen
-        ClientSize = New Size(420, 200)
+        ClientSize = New Size(500, 200)
         Dim pnlCampos As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 3, .Padding = New Padding(8)}
         For Each objCampo As Tuple(Of String, Control) In {Tuple.Create("CEP", CType(txtCEP, Control)), Tuple.Create("Logradouro", CType(txtLogradouro, Control)),
                                                            Tuple.Create("Bairro", CType(txtBairro, Control)), Tuple.Create("Cidade", CType(txtCidade, Control)),
