@@ -167,3 +167,11 @@ GO
 -- The city of company 1 (TBPAR.CODCIDADE), which the company's data for the NF-e and NFS-e joins on.
 INSERT INTO TBIBGE (CODIBGE, CEP, CIDADE, UF, CODCIDADE) VALUES (3550308, '01001000', 'SAO PAULO', 'SP', 3550308)
 GO
+
+-- The sale price type and the unit of company 1, which the product's equivalence screen offers (no screen
+-- writes TBMATTP or TBUND).
+INSERT INTO TBMATTP (EMPRESA, TIPO, CAMPOLIVRE1) VALUES (1, 1, 'VENDA')
+GO
+
+INSERT INTO TBUND (EMPRESA, CODIGO, DSCUND) VALUES (1, 'UN', 'UNIDADE')
+GO
