@@ -996,9 +996,10 @@ Public Class frmConsulta
                 For Each col As DataGridViewColumn In grdProdutos.Columns
                     ' Every column is hidden and moved to the front first, so only the listed
                     ' codes end up visible. It takes the name of its bound property (Mono names it
-                    ' after its caption), by which the codes below look it up.
+                    ' after its caption), by which the codes below look it up, and keeps its caption.
                     col.DisplayIndex = 0
                     col.Visible = False
+                    col.HeaderText = col.HeaderText
                     col.Name = col.DataPropertyName
                 Next
 

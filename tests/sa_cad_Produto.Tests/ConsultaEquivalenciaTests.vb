@@ -80,11 +80,11 @@ Public Class ConsultaEquivalenciaTests
         Return lstMensagens
     End Function
 
-    ''' <summary>The columns the lookup shows, by bound property, with the first row's values, sorted (Mono's DisplayIndex
+    ''' <summary>The captions of the columns the lookup shows, with the first row's values, sorted (Mono's DisplayIndex
     ''' does not move the other columns as .NET's does, so the order shown is Mono's).</summary>
     Private Shared Function fnColunasVisiveis(ByVal p_grdGrade As DataGridView) As String()
         Return p_grdGrade.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).
-            Select(Function(c) c.DataPropertyName & "=" & Convert.ToString(p_grdGrade.Rows(0).Cells(c.Index).Value).Trim).OrderBy(Function(c) c).ToArray
+            Select(Function(c) c.HeaderText & "=" & Convert.ToString(p_grdGrade.Rows(0).Cells(c.Index).Value).Trim).OrderBy(Function(c) c).ToArray
     End Function
 
     ''' <summary>
@@ -101,7 +101,7 @@ Public Class ConsultaEquivalenciaTests
             Sub(frmTela) strColunas = fnColunasVisiveis(CType(fnControle(frmTela, "grdProdutos"), DataGridView)))
 
         Assert.Empty(lstMensagens)
-        Assert.Equal({"CodigoEquivalencia=000301", "CodigoItem=000301", "Descricao=PRODUTO 000301", "QTDEstoque=6", "QTDUnidade=UN", "Valor=10,00"}, strColunas)
+        Assert.Equal({"Codigo do item=000301", "Codigo equivalencia=000301", "Descrição=PRODUTO 000301", "Unidade do item=UN", "Valor=10,00", "Estoque=6"}.OrderBy(Function(c) c), strColunas)
     End Sub
 
     ''' <summary>The register's taxation screen opens with the product's situations, the default one at least.</summary>
