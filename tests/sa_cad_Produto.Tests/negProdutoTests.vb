@@ -320,9 +320,8 @@ Public Class negProdutoTests
             Sub(frmTela) sbClica(frmTela, "btnSalvar"))
 
         Assert.Equal("73181500", strNCM)
-        ' The taxation screen's own grid (filled through Rows.GetLastRow, which Mono answers -1) may add its load errors first.
         Assert.Equal({"Código do produto não informado, deseja que o mesmo seja criado automaticamente?", "Não há empresas configuradas para replicação.",
-                      "Produto salvo com sucesso."}, lstInclusao.Except({"Erro ao carregar Tela.", "Erro ao atualizar."}).ToArray)
+                      "Produto salvo com sucesso."}, lstInclusao.ToArray)
         Dim strCodigo As String = fnValor("Select CODITEM From TBMAT Where EMPRESA = 1 And DSCITEM = 'PARAFUSO TELA'")
         Assert.Equal("91 73181500", fnValor("Select GRPITEM + ' ' + NBM From TBMAT Where EMPRESA = 1 And CODITEM = '" & strCodigo & "'"))
 
