@@ -248,7 +248,7 @@ Public Class repDanfe
                                   numeroDocumento As Integer) As XDocument
         Try
             Dim strComando As String
-            strComando = " select top 1 XMLCORRECAO , XMLRetorno ,DtEmissao,IDSeqCorr ,t1.Seq"
+            strComando = " select top 1 XMLCORRECAO , XMLRetorno ,DtEmissao,IDSeqCorr ,t1.Seq, T2.NumNF"
             strComando = strComando & " from SATBGLD_FIS_CARTA_CORR  T1 inner join TBDOCNF T2  "
             strComando = strComando & " on T1.Empresa = T2.Empresa and T1.Seq = T2.Seq "
             strComando = strComando & " where "
@@ -278,6 +278,7 @@ Public Class repDanfe
                                                       New XElement("REG",
                                                                     New XElement("NFE",
                                                                                      New XElement("NUMDOC", dados.Tables(0).Rows(0).Item("Seq")),
+                                                                                     New XElement("NUMNF", dados.Tables(0).Rows(0).Item("NumNF")),
                                                                                      New XElement("DATAEMISSAO", dados.Tables(0).Rows(0).Item("DtEmissao")),
                                                                                      New XElement("SEQEVENTO", dados.Tables(0).Rows(0).Item("IDSeqCorr")),
                                                                                      New XElement("XMLENVIO", XDocument.Parse(dados.Tables(0).Rows(0).Item("XMLCORRECAO").ToString).Elements),
