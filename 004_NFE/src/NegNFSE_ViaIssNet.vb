@@ -420,6 +420,9 @@ Public Class NegNFSE_ViaIssNet
                                          <Numero><%= strNumeroNota %></Numero>
                                          <CodVerificacao><%= strNumeroNota %></CodVerificacao>
                                      </IndentificacaoNFSE>
+                                     <IndentificacaoRPS>
+                                         <Numero><%= xmlNotasRetorno.Elements("nfdok").Elements("NewDataSet").Elements("NOTA_FISCAL").Elements("NumeroRps").Value %></Numero>
+                                     </IndentificacaoRPS>
                                  </NFSE>)
                 Next
 
