@@ -187,6 +187,7 @@ Partial Public Class negDanfe
         Try
             Dim objTela As New frmDanfe(p_intEmpresa,p_strUsuario)
             objTela.ShowDialog()
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -196,6 +197,7 @@ Partial Public Class negDanfe
         Try
             Dim objTela As New frmDanfe(p_intEmpresa, p_strUsuario, p_intSeq)
             objTela.ShowDialog()
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -206,6 +208,7 @@ Partial Public Class negDanfe
         Try
             Dim objTela As New frmDanfe(p_intEmpresa,p_strUsuario, p_intSeq,True)
             objTela.ShowDialog()
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -215,6 +218,7 @@ Partial Public Class negDanfe
         Try
             Dim objTela As New frmDanfe(p_intEmpresa,p_strUsuario,p_dtaData)
             objTela.ShowDialog()
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

@@ -22,6 +22,7 @@ Public Class Servico
             ' ShowDialog blocks until the user closes the form. Status 00 only means the screen
             ' was opened and closed, not that anything was printed or saved.
             objImp.ShowDialog()
+            objImp.Dispose()
 
             Dim _xmlNFe = "<RETORNO>"
             _xmlNFe += "<STATUS>00</STATUS>"
@@ -67,6 +68,7 @@ Public Class Servico
             Dim objNFSE As New FrmNFSE(_arqXML...<ENTRADA>...<DADOS>...<Empresa>.Value, _arqXML...<ENTRADA>...<DADOS>...<Usuario>.Value.ToString)
 
             objNFSE.ShowDialog()
+            objNFSE.Dispose()
 
             Dim _xmlNFe = "<RETORNO>"
             _xmlNFe += "<STATUS>00</STATUS>"

@@ -5,6 +5,7 @@ Public Class negTelas
             Dim frm As New frmBoleto(empresa, usuario)
             ' Blocks until the slip window closes, so the caller resumes only afterwards.
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             ' A bare Throw keeps the original stack trace for the caller.
             Throw
@@ -15,6 +16,7 @@ Public Class negTelas
         Try
             Dim frm As New frmRemessa(empresa, usuario)
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             Throw
         End Try
@@ -24,6 +26,7 @@ Public Class negTelas
         Try
             Dim frm As New frmRetorno(empresa, usuario)
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             Throw
         End Try
