@@ -161,13 +161,13 @@ Public Class NegImprimirDanfe
     ''' <summary>
     ''' Writes the text with its point at (X, Y) in millimetres: the point goes through the transform, because
     ''' libgdiplus takes the coordinates of DrawString as device units, whatever the page unit, while the
-    ''' boxes follow it. On Mono the printer (libgdiplus' PostScript) writes the points as 96 dpi pixels, so
-    ''' there the font goes at 72/96 of its size, as lib/Impressao does; the preview does not.
+    ''' boxes follow it. The font goes at the size lib/Impressao writes with on this printer (72/96 of it on Mono's
+    ''' printer, whose PostScript writes the points as 96 dpi pixels; the preview at its size).
     ''' </summary>
     Private Sub sbEscreve(g As Graphics, p_strTexto As String, p_objFonte As Font, p_objPincel As Brush, p_sngX As Single, p_sngY As Single, Optional p_objFormato As StringFormat = Nothing)
         Dim objEstado = g.Save()
         g.TranslateTransform(p_sngX, p_sngY)
-        Dim sngEscala As Single = If(Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not documento.PrintController.IsPreview, 72.0F / 96, 1)
+        Dim sngEscala As Single = Impressao.NegImprimir.fnEscalaFonte(documento.PrintController)
         Using objFonte As New Font(p_objFonte.FontFamily, p_objFonte.SizeInPoints * sngEscala, p_objFonte.Style, GraphicsUnit.Point)
             g.DrawString(p_strTexto, objFonte, p_objPincel, 0, 0, p_objFormato)
         End Using

@@ -97,14 +97,19 @@ Public Class NegImprimir
         AddHandler objDocumento.PrintPage,
             Sub(sender, e)
                 Dim objPagina As basDadoPagina = If(intPagina < p_objImpressao.Dados.Count, p_objImpressao.Dados(intPagina), Nothing)
-                ' No Mono a impressora (PostScript do libgdiplus) escreve as fontes 96/72 maiores; a
-                ' visualização não.
-                Dim blnPostScript As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not objDocumento.PrintController.IsPreview
-                Call New NegDesenho(objConfiguracao, If(blnPostScript, 72.0F / 96, 1)).sbDesenhaPagina(e.Graphics, p_objImpressao.Estrutura, objPagina)
+                Call New NegDesenho(objConfiguracao, fnEscalaFonte(objDocumento.PrintController)).sbDesenhaPagina(e.Graphics, p_objImpressao.Estrutura, objPagina)
                 intPagina += 1
                 e.HasMorePages = intPagina < p_objImpressao.Dados.Count
             End Sub
         Return objDocumento
+    End Function
+
+    ''' <summary>
+    ''' O fator do tamanho das fontes ao escrever pelo controlador dado: no Mono a impressora (PostScript do libgdiplus)
+    ''' escreve as fontes 96/72 maiores, e ali elas vão a 72/96 do tamanho; a visualização não.
+    ''' </summary>
+    Public Shared Function fnEscalaFonte(p_objControlador As PrintController) As Single
+        Return If(Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not p_objControlador.IsPreview, 72.0F / 96, 1)
     End Function
 
 End Class
