@@ -965,9 +965,14 @@ Public Class frmConsulta
     ''' <remarks></remarks>
     Public Sub sbMontarGridFiltros(p_Produto As List(Of basEquivalenciaEstoqueResumo))
         Try
+            ' The list shown is the one the row indexes of sbCapturar and sbChamarTelaCadastro point into.
+            objProdutoEstoqueResumo = p_Produto
+            subLista = p_Produto
             objBindingGrid = New BindingSource
             objBindingGrid.DataSource = p_Produto
             grdProdutos.DataSource = objBindingGrid
+            ' Mono makes the columns anew for a new data source: they are laid out again.
+            sbFormatarGrid()
 
         Catch ex As Exception
             Throw New Exception("Erro ao tentar preencher grid de filtros", ex)
@@ -989,8 +994,8 @@ Public Class frmConsulta
         lstOrdemGrid = Config.IN_OrdemCampos
         Try
 
-            ' With an empty list the columns keep their previous layout.
-            If objProdutoEstoqueResumo.Count > 0 Then
+            ' An empty list is laid out too: Mono makes its columns anew, as for any other list.
+            If grdProdutos.Columns.Count > 0 Then
 
                 'Esconde todas as colunas
                 For Each col As DataGridViewColumn In grdProdutos.Columns
