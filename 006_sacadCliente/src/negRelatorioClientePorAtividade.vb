@@ -140,7 +140,7 @@ Public Class negRelatorioClientePorAtividade
             With objImpressaoMontada.Configuracao
                 .Preview = p_blnVisualizar
                 .ExibeDialogo = True
-                .Orientacao = basConfiguracao.enmOrientacao.Retrato
+                .Orientacao = basConfiguracao.enmOrientacao.Paisagem
                 With .Tamanho
                     ' 210 by 297 are the A4 dimensions in millimetres.
                     .Altura = 297

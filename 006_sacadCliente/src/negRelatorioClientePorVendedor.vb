@@ -165,8 +165,8 @@ Public Class negRelatorioClientePorVendedor
             ' Configura a impressão.
             objImp.Configuracao.Preview = p_blnVisualizar
             objImp.Configuracao.ExibeDialogo = True
-            objImp.Configuracao.Orientacao = basConfiguracao.enmOrientacao.Retrato
-            ' A4 portrait in millimetres: 297 tall, 210 wide.
+            objImp.Configuracao.Orientacao = basConfiguracao.enmOrientacao.Paisagem
+            ' A4 in millimetres: 297 by 210, turned by the orientation.
             objImp.Configuracao.Tamanho.Altura = 297
             objImp.Configuracao.Tamanho.Largura = 210
             objImp.Configuracao.BordaEsquerda = CONST_BordaEsquerda
@@ -234,7 +234,7 @@ Public Class negRelatorioClientePorVendedor
             objEst.sbAdicionaLinha(Color.Black, 0, 218, 29, 218, 201) ' Linha da coluna Cidade
 
             ' Adiciona nome do relatório
-            objEst.sbAdicionaTexto(Color.Black, "ARIAL", 11, 143.5, 26, FontStyle.Bold)
+            objEst.sbAdicionaTexto(Color.Black, "ARIAL", 11, 143.5, 26, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Centro)
             ' Requires at least one row in Dados, and at least one character in that row's
             ' Vendedor. The title depends only on that first letter: "V" gives the salesperson
             ' title, "R" the commercial representative title, and any other letter leaves the
@@ -294,7 +294,7 @@ Public Class negRelatorioClientePorVendedor
             objEst.Textos.Last.sbAdicionaValor("Núm.")
 
             'COMPLEMENTO
-            objEst.sbAdicionaTexto(Color.Black, "ARIAL", 10, 169, 33, FontStyle.Bold)
+            objEst.sbAdicionaTexto(Color.Black, "ARIAL", 10, 169, 33, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Centro)
             objEst.Textos.Last.sbAdicionaValor("Complemento")
 
             'UF
