@@ -63,8 +63,8 @@ Public Class negRelatorioOSImpressao
                 ' Preview comes from the caller. The PDF path always passes False here.
                 .Preview = p_blnVisualizar
                 .ExibeDialogo = True
-                .Orientacao = Impressao.basConfiguracao.enmOrientacao.Retrato
-                ' The paper is 210 by 297, which is A4 in millimetres, in portrait orientation.
+                .Orientacao = Impressao.basConfiguracao.enmOrientacao.Paisagem
+                ' The paper is 210 by 297, which is A4 in millimetres, turned to landscape.
                 .Tamanho.Altura = 297
                 .Tamanho.Largura = 210
                 .BordaEsquerda = CONST_BordaEsquerda
@@ -86,7 +86,7 @@ Public Class negRelatorioOSImpressao
             objEstrutura.sbAdicionaLinha(Color.Black, 0, 10, 30, 290, 30)
             objEstrutura.sbAdicionaLinha(Color.Black, 0, 10, 40, 290, 40)
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 22, 80, 10, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 22, 80, 10, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Ordem de Serviço")
 
             ' CONST_IntQtdLinhas also sets the font size of the column titles and filter texts, so
@@ -106,66 +106,66 @@ Public Class negRelatorioOSImpressao
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 270, 35, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Situação")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 90, 10, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 90, 10, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Filtros:")
 
             ' The optional filters sit at fixed positions in columns at 90, 160 and 230, with rows
             ' at 10 to 25. An empty filter leaves a blank slot and does not shift the others.
             If p_objOSImpressao.Filtros.codigoOS <> "" Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 90, 15, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 90, 15, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("C. da O.S. - " & p_objOSImpressao.Filtros.codigoOS)
             End If
 
             If p_objOSImpressao.Filtros.codCliente <> "" Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 90, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 90, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("C. do cliente - " & p_objOSImpressao.Filtros.codCliente)
             End If
 
             If p_objOSImpressao.Filtros.CodProduto <> "" Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 90, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 90, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("C. do produto - " & p_objOSImpressao.Filtros.CodProduto)
             End If
 
             If p_objOSImpressao.Filtros.OSorigem <> "" Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 160, 10, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 160, 10, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("OS Origem - " & p_objOSImpressao.Filtros.OSorigem)
             End If
 
             If p_objOSImpressao.Filtros.Serie <> "" Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 160, 15, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 160, 15, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("Série - " & p_objOSImpressao.Filtros.Serie)
             End If
 
             If p_objOSImpressao.Filtros.Usuario <> "" Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 160, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 160, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("Usuário - " & p_objOSImpressao.Filtros.Usuario)
             End If
 
             If p_objOSImpressao.Filtros.Tecnico <> "" Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 160, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 160, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("Técnico - " & p_objOSImpressao.Filtros.Tecnico)
             End If
 
             If p_objOSImpressao.Filtros.CCusto <> "" Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 230, 10, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 230, 10, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("C.Custo - " & p_objOSImpressao.Filtros.CCusto)
             End If
 
             ' Status, Categoria and Retorno are always printed, even when empty, unlike the
             ' filters above, which appear only when filled in.
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 230, 15, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 230, 15, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Status - " & p_objOSImpressao.Filtros.Status)
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 230, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 230, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Categoria - " & p_objOSImpressao.Filtros.Categoria)
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 230, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 230, 25, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Retorno - " & p_objOSImpressao.Filtros.Retorno)
 
             ' Only DataIni decides whether the date range is shown. DataFim is formatted alongside
             ' it whether or not it is filled.
             If p_objOSImpressao.Filtros.DataIni <> "" Then
-                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 13, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 13, 20, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last.sbAdicionaValor("Data: " & sa_glo_FuncoesGlobais.Globais.fnFormatarData(p_objOSImpressao.Filtros.DataIni) & " - " & sa_glo_FuncoesGlobais.Globais.fnFormatarData(p_objOSImpressao.Filtros.DataFim))
             End If
             Return objEstrutura
