@@ -146,13 +146,13 @@ Public Class negRelatorioRelatoriosemmovimento
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 14, 185, 26, FontStyle.Bold)
             objEstrutura.Textos.Last.sbAdicionaValor("Relatório de Análise de estoque")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 26, 32, FontStyle.Bold)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 26, 32, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Direita)
             objEstrutura.Textos.Last.sbAdicionaValor("Codigo do item")
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 87, 32, FontStyle.Bold)
             objEstrutura.Textos.Last.sbAdicionaValor("Descrição do item")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 140, 32, FontStyle.Bold)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 140, 32, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Direita)
             objEstrutura.Textos.Last.sbAdicionaValor("Estoque")
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 32, FontStyle.Bold)
@@ -161,9 +161,9 @@ Public Class negRelatorioRelatoriosemmovimento
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 202, 32, FontStyle.Bold)
             objEstrutura.Textos.Last.sbAdicionaValor("Custo")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 242, 32, FontStyle.Bold)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 242, 32, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Direita)
             objEstrutura.Textos.Last.sbAdicionaValor("Valor do custo")
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 280, 32, FontStyle.Bold)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 280, 32, FontStyle.Bold, , , , basAlinhamento.enmAlinHorizontal.Direita)
             objEstrutura.Textos.Last.sbAdicionaValor("Valor da venda")
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 79, 7, FontStyle.Bold)
@@ -266,15 +266,15 @@ Public Class negRelatorioRelatoriosemmovimento
     Private Function fnMontaPagina(p_objRelatoriosemmovimento As basRelatoriosemmovimento, p_intNumPagina As Integer) As basDadoPagina
         Try
             Dim objDadoPagina As New basDadoPagina
-            objDadoPagina.sbAdicionaColuna("CODITEM2", Color.Black, "ARIAL", 9, 23, 37, FontStyle.Regular, , , , , 0)
+            objDadoPagina.sbAdicionaColuna("CODITEM2", Color.Black, "ARIAL", 9, 23, 37, FontStyle.Regular, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
             ' Only the description is left-aligned. It starts at X 31, just right of the
             ' divider at 30.
-            objDadoPagina.sbAdicionaColuna("DSCITEM2", Color.Black, "ARIAL", 9, 31, 37, FontStyle.Regular, , , , basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            objDadoPagina.sbAdicionaColuna("DESTOQUE", Color.Black, "ARIAL", 9, 142, 37, FontStyle.Regular, , , , , 0)
-            objDadoPagina.sbAdicionaColuna("DVENDA", Color.Black, "ARIAL", 9, 172, 37, FontStyle.Regular, , , , , 0)
-            objDadoPagina.sbAdicionaColuna("DCUSTO", Color.Black, "ARIAL", 9, 205, 37, FontStyle.Regular, , , , , 0)
-            objDadoPagina.sbAdicionaColuna("DVALORCUSTO", Color.Black, "ARIAL", 9, 240, 37, FontStyle.Regular, , , , , 0)
-            objDadoPagina.sbAdicionaColuna("DVALORVENDA", Color.Black, "ARIAL", 9, 275, 37, FontStyle.Regular, , , , , 0)
+            objDadoPagina.sbAdicionaColuna("DSCITEM2", Color.Black, "ARIAL", 9, 31, 37, FontStyle.Regular, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objDadoPagina.sbAdicionaColuna("DESTOQUE", Color.Black, "ARIAL", 9, 142, 37, FontStyle.Regular, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
+            objDadoPagina.sbAdicionaColuna("DVENDA", Color.Black, "ARIAL", 9, 172, 37, FontStyle.Regular, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
+            objDadoPagina.sbAdicionaColuna("DCUSTO", Color.Black, "ARIAL", 9, 205, 37, FontStyle.Regular, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
+            objDadoPagina.sbAdicionaColuna("DVALORCUSTO", Color.Black, "ARIAL", 9, 240, 37, FontStyle.Regular, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
+            objDadoPagina.sbAdicionaColuna("DVALORVENDA", Color.Black, "ARIAL", 9, 275, 37, FontStyle.Regular, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
 
             Return objDadoPagina
         Catch ex As Exception
