@@ -48,8 +48,8 @@ Public Class negEventoCancelamento
 
                 .DadosEndereco = DadosEmpresa.Endereco.Trim
                 .DadosBairro = DadosEmpresa.Bairro.Trim
-                ' A # placeholder drops leading zeros. For example, 12345678 prints as 12345-678.
-                .DadosCep = String.Format("{0:#####-###}", CLng(DadosEmpresa.Cep.Trim))
+                ' A 0 placeholder keeps leading zeros. For example, 01001000 prints as 01001-000.
+                .DadosCep = String.Format("{0:00000-000}", CLng(DadosEmpresa.Cep.Trim))
                 .DadosEstado = DadosEmpresa.Uf.Trim
                 ' The two parts are joined without a space, so DDD 11 and phone 12345678 give
                 ' (11)1234-5678.

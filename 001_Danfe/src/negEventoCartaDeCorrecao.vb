@@ -168,7 +168,7 @@ Public Class negEventoCartaDeCorrecao
             Dim dadosCarta = New basDadosCartaCorrecaoEeletronica() With {.CodigoDeBarras0 = p_Xml.<ENTRADA>.<DADOS>.<REG>.<NFE>.<RETORNOSEFAZ>.<retEnvEvento>.<retEvento>.<infEvento>.<chNFe>.Value.Trim(),
                                                                       .DadosEndereco = empresa.Endereco.Trim(),
                                                                       .DadosBairro = empresa.Bairro.Trim(),
-                                                                   .DadosCep = String.Format("{0:#####-###}", CLng(empresa.Cep.Trim())),
+                                                                   .DadosCep = String.Format("{0:00000-000}", CLng(empresa.Cep.Trim())),
                                                                       .DadosEstado = empresa.Uf.Trim(),
                                                                       .DadosFoneFax = String.Format("{0:(###)}", CInt(empresa.Ddd1)) & String.Format("{0:######-####}", CLng(empresa.Telefone1)),
                                                                       .DadosInscricaoEstadual = empresa.Inscestad.Trim(),
