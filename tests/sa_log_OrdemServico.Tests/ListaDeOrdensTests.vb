@@ -1,0 +1,55 @@
+Imports System.IO
+
+Partial Public Class negordemServicoTests
+
+    ''' <summary>Consulta > Imprimir com os filtros de cliente e de datas: a lista sai inteira numa folha deitada, como é desenhada,
+    ''' com a situação de cada ordem (em 270 mm); o título, os filtros e o intervalo de datas não se sobrepõem.</summary>
+    <Fact>
+    Public Sub Lista_de_ordens_impressa_inteira_e_legivel()
+        Dim objOrdem As basordemServico = fnNovaOrdem("LISTA DEITADA")
+        objOrdem.Dtabertura = Format(Now, "yyyyMMdd")
+        Call New negordemServico(1, "TESTE").fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-L")})
+
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+        Dim lstVistas As New List(Of Form)
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) Not lstVistas.Contains(f)).ToList
+                                         lstVistas.Add(frmTela)
+                                         Dim frmAberta As Form = frmTela
+                                         If frmTela.GetType.Name = "frmConsultarOrdemServico" Then
+                                             frmTela.BeginInvoke(Sub()
+                                                                     frmAberta.Controls.Find("txtCliente", True)(0).Text = "10"
+                                                                     CType(frmAberta.Controls.Find("btnImprimir", True)(0), Button).PerformClick()
+                                                                     frmAberta.Close()
+                                                                 End Sub)
+                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
+                                             frmTela.BeginInvoke(New Action(AddressOf frmAberta.AcceptButton.PerformClick))
+                                         Else
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negordemServico.fnChamarTelaConsulta(1, "TESTE")
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Dim strTexto As String = ""
+        For i = 1 To 120
+            For Each strPdf In Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio)
+                Dim strArquivo As String = Path.GetTempFileName()
+                Process.Start("pdftotext", "-layout """ & strPdf & """ """ & strArquivo & """").WaitForExit()
+                If File.ReadAllText(strArquivo).Contains("LISTA DEITADA") Then strTexto = File.ReadAllText(strArquivo)
+            Next
+            If strTexto <> "" Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Matches("Ordem de Serviço\s+Filtros:", strTexto)
+        Assert.Matches("Data: \d\d/\d\d/\d{4} - \d\d/\d\d/\d{4}\s+C. do cliente - 10", strTexto)
+        Assert.Matches("LISTA DEITADA\s+PENDENTE", strTexto)
+    End Sub
+
+End Class
