@@ -26,11 +26,13 @@ Partial Public Class negDanfe
     ''' <param name="p_objEmpresa">Objeto da empresa.</param>
     ''' <param name="p_intTipoEmissao">tpEmis da nota (9: contingência off-line da NFC-e).</param>
     ''' <param name="p_blnContingencia">Nota emitida em contingência: assinada e devolvida sem ir ao webservice.</param>
+    ''' <param name="p_dblTroco">Troco devolvido: o pagamento em dinheiro vai com o valor entregue (o título, com o da nota).</param>
     '''
     ''' <returns>XDocument</returns>
     ''' ---------------------------------------------------------------------------------------------
     Public Function fnEnviaEmissao(ByVal p_objDocumento As basDocumentoExtendido, ByVal p_objEmpresa As sa_cad_Empresa.basEmpresa,
-                                   Optional ByVal p_intTipoEmissao As Integer = 1, Optional ByVal p_blnContingencia As Boolean = False) As XDocument
+                                   Optional ByVal p_intTipoEmissao As Integer = 1, Optional ByVal p_blnContingencia As Boolean = False,
+                                   Optional ByVal p_dblTroco As Double = 0) As XDocument
 
         ' The method works with three documents. xmlRetorno is what the caller gets back.
         ' xmlEntrada is the request skeleton. xmlReturn starts as a copy of the request, gets
@@ -1229,7 +1231,7 @@ Partial Public Class negDanfe
                             xmlReturn.Elements("ENTRADA").Elements("DADOS").Elements("REG").Elements("NFE").First.
                             Add(New XElement("PAGAMENTO",
                                              New XElement("TIPOPAGAMENTO", "01"),
-                                             New XElement("VALORPAGAMENTO", objCredito.Valparc.ToString.Replace(",", "."))))
+                                             New XElement("VALORPAGAMENTO", (objCredito.Valparc + p_dblTroco).ToString.Replace(",", "."))))
 
                         End If '  Numparc
 

@@ -120,7 +120,7 @@ Partial Public Class NegNFE
             New XElement(ns + "cDV", strChave.Substring(43, 1)),
             New XElement(ns + "tpAmb", xmlNota.<TPAMBIENTE>.Value.Trim),
             New XElement(ns + "finNFe", fnCampo(xmlNota, "FINNFE", "1")),
-            New XElement(ns + "indFinal", fnCampo(xmlNota, "CLIENTEFINAL", "1")),
+            New XElement(ns + "indFinal", If({"TRUE", "1"}.Contains(fnCampo(xmlNota, "CLIENTEFINAL", "1").ToUpper), "1", "0")),
             New XElement(ns + "indPres", fnCampo(xmlNota, "INDICADORDEPRESENCA", "1")),
             New XElement(ns + "procEmi", fnCampo(xmlNota, "PROCEMISSAO", "0")),
             New XElement(ns + "verProc", fnCampo(xmlNota, "VERSAOPROCESSO", "1")))

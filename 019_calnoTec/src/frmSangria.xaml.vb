@@ -609,8 +609,9 @@ Public Class frmSangria
                         'informando que é o primeiro lançamnento deste codigo de transação para esta data
                         Caixa.Sequencial = 1
                         ' This changes the queued entries themselves, so the receipt gets the
-                        ' prefixed code as well; a code "12" is saved and printed as "912".
-                        Caixa.Codigotransacao = "9" & Caixa.Codigotransacao
+                        ' prefixed code as well; a code "12" is saved and printed as "912", "1" as "901"
+                        ' (the cash reports take withdrawals from 900 up).
+                        Caixa.Codigotransacao = "9" & Format(Caixa.Codigotransacao, "00")
                         ' Colons are stripped from the formatted time, so "14:05:30" is stored as
                         ' "140530".
                         Caixa.Hora = Globais.fnFormatarHora(Now).Replace(":", "")

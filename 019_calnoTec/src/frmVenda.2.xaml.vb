@@ -167,7 +167,7 @@ Partial Public Class frmVenda
             ' leaves no cash entries behind.
             If objNota.Transacoes.Count > 0 Then
                 Dim objCaixa As New negCAIXA(Config.Empresa, Config.Usuario)
-                objCaixa.sbDeletar(objNota.Empresa, objNota.Id, objNota.Numeropdv)
+                objCaixa.sbDeletar(objNota.Empresa, objNota.Id_caixa, objNota.Numeropdv)
                 objNota.Transacoes = Nothing
             End If
 

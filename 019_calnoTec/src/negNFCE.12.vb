@@ -27,7 +27,10 @@ Partial Public Class negNFCE
                 p_objDocumento.Obs = (If(p_objDocumento.Obs, "").Trim & " " & p_strObservacao.Trim).Trim
             End If
 
-            Dim xmlRetorno As XDocument = New Danfe.negDanfe(Config.Empresa, Config.Usuario).fnEnviaEmissao(p_objDocumento, objEmpresa, p_intTipoEmissao, p_blnContingencia)
+            ' The change given back (Troco, in the note's cash) goes with the cash paid.
+            Dim dblTrocoNota As Double = objNegCaixa.fnConsulta01(Config.Empresa, p_objNFCE.Id_caixa, p_objNFCE.Numeropdv).
+                FindAll(Function(Caixa) Caixa.Tipotransacao = sa_pdv_Recebimento.basCaixa.enmTipoTransacao.Troco).Sum(Function(Caixa) Caixa.Valortransacao)
+            Dim xmlRetorno As XDocument = New Danfe.negDanfe(Config.Empresa, Config.Usuario).fnEnviaEmissao(p_objDocumento, objEmpresa, p_intTipoEmissao, p_blnContingencia, dblTrocoNota)
 
             ' The routine keeps inside XMLNFE the request sent (XMLENVIO, the enviNFe) and the service's answer
             ' (RETORNOSEFAZ); the callers read the nfeProc, the note with its protocol, in XMLNFE and the answer in

@@ -540,7 +540,8 @@ Public Class repMovimentacaoCaixa
                 For Each objLinha As DataRow In objDados.fnExecutaComando(comando).Tables(0).Rows
                     lngValorVenda += objLinha("valor")
                 Next
-                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorVenda, 2), .Descicao = "Venda Bruta"})
+                ' The cash paid holds the change given back (as in fnConsultaDinherioLiquido), which is no sale.
+                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorVenda - fnConsultaConsultaTroco(p_objFiltro), 2), .Descicao = "Venda Bruta"})
             Catch excecao As BancoDados.ExcecaoBancoDados
                 If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao

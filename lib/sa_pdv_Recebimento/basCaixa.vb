@@ -5,24 +5,25 @@ Public Class basCaixa
     Inherits absCaixa
 
     ''' <summary>
-    ''' The kinds of movement kept in TIPOTRANSACAO: 5 is cash (the only kind a withdrawal may take in part), 3 the
-    ''' change given back.
+    ''' The kinds of movement kept in TIPOTRANSACAO, numbered as 019's totals and 001's payments of the note read them: 5
+    ''' is cash (the only kind a withdrawal may take in part), 3 the change given back (deducted from the cash as a
+    ''' payment), 6 a cheque, 7 a post-dated one, 8 a card (credit or debit, told apart by its TIPOFINANCIAMENTO).
     ''' </summary>
     Public Enum enmTipoTransacao
-        rcvMoneyCheque = 1
-        rcvMoneyChequePresente = 2
+        rcvMoneyCheque = 6
+        rcvMoneyChequePresente = 6
         Troco = 3
-        rcvMoneyCartaoCredito = 4
+        rcvMoneyCartaoCredito = 8
         rcvMoneyDinheiro = 5
-        rcvMoneyCartaoDebito = 6
-        rcvMoneyChequeTerceiro = 7
-        rcvMoneyChequeAPrazo = 8
+        rcvMoneyCartaoDebito = 8
+        rcvMoneyChequeTerceiro = 6
+        rcvMoneyChequeAPrazo = 7
         rcvMoneyBoleto = 9
         rcvMoneyOutroCredito = 10
         rcvMoneyRecebimento = 11
         rcvMoneyDebito = 12
         rcvMoneySangria = 13
-        rcvMoneyPagamento = 14
+        rcvMoneyPagamento = Troco
         rcvMoneyRecebimentoDinheiro = 15
         rcvMoneyPrevisaoPagamento = 16
         rcvMoneyCondicionalVenda = 17

@@ -72,7 +72,9 @@ Public Class frmRecebimento
             If dblPagamento <= 0 Then Exit Sub
 
             Dim objTipo As KeyValuePair(Of String, basCaixa.enmTipoTransacao) = cmbTipo.SelectedItem
-            objPagamentos.Add(New basCaixa With {.Tipotransacao = CStr(CInt(objTipo.Value)), .Descricao = objTipo.Key, .Valortransacao = dblPagamento})
+            ' Both cards are of kind 8; a credit card is financed at sight ("A"), a debit card not at all.
+            objPagamentos.Add(New basCaixa With {.Tipotransacao = CStr(CInt(objTipo.Value)), .Descricao = objTipo.Key, .Valortransacao = dblPagamento,
+                                                 .Tipofinanciamento = If(objTipo.Key = "CARTAO DE CREDITO", "A", "")})
             lstPagamentos.Items.Add(objTipo.Key & "  " & Globais.fnFormataValorMonetario(dblPagamento, 2, False, False))
 
             If Globais.fnArredondar(objPagamentos.Sum(Function(Pagamento) Pagamento.Valortransacao), 2) >= Globais.fnArredondar(dblValor, 2) Then

@@ -110,9 +110,9 @@ Public Class negCAIXA
                 Dim intCodigo As Integer = Movimento.Codigotransacao
                 Dim strCodigo As String = intCodigo.ToString
                 Dim intTurno As Integer = Movimento.Turno
-                ' A withdrawal is written under "9" and the code of the kind it takes from.
+                ' A withdrawal is written under "9" and the code of the kind it takes from, in two digits at least (901).
                 If Movimento.Operacao = "C" AndAlso strCodigo.Length > 1 AndAlso strCodigo.StartsWith("9") AndAlso
-                   p_lstMovimentos.Exists(Function(Outro) Outro.Codigotransacao.ToString = strCodigo.Substring(1) AndAlso Outro.Turno = intTurno) Then
+                   p_lstMovimentos.Exists(Function(Outro) Outro.Codigotransacao = CInt(strCodigo.Substring(1)) AndAlso Outro.Turno = intTurno) Then
                     intCodigo = CInt(strCodigo.Substring(1))
                 End If
                 Dim objSaldo As basCaixa = lstSaldos.Find(Function(Saldo) Saldo.Turno = intTurno AndAlso Saldo.Codigotransacao = intCodigo)

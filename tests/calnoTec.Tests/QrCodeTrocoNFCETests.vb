@@ -37,6 +37,7 @@ Public Class QrCodeTrocoNFCETests
             objNota.Transacoes.Add(New basCaixa With {.Empresa = 1, .Numeropdv = 11, .Turno = 1, .Sequencial = objNota.Transacoes.Last.Sequencial + 1, .Id = objNota.Id_caixa,
                                                       .Tipotransacao = basCaixa.enmTipoTransacao.Troco, .Valortransacao = objRetorno.Troco, .Descricao = "TROCO", .Operacao = "C",
                                                       .Data = Now.ToString("yyyyMMdd"), .Hora = "100000"})
+            Call New negCAIXA(1, "TESTE").fnPersistir(objNota.Transacoes.Last)
             objNegocio.fnPersistir(objNota)
             Dim xmlRetorno As XDocument = objNegocio.fnEmitirNFCE(objNota, True, True, "OBRIGADO", "", "", "")
 

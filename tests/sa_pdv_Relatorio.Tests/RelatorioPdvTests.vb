@@ -185,9 +185,11 @@ Public Class RelatorioPdvTests
         Assert.Equal("200,00", strLiquido)
         Assert.Equal("169,60", strATransportar)
         Dim strTexto As String = fnTextoImpresso(dtmInicio, "RELATÓRIO DE CAIXAS")
-        For Each strEsperado In {"CARTAO CREDITO", "144,75", "200,00", "169,60", "30,40", "999,00", "210,50", "4,75", "|___|___|___| . |___|___|___| , |___|___|"}
+        For Each strEsperado In {"CARTAO CREDITO", "144,75", "200,00", "169,60", "30,40", "999,00", "4,75", "|___|___|___| . |___|___|___| , |___|___|"}
             Assert.Contains(strEsperado, strTexto)
         Next
+        ' The gross sales are what was paid less the change given back.
+        Assert.Matches("Venda Bruta +200,00", strTexto)
     End Sub
 
     <Fact>
