@@ -294,34 +294,34 @@ Public Class negRelatorioOsentrada
             objEstrutura.sbAdicionaLinha(Drawing.Color.Black, 0, 10, 265, 200, 265)
 
             ' texto primeira linha
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 16, 82, 6, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 16, 82, 6, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Ordem de Serviço")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 10, 52, 14, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 10, 52, 14, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor(p_objOsentrada.Cabecalho.NomeEmpresa.Trim)
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 10, 52, 18, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 10, 52, 18, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor(p_objOsentrada.Cabecalho.EnderecoEmpresa & " - " & p_objOsentrada.Cabecalho.TelefoneEmpresa)
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 10, 52, 22, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 10, 52, 22, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("CNPJ: " & p_objOsentrada.Cabecalho.CNPJEmpresa & " - Inscrição: " & " " & p_objOsentrada.Cabecalho.InscEsEmpresa)
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 30, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 30, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Cliente:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 34, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 34, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Endereço:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 38, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 38, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Bairro:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 42, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 42, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Cidade:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 46, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 46, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Telefone:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 55, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 55, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Atendimento:")
 
             If Configuracao.Config.GLO_ConfiguracaoOS.OficinaSelecionada = "SIM" Then
@@ -333,25 +333,25 @@ Public Class negRelatorioOsentrada
                 ' nothing is printed or exported. The same lookup is repeated per record in
                 ' fnMontaDados.
                 objConsulta = negOs.fnConsultaOS("Codigo da O.S.", p_objOsentrada.Dados(0).numeroOrdem)(0)
-                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 8, 10, 68, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 8, 10, 68, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last().sbAdicionaValor("Centro de Custo:")
 
             Else
-                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 68, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 68, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last().sbAdicionaValor("Nº de Série:")
             End If
 
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 74, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 74, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Produto:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 90, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 90, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Material Deixado:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 122, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 122, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Defeito Reportado:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 230, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 230, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Observação:")
 
             If Configuracao.Config.GLO_ConfiguracaoOS.OficinaSelecionada = "SIM" Then
@@ -364,48 +364,48 @@ Public Class negRelatorioOsentrada
             Else
                 ' The non-workshop layout prints the abandonment clause as four fixed lines. Each
                 ' line is broken by hand, so the text wraps at these y positions only.
-                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 238, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 238, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last().sbAdicionaValor("A não retirada no periodo de 90(noventa) dias, após abertura desta O.S, será considerada depósito abandonado, assim ficamos ")
 
-                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 242, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 242, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last().sbAdicionaValor("autorizados a dispor da melhor forma que nos convier, conforme o ARTIGO 1275, sem prejuízo do disposto do ART. 1278 do ")
 
-                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 246, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 246, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last().sbAdicionaValor("CÓDIGO CIVIL BRASILEIRO, a fim de ressarcir-se dos enventuais prejuízos havidos.")
 
-                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 253, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 253, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last().sbAdicionaValor("RECONHEÇO E ESTOU DE ACORDO COM OS TERMOS ACIMA. Ass.")
             End If
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 220, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 220, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("                   ")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 272, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 272, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Data de Entrada:")
 
             If Configuracao.Config.GLO_ConfiguracaoOS.OficinaSelecionada = "SIM" Then
-                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 70, 287, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 70, 287, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last().sbAdicionaValor(" Ass. Técnico 1")
-                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 150, 287, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+                objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 150, 287, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
                 objEstrutura.Textos.Last().sbAdicionaValor(" Ass. Técnico 2")
             End If
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 278, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 10, 278, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Previsão:")
 
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 120, 46, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 120, 46, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Celular:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 120, 30, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 120, 30, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("CNPJ/CPF:")
 
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 120, 55, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 9, 120, 55, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Categoria:")
 
 
             ' Pairs with the NUMEROORDEM column at x 173, y 22 on each page.
-            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 10, 152, 22, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 10, 152, 22, Drawing.FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last().sbAdicionaValor("Nº ORDEM:")
 
             Return objEstrutura
@@ -537,48 +537,48 @@ Public Class negRelatorioOsentrada
             objRetorno.sbAdicionaImagem(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\Imagem\logo.png", 15, 40, 10, 7)
 
             ' Adiciona coluna cabecalho
-            objRetorno.sbAdicionaColuna("CLIENTE", System.Drawing.Color.Black, "ARIAL", 9, 23, 30, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("ENDERECO", System.Drawing.Color.Black, "ARIAL", 9, 27, 34, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("BAIRRO", System.Drawing.Color.Black, "ARIAL", 9, 23, 38, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("CIDADE", System.Drawing.Color.Black, "ARIAL", 9, 23, 42, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("TELEFONE", System.Drawing.Color.Black, "ARIAL", 9, 27, 46, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("CELULAR", System.Drawing.Color.Black, "ARIAL", 9, 137, 46, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objRetorno.sbAdicionaColuna("CLIENTE", System.Drawing.Color.Black, "ARIAL", 9, 23, 30, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("ENDERECO", System.Drawing.Color.Black, "ARIAL", 9, 27, 34, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("BAIRRO", System.Drawing.Color.Black, "ARIAL", 9, 23, 38, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("CIDADE", System.Drawing.Color.Black, "ARIAL", 9, 23, 42, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("TELEFONE", System.Drawing.Color.Black, "ARIAL", 9, 27, 46, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("CELULAR", System.Drawing.Color.Black, "ARIAL", 9, 137, 46, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
-            objRetorno.sbAdicionaColuna("CNPJCPF", System.Drawing.Color.Black, "ARIAL", 9, 141, 30, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("USUARIO", System.Drawing.Color.Black, "ARIAL", 9, 35, 55, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("CATEGORIA", System.Drawing.Color.Black, "ARIAL", 9, 140, 55, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objRetorno.sbAdicionaColuna("CNPJCPF", System.Drawing.Color.Black, "ARIAL", 9, 141, 30, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("USUARIO", System.Drawing.Color.Black, "ARIAL", 9, 35, 55, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("CATEGORIA", System.Drawing.Color.Black, "ARIAL", 9, 140, 55, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
-            objRetorno.sbAdicionaColuna("NSERIE", System.Drawing.Color.Black, "ARIAL", 9, 35, 68, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("PRODUTO1", System.Drawing.Color.Black, "ARIAL", 9, 30, 74, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("PRODUTO2", System.Drawing.Color.Black, "ARIAL", 9, 11, 78, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("PRODUTO3", System.Drawing.Color.Black, "ARIAL", 9, 11, 82, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("PRODUTO4", System.Drawing.Color.Black, "ARIAL", 9, 11, 86, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objRetorno.sbAdicionaColuna("NSERIE", System.Drawing.Color.Black, "ARIAL", 9, 35, 68, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("PRODUTO1", System.Drawing.Color.Black, "ARIAL", 9, 30, 74, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("PRODUTO2", System.Drawing.Color.Black, "ARIAL", 9, 11, 78, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("PRODUTO3", System.Drawing.Color.Black, "ARIAL", 9, 11, 82, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("PRODUTO4", System.Drawing.Color.Black, "ARIAL", 9, 11, 86, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
-            objRetorno.sbAdicionaColuna("MATERIAL2", System.Drawing.Color.Black, "ARIAL", 9, 11, 94, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("MATERIAL3", System.Drawing.Color.Black, "ARIAL", 9, 11, 98, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("MATERIAL4", System.Drawing.Color.Black, "ARIAL", 9, 11, 102, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("MATERIAL5", System.Drawing.Color.Black, "ARIAL", 9, 11, 106, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("MATERIAL6", System.Drawing.Color.Black, "ARIAL", 9, 11, 110, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objRetorno.sbAdicionaColuna("MATERIAL2", System.Drawing.Color.Black, "ARIAL", 9, 11, 94, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("MATERIAL3", System.Drawing.Color.Black, "ARIAL", 9, 11, 98, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("MATERIAL4", System.Drawing.Color.Black, "ARIAL", 9, 11, 102, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("MATERIAL5", System.Drawing.Color.Black, "ARIAL", 9, 11, 106, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("MATERIAL6", System.Drawing.Color.Black, "ARIAL", 9, 11, 110, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
-            objRetorno.sbAdicionaColuna("DEFEITO1", System.Drawing.Color.Black, "ARIAL", 9, 40, 122, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("DEFEITO3", System.Drawing.Color.Black, "ARIAL", 9, 11, 130, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("DEFEITO4", System.Drawing.Color.Black, "ARIAL", 9, 11, 134, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("DEFEITO5", System.Drawing.Color.Black, "ARIAL", 9, 11, 138, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("DEFEITO6", System.Drawing.Color.Black, "ARIAL", 9, 11, 142, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objRetorno.sbAdicionaColuna("DEFEITO1", System.Drawing.Color.Black, "ARIAL", 9, 40, 122, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("DEFEITO3", System.Drawing.Color.Black, "ARIAL", 9, 11, 130, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("DEFEITO4", System.Drawing.Color.Black, "ARIAL", 9, 11, 134, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("DEFEITO5", System.Drawing.Color.Black, "ARIAL", 9, 11, 138, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("DEFEITO6", System.Drawing.Color.Black, "ARIAL", 9, 11, 142, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' DEFEITO2 is placed at y 126, between DEFEITO1 at 122 and DEFEITO3 at 130. The defect
             ' lines print in numeric order even though they are declared out of order.
-            objRetorno.sbAdicionaColuna("DEFEITO2", System.Drawing.Color.Black, "ARIAL", 9, 11, 126, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objRetorno.sbAdicionaColuna("DEFEITO2", System.Drawing.Color.Black, "ARIAL", 9, 11, 126, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
-            objRetorno.sbAdicionaColuna("DATAENTREGA", System.Drawing.Color.Black, "ARIAL", 9, 40, 272, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
-            objRetorno.sbAdicionaColuna("PREVISAO", System.Drawing.Color.Black, "ARIAL", 9, 28, 278, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objRetorno.sbAdicionaColuna("DATAENTREGA", System.Drawing.Color.Black, "ARIAL", 9, 40, 272, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objRetorno.sbAdicionaColuna("PREVISAO", System.Drawing.Color.Black, "ARIAL", 9, 28, 278, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' This is the only column aligned left. It sits at the signature area in the bottom
             ' right of the page.
             objRetorno.sbAdicionaColuna("CLIENTEASS", System.Drawing.Color.Black, "ARIAL", 9, 140, 286, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             ' The DATACOMPLETA value prints at y 260, between the observation area and the divider
             ' at y 265.
-            objRetorno.sbAdicionaColuna("DATACOMPLETA", System.Drawing.Color.Black, "ARIAL", 9, 15, 260, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objRetorno.sbAdicionaColuna("DATACOMPLETA", System.Drawing.Color.Black, "ARIAL", 9, 15, 260, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
-            objRetorno.sbAdicionaColuna("NUMEROORDEM", System.Drawing.Color.Black, "ARIAL", 9, 173, 22, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, 0)
+            objRetorno.sbAdicionaColuna("NUMEROORDEM", System.Drawing.Color.Black, "ARIAL", 9, 173, 22, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
             Return objRetorno
 

@@ -185,7 +185,7 @@ Public Class negordemServicoTests
 
     Private Shared Function fnTextoDoPdf(p_strPdf As String) As String
         Dim strTexto As String = Path.GetTempFileName()
-        Process.Start("pdftotext", """" & p_strPdf & """ """ & strTexto & """").WaitForExit()
+        Process.Start("pdftotext", "-layout """ & p_strPdf & """ """ & strTexto & """").WaitForExit()
         Return File.ReadAllText(strTexto)
     End Function
 
