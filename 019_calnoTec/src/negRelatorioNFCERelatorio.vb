@@ -163,20 +163,20 @@ Public Class negRelatorioNFCERelatorio
             objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 2, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor("Operador")
 
-            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 22, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, CONST_LarguraPagina - 3)
+            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 22, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, CONST_LarguraPagina - 3)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor(p_objNFCERelatorio.Cabecalho.Usuario)
             sngVariante = sngVariante + 5
 
             objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 2, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor("PDV:")
 
-            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 22, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, CONST_LarguraPagina - 3)
+            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 22, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, CONST_LarguraPagina - 3)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor(p_objNFCERelatorio.Cabecalho.PDV)
 
             objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 49, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor("Turno:")
 
-            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 61, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, CONST_LarguraPagina - 3)
+            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 61, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, CONST_LarguraPagina - 3)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor(p_objNFCERelatorio.Cabecalho.Turno)
 
             sngVariante = sngVariante + 5
@@ -184,7 +184,7 @@ Public Class negRelatorioNFCERelatorio
             objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 2, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor("Cliente:")
 
-            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 22, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, CONST_LarguraPagina - 3)
+            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 22, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, CONST_LarguraPagina - 3)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor(p_objNFCERelatorio.Cabecalho.Cliente)
 
             sngVariante = sngVariante + 5
@@ -192,7 +192,7 @@ Public Class negRelatorioNFCERelatorio
             objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 2, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor("Data\Hora:")
 
-            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 22, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro, CONST_LarguraPagina - 3)
+            objImpressao.Dados.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 22, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, CONST_LarguraPagina - 3)
             objImpressao.Dados.Last.Textos.Last.sbAdicionaValor(p_objNFCERelatorio.Cabecalho.DataProtocolo)
 
             sngVariante = sngVariante + 3
@@ -249,7 +249,7 @@ Public Class negRelatorioNFCERelatorio
                         End Try
                         lisDadoPagina.Last.Textos.Last.sbAdicionaValor(strEmpCNPJ)
 
-                        lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 48, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro)
+                        lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 48, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
                         Dim strEmpInscEst As String = ""
                         ' EmpInscEst also goes through the CPF/CNPJ formatter. On failure the raw
@@ -293,19 +293,19 @@ Public Class negRelatorioNFCERelatorio
 
                     sngVariante = sngVariante + 3
 
-                    lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 37, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                    lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 37, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro)
                     lisDadoPagina.Last.Textos.Last.sbAdicionaValor(p_objNFCERelatorio.Cabecalho.Operacao)
 
                     sngVariante = sngVariante + 5
 
-                    lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 37, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                    lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 37, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro)
                     lisDadoPagina.Last.Textos.Last.sbAdicionaValor("NÃO É DOCUMENTO FISCAL")
 
                     sngVariante = sngVariante + 3
                     lisDadoPagina.Last.sbAdicionaLinha(Color.Black, 0, CONST_BordaEsquerda, CONST_BordaSuperior + sngVariante, CONST_BordaEsquerda + CONST_LarguraPagina, CONST_BordaSuperior + sngVariante)
                     sngVariante = sngVariante + 3
 
-                    lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 37, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
+                    lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 37, sngVariante, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Centro)
                     lisDadoPagina.Last.Textos.Last.sbAdicionaValor(p_objNFCERelatorio.Cabecalho.Data)
 
 

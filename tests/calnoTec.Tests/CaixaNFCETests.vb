@@ -185,17 +185,7 @@ Public Class CaixaNFCETests
         Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
         Call New calnoTec.negImpNFCE().sbImprimirSangria({New basCaixa With {.Descricao = "SANGRIA DINHEIRO", .Valortransacao = 30.4},
                                                           New basCaixa With {.Descricao = "SANGRIA CHEQUE", .Valortransacao = 12.5}}.ToList, 3, 1)
-        Dim strTexto As String = ""
-        For i = 1 To 120
-            Threading.Thread.Sleep(500)
-            strTexto = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).Select(
-                Function(f)
-                    Dim strArquivo As String = Path.GetTempFileName()
-                    Process.Start("pdftotext", "-layout """ & f & """ """ & strArquivo & """").WaitForExit()
-                    Return File.ReadAllText(strArquivo)
-                End Function).FirstOrDefault(Function(t) t.Contains("SANGRIA CHEQUE"))
-            If strTexto IsNot Nothing Then Exit For
-        Next
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "SANGRIA CHEQUE")
         Assert.Contains("EMPRESA EXEMPLO LTDA", strTexto)
         Assert.Matches("(?m)^\s*SANGRIA DINHEIRO\s+30,40\s*$", strTexto)
         Assert.Matches("(?m)^\s*SANGRIA CHEQUE\s+12,50\s*$", strTexto)
