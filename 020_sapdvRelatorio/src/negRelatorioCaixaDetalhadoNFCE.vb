@@ -242,11 +242,11 @@ Public Class negRelatorioCaixaDetalhadoNFCE
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("USUÁRIO:")
 
             '-------------------------EMPRESA
-            Call fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 6, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            Call fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 6, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioCaixaDetalhadoNFCE.Cabecalho.NomeEmpresa)
 
             '-------------------------USUÁRIO
-            Call fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 11, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            Call fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 11, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioCaixaDetalhadoNFCE.Cabecalho.Usuario)
 
             '-------------------------DATA/HORA
@@ -255,56 +255,56 @@ Public Class negRelatorioCaixaDetalhadoNFCE
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("DATA\HORA:")
 
             '-------------------------DATA
-            Call fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 16, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            Call fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 170, 16, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioCaixaDetalhadoNFCE.Cabecalho.DataHora)
 
 
             '-------------------------titulo PDV
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
                                                   "ARIAL",
-                                                  11, 6, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                                                  11, 6, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("PDV")
             '-------------------------titulo Data
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
                                                   "ARIAL",
-                                                  11, 35, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                                                  11, 35, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Data")
             '-------------------------titulo Hora
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
                                                   "ARIAL",
-                                                  11, 55, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                                                  11, 55, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Hora")
             '-------------------------titulo Nota
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
                                                   "ARIAL",
-                                                  11, 18, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                                                  11, 18, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             ' On the page, Nota sits between PDV and Data, while the text export puts NFCE after
             ' Hora.
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Nota")
             '-------------------------titulo Descricao
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
                                                   "ARIAL",
-                                                  11, 75, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                                                  11, 75, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Descrição")
             '-------------------------titulo Valor
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
                                                   "ARIAL",
-                                                  11, 120, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                                                  11, 120, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Valor")
             '-------------------------titulo Parcelas
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
                                                   "ARIAL",
-                                                  11, 140, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                                                  11, 140, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Parcelas")
             '-------------------------titulo NSU
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
                                                   "ARIAL",
-                                                  11, 157, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                                                  11, 157, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("NSU")
             '-------------------------titulo NumeroCheque
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
                                                   "ARIAL",
-                                                  11, 187, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+                                                  11, 187, 32.5, FontStyle.Bold, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("Nº Cheque")
 
             Call fnMontaEstrutura.sbAdicionaTexto(Color.Black,
@@ -313,7 +313,7 @@ Public Class negRelatorioCaixaDetalhadoNFCE
             fnMontaEstrutura.Textos.Last.sbAdicionaValor("CNPJ:")
 
             '-------------------------CNPJ
-            Call fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 11, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+            Call fnMontaEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 8, 76, 11, FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             fnMontaEstrutura.Textos.Last.sbAdicionaValor(p_objRelatorioCaixaDetalhadoNFCE.Cabecalho.CNPJ)
 
         Catch ex As Exception
@@ -554,17 +554,17 @@ Public Class negRelatorioCaixaDetalhadoNFCE
             ' structure.
             fnMontaPagina.sbAdicionaTexto(Color.Black,
                                           "ARIAL",
-                                          8, 170, 6, CStr(p_intNumPagina), FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0, False, 0)
+                                          8, 170, 6, CStr(p_intNumPagina), FontStyle.Regular, 0, 4, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             '-----------------------PDV
             Call fnMontaPagina.sbAdicionaColuna("PDV", Color.Black, "ARIAL", 8, 10, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
             '-----------------------Data
-            Call fnMontaPagina.sbAdicionaColuna("DATA", Color.Black, "ARIAL", 8, 31, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0)
+            Call fnMontaPagina.sbAdicionaColuna("DATA", Color.Black, "ARIAL", 8, 31, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             '-----------------------Hora
-            Call fnMontaPagina.sbAdicionaColuna("HORA", Color.Black, "ARIAL", 8, 50, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0)
+            Call fnMontaPagina.sbAdicionaColuna("HORA", Color.Black, "ARIAL", 8, 50, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             '-----------------------Nota
             Call fnMontaPagina.sbAdicionaColuna("NFCE", Color.Black, "ARIAL", 8, 26, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
             '-----------------------Descricao
-            Call fnMontaPagina.sbAdicionaColuna("DESCRICAO", Color.Black, "ARIAL", 8, 65.5, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0)
+            Call fnMontaPagina.sbAdicionaColuna("DESCRICAO", Color.Black, "ARIAL", 8, 65.5, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             '-----------------------Valor
             Call fnMontaPagina.sbAdicionaColuna("VALOR", Color.Black, "ARIAL", 8, 128, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
             '-----------------------Parcelas
@@ -572,7 +572,7 @@ Public Class negRelatorioCaixaDetalhadoNFCE
             '-----------------------NSU
             Call fnMontaPagina.sbAdicionaColuna("NSU", Color.Black, "ARIAL", 8, 173, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita, 0)
             '------------------------NumeroCheque
-            Call fnMontaPagina.sbAdicionaColuna("NUMEROCHEQUE", Color.Black, "ARIAL", 8, 177, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, 0)
+            Call fnMontaPagina.sbAdicionaColuna("NUMEROCHEQUE", Color.Black, "ARIAL", 8, 177, 40, FontStyle.Regular, 0, 1.5, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
 
         Catch ex As Exception
             Throw ex

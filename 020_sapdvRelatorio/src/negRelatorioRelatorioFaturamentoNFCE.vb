@@ -246,10 +246,10 @@ Public Class negRelatorioRelatorioFaturamentoNFCE
                 .sbAdicionaTexto(Color.Black, "ARIAL", 10, 244, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .Textos.Last.sbAdicionaValor("Vendedor")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 280, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 280, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Direita)
                 .Textos.Last.sbAdicionaValor("Operador")
 
-                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 287, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
+                .sbAdicionaTexto(Color.Black, "ARIAL", 10, 287, 34, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
                 .Textos.Last.sbAdicionaValor("Turno")
 
                 .sbAdicionaTexto(Color.Black, "ARIAL", 9, 5, 7, FontStyle.Bold, , , basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, )
@@ -360,16 +360,16 @@ Public Class negRelatorioRelatorioFaturamentoNFCE
                 .sbAdicionaColuna("PAGINA", Color.Black, "ARIAL", 9, 272, 19, FontStyle.Bold, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, )
                 ' All row columns start at Y 42, just below the title band that closes at Y 37.
                 .sbAdicionaColuna("PDV", Color.Black, "ARIAL", 9, 24, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, )
-                .sbAdicionaColuna("CHAVEDANOTA", Color.Black, "ARIAL", 9, 93, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
+                .sbAdicionaColuna("CHAVEDANOTA", Color.Black, "ARIAL", 9, 93, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
                 .sbAdicionaColuna("DOCUMENTO", Color.Black, "ARIAL", 9, 8, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .sbAdicionaColuna("NUMNFCE", Color.Black, "ARIAL", 9, 38, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro, )
                 .sbAdicionaColuna("SITUACAO", Color.Black, "ARIAL", 9, 141, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
-                .sbAdicionaColuna("DATA", Color.Black, "ARIAL", 9, 158, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
+                .sbAdicionaColuna("DATA", Color.Black, "ARIAL", 9, 158, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
                 .sbAdicionaColuna("QUANTIDADE", Color.Black, "ARIAL", 9, 189, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
                 .sbAdicionaColuna("VALORTOTAL", Color.Black, "ARIAL", 9, 237, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
                 .sbAdicionaColuna("DESCONTO", Color.Black, "ARIAL", 9, 218, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
                 .sbAdicionaColuna("VENDEDOR", Color.Black, "ARIAL", 9, 250, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
-                .sbAdicionaColuna("HORA", Color.Black, "ARIAL", 9, 175, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
+                .sbAdicionaColuna("HORA", Color.Black, "ARIAL", 9, 175, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
                 .sbAdicionaColuna("OPERADOR", Color.Black, "ARIAL", 9, 270, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda, )
                 .sbAdicionaColuna("TURNO", Color.Black, "ARIAL", 9, 287, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Esquerda)
                 .sbAdicionaColuna("ACRESCIMO", Color.Black, "ARIAL", 9, 204, 42, FontStyle.Regular, , 2, basAlinhamento.enmAlinVertical.Centro, basAlinhamento.enmAlinHorizontal.Centro)
