@@ -53,6 +53,7 @@ Public Class DanfeNFe
             ' The dialog is modal, so nothing below runs until the user closes it.
             Dim frmInfor As New frmPapelMoeda(p_strEmpresa, p_strUsuario, p_strSeq)
             frmInfor.ShowDialog()
+            frmInfor.Dispose()
 
             ' Printing runs only when the dialog set Retorno. Closing it any other way returns 99
             ' with a fixed message and prints nothing.

@@ -55,6 +55,7 @@ Partial Public Class negDanfe
             objSelecionarData.ShowDialog()
 
             fnAbreTelaSelecaoDataEntradaSaida = objSelecionarData.EntradaSaida
+            objSelecionarData.Dispose()
         Catch ex As Exception
             Throw
         End Try
@@ -91,6 +92,7 @@ Partial Public Class negDanfe
             objImpressao = fnMontaImpressao(p_xmlEntrada, False, p_intSeq)
             Dim objImpressoes As New frmVisualizar(objImpressao)
             objImpressoes.ShowDialog()
+            objImpressoes.Dispose()
             objNegImpressao = Nothing
         Catch ex As Exception
             Throw ex

@@ -49,6 +49,7 @@ Public Class negDanfeNFSE
             Else
                 Dim frmVis As New Danfe.frmVisualizar(objImpressao)
                 frmVis.ShowDialog()
+                frmVis.Dispose()
             End If
             ' This is cleared only when printing succeeds; on an exception the field keeps its
             ' reference.

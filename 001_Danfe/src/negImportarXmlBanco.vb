@@ -10,6 +10,7 @@ Public Class negImportarXmlBanco
             ' ShowDialog is modal, so this call returns only after the import screen has been
             ' closed.
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

@@ -104,6 +104,7 @@ Public Class negRelatorioNotaDP
 
             Dim formVisualizar As frmVisualizar = New frmVisualizar(objImpressao)
             formVisualizar.ShowDialog()
+            formVisualizar.Dispose()
 
             objNegImpressao = Nothing
 

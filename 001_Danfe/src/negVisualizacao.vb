@@ -10,6 +10,7 @@ Public Class negVisualizacao
             Dim objVisualizacao As New frmVisualizar(p_objImpressao)
 
             objVisualizacao.ShowDialog()
+            objVisualizacao.Dispose()
 
         Catch ex As Exception
             Throw ex

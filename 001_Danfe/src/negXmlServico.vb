@@ -39,6 +39,7 @@ Public Class negXmlServico
         Try
             Dim objTelaXmlServico As New frmExportaXmlServico(p_intEmpresa, p_strUsuario)
             objTelaXmlServico.ShowDialog()
+            objTelaXmlServico.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

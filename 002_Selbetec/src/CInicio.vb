@@ -239,6 +239,7 @@ continua:
         If opcao = 0 Then
             Dim F As Object = New Opcao
             F.showDialog()
+            F.Dispose()
         Else
             Cripto.Gopcao = opcao
         End If
@@ -248,17 +249,21 @@ continua:
             Case 1
                 Dim F As Object = New AtivacaoAutomatica(0)
                 F.showDialog()
+                F.Dispose()
 
             Case 2
                 Dim F As Object = New AtivacaoSemiAuto
                 F.showDialog()
+                F.Dispose()
             Case 3
                 Dim F As Object = New AtivacaoManual
                 F.showDialog()
+                F.Dispose()
 
             Case 4
                 Dim F As Object = New AtivacaoAutomatica(1)
                 F.showDialog()
+                F.Dispose()
 
             Case 0
                 Cripto.Resposta = "88"
@@ -272,6 +277,7 @@ continua:
         Try
             Dim F As Object = New TelaStatus(url)
             F.showDialog()
+            F.Dispose()
 
         Catch ex As Exception
             MsgBox("Erro: " + ex.Message, MsgBoxStyle.Critical, "Licenciador Elroro")

@@ -269,6 +269,7 @@ Public Class FrmNFSE
 
             Frm = New FrmImp(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
             Frm.ShowDialog()
+            Frm.Dispose()
 
         Catch ex As Exception
             Throw New Exception("Erro ao chamar tela de impressão.", ex)

@@ -608,6 +608,7 @@ Public Class NegNFSE_FrmNFSE
 
             Dim frmConsultaMotivoCancelamento As New frmConsultaMotivoCancelamento(CInt(Configuracao.Config.IN_EmpresaOrigem), Configuracao.Config.Usuario)
             frmConsultaMotivoCancelamento.ShowDialog()
+            frmConsultaMotivoCancelamento.Dispose()
             objMotivo = frmConsultaMotivoCancelamento.MotivoSelecionado
 
             If objMotivo Is Nothing Then
@@ -735,6 +736,7 @@ Public Class NegNFSE_FrmNFSE
             objMotivo = Nothing
             Dim frmConsultaMotivoCancelamento As New frmConsultaMotivoCancelamento(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
             frmConsultaMotivoCancelamento.ShowDialog()
+            frmConsultaMotivoCancelamento.Dispose()
             objMotivo = frmConsultaMotivoCancelamento.MotivoSelecionado
 
             ' Offline cancellation. Nothing is sent to the city. Each note is marked 3 and

@@ -334,6 +334,7 @@ Public Class negbanco
         Try
             Dim frm As frmAtualizacao = New frmAtualizacao(p_intEmpresa, p_strUsuario)
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             Throw
         End Try
@@ -346,6 +347,7 @@ Public Class negbanco
         Try
             Dim frm As frmAtualizacao = New frmAtualizacao(p_intEmpresa, p_strUsuario, p_objBanco)
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             Throw
         End Try
@@ -358,6 +360,7 @@ Public Class negbanco
         Try
             Dim frm As frmConsulta = New frmConsulta(p_intEmpresa, p_strUsuario)
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

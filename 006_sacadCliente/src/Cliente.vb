@@ -95,6 +95,7 @@ Public Class Cliente
             ' ShowDialog blocks until the form closes, and "00" follows whether the user saved or
             ' cancelled. Callers that need to know whether a customer now exists must query again.
             frmCliente.ShowDialog()
+            frmCliente.Dispose()
 
             fnChamaTelaManutencao = "00"
         Catch ex As Exception
@@ -127,6 +128,7 @@ Public Class Cliente
                                                -1)
 
                 frmCliente.ShowDialog()
+                frmCliente.Dispose()
 
                 fnChamaTelaManutencao = "00"
             Else
@@ -153,6 +155,7 @@ Public Class Cliente
 
             ' Exibe a consulta como dialogo
             objFormulario.ShowDialog()
+            objFormulario.Dispose()
 
             ' Processa o retorno
             Dim ClienteRetorno As basCliente = objFormulario.ClienteSelecionado
@@ -226,6 +229,7 @@ Public Class Cliente
 
             ' Exibe a consulta como dialogo
             objFormulario.ShowDialog()
+            objFormulario.Dispose()
 
             ' Processa o retorno
             Dim ClienteRetorno As basCliente = objFormulario.ClienteSelecionado

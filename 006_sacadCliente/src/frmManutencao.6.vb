@@ -544,6 +544,7 @@ Partial Class frmManutencao
             ' It is read before Close.
             objClienteCB = telaCobranca.ClienteCB
             telaCobranca.Close()
+            telaCobranca.Dispose()
             telaCobranca = Nothing
         Catch ex As Exception
             Throw New Exception("Erro ao tentar chamar a tela de cobrança " & ex.Message, ex)
@@ -554,6 +555,7 @@ Partial Class frmManutencao
             Dim telaDup As New frmDuplicatas(Configuracao.Config.Empresa, Configuracao.Config.Usuario, objCliente)
             telaDup.ShowDialog()
             telaDup.Close()
+            telaDup.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao tentar chamar a tela de duplicatas " & ex.Message, ex)
         End Try
@@ -579,6 +581,7 @@ Partial Class frmManutencao
             ' The dialog's result replaces objClienteCAD and is persisted with the next save.
             objClienteCAD = telaComplemento.ClienteCAD
             telaComplemento.Close()
+            telaComplemento.Dispose()
             telaComplemento = Nothing
         Catch ex As Exception
             Throw New Exception("Erro ao tentar chamar a tela de cobrança " & ex.Message, ex)
@@ -594,6 +597,7 @@ Partial Class frmManutencao
                 objCliente.Obs = telaObs.Observacoes
                 ToolTip1.SetToolTip(btnObservacao, objCliente.Obs.Trim)
             End If
+            telaObs.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao chamar tela de observação.", ex)
         End Try

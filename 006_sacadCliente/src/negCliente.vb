@@ -74,6 +74,7 @@ Public Class negCliente
         Try
             Dim tela As New frmConsulta(CInt(Configuracao.Config.IN_CodEmpresa), Configuracao.Config.Usuario, False, False)
             tela.ShowDialog()
+            tela.Dispose()
         Catch err As Exception
             Throw err
         End Try
@@ -83,6 +84,7 @@ Public Class negCliente
         Try
             Dim tela As New frmConsulta(Configuracao.Config.Empresa, Configuracao.Config.Usuario, True, False)
             tela.ShowDialog()
+            tela.Dispose()
 
             Return tela.ClienteSelecionado
 
@@ -97,6 +99,7 @@ Public Class negCliente
         Try
             Dim tela As New frmConsulta(p_intEmpresa, p_strUsuario, True, False)
             tela.ShowDialog()
+            tela.Dispose()
 
             Return tela.ClienteSelecionado
 
@@ -124,6 +127,7 @@ Public Class negCliente
         Try
             Dim tela As New frmManutencao(Configuracao.Config.Empresa, Configuracao.Config.Usuario, p_objCliente, p_objClientes, p_intIndiceCliente)
             tela.ShowDialog()
+            tela.Dispose()
         Catch err As Exception
             Throw err
         End Try
@@ -136,6 +140,7 @@ Public Class negCliente
             Dim tela As New frmAgenda(Configuracao.Config.Empresa, Configuracao.Config.Usuario, p_objCliente)
 
             tela.ShowDialog()
+            tela.Dispose()
         Catch err As Exception
             Throw New Exception("Erro ao chamar tela agenda.", err)
         End Try
@@ -147,6 +152,7 @@ Public Class negCliente
             Dim tela As sa_cad_transportadora.frmTelaCadTransp
             tela = New sa_cad_transportadora.frmTelaCadTransp(p_intEmpresa, p_intCodCliente)
             tela.ShowDialog()
+            tela.Dispose()
         Catch err As Exception
             Throw New Exception("Erro ao chamar tela Transportadora.", err)
         End Try
@@ -157,6 +163,7 @@ Public Class negCliente
         Try
             Dim tela As New frmRelatorioCompactado(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
             tela.ShowDialog()
+            tela.Dispose()
         Catch err As Exception
             Throw New Exception("Erro ao chamar tela de relatório.", err)
         End Try
@@ -167,6 +174,7 @@ Public Class negCliente
         Try
             Dim tela As New frmManutencao(p_intEmpresa, p_strUsuario)
             tela.ShowDialog()
+            tela.Dispose()
         Catch err As Exception
             Throw err
         End Try
@@ -176,6 +184,7 @@ Public Class negCliente
         Try
             Dim tela As New frmManutencao(p_intEmpresa, p_strUsuario, p_objFornecedor)
             tela.ShowDialog()
+            tela.Dispose()
         Catch err As Exception
             Throw err
         End Try

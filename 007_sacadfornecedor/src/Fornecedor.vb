@@ -63,6 +63,7 @@ Public Class Fornecedor
             ' ShowDialog blocks until the form closes, so FornecedorSelecionado is read only after
             ' the user has finished.
             frmPesquisa.ShowDialog()
+            frmPesquisa.Dispose()
 
             Dim objBaseFornecedor As basTBFOR = frmPesquisa.FornecedorSelecionado
             '-------------------------------------------------------------------
@@ -130,6 +131,7 @@ Public Class Fornecedor
                                            p_strUsuario_Logado, New basTBFOR)
 
             frmPesquisa.ShowDialog()
+            frmPesquisa.Dispose()
 
             '-------------------------------------------------------------------
 
@@ -170,6 +172,7 @@ Public Class Fornecedor
                                            p_strUsuario_Logado, objBase)
 
             frmPesquisa.ShowDialog()
+            frmPesquisa.Dispose()
 
             '-------------------------------------------------------------------
 

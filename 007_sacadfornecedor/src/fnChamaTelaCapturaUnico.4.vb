@@ -439,6 +439,7 @@ Partial Public Class fnChamaTelaCapturaUnico
             Dim objComplemento As New frmComplemento(objFornecedor)
 
             objComplemento.ShowDialog()
+            objComplemento.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao abrir tela de complemento.")
         End Try
@@ -507,6 +508,7 @@ Partial Public Class fnChamaTelaCapturaUnico
             objFrmDuplicatas = New frmDuplicatas(Empresa, Usuario, objFornecedor)
             objFrmDuplicatas.ShowDialog()
             objFrmDuplicatas.Close()
+            objFrmDuplicatas.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao tentar chamar a tela de duplicatas " & ex.Message, ex)
         End Try

@@ -1096,6 +1096,7 @@ Public Class negFornecedor
             Dim objListaRetorno As New List(Of basTBFOR)
             Dim objTela As New frmConsultaFornecedor(p_intEmpresa, p_strUsuario, True)
             objTela.ShowDialog()
+            objTela.Dispose()
 
             If Not objTela.FornecedoresSelecionados Is Nothing Then
 
@@ -1129,6 +1130,7 @@ Public Class negFornecedor
             ' is chosen, otherwise the first selected.
             Dim objTela As New frmConsultaFornecedor(p_intEmpresa, p_strUsuario, True, True)
             objTela.ShowDialog()
+            objTela.Dispose()
 
             If Not objTela.FornecedoresSelecionados Is Nothing Then
                 If objTela.FornecedoresSelecionados.Count > 0 Then
@@ -1153,6 +1155,7 @@ Public Class negFornecedor
             ' Opened with False, the screen only browses and returns nothing.
             Dim objTela As New frmConsultaFornecedor(p_intEmpresa, p_strUsuario, False)
             objTela.ShowDialog()
+            objTela.Dispose()
 
         Catch ex As Exception
 
@@ -1165,6 +1168,7 @@ Public Class negFornecedor
         Try
             Dim objTelaCaptura As New fnChamaTelaCapturaUnico(p_intEmpresa, p_strUsuario, New basTBFOR)
             objTelaCaptura.ShowDialog()
+            objTelaCaptura.Dispose()
         Catch e As Exception
             Throw e
         End Try
@@ -1174,6 +1178,7 @@ Public Class negFornecedor
         Try
             Dim objTelaCaptura As New fnChamaTelaCapturaUnico(p_intEmpresa, p_strUsuario, p_objFornecedor)
             objTelaCaptura.ShowDialog()
+            objTelaCaptura.Dispose()
 
         Catch e As Exception
             Throw e
@@ -1184,6 +1189,7 @@ Public Class negFornecedor
         Try
             Dim objTelaCaptura As New fnChamaTelaCapturaUnico(p_intEmpresa, p_strUsuario, p_objFornecedor)
             objTelaCaptura.ShowDialog()
+            objTelaCaptura.Dispose()
 
         Catch e As Exception
             Throw e
@@ -1194,6 +1200,7 @@ Public Class negFornecedor
         Try
             Dim objTelaCaptura As New fnChamaTelaCapturaUnico(p_intEmpresa, p_strUsuario)
             objTelaCaptura.ShowDialog()
+            objTelaCaptura.Dispose()
             ' ShowDialog blocks until the form closes, so FornecedorCapturado holds the final
             ' capture.
             Return objTelaCaptura.FornecedorCapturado
@@ -1206,6 +1213,7 @@ Public Class negFornecedor
         Try
             Dim objTelaCaptura As New fnChamaTelaCapturaUnico(p_intEmpresa, p_strUsuario, p_objCliente)
             objTelaCaptura.ShowDialog()
+            objTelaCaptura.Dispose()
         Catch e As Exception
             Throw e
         End Try

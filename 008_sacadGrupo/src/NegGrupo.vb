@@ -367,6 +367,7 @@ Public Class NegGrupo
             If tempFormulario.ShowDialog = DialogResult.OK Then
                 objRetorno = tempFormulario.GrupoSelecionado
             End If
+            tempFormulario.Dispose()
             Return objRetorno
         Catch ex As Exception
             Throw ex
@@ -383,6 +384,7 @@ Public Class NegGrupo
             If tempFormulario.ShowDialog = DialogResult.OK Then
                 objRetorno = tempFormulario.GrupoSelecionado.Find(Function(grupo) grupo.Tipo = p_intTipo)
             End If
+            tempFormulario.Dispose()
             Return objRetorno
         Catch ex As Exception
             Throw ex
@@ -399,6 +401,7 @@ Public Class NegGrupo
             If tempFormulario.ShowDialog = DialogResult.OK Then
                 objRetorno = tempFormulario.GruposSelecionados
             End If
+            tempFormulario.Dispose()
             Return objRetorno
         Catch ex As Exception
             Throw ex
@@ -412,6 +415,7 @@ Public Class NegGrupo
             If tempFormulario.ShowDialog = DialogResult.OK Then
                 objRetorno = tempFormulario.GruposSelecionados
             End If
+            tempFormulario.Dispose()
             Return objRetorno
         Catch ex As Exception
             Throw ex
@@ -435,6 +439,7 @@ Public Class NegGrupo
             Dim objForm As frmManutencaoGrupo
             objForm = New frmManutencaoGrupo(p_intEmpresa, p_strUsuario)
             objForm.ShowDialog()
+            objForm.Dispose()
 
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Usuario)
@@ -446,6 +451,7 @@ Public Class NegGrupo
             Dim objForm As frmRelatorioGrupo
             objForm = New frmRelatorioGrupo(p_intEmpresa, p_strUsuario)
             objForm.ShowDialog()
+            objForm.Dispose()
 
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Usuario)
@@ -474,6 +480,7 @@ Public Class NegGrupo
             Dim objForm As frmBloqueiaEstoqueNegativo
             objForm = New frmBloqueiaEstoqueNegativo(p_intEmpresa, p_strUsuario)
             objForm.ShowDialog()
+            objForm.Dispose()
 
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Usuario)

@@ -108,6 +108,7 @@ Public Class negNivel
             Dim objForm As frmEstruturaDosNiveis
             objForm = New frmEstruturaDosNiveis(p_intEmpresa, p_strUsuario)
             objForm.ShowDialog()
+            objForm.Dispose()
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Config.Usuario)
         End Try

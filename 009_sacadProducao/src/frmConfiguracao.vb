@@ -477,6 +477,7 @@ Friend Class frmConfiguracao
 			Dim objTipoMovimento As sa_cad_TipoMovimento.basTipoMovimento
 
 			objForm.ShowDialog()
+			objForm.Dispose()
 
 			objTipoMovimento = objForm.TipoSelecionado
 

@@ -456,6 +456,7 @@ Friend Class frmConsulta
                 Dim objForm As New frmDigitacao(Config.Empresa, Config.Usuario, intIdLote)
 
                 objForm.ShowDialog()
+                objForm.Dispose()
 
                 ' Atualiza Grid
                 sbPesquisar()
@@ -600,6 +601,7 @@ Friend Class frmConsulta
                             Dim objForm As New frmEditarItem(objLoteDetalhe, intIdItem)
 
                             objForm.ShowDialog()
+                            objForm.Dispose()
 
                         Else
 
@@ -607,6 +609,7 @@ Friend Class frmConsulta
                             Dim frmMotivo As New frmMotivoCancelamento(objItem.Motcancelamento)
 
                             frmMotivo.ShowDialog()
+                            frmMotivo.Dispose()
 
                         End If
 

@@ -645,6 +645,7 @@ Friend Class frmDigitacao
             If Not objNegocio.LoteCarregado Is Nothing Then
                 Dim frmImprimir As New frmImprimeSolicitacao(objNegocio.LoteCarregado.Perifericos)
                 frmImprimir.ShowDialog()
+                frmImprimir.Dispose()
             End If
 
         Catch ex As Exception
@@ -660,6 +661,7 @@ Friend Class frmDigitacao
             If Not objNegocio.LoteCarregado Is Nothing Then
                 Dim frmImp As New frmImprimir(objNegocio.LoteCarregado.Itens, objNegocio)
                 frmImp.ShowDialog()
+                frmImp.Dispose()
             End If
 
         Catch ex As Exception
@@ -1436,6 +1438,7 @@ Friend Class frmDigitacao
             If Not objNegocio.LoteCarregado Is Nothing Then
                 Dim frmMot As New frmMotivoCancelamento(objNegocio.LoteCarregado.Motcancelamento)
                 frmMot.ShowDialog()
+                frmMot.Dispose()
             End If
 
         Catch ex As Exception

@@ -49,6 +49,7 @@ Public Class negProducaoLote
             If fnVerificaConfiguracao(p_intEmpresa, p_strUsuario) Then
                 Dim objForm = New frmDigitacao(p_intEmpresa, p_strUsuario)
                 objForm.ShowDialog()
+                objForm.Dispose()
             End If
         Catch ex As Exception
             Throw ex
@@ -66,6 +67,7 @@ Public Class negProducaoLote
                 If objForm.ShowDialog() = DialogResult.OK Then
                     objLoteCapturado = objForm.LoteCapturado
                 End If
+                objForm.Dispose()
                 objForm = Nothing
             End If
             fnChamarTelaConsulta = objLoteCapturado
@@ -84,6 +86,7 @@ Public Class negProducaoLote
                 If objForm.ShowDialog() = DialogResult.OK Then
                     objLoteCapturado = objForm.LoteCapturado
                 End If
+                objForm.Dispose()
                 objForm = Nothing
             End If
             fnChamarTelaConsulta = objLoteCapturado
@@ -95,6 +98,7 @@ Public Class negProducaoLote
         Try
             Dim objForm = New frmConfiguracao(p_strEmpresa, p_strUsuario)
             objForm.ShowDialog()
+            objForm.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -1450,6 +1454,7 @@ Public Class negProducaoLote
                 If objForm.ShowDialog() = DialogResult.OK Then
                     blnRetorno = True
                 End If
+                objForm.Dispose()
             End If
             Return blnRetorno
         Catch ex As Exception

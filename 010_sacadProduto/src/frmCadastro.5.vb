@@ -121,6 +121,7 @@ Partial Public Class frmCadastro
                 If strUsuario <> "" Then
                     frmNovo = New frmEquivalencias(objNegocio, objProdutoTela, objUnidades, objTiposDePreco)
                     frmNovo.ShowDialog()
+                    frmNovo.Dispose()
                     ' The dialog's product replaces the screen copy. Its equivalences are also
                     ' copied to the loaded product so both objects stay in step.
                     objProdutoTela = frmNovo.Produto
@@ -142,6 +143,7 @@ Partial Public Class frmCadastro
         Try
             frmNovo = New frmTributacaoProduto(objNegocio, objProdutoTela)
             frmNovo.ShowDialog()
+            frmNovo.Dispose()
             objProdutoTela = frmNovo.Produto
             frmNovo = Nothing
         Catch ex As Exception

@@ -349,6 +349,7 @@ Public Class negNCM
             Dim objFrom As New frmConsultaNCM(Config.Empresa, Config.Usuario, False)
             ' ShowDialog blocks until the form closes, and its result is ignored.
             objFrom.ShowDialog()
+            objFrom.Dispose()
 
         Catch ex As Exception
             Throw ex
@@ -371,6 +372,7 @@ Public Class negNCM
             If objFrom.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 objNCM = objFrom.NCMSelecionado
             End If
+            objFrom.Dispose()
 
             objFrom = Nothing
             Return objNCM
@@ -388,6 +390,7 @@ Public Class negNCM
 
             Dim objFrom As New frmCadastroNCM(Config.Empresa, Config.Usuario)
             objFrom.ShowDialog()
+            objFrom.Dispose()
 
         Catch ex As Exception
             Throw ex
@@ -404,6 +407,7 @@ Public Class negNCM
             ' The basNCM is handed to the form as given; this overload does no null check.
             Dim objFrom As New frmCadastroNCM(Config.Empresa, Config.Usuario, p_objNCM)
             objFrom.ShowDialog()
+            objFrom.Dispose()
 
         Catch ex As Exception
             Throw ex
@@ -421,6 +425,7 @@ Public Class negNCM
             ' unchanged.
             Dim objFrom As New frmCadastroNCM(Config.Empresa, Config.Usuario, p_objNCM)
             objFrom.ShowDialog()
+            objFrom.Dispose()
 
         Catch ex As Exception
             Throw ex

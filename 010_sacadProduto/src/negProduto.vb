@@ -116,6 +116,7 @@ Public Class negProduto
         Try
             Dim objtela As New frmConsulta(Empresa, Usuario, True)
             objtela.ShowDialog()
+            objtela.Dispose()
             Return objtela.ProdutoSelecionado
         Catch ex As Exception
             Throw ex
@@ -125,6 +126,7 @@ Public Class negProduto
         Try
             Dim objtela As New frmConsulta(Empresa, Usuario, True, p_intTipoItemProducao)
             objtela.ShowDialog()
+            objtela.Dispose()
             Return objtela.ProdutoSelecionado
         Catch ex As Exception
             Throw ex
@@ -135,6 +137,7 @@ Public Class negProduto
         Try
             Dim objTela As New frmCadastro(p_intEmpresa, p_strUsuario)
             objTela.ShowDialog()
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -144,6 +147,7 @@ Public Class negProduto
         Try
             Dim objTela As New frmCadastro(p_intEmpresa, p_strUsuario, p_strCodProduto)
             objTela.ShowDialog()
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -152,6 +156,7 @@ Public Class negProduto
         Try
             Dim objtela As New frmConsulta(p_intEmpresa, p_strUsuario, True)
             objtela.ShowDialog()
+            objtela.Dispose()
             Return objtela.ProdutoSelecionado
         Catch ex As Exception
             Throw ex
@@ -162,6 +167,7 @@ Public Class negProduto
         Try
             Dim objtela As New frmConsulta(Empresa, Usuario, True, p_estoque)
             objtela.ShowDialog()
+            objtela.Dispose()
             Return objtela.ProdutoSelecionado
         Catch ex As Exception
             Throw ex
@@ -172,6 +178,7 @@ Public Class negProduto
         Try
             Dim objTela As New frmRelatorioProdutosSemMovimento(p_intEmpresa, p_strUsuario)
             objTela.ShowDialog()
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -195,6 +202,7 @@ Public Class negProduto
             ' False is passed here, where no selection is read back.
             Dim objTela As New frmConsulta(Empresa, Usuario, False)
             objTela.ShowDialog()
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

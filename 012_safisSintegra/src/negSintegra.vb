@@ -55,6 +55,7 @@ Public Class negSintegra
         Try
             Dim objFrmSintegra As New frmGerarSintegra(p_Id, p_Usuario)
             objFrmSintegra.ShowDialog()
+            objFrmSintegra.Dispose()
 
         Catch ex As Exception
 

@@ -29,6 +29,7 @@ Public Class negRelatoriosGerenciais
             Dim frmTela As New frmRelatorioMelhoresFornecedoresPorCompra(p_Empresa, p_Usuario)
 
             frmTela.ShowDialog()
+            frmTela.Dispose()
 
         Catch ex As Exception
             Throw (ex)
@@ -40,6 +41,7 @@ Public Class negRelatoriosGerenciais
             Dim frmTela As New frmRelatorioMelhoresFornecedoresPorVenda(p_Empresa, p_Usuario)
 
             frmTela.ShowDialog()
+            frmTela.Dispose()
 
         Catch ex As Exception
             Throw (ex)

@@ -716,14 +716,17 @@ Public Class negElroroGold
     Private Sub sbChamaBalanca()
         Dim tela As New Pound.MainWindow
         tela.ShowDialog()
+        tela.Dispose()
     End Sub
     Private Sub chamaConsulta()
         Dim telaCadastrarCEP As sa_cad_CEP.frmConsultaCEP = New sa_cad_CEP.frmConsultaCEP(Empresa, Usuario)
         telaCadastrarCEP.ShowDialog()
+        telaCadastrarCEP.Dispose()
     End Sub
     Private Sub chamaCadastrar()
         Dim telaCadastrarCEP As sa_cad_CEP.frmCadastrarCEP = New sa_cad_CEP.frmCadastrarCEP(Empresa, Usuario)
         telaCadastrarCEP.ShowDialog()
+        telaCadastrarCEP.Dispose()
     End Sub
 
     Private Sub sbChamaRelatorioDinamico(p_strChamada As String)

@@ -360,6 +360,7 @@ Public Class negMenuElroro
             If sa_seg_Seguranca.negSeguranca.fnChecaSeguranca(p_intempresa, p_strUsuario, "MENUADAPTA", "CFGMNU") Then
                 Dim frm As New frmMenuElroro(p_intempresa, p_strUsuario)
                 frm.ShowDialog()
+                frm.Dispose()
             End If
         Catch ex As Exception
             Throw

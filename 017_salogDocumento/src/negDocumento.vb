@@ -536,6 +536,7 @@ ByVal p_strSTATUS As String) As List(Of basDocumento)
 
 
                frmTela.ShowDialog()
+               frmTela.Dispose()
 
            Catch ex As Exception
                Throw ex
@@ -552,6 +553,7 @@ ByVal p_strSTATUS As String) As List(Of basDocumento)
 			Dim frmTela As New frmImportacao(p_intEmpresa, p_strUsuario, p_intSeq)
 
 			frmTela.ShowDialog()
+			frmTela.Dispose()
 
 		Catch ex As Exception
 			Throw ex
@@ -576,6 +578,7 @@ ByVal p_strSTATUS As String) As List(Of basDocumento)
                frmTela = New frmDevolucao(p_intEmpresa, p_strUsuario, blnEntrada)
 
                frmTela.ShowDialog()
+               frmTela.Dispose()
 
            Catch ex As Exception
                Throw ex
@@ -598,6 +601,7 @@ ByVal p_strSTATUS As String) As List(Of basDocumento)
                Dim frmTela As New frmDevolucao(p_intEmpresa, p_strUsuario, blnEntrada)
 
                frmTela.ShowDialog()
+               frmTela.Dispose()
 
            Catch ex As Exception
                Throw ex
@@ -619,6 +623,7 @@ ByVal p_strSTATUS As String) As List(Of basDocumento)
                frmTela = New frmDevolucao(p_intEmpresa, p_strUsuario, blnEntrada, p_telaNfce)
 
                frmTela.ShowDialog()
+               frmTela.Dispose()
 
            Catch ex As Exception
                Throw ex
@@ -638,6 +643,7 @@ ByVal p_strSTATUS As String) As List(Of basDocumento)
                Dim frmTela As New frmDevolucao(p_intEmpresa, p_strUsuario, blnEntrada, p_telaNfce)
 
                frmTela.ShowDialog()
+               frmTela.Dispose()
 
            Catch ex As Exception
                Throw ex
@@ -654,6 +660,7 @@ ByVal p_strSTATUS As String) As List(Of basDocumento)
 			Dim frmTela As New frmDevolucao(p_intEmpresa, p_strUsuario, p_objDocumento)
 
 			frmTela.ShowDialog()
+			frmTela.Dispose()
 
 		Catch ex As Exception
 			Throw ex
@@ -1294,6 +1301,7 @@ ByVal p_strSTATUS As String) As List(Of basDocumento)
            Try
                Dim frmRelatorioEltario As New frmRelatorioEltario(p_intEmpresa, p_strUsuario)
                frmRelatorioEltario.ShowDialog()
+               frmRelatorioEltario.Dispose()
            Catch ex As Exception
                Throw ex
            End Try

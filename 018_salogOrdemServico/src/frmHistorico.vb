@@ -115,6 +115,7 @@ Public Class frmHistorico
             ' p_index is a grid row index and depends on the grid and list sharing one order.
             Dim objFrmInfoHis As New frmInfoHistorico(objListaHistorico(p_index))
             objFrmInfoHis.ShowDialog()
+            objFrmInfoHis.Dispose()
         Catch ex As Exception
             Throw
         End Try

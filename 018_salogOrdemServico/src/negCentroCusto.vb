@@ -65,6 +65,7 @@ Public Class negCentroCusto
         Try
             Dim frmCaptura As New frmCentrodeCusto
             frmCaptura.ShowDialog()
+            frmCaptura.Dispose()
             Return frmCaptura.LinhaSelecionada
         Catch ex As Exception
             Throw ex

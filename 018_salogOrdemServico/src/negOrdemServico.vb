@@ -254,6 +254,7 @@ Public Class negordemServico
         Try
             Dim frmInst As New sa_log_OrdemServico.frmOrdemServico(p_intEmpresa, p_strUsuario)
             frmInst.ShowDialog()
+            frmInst.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -262,6 +263,7 @@ Public Class negordemServico
         Try
             Dim frmInst As New sa_log_OrdemServico.frmOrdemServico(p_intEmpresa, p_strUsuario, p_idOrdem)
             frmInst.ShowDialog()
+            frmInst.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -271,6 +273,7 @@ Public Class negordemServico
             'Local: TELA DE CONSULTA SIMPLES (Habilita Ações)
             Dim frmInst As New sa_log_OrdemServico.frmConsultarOrdemServico(p_intEmpresa, p_strUsuario)
             frmInst.ShowDialog()
+            frmInst.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -283,6 +286,7 @@ Public Class negordemServico
         Try
             Dim frmInst As New sa_log_OrdemServico.frmConsultarOrdemServico(p_intEmpresa, p_strUsuario, p_captura)
             frmInst.ShowDialog()
+            frmInst.Dispose()
             Return frmInst.IdOs
         Catch ex As Exception
             Throw ex
@@ -293,6 +297,7 @@ Public Class negordemServico
         Try
             Dim frmInst As New sa_log_OrdemServico.frmConfiguracaoOS(p_intEmpresa, p_strUsuario)
             frmInst.ShowDialog()
+            frmInst.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

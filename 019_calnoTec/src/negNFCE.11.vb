@@ -107,6 +107,7 @@ Partial Public Class negNFCE
             Dim frm As New calnoTec.frmConsultaNFCEPedido(p_intEmpresa, p_strUsuario)
             ' Blocks until the form is closed.
             frm.ShowDialog()
+            frm.Dispose()
 
         Catch ex As Exception
             Throw ex
@@ -130,6 +131,7 @@ Partial Public Class negNFCE
         Try
             Dim frm As New frmContingencia(p_intEmpresa, p_strUsuario)
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao abrir tela de contingência.", ex)
         End Try
@@ -139,6 +141,7 @@ Partial Public Class negNFCE
         Try
             Dim frm As New frmAnaliseFaturamento(p_intEmpresa, p_strUsuario)
             frm.ShowDialog()
+            frm.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao abrir tela de análise.", ex)
         End Try

@@ -487,6 +487,7 @@ Partial Public Class negNFCE
         Try
             Dim frmConfigNFCE As New frmConfiguracaoNFCE
             frmConfigNFCE.ShowDialog()
+            frmConfigNFCE.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -495,6 +496,7 @@ Partial Public Class negNFCE
         Try
             Dim frmConfigNFCE As New frmConfiguracaoNFCE(p_intEmpresa, p_strUsuario)
             frmConfigNFCE.ShowDialog()
+            frmConfigNFCE.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

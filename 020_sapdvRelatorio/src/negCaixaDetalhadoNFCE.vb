@@ -359,6 +359,7 @@ Public Class negCaixaDetalhadoNFCE
         Try
             Dim frmRel As New frmCaixaDetalhadoNFCE(p_intEmpresa, p_strUsuario)
             frmRel.ShowDialog()
+            frmRel.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao Abrir tela de relatorios", ex)
         End Try

@@ -31,6 +31,7 @@ Public Class negFaturamento
             Dim objFaturamento As New frmFaturamento(p_intEmpresa, p_strUsuario)
             ' ShowDialog blocks until the user closes the reports screen.
             objFaturamento.ShowDialog()
+            objFaturamento.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao Abrir tela de relatorios", ex)
         End Try

@@ -119,6 +119,7 @@ Public Class negMovimentacaoCaixa
             Dim frmRel As New frmMovimentacaoCaixas(p_intEmpresa, p_strUsuario)
 
             frmRel.ShowDialog()
+            frmRel.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao Abrir tela de relatorios", ex)
         End Try

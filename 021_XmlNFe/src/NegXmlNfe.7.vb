@@ -164,6 +164,7 @@ Partial Public Class NegXmlNfe
             ' ShowDialog blocks until the user closes the form.
             Dim l_frm As New frmImportarXml(p_intEmpresa, p_strUsuario)
             l_frm.ShowDialog()
+            l_frm.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -173,6 +174,7 @@ Partial Public Class NegXmlNfe
         Try
             Dim l_frm As New frmConsultaXml(p_intEmpresa, p_strUsuario)
             l_frm.ShowDialog()
+            l_frm.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -182,6 +184,7 @@ Partial Public Class NegXmlNfe
         Try
             Dim l_frm As New frmImportarXmlSimplificado(p_intEmpresa, p_strUsuario)
             l_frm.ShowDialog()
+            l_frm.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

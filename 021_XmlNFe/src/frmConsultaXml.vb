@@ -392,6 +392,7 @@ Public Class frmConsultaXml
             ' reported by the click handler.
             Dim frmSel As New frmVisualizar(Configuracao.Config.Empresa, Configuracao.Config.Usuario, objXmlsNFEs(p_intIndex).fnToClsXmlNfe())
             frmSel.ShowDialog()
+            frmSel.Dispose()
 
         Catch ex As Exception
             Throw New System.Exception("Erro ao selecionar Xml NFe.", ex)

@@ -335,6 +335,7 @@ Public Class frmVisualizar
             ' Opens modally with the same invoice object this screen holds.
             Dim ofrmAux As New XmlNFe.frmConciliacao(Configuracao.Config.Empresa, Configuracao.Config.Usuario, objXmlNfe)
             ofrmAux.ShowDialog()
+            ofrmAux.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao abrir conciliacão.", ex)
         End Try
