@@ -617,6 +617,7 @@ Public Class FrmNFSE
                     Else
                         sbSair()
                     End If
+                    objTelaUsuarioSenha.Dispose()
                     ' Closing here does not stop this method; the lines below, including the
                     ' search, still run. An OK with an empty user also closes the form.
                     If Neg.UsuarioIss = "" Then sbSair()

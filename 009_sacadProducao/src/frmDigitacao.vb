@@ -594,6 +594,7 @@ Friend Class frmDigitacao
                 Else
                     MostraMsg.sbMsgOk("Produção não cancelada.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                 End If
+                frmMot.Dispose()
 
                 frmMot = Nothing
             End If
@@ -630,6 +631,7 @@ Friend Class frmDigitacao
                 objNegocio.sbSalvarLote()
                 Call sbCarregarGrids()
             End If
+            frmAdicionarProdutos.Dispose()
 
         Catch ex As Exception
             Throw New Exception("Erro ao adicionar agrupamento.", ex)
@@ -789,6 +791,7 @@ Friend Class frmDigitacao
                     frmSer.ShowDialog()
 
                     lstPerifericos = frmSer.Perifericos
+                    frmSer.Dispose()
                     objNegocio.sbSalvarLote()
 
                     sbSelecionaCampos()
@@ -829,6 +832,7 @@ Friend Class frmDigitacao
                         MostraMsg.sbMsgOk("Item " & CStr(intItem) & " não cancelado.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
 
                     End If
+                    frmMot.Dispose()
 
                     frmMot = Nothing
                 End If
@@ -840,6 +844,7 @@ Friend Class frmDigitacao
                 If Not objItem Is Nothing Then
                     Dim frmMot As New frmMotivoCancelamento(objItem.Motcancelamento)
                     frmMot.ShowDialog()
+                    frmMot.Dispose()
 
                     frmMot = Nothing
                 End If
@@ -937,6 +942,7 @@ Friend Class frmDigitacao
                     Call sbCarregarGrids()
 
                 End If
+                frmAlteraQtd.Dispose()
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao alterar a quantidade de itens.", ex)
@@ -970,6 +976,7 @@ Friend Class frmDigitacao
                     objNegocio.sbSalvarLote()
                     Call sbCarregarGrids()
                 End If
+                frmAlteraQtd.Dispose()
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao alterar periférico.", ex)
@@ -998,6 +1005,7 @@ Friend Class frmDigitacao
                 ' The dialog hands back the business object, and the form continues with that
                 ' instance.
                 objNegocio = frmDetalhes.Negocio
+                frmDetalhes.Dispose()
 
                 frmDetalhes = Nothing
                 If objNegocio.LoteCarregado.Status.Trim.ToUpper <> "FINALIZADO" And objNegocio.LoteCarregado.Status.Trim.ToUpper <> "CANCELADO" Then
@@ -1035,6 +1043,7 @@ Friend Class frmDigitacao
                 ' The distribution dialog hands back the business object. It is saved and both
                 ' grids reloaded whatever the dialog result.
                 objNegocio = frmDist.Negocio
+                frmDist.Dispose()
                 frmDist = Nothing
 
                 objNegocio.sbSalvarLote()

@@ -217,6 +217,7 @@ Friend Class frmEditarItem
 
                         sbCarregarGrids()
                     End If
+                    objAlteraQuantidade.Dispose()
                 End If
             End If
         Catch ex As Exception
@@ -269,6 +270,7 @@ Friend Class frmEditarItem
                         objFormulario = New frmSerializacao(lstPer, objNegocio, blnEditavel)
                         objFormulario.ShowDialog()
                         lstPer = objFormulario.Perifericos
+                        objFormulario.Dispose()
 
                         ' In read-only mode the dialog still opens, but nothing is saved.
                         If blnEditavel Then

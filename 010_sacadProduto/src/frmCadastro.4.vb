@@ -550,6 +550,7 @@ Partial Public Class frmCadastro
                         If frmSelecaoEmpresa.ShowDialog = DialogResult.OK Then
                             objNegocio.sbReplicarProdutoEmpresas(objProduto, frmSelecaoEmpresa.Empresas, frmSelecaoEmpresa.ReplicaPreco, frmSelecaoEmpresa.ReplicaDisponibilidade, p_strUsuarioLiberacao)
                         End If
+                        frmSelecaoEmpresa.Dispose()
                     End If
 
                 ElseIf p_blnMostraMensagem Then
@@ -598,6 +599,7 @@ Partial Public Class frmCadastro
                         If frmSelecaoEmpresa.ShowDialog = DialogResult.OK Then
                             blnRetorno = objNegocio.fnDeletarProdutoEmpresas(objProduto.Coditem, frmSelecaoEmpresa.Empresas, p_strUsuarioLiberacao)
                         End If
+                        frmSelecaoEmpresa.Dispose()
                     End If
 
                 ElseIf p_blnMostraMensagem Then

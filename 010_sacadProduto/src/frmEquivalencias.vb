@@ -938,6 +938,7 @@ Public Class frmEquivalencias
                                                                       SelecaoEmpresa.ReplicaDisponibilidade, _
                                                                       p_strUsuarioLiberacao)
                         End If
+                        SelecaoEmpresa.Dispose()
                     End If
                 ElseIf p_blnMostraMensagem Then
                     MostraMsg.sbMsgOk("Não há empresas configuradas para replicação.", "Produto", ImagemMsg.Erro)
@@ -986,6 +987,7 @@ Public Class frmEquivalencias
                                                                                      SelecaoEmpresa.Empresas, _
                                                                                      p_strUsuarioLiberacao)
                         End If
+                        SelecaoEmpresa.Dispose()
                     End If
                 ElseIf p_blnMostraMensagem Then
                     MostraMsg.sbMsgOk("Não há empresas configuradas para a exclusão.", "Produto", ImagemMsg.Erro)

@@ -232,6 +232,7 @@ Public Class frmDevolucao
         Try
             Dim frmResultadoPesquisa As New frmDevolucaoResultadoPesquisa(p_intEmpresa, p_strUsuario, p_blnEntrada, p_objDoc)
             frmResultadoPesquisa.ShowDialog()
+            frmResultadoPesquisa.Dispose()
             Return frmResultadoPesquisa.NotaSelecionada
         Catch ex As Exception
             Throw ex

@@ -301,6 +301,7 @@ Partial Class frmOrdemServico
             ' ShowDialog blocks until frmIpem closes, so the order read back here holds whatever
             ' that screen left in it. It then replaces the form's own reference.
             objOrdemServico = frm.objOrdemServico
+            frm.Dispose()
 
         Catch ex As Exception
             Throw

@@ -146,6 +146,7 @@ Partial Friend Class frmOrdemServico
                         End If
 
                     End If
+                    objInformacao.Dispose()
                 End If
             End If
         Catch ex As Exception
@@ -279,6 +280,7 @@ Partial Friend Class frmOrdemServico
             objTela = New frmInformacao(Me.objOrdemServico, Me.strModo)
             objTela.ShowDialog()
             Me.objOrdemServico = objTela.ordemServico
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         Finally
@@ -292,6 +294,7 @@ Partial Friend Class frmOrdemServico
             objTela = New frmInformacao(Me.objOrdemServico, p_focus, Me.strModo)
             objTela.ShowDialog()
             Me.objOrdemServico = objTela.ordemServico
+            objTela.Dispose()
         Catch ex As Exception
             Throw ex
         Finally
@@ -309,6 +312,7 @@ Partial Friend Class frmOrdemServico
             ' Captures the window's alterarOS value, then reloads the order values in case items
             ' changed.
             Me.strAlteraOS = objTela.alterarOS
+            objTela.Dispose()
             Me.sbPreencherValor(Me.txtCodigo.Text)
         Catch ex As Exception
             Throw ex

@@ -627,6 +627,7 @@ Partial Friend Class frmOrdemServico
 
             objAcesso = New frmHistorico(objOrdemServico.Idordemservico)
             objAcesso.ShowDialog()
+            objAcesso.Dispose()
 
         Catch ex As Exception
 

@@ -153,6 +153,7 @@ Partial Public Class frmVenda
             If tela.ShowDialog = Windows.Forms.DialogResult.OK Then
                 blnRetorno = True
             End If
+            tela.Dispose()
             Return blnRetorno
         Catch ex As Exception
             Throw New Exception("Erro ao abrir tela de contingência.", ex)

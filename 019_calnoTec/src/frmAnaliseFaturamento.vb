@@ -250,6 +250,7 @@ Public Class frmAnaliseFaturamento
 
                     sbFiltrar(blnCarregamento)
                 End If
+                frmPedeCPF.Dispose()
             Else
                 sbMsgOk("Não foi possível concluir a ação, nota já foi emitida ou está com erro.", "Análise de Faturamento", sa_glo_Componentes.ImagemMsg.Informacao)
             End If

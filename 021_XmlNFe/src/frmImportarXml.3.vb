@@ -30,6 +30,7 @@ Partial Class frmImportarXml
                     frm.ShowDialog()
 
                     Dim strArq As String = frm.CaminhoNFe
+                    frm.Dispose()
 
                     If strArq.Trim <> "" Then
                         Negocio.sbValidaXmlOnline(True)

@@ -134,6 +134,7 @@ Partial Friend Class frmImportarXml
                 ' not checked.
                 oPedidoCompra.Duplicatas = auxForm.Duplicatas
                 oPedidoCompra.DuplicatasDt = auxForm.DuplicatasDt
+                auxForm.Dispose()
                 auxForm = Nothing
             End If
         Catch ex As Exception
@@ -257,6 +258,7 @@ Partial Friend Class frmImportarXml
                                 xmlConciliacao = auxForm.Conciliacao
                             End If
                         End If
+                        auxForm.Dispose()
                         auxForm = Nothing
                     Else
                         MostraMsg.sbMsgOk("Existem itens sem associações.", "Importador de NF-e", ImagemMsg.Alerta)

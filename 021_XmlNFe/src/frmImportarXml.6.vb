@@ -293,6 +293,7 @@ Partial Class frmImportarXml
                 Next
                 sbAlteraCFOPgrid(frmTela.CFOP)
             End If
+            frmTela.Dispose()
             frmTela = Nothing
         End If
     End Sub

@@ -537,6 +537,7 @@ Partial Class frmImportarXmlSimplificado
                     frmCodigoBarras.ShowDialog()
 
                     Dim strCaminho As String = frmCodigoBarras.CaminhoNFe
+                    frmCodigoBarras.Dispose()
 
                     ' If the reading screen returns an empty path, nothing is imported.
                     If strCaminho.Trim <> "" Then

@@ -465,6 +465,7 @@ Partial Friend Class frmImportarXmlSimplificado
                 ' whichever way it was closed.
                 oPedidoCompra.Duplicatas = v_tela.Duplicatas
                 oPedidoCompra.DuplicatasDt = v_tela.DuplicatasDt
+                v_tela.Dispose()
                 v_tela = Nothing
 
             End If

@@ -122,6 +122,7 @@ Partial Friend Class frmImportarXmlSimplificado
 
                             End If
                         End If
+                        frmConciliacao.Dispose()
                         frmConciliacao = Nothing
                     Else
                         MostraMsg.sbMsgOk("Existem itens sem associações.", "Importador de NF-e", ImagemMsg.Alerta)
