@@ -248,6 +248,7 @@ Public Class frmFaturamento
             Dim objFormFiltro As New frmFiltros
             objMovimentos = objFormFiltro.fnMovimentosFiltrados()
             objFiltro = objFormFiltro.fnFiltrosUsados()
+            objFormFiltro.Dispose()
 
             sbMontaFiltrosUsados(objFiltro)
             sbMontaGrid()

@@ -78,6 +78,7 @@ Public Class frmMovimentacaoCaixas
             Else
                 MostraMsg.sbMsgErro("Não há dados", "Atenção", Configuracao.Config.Usuario)
             End If
+            frmFiltroCaixa.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao pesquisar movimentações", ex)
         End Try
