@@ -269,6 +269,7 @@ Public Class FrmNFSE
 
             Frm = New FrmImp(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
             Frm.ShowDialog()
+            Frm.Dispose()
 
         Catch ex As Exception
             Throw New Exception("Erro ao chamar tela de impressão.", ex)
@@ -616,6 +617,7 @@ Public Class FrmNFSE
                     Else
                         sbSair()
                     End If
+                    objTelaUsuarioSenha.Dispose()
                     ' Closing here does not stop this method; the lines below, including the
                     ' search, still run. An OK with an empty user also closes the form.
                     If Neg.UsuarioIss = "" Then sbSair()
