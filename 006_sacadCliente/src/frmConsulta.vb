@@ -609,11 +609,11 @@ Friend Class frmConsulta
             ' Set by clicking a grid row. With no row clicked this is Nothing, and the report
             ' stops with the wrapped error.
             Dim objCliente As basCliente = ClienteSelecionado
-            ' First requires the client to have a billing record, a seller and a representative.
-            ' Any empty lookup throws, and no report is printed.
+            ' First requires the client to have a billing record; a client without seller or
+            ' representative prints with those lines blank.
             Dim objClienteCobranca As basClienteCB = objNegClienteCB.fnConsulta01(intEmpresa, objCliente.Codcliente).First
-            Dim objVendedor As basVendedor = objNegVendedor.fnConsulta01(intEmpresa, objCliente.Codvend).First
-            Dim objRepresentanteComercial As sa_cad_RepComercial.basRepComercial = objNegRepComercial.fnConsulta01(intEmpresa, objCliente.Codrepcom).First
+            Dim objVendedor As basVendedor = objNegVendedor.fnConsulta01(intEmpresa, objCliente.Codvend).FirstOrDefault
+            Dim objRepresentanteComercial As sa_cad_RepComercial.basRepComercial = objNegRepComercial.fnConsulta01(intEmpresa, objCliente.Codrepcom).FirstOrDefault
 
             ' Se cliente possui site, se sim, carga de dados no obj
             If objNegCadastroAuxiliar.fnConsulta01(intEmpresa, 1, objCliente.Codcliente).Count > 0 Then
@@ -676,8 +676,8 @@ Friend Class frmConsulta
             objDados.PaisCob = objClienteCobranca.Pais.Trim()
             objDados.CaixaPostalCob = objClienteCobranca.Cxapostal.Trim()
             objDados.Agencia = objClienteCobranca.Codage
-            objDados.Vendedor = objVendedor.Codvend & " - " & objVendedor.Nome.Trim()
-            objDados.RepresComercial = objRepresentanteComercial.Codrepcom & " - " & objRepresentanteComercial.Razsocial.Trim()
+            objDados.Vendedor = If(objVendedor Is Nothing, "", objVendedor.Codvend & " - " & objVendedor.Nome.Trim())
+            objDados.RepresComercial = If(objRepresentanteComercial Is Nothing, "", objRepresentanteComercial.Codrepcom & " - " & objRepresentanteComercial.Razsocial.Trim())
             objDados.Nascimento = objCliente.Dtnasc.Trim()
             ' The three mappings here turn stored codes into labels; unknown codes print as
             ' "Outros ".

@@ -50,7 +50,7 @@ Public Class negVendedor
     ''' Every seller of the company (an empty list when there is none).
     ''' </summary>
     Public Function fnConsulta01(p_intEmpresa As Integer) As List(Of basVendedor)
-        Return fnConsulta01(p_intEmpresa, 0)
+        Return objRepositorio.fnConsulta01(p_intEmpresa, Nothing)
     End Function
 
     ''' <summary>
@@ -73,7 +73,7 @@ Public Class negVendedor
         Dim objNegocio As negVendedor = Nothing
         Try
             objNegocio = New negVendedor(p_intEmpresa, p_strUsuario)
-            Using frmTela As sa_glo_Componentes.frmCapturaLista = fnTelaConsulta(objNegocio.fnConsulta01(p_intEmpresa, 0))
+            Using frmTela As sa_glo_Componentes.frmCapturaLista = fnTelaConsulta(objNegocio.fnConsulta01(p_intEmpresa))
                 If frmTela.ShowDialog = DialogResult.OK Then Return CType(frmTela.ItemSelecionado, basVendedor)
             End Using
             Return Nothing

@@ -22,15 +22,15 @@ Friend Class repVendedor_SqlServer
     End Sub
 
     ''' <summary>
-    ''' The company's sellers with the code (every seller when the code is 0), in code order; an empty list when none.
+    ''' The company's sellers with the code (every seller when no code is given), in code order; an empty list when none.
     ''' </summary>
-    Public Function fnConsulta01(p_intEmpresa As Integer, p_lngCodvend As Long) As List(Of basVendedor)
+    Public Function fnConsulta01(p_intEmpresa As Integer, p_lngCodvend As Long?) As List(Of basVendedor)
         Dim objRetorno As New List(Of basVendedor)
         Try
             Dim dicParametros As New Dictionary(Of String, Object)
             dicParametros.Add("@EMPRESA", p_intEmpresa)
             Comando = "Select EMPRESA, CODVEND, NOME, DEPTO From TBVEN Where EMPRESA = @EMPRESA"
-            If p_lngCodvend <> 0 Then
+            If p_lngCodvend.HasValue Then
                 dicParametros.Add("@CODVEND", p_lngCodvend)
                 Comando &= " And CODVEND = @CODVEND"
             End If

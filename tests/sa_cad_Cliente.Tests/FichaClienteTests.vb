@@ -1,0 +1,52 @@
+Imports Configuracao
+
+Partial Public Class negClienteTests
+
+    ''' <summary>Ficha do cliente (Imprimir > Cliente selecionado, F3, na consulta) de um cliente que a manutenção gravou sem
+    ''' vendedor nem representante: sai impressa, sem vendedor, mesmo com um vendedor 1 cadastrado.</summary>
+    <Fact>
+    Public Sub Ficha_do_cliente_sem_vendedor_impressa_pela_consulta()
+        Config.IN_CodEmpresa = 1
+        Assert.Contains("Sucesso", fnDigitaCliente("55566677000183", "ARMAZEM SEM VENDEDOR"))
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 1, 'VENDEDOR UM')")
+        objDados.sbFazCommit()
+
+        Dim dtmInicio As Date = Now.AddSeconds(-1)
+        Dim lstVistas As New List(Of Form)
+        Dim lstMensagens As New List(Of String)
+        Dim tmrTela As New Timer With {.Interval = 500}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If lstVistas.Contains(frmTela) Then Continue For
+                                         lstVistas.Add(frmTela)
+                                         If frmTela.GetType.Name = "frmConsulta" Then
+                                             Dim frmConsulta As Form = frmTela
+                                             Dim grdClientes As DataGridView = frmTela.Controls.Find("grdClientes", True).OfType(Of DataGridView).First
+                                             Dim mnuFicha As ToolStripMenuItem = CType(frmTela.GetType.GetField("_ClienteSelecionadoToolStripMenuItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmTela), ToolStripMenuItem)
+                                             frmTela.BeginInvoke(Sub()
+                                                                     ' A linha do cliente clicada, e a ficha pedida.
+                                                                     Dim drwLinha As DataGridViewRow = grdClientes.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) c.FormattedValue IsNot Nothing AndAlso c.FormattedValue.ToString.Contains("ARMAZEM SEM VENDEDOR")))
+                                                                     grdClientes.CurrentCell = drwLinha.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                                                                     GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grdClientes, {New DataGridViewCellEventArgs(grdClientes.CurrentCell.ColumnIndex, drwLinha.Index)})
+                                                                     mnuFicha.PerformClick()
+                                                                     frmConsulta.Close()
+                                                                 End Sub)
+                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
+                                             CType(frmTela.AcceptButton, Button).PerformClick()
+                                         Else
+                                             lstMensagens.Add(frmTela.Text)
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        negCliente.sbChamarTelaConsulta()
+        tmrTela.Stop()
+
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "ARMAZEM SEM VENDEDOR")
+        Assert.True(strTexto <> "", String.Join(", ", lstMensagens))
+        Assert.DoesNotContain("VENDEDOR UM", strTexto)
+    End Sub
+
+End Class
