@@ -899,6 +899,9 @@ Partial Public Class frmImportacao
 
                 ' Alterar status do documento
                 objDocumento.Status = enm_Status.Faturado
+                ' Uma compra: do fornecedor, e cada item com o tipo de movimento do documento
+                objDocumento.Tipofc = "0"
+                objDocumento.Itens.ForEach(Sub(objItemDocumento) objItemDocumento.Tpmov = objDocumento.Tpmov)
 
                 ' Inserir documento
                 objDocumento.Seq = objNegDocumento.fnInsereDoc(New basDocumentoExtendido(objDocumento))
