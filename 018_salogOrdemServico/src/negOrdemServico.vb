@@ -2060,8 +2060,8 @@ Public Class negordemServico
             'Pegando os produto do banco
             Dim listaItemOS As List(Of basItensOS) = negOsItem.fnConsultaProdServOs(p_objOrdemServico.Idordemservico)
 
-            'Verificar se tem algum produto do tipo servico
-            If fnVerificaServico(listaItemOS) Then
+            'Verificar se tem algum produto do tipo servico, entre os itens que o faturamento leva
+            If fnVerificaServico(listaItemOS.FindAll(Function(objItem) Not (Configuracao.Config.GLO_ConfiguracaoOS.OficinaSelecionada = "SIM" And p_objOrdemServico.Status = "FINALIZADA COM PENDENCIA") OrElse objItem.Utilizado = "SIM")) Then
                 'Agora que sabemos que tem algum serviço, gerar o pedido de venda e o documento
                 sbGerarPedidoComercioServico(p_objOrdemServico, listaItemOS)
                 ' True means generation was attempted. Stopped dialogs inside it do not change
