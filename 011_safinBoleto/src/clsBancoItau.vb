@@ -432,7 +432,7 @@ Public Class clsBancoItau
             strLinha.Append(Right("0000" & p_objBanco.Agencia.Trim, 4))
             strLinha.Append("00")
             strLinha.Append(Right("00000" & p_objBanco.Conta.Trim, 5))
-            strLinha.Append("0")
+            strLinha.Append(Right("0" & p_objBanco.DigitoConta.Trim, 1))
             strLinha.Append(StrDup(8, " "))
             strLinha.Append(Left(p_objBanco.RazaoSocialDaEmpresa.Trim.PadRight(30), 30))
             strLinha.Append("341")

@@ -153,6 +153,8 @@ Public Class negFinBoletoTests
         Dim strLinhas() As String = fnLinhasRemessa(strPasta)
         Assert.Equal(3, strLinhas.Length)
         Assert.All(strLinhas, Sub(l) Assert.Equal(400, l.Length))
+        ' Header: agência, conta e o seu DAC (5), como no detalhe.
+        Assert.Equal("01REMESSA01COBRANCA       123400567895", strLinhas(0).Substring(0, 38))
         ' Detalhe: CNPJ da empresa, agência, conta e DAC, o título, o nosso número (201), carteira, vencimento, valor e o pagador.
         Assert.Equal("0211222333000181123400567895", strLinhas(1).Substring(1, 28))
         Assert.Equal("000201".PadLeft(25, "0"c) & "00000201", strLinhas(1).Substring(37, 33))
