@@ -21,33 +21,16 @@ Partial Public Class negClienteTests
         ' Searched, then F6 with the seller and with the representative checked (menu Imprimir > Por Vendedor / Rep.
         ' Comercial), then F9 (Por Atividade); each print dialog is accepted and each preview closed.
         Dim dtmInicio As Date = Now.AddSeconds(-1)
-        Dim lstVistas As New List(Of Form)
-        Dim tmrTela As New Timer With {.Interval = 500}
-        AddHandler tmrTela.Tick, Sub()
-                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) Not lstVistas.Contains(f)).ToList
-                                         lstVistas.Add(frmTela)
-                                         Dim frmAberta As Form = frmTela
-                                         Dim sbMenu = Sub(p_strItem As String) CType(frmAberta.GetType.GetField("_" & p_strItem, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmAberta), ToolStripMenuItem).PerformClick()
-                                         If frmTela.GetType.Name = "frmConsulta" Then
-                                             frmTela.BeginInvoke(Sub()
-                                                                     CType(frmAberta.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
-                                                                     CType(frmAberta.Controls.Find("rbVendedor", True).First, RadioButton).Checked = True
-                                                                     sbMenu("PorVendedorRepComercialToolStripMenuItem")
-                                                                     CType(frmAberta.Controls.Find("rbRepresentante", True).First, RadioButton).Checked = True
-                                                                     sbMenu("PorVendedorRepComercialToolStripMenuItem")
-                                                                     sbMenu("PorAtividadeToolStripMenuItem")
-                                                                     frmAberta.Close()
-                                                                 End Sub)
-                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
-                                             CType(frmTela.AcceptButton, Button).PerformClick()
-                                         Else
-                                             frmTela.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        tmrTela.Start()
-        negCliente.sbChamarTelaConsulta()
-        tmrTela.Stop()
+        fnImprimeDaTela(AddressOf negCliente.sbChamarTelaConsulta, "frmConsulta",
+                        Sub(frmConsulta)
+                            Dim sbMenu = Sub(p_strItem As String) CType(frmConsulta.GetType.GetField("_" & p_strItem, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmConsulta), ToolStripMenuItem).PerformClick()
+                            CType(frmConsulta.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
+                            CType(frmConsulta.Controls.Find("rbVendedor", True).First, RadioButton).Checked = True
+                            sbMenu("PorVendedorRepComercialToolStripMenuItem")
+                            CType(frmConsulta.Controls.Find("rbRepresentante", True).First, RadioButton).Checked = True
+                            sbMenu("PorVendedorRepComercialToolStripMenuItem")
+                            sbMenu("PorAtividadeToolStripMenuItem")
+                        End Sub)
 
         For Each strTitulo In {"VENDEDOR", "REP. COMERCIAL", "ATIVIDADE"}
             Dim strTexto As String = fnTextoImpresso(dtmInicio, "RELATÓRIO DE CLIENTE POR " & strTitulo)

@@ -13,36 +13,15 @@ Partial Public Class negClienteTests
         objDados.sbFazCommit()
 
         Dim dtmInicio As Date = Now.AddSeconds(-1)
-        Dim lstVistas As New List(Of Form)
-        Dim lstMensagens As New List(Of String)
-        Dim tmrTela As New Timer With {.Interval = 500}
-        AddHandler tmrTela.Tick, Sub()
-                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
-                                         If lstVistas.Contains(frmTela) Then Continue For
-                                         lstVistas.Add(frmTela)
-                                         If frmTela.GetType.Name = "frmConsulta" Then
-                                             Dim frmConsulta As Form = frmTela
-                                             Dim grdClientes As DataGridView = frmTela.Controls.Find("grdClientes", True).OfType(Of DataGridView).First
-                                             Dim mnuFicha As ToolStripMenuItem = CType(frmTela.GetType.GetField("_ClienteSelecionadoToolStripMenuItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmTela), ToolStripMenuItem)
-                                             frmTela.BeginInvoke(Sub()
-                                                                     ' A linha do cliente clicada, e a ficha pedida.
-                                                                     Dim drwLinha As DataGridViewRow = grdClientes.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) c.FormattedValue IsNot Nothing AndAlso c.FormattedValue.ToString.Contains("ARMAZEM SEM VENDEDOR")))
-                                                                     grdClientes.CurrentCell = drwLinha.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
-                                                                     GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grdClientes, {New DataGridViewCellEventArgs(grdClientes.CurrentCell.ColumnIndex, drwLinha.Index)})
-                                                                     mnuFicha.PerformClick()
-                                                                     frmConsulta.Close()
-                                                                 End Sub)
-                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
-                                             CType(frmTela.AcceptButton, Button).PerformClick()
-                                         Else
-                                             lstMensagens.Add(frmTela.Text)
-                                             frmTela.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        tmrTela.Start()
-        negCliente.sbChamarTelaConsulta()
-        tmrTela.Stop()
+        Dim lstMensagens As List(Of String) = fnImprimeDaTela(AddressOf negCliente.sbChamarTelaConsulta, "frmConsulta",
+            Sub(frmConsulta)
+                ' A linha do cliente clicada, e a ficha pedida.
+                Dim grdClientes As DataGridView = frmConsulta.Controls.Find("grdClientes", True).OfType(Of DataGridView).First
+                Dim drwLinha As DataGridViewRow = grdClientes.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) c.FormattedValue IsNot Nothing AndAlso c.FormattedValue.ToString.Contains("ARMAZEM SEM VENDEDOR")))
+                grdClientes.CurrentCell = drwLinha.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grdClientes, {New DataGridViewCellEventArgs(grdClientes.CurrentCell.ColumnIndex, drwLinha.Index)})
+                CType(frmConsulta.GetType.GetField("_ClienteSelecionadoToolStripMenuItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmConsulta), ToolStripMenuItem).PerformClick()
+            End Sub)
 
         Dim strTexto As String = fnTextoImpresso(dtmInicio, "ARMAZEM SEM VENDEDOR")
         Assert.True(strTexto <> "", String.Join(", ", lstMensagens))

@@ -34,6 +34,38 @@ Public Class negClienteTests
         Return ""
     End Function
 
+    ''' <summary>
+    ''' Opens a screen with p_sbAbre and, once the screen named p_strTela shows, runs p_sbAcao on it and closes it; each
+    ''' print dialog is accepted and each other window (message, preview) closed. Returns the titles of those windows.
+    ''' </summary>
+    Private Shared Function fnImprimeDaTela(ByVal p_sbAbre As Action, ByVal p_strTela As String, ByVal p_sbAcao As Action(Of Form)) As List(Of String)
+        Dim lstMensagens As New List(Of String)
+        Dim lstVistas As New List(Of Form)
+        Dim tmrTela As New Timer With {.Interval = 500}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If lstVistas.Contains(frmTela) Then Continue For
+                                         lstVistas.Add(frmTela)
+                                         If frmTela.GetType.Name = p_strTela Then
+                                             Dim frmAberta As Form = frmTela
+                                             frmTela.BeginInvoke(Sub()
+                                                                     p_sbAcao(frmAberta)
+                                                                     frmAberta.Close()
+                                                                 End Sub)
+                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
+                                             CType(frmTela.AcceptButton, Button).PerformClick()
+                                         Else
+                                             lstMensagens.Add(frmTela.Text)
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        p_sbAbre()
+        tmrTela.Stop()
+        Return lstMensagens
+    End Function
+
     <Fact>
     Public Sub Cliente_gravado_com_complemento_e_cobranca_e_alterado()
         Dim objNegocio As New negCliente(1, "ADMIN")
@@ -314,29 +346,8 @@ Public Class negClienteTests
 
         ' Menu Imprimir > Todos os clientes of the search screen, printed on the CUPS PDF printer (.ci/printers.sh).
         Dim dtmInicio As Date = Now.AddSeconds(-1)
-        Dim lstVistas As New List(Of Form)
-        Dim tmrTela As New Timer With {.Interval = 500}
-        AddHandler tmrTela.Tick, Sub()
-                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
-                                         If lstVistas.Contains(frmTela) Then Continue For
-                                         lstVistas.Add(frmTela)
-                                         If frmTela.GetType.Name = "frmConsulta" Then
-                                             Dim frmConsulta As Form = frmTela
-                                             Dim mnuTodos As ToolStripMenuItem = CType(frmTela.GetType.GetField("_TodosOsClientesToolStripMenuItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmTela), ToolStripMenuItem)
-                                             frmTela.BeginInvoke(Sub()
-                                                                     mnuTodos.PerformClick()
-                                                                     frmConsulta.Close()
-                                                                 End Sub)
-                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
-                                             CType(frmTela.AcceptButton, Button).PerformClick()
-                                         Else
-                                             frmTela.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        tmrTela.Start()
-        negCliente.sbChamarTelaConsulta()
-        tmrTela.Stop()
+        fnImprimeDaTela(AddressOf negCliente.sbChamarTelaConsulta, "frmConsulta",
+                        Sub(frmConsulta) CType(frmConsulta.GetType.GetField("_TodosOsClientesToolStripMenuItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmConsulta), ToolStripMenuItem).PerformClick())
 
         Assert.Contains("(11) 4004-1234", fnTextoImpresso(dtmInicio, "DISTRIBUIDORA RELACAO"))
     End Sub
@@ -391,28 +402,8 @@ Public Class negClienteTests
 
         ' The compact report's filter screen (search screen, F5), printed on the CUPS PDF printer with no filter.
         Dim dtmInicio As Date = Now.AddSeconds(-1)
-        Dim lstVistas As New List(Of Form)
-        Dim tmrTela As New Timer With {.Interval = 500}
-        AddHandler tmrTela.Tick, Sub()
-                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
-                                         If lstVistas.Contains(frmTela) Then Continue For
-                                         lstVistas.Add(frmTela)
-                                         If frmTela.GetType.Name = "frmRelatorioCompactado" Then
-                                             Dim frmFiltro As Form = frmTela
-                                             frmTela.BeginInvoke(Sub()
-                                                                     CType(frmFiltro.Controls.Find("btnImprimir", True).First, Button).PerformClick()
-                                                                     frmFiltro.Close()
-                                                                 End Sub)
-                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
-                                             CType(frmTela.AcceptButton, Button).PerformClick()
-                                         Else
-                                             frmTela.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        tmrTela.Start()
-        negCliente.sbRelatorioCompactado(1, "ADMIN")
-        tmrTela.Stop()
+        fnImprimeDaTela(Sub() negCliente.sbRelatorioCompactado(1, "ADMIN"), "frmRelatorioCompactado",
+                        Sub(frmFiltro) CType(frmFiltro.Controls.Find("btnImprimir", True).First, Button).PerformClick())
 
         Dim strTexto As String = fnTextoImpresso(dtmInicio, "COMERCIAL COMPACTO")
         Assert.Contains("VAREJO DE BAIRRO", strTexto)
