@@ -1,5 +1,3 @@
-Imports System.IO
-
 Partial Public Class negordemServicoTests
 
     ''' <summary>Consulta > Imprimir com os filtros de cliente e de datas: a lista sai inteira numa folha deitada, como é desenhada,
@@ -37,16 +35,7 @@ Partial Public Class negordemServicoTests
             tmrTela.Stop()
         End Try
 
-        Dim strTexto As String = ""
-        For i = 1 To 120
-            For Each strPdf In Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio)
-                Dim strArquivo As String = Path.GetTempFileName()
-                Process.Start("pdftotext", "-layout """ & strPdf & """ """ & strArquivo & """").WaitForExit()
-                If File.ReadAllText(strArquivo).Contains("LISTA DEITADA") Then strTexto = File.ReadAllText(strArquivo)
-            Next
-            If strTexto <> "" Then Exit For
-            Threading.Thread.Sleep(500)
-        Next
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "LISTA DEITADA")
         Assert.Matches("Ordem de Serviço\s+Filtros:", strTexto)
         Assert.Matches("Data: \d\d/\d\d/\d{4} - \d\d/\d\d/\d{4}\s+C. do cliente - 10", strTexto)
         Assert.Matches("LISTA DEITADA\s+PENDENTE", strTexto)

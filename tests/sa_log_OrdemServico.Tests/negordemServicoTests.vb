@@ -173,10 +173,15 @@ Public Class negordemServicoTests
         Finally
             tmrTela.Stop()
         End Try
+        Return fnTextoImpresso(dtmInicio, p_strMarca)
+    End Function
+
+    ''' <summary>The text of the PDF printed since p_dtmInicio that holds p_strMarca (Nothing when none comes).</summary>
+    Private Shared Function fnTextoImpresso(p_dtmInicio As Date, p_strMarca As String) As String
         Dim strTexto As String = Nothing
         For i = 1 To 120
             Threading.Thread.Sleep(500)
-            strTexto = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
+            strTexto = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio).
                 Select(Function(f) fnTextoDoPdf(f)).FirstOrDefault(Function(t) t.Contains(p_strMarca))
             If strTexto IsNot Nothing Then Exit For
         Next
