@@ -289,6 +289,7 @@ Public Class frmConsulta
             ' Empty text reloads the first page. Option 10 takes its input from the check boxes,
             ' so it goes on to the search even with empty text.
             If txtConteudo.Text = "" And Not cmbTipoConsulta.SelectedIndex = 10 Then
+                intLimitador = 0
                 sbMontarGrid(intLimitador)
                 sbFormatarGrid()
                 ' Rebuilds the first page from scratch and makes a new loader from its last item
@@ -968,6 +969,7 @@ Public Class frmConsulta
             ' The list shown is the one the row indexes of sbCapturar and sbChamarTelaCadastro point into.
             objProdutoEstoqueResumo = p_Produto
             subLista = p_Produto
+            intLimitador = 0
             objBindingGrid = New BindingSource
             objBindingGrid.DataSource = p_Produto
             grdProdutos.DataSource = objBindingGrid
@@ -1151,6 +1153,7 @@ Public Class frmConsulta
                 ' Only OK reruns the query. The result is bound whole, without paging.
                 sbMontarGridFiltros(objNegocio.fnConsultaLimitadorEstoqueFiltroResumo(Config.Empresa, objFiltros))
             End If
+            objFrm.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -1165,6 +1168,7 @@ Public Class frmConsulta
             If objFrm.DialogResult = Windows.Forms.DialogResult.OK Then
                 sbMontarGridFiltros(objNegocio.fnConsultaLimitadorEstoqueFiltroResumo(Config.Empresa, objFiltros))
             End If
+            objFrm.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -1484,6 +1488,7 @@ Public Class frmConsulta
         Try
             Dim objFrm As New frmPesquisaEstoqueFilial(p_intEmpresa, p_strUsuario, objProdutoEstoqueResumo(intLimitador + grdProdutos.SelectedRows(0).Index))
             objFrm.ShowDialog()
+            objFrm.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao abrir tela de presquisa estoque filial.", ex)
         End Try
@@ -1496,6 +1501,7 @@ Public Class frmConsulta
         Try
             Dim objFrm As New frmPrecoPlano(p_intEmpresa, p_strUsuario, objProdutoEstoqueResumo(intLimitador + grdProdutos.SelectedRows(0).Index))
             objFrm.ShowDialog()
+            objFrm.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao abrir tela de pesquisa preço por plano.", ex)
         End Try
@@ -1508,6 +1514,7 @@ Public Class frmConsulta
         Try
             Dim objFrm As New frmPesquisaProduto(objProdutoEstoqueResumo(intLimitador + grdProdutos.SelectedRows(0).Index).CodigoItem)
             objFrm.ShowDialog()
+            objFrm.Dispose()
         Catch ex As Exception
             Throw New Exception("Erro ao abrir tela de consulta de produto.", ex)
         End Try
