@@ -648,6 +648,7 @@ Friend Class frmConsulta
             objDados.InscEstadual = objCliente.Inscestad.Trim()
             objDados.CtaContabil = objCliente.Ctacontab.Trim()
             objDados.EnderecoCli = objCliente.Endereco.Trim()
+            objDados.Complemento = objCliente.Complemento.Trim()
             objDados.CidadeCli = objCliente.Cidade.Trim()
             objDados.CEPCli = Globais.fnFormataCEP(objCliente.Cep)
             objDados.Numero = objCliente.Numero
@@ -946,9 +947,11 @@ Friend Class frmConsulta
             ' SEM ATIVIDADE". Keys are compared as text, Atividade trimmed against
             ' Codigo.ToString, so " 12" matches 12 but "012" does not. Only the description is
             ' upper-cased, e.g. "Ativ.:  12 - VAREJO".
+            ' Rows go in activity code order, clients without one first, as the report heads each run.
             objImpressao.Dados = (From Cliente In objClientes
                            Group Join Atv In objAtividades On Cliente.Empresa Equals Atv.Empresa And Cliente.Atividade.Trim Equals Atv.Codigo.ToString
                            Into Atividade = Group
+                          Order By Atividade.FirstOrDefault?.Codigo
                           Select New basDadosRelatorioClientePorAtividade() With {
                                     .Atividade = CStr("Ativ.:  " & If(Atividade.Count > 0, Atividade.FirstOrDefault.Codigo, "") & " - " & If(Atividade.Count > 0, Atividade.FirstOrDefault.Descricao, "Sem Atividade").ToUpper),
                                     .Codigo = Cliente.Codcliente,

@@ -3,13 +3,14 @@ Imports Configuracao
 Partial Public Class negClienteTests
 
     ''' <summary>Ficha do cliente (Imprimir > Cliente selecionado, F3, na consulta) de um cliente que a manutenção gravou sem
-    ''' vendedor nem representante: sai impressa, sem vendedor, mesmo com um vendedor 1 cadastrado.</summary>
+    ''' vendedor nem representante: sai impressa, sem vendedor, mesmo com um vendedor 1 cadastrado, e com o complemento.</summary>
     <Fact>
     Public Sub Ficha_do_cliente_sem_vendedor_impressa_pela_consulta()
         Config.IN_CodEmpresa = 1
         Assert.Contains("Sucesso", fnDigitaCliente("55566677000183", "ARMAZEM SEM VENDEDOR"))
         Dim objDados As New BancoDados.Dados
         objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 1, 'VENDEDOR UM')")
+        objDados.sbExecutaComando("Update TBCLI Set COMPLEMENTO = 'SALA 3' Where RAZSOCIAL = 'ARMAZEM SEM VENDEDOR'")
         objDados.sbFazCommit()
 
         Dim dtmInicio As Date = Now.AddSeconds(-1)
@@ -26,6 +27,7 @@ Partial Public Class negClienteTests
         Dim strTexto As String = fnTextoImpresso(dtmInicio, "ARMAZEM SEM VENDEDOR")
         Assert.True(strTexto <> "", String.Join(", ", lstMensagens))
         Assert.DoesNotContain("VENDEDOR UM", strTexto)
+        Assert.Matches("Complemento:\s+SALA 3", strTexto)
     End Sub
 
 End Class
