@@ -345,9 +345,10 @@ Public Class basProdutoExtendidoTela
         Get
 
             ' Joins the configured photo folder, with doubled backslashes collapsed, to the stored
-            ' file name; a product without a photo has no path.
+            ' file name, as a full path in this system's form (the picture box hands it to GDI+ as
+            ' it is); a product without a photo has no path.
             If String.IsNullOrWhiteSpace(MyBase.Foto) Then Return ""
-            Return Configuracao.Config.IN_NomeFoto.Replace("\\", "\") & "\" & MyBase.Foto
+            Return IO.Path.GetFullPath(Configuracao.Config.IN_NomeFoto.Replace("\\", "\") & "\" & MyBase.Foto)
         End Get
         Set(ByVal value As String)
             ' Only the file name is kept, so the folder always comes from configuration.

@@ -19,9 +19,9 @@ Partial Public Class frmCadastro
 #Region " Captura Imagem "
     Private Sub sbCapturaImagem()
         Try
-            ' The photo file is named after the product code, so a blank code stops here with a
-            ' message instead of opening the dialog.
-            If objProdutoTela.Coditem.Trim <> "" Then
+            ' The photo file is named after the product code, so a blank or zero code (a product
+            ' not yet saved) stops here with a message instead of opening the dialog.
+            If Globais.fnToDbl(objProdutoTela.Coditem) <> 0 Then
                 Dim op As New OpenFileDialog
                 op.Title = "Abrir imagem para o produto."
                 op.Filter = "Imagem Bitmap (.bmp)|*.bmp"
@@ -29,11 +29,13 @@ Partial Public Class frmCadastro
                     Me.pctImagemProduto.Load(op.FileName)
                     ' The configured folder has doubled backslashes collapsed, and the photo is
                     ' stored as "<trimmed code>.bmp" in it. A later photo for the same code
-                    ' targets the same file name.
-                    Me.pctImagemProduto.Image.Save(Config.IN_NomeFoto.Replace("\\", "\") & "\" & objProdutoTela.Coditem.Trim & ".bmp")
+                    ' targets the same file name. GDI+ gets the full path in this system's form.
+                    Me.pctImagemProduto.Image.Save(IO.Path.GetFullPath(Config.IN_NomeFoto.Replace("\\", "\") & "\" & objProdutoTela.Coditem.Trim & ".bmp"))
                     ' The control is pointed at the stored copy rather than the file the user
-                    ' picked, before the pending binding edit is committed.
-                    Me.pctImagemProduto.ImageLocation = Config.IN_NomeFoto.Replace("\\", "\") & "\" & objProdutoTela.Coditem.Trim & ".bmp"
+                    ' picked, and writes it to Foto (a picture box is never validated), before the
+                    ' pending binding edit is committed.
+                    Me.pctImagemProduto.ImageLocation = IO.Path.GetFullPath(Config.IN_NomeFoto.Replace("\\", "\") & "\" & objProdutoTela.Coditem.Trim & ".bmp")
+                    Me.pctImagemProduto.DataBindings("ImageLocation").WriteValue()
                     objDataBiding.EndEdit()
                 End If
                 op = Nothing

@@ -1633,6 +1633,7 @@ Partial Class frmCadastro
         Me.pctImagemProduto.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.pctImagemProduto.TabIndex = 0
         Me.pctImagemProduto.TabStop = False
+        Me.pctImagemProduto.WaitOnLoad = True
         '
         'grpObservacao
         '
