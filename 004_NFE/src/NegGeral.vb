@@ -13,7 +13,7 @@ Partial Public Class NegGeral
     ''' the message.
     ''' </summary>
     Public Shared Sub Grava_Log(pMENSAGEM As String, Optional pProjeto As String = "", Optional pRotina As String = "", Optional pErro As Boolean = False)
-        Dim pLinha As String = Format(Now, "dd/MM/yyyy") & " " & Format(Now, "hh:mm:ss")
+        Dim pLinha As String = Format(Now, "dd/MM/yyyy") & " " & Format(Now, "HH:mm:ss")
 
         If pProjeto <> "" Then
             pLinha = pLinha & " Projeto: " & pProjeto

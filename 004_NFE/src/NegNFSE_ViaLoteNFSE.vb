@@ -257,8 +257,8 @@ Public Class NegNFSE_ViaLoteNFSE
                 DadosLoteRPS = DadosLoteRPS & "<NumeroRPS>" & CodRPS & "</NumeroRPS></RPS>"
 
                 ' Only the date comes from the input. The time part is the current server time
-                ' formatted with "hh".
-                DataEmissao = NegGeral.fnFormataData(p_EntradaXml.<ENTRADA>.<DADOS>.<ListaRPS>.<RPS>.ElementAtOrDefault(I).<IdentificacaoRps>.<DataRPS>.Value) & " " & Format(Now, "hh:mm:ss")
+                ' on the 24-hour clock.
+                DataEmissao = NegGeral.fnFormataData(p_EntradaXml.<ENTRADA>.<DADOS>.<ListaRPS>.<RPS>.ElementAtOrDefault(I).<IdentificacaoRps>.<DataRPS>.Value) & " " & Format(Now, "HH:mm:ss")
                 ' Status "2" is sent as situation "C". Every other value, including a missing one,
                 ' is sent as "N".
                 Situacao = IIf(p_EntradaXml.<ENTRADA>.<DADOS>.<ListaRPS>.<RPS>.ElementAtOrDefault(I).<IdentificacaoRps>.<Status>.Value.ToString.Trim = "2", "C", "N")
@@ -451,7 +451,7 @@ Public Class NegNFSE_ViaLoteNFSE
             Xml = Xml & "<DADOS>"
             Xml = Xml & "<NumeroLote>" & NumLote & "</NumeroLote>"
             Xml = Xml & "<CodVerificacao>" & NumLote & "</CodVerificacao>"
-            Xml = Xml & "<DataRecebimento>" & Format(Now, "dd/MM/yyyy") & "T" & Format(Now, "hh:mm:ss") & "</DataRecebimento>"
+            Xml = Xml & "<DataRecebimento>" & Format(Now, "dd/MM/yyyy") & "T" & Format(Now, "HH:mm:ss") & "</DataRecebimento>"
             Xml = Xml & DadosLoteRPS
 
             If Erros > 0 Then

@@ -480,7 +480,7 @@ Public Class negNFSE_SaoLuis
                 End If
                 ' The date part is the RPS date, but the time part is the current clock time when
                 ' the lote is built.
-                strDataFormat = strDataEmis & "T" & Format(Now, "hh:mm:ss")
+                strDataFormat = strDataEmis & "T" & Format(Now, "HH:mm:ss")
                 ' Status 2 marks the RPS as C. Every other status is sent as N.
                 Dim strSituacaoRps As String = IIf(p_EntradaXml.<ENTRADA>.<DADOS>.<ListaRPS>.<RPS>(i).<IdentificacaoRps>.<Status>.Value.ToString.Trim = "2", "C", "N")
 
@@ -806,7 +806,7 @@ Public Class negNFSE_SaoLuis
 
             ' CodVerificacao carries the lote number returned by the service. DataRecebimento is
             ' local time in dd/MM/yyyy followed by a 12-hour clock time.
-            objRetorno = New XDocument(New XElement("RETORNO", New XElement("DADOS", New XElement("NumeroLote", intNumLoteGerado), New XElement("CodVerificacao", intNumLoteGerado), New XElement("DataRecebimento", Format(Now, "dd/MM/yyyy") & "T" & Format(Now, "hh:mm:ss"))), New XElement("STATUS", "00"), New XElement("MENSAGEM", "Ok")))
+            objRetorno = New XDocument(New XElement("RETORNO", New XElement("DADOS", New XElement("NumeroLote", intNumLoteGerado), New XElement("CodVerificacao", intNumLoteGerado), New XElement("DataRecebimento", Format(Now, "dd/MM/yyyy") & "T" & Format(Now, "HH:mm:ss"))), New XElement("STATUS", "00"), New XElement("MENSAGEM", "Ok")))
             ' ListaNumRPS is attached to DADOS even when the service returns errors.
             objRetorno.Elements(XName.Get("RETORNO")).Elements(XName.Get("DADOS")).First.Add(xDocResumo.Elements)
 

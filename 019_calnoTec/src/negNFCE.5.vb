@@ -30,6 +30,10 @@ Partial Public Class negNFCE
 
         Try
             Dim _objDocumento As basDocumentoExtendido = objNegocioDocumento.fnConsultaDocumentoCompleto(Config.Empresa, p_seq)
+            ' The note's customer, as the sale gave it to the document: the stored document holds no
+            ' CPF typed at the sale, nor the customer corrected on the billing analysis.
+            _objDocumento.Codfc = p_objNFCE.Cliente
+            _objDocumento.CPFCNPJFC = p_objNFCE.CPFCNPJ
             _objDocumento = objnegCalculo.fnCalculaImpostosDocumento(_objDocumento)
             _objDocumento.Nomenop = Globais.fnVerificaCFOP(_objDocumento.Natoper)
 

@@ -17,9 +17,9 @@ Public Module Globais
     ''' <summary>
     ''' Converte em Double um texto em pt-BR ("1.234,56") ou invariante ("1234.56"): havendo ponto e vírgula, o
     ''' último é o separador decimal; um separador só, uma vez, é o decimal; repetido, é o de milhar. Vazio ou
-    ''' Nothing dá 0.
+    ''' Nothing dá 0; outro texto que não é número dá 0, ou InvalidCastException com p_blnSomenteNumero.
     ''' </summary>
-    Public Function fnToDbl(p_objValor As Object) As Double
+    Public Function fnToDbl(p_objValor As Object, Optional p_blnSomenteNumero As Boolean = False) As Double
         If p_objValor Is Nothing OrElse IsDBNull(p_objValor) Then Return 0
         If TypeOf p_objValor Is Double OrElse TypeOf p_objValor Is Decimal OrElse TypeOf p_objValor Is Integer _
             OrElse TypeOf p_objValor Is Single OrElse TypeOf p_objValor Is Long OrElse TypeOf p_objValor Is Short Then
@@ -40,6 +40,7 @@ Public Module Globais
         strValor = strValor.Replace(If(chrDecimal = ","c, ".", ","), "").Replace(chrDecimal, "."c)
         Dim dblValor As Double
         If Double.TryParse(strValor, NumberStyles.Float, CultureInfo.InvariantCulture, dblValor) Then Return dblValor
+        If p_blnSomenteNumero Then Throw New InvalidCastException("O texto """ & p_objValor.ToString & """ não é um número.")
         Return 0
     End Function
 
@@ -59,7 +60,7 @@ Public Module Globais
     End Function
 
     Public Function fnFormataValorMonetario(p_objValor As Object, p_intCasas As Integer, p_blnSeparadorMilhar As Boolean, p_blnCifrao As Boolean) As String
-        Dim strValor As String = Math.Round(fnToDbl(p_objValor), p_intCasas, MidpointRounding.AwayFromZero).ToString(If(p_blnSeparadorMilhar, "N", "F") & p_intCasas, CultureInfo.CurrentCulture)
+        Dim strValor As String = Math.Round(fnToDbl(p_objValor, True), p_intCasas, MidpointRounding.AwayFromZero).ToString(If(p_blnSeparadorMilhar, "N", "F") & p_intCasas, CultureInfo.CurrentCulture)
         Return If(p_blnCifrao, "R$ ", "") & strValor
     End Function
 

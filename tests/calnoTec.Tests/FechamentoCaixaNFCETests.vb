@@ -1,0 +1,24 @@
+Imports sa_pdv_Recebimento
+
+Partial Public Class PagamentoContingenciaNFCETests
+
+    ''' <summary>The till's closing report (frmVenda's menu, negNFCE.sbRelatorioFechamentoCaixa) after a sale in cash: each
+    ''' figure is a line for the operator to write the count on, not 0,00.</summary>
+    <Fact>
+    Public Sub Fechamento_de_caixa_deixa_a_linha_para_o_operador_escrever_a_contagem()
+        Using objSefaz As Sefaz.ServidorSefaz = EmissaoNFCETests.fnSefaz()
+            Dim xmlRetorno As XDocument = Nothing
+            fnEmitir(10, CStr(basCaixa.enmTipoTransacao.rcvMoneyDinheiro), "NAO", xmlRetorno)
+            Assert.Equal("00", xmlRetorno.<RETORNO>.<SITUACAO>.Value)
+        End Using
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+        Dim strHoje As String = sa_glo_FuncoesGlobais.Globais.fnConverterData(Now)
+        Call New calnoTec.negNFCE(1, "TESTE").sbRelatorioFechamentoCaixa(strHoje, strHoje, 12, "", 0, 0)
+
+        Dim strTexto As String = EmissaoNFCETests.fnTextoImpresso(dtmInicio, "Fechamento de Caixa")
+        ' The payment, the net cash, the total, the grand total and the net total, in the value column.
+        Assert.Contains("PAGAMENTO", strTexto)
+        Assert.Matches("(__________\n){5}", strTexto)
+    End Sub
+
+End Class
