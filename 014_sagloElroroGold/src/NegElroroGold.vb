@@ -357,16 +357,16 @@ Public Class negElroroGold
     Public Function fnVerificaForce() As Boolean
         Try
             fnVerificaForce = False
-            ' Update.cfg at the root of the Windows drive works as a one-time signal. It is read,
+            ' Update.cfg at the root of the program's drive works as a one-time signal. It is read,
             ' deleted, and the version it holds is stored, so the next call no longer sees it.
-            If File.Exists(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "\Elroro\Config\Update.cfg") Then
-                Dim reader As New StreamReader(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "\Elroro\Config\Update.cfg")
+            If File.Exists(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\Update.cfg") Then
+                Dim reader As New StreamReader(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\Update.cfg")
                 Dim strVersao = reader.ReadToEnd()
                 ' The reader is closed before File.Delete because a file held open cannot be
                 ' deleted.
                 reader.Close()
                 reader.Dispose()
-                File.Delete(Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "\Elroro\Config\Update.cfg")
+                File.Delete(Path.GetPathRoot(Application.StartupPath) & "Elroro\Config\Update.cfg")
                 ' An empty file still makes the function return True; only the stored version is
                 ' left as it was.
                 If strVersao.Trim() <> "" Then

@@ -56,10 +56,10 @@ Partial Public Class NegXmlNfe
 
                     If objPedidoItens IsNot Nothing Then
                         ObjPedidoCompra.Itens = objPedidoItens
-                        ' The stored document is read with unqualified axis names, so it must
-                        ' also have been saved without the default namespace.
-                        ObjPedidoCompra.CNPJ = ObjPedidoCompra.XmlNfe.Xmlnfe.<nfeProc>.<NFe>.<infNFe>.<emit>.<CNPJ>.Value.ToString.Trim()
-                        ObjPedidoCompra.InscEstad = ObjPedidoCompra.XmlNfe.Xmlnfe.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value.ToString.Trim()
+                        ' The stored document carries the portal namespace; it is read without it, as the import reads it.
+                        Dim xmlNfe As XDocument = XDocument.Parse(ObjPedidoCompra.XmlNfe.Xmlnfe.ToString.Replace("xmlns=""http://www.portalfiscal.inf.br/nfe""", ""))
+                        ObjPedidoCompra.CNPJ = xmlNfe.<nfeProc>.<NFe>.<infNFe>.<emit>.<CNPJ>.Value.ToString.Trim()
+                        ObjPedidoCompra.InscEstad = xmlNfe.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value.ToString.Trim()
                     Else
                         Throw New Exception("Itens do pedido não encontrados. NumPed: " & ObjPedidoCompra.XmlNfe.Numped)
                     End If

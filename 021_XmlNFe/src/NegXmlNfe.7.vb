@@ -40,7 +40,7 @@ Partial Public Class NegXmlNfe
     End Sub
 
     ''' <summary>
-    ''' Compares Qtdrec item by item at the same index, so the origin order must have at least
+    ''' Compares Qtdrec and Qtdmat item by item at the same index, so the origin order must have at least
     ''' as many items in the same order. It stops at the first difference, and an order with no
     ''' items counts as unchanged.
     ''' </summary>
@@ -48,7 +48,7 @@ Partial Public Class NegXmlNfe
         Try
             Dim l_blnStatus As Boolean = False
             For i = 0 To p_objPedido.Itens.Length - 1
-                If p_objPedido.Itens(i).Qtdrec <> p_objPedidoOrigem.Itens(i).Qtdrec Then
+                If p_objPedido.Itens(i).Qtdrec <> p_objPedidoOrigem.Itens(i).Qtdrec Or p_objPedido.Itens(i).Qtdmat <> p_objPedidoOrigem.Itens(i).Qtdmat Then
                     l_blnStatus = True
                     Exit For
                 End If

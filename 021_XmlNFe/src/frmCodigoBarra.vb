@@ -62,8 +62,8 @@ Friend Class frmCodigoBarra
         Try
             ' GetPathRoot keeps its trailing separator, e.g. "C:\" gives
             ' "C:\Elroro\XmlNfeEntrada".
-            If Not IO.Directory.Exists(IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\XmlNfeEntrada") Then
-                IO.Directory.CreateDirectory(IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\XmlNfeEntrada")
+            If Not IO.Directory.Exists(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\XmlNfeEntrada") Then
+                IO.Directory.CreateDirectory(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\XmlNfeEntrada")
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao verificar pasta.", ex)
@@ -77,10 +77,11 @@ Friend Class frmCodigoBarra
             Dim bAcessoOnLineBaixaXml As Boolean = False
 
             ' TextChanged fires on every keystroke, so the search only runs once all 44 mask
-            ' digits are filled.
-            If txChaveNfe.Text.Trim.Length = 44 Then
+            ' digits are filled (under Mono the text holds the prompt characters, 44 of them as the
+            ' screen is built, so the mask tells it).
+            If txChaveNfe.MaskCompleted Then
 
-                aArquivos = IO.Directory.GetFiles(IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\XmlNfeEntrada")
+                aArquivos = IO.Directory.GetFiles(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\XmlNfeEntrada")
 
                 For i As Integer = 0 To aArquivos.Length - 1
                     Try
@@ -115,8 +116,8 @@ Friend Class frmCodigoBarra
                             ' A root other than RETORNO means the query returned the invoice
                             ' itself; a null result throws here and lands in the inner catch.
                             If structLeitura.<RETORNO>.Value Is Nothing Then
-                                structLeitura.Save(IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\XmlNfeEntrada\" & txChaveNfe.Text & ".xml")
-                                sCaminho = IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows)) & "Elroro\XmlNfeEntrada\" & txChaveNfe.Text & ".xml"
+                                structLeitura.Save(IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\XmlNfeEntrada\" & txChaveNfe.Text & ".xml")
+                                sCaminho = IO.Path.GetPathRoot(Application.StartupPath) & "Elroro\XmlNfeEntrada\" & txChaveNfe.Text & ".xml"
                             Else
                                 ' With the flag still False, this message is followed by the "not
                                 ' found" one as well.

@@ -38,7 +38,7 @@ Partial Public Class frmConciliacao
                             <ValorUnitarioPedido><%= grdConcilia.Rows(intX).Cells(4).Value.ToString.Trim.Replace(",", ".") %></ValorUnitarioPedido>
                             <ValorTotalPedido><%= grdConcilia.Rows(intX).Cells(5).Value.ToString.Trim.Replace(",", ".") %></ValorTotalPedido>
                             <QuantidadeRecebida><%= grdConcilia.Rows(intX).Cells(6).Value.ToString.Trim.Replace(",", ".") %></QuantidadeRecebida>
-                            <ValorUnitarioRecebido><%= grdConcilia.Rows(intX).Cells(8).Value.ToString.Trim.Replace(",", ".") %></ValorUnitarioRecebido>
+                            <ValorUnitarioRecebido><%= grdConcilia.Rows(intX).Cells(7).Value.ToString.Trim.Replace(",", ".") %></ValorUnitarioRecebido>
                             <ValorTotalRecebido><%= grdConcilia.Rows(intX).Cells(8).Value.ToString.Trim.Replace(",", ".") %></ValorTotalRecebido>
                         </Item>
                     )

@@ -306,6 +306,7 @@ Partial Friend Class frmImportarXml
                     ' The combo lists order numbers in the same order as objListaPedidosConcilia.
                     cbPedidos.SelectedIndex = 0
                 End If
+                auxForm.Dispose()
                 auxForm = Nothing
             End If
         Catch ex As Exception

@@ -173,6 +173,7 @@ Partial Friend Class frmImportarXmlSimplificado
                     cbPedidos.SelectedIndex = 0
                 End If
 
+                frmBuscaPedidos.Dispose()
                 frmBuscaPedidos = Nothing
             End If
         Catch ex As Exception

@@ -5,7 +5,9 @@
 ' 1.1/1.2 server on HttpListener. It answers each request from what it carries: the signature of infNFe,
 ' infMDFe, infEvento and infInut is checked against the certificate in KeyInfo, the access key against the
 ' fields of the document, and the documents it authorised are kept (by key, with their protocol) for the
-' queries and events that follow.
+' queries and events that follow. Each authorised NF-e is also kept as its nfeProc, <key>.xml, in the folder
+' of authorised notes (environment variable SEFAZ_STANDIN_DIR, else <drive root of the program>/Elroro/Sefaz),
+' where the stand-ins of the portal's lookups read it.
 '------------------------------------------------------------------------------
 Imports System.Net
 Imports System.IO
@@ -192,12 +194,19 @@ Public Class ServidorSefaz
             strStat = "100" : strMotivo = "Autorizado o uso da NF-e"
         End If
 
-        Return New XElement(N("protNFe"), New XAttribute("versao", "4.00"),
+        Dim xmlProtocolo As New XElement(N("protNFe"), New XAttribute("versao", "4.00"),
             New XElement(N("infProt"),
                 New XElement(N("tpAmb"), strTpAmb), New XElement(N("verAplic"), "SEFAZ-LOCAL"), New XElement(N("chNFe"), strChave),
                 New XElement(N("dhRecbto"), fnAgora), If(strProtocolo Is Nothing, Nothing, New XElement(N("nProt"), strProtocolo)),
                 If(strDigest Is Nothing, Nothing, New XElement(N("digVal"), strDigest)),
                 New XElement(N("cStat"), strStat), New XElement(N("xMotivo"), strMotivo)))
+        If strProtocolo IsNot Nothing Then
+            Dim strPasta As String = Environment.GetEnvironmentVariable("SEFAZ_STANDIN_DIR")
+            If String.IsNullOrEmpty(strPasta) Then strPasta = Path.Combine(Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory), "Elroro", "Sefaz")
+            Directory.CreateDirectory(strPasta)
+            Call New XElement(N("nfeProc"), New XAttribute("versao", "4.00"), p_xmlNFe, xmlProtocolo).Save(Path.Combine(strPasta, strChave & ".xml"), SaveOptions.DisableFormatting)
+        End If
+        Return xmlProtocolo
     End Function
 
     Private Function fnAutorizar(ByVal p_xmlPedido As XElement) As XElement
