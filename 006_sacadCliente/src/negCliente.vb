@@ -353,14 +353,14 @@ Public Class negCliente
                     Dim objXML As XDocument = XDocument.Parse(objWebservice.fnConsultarCliente(p_strCNPJ))
                     sa_glo_Componentes.MostraMsg.sbFinalizaMsgAguarde()
                     If objXML.<RETORNO>.<SITUACAO>.Value.ToString.Trim = "00" Then
-                        objCliente = New basCliente(New XDocument(objXML.<RETORNO>.<DADOS>.<TBCLI>))
+                        objCliente = New basCliente(New XDocument(objXML.<RETORNO>.<DADOS>.<TBCLI>.<Cliente>))
                         If Not objXML.<RETORNO>.<DADOS>.<TBCAD>.Value.Trim = "23" Then
-                            p_objClienteCAD = New basCAD(New XDocument(objXML.<RETORNO>.<DADOS>.<TBCAD>))
+                            p_objClienteCAD = New basCAD(New XDocument(objXML.<RETORNO>.<DADOS>.<TBCAD>.<CAD>))
                         Else
                             p_objClienteCAD = Nothing
                         End If
                         If Not objXML.<RETORNO>.<DADOS>.<TBCLICB>.Value.Trim = "23" Then
-                            p_objClienteCB = New basClienteCB(New XDocument(objXML.<RETORNO>.<DADOS>.<TBCLICB>))
+                            p_objClienteCB = New basClienteCB(New XDocument(objXML.<RETORNO>.<DADOS>.<TBCLICB>.<ClienteCB>))
                         Else
                             p_objClienteCB = Nothing
                         End If

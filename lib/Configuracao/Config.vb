@@ -263,7 +263,7 @@ Partial Public Module Config
 
     Public ReadOnly Property IN_ServidorCentral As String
         Get
-            Return fnLerConfig("ServidorCentral", "127.0.0.1")
+            Return fnLerConfig("ServidorCentral", "127.0.0.1:18916")
         End Get
     End Property
 

@@ -58,7 +58,7 @@ Public Class ConfigTests
         Assert.True(Config.IN_QuantidadeFracionada = "True")
         Assert.Equal("SIM", Config.GLO_ConfiguracaoOS.OficinaSelecionada)
         ' Não gravada: o padrão, que aponta para esta máquina.
-        Assert.Equal("127.0.0.1", Config.IN_ServidorCentral)
+        Assert.Equal("127.0.0.1:18916", Config.IN_ServidorCentral)
         Assert.Empty(Config.IN_EmpresaGera)
     End Sub
 

@@ -1,0 +1,128 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text
+Imports System.Threading
+
+''' <summary>
+''' Stand-in for the product's central register service (WebServiceCadastro.asmx at the setting ServidorCentral),
+''' which 006 calls when IN_CadastroRemoto is "SIM". A SOAP 1.1 server with the two operations the client
+''' maintenance calls: fnPersistirCliente keeps the client it is sent (with its complement and billing address)
+''' under its CPF/CNPJ and answers the client's code in the register, and fnConsultarCliente answers a CPF/CNPJ
+''' from the clients kept, in TBCLI, TBCAD and TBCLICB ("23" for a part it doesn't hold). Both answer a RETORNO
+''' with SITUACAO 00, 23 (not found) or 99 (error), as the program's own services do.
+''' </summary>
+Public Class ServidorCadastro
+    Private Const NS_SOAP As String = "http://schemas.xmlsoap.org/soap/envelope/"
+    Private Const NS_SERVICO As String = "http://tempuri.org/"
+
+    Private objListener As HttpListener
+    Private thrAtende As Thread
+    ' CPF/CNPJ (digits) -> the client's Cliente, CAD and ClienteCB documents, as last sent
+    Private objClientes As New Dictionary(Of String, XElement())
+
+    ''' <param name="p_strEndereco">Prefix to listen on, e.g. "http://127.0.0.1:18916/".</param>
+    Public Sub New(p_strEndereco As String)
+        objListener = New HttpListener
+        objListener.Prefixes.Add(p_strEndereco)
+    End Sub
+
+    Public Sub Iniciar()
+        objListener.Start()
+        thrAtende = New Thread(AddressOf sbAtende)
+        thrAtende.IsBackground = True
+        thrAtende.Start()
+    End Sub
+
+    Public Sub Parar()
+        objListener.Close()
+    End Sub
+
+    Private Sub sbAtende()
+        Do While objListener.IsListening
+            Dim objContexto As HttpListenerContext
+            Try
+                objContexto = objListener.GetContext()
+            Catch ex As Exception
+                Exit Do
+            End Try
+            Dim strEntrada As String
+            Using objLeitor As New StreamReader(objContexto.Request.InputStream, Encoding.UTF8)
+                strEntrada = objLeitor.ReadToEnd()
+            End Using
+            Dim strResposta As String
+            Try
+                strResposta = fnResponde(strEntrada)
+            Catch ex As Exception
+                strResposta = fnEnvelope(New XElement(XName.Get("Fault", NS_SOAP), New XElement("faultcode", "soap:Client"), New XElement("faultstring", ex.Message)))
+                objContexto.Response.StatusCode = 500
+            End Try
+            Dim bytResposta() As Byte = Encoding.UTF8.GetBytes(strResposta)
+            objContexto.Response.ContentType = "text/xml; charset=utf-8"
+            objContexto.Response.ContentLength64 = bytResposta.Length
+            objContexto.Response.OutputStream.Write(bytResposta, 0, bytResposta.Length)
+            objContexto.Response.Close()
+        Loop
+    End Sub
+
+    Private Function fnResponde(p_strEntrada As String) As String
+        Dim xmlChamada As XElement = XDocument.Parse(p_strEntrada).Root.Element(XName.Get("Body", NS_SOAP)).Elements().First()
+        Dim fnParametro As Func(Of String, String) = Function(strNome) xmlChamada.Elements.Where(Function(x) x.Name.LocalName = strNome).Select(Function(x) x.Value).FirstOrDefault
+        Dim xmlRetorno As XElement
+        Select Case xmlChamada.Name.LocalName
+            Case "fnConsultarCliente"
+                xmlRetorno = fnConsultar(fnParametro("p_strCPFCNPJ"))
+            Case "fnPersistirCliente"
+                xmlRetorno = fnPersistir(fnParametro("p_objCliente"), fnParametro("p_objClienteCAD"), fnParametro("p_objClienteCB"))
+            Case Else
+                Throw New Exception("Operação desconhecida: " & xmlChamada.Name.LocalName)
+        End Select
+        Return fnEnvelope(New XElement(XName.Get(xmlChamada.Name.LocalName & "Response", NS_SERVICO),
+                                       New XElement(XName.Get(xmlChamada.Name.LocalName & "Result", NS_SERVICO), xmlRetorno.ToString)))
+    End Function
+
+    Private Shared Function fnDigitos(p_strTexto As String) As String
+        Return New String((If(p_strTexto, "")).Where(Function(c) Char.IsDigit(c)).ToArray)
+    End Function
+
+    Private Shared Function fnRetorno(p_strSituacao As String, p_objDados As Object, p_strMensagem As String) As XElement
+        Return <RETORNO><SITUACAO><%= p_strSituacao %></SITUACAO><DADOS><%= p_objDados %></DADOS><MENSAGEM><%= p_strMensagem %></MENSAGEM></RETORNO>
+    End Function
+
+    Private Function fnConsultar(p_strCPFCNPJ As String) As XElement
+        Dim xmlCliente() As XElement = Nothing
+        SyncLock objClientes
+            If Not objClientes.TryGetValue(fnDigitos(p_strCPFCNPJ), xmlCliente) Then Return fnRetorno("23", Nothing, "Inexistente")
+            Return fnRetorno("00", {New XElement("TBCLI", xmlCliente(0)), New XElement("TBCAD", If(xmlCliente(1), "23")),
+                                    New XElement("TBCLICB", If(xmlCliente(2), "23"))}, "OK")
+        End SyncLock
+    End Function
+
+    ''' <summary>Keeps the client under its CPF/CNPJ; a new one gets the next code of the register, a known one keeps its code.</summary>
+    Private Function fnPersistir(p_strCliente As String, p_strCAD As String, p_strClienteCB As String) As XElement
+        Try
+            Dim xmlCliente As XElement = XElement.Parse(p_strCliente)
+            Dim strChave As String = fnDigitos(xmlCliente.Element("Cgccpf").Value)
+            If strChave = "" Then Return fnRetorno("99", Nothing, "CPF/CNPJ não informado.")
+            SyncLock objClientes
+                Dim xmlAnterior() As XElement = Nothing
+                objClientes.TryGetValue(strChave, xmlAnterior)
+                Dim intCodigo As Integer = If(xmlAnterior Is Nothing, objClientes.Count + 1, CInt(xmlAnterior(0).Element("Codcliente").Value))
+                xmlCliente.SetElementValue("Codcliente", intCodigo)
+                Dim xmlCAD As XElement = If(p_strCAD Is Nothing OrElse p_strCAD.Trim = "23", xmlAnterior?(1), XElement.Parse(p_strCAD))
+                Dim xmlClienteCB As XElement = If(p_strClienteCB Is Nothing OrElse p_strClienteCB.Trim = "23", xmlAnterior?(2), XElement.Parse(p_strClienteCB))
+                xmlCAD?.SetElementValue("Codigo", intCodigo)
+                xmlClienteCB?.SetElementValue("Codcliente", intCodigo)
+                objClientes(strChave) = {xmlCliente, xmlCAD, xmlClienteCB}
+                Return fnRetorno("00", intCodigo, "OK")
+            End SyncLock
+        Catch ex As Exception
+            Return fnRetorno("99", Nothing, ex.Message)
+        End Try
+    End Function
+
+    Private Function fnEnvelope(p_xmlConteudo As XElement) As String
+        Dim xmlEnvelope As New XElement(XName.Get("Envelope", NS_SOAP), New XAttribute(XNamespace.Xmlns + "soap", NS_SOAP),
+                                        New XElement(XName.Get("Body", NS_SOAP), p_xmlConteudo))
+        Return "<?xml version=""1.0"" encoding=""utf-8""?>" & xmlEnvelope.ToString(SaveOptions.DisableFormatting)
+    End Function
+End Class
