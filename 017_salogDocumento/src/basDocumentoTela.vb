@@ -545,16 +545,15 @@ Public Class basDocumentoTela
     End Property
 
     ''' <summary>
-    ''' Reads and writes strDtemdoc, the same field as Dtemdoc. Unlike Dtemdoc, it has no fallback
-    ''' for an empty value.
+    ''' The entry or exit date, kept as text in strDtesdoc; today while none is stored, as Dtemdoc.
     ''' </summary>
     Property Dtesdoc() As Date
         Get
-            Return fnConverterData(strDtemdoc)
+            Return If(strDtesdoc <> "", fnConverterData(strDtesdoc), Date.Now)
         End Get
 
         Set(ByVal value As Date)
-            strDtemdoc = fnConverterData(value)
+            strDtesdoc = fnConverterData(value)
         End Set
     End Property
 

@@ -902,6 +902,9 @@ Partial Public Class frmImportacao
                 ' Uma compra: do fornecedor, e cada item com o tipo de movimento do documento
                 objDocumento.Tipofc = "0"
                 objDocumento.Itens.ForEach(Sub(objItemDocumento) objItemDocumento.Tpmov = objDocumento.Tpmov)
+                ' Lançada hoje, com a data de entrada da tela
+                objDocumento.Dtatdoc = fnConverterData(Now)
+                objDocumento.Dtesdoc = dtEntSaida.Value
 
                 ' Inserir documento
                 objDocumento.Seq = objNegDocumento.fnInsereDoc(New basDocumentoExtendido(objDocumento))

@@ -62,12 +62,12 @@ Public Class negCFOP
     End Function
 
     ''' <summary>
-    ''' The company's return CFOPs of the type: inside the state (first digit 1 or 5) when asked, otherwise from or to
-    ''' another state (2 or 6).
+    ''' The company's CFOPs for returning a document of the type: entry CFOPs for an exit (a sale's return), exit CFOPs
+    ''' for an entry; inside the state (first digit 1 or 5) when asked, otherwise from or to another state (2 or 6).
     ''' </summary>
     Public Function fnConsultaDevolucao(ByVal p_intEmpresa As Integer, ByVal p_enmTipo As enm_TipoCFOP, ByVal p_blnDentroEstado As Boolean) As List(Of basCFOP)
-        Dim strPrimeiro As String = If(p_enmTipo = enm_TipoCFOP.Entrada, If(p_blnDentroEstado, "1", "2"), If(p_blnDentroEstado, "5", "6"))
-        Return fnConsultaTipo(p_intEmpresa, p_enmTipo).Where(Function(c) c.Codigo.Length = 4 AndAlso c.Codigo.StartsWith(strPrimeiro) AndAlso
+        Dim strPrimeiro As String = If(p_enmTipo = enm_TipoCFOP.Saida, If(p_blnDentroEstado, "1", "2"), If(p_blnDentroEstado, "5", "6"))
+        Return fnConsultaTipo(p_intEmpresa, If(p_enmTipo = enm_TipoCFOP.Saida, enm_TipoCFOP.Entrada, enm_TipoCFOP.Saida)).Where(Function(c) c.Codigo.Length = 4 AndAlso c.Codigo.StartsWith(strPrimeiro) AndAlso
                                                                   strFinaisDevolucao.Contains(c.Codigo.Substring(1))).ToList
     End Function
 
@@ -116,12 +116,13 @@ Public Class negCFOP
 
     ''' <summary>Opens the list of the return CFOPs of the type inside the state; returns the one picked, or Nothing.</summary>
     Public Shared Function sbAbreTelaCapturaDevolucao(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_enmTipo As enm_TipoCFOP) As basCFOP
-        Return sbAbreTelaCapturaDevolucao(p_intEmpresa, p_strUsuario, p_enmTipo, False)
+        Return sbAbreTelaCapturaDevolucao(p_intEmpresa, p_strUsuario, p_enmTipo, True)
     End Function
 
-    ''' <summary>Opens the list of the return CFOPs of the type, of another state when asked; returns the one picked, or Nothing.</summary>
-    Public Shared Function sbAbreTelaCapturaDevolucao(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_enmTipo As enm_TipoCFOP, ByVal p_blnInterestadual As Boolean) As basCFOP
-        Return fnEscolher(New negCFOP(p_intEmpresa, p_strUsuario).fnConsultaDevolucao(p_intEmpresa, p_enmTipo, Not p_blnInterestadual))
+    ''' <summary>Opens the list of the return CFOPs of the type, inside the state when asked (the caller's flag is set
+    ''' for a party of the company's UF); returns the one picked, or Nothing.</summary>
+    Public Shared Function sbAbreTelaCapturaDevolucao(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_enmTipo As enm_TipoCFOP, ByVal p_blnDentroEstado As Boolean) As basCFOP
+        Return fnEscolher(New negCFOP(p_intEmpresa, p_strUsuario).fnConsultaDevolucao(p_intEmpresa, p_enmTipo, p_blnDentroEstado))
     End Function
 
 End Class

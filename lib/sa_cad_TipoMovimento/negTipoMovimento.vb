@@ -72,16 +72,16 @@ Public Class negTipoMovimento
     End Function
 
     ''' <summary>
-    ''' The company's return movement types (DEVOLUCAO "SIM"): exit types (FLGES "2") when p_blnSaida, entry types
-    ''' otherwise. Ordered by code.
+    ''' The company's return movement types (DEVOLUCAO "SIM") for returning an exit (a sale) when p_blnSaida: entry types,
+    ''' the goods coming back in; for returning an entry (a purchase) otherwise: exit types (FLGES "2"). Ordered by code.
     ''' </summary>
     Public Function fnConsultaDevolucao(ByVal p_intEmpresa As Integer, ByVal p_blnSaida As Boolean) As List(Of basTipoMovimento)
-        Return fnConsulta(" and DEVOLUCAO = 'SIM' and " & If(p_blnSaida, "FLGES = '2'", "isnull(FLGES,'') <> '2'") & " Order by CODIGO",
+        Return fnConsulta(" and DEVOLUCAO = 'SIM' and " & If(p_blnSaida, "isnull(FLGES,'') <> '2'", "FLGES = '2'") & " Order by CODIGO",
                           New Dictionary(Of String, Object) From {{"@Empresa", p_intEmpresa}})
     End Function
 
     ''' <summary>
-    ''' Opens the picking screen over the company's return types (exit types when p_blnSaida); returns the type chosen,
+    ''' Opens the picking screen over the company's return types (those returning an exit when p_blnSaida); returns the type chosen,
     ''' or Nothing when the user leaves without choosing.
     ''' </summary>
     Public Shared Function fnAbreTelaCapturaDevolucao(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_blnSaida As Boolean) As basTipoMovimento

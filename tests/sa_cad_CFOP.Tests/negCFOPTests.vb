@@ -24,8 +24,8 @@ Public Class negCFOPTests
     <Fact>
     Public Sub Devolucao_oferece_so_os_CFOPs_de_devolucao_do_tipo_e_do_estado()
         Dim objNegocio As New negCFOP(1, "TESTE")
-        Assert.Equal({"1202", "1411"}, objNegocio.fnConsultaDevolucao(1, negCFOP.enm_TipoCFOP.Entrada, True).Select(Function(c) c.Codigo).ToArray)
-        Assert.Equal({"6202"}, objNegocio.fnConsultaDevolucao(1, negCFOP.enm_TipoCFOP.Saida, False).Select(Function(c) c.Codigo).ToArray)
+        Assert.Equal({"1202", "1411"}, objNegocio.fnConsultaDevolucao(1, negCFOP.enm_TipoCFOP.Saida, True).Select(Function(c) c.Codigo).ToArray)
+        Assert.Equal({"6202"}, objNegocio.fnConsultaDevolucao(1, negCFOP.enm_TipoCFOP.Entrada, False).Select(Function(c) c.Codigo).ToArray)
         Assert.Equal("CFOP 5202", objNegocio.fnConsulta01(1, "5202").Single.Descricao)
     End Sub
 

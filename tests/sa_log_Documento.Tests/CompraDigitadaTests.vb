@@ -6,7 +6,9 @@ Partial Public Class DocumentoTests
 
     ''' <summary>Compra digitada na tela de digitação de notas (fornecedor, tipo de movimento de entrada, CFOP e o produto
     ''' capturado na pesquisa) e faturada; depois devolvida pela devolução de entrada (MNUDOC_DEVOLUCAOENT). A compra fica do
-    ''' fornecedor (TIPOFC 0), com o seu tipo de movimento nos itens, e a devolução é gravada ligada a ela.</summary>
+    ''' fornecedor (TIPOFC 0), com o seu tipo de movimento nos itens e lançada hoje, no relatório de compras do 013; a
+    ''' devolução, com o CFOP de devolução de compra e o tipo de saída que a lista oferece, é gravada ligada a ela, e o
+    ''' estoque que a compra pôs volta a sair.</summary>
     <Fact>
     Public Sub Compra_digitada_na_entrada_de_notas_e_devolvida()
         Dim objDados As New Dados
@@ -15,7 +17,7 @@ Partial Public Class DocumentoTests
                                           "Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 630, '1', '0', '1', 'NAO')",
                                           "Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 640, '2', '1', '1', 'SIM')",
                                           "Insert Into TBNOP (EMPRESA, CODIGO, DESCRICAO) Values (1, '1102', 'COMPRA PARA COMERCIALIZACAO')",
-                                          "Insert Into TBNOP (EMPRESA, CODIGO, DESCRICAO) Values (1, '1202', 'DEVOLUCAO DE MERCADORIA')",
+                                          "Insert Into TBNOP (EMPRESA, CODIGO, DESCRICAO) Values (1, '5202', 'DEVOLUCAO DE COMPRA')",
                                           "Insert Into TBMAT (EMPRESA, CODITEM, DSCITEM, UNDITEM, GRPITEM, SITTRIB, PRCITEM, QTDITATU) Values (1, '000050', 'ARRUELA', 'UN', '01', '0', 2, 10)",
                                           "Insert Into TBMATEQ (EMPRESA, CODEQUIV, CODITEM, DSCITEM, UNDITEM, GRPITEM, QTDUND, TIPO, VALOR, DISPON, CODREF) Values (1, '000050', '000050', 'ARRUELA', 'UN', '01', 1, 1, 2, 0, '')"}
             objDados.sbExecutaComando(strComando, False)
@@ -33,6 +35,7 @@ Partial Public Class DocumentoTests
                        End Sub
         Dim intCompra As Integer = 0
         Dim intPasso As Integer = 0
+        Dim intPerguntas As Integer = 0
         Dim lstMensagens As New List(Of String)
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler tmrTela.Tick, Sub()
@@ -57,16 +60,22 @@ Partial Public Class DocumentoTests
                                          Case "frmDevolucao"
                                              intPasso += 1
                                              If intPasso = 1 Then
-                                                 frmTela.Controls.Find("txtSEQ", True)(0).Text = CStr(intCompra)
+                                                 sbDigita(frmTela, "txtSEQ", CStr(intCompra))
                                                  frmTela.BeginInvoke(New Action(AddressOf fnBotao("btnPesquisar").PerformClick))
                                              ElseIf intPasso = 2 Then
                                                  frmTela.BeginInvoke(New Action(AddressOf fnBotao("btnSelecionarTodosItens").PerformClick))
                                              ElseIf intPasso = 3 Then
-                                                 frmTela.Controls.Find("txtTpMovDevolucao", True)(0).Text = "640"
+                                                 ' Seta para a direita: a lista dos tipos de movimento de devolução.
+                                                 Dim txtTpMov As Control = frmTela.Controls.Find("txtTpMovDevolucao", True)(0)
+                                                 frmTela.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(txtTpMov, {New KeyEventArgs(Keys.Right)})))
+                                             ElseIf intPasso = 4 Then
                                                  frmTela.BeginInvoke(New Action(AddressOf fnBotao("btnConfirmar").PerformClick))
                                              Else
                                                  frmTela.BeginInvoke(New Action(AddressOf frmTela.Close))
                                              End If
+                                         Case "frmCapturaLista"
+                                             frmTela.Tag = "visto"
+                                             frmTela.BeginInvoke(New Action(AddressOf frmTela.AcceptButton.PerformClick))
                                          Case "frmConsulta", "frmCredito"
                                              ' A pesquisa de produtos (o produto na primeira linha) e as parcelas (à vista).
                                              frmTela.Tag = "visto"
@@ -75,7 +84,9 @@ Partial Public Class DocumentoTests
                                              frmTela.Tag = "visto"
                                              If frmTela.Controls.OfType(Of TextBox).Any Then
                                                  ' O CFOP da devolução (sbMsgPrompt).
-                                                 frmTela.Controls.OfType(Of TextBox).First.Text = "1202"
+                                                 ' Só a primeira pergunta: um CFOP recusado volta a ser pedido, e a segunda sai vazia.
+                                                 intPerguntas += 1
+                                                 frmTela.Controls.OfType(Of TextBox).First.Text = If(intPerguntas = 1, "5202", "")
                                                  frmTela.DialogResult = DialogResult.OK
                                                  Return
                                              End If
@@ -96,6 +107,10 @@ Partial Public Class DocumentoTests
             intCompra = CInt(objCompra("SEQ"))
             Assert.Equal("0|31", CStr(objCompra("TIPOFC")).Trim & "|" & CInt(objCompra("CODFC")))
             Assert.Equal("000050|630", String.Join("|", New Dados().fnExecutaComando("Select CODMAT2, TPMOV From TBDOCIT Where EMPRESA = 1 And SEQ = " & intCompra).Tables(0).Rows(0).ItemArray.Select(Function(v) CStr(v).Trim)))
+            Dim strHoje As String = Format(Now, "yyyyMMdd")
+            Assert.Equal(strHoje & "|" & strHoje, CStr(fnValor("Select DTATDOC From TBDOC Where EMPRESA = 1 And SEQ = " & intCompra)).Trim & "|" & CStr(fnValor("Select DTESDOC From TBDOC Where EMPRESA = 1 And SEQ = " & intCompra)).Trim)
+            Assert.Equal(31, New sa_ger_Relatorios.negRelatorioPorCompra().fnConsulta01("10", 1, strHoje, strHoje, "630").Single.Codigo)
+            Assert.Equal(11.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000050'")))
             intPasso = 0
             negDocumento.sbAbreTelaDevolucao(1, "TESTE", True)
         Finally
@@ -105,6 +120,7 @@ Partial Public Class DocumentoTests
         Assert.Contains(lstMensagens, Function(m) m.Contains("Devolução realizada com sucesso"))
         Dim objDevolucao As DataRow = New Dados().fnExecutaComando("Select TPMOV, TIPOFC, CODFC From TBDOC Where EMPRESA = 1 And SEQRELACIONADO = " & intCompra).Tables(0).Rows(0)
         Assert.Equal("640|1|11", CInt(objDevolucao("TPMOV")) & "|" & CStr(objDevolucao("TIPOFC")).Trim & "|" & CInt(objDevolucao("CODFC")))
+        Assert.Equal(10.0, CDbl(fnValor("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM = '000050'")))
     End Sub
 
 End Class

@@ -108,25 +108,31 @@ Public Class DocumentoTests
     End Sub
 
     ''' <summary>Devolução de saída (a tela do menu MNUDOC_DEVOLUCAOSAI): a venda achada pelo documento traz os seus dois
-    ''' itens; todos vão para a devolução com o CFOP de devolução, e a confirmação grava o documento de devolução ligado à
-    ''' venda, para o fornecedor do CPF do cliente.</summary>
+    ''' itens; todos vão para a devolução com o CFOP de devolução de venda e o tipo de entrada que a lista oferece, e a
+    ''' confirmação grava o documento de devolução ligado à venda, para o fornecedor do CPF do cliente: o estoque volta, e o
+    ''' sell-out mostra a devolução, uma vez emitida a sua nota.</summary>
     <Fact>
     Public Sub Venda_devolvida_pela_tela_com_os_seus_itens()
         Dim objDados As New Dados
         objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, UF, CGCCPF) Values (1, 10, 'F', 'CLIENTE DE TESTE', 'SP', '12345678909')", False)
-        objDados.sbExecutaComando("Insert Into TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF, UF) Values (1, 30, 'CLIENTE DE TESTE', '12345678909', 'SP')", False)
+        objDados.sbExecutaComando("Insert Into TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF, UF) Values (1, 10, 'CLIENTE DE TESTE', '12345678909', 'SP')", False)
         objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 600, '2', '1', '1', 'NAO')", False)
-        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 610, '2', '1', '1', 'SIM')", False)
-        objDados.sbExecutaComando("Insert Into TBNOP (EMPRESA, CODIGO, DESCRICAO) Values (1, '5202', 'DEVOLUCAO DE COMPRA')", False)
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 610, '1', '1', '1', 'SIM')", False)
+        objDados.sbExecutaComando("Insert Into TBNOP (EMPRESA, CODIGO, DESCRICAO) Values (1, '1202', 'DEVOLUCAO DE VENDA')", False)
+        objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 43, 'VENDEDOR DA VENDA')", False)
+        For Each strItem As String In {"000001", "000002"}
+            objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, ULTCFORN, QTDITATU) Values (1, '" & strItem & "', '01', 10, 10)", False)
+        Next
         Config.Empresa = 1 : Config.Usuario = "TESTE"
-        Dim objVenda As New basDocumentoExtendido With {.Empresa = 1, .Tpmov = 600, .Numnf = "2001", .Serienf = "1", .Tipofc = "1", .Codfc = 10, .Uf = "SP",
-                                                        .Status = "4", .Dtemdoc = Format(Now, "yyyyMMdd"), .Valtotnota = 50, .Valtotprod = 50, .Natoper = 5102}
+        Dim objVenda As New basDocumentoExtendido With {.Empresa = 1, .Tpmov = 600, .Numnf = "2001", .Serienf = "1", .Tipofc = "1", .Codfc = 10, .Uf = "SP", .Vendedor = 43,
+                                                        .Status = "4", .Dtesdoc = Format(Now, "yyyyMMdd"), .Dtemdoc = Format(Now, "yyyyMMdd"), .Valtotnota = 50, .Valtotprod = 50, .Natoper = 5102}
         objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 1, .Codmat = "000001", .Codmat2 = "000001", .Dscmat = "PARAFUSO", .Qtdmat = 3, .Valunit = 10, .Valtotal = 30, .Tpmov = 600, .Natoper = 5102})
         objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 2, .Codmat = "000002", .Codmat2 = "000002", .Dscmat = "PORCA", .Qtdmat = 4, .Valunit = 5, .Valtotal = 20, .Tpmov = 600, .Natoper = 5102})
         Dim intVenda As Integer = New negDocumento(1, "TESTE").fnInsereDoc(objVenda)
 
         Dim intPasso As Integer = 0
         Dim intItensAchados As Integer = -1
+        Dim intPerguntas As Integer = 0
         Dim strSucesso As String = ""
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler tmrTela.Tick, Sub()
@@ -143,15 +149,23 @@ Public Class DocumentoTests
                                                  intItensAchados = CType(frmTela.Controls.Find("grdItens", True)(0), DataGridView).Rows.Count
                                                  frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnSelecionarTodosItens", True)(0), Button).PerformClick))
                                              Case 3
-                                                 frmTela.Controls.Find("txtTpMovDevolucao", True)(0).Text = "610"
+                                                 ' Seta para a direita: a lista dos tipos de movimento de devolução.
+                                                 Dim txtTpMov As Control = frmTela.Controls.Find("txtTpMovDevolucao", True)(0)
+                                                 frmTela.BeginInvoke(New Action(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(txtTpMov, {New KeyEventArgs(Keys.Right)})))
+                                             Case 4
                                                  frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnConfirmar", True)(0), Button).PerformClick))
                                              Case Else
                                                  frmTela.Close()
                                          End Select
+                                     ElseIf TypeOf frmTela Is sa_glo_Componentes.frmCapturaLista Then
+                                         frmTela.Tag = "visto"
+                                         frmTela.BeginInvoke(New Action(AddressOf frmTela.AcceptButton.PerformClick))
                                      ElseIf frmTela.Controls.OfType(Of TextBox).Any Then
                                          ' A pergunta do CFOP (sbMsgPrompt).
                                          frmTela.Tag = "visto"
-                                         frmTela.Controls.OfType(Of TextBox).First.Text = "5202"
+                                         ' Só a primeira pergunta: um CFOP recusado volta a ser pedido, e a segunda sai vazia.
+                                         intPerguntas += 1
+                                         frmTela.Controls.OfType(Of TextBox).First.Text = If(intPerguntas = 1, "1202", "")
                                          frmTela.DialogResult = DialogResult.OK
                                      ElseIf lstBotoes.Count > 0 Then
                                          ' Caixas de mensagem: repete o CFOP para os outros itens e não põe observação.
@@ -174,10 +188,15 @@ Public Class DocumentoTests
         Assert.Equal(2, intItensAchados)
         Assert.Contains("Devolução realizada com sucesso", strSucesso)
         Dim objDevolucao As DataRow = New Dados().fnExecutaComando("Select SEQ, TPMOV, TIPOFC, CODFC From TBDOC Where EMPRESA = 1 And SEQRELACIONADO = " & intVenda).Tables(0).Rows(0)
-        Assert.Equal("610|0|30", CInt(objDevolucao("TPMOV")) & "|" & CStr(objDevolucao("TIPOFC")).Trim & "|" & CInt(objDevolucao("CODFC")))
-        Assert.Equal({"1|000001|3|5202|" & intVenda, "2|000002|4|5202|" & intVenda},
+        Assert.Equal("610|0|10", CInt(objDevolucao("TPMOV")) & "|" & CStr(objDevolucao("TIPOFC")).Trim & "|" & CInt(objDevolucao("CODFC")))
+        Assert.Equal({"1|000001|3|1202|" & intVenda, "2|000002|4|1202|" & intVenda},
                      New Dados().fnExecutaComando("Select ITEM, CODMAT, QTDMAT, NATOPER, ITEMRELACIONADO From TBDOCIT Where EMPRESA = 1 And SEQ = " & CInt(objDevolucao("SEQ")) & " Order By ITEM").Tables(0).Rows.Cast(Of DataRow).
                          Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) CStr(v).Trim))).ToArray)
+        Assert.Equal({10.0, 10.0}, New Dados().fnExecutaComando("Select QTDITATU From TBMAT Where EMPRESA = 1 And CODITEM In ('000001', '000002') Order By CODITEM").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(0))))
+        ' A nota da devolução emitida: o sell-out a traz como devolução (DV).
+        Call New Dados().sbExecutaComando("Update TBDOC Set STATUS = '4', NUMNF = '3001' Where EMPRESA = 1 And SEQ = " & CInt(objDevolucao("SEQ")), False)
+        Assert.Equal({"000001", "000002"}, New negDocumento(1, "TESTE").fnConsultaELTARIO("1", "", Format(Now, "yyyyMMdd"), Format(Now, "yyyyMMdd")).
+                         Where(Function(r) r.TipoTransacao = "DV").Select(Function(r) r.NumCodBarra.Trim).ToArray)
     End Sub
 
     ''' <summary>Relatório ELTARIO (sell-out) impresso pela sua tela: as quantidades e os valores das vendas saem como foram
