@@ -100,7 +100,7 @@ Public Class clsBancoNordeste
                                                                                       .Codbco = p_objBanco.Codigo,
                                                                                       .Codage = p_objBanco.Agencia,
                                                                                       .Codcta = p_objBanco.Conta,
-                                                                                      .Lote = p_objBanco.Lote + 1,
+                                                                                      .Lote = p_objBanco.Lote,
                                                                                       .Dtgeracao = Now.ToString("yyyyMMdd"),
                                                                                       .Hrgeracao = Now.ToString("HHmmss"),
                                                                                       .Valorpagar = Boleto.ValorDocumento,

@@ -391,7 +391,7 @@ Public Class clsBancoSafra
                 objLinha.Append(p_objBanco.DigitoConta.Trim.PadLeft(1, " "))                                                                        ' digito de controle da conta
                 objLinha.Append(New String(" ", 6))                                                                                                 ' Fixo brancos
                 objLinha.Append(objDados.NumeroDuplicata.Replace("-", "").Trim.PadLeft(25, "0"))                                                         ' id do produto
-                objLinha.Append(p_objBanco.NossoNumero.PadLeft(9, "0"))                                                                         ' Numero do titulo no banco
+                objLinha.Append(objDados.NossoNumero.PadLeft(9, "0"))                                                                         ' Numero do titulo no banco
                 objLinha.Append(New String(" ", 30))                                                                                                ' brancos
                 objLinha.Append("0")                                                                                                                ' informações Status
                 objLinha.Append("00")                                                                                                               ' Instruçoes para baixa e devolução
@@ -405,7 +405,7 @@ Public Class clsBancoSafra
                 End If                                                                                    ' Rateio
                 objLinha.Append(objDados.Carteira)                                                                             ' Espece Moeda Carteira
                 objLinha.Append("01")                                                                                                               ' codigo de entrada
-                objLinha.Append(p_objBanco.NossoNumero.PadLeft(10, "0"))                                                                         ' numero do documento
+                objLinha.Append(objDados.NossoNumero.PadLeft(10, "0"))                                                                         ' numero do documento
                 ' Day and month plus the last two characters of the year: "25/12/2024" gives
                 ' "251224".
                 objLinha.Append(Left(objDados.DataVencimento.Replace("/", ""), 4) & Right(objDados.DataVencimento, 2))                                ' data de vencimento
@@ -438,7 +438,7 @@ Public Class clsBancoSafra
                 objLinha.Append(New String(" ", 8))                                                                                                 ' Brancos
                 objLinha.Append("422")                                                                                                              ' codigo do corresponde bancario
                 objLinha.Append(New String(" ", 2))                                                                                                 ' Brancos
-                objLinha.Append("000001".Trim)          ' Numero sequencial do registro
+                objLinha.Append(intLinhas.ToString.PadLeft(6, "0"))          ' Numero sequencial do registro
 
                 p_objArquivo.WriteLine(objLinha.ToString)
                 intLinhas += 1

@@ -93,7 +93,7 @@ Public Class clsBancoSantander
             'Montando a lista de remessas
             Dim objRemessa As List(Of basRemessa) = (From Boleto In p_objDados Select New basRemessa With {.Empresa = p_objBanco.Empresa, .Tpcodigo = Boleto.TipoCodigo, .Numdup = Boleto.NumeroDuplicata,
             .Seqregdupex = p_objNegocio.fnBuscarSequencialDoExtrato(p_objBanco.Empresa, Boleto.TipoCodigo, Boleto.NumeroDuplicata), .Codbco = p_objBanco.Codigo, .Codage = p_objBanco.Agencia,
-            .Codcta = p_objBanco.Conta, .Lote = p_objBanco.Lote + 1, .Dtgeracao = Now.ToString("yyyyMMdd"), .Hrgeracao = Now.ToString("HHmmss"),
+            .Codcta = p_objBanco.Conta, .Lote = p_objBanco.Lote, .Dtgeracao = Now.ToString("yyyyMMdd"), .Hrgeracao = Now.ToString("HHmmss"),
              .Valorpagar = Boleto.ValorDocumento, .Valorliquido = Boleto.ValorLiquido, .Nossonum = Boleto.NossoNumero,
               .Tiporemessa = "I", .Situacaorecebimento = "E", .Ocorrenciaretorno = "", .Usuario = Configuracao.Config.Usuario}).ToList
 

@@ -969,7 +969,7 @@ Public Class repFinBoleto
             strSQL &= " and TpCodigo = '" & Replace(p_objDetalhe.CodigoTipoDuplicata, "'", "''") & "'"
             strSQL &= " and NumDup = '" & Replace(p_objDetalhe.NumeroDuplicata, "'", "''") & "'"
             strSQL &= " and CodBco = '" & Replace(p_objDetalhe.Banco, "'", "''") & "'"
-            strSQL &= " and NossoNum = '" & Replace(p_objDetalhe.NossoNumero, "'", "''") & "'"
+            strSQL &= " and NossoNum = '" & Replace(If(p_objDetalhe.Banco = "004", Right("000000000000" & p_objDetalhe.NossoNumero, 12), p_objDetalhe.NossoNumero), "'", "''") & "'"
 
             objDados.sbExecutaComando(strSQL, False)
         Catch ex As BancoDados.ExcecaoBancoDados

@@ -134,17 +134,36 @@ Public Class negRelatorioBoletoSimples
 
     ''' <summary>
     ''' Uma caixa de 8 mm de altura com o rótulo pequeno em cima e o valor embaixo (à direita nas
-    ''' caixas de valores).
+    ''' caixas de valores), em 9 pt ou, se mais largo que a caixa, numa fonte menor que cabe nela.
     ''' </summary>
     Private Sub sbCampo(p_objPagina As basDadoPagina, p_strRotulo As String, p_strValor As String, p_dblX As Double, p_dblY As Double, p_dblLargura As Double,
                         Optional p_blnDireita As Boolean = False)
         p_objPagina.sbAdicionaRetangulo(Color.Black, 0.2, 8, p_dblLargura, p_dblX, p_dblY)
         p_objPagina.sbAdicionaTexto(Color.Black, CONST_Fonte, 6, p_dblX + 1, p_dblY + 0.5, p_strRotulo)
+        Dim dblTamanho As Double = 9
+        Do While dblTamanho > 4 AndAlso fnLargura(If(p_strValor, ""), dblTamanho, If(p_blnDireita, FontStyle.Bold, FontStyle.Regular)) > p_dblLargura - 2
+            dblTamanho -= 0.25
+        Loop
         If p_blnDireita Then
-            p_objPagina.sbAdicionaTexto(Color.Black, CONST_Fonte, 9, p_dblX + p_dblLargura - 1, p_dblY + 3.5, If(p_strValor, ""), FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
+            p_objPagina.sbAdicionaTexto(Color.Black, CONST_Fonte, dblTamanho, p_dblX + p_dblLargura - 1, p_dblY + 3.5, If(p_strValor, ""), FontStyle.Bold, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
         Else
-            p_objPagina.sbAdicionaTexto(Color.Black, CONST_Fonte, 9, p_dblX + 1, p_dblY + 3.5, If(p_strValor, ""), FontStyle.Regular)
+            p_objPagina.sbAdicionaTexto(Color.Black, CONST_Fonte, dblTamanho, p_dblX + 1, p_dblY + 3.5, If(p_strValor, ""), FontStyle.Regular)
         End If
     End Sub
+
+    ''' <summary>
+    ''' A largura em mm do texto escrito, a maior entre a da impressora PostScript do libgdiplus (pontos como pixels
+    ''' de 96 dpi: a fonte em 72/96 do tamanho) e a das outras (fator 1): cada letra se arredonda aos pixels.
+    ''' </summary>
+    Private Function fnLargura(p_strTexto As String, p_dblTamanho As Double, p_enmEstilo As FontStyle) As Double
+        Using objBitmap As New Bitmap(1, 1), objMedida As Graphics = Graphics.FromImage(objBitmap)
+            objMedida.PageUnit = GraphicsUnit.Pixel
+            Return {0.75, 1}.Max(Function(dblEscala)
+                                     Using objFonte As New Font(CONST_Fonte, CSng(p_dblTamanho * dblEscala), p_enmEstilo, GraphicsUnit.Point)
+                                         Return objMedida.MeasureString(p_strTexto, objFonte, PointF.Empty, StringFormat.GenericTypographic).Width / objMedida.DpiX * 25.4 / dblEscala
+                                     End Using
+                                 End Function)
+        End Using
+    End Function
 
 End Class
