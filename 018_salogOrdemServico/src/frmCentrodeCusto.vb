@@ -71,7 +71,7 @@ Public Class frmCentrodeCusto
     ''' </summary>
     Private Sub sbSair()
         Try
-            Me.Dispose()
+            Me.Close()
         Catch ex As Exception
             Throw New Exception("Erro ao sair da tela", ex)
         End Try

@@ -340,6 +340,7 @@ Partial Friend Class frmOrdemServico
             frmCondPag.ShowDialog()
             If Not frmCondPag Is Nothing Then
                 Me.strTpSelecionado = frmCondPag.strTpSelecionado
+                frmCondPag.Dispose()
             End If
         Catch ex As Exception
             Throw ex

@@ -54,6 +54,7 @@ Partial Friend Class frmOrdemServico
             objOrdemServico.Lacre01Retirado = p_ordemServico.Lacre01Retirado
             objOrdemServico.Lacre02Retirado = p_ordemServico.Lacre02Retirado
             objOrdemServico.LocalRealizacaoServico = p_ordemServico.LocalRealizacaoServico
+            objOrdemServico.Status = p_ordemServico.Status
             txtObservacao.Text = p_ordemServico.Observacao
             ' The cost center is copied into the working order only when both configuration
             ' flags are "SIM". txtCCusto below shows it either way.

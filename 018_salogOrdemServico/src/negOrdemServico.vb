@@ -334,6 +334,7 @@ Public Class negordemServico
             Me.frmCondPag = New frmCondPag(Configuracao.Config.Empresa, _
                                        Configuracao.Config.Usuario, CStr(p_Valor), p_TpCondPag, p_blnPago, p_intSeq)
             Me.frmCondPag.ShowDialog()
+            Me.frmCondPag.Dispose()
         Catch ex As Exception
             Throw ex
         End Try

@@ -103,7 +103,7 @@ Public Class negRelatorioOSImpressao
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 180, 35, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Problema")
 
-            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 270, 35, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
+            objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 240, 35, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
             objEstrutura.Textos.Last.sbAdicionaValor("Situação")
 
             objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", CONST_IntQtdLinhas, 90, 10, FontStyle.Bold, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0, False, 0)
@@ -222,7 +222,7 @@ Public Class negRelatorioOSImpressao
             dadoPagina.sbAdicionaColuna("cnpj", Color.Black, "ARIAL", 9, 70, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             dadoPagina.sbAdicionaColuna("ccusto", Color.Black, "ARIAL", 9, 115, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             dadoPagina.sbAdicionaColuna("prob", Color.Black, "ARIAL", 9, 175, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            dadoPagina.sbAdicionaColuna("sit", Color.Black, "ARIAL", 9, 270, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            dadoPagina.sbAdicionaColuna("sit", Color.Black, "ARIAL", 9, 240, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             Return dadoPagina
         Catch ex As Exception
             Throw ex

@@ -1,9 +1,11 @@
 ''' <summary>
 ''' The picking screen as 009 opens it: the company's entry and/or exit types; TipoSelecionado is the type chosen,
-''' or Nothing when the user leaves without choosing.
+''' or Nothing when the user leaves without choosing. It is kept when the screen closes, so it can be read after Dispose.
 ''' </summary>
 Public Class frmPesquisaTipoMovimento
     Inherits sa_glo_Componentes.frmCapturaLista
+
+    Private objTipoSelecionado As basTipoMovimento
 
     Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String, ByVal p_blnCaptura As Boolean,
                    ByVal p_blnEntrada As Boolean, ByVal p_blnSaida As Boolean)
@@ -12,9 +14,13 @@ Public Class frmPesquisaTipoMovimento
 
     Public ReadOnly Property TipoSelecionado As basTipoMovimento
         Get
-            If DialogResult <> DialogResult.OK Then Return Nothing
-            Return CType(ItemSelecionado, basTipoMovimento)
+            Return objTipoSelecionado
         End Get
     End Property
+
+    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+        If DialogResult = DialogResult.OK Then objTipoSelecionado = CType(ItemSelecionado, basTipoMovimento)
+        MyBase.OnFormClosed(e)
+    End Sub
 
 End Class

@@ -1,12 +1,20 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Text.RegularExpressions
+
 Partial Public Class negordemServicoTests
 
     ''' <summary>Consulta > Imprimir com os filtros de cliente e de datas: a lista sai inteira numa folha deitada, como é desenhada,
-    ''' com a situação de cada ordem (em 270 mm); o título, os filtros e o intervalo de datas não se sobrepõem.</summary>
+    ''' com a situação de cada ordem, também a mais longa, dentro da folha; o título, os filtros e o intervalo de datas não se
+    ''' sobrepõem.</summary>
     <Fact>
     Public Sub Lista_de_ordens_impressa_inteira_e_legivel()
         Dim objOrdem As basordemServico = fnNovaOrdem("LISTA DEITADA")
         objOrdem.Dtabertura = Format(Now, "yyyyMMdd")
         Call New negordemServico(1, "TESTE").fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-L")})
+        objOrdem.Problema = "SITUACAO LONGA"
+        objOrdem.Status = "FINALIZADA COM PENDENCIA"
+        Call New negordemServico(1, "TESTE").fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-L2")})
 
         Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
         Dim lstVistas As New List(Of Form)
@@ -39,6 +47,13 @@ Partial Public Class negordemServicoTests
         Assert.Matches("Ordem de Serviço\s+Filtros:", strTexto)
         Assert.Matches("Data: \d\d/\d\d/\d{4} - \d\d/\d\d/\d{4}\s+C. do cliente - 10", strTexto)
         Assert.Matches("LISTA DEITADA\s+PENDENTE", strTexto)
+        Assert.Matches("SITUACAO LONGA\s+FINALIZADA COM PENDENCIA", strTexto)
+        ' The landscape sheet is 842 pt wide: the word that ends the longest status stays inside it.
+        Dim strCaixas As String = Path.GetTempFileName()
+        Process.Start("pdftotext", "-bbox """ & Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
+                      First(Function(f) fnTextoDoPdf(f).Contains("LISTA DEITADA")) & """ """ & strCaixas & """").WaitForExit()
+        Dim objPalavra As Match = Regex.Match(File.ReadAllText(strCaixas), "xMax=""([\d.]+)""[^>]*>PENDENCIA<")
+        Assert.InRange(Double.Parse(objPalavra.Groups(1).Value, CultureInfo.InvariantCulture), 0, 842 - 20)
     End Sub
 
 End Class

@@ -228,8 +228,8 @@ Public Class negordemServicoTests
         Assert.Contains(lstLinhas, Function(l) l.Split("|"c).Contains(strId) AndAlso l.Contains("ABERTA HOJE"))
     End Sub
 
-    ''' <summary>Centro de custo (seta para a direita na tela): a lista dos analíticos da empresa com o sintético pai; Ctrl+C
-    ''' devolve a linha escolhida.</summary>
+    ''' <summary>Centro de custo (integrado, seta para a direita na caixa da ordem): a lista dos analíticos da empresa com o
+    ''' sintético pai; Ctrl+C põe o escolhido na caixa, e a tela da ordem volta a receber o teclado e o mouse.</summary>
     <Fact>
     Public Sub Centro_de_custo_capturado_na_lista()
         Dim objDados As New Dados
@@ -240,29 +240,52 @@ Public Class negordemServicoTests
         objDados.sbFechaBanco()
 
         Dim lstLinhas As New List(Of String)
+        Dim strEscolhido As String = Nothing
+        Dim blnUsavel As Boolean = False
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 500}
         AddHandler tmrTela.Tick, Sub()
-                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
-                                         If frmTela.GetType.Name = "frmCentrodeCusto" AndAlso lstLinhas.Count = 0 Then
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Tag Is Nothing).ToList
+                                         frmTela.Tag = "visto"
+                                         Dim frmAberta As Form = frmTela
+                                         If frmTela.GetType.Name = "frmOrdemServico" Then
+                                             Dim txtCCusto As Control = frmTela.Controls.Find("txtCCusto", True)(0)
+                                             frmTela.BeginInvoke(New Action(Sub()
+                                                                                GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(txtCCusto, {New KeyEventArgs(Keys.Right)})
+                                                                                strEscolhido = txtCCusto.Text
+                                                                                blnUsavel = frmAberta.Enabled
+                                                                                ' Left disabled, the screen would not close, and the test would not end.
+                                                                                frmAberta.Enabled = True
+                                                                                frmAberta.Close()
+                                                                            End Sub))
+                                         ElseIf frmTela.GetType.Name = "frmCentrodeCusto" Then
                                              For Each objLinha As DataGridViewRow In CType(frmTela.Controls.Find("grdAnalitica", True)(0), DataGridView).Rows
                                                  lstLinhas.Add(String.Join("|", objLinha.Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value))))
                                              Next
                                              Dim objTecla As New KeyEventArgs(Keys.Control Or Keys.C)
-                                             frmTela.BeginInvoke(New Action(Sub() GetType(Form).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmTela, {objTecla})))
+                                             frmTela.BeginInvoke(New Action(Sub() GetType(Form).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmAberta, {objTecla})))
+                                         Else
+                                             frmTela.Close()
                                          End If
                                      Next
                                  End Sub
+        Using objChave = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(Config.CHAVE_INI)
+            objChave.SetValue("ElroroIntegrado", "SIM")
+        End Using
+        Config.sbLimparConfig(1)
         tmrTela.Start()
-        Dim objEscolhido As basCentroCusto
         Try
-            objEscolhido = New negCentroCusto(1, "TESTE").fnChamaCaptura()
+            negordemServico.fnChamarTelaCadastro(1, "TESTE")
         Finally
             tmrTela.Stop()
+            Using objChave = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(Config.CHAVE_INI)
+                objChave.DeleteValue("ElroroIntegrado")
+            End Using
+            Config.sbLimparConfig(1)
         End Try
 
         Assert.Equal({"101|OFICINA|PRODUCAO"}, lstLinhas.ToArray)
-        Assert.Equal("101", objEscolhido.Ccusto.Trim)
-        Assert.Equal("OFICINA", objEscolhido.Descricao.Trim)
+        Assert.Equal("101", strEscolhido)
+        Assert.True(blnUsavel)
     End Sub
 
     ''' <summary>Impressão de saída: o recibo de entrega traz a solução (a última alteração para FINALIZADA) e a declaração de
