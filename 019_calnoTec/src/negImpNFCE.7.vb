@@ -148,6 +148,7 @@ Partial Public Class negImpNFCE
                     If Not objOBjDados.TipoValor.StartsWith("-----") Then
                         If objOBjDados.TipoValor.Trim.ToUpper <> "SANGRIA" Then
 
+                            ' A value that is not a number (the line left for the count) prints as it is.
                             ' Descriptions longer than 25 characters are cut to 25 so the value
                             ' column stays aligned. For example, a 30-character description keeps
                             ' its first 25. PadLeft never cuts, so a formatted value longer than
@@ -158,13 +159,13 @@ Partial Public Class negImpNFCE
                                     .Negrito = False,
                                     .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda,
                                     .Tipo = enm_TipoValorTermica.Texto,
-                                        .Valor = objOBjDados.TipoValor.Trim.PadRight(25) & fnFormataValorMonetario(objOBjDados.Valor, True, False).PadLeft(23)})
+                                        .Valor = objOBjDados.TipoValor.Trim.PadRight(25) & If(IsNumeric(objOBjDados.Valor), fnFormataValorMonetario(objOBjDados.Valor, True, False), objOBjDados.Valor).PadLeft(23)})
                             Else ' muito menssagem para tela, executa isso
                                 objImpressao.Valores.Add(New basValorTermica With {
                                 .Negrito = False,
                                 .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda,
                                 .Tipo = enm_TipoValorTermica.Texto,
-                                    .Valor = objOBjDados.TipoValor.Trim.Substring(0, 25) & fnFormataValorMonetario(objOBjDados.Valor, True, False).PadLeft(23)})
+                                    .Valor = objOBjDados.TipoValor.Trim.Substring(0, 25) & If(IsNumeric(objOBjDados.Valor), fnFormataValorMonetario(objOBjDados.Valor, True, False), objOBjDados.Valor).PadLeft(23)})
                             End If
 
                         Else

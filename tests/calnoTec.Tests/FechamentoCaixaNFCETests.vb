@@ -1,3 +1,4 @@
+Imports Configuracao
 Imports sa_pdv_Recebimento
 
 Partial Public Class PagamentoContingenciaNFCETests
@@ -19,6 +20,17 @@ Partial Public Class PagamentoContingenciaNFCETests
         ' The payment, the net cash, the total, the grand total and the net total, in the value column.
         Assert.Contains("PAGAMENTO", strTexto)
         Assert.Matches("(__________\n){5}", strTexto)
+
+        ' The same report on the thermal printer.
+        Dim lngTermica As Long = New IO.FileInfo("/tmp/termica.bin").Length
+        Config.IN_TipoImpressoraNFCE = enm_TipoImpressoraNFCE.TermicaBematech
+        Try
+            Call New calnoTec.negNFCE(1, "TESTE").sbRelatorioFechamentoCaixa(strHoje, strHoje, 12, "", 0, 0)
+        Finally
+            Config.IN_TipoImpressoraNFCE = enm_TipoImpressoraNFCE.Jato
+        End Try
+        Threading.Thread.Sleep(1000)
+        Assert.Contains("__________", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes("/tmp/termica.bin").Skip(CInt(lngTermica)).ToArray))
     End Sub
 
 End Class
