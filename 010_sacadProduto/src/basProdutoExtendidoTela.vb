@@ -346,9 +346,10 @@ Public Class basProdutoExtendidoTela
 
             ' Joins the configured photo folder, with doubled backslashes collapsed, to the stored
             ' file name, as a full path in this system's form (the picture box hands it to GDI+ as
-            ' it is); a product without a photo has no path.
+            ' it is); a product without a photo, or whose file is gone, has no path.
             If String.IsNullOrWhiteSpace(MyBase.Foto) Then Return ""
-            Return IO.Path.GetFullPath(Configuracao.Config.IN_NomeFoto.Replace("\\", "\") & "\" & MyBase.Foto)
+            Dim strCaminho As String = IO.Path.GetFullPath(Configuracao.Config.IN_NomeFoto.Replace("\\", "\") & "\" & MyBase.Foto)
+            Return If(IO.File.Exists(strCaminho), strCaminho, "")
         End Get
         Set(ByVal value As String)
             ' Only the file name is kept, so the folder always comes from configuration.

@@ -37,6 +37,10 @@ Partial Public Class negProdutoTests
         Assert.Empty(fnPercorreTelas(Sub() negProduto.sbChamarTelaCadastro(1, "ADMIN", "000161"),
                                      Sub(frmTela) intLargura = CType(fnControle(frmTela, "pctImagemProduto"), PictureBox).Image.Width))
         Assert.Equal(40, intLargura)
+
+        ' With its file gone from the folder, the product still opens.
+        File.Delete(Path.Combine(Config.IN_NomeFoto.Replace("\\", "\"), "000161.bmp"))
+        Assert.Empty(fnPercorreTelas(Sub() negProduto.sbChamarTelaCadastro(1, "ADMIN", "000161"), Sub(frmTela) frmTela.Close()))
     End Sub
 
 End Class
