@@ -27,39 +27,14 @@ Partial Public Class negordemServicoTests
                                                             .Numeroserie = "", .Situacaolacre = "SEM LACRE", .Situacaoserie = "", .Quantidade = 1, .Dtinc = "20261201",
                                                             .Hrinc = "080000", .Utilizado = strItem.Split(":"c)(2), .Usuario = "TESTE"})
         Next
-        Dim blnGerado As Boolean = False
-        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
-        AddHandler tmrTela.Tick, Sub()
-                                     Dim frmTela As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
-                                     If frmTela Is Nothing OrElse frmTela.Tag IsNot Nothing Then Return
-                                     frmTela.Tag = "visto"
-                                     Select Case frmTela.GetType.Name
-                                         Case "frmCapturaLista"
-                                             frmTela.DialogResult = DialogResult.OK
-                                         Case "frmCondPag"
-                                             frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnOk", True)(0), Button).PerformClick))
-                                         Case "frmOrdemServico"
-                                             frmTela.Tag = Nothing
-                                             If Not blnGerado Then
-                                                 blnGerado = True
-                                                 frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnGeraDoc", True)(0), Button).PerformClick))
-                                             Else
-                                                 frmTela.Close()
-                                             End If
-                                         Case Else
-                                             frmTela.Close()
-                                     End Select
-                                 End Sub
         Config.GLO_ConfiguracaoOS.OficinaSelecionada = "SIM"
-        tmrTela.Start()
         objDados = New Dados
         Try
-            negordemServico.fnChamarTelaCadastro(1, "TESTE", CStr(intId))
+            sbGeraDocNaTela(intId)
             Dim intSeq As Integer = CInt(objDados.fnExecutaComando("Select SEQDOCSERVICO From SATBLOG_ORDEMSERVICO Where IDORDEMSERVICO = " & intId).Tables(0).Rows(0)(0))
             Assert.Equal(80.0, CDbl(objDados.fnExecutaComando("Select VALTOTNOTA From TBDOC Where EMPRESA = 1 And SEQ = " & intSeq).Tables(0).Rows(0)(0)))
             Assert.Equal({"000600"}, objDados.fnExecutaComando("Select CODMAT From TBDOCIT Where EMPRESA = 1 And SEQ = " & intSeq).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)).Trim).ToArray)
         Finally
-            tmrTela.Stop()
             Config.GLO_ConfiguracaoOS.OficinaSelecionada = "NAO"
             objDados.sbExecutaComando("Delete From TBPNF Where EMPRESA = 1 And CODIGO = 520", False)
             objDados.sbFechaBanco()

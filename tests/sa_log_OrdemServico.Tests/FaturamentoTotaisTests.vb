@@ -27,6 +27,22 @@ Partial Public Class negordemServicoTests
                                                             .Numeroserie = "", .Situacaolacre = "SEM LACRE", .Situacaoserie = "", .Quantidade = CInt(strItem.Split(":"c)(2)),
                                                             .Dtinc = "20261201", .Hrinc = "080000", .Utilizado = "SIM", .Usuario = "TESTE"})
         Next
+        objDados = New Dados
+        Try
+            sbGeraDocNaTela(intId)
+            Dim objOrdemGravada As DataRow = objDados.fnExecutaComando("Select SEQDOCSERVICO, SEQDOCCOMERCIO From SATBLOG_ORDEMSERVICO Where IDORDEMSERVICO = " & intId).Tables(0).Rows(0)
+            Assert.Equal({"510|80|80", "511|50|50"},
+                         {objOrdemGravada("SEQDOCSERVICO"), objOrdemGravada("SEQDOCCOMERCIO")}.Select(Function(s) objDados.fnExecutaComando("Select TPMOV, VALTOTPROD, VALTOTNOTA From TBDOC Where EMPRESA = 1 And SEQ = " & CInt(s)).Tables(0).Rows(0)).
+                             Select(Function(r) CDbl(r("TPMOV")) & "|" & CDbl(r("VALTOTPROD")) & "|" & CDbl(r("VALTOTNOTA"))).ToArray)
+        Finally
+            objDados.sbExecutaComando("Delete From TBPNF Where EMPRESA = 1 And CODIGO In (510, 511)", False)
+            objDados.sbFechaBanco()
+        End Try
+    End Sub
+
+    ''' <summary>Abre a ordem na tela e aperta Gerar Doc uma vez: o tipo escolhido na lista, a condição de pagamento como
+    ''' vem; as outras telas se fecham, e a da ordem depois do faturamento.</summary>
+    Private Shared Sub sbGeraDocNaTela(ByVal p_intId As Integer)
         Dim blnGerado As Boolean = False
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler tmrTela.Tick, Sub()
@@ -51,17 +67,10 @@ Partial Public Class negordemServicoTests
                                      End Select
                                  End Sub
         tmrTela.Start()
-        objDados = New Dados
         Try
-            negordemServico.fnChamarTelaCadastro(1, "TESTE", CStr(intId))
-            Dim objOrdemGravada As DataRow = objDados.fnExecutaComando("Select SEQDOCSERVICO, SEQDOCCOMERCIO From SATBLOG_ORDEMSERVICO Where IDORDEMSERVICO = " & intId).Tables(0).Rows(0)
-            Assert.Equal({"510|80|80", "511|50|50"},
-                         {objOrdemGravada("SEQDOCSERVICO"), objOrdemGravada("SEQDOCCOMERCIO")}.Select(Function(s) objDados.fnExecutaComando("Select TPMOV, VALTOTPROD, VALTOTNOTA From TBDOC Where EMPRESA = 1 And SEQ = " & CInt(s)).Tables(0).Rows(0)).
-                             Select(Function(r) CDbl(r("TPMOV")) & "|" & CDbl(r("VALTOTPROD")) & "|" & CDbl(r("VALTOTNOTA"))).ToArray)
+            negordemServico.fnChamarTelaCadastro(1, "TESTE", CStr(p_intId))
         Finally
             tmrTela.Stop()
-            objDados.sbExecutaComando("Delete From TBPNF Where EMPRESA = 1 And CODIGO In (510, 511)", False)
-            objDados.sbFechaBanco()
         End Try
     End Sub
 
