@@ -14,8 +14,7 @@ Public Class negConsultaCNPJ
         Dim strDigitos As String = New String(p_strCNPJ.Where(Function(c) Char.IsDigit(c)).ToArray)
         If strDigitos.Length <> 14 Then Return fnRetorno("99", Nothing, "CNPJ inválido: " & p_strCNPJ)
 
-        Dim strPasta As String = Environment.GetEnvironmentVariable("SEFAZ_STANDIN_DIR")
-        If String.IsNullOrEmpty(strPasta) Then strPasta = IO.Path.Combine(IO.Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory), "Elroro", "Sefaz")
+        Dim strPasta As String = negConsultaNFE.fnPastaNotasAutorizadas()
         Dim xmlEmpresa As XElement = Nothing
         Dim strEmissao As String = ""
         If IO.Directory.Exists(strPasta) Then

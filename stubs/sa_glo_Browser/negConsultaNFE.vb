@@ -16,11 +16,16 @@ Public Class negConsultaNFE
                                      <MENSAGEM><%= "Chave de NF-e inválida: " & p_strChave %></MENSAGEM>
                                  </RETORNO>)
         End If
-        Dim strPasta As String = Environment.GetEnvironmentVariable("SEFAZ_STANDIN_DIR")
-        If String.IsNullOrEmpty(strPasta) Then strPasta = IO.Path.Combine(IO.Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory), "Elroro", "Sefaz")
-        Dim strArquivo As String = IO.Path.Combine(strPasta, strDigitos & ".xml")
+        Dim strArquivo As String = IO.Path.Combine(fnPastaNotasAutorizadas(), strDigitos & ".xml")
         If Not IO.File.Exists(strArquivo) Then Throw New Exception("NF-e " & strDigitos & " não consta no portal.")
         Return XDocument.Load(strArquivo)
+    End Function
+
+    ''' <summary>The SEFAZ stand-in's folder of authorised notes: SEFAZ_STANDIN_DIR, else &lt;drive root&gt;/Elroro/Sefaz.</summary>
+    Friend Shared Function fnPastaNotasAutorizadas() As String
+        Dim strPasta As String = Environment.GetEnvironmentVariable("SEFAZ_STANDIN_DIR")
+        If String.IsNullOrEmpty(strPasta) Then strPasta = IO.Path.Combine(IO.Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory), "Elroro", "Sefaz")
+        Return strPasta
     End Function
 
 End Class
