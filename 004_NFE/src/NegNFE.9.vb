@@ -139,7 +139,7 @@ Partial Public Class NegNFE
             Dim strIE As String = Globais.fnRetiraMascara(fnCampo(xmlDest, "INSCESTCOM", ""))
             xmlInfNFe.Add(New XElement(ns + "dest",
                 fnDocumento(ns, fnCampo(xmlDest, "CNPJCPF", "")),
-                New XElement(ns + "xNome", fnCampo(xmlDest, "RAZSOCIAL", "")),
+                If(fnCampo(xmlDest, "RAZSOCIAL", "") <> "", New XElement(ns + "xNome", fnCampo(xmlDest, "RAZSOCIAL", "")), Nothing),
                 If(fnCampo(xmlDest, "ENDERECO", "") <> "", fnEndereco(ns, "enderDest", xmlDest), Nothing),
                 New XElement(ns + "indIEDest", If(IsNumeric(strIE), "1", "9")),
                 If(IsNumeric(strIE), New XElement(ns + "IE", strIE), Nothing),

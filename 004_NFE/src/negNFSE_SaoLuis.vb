@@ -805,7 +805,7 @@ Public Class negNFSE_SaoLuis
             End If
 
             ' CodVerificacao carries the lote number returned by the service. DataRecebimento is
-            ' local time in dd/MM/yyyy followed by a 12-hour clock time.
+            ' local time in dd/MM/yyyy followed by "T" and a 24-hour clock time (HH:mm:ss).
             objRetorno = New XDocument(New XElement("RETORNO", New XElement("DADOS", New XElement("NumeroLote", intNumLoteGerado), New XElement("CodVerificacao", intNumLoteGerado), New XElement("DataRecebimento", Format(Now, "dd/MM/yyyy") & "T" & Format(Now, "HH:mm:ss"))), New XElement("STATUS", "00"), New XElement("MENSAGEM", "Ok")))
             ' ListaNumRPS is attached to DADOS even when the service returns errors.
             objRetorno.Elements(XName.Get("RETORNO")).Elements(XName.Get("DADOS")).First.Add(xDocResumo.Elements)
