@@ -221,7 +221,7 @@ Public Class negRelatorioOSImpressao
             dadoPagina.sbAdicionaColuna("nOS", Color.Black, "ARIAL", 9, 17, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             dadoPagina.sbAdicionaColuna("cnpj", Color.Black, "ARIAL", 9, 70, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             dadoPagina.sbAdicionaColuna("ccusto", Color.Black, "ARIAL", 9, 115, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
-            dadoPagina.sbAdicionaColuna("prob", Color.Black, "ARIAL", 9, 175, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            dadoPagina.sbAdicionaColuna("prob", Color.Black, "ARIAL", 9, 175, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 60)
             dadoPagina.sbAdicionaColuna("sit", Color.Black, "ARIAL", 9, 240, 50, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             Return dadoPagina
         Catch ex As Exception
