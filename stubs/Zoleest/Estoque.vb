@@ -6,7 +6,8 @@ Imports BancoDados
 ''' Stand-in for the legacy VB6 COM server Zoleest.Estoque, which posts stock documents and can't be had here;
 ''' CreateObject finds it by its ProgId. The caller sets the header fields (c*), and for each line the item fields (i*)
 ''' followed by InsereItem; InsereDocDig writes the document (TBDOC, its lines in TBDOCIT, each field into the column
-''' of the same name when the table has one) under the company's next SEQ, given back in cSeq; AtualizaDoc moves the
+''' of the same name when the table has one; a line's ICMS ST, VALICMSS, which the interface doesn't carry, is 0) under
+''' the company's next SEQ, given back in cSeq; AtualizaDoc moves the
 ''' stock of its lines (TBMAT QTDITATU of CODMAT2): out for a movement type whose FLGES is "2", in otherwise. InsereDoc
 ''' writes and posts the document at once (both of the above); CancelaDoc marks a document cancelled (STATUS "2", DTCANC)
 ''' and moves its stock back. Errors come back as the VB6 component gave them: a code other than 0 and its text.
@@ -94,6 +95,7 @@ Public Class Estoque
         For Each dicItem In lstItens
             dicItem("EMPRESA") = p_intEmpresa
             dicItem("SEQ") = intSeq
+            dicItem("VALICMSS") = 0
             sbInsere(p_objDados, "TBDOCIT", dicItem)
         Next
         Return intSeq
