@@ -8,7 +8,9 @@ Imports System.Threading
 ''' which 006 calls when IN_CadastroRemoto is "SIM". A SOAP 1.1 server with the two operations the client
 ''' maintenance calls: fnPersistirCliente keeps the client it is sent (with its complement and billing address)
 ''' under its CPF/CNPJ and answers the client's code in the register, and fnConsultarCliente answers a CPF/CNPJ
-''' from the clients kept, in TBCLI, TBCAD and TBCLICB ("23" for a part it doesn't hold). Both answer a RETORNO
+''' from the clients kept, in TBCLI, TBCAD and TBCLICB ("23" for a part it doesn't hold). For 007's supplier
+''' maintenance, fnPersistirFornecedor keeps the supplier it is sent (its TBFOR, with its complement) the same way and
+''' answers its code, and fnConsultarFornecedor answers a CPF/CNPJ with the TBFOR kept. All answer a RETORNO
 ''' with SITUACAO 00, 23 (not found) or 99 (error), as the program's own services do.
 ''' </summary>
 Public Class ServidorCadastro
@@ -19,6 +21,8 @@ Public Class ServidorCadastro
     Private thrAtende As Thread
     ' CPF/CNPJ (digits) -> the client's Cliente, CAD and ClienteCB documents, as last sent
     Private objClientes As New Dictionary(Of String, XElement())
+    ' CPF/CNPJ (digits) -> the supplier's TBFOR document, as last sent
+    Private objFornecedores As New Dictionary(Of String, XElement)
 
     ''' <param name="p_strEndereco">Prefix to listen on, e.g. "http://127.0.0.1:18916/".</param>
     Public Sub New(p_strEndereco As String)
@@ -73,6 +77,10 @@ Public Class ServidorCadastro
                 xmlRetorno = fnConsultar(fnParametro("p_strCPFCNPJ"))
             Case "fnPersistirCliente"
                 xmlRetorno = fnPersistir(fnParametro("p_objCliente"), fnParametro("p_objClienteCAD"), fnParametro("p_objClienteCB"))
+            Case "fnConsultarFornecedor"
+                xmlRetorno = fnConsultarFornecedor(fnParametro("p_strCPFCNPJ"))
+            Case "fnPersistirFornecedor"
+                xmlRetorno = fnPersistirFornecedor(fnParametro("p_objTBFORExtendido"))
             Case Else
                 Throw New Exception("Operação desconhecida: " & xmlChamada.Name.LocalName)
         End Select
@@ -92,8 +100,8 @@ Public Class ServidorCadastro
         Dim xmlCliente() As XElement = Nothing
         SyncLock objClientes
             If Not objClientes.TryGetValue(fnDigitos(p_strCPFCNPJ), xmlCliente) Then Return fnRetorno("23", Nothing, "Inexistente")
-            Return fnRetorno("00", {New XElement("TBCLI", xmlCliente(0)), New XElement("TBCAD", If(xmlCliente(1), "23")),
-                                    New XElement("TBCLICB", If(xmlCliente(2), "23"))}, "OK")
+            Return fnRetorno("00", {New XElement("TBCLI", xmlCliente(0)), New XElement("TBCAD", If(xmlCliente(1), CObj("23"))),
+                                    New XElement("TBCLICB", If(xmlCliente(2), CObj("23")))}, "OK")
         End SyncLock
     End Function
 
@@ -113,6 +121,34 @@ Public Class ServidorCadastro
                 xmlCAD?.SetElementValue("Codigo", intCodigo)
                 xmlClienteCB?.SetElementValue("Codcliente", intCodigo)
                 objClientes(strChave) = {xmlCliente, xmlCAD, xmlClienteCB}
+                Return fnRetorno("00", intCodigo, "OK")
+            End SyncLock
+        Catch ex As Exception
+            Return fnRetorno("99", Nothing, ex.Message)
+        End Try
+    End Function
+
+    Private Function fnConsultarFornecedor(p_strCPFCNPJ As String) As XElement
+        Dim xmlFornecedor As XElement = Nothing
+        SyncLock objFornecedores
+            If Not objFornecedores.TryGetValue(fnDigitos(p_strCPFCNPJ), xmlFornecedor) Then Return fnRetorno("23", Nothing, "Inexistente")
+            Return fnRetorno("00", xmlFornecedor, "OK")
+        End SyncLock
+    End Function
+
+    ''' <summary>Keeps the supplier under its CPF/CNPJ; a new one gets the next code of the register, a known one keeps its code.</summary>
+    Private Function fnPersistirFornecedor(p_strFornecedor As String) As XElement
+        Try
+            Dim xmlFornecedor As XElement = XElement.Parse(p_strFornecedor)
+            Dim strChave As String = fnDigitos(xmlFornecedor.Element("Cgccpf").Value)
+            If strChave = "" Then Return fnRetorno("99", Nothing, "CPF/CNPJ não informado.")
+            SyncLock objFornecedores
+                Dim xmlAnterior As XElement = Nothing
+                objFornecedores.TryGetValue(strChave, xmlAnterior)
+                Dim intCodigo As Integer = If(xmlAnterior Is Nothing, objFornecedores.Count + 1, CInt(xmlAnterior.Element("Codforn").Value))
+                xmlFornecedor.SetElementValue("Codforn", intCodigo)
+                xmlFornecedor.Element("DadosComplementares")?.Element("TBCAD")?.SetElementValue("Codigo", intCodigo)
+                objFornecedores(strChave) = xmlFornecedor
                 Return fnRetorno("00", intCodigo, "OK")
             End SyncLock
         Catch ex As Exception

@@ -17,6 +17,9 @@ Partial Public Class negClienteTests
             ' Saved from the maintenance screen: the client goes to the central register, which gives its code.
             Assert.Contains("Sucesso", fnDigitaCliente("45987321000160", "ARMAZEM DA MATRIZ"))
             Dim objCliente As basCliente = New negCliente(1, "ADMIN").fnConsultaCPFCNPJ(1, "45987321000160").Single
+            ' Its e-mail and billing bank, as the Complemento and Cobrança screens give them, go to the register too.
+            Call New negCliente(1, "ADMIN").sbPersistir(objCliente, New basCAD With {.Empresa = 1, .Tipo = 1, .Email1 = "compras@matriz.com"},
+                                                        New basClienteCB With {.Empresa = 1, .Codbco = "237", .Codage = "4455"})
 
             ' A branch whose database doesn't hold it (company 2): leaving the CNPJ box fills the screen from the register.
             Config.sbLimparConfig(2)
@@ -47,6 +50,12 @@ Partial Public Class negClienteTests
             tmrTela.Stop()
             Assert.Equal("ARMAZEM DA MATRIZ", strRazao)
             Assert.Equal(objCliente.Codcliente.ToString, strCodigo)
+            ' ... with its complement and billing record.
+            Dim objCAD As basCAD = Nothing
+            Dim objCB As basClienteCB = Nothing
+            Call New negCliente(2, "ADMIN").fnConsultaCPFCNPJ("45987321000160", objCAD, objCB)
+            Assert.Equal("compras@matriz.com", objCAD.Email1.Trim)
+            Assert.Equal("237/4455", objCB.Codbco.Trim & "/" & objCB.Codage.Trim)
         Finally
             Using objChave = Registry.LocalMachine.CreateSubKey(Config.CHAVE_INI)
                 objChave.DeleteValue("CadastroRemoto", False)
