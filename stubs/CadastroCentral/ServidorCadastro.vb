@@ -61,6 +61,7 @@ Public Class ServidorCadastro
                 objContexto.Response.StatusCode = 500
             End Try
             Dim bytResposta() As Byte = Encoding.UTF8.GetBytes(strResposta)
+            objContexto.Response.KeepAlive = False
             objContexto.Response.ContentType = "text/xml; charset=utf-8"
             objContexto.Response.ContentLength64 = bytResposta.Length
             objContexto.Response.OutputStream.Write(bytResposta, 0, bytResposta.Length)
