@@ -57,37 +57,7 @@ Public Class negFornecedorTests
 
     <Fact>
     Public Sub Manutencao_do_menu_inclui_o_fornecedor_digitado()
-        Dim lstMensagens As New List(Of String)
-        Dim blnDigitado As Boolean = False
-        sbNaTela(Sub() negFornecedor.sbChamaTelaManutencao(1, "ADMIN"),
-                 Sub()
-                     Dim frmTela As Form = Application.OpenForms.OfType(Of fnChamaTelaCapturaUnico).FirstOrDefault
-                     If frmTela Is Nothing Then Exit Sub
-                     Dim strMensagem As String = fnFechaMensagem()
-                     If strMensagem <> "" Then
-                         lstMensagens.Add(strMensagem)
-                         frmTela.Close()
-                         Exit Sub
-                     End If
-                     If blnDigitado Then Exit Sub
-                     blnDigitado = True
-                     fnControle(Of ComboBox)(frmTela, "cmbPessoa").SelectedIndex = 1
-                     fnControle(Of Control)(frmTela, "txtCNPJCPF").Text = "88999000000198"
-                     fnControle(Of Control)(frmTela, "txtRazaoSocial").Text = "EPSILON DIGITADO"
-                     fnControle(Of Control)(frmTela, "txtNome").Text = "EPSILON"
-                     fnControle(Of Control)(frmTela, "txtCep").Text = "26570000"
-                     fnControle(Of Control)(frmTela, "txtEndereco").Text = "RUA B"
-                     fnControle(Of Control)(frmTela, "txtNumero").Text = "20"
-                     fnControle(Of Control)(frmTela, "txtBairro").Text = "CENTRO"
-                     Dim cmbUF As ComboBox = fnControle(Of ComboBox)(frmTela, "cmbUF")
-                     cmbUF.SelectedItem = cmbUF.Items.Cast(Of sa_glo_PaisesCidades.basEstado).First(Function(e) e.Sigla = "RJ")
-                     fnControle(Of ComboBox)(frmTela, "cmbCidade").SelectedIndex = 0
-                     fnControle(Of ComboBox)(frmTela, "cmbTipoInscricao").SelectedIndex = 2
-                     fnControle(Of Control)(frmTela, "txtDDD1").Text = "21"
-                     fnControle(Of Control)(frmTela, "txtTelefone1").Text = "12345678"
-                     frmTela.BeginInvoke(New Action(Sub() fnControle(Of sa_glo_Componentes.Botao)(frmTela, "btnSalvar").PerformClick()))
-                 End Sub)
-        Assert.Equal({"Informações Salvas com sucesso!"}, lstMensagens)
+        Assert.Equal({"Informações Salvas com sucesso!"}, fnSalvaPeloCNPJ("88999000000198", "EPSILON DIGITADO"))
         Dim objGravado As basTBFOR = New negFornecedor(1, "ADMIN").fnConsultarFornecedor(1, "88999000000198")
         Assert.Equal("EPSILON DIGITADO", objGravado.Razsocial.Trim)
         Assert.Equal("RJ", objGravado.Uf.Trim)
