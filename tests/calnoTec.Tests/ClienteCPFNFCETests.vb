@@ -1,5 +1,3 @@
-Imports sa_pdv_Recebimento
-
 ''' <summary>
 ''' An NFC-e of a sale given a CPF alone, with no registered customer (the walk-in customer and the CPF typed at the sale),
 ''' on the database and stand-in of EmissaoNFCETests: the note goes to the receiver by its CPF, with no empty name, and
@@ -15,20 +13,9 @@ Public Class ClienteCPFNFCETests
     Public Sub Nfce_ao_cpf_sem_cadastro_vai_sem_nome_vazio_e_segue_o_leiaute()
         Using objSefaz As Sefaz.ServidorSefaz = EmissaoNFCETests.fnSefaz()
             Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
-            Dim objNota As calnoTec.basNFCEExtendida = objNegocio.fnIniciaNota(11)
+            Dim objNota As calnoTec.basNFCEExtendida = EmissaoNFCETests.fnNota(objNegocio, "000030", "ARRUELA")
             objNota.Cliente = 500
             objNota.CPFCNPJ = "11144477735"
-            Dim objDinheiro As New basCaixa With {.Empresa = 1, .Numeropdv = 11, .Sequencial = 1, .Turno = 1, .Descricao = "DINHEIRO", .Codigotransacao = 1,
-                                                  .Tipotransacao = basCaixa.enmTipoTransacao.rcvMoneyDinheiro, .Operacao = "D", .Valortransacao = 25, .Data = Now.ToString("yyyyMMdd"), .Hora = "100000", .Operador = "TESTE"}
-            objNota.Id_caixa = New negCAIXA(1, "TESTE").fnInserir(objDinheiro)
-            objNota.Transacoes = New List(Of basCaixa) From {objDinheiro}
-            objNota.Itens = New List(Of calnoTec.basNFCEITEM) From {
-                New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 11, .Sequencia = 1, .Codequiv = "000030", .Codmat = "000030", .Descricao = "ARRUELA", .Unidade = "UN",
-                                               .Qtdunidade = 1, .Quantidade = 2, .Valorunitario = 12.5, .Valortotal = 25, .Valorfinal = 25, .Status = "OK", .CFOP = 5102}}
-            objNota.Tipomovimento = 652
-            objNota.Valorprodutos = 25
-            objNota.Valortotal = 25
-            objNota.contingencia = "NAO"
             objNegocio.fnPersistir(objNota)
             Dim xmlRetorno As XDocument = objNegocio.fnEmitirNFCE(objNota, False, True, "", "", "", "")
 

@@ -51,6 +51,14 @@ Public Class EmissaoNFCETests
 
     ''' <summary>A sale of two screws at 12,50 paid in cash on terminal 11, issued as an NFC-e and its receipt printed.</summary>
     Private Shared Function fnEmitir(ByVal p_objNegocio As calnoTec.negNFCE, ByRef p_xmlRetorno As XDocument) As calnoTec.basNFCEExtendida
+        Dim objNota As calnoTec.basNFCEExtendida = fnNota(p_objNegocio, "000010", "PARAFUSO")
+        p_objNegocio.fnPersistir(objNota)
+        p_xmlRetorno = p_objNegocio.fnEmitirNFCE(objNota, True, True, "OBRIGADO", "", "", "")
+        Return objNota
+    End Function
+
+    ''' <summary>A sale on terminal 11 of two of the product p_strCodigo at 12,50, paid in cash, not yet stored.</summary>
+    Friend Shared Function fnNota(ByVal p_objNegocio As calnoTec.negNFCE, ByVal p_strCodigo As String, ByVal p_strDescricao As String) As calnoTec.basNFCEExtendida
         Dim objNota As calnoTec.basNFCEExtendida = p_objNegocio.fnIniciaNota(11)
         ' The payment in cash, handed to the note as the sale screen hands it the payment screen's movements.
         Dim objDinheiro As New sa_pdv_Recebimento.basCaixa With {.Empresa = 1, .Numeropdv = 11, .Sequencial = 1, .Turno = 1, .Descricao = "DINHEIRO", .Codigotransacao = 1,
@@ -58,14 +66,12 @@ Public Class EmissaoNFCETests
         objNota.Id_caixa = New sa_pdv_Recebimento.negCAIXA(1, "TESTE").fnInserir(objDinheiro)
         objNota.Transacoes = New List(Of sa_pdv_Recebimento.basCaixa) From {objDinheiro}
         objNota.Itens = New List(Of calnoTec.basNFCEITEM) From {
-            New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 11, .Sequencia = 1, .Codequiv = "000010", .Codmat = "000010", .Descricao = "PARAFUSO", .Unidade = "UN",
+            New calnoTec.basNFCEITEM With {.Empresa = 1, .Numeropdv = 11, .Sequencia = 1, .Codequiv = p_strCodigo, .Codmat = p_strCodigo, .Descricao = p_strDescricao, .Unidade = "UN",
                                            .Qtdunidade = 1, .Quantidade = 2, .Valorunitario = 12.5, .Valortotal = 25, .Valorfinal = 25, .Status = "OK", .CFOP = 5102}}
         objNota.Tipomovimento = 652
         objNota.Valorprodutos = 25
         objNota.Valortotal = 25
         objNota.contingencia = "NAO"
-        p_objNegocio.fnPersistir(objNota)
-        p_xmlRetorno = p_objNegocio.fnEmitirNFCE(objNota, True, True, "OBRIGADO", "", "", "")
         Return objNota
     End Function
 
