@@ -111,7 +111,7 @@ Partial Public Class NegNFE
             New XElement(ns + "serie", CInt(Val(xmlNota.<SERIE>.Value))),
             New XElement(ns + "nNF", CLng(Val(xmlNota.<NUMNF>.Value))),
             New XElement(ns + "dhEmi", fnDataHora(dtmEmissao)),
-            If(strModelo = "55" AndAlso fnCampo(xmlNota, "DTENTSAI", "") <> "", New XElement(ns + "dhSaiEnt", fnDataHora(CDate(xmlNota.<DTENTSAI>.Value))), Nothing),
+            If(strModelo = "55" AndAlso fnCampo(xmlNota, "DTENTSAI", "") <> "", New XElement(ns + "dhSaiEnt", fnDataHora(Globais.fnConverterData(xmlNota.<DTENTSAI>.Value))), Nothing),
             New XElement(ns + "tpNF", fnCampo(xmlNota, "TPNF", "1")),
             New XElement(ns + "idDest", If(xmlDest Is Nothing OrElse fnCampo(xmlDest, "UF", fnCampo(xmlEmit, "UF", "")) = fnCampo(xmlEmit, "UF", ""), "1", If(fnCampo(xmlDest, "UF", "") = "EX", "3", "2"))),
             New XElement(ns + "cMunFG", fnCampo(xmlNota, "CODMUN", fnCampo(xmlEmit, "CODMUN", ""))),

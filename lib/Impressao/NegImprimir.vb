@@ -85,12 +85,15 @@ Public Class NegImprimir
         objDocumento.PrintController = New StandardPrintController
         objDocumento.OriginAtMargins = False
         objDocumento.DefaultPageSettings.Margins = New Margins(0, 0, 0, 0)
-        objDocumento.DefaultPageSettings.Landscape = (objConfiguracao.Orientacao = basConfiguracao.enmOrientacao.Paisagem)
+        Dim blnPaisagem As Boolean = (objConfiguracao.Orientacao = basConfiguracao.enmOrientacao.Paisagem)
         If objConfiguracao.Tamanho IsNot Nothing AndAlso objConfiguracao.Tamanho.Altura > 0 AndAlso objConfiguracao.Tamanho.Largura > 0 Then
-            ' O papel vai em retrato (o menor lado como largura); a orientação gira a página.
-            Dim intLargura As Integer = CInt(Math.Min(objConfiguracao.Tamanho.Altura, objConfiguracao.Tamanho.Largura) / 25.4 * 100)
-            Dim intAltura As Integer = CInt(Math.Max(objConfiguracao.Tamanho.Altura, objConfiguracao.Tamanho.Largura) / 25.4 * 100)
-            objDocumento.DefaultPageSettings.PaperSize = New PaperSize("Personalizado", intLargura, intAltura)
+            ' O papel já tem a forma da página (em paisagem, o maior lado como largura), sem girá-la: no Mono a
+            ' orientação vai ao CUPS, que gira e corta na largura do retrato cada página depois da primeira.
+            Dim intMenor As Integer = CInt(Math.Min(objConfiguracao.Tamanho.Altura, objConfiguracao.Tamanho.Largura) / 25.4 * 100)
+            Dim intMaior As Integer = CInt(Math.Max(objConfiguracao.Tamanho.Altura, objConfiguracao.Tamanho.Largura) / 25.4 * 100)
+            objDocumento.DefaultPageSettings.PaperSize = New PaperSize("Personalizado", If(blnPaisagem, intMaior, intMenor), If(blnPaisagem, intMenor, intMaior))
+        Else
+            objDocumento.DefaultPageSettings.Landscape = blnPaisagem
         End If
 
         AddHandler objDocumento.BeginPrint, Sub(sender, e) intPagina = 0

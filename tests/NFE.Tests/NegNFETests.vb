@@ -83,7 +83,7 @@ Public Class NegNFETests
                    <MODELO>55</MODELO>
                    <SERIE>1</SERIE>
                    <DTEMISSAO><%= New Date(2026, 12, 14, 10, 30, 0) %></DTEMISSAO>
-                   <DTENTSAI><%= New Date(2026, 12, 14, 10, 30, 0) %></DTENTSAI>
+                   <DTENTSAI>20261214</DTENTSAI>
                    <TPNF>1</TPNF>
                    <CODMUN>4314902</CODMUN>
                    <TPIMP>1</TPIMP>
@@ -132,6 +132,7 @@ Public Class NegNFETests
         Dim xmlInf As XElement = xmlNFe.Element(NS & "infNFe")
         Assert.Equal("NFe432612" & "11222333000181" & "55" & "001" & "000000900" & "1" & "00005900", xmlInf.@Id.Substring(0, 46))
         Assert.Equal(xmlInf.@Id.Substring(46), xmlInf.Element(NS & "ide").Element(NS & "cDV").Value)
+        Assert.StartsWith("2026-12-14T00:00:00", xmlInf.Element(NS & "ide").Element(NS & "dhSaiEnt").Value)
         Assert.Equal("12345678909", xmlInf.Element(NS & "dest").Element(NS & "CPF").Value)
         Assert.Equal("12.5000000000", xmlInf.Element(NS & "det").Element(NS & "prod").Element(NS & "vUnCom").Value)
         Assert.Equal("4.25", xmlInf.Element(NS & "det").Element(NS & "imposto").Element(NS & "ICMS").Element(NS & "ICMS00").Element(NS & "vICMS").Value)
