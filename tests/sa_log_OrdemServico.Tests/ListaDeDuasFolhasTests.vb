@@ -23,36 +23,10 @@ Partial Public Class negordemServicoTests
         Next
 
         Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
-        Dim lstVistas As New List(Of Form)
-        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
-        AddHandler tmrTela.Tick, Sub()
-                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) Not lstVistas.Contains(f)).ToList
-                                         lstVistas.Add(frmTela)
-                                         Dim frmAberta As Form = frmTela
-                                         If frmTela.GetType.Name = "frmConsultarOrdemServico" Then
-                                             frmTela.BeginInvoke(Sub()
-                                                                     frmAberta.Controls.Find("txtCliente", True)(0).Text = "11"
-                                                                     CType(frmAberta.Controls.Find("btnConsultar", True)(0), Button).PerformClick()
-                                                                     CType(frmAberta.Controls.Find("btnImprimir", True)(0), Button).PerformClick()
-                                                                     frmAberta.Close()
-                                                                 End Sub)
-                                         ElseIf frmTela.AcceptButton IsNot Nothing Then
-                                             frmTela.BeginInvoke(New Action(AddressOf frmAberta.AcceptButton.PerformClick))
-                                         Else
-                                             frmTela.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        tmrTela.Start()
-        Try
-            negordemServico.fnChamarTelaConsulta(1, "TESTE")
-        Finally
-            tmrTela.Stop()
-        End Try
+        sbImprimeLista("11")
 
         Assert.NotNull(fnTextoImpresso(dtmInicio, "PRIMEIRA DA LISTA"))
-        Dim strPdf As String = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
-            First(Function(f) fnTextoDoPdf(f).Contains("PRIMEIRA DA LISTA"))
+        Dim strPdf As String = fnPdfImpresso(dtmInicio, "PRIMEIRA DA LISTA")
         Dim objInfo As Process = Process.Start(New ProcessStartInfo("pdfinfo", "-f 2 -l 2 """ & strPdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim strInfo As String = objInfo.StandardOutput.ReadToEnd()
         objInfo.WaitForExit()

@@ -17,6 +17,22 @@ Partial Public Class negordemServicoTests
         Call New negordemServico(1, "TESTE").fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-L2")})
 
         Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+        sbImprimeLista("10")
+
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "LISTA DEITADA")
+        Assert.Matches("Ordem de Serviço\s+Filtros:", strTexto)
+        Assert.Matches("Data: \d\d/\d\d/\d{4} - \d\d/\d\d/\d{4}\s+C. do cliente - 10", strTexto)
+        Assert.Matches("LISTA DEITADA\s+PENDENTE", strTexto)
+        Assert.Matches("SITUACAO LONGA\s+FINALIZADA COM PENDENCIA", strTexto)
+        ' The landscape sheet is 842 pt wide: the word that ends the longest status stays inside it.
+        Dim strCaixas As String = Path.GetTempFileName()
+        Process.Start("pdftotext", "-bbox """ & fnPdfImpresso(dtmInicio, "LISTA DEITADA") & """ """ & strCaixas & """").WaitForExit()
+        Dim objPalavra As Match = Regex.Match(File.ReadAllText(strCaixas), "xMax=""([\d.]+)""[^>]*>PENDENCIA<")
+        Assert.InRange(Double.Parse(objPalavra.Groups(1).Value, CultureInfo.InvariantCulture), 0, 842 - 20)
+    End Sub
+
+    ''' <summary>Consulta > Consultar > Imprimir com o filtro do cliente dado, aceitando o diálogo de impressão.</summary>
+    Private Shared Sub sbImprimeLista(p_strCliente As String)
         Dim lstVistas As New List(Of Form)
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler tmrTela.Tick, Sub()
@@ -25,7 +41,8 @@ Partial Public Class negordemServicoTests
                                          Dim frmAberta As Form = frmTela
                                          If frmTela.GetType.Name = "frmConsultarOrdemServico" Then
                                              frmTela.BeginInvoke(Sub()
-                                                                     frmAberta.Controls.Find("txtCliente", True)(0).Text = "10"
+                                                                     frmAberta.Controls.Find("txtCliente", True)(0).Text = p_strCliente
+                                                                     CType(frmAberta.Controls.Find("btnConsultar", True)(0), Button).PerformClick()
                                                                      CType(frmAberta.Controls.Find("btnImprimir", True)(0), Button).PerformClick()
                                                                      frmAberta.Close()
                                                                  End Sub)
@@ -42,18 +59,12 @@ Partial Public Class negordemServicoTests
         Finally
             tmrTela.Stop()
         End Try
-
-        Dim strTexto As String = fnTextoImpresso(dtmInicio, "LISTA DEITADA")
-        Assert.Matches("Ordem de Serviço\s+Filtros:", strTexto)
-        Assert.Matches("Data: \d\d/\d\d/\d{4} - \d\d/\d\d/\d{4}\s+C. do cliente - 10", strTexto)
-        Assert.Matches("LISTA DEITADA\s+PENDENTE", strTexto)
-        Assert.Matches("SITUACAO LONGA\s+FINALIZADA COM PENDENCIA", strTexto)
-        ' The landscape sheet is 842 pt wide: the word that ends the longest status stays inside it.
-        Dim strCaixas As String = Path.GetTempFileName()
-        Process.Start("pdftotext", "-bbox """ & Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= dtmInicio).
-                      First(Function(f) fnTextoDoPdf(f).Contains("LISTA DEITADA")) & """ """ & strCaixas & """").WaitForExit()
-        Dim objPalavra As Match = Regex.Match(File.ReadAllText(strCaixas), "xMax=""([\d.]+)""[^>]*>PENDENCIA<")
-        Assert.InRange(Double.Parse(objPalavra.Groups(1).Value, CultureInfo.InvariantCulture), 0, 842 - 20)
     End Sub
+
+    ''' <summary>O PDF impresso desde p_dtmInicio que traz p_strMarca.</summary>
+    Private Shared Function fnPdfImpresso(p_dtmInicio As Date, p_strMarca As String) As String
+        Return Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio).
+            First(Function(f) fnTextoDoPdf(f).Contains(p_strMarca))
+    End Function
 
 End Class
