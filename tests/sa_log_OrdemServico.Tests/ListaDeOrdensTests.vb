@@ -4,7 +4,7 @@ Imports System.Text.RegularExpressions
 
 Partial Public Class negordemServicoTests
 
-    ''' <summary>Consulta > Imprimir com os filtros de cliente e de datas: a lista sai inteira numa folha deitada, como é desenhada,
+    ''' <summary>Consulta > Consultar > Imprimir com os filtros de cliente e de datas: a lista sai inteira numa folha deitada, como é desenhada,
     ''' com a situação de cada ordem, também a mais longa, dentro da folha; o título, os filtros e o intervalo de datas não se
     ''' sobrepõem.</summary>
     <Fact>
