@@ -39,6 +39,8 @@ Public Class NegNFSE_ViaIssNet
             ' Transport mode is needed because both endpoints are https. BasicHttpBinding without
             ' it only accepts the http scheme and throws when the client is built.
             objBasicBindingSaida.Security.Mode = System.ServiceModel.BasicHttpSecurityMode.Transport
+            ' Each call to the service runs on a pool thread (Task.Run): under Mono the request resumes on the caller's
+            ' synchronization context, and on a screen's thread, which waits for the reply, it would stay stuck until the timeout.
             objWsSaidaSoap = New IssNetWebServiceSaida.WsSaidaSoapClient(objBasicBindingSaida, objEndPointSaida)
 
             objBasicBindingEntrada.Name = "WsEntradaSoap"
@@ -234,7 +236,7 @@ Public Class NegNFSE_ViaIssNet
             Next
 
             'Efetiuar o envio
-            objNfdRetorno = objWsEntradaSoap.NfdEntrada(objSend)
+            objNfdRetorno = Task.Run(Function() objWsEntradaSoap.NfdEntrada(objSend)).GetAwaiter.GetResult
 
             ' The raw reply is logged before it is parsed, so a reply that fails to parse is still
             ' recorded.
@@ -375,7 +377,7 @@ Public Class NegNFSE_ViaIssNet
             objSend.Body.recibo = xmlTemp.ToString
 
             'Efetiuar o envio
-            objNfdNotas = objWsSaidaSoap.NfdSaida(objSend)
+            objNfdNotas = Task.Run(Function() objWsSaidaSoap.NfdSaida(objSend)).GetAwaiter.GetResult
             xmlNfdRespostas = XDocument.Parse(objNfdNotas.Body.NfdSaidaResult)
 
             sa_glo_Componentes.NegLog.sbGravaLog(Configuracao.Config.Usuario, "Retorno da busca de NFSE Via Iss.net", "XML RETORNO: " & xmlNfdRespostas.ToString(), "NFE", "NegNFSEViaIssNet.fnBuscaLoteNFSE")

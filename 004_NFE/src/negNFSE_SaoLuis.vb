@@ -48,6 +48,8 @@ Public Class negNFSE_SaoLuis
             ' BasicHttpBinding with transport security refuses an http address.
             binding_base_wsdl.Security.Mode = System.ServiceModel.BasicHttpSecurityMode.None
 
+            ' Each call to the service runs on a pool thread (Task.Run): under Mono the request resumes on the caller's
+            ' synchronization context, and on a screen's thread, which waits for the reply, it would stay stuck until the timeout.
             objWebService = New ISSDigitalSaoLuis.LoteRpsClient(binding_base_wsdl, endereco_base_wsdl)
         Catch ex As Exception
             Throw (ex)
@@ -93,7 +95,7 @@ Public Class negNFSE_SaoLuis
             ' XDocument.ToString leaves out the XML declaration, so the message starts at the root
             ' element.
             oConsultaLoteRq.mensagemXml = objXml.ToString()
-            Dim oRetorno As ISSDigitalSaoLuis.consultarLoteResponse = objWebService.consultarLote(oConsultaLoteRq)
+            Dim oRetorno As ISSDigitalSaoLuis.consultarLoteResponse = Task.Run(Function() objWebService.consultarLote(oConsultaLoteRq)).GetAwaiter.GetResult
 
             Dim xDocRetornoBusca As XDocument
             Try
@@ -199,7 +201,7 @@ Public Class negNFSE_SaoLuis
 
             Dim objXml As New XDocument(xDocSolicitaNumSeq)
             oConsultaSeqRpsRq.mensagemXml = objXml.ToString()
-            Dim oRetorno As ISSDigitalSaoLuis.consultarSequencialRpsResponse = objWebService.consultarSequencialRps(oConsultaSeqRpsRq)
+            Dim oRetorno As ISSDigitalSaoLuis.consultarSequencialRpsResponse = Task.Run(Function() objWebService.consultarSequencialRps(oConsultaSeqRpsRq)).GetAwaiter.GetResult
 
             Dim xDocSeq As XDocument
             xDocSeq = XDocument.Parse(oRetorno.consultarSequencialRpsReturn)
@@ -284,7 +286,7 @@ Public Class negNFSE_SaoLuis
             ' after this point would break the signature.
             oCancelarRq.mensagemXml = objAssinar.fnAssinarXML(objxDocCancelamento.ToString(), "Lote")
 
-            oRetorno = objWebService.cancelar(oCancelarRq)
+            oRetorno = Task.Run(Function() objWebService.cancelar(oCancelarRq)).GetAwaiter.GetResult
 
             Try
                 xDocCancelamentoRetorno = XDocument.Parse(oRetorno.cancelarReturn)
@@ -767,10 +769,10 @@ Public Class negNFSE_SaoLuis
                 ' Signing must come after the header dates and totals are filled in. Any change to
                 ' the lote after fnAssinarXML would no longer match the signature.
                 oEnviarRq.mensagemXml = objAssinar.fnAssinarXML(xDocLote.ToString(), "Lote")
-                strStatusEnvioLote = objWebService.enviar(oEnviarRq).enviarReturn
+                strStatusEnvioLote = Task.Run(Function() objWebService.enviar(oEnviarRq)).GetAwaiter.GetResult.enviarReturn
             Else
                 oEnviarTesteRq.mensagemXml = objAssinar.fnAssinarXML(xDocLote.ToString(), "Lote")
-                strStatusEnvioLote = objWebService.testeEnviar(oEnviarTesteRq).testeEnviarReturn
+                strStatusEnvioLote = Task.Run(Function() objWebService.testeEnviar(oEnviarTesteRq)).GetAwaiter.GetResult.testeEnviarReturn
             End If
             Dim xDocRetEnvioLoteRps As XDocument
             Try

@@ -16,6 +16,8 @@ Public Class negCliente
     Dim objRepositorio As ICliente
     Dim strLockConfig As String
     Dim intIdConexao As Integer
+    ' Its calls run on a pool thread (Task.Run): under Mono the request resumes on the caller's synchronization
+    ' context, and on a screen's thread, which waits for the reply, it would stay stuck until the timeout.
     Dim objWebservice As sa_cad_webserviceSoapClient = Nothing
     Dim objNegocioFicha As negFichaFinanceira
 
@@ -350,7 +352,7 @@ Public Class negCliente
             Else
                 If Configuracao.Config.IN_CadastroRemoto.ToUpper = "SIM" Then
                     sa_glo_Componentes.MostraMsg.sbIniciaMsgAguarde(-1, -1, "Consultando CPF/CNPJ na Matriz")
-                    Dim objXML As XDocument = XDocument.Parse(objWebservice.fnConsultarCliente(p_strCNPJ))
+                    Dim objXML As XDocument = XDocument.Parse(Task.Run(Function() objWebservice.fnConsultarCliente(p_strCNPJ)).GetAwaiter.GetResult)
                     sa_glo_Componentes.MostraMsg.sbFinalizaMsgAguarde()
                     If objXML.<RETORNO>.<SITUACAO>.Value.ToString.Trim = "00" Then
                         objCliente = New basCliente(New XDocument(objXML.<RETORNO>.<DADOS>.<TBCLI>.<Cliente>))
@@ -469,7 +471,8 @@ Public Class negCliente
                     Try
                         If Configuracao.Config.IN_CadastroRemoto.ToUpper = "SIM" Then
                             Dim objXML As XDocument
-                            objXML = XDocument.Parse(objWebservice.fnPersistirCliente(p_objEntrada.fnToXml().ToString(), "23", "23"))
+                            Dim strCliente As String = p_objEntrada.fnToXml().ToString()
+                            objXML = XDocument.Parse(Task.Run(Function() objWebservice.fnPersistirCliente(strCliente, "23", "23")).GetAwaiter.GetResult)
                             If objXML.<RETORNO>.<SITUACAO>.Value.ToString = "00" Then
                                 p_objEntrada.Codcliente = CInt(objXML.<RETORNO>.<DADOS>.Value.ToString)
                                 Try
@@ -603,7 +606,8 @@ Public Class negCliente
                     strCliCB = "23"
                 End If
 
-                objXML = XDocument.Parse(objWebservice.fnPersistirCliente(p_objEntrada.fnToXml().ToString(), strCad, strCliCB))
+                Dim strCliente As String = p_objEntrada.fnToXml().ToString()
+                objXML = XDocument.Parse(Task.Run(Function() objWebservice.fnPersistirCliente(strCliente, strCad, strCliCB)).GetAwaiter.GetResult)
                 If objXML.<RETORNO>.<SITUACAO>.Value.ToString = "00" Then
                     p_objEntrada.Codcliente = CInt(objXML.<RETORNO>.<DADOS>.Value.ToString)
                     Try

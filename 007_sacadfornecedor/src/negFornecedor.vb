@@ -15,6 +15,8 @@ Public Class negFornecedor
 
     Private strLockConfig As String
     Private intIdConexao As Integer
+    ' Its calls run on a pool thread (Task.Run): under Mono the request resumes on the caller's synchronization
+    ' context, and on a screen's thread, which waits for the reply, it would stay stuck until the timeout.
     Private objWebservice As sa_cad_webservice.sa_cad_webserviceSoapClient
 
 #Region " Contrutores "
@@ -706,7 +708,7 @@ Public Class negFornecedor
                 MostraMsg.sbIniciaMsgAguarde(, , "Consultando CPF/CNPJ na Matriz")
 
                 ' Needs objWebservice, which only the first two constructors create.
-                Dim xmlConsultarcpfcnpj As System.Xml.Linq.XDocument = System.Xml.Linq.XDocument.Parse(objWebservice.fnConsultarFornecedor(fnRetiraMascara(CStr(p_strCPFCNPJ)).Trim))
+                Dim xmlConsultarcpfcnpj As System.Xml.Linq.XDocument = System.Xml.Linq.XDocument.Parse(Task.Run(Function() objWebservice.fnConsultarFornecedor(fnRetiraMascara(CStr(p_strCPFCNPJ)).Trim)).GetAwaiter.GetResult)
 
                 MostraMsg.sbFinalizaMsgAguarde()
                 ' "00" builds the supplier from the children of DADOS. "99" shows MENSAGEM and
@@ -856,7 +858,7 @@ Public Class negFornecedor
             If Configuracao.Config.IN_CadastroRemoto = "NAO" Then 'se não for cadastro remoto (apenas 1 servidor), então puxa para todas as empresas definidas no 'QUASABEX.INI'
                 sbPersistirMultiplasEmpresas(p_objFornecedor)
             Else
-                Dim objXMLPersitido As System.Xml.Linq.XDocument = System.Xml.Linq.XDocument.Parse(objWebservice.fnPersistirFornecedor(p_objFornecedor.fnToXml().ToString))
+                Dim objXMLPersitido As System.Xml.Linq.XDocument = System.Xml.Linq.XDocument.Parse(Task.Run(Function() objWebservice.fnPersistirFornecedor(p_objFornecedor.fnToXml().ToString)).GetAwaiter.GetResult)
                 ' The central server assigns the code. Its DADOS element must hold an integer, or
                 ' CInt throws. The code is copied to the object before the local write so both
                 ' sides share it.

@@ -154,7 +154,7 @@ Partial Public Class negNFCE
                 ' below.
                 If Config.IN_UtilizaWebServiceNFCE Then
                     objWebService = fnConetarWebService()
-                    xmlRet = XDocument.Parse(objWebService.fnCancelar(objXML.ToString))
+                    xmlRet = XDocument.Parse(Task.Run(Function() objWebService.fnCancelar(objXML.ToString)).GetAwaiter.GetResult)
                 Else
                     ' The Nfemiss value chooses the flag passed to NegNFE here. Further down
                     ' it also chooses between sbImprimir and sbImprimirNFE.

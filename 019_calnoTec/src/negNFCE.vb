@@ -14,6 +14,8 @@ Partial Public Class negNFCE
     Private objNegocioItens As negNFCEITEM
     Private objEmpresa As sa_cad_Empresa.basEmpresa
     Private objNegEmpresa As sa_cad_Empresa.negEmpresa
+    ' Its calls run on a pool thread (Task.Run): under Mono the request resumes on the caller's synchronization
+    ' context, and on a screen's thread, which waits for the reply, it would stay stuck until the timeout.
     Private objWebService As NFCEService.NFCEServiceSoapClient
     Const CONST_TEMPO_BUSCA As Long = 3000
 
