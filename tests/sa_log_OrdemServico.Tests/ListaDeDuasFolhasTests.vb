@@ -25,8 +25,8 @@ Partial Public Class negordemServicoTests
         Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
         sbImprimeLista("11")
 
-        Assert.NotNull(fnTextoImpresso(dtmInicio, "PRIMEIRA DA LISTA"))
         Dim strPdf As String = fnPdfImpresso(dtmInicio, "PRIMEIRA DA LISTA")
+        Assert.NotNull(strPdf)
         Dim objInfo As Process = Process.Start(New ProcessStartInfo("pdfinfo", "-f 2 -l 2 """ & strPdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim strInfo As String = objInfo.StandardOutput.ReadToEnd()
         objInfo.WaitForExit()

@@ -61,10 +61,4 @@ Partial Public Class negordemServicoTests
         End Try
     End Sub
 
-    ''' <summary>O PDF impresso desde p_dtmInicio que traz p_strMarca.</summary>
-    Private Shared Function fnPdfImpresso(p_dtmInicio As Date, p_strMarca As String) As String
-        Return Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio).
-            First(Function(f) fnTextoDoPdf(f).Contains(p_strMarca))
-    End Function
-
 End Class

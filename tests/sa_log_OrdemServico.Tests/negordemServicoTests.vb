@@ -178,14 +178,20 @@ Public Class negordemServicoTests
 
     ''' <summary>The text of the PDF printed since p_dtmInicio that holds p_strMarca (Nothing when none comes).</summary>
     Private Shared Function fnTextoImpresso(p_dtmInicio As Date, p_strMarca As String) As String
-        Dim strTexto As String = Nothing
+        Dim strPdf As String = fnPdfImpresso(p_dtmInicio, p_strMarca)
+        Return If(strPdf Is Nothing, Nothing, fnTextoDoPdf(strPdf))
+    End Function
+
+    ''' <summary>The PDF printed since p_dtmInicio that holds p_strMarca, waited for up to a minute (Nothing when none comes).</summary>
+    Private Shared Function fnPdfImpresso(p_dtmInicio As Date, p_strMarca As String) As String
+        Dim strPdf As String = Nothing
         For i = 1 To 120
             Threading.Thread.Sleep(500)
-            strTexto = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio).
-                Select(Function(f) fnTextoDoPdf(f)).FirstOrDefault(Function(t) t.Contains(p_strMarca))
-            If strTexto IsNot Nothing Then Exit For
+            strPdf = Directory.GetFiles("/var/spool/cups-pdf/ANONYMOUS", "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= p_dtmInicio).
+                FirstOrDefault(Function(f) fnTextoDoPdf(f).Contains(p_strMarca))
+            If strPdf IsNot Nothing Then Exit For
         Next
-        Return strTexto
+        Return strPdf
     End Function
 
     Private Shared Function fnTextoDoPdf(p_strPdf As String) As String
