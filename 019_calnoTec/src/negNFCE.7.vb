@@ -84,7 +84,7 @@ Partial Public Class negNFCE
             ' RETORNOSEFAZ, XMLENVIO), because all parsing below is shared.
             If Configuracao.Config.IN_UtilizaWebServiceNFCE = True Then
 
-                l_xmlRetorno = XDocument.Parse(fnConetarWebService.fnInutilizarNumeracao(CStr(l_xmlServico.ToString)))
+                l_xmlRetorno = XDocument.Parse(Task.Run(Function() fnConetarWebService.fnInutilizarNumeracao(CStr(l_xmlServico.ToString))).GetAwaiter.GetResult)
 
             Else
 
@@ -369,7 +369,7 @@ Partial Public Class negNFCE
             ' whatever the model.
             If Configuracao.Config.IN_UtilizaWebServiceNFCE = True Then
 
-                l_xmlRetorno = XDocument.Parse(fnConetarWebService.fnStatusServico(CStr(l_xmlServico.ToString)))
+                l_xmlRetorno = XDocument.Parse(Task.Run(Function() fnConetarWebService.fnStatusServico(CStr(l_xmlServico.ToString))).GetAwaiter.GetResult)
 
                 If CStr(l_xmlRetorno.<RETORNO>.<SITUACAO>.Value) = "00" Then
 
