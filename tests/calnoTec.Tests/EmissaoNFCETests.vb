@@ -139,6 +139,33 @@ Public Class EmissaoNFCETests
     End Sub
 
     <Fact>
+    Public Sub Nfce_cancelada_pelo_web_service_da_nfce_chega_a_sefaz_e_cancela_o_documento()
+        Using objSefaz As Sefaz.ServidorSefaz = fnSefaz(), objServico As New WebServiceNFCE.ServidorNFCE("http://127.0.0.1:18917/")
+            objServico.Iniciar()
+            Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+            Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(objNegocio, Nothing)
+            Dim blnServico As Boolean = Config.IN_UtilizaWebServiceNFCE
+            Dim strEndereco As String = Config.IN_EnderecoWebserviceNFCE
+            Try
+                ' As frmConfiguracaoNFCE stores them: web service Sim, at the stand-in's address.
+                Config.IN_UtilizaWebServiceNFCE = True
+                Config.IN_EnderecoWebserviceNFCE = "http://127.0.0.1:18917/"
+                Assert.True(objNegocio.fnCancelarNFCESefaz(objNota, "CANCELAMENTO PELO WEB SERVICE", New Drawing.Bitmap(10, 10), False))
+            Finally
+                Config.IN_UtilizaWebServiceNFCE = blnServico
+                Config.IN_EnderecoWebserviceNFCE = strEndereco
+            End Try
+
+            Assert.Equal("4", fnValor("Select STATUS From SATBPDV_NFCE Where EMPRESA = 1 And ID = " & objNota.Id & " And NUMEROPDV = 11"))
+            Assert.Equal("2", fnValor("Select STATUS From TBDOC Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+            Assert.Equal("135", fnValor("Select STTRCANINU From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+            ' The SEFAZ stand-in got the note's cancel event.
+            Dim ns As XNamespace = "http://www.portalfiscal.inf.br/nfe"
+            Assert.Contains(objSefaz.Recebidos, Function(x) x.Name = ns + "envEvento" AndAlso x.Descendants(ns + "chNFe").Single.Value = objNota.Chavenfce)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Numeracao_inutilizada_cancela_o_documento()
         Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
                 Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
