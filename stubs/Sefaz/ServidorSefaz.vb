@@ -7,7 +7,8 @@
 ' fields of the document, and the documents it authorised are kept (by key, with their protocol) for the
 ' queries and events that follow. Each authorised NF-e is also kept as its nfeProc, <key>.xml, in the folder
 ' of authorised notes (environment variable SEFAZ_STANDIN_DIR, else <drive root of the program>/Elroro/Sefaz),
-' where the stand-ins of the portal's lookups read it.
+' where the stand-ins of the portal's lookups read it, and the cancellation of one as its procEventoNFe,
+' <key>-procEventoNFe.xml, beside it: a protocol query of that note answers 101 with it, also after a restart.
 '------------------------------------------------------------------------------
 Imports System.Net
 Imports System.IO
@@ -201,12 +202,20 @@ Public Class ServidorSefaz
                 If(strDigest Is Nothing, Nothing, New XElement(N("digVal"), strDigest)),
                 New XElement(N("cStat"), strStat), New XElement(N("xMotivo"), strMotivo)))
         If strProtocolo IsNot Nothing Then
-            Dim strPasta As String = Environment.GetEnvironmentVariable("SEFAZ_STANDIN_DIR")
-            If String.IsNullOrEmpty(strPasta) Then strPasta = Path.Combine(Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory), "Elroro", "Sefaz")
+            Dim strPasta As String = fnPastaNotas()
             Directory.CreateDirectory(strPasta)
             Call New XElement(N("nfeProc"), New XAttribute("versao", "4.00"), p_xmlNFe, xmlProtocolo).Save(Path.Combine(strPasta, strChave & ".xml"), SaveOptions.DisableFormatting)
+            ' A cancellation kept from an earlier note under the same key is no longer this note's.
+            File.Delete(Path.Combine(strPasta, strChave & "-procEventoNFe.xml"))
         End If
         Return xmlProtocolo
+    End Function
+
+    ''' <summary>The folder of authorised notes: SEFAZ_STANDIN_DIR, else &lt;drive root of the program&gt;/Elroro/Sefaz.</summary>
+    Private Function fnPastaNotas() As String
+        Dim strPasta As String = Environment.GetEnvironmentVariable("SEFAZ_STANDIN_DIR")
+        If String.IsNullOrEmpty(strPasta) Then strPasta = Path.Combine(Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory), "Elroro", "Sefaz")
+        Return strPasta
     End Function
 
     Private Function fnAutorizar(ByVal p_xmlPedido As XElement) As XElement
@@ -238,6 +247,15 @@ Public Class ServidorSefaz
 
     Private Function fnConsultarNota(ByVal p_xmlPedido As XElement) As XElement
         Dim strChave As String = fnValor(p_xmlPedido, "chNFe")
+        ' A cancelled note: 101, with the protocol of its authorisation and its cancellation (evento and retEvento).
+        Dim strCancelamento As String = Path.Combine(fnPastaNotas(), strChave & "-procEventoNFe.xml")
+        If File.Exists(strCancelamento) Then
+            Return New XElement(N("retConsSitNFe"), New XAttribute("versao", p_xmlPedido.@versao),
+                New XElement(N("tpAmb"), strTpAmb), New XElement(N("verAplic"), "SEFAZ-LOCAL"),
+                New XElement(N("cStat"), "101"), New XElement(N("xMotivo"), "Cancelamento de NF-e homologado"),
+                New XElement(N("cUF"), strChave.Substring(0, 2)), New XElement(N("chNFe"), strChave),
+                XElement.Load(Path.Combine(fnPastaNotas(), strChave & ".xml")).Element(N("protNFe")), XElement.Load(strCancelamento))
+        End If
         Dim blnExiste As Boolean = objNotas.ContainsKey(strChave)
         Return New XElement(N("retConsSitNFe"), New XAttribute("versao", p_xmlPedido.@versao),
             New XElement(N("tpAmb"), strTpAmb), New XElement(N("verAplic"), "SEFAZ-LOCAL"),
@@ -287,12 +305,16 @@ Public Class ServidorSefaz
             Else
                 strStat = "490" : strMotivo = "Rejeicao: Tipo de evento nao reconhecido"
             End If
-            xmlRetorno.Add(New XElement(N("retEvento"), New XAttribute("versao", xmlEvento.@versao),
+            Dim xmlRetEvento As New XElement(N("retEvento"), New XAttribute("versao", xmlEvento.@versao),
                 New XElement(N("infEvento"),
                     New XElement(N("tpAmb"), strTpAmb), New XElement(N("verAplic"), "SEFAZ-LOCAL"), New XElement(N("cOrgao"), fnValor(xmlInf, "cOrgao")),
                     New XElement(N("cStat"), strStat), New XElement(N("xMotivo"), strMotivo), New XElement(N("chNFe"), strChave),
                     New XElement(N("tpEvento"), strTipo), New XElement(N("nSeqEvento"), fnValor(xmlInf, "nSeqEvento")),
-                    New XElement(N("dhRegEvento"), fnAgora), If(strStat = "135", New XElement(N("nProt"), fnNovoProtocolo()), Nothing))))
+                    New XElement(N("dhRegEvento"), fnAgora), If(strStat = "135", New XElement(N("nProt"), fnNovoProtocolo()), Nothing)))
+            xmlRetorno.Add(xmlRetEvento)
+            If strStat = "135" AndAlso strTipo = "110111" Then
+                Call New XElement(N("procEventoNFe"), New XAttribute("versao", xmlEvento.@versao), xmlEvento, xmlRetEvento).Save(Path.Combine(fnPastaNotas(), strChave & "-procEventoNFe.xml"), SaveOptions.DisableFormatting)
+            End If
         Next
         Return xmlRetorno
     End Function

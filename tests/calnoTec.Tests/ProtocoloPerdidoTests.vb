@@ -3,7 +3,9 @@ Imports BancoDados
 ''' <summary>
 ''' An NFC-e authorised by the SEFAZ stand-in whose answer never reached the program: its document's NF-e record is
 ''' as the first attempt left it (no key, no protocol), and 001 (negDanfe.fnConsultaProtocoloNCFe, as the DANFE of a
-''' note without protocol reaches it) checks the service, queries the note by its key and stores the protocol.
+''' note without protocol reaches it) checks the service, queries the note by its key and stores the protocol. And an
+''' NFC-e cancelled at the SEFAZ stand-in that the program still holds as issued: 019's protocol query
+''' (negNFCE.fnConsultaProtocoloNCFe, as frmConsultaNFCE's search calls it) gets 101 with the cancellation and cancels it.
 ''' </summary>
 Partial Public Class EmissaoNFCETests
 
@@ -21,6 +23,32 @@ Partial Public Class EmissaoNFCETests
             Assert.Equal(objNota.Chavenfce, fnValor("Select NUMNFE From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
             Assert.Equal(strProtocolo, fnValor("Select NUMPROOK From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
             Assert.Equal("12", fnValor("Select STTRNFE From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Nfce_cancelada_na_sefaz_e_nao_no_programa_cancelada_pela_consulta_do_protocolo()
+        Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
+            Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+            Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(objNegocio, Nothing)
+            Dim strFiltro As String = " Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc
+            Dim strDocumento As String = fnValor("Select STATUS From TBDOC" & strFiltro)
+            ' Cancelled at SEFAZ by the program's cancel, then its rows put back as issued.
+            Assert.True(objNegocio.fnCancelarNFCESefaz(objNota, "CANCELAMENTO DE TESTE DA NOTA", New Drawing.Bitmap(10, 10), False))
+            Dim strEvento As String = fnValor("Select NPROCANINU From TBDOCNE" & strFiltro)
+            For Each strComando In {"Update TBDOC Set STATUS = '" & strDocumento & "'" & strFiltro, "Update TBDOCNE Set STTRNFE = 12" & strFiltro,
+                                    "Update SATBPDV_NFCE Set STATUS = 3 Where EMPRESA = 1 And NUMEROPDV = 11 And ID = " & objNota.Id}
+                Call New Dados().sbExecutaComando(strComando, False)
+            Next
+
+            Dim xmlRetorno As XDocument = objNegocio.fnConsultaProtocoloNCFe(objNegocio.fnConsultaExtendido(1, objNota.Id, 11), Configuracao.Config.IN_AmbienteNFCE)
+
+            Assert.Equal("15", xmlRetorno.<RETORNO>.<SITUACAO>.Value)
+            Assert.Equal("4", fnValor("Select STATUS From SATBPDV_NFCE Where EMPRESA = 1 And NUMEROPDV = 11 And ID = " & objNota.Id))
+            Assert.Equal("2", fnValor("Select STATUS From TBDOC" & strFiltro))
+            Assert.Equal("15", fnValor("Select STTRNFE From TBDOCNE" & strFiltro))
+            ' The protocol of the cancellation, read from the event the query answered with.
+            Assert.Equal(strEvento, fnValor("Select NUMPROOK From TBDOCNE" & strFiltro))
         End Using
     End Sub
 
