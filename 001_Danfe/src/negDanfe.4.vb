@@ -162,20 +162,20 @@ Partial Public Class negDanfe
                                 If CodRet.Trim = "101" Then
                                     'NOTA CANCELADA
                                     Try
-                                        N1 = docRetorno1.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}procEventoNFe").Element("{http://www.portalfiscal.inf.br/nfe}evento").Element("{http://www.portalfiscal.inf.br/nfe}detEvento").Element("{http://www.portalfiscal.inf.br/nfe}nProt").Value.Trim
+                                        N1 = docRetorno1.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}procEventoNFe").Element("{http://www.portalfiscal.inf.br/nfe}evento").Element("{http://www.portalfiscal.inf.br/nfe}infEvento").Element("{http://www.portalfiscal.inf.br/nfe}detEvento").Element("{http://www.portalfiscal.inf.br/nfe}nProt").Value.Trim
                                     Catch ex As Exception
 
                                     End Try
 
                                     Try
-                                        TxtRet = docRetorno1.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}procEventoNFe").Element("{http://www.portalfiscal.inf.br/nfe}evento").Element("{http://www.portalfiscal.inf.br/nfe}detEvento").Element("{http://www.portalfiscal.inf.br/nfe}xJust").Value.Trim
+                                        TxtRet = docRetorno1.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}procEventoNFe").Element("{http://www.portalfiscal.inf.br/nfe}evento").Element("{http://www.portalfiscal.inf.br/nfe}infEvento").Element("{http://www.portalfiscal.inf.br/nfe}detEvento").Element("{http://www.portalfiscal.inf.br/nfe}xJust").Value.Trim
                                     Catch ex As Exception
 
                                     End Try
 
                                     Try
-                                        DataNfe = CDate(docRetorno1.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}procEventoNFe").Element("{http://www.portalfiscal.inf.br/nfe}evento").Element("{http://www.portalfiscal.inf.br/nfe}detEvento").Element("{http://www.portalfiscal.inf.br/nfe}dhEvento").Value.Replace("T", " ")).ToString("yyyyMMdd")
-                                        HoraNfe = CDate(docRetorno1.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}procEventoNFe").Element("{http://www.portalfiscal.inf.br/nfe}evento").Element("{http://www.portalfiscal.inf.br/nfe}detEvento").Element("{http://www.portalfiscal.inf.br/nfe}dhEvento").Value.Replace("T", " ")).ToString("HH:mm:ss")
+                                        DataNfe = CDate(docRetorno1.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}procEventoNFe").Element("{http://www.portalfiscal.inf.br/nfe}evento").Element("{http://www.portalfiscal.inf.br/nfe}infEvento").Element("{http://www.portalfiscal.inf.br/nfe}dhEvento").Value.Replace("T", " ")).ToString("yyyyMMdd")
+                                        HoraNfe = CDate(docRetorno1.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}procEventoNFe").Element("{http://www.portalfiscal.inf.br/nfe}evento").Element("{http://www.portalfiscal.inf.br/nfe}infEvento").Element("{http://www.portalfiscal.inf.br/nfe}dhEvento").Value.Replace("T", " ")).ToString("HH:mm:ss")
 
                                     Catch ex As Exception
 
