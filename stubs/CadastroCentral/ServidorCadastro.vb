@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Net
-Imports System.Text
-Imports System.Threading
-
 ''' <summary>
 ''' Stand-in for the product's central register service (WebServiceCadastro.asmx at the setting ServidorCentral),
 ''' which 006 calls when IN_CadastroRemoto is "SIM". A SOAP 1.1 server with the two operations the client
@@ -14,11 +9,10 @@ Imports System.Threading
 ''' with SITUACAO 00, 23 (not found) or 99 (error), as the program's own services do.
 ''' </summary>
 Public Class ServidorCadastro
-    Private Const NS_SOAP As String = "http://schemas.xmlsoap.org/soap/envelope/"
+    Inherits ServidorSoap
+
     Private Const NS_SERVICO As String = "http://tempuri.org/"
 
-    Private objListener As HttpListener
-    Private thrAtende As Thread
     ' CPF/CNPJ (digits) -> the client's Cliente, CAD and ClienteCB documents, as last sent
     Private objClientes As New Dictionary(Of String, XElement())
     ' CPF/CNPJ (digits) -> the supplier's TBFOR document, as last sent
@@ -26,50 +20,10 @@ Public Class ServidorCadastro
 
     ''' <param name="p_strEndereco">Prefix to listen on, e.g. "http://127.0.0.1:18916/".</param>
     Public Sub New(p_strEndereco As String)
-        objListener = New HttpListener
-        objListener.Prefixes.Add(p_strEndereco)
+        MyBase.New(p_strEndereco)
     End Sub
 
-    Public Sub Iniciar()
-        objListener.Start()
-        thrAtende = New Thread(AddressOf sbAtende)
-        thrAtende.IsBackground = True
-        thrAtende.Start()
-    End Sub
-
-    Public Sub Parar()
-        objListener.Close()
-    End Sub
-
-    Private Sub sbAtende()
-        Do While objListener.IsListening
-            Dim objContexto As HttpListenerContext
-            Try
-                objContexto = objListener.GetContext()
-            Catch ex As Exception
-                Exit Do
-            End Try
-            Dim strEntrada As String
-            Using objLeitor As New StreamReader(objContexto.Request.InputStream, Encoding.UTF8)
-                strEntrada = objLeitor.ReadToEnd()
-            End Using
-            Dim strResposta As String
-            Try
-                strResposta = fnResponde(strEntrada)
-            Catch ex As Exception
-                strResposta = fnEnvelope(New XElement(XName.Get("Fault", NS_SOAP), New XElement("faultcode", "soap:Client"), New XElement("faultstring", ex.Message)))
-                objContexto.Response.StatusCode = 500
-            End Try
-            Dim bytResposta() As Byte = Encoding.UTF8.GetBytes(strResposta)
-            objContexto.Response.KeepAlive = False
-            objContexto.Response.ContentType = "text/xml; charset=utf-8"
-            objContexto.Response.ContentLength64 = bytResposta.Length
-            objContexto.Response.OutputStream.Write(bytResposta, 0, bytResposta.Length)
-            objContexto.Response.Close()
-        Loop
-    End Sub
-
-    Private Function fnResponde(p_strEntrada As String) As String
+    Protected Overrides Function fnResponde(p_strEntrada As String) As String
         Dim xmlChamada As XElement = XDocument.Parse(p_strEntrada).Root.Element(XName.Get("Body", NS_SOAP)).Elements().First()
         Dim fnParametro As Func(Of String, String) = Function(strNome) xmlChamada.Elements.Where(Function(x) x.Name.LocalName = strNome).Select(Function(x) x.Value).FirstOrDefault
         Dim xmlRetorno As XElement
@@ -155,11 +109,5 @@ Public Class ServidorCadastro
         Catch ex As Exception
             Return fnRetorno("99", Nothing, ex.Message)
         End Try
-    End Function
-
-    Private Function fnEnvelope(p_xmlConteudo As XElement) As String
-        Dim xmlEnvelope As New XElement(XName.Get("Envelope", NS_SOAP), New XAttribute(XNamespace.Xmlns + "soap", NS_SOAP),
-                                        New XElement(XName.Get("Body", NS_SOAP), p_xmlConteudo))
-        Return "<?xml version=""1.0"" encoding=""utf-8""?>" & xmlEnvelope.ToString(SaveOptions.DisableFormatting)
     End Function
 End Class

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Net
-Imports System.Text
-Imports System.Threading
 Imports Configuracao
 
 ''' <summary>
@@ -13,63 +9,14 @@ Imports Configuracao
 ''' the SEFAZ at 004's addresses (stubs/Sefaz here). An error of the engine is answered as a SOAP fault.
 ''' </summary>
 Public Class ServidorNFCE
-    Implements IDisposable
-
-    Private Const NS_SOAP As String = "http://schemas.xmlsoap.org/soap/envelope/"
-
-    Private objListener As HttpListener
-    Private thrAtende As Thread
+    Inherits ServidorSoap
 
     ''' <param name="p_strEndereco">Prefix to listen on, e.g. "http://127.0.0.1:18917/".</param>
     Public Sub New(p_strEndereco As String)
-        objListener = New HttpListener
-        objListener.Prefixes.Add(p_strEndereco)
+        MyBase.New(p_strEndereco)
     End Sub
 
-    Public Sub Iniciar()
-        objListener.Start()
-        thrAtende = New Thread(AddressOf sbAtende)
-        thrAtende.IsBackground = True
-        thrAtende.Start()
-    End Sub
-
-    Public Sub Parar()
-        objListener.Close()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Parar()
-    End Sub
-
-    Private Sub sbAtende()
-        Do While objListener.IsListening
-            Dim objContexto As HttpListenerContext
-            Try
-                objContexto = objListener.GetContext()
-            Catch ex As Exception
-                Exit Do
-            End Try
-            Dim strEntrada As String
-            Using objLeitor As New StreamReader(objContexto.Request.InputStream, Encoding.UTF8)
-                strEntrada = objLeitor.ReadToEnd()
-            End Using
-            Dim strResposta As String
-            Try
-                strResposta = fnResponde(strEntrada)
-            Catch ex As Exception
-                strResposta = fnEnvelope(New XElement(XName.Get("Fault", NS_SOAP), New XElement("faultcode", "soap:Server"), New XElement("faultstring", ex.Message)))
-                objContexto.Response.StatusCode = 500
-            End Try
-            Dim bytResposta() As Byte = Encoding.UTF8.GetBytes(strResposta)
-            objContexto.Response.KeepAlive = False
-            objContexto.Response.ContentType = "text/xml; charset=utf-8"
-            objContexto.Response.ContentLength64 = bytResposta.Length
-            objContexto.Response.OutputStream.Write(bytResposta, 0, bytResposta.Length)
-            objContexto.Response.Close()
-        Loop
-    End Sub
-
-    Private Function fnResponde(p_strEntrada As String) As String
+    Protected Overrides Function fnResponde(p_strEntrada As String) As String
         Dim xmlChamada As XElement = XDocument.Parse(p_strEntrada).Root.Element(XName.Get("Body", NS_SOAP)).Elements().First()
         Dim xmlEntrada As XDocument = XDocument.Parse(xmlChamada.Elements.First(Function(x) x.Name.LocalName = "p_strEntrada").Value)
         Dim strOperador As String = xmlEntrada.<ENTRADA>.<AUXILIAR>.<REG>.<OPERADOR>.Value
@@ -90,11 +37,5 @@ Public Class ServidorNFCE
         Dim nsServico As XNamespace = xmlChamada.Name.Namespace
         Return fnEnvelope(New XElement(nsServico + (xmlChamada.Name.LocalName & "Response"),
                                        New XElement(nsServico + (xmlChamada.Name.LocalName & "Result"), xmlRetorno.ToString)))
-    End Function
-
-    Private Function fnEnvelope(p_xmlConteudo As XElement) As String
-        Dim xmlEnvelope As New XElement(XName.Get("Envelope", NS_SOAP), New XAttribute(XNamespace.Xmlns + "soap", NS_SOAP),
-                                        New XElement(XName.Get("Body", NS_SOAP), p_xmlConteudo))
-        Return "<?xml version=""1.0"" encoding=""utf-8""?>" & xmlEnvelope.ToString(SaveOptions.DisableFormatting)
     End Function
 End Class
