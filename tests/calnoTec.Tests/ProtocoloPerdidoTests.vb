@@ -5,7 +5,8 @@ Imports BancoDados
 ''' as the first attempt left it (no key, no protocol), and 001 (negDanfe.fnConsultaProtocoloNCFe, as the DANFE of a
 ''' note without protocol reaches it) checks the service, queries the note by its key and stores the protocol. And an
 ''' NFC-e cancelled at the SEFAZ stand-in that the program still holds as issued: 019's protocol query
-''' (negNFCE.fnConsultaProtocoloNCFe, as frmConsultaNFCE's search calls it) gets 101 with the cancellation and cancels it.
+''' (negNFCE.fnConsultaProtocoloNCFe, as frmConsultaNFCE's search calls it) gets 101 with the cancellation and cancels it,
+''' and 001's query keeps the protocol and reason that the cancel event carries.
 ''' </summary>
 Partial Public Class EmissaoNFCETests
 
@@ -26,20 +27,29 @@ Partial Public Class EmissaoNFCETests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' An NFC-e issued and cancelled at the SEFAZ stand-in by the program's cancel, its rows then put back as issued: a
+    ''' note cancelled at SEFAZ that the program still holds as issued.
+    ''' </summary>
+    Private Shared Function fnCanceladaSoNaSefaz(ByVal p_objNegocio As calnoTec.negNFCE) As calnoTec.basNFCEExtendida
+        Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(p_objNegocio, Nothing)
+        Dim strFiltro As String = " Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc
+        Dim strDocumento As String = fnValor("Select STATUS From TBDOC" & strFiltro)
+        Assert.True(p_objNegocio.fnCancelarNFCESefaz(objNota, "CANCELAMENTO DE TESTE DA NOTA", New Drawing.Bitmap(10, 10), False))
+        For Each strComando In {"Update TBDOC Set STATUS = '" & strDocumento & "'" & strFiltro, "Update TBDOCNE Set STTRNFE = 12" & strFiltro,
+                                "Update SATBPDV_NFCE Set STATUS = 3 Where EMPRESA = 1 And NUMEROPDV = 11 And ID = " & objNota.Id}
+            Call New Dados().sbExecutaComando(strComando, False)
+        Next
+        Return objNota
+    End Function
+
     <Fact>
     Public Sub Nfce_cancelada_na_sefaz_e_nao_no_programa_cancelada_pela_consulta_do_protocolo()
         Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
             Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
-            Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(objNegocio, Nothing)
+            Dim objNota As calnoTec.basNFCEExtendida = fnCanceladaSoNaSefaz(objNegocio)
             Dim strFiltro As String = " Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc
-            Dim strDocumento As String = fnValor("Select STATUS From TBDOC" & strFiltro)
-            ' Cancelled at SEFAZ by the program's cancel, then its rows put back as issued.
-            Assert.True(objNegocio.fnCancelarNFCESefaz(objNota, "CANCELAMENTO DE TESTE DA NOTA", New Drawing.Bitmap(10, 10), False))
             Dim strEvento As String = fnValor("Select NPROCANINU From TBDOCNE" & strFiltro)
-            For Each strComando In {"Update TBDOC Set STATUS = '" & strDocumento & "'" & strFiltro, "Update TBDOCNE Set STTRNFE = 12" & strFiltro,
-                                    "Update SATBPDV_NFCE Set STATUS = 3 Where EMPRESA = 1 And NUMEROPDV = 11 And ID = " & objNota.Id}
-                Call New Dados().sbExecutaComando(strComando, False)
-            Next
 
             Dim xmlRetorno As XDocument = objNegocio.fnConsultaProtocoloNCFe(objNegocio.fnConsultaExtendido(1, objNota.Id, 11), Configuracao.Config.IN_AmbienteNFCE)
 
@@ -49,6 +59,24 @@ Partial Public Class EmissaoNFCETests
             Assert.Equal("15", fnValor("Select STTRNFE From TBDOCNE" & strFiltro))
             ' The protocol of the cancellation, read from the event the query answered with.
             Assert.Equal(strEvento, fnValor("Select NUMPROOK From TBDOCNE" & strFiltro))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Nfce_cancelada_na_sefaz_e_nao_no_programa_guardada_pelo_danfe_com_o_evento()
+        Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
+            Dim objNota As calnoTec.basNFCEExtendida = fnCanceladaSoNaSefaz(New calnoTec.negNFCE(1, "TESTE"))
+            Dim strFiltro As String = " Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc
+            Dim strProtocolo As String = fnValor("Select NUMPROOK From TBDOCNE" & strFiltro)
+            Call New Dados().sbExecutaComando("Update TBDOCNE Set NUMPROOK = ''" & strFiltro, False)
+
+            Dim xmlRetorno As XDocument = New Danfe.negDanfe(1, "TESTE").fnConsultaProtocoloNCFe(New sa_log_Documento.negDocumento(1, "TESTE").fnConsultaDocumentoCompleto(1, objNota.Seqdoc))
+
+            Assert.Equal("15", xmlRetorno.<RETORNO>.<SITUACAO>.Value)
+            Assert.Equal("15", fnValor("Select STTRNFE From TBDOCNE" & strFiltro))
+            ' The protocol and the reason the cancel event carries.
+            Assert.Equal(strProtocolo, fnValor("Select NUMPROOK From TBDOCNE" & strFiltro))
+            Assert.Equal("CANCELAMENTO DE TESTE DA NOTA", fnValor("Select MSGERRO From TBDOCNE" & strFiltro))
         End Using
     End Sub
 
