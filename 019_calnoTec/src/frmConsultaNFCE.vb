@@ -637,6 +637,7 @@ Public Class frmConsultaNFCE
 
                     Try
                         Dim objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
+                        objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
                         objNegFin.sbCancelarFinanceiro(objDocAux)
                         objNegFin.Dispose()
                     Catch ex As Exception
@@ -665,6 +666,7 @@ Public Class frmConsultaNFCE
 
                     Try
                         Dim objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
+                        objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
                         objNegFin.sbCancelarFinanceiro(objDocAux)
                         objNegFin.Dispose()
                     Catch ex As Exception
@@ -702,6 +704,7 @@ Public Class frmConsultaNFCE
 
                     Try
                         Dim objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
+                        objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
                         objNegFin.sbCancelarFinanceiro(objDocAux)
                         objNegFin.Dispose()
                     Catch ex As Exception
