@@ -170,7 +170,11 @@ Public Class DanfeNFe
             End If
 
             Dim prtDanfeNFe As New negDanfe(p_strEmpresa, p_strUsuario)
-            prtDanfeNFe.sbGerarPDF(Document, p_strCaminhoPDF, imagem, 0)
+            Try
+                prtDanfeNFe.sbGerarPDF(Document, p_strCaminhoPDF, imagem, 0)
+            Finally
+                If imagem IsNot Nothing Then imagem.Dispose()
+            End Try
 
         Catch ex As Exception
             ' On failure DADOS is left empty, so callers should not read a path from it.
