@@ -21,7 +21,7 @@ Public Class DanfeNFe
         Catch ex As Exception
             fnTelaDanfe = "<RETORNO>"
             fnTelaDanfe &= "<SITUACAO>99</SITUACAO>"
-            fnTelaDanfe &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnTelaDanfe &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             fnTelaDanfe &= "</RETORNO>"
 
         End Try
@@ -41,7 +41,7 @@ Public Class DanfeNFe
         Catch ex As Exception
             fnTelaDanfeSeq = "<RETORNO>"
             fnTelaDanfeSeq &= "<SITUACAO>99</SITUACAO>"
-            fnTelaDanfeSeq &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnTelaDanfeSeq &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             fnTelaDanfeSeq &= "</RETORNO>"
 
         End Try
@@ -76,7 +76,7 @@ Public Class DanfeNFe
         Catch ex As Exception
             fnTelaDanfeFSDA = "<RETORNO>"
             fnTelaDanfeFSDA &= "<SITUACAO>99</SITUACAO>"
-            fnTelaDanfeFSDA &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnTelaDanfeFSDA &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             fnTelaDanfeFSDA &= "</RETORNO>"
 
         End Try
@@ -97,7 +97,7 @@ Public Class DanfeNFe
         Catch ex As Exception
             fnTelaDanfeData = "<RETORNO>"
             fnTelaDanfeData &= "<SITUACAO>99</SITUACAO>"
-            fnTelaDanfeData &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnTelaDanfeData &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             fnTelaDanfeData &= "</RETORNO>"
 
         End Try
@@ -136,7 +136,7 @@ Public Class DanfeNFe
         Catch ex As Exception
             fnCancelamento = "<RETORNO>"
             fnCancelamento &= "<SITUACAO>99</SITUACAO>"
-            fnCancelamento &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnCancelamento &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             fnCancelamento &= "</RETORNO>"
 
         End Try

@@ -21,7 +21,7 @@ Public Class Email
             fnEnviarEmail &= "<SITUACAO>99</SITUACAO>"
             ' Error replies here carry STATUS 99 as well as SITUACAO.
             fnEnviarEmail &= "<STATUS>99</STATUS>"
-            fnEnviarEmail &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnEnviarEmail &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             fnEnviarEmail &= "</RETORNO>"
 
         Catch ex As Exception
@@ -34,7 +34,7 @@ Public Class Email
             fnEnviarEmail = "<RETORNO>"
             fnEnviarEmail &= "<SITUACAO>99</SITUACAO>"
             fnEnviarEmail &= "<STATUS>99</STATUS>"
-            fnEnviarEmail &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnEnviarEmail &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             fnEnviarEmail &= "</RETORNO>"
 
         End Try
