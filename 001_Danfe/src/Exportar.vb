@@ -15,7 +15,7 @@ Public Class Exportar
         Catch ex As Exception
             g = "<RETORNO>"
             g &= "<SITUACAO>99</SITUACAO>"
-            g &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            g &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             g &= "</RETORNO>"
 
         End Try

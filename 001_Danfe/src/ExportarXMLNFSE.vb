@@ -13,7 +13,7 @@ Public Class ExportarXMLNFSE
         Catch ex As Exception
             fnTelaDanfeXmlNfse = "<RETORNO>"
             fnTelaDanfeXmlNfse &= "<SITUACAO>99</SITUACAO>"
-            fnTelaDanfeXmlNfse &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnTelaDanfeXmlNfse &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             fnTelaDanfeXmlNfse &= "</RETORNO>"
 
         End Try

@@ -13,7 +13,7 @@ Public Class ImportarXMLBanco
         Catch ex As Exception
             frmTelaImportaXmlBanco = "<RETORNO>"
             frmTelaImportaXmlBanco &= "<SITUACAO>99</SITUACAO>"
-            frmTelaImportaXmlBanco &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            frmTelaImportaXmlBanco &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             frmTelaImportaXmlBanco &= "</RETORNO>"
 
         End Try

@@ -24,7 +24,7 @@ Public Class Imprimir
         Catch ex As Exception
             ImprimirDANFE_NFSE = "<RETORNO>"
             ImprimirDANFE_NFSE &= "<SITUACAO>99</SITUACAO>"
-            ImprimirDANFE_NFSE &= "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            ImprimirDANFE_NFSE &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             ImprimirDANFE_NFSE &= "</RETORNO>"
         End Try
     End Function
@@ -111,7 +111,7 @@ Public Class Imprimir
             Dim _strRetorno As String
             _strRetorno = "<RETORNO>"
             _strRetorno += "<SITUACAO>99</SITUACAO>"
-            _strRetorno += "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            _strRetorno += "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             _strRetorno += "</RETORNO>"
 
             Return _strRetorno
@@ -190,7 +190,7 @@ Public Class Imprimir
             Dim _strRetorno As String
             _strRetorno = "<RETORNO>"
             _strRetorno += "<SITUACAO>99</SITUACAO>"
-            _strRetorno += "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            _strRetorno += "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             _strRetorno += "</RETORNO>"
 
             Return _strRetorno
@@ -269,7 +269,7 @@ Public Class Imprimir
             Dim _strRetorno As String
             _strRetorno = "<RETORNO>"
             _strRetorno += "<SITUACAO>99</SITUACAO>"
-            _strRetorno += "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            _strRetorno += "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             _strRetorno += "</RETORNO>"
 
             Return _strRetorno

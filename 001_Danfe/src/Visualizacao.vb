@@ -20,7 +20,7 @@ Public Class Visualizacao
         Catch ex As Exception
             fnVisualizar = "<RETORNO>"
             fnVisualizar += "<SITUACAO>99</SITUACAO>"
-            fnVisualizar += "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnVisualizar += "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
             fnVisualizar += "</RETORNO>"
         End Try
 
