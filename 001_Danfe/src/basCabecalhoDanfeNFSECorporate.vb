@@ -145,7 +145,7 @@ Public Class basCabecalhoDanfeNFSECorporate
             strstrBaseCalculo = p_xmlEntrada.Elements("Cabecalho").Elements("strBaseCalculo").Value
             strstrValorTotalServicos = p_xmlEntrada.Elements("Cabecalho").Elements("strValorTotalServicos").Value
             strstrMunicipio = p_xmlEntrada.Elements("Cabecalho").Elements("strMunicipio").Value
-            strMunicipioDestinatario = p_xmlEntrada.Elements("Cabecalho").Elements("strMunicipio").Value
+            strMunicipioDestinatarioo = p_xmlEntrada.Elements("Cabecalho").Elements("strMunicipio").Value
             strstrCSLL = p_xmlEntrada.Elements("Cabecalho").Elements("strCSLL").Value
             strstrIR = p_xmlEntrada.Elements("Cabecalho").Elements("strIR").Value
             strstrCofins = p_xmlEntrada.Elements("Cabecalho").Elements("strCofins").Value
@@ -201,7 +201,6 @@ Public Class basCabecalhoDanfeNFSECorporate
             xmlSaida.Elements("Cabecalho").First.Add(New XElement("strBaseCalculo", strstrBaseCalculo))
             xmlSaida.Elements("Cabecalho").First.Add(New XElement("strValorTotalServicos", strstrValorTotalServicos))
             xmlSaida.Elements("Cabecalho").First.Add(New XElement("strMunicipio", strstrMunicipio))
-            xmlSaida.Elements("Cabecalho").First.Add(New XElement("strMunicipio", strMunicipioDestinatario))
             xmlSaida.Elements("Cabecalho").First.Add(New XElement("strCSLL", strstrCSLL))
             xmlSaida.Elements("Cabecalho").First.Add(New XElement("strIR", strstrIR))
             xmlSaida.Elements("Cabecalho").First.Add(New XElement("strCofins", strstrCofins))
