@@ -94,7 +94,12 @@ Public Class basDanfePesq
             intCodigoParticipante = CInt(Globais.fnToDbl(p_xmlEntrada.Elements("DanfePesq").Elements("CodigoParticipante").Value))
             strNomeParticipante = p_xmlEntrada.Elements("DanfePesq").Elements("NomeParticipante").Value
             strDataEmissao = p_xmlEntrada.Elements("DanfePesq").Elements("DataEmissao").Value
-            xmlXmlNfe = New Xml.Linq.XDocument(p_xmlEntrada.Elements("DanfePesq").Elements("XmlNfe"))
+            Dim strXmlNfe As String = p_xmlEntrada.Elements("DanfePesq").Elements("XmlNfe").Value
+            If String.IsNullOrWhiteSpace(strXmlNfe) Then
+                xmlXmlNfe = New Xml.Linq.XDocument
+            Else
+                xmlXmlNfe = Xml.Linq.XDocument.Parse(strXmlNfe)
+            End If
             strStatusDoc = p_xmlEntrada.Elements("DanfePesq").Elements("StatusDoc").Value
             strNFEmiss = p_xmlEntrada.Elements("DanfePesq").Elements("NFEmiss").Value
         Catch excecao As Exception
