@@ -61,12 +61,14 @@ Public Class basXmlServico
             numeroNota = p_xmlEntrada.Elements("XmlServico").Elements("Numero").Value
             chave = p_xmlEntrada.Elements("XmlServico").Elements("Chave").Value
             data = p_xmlEntrada.Elements("XmlServico").Elements("Data").Value
-            ' The text is converted implicitly, so a non-numeric CodCliente or Valor throws
-            ' InvalidCastException.
+            ' The text is converted implicitly, so a non-numeric CodCliente throws
+            ' InvalidCastException. Valor is read as invariant text, so a non-numeric Valor throws
+            ' FormatException.
             codCliente = p_xmlEntrada.Elements("XmlServico").Elements("CodCliente").Value
             nomeCliente = p_xmlEntrada.Elements("XmlServico").Elements("NomeCliente").Value
-            valor = p_xmlEntrada.Elements("XmlServico").Elements("Valor").Value
-            XmlNfse = new XDocument(p_xmlEntrada.Elements("XmlServico").Elements("XmlNfe"))
+            valor = Convert.ToDouble(p_xmlEntrada.Elements("XmlServico").Elements("Valor").Value, System.Globalization.CultureInfo.InvariantCulture)
+            Dim textoNfe As String = p_xmlEntrada.Elements("XmlServico").Elements("XmlNfe").Value
+            XmlNfse = If(String.IsNullOrEmpty(textoNfe), New XDocument, XDocument.Parse(textoNfe))
         Catch ex As Exception
             Throw ex
         End Try
