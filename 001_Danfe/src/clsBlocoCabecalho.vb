@@ -195,7 +195,7 @@ Friend Class clsBlocoCabecalho : Inherits absBlocoDanfe
             objSaidaBloco.sbAdicionaValorAColuna("CNPJEMISSOR", objCampos.Valor("strCNPJEmissor"))
 
             'CODIGO DE BARRA
-            objSaidaBloco.sbAdicionaCodigoDeBarra(Impressao.basCodigoDeBarra.enmTipoCodigo.CODE128B, objCampos.Valor("strChaveDeAcesso"), 7, 85, 114, PosicaoY + 4, False)
+            objSaidaBloco.sbAdicionaCodigoDeBarra(Impressao.basCodigoDeBarra.enmTipoCodigo.CODE128C, objCampos.Valor("strChaveDeAcesso"), 7, 85, 114, PosicaoY + 4, False)
 
         Catch ex As Exception
             Throw ex
