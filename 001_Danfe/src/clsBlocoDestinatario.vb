@@ -289,7 +289,13 @@ Friend Class clsBlocoDestinatario
             End If
 
             'Verificar a diferença em dias entre as datas
-            If DateDiff(DateInterval.Day, dtEmissao, dtEntSai) <= 30 Then
+            If dtEntSai = Nothing Then
+
+                ' No exit date tag: the date and time are left blank.
+                objCampos.Valor("strDataEntSaiDestinatario") = ""
+                objCampos.Valor("strHoraEntSaiiDestinatario") = ""
+
+            ElseIf DateDiff(DateInterval.Day, dtEmissao, dtEntSai) <= 30 Then
 
                 ' DateDiff counts day boundaries crossed, not full 24-hour spans. An exit up
                 ' to 30 days after emission, or any exit before it, is printed as given.
