@@ -188,14 +188,14 @@ Friend Class clsBlocoFaturaSimples
                         Dim dblDiasPer As Integer
 
                         ' dEmi is tried before dhEmi. Whichever is found is compared with the
-                        ' first dup's dVenc. If neither exists, the gap is 0.
-                        If p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("ide").Elements("dEmi").Value IsNot Nothing Then
+                        ' first dup's dVenc. If neither exists, or dVenc is missing, the gap is 0.
+                        If p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("ide").Elements("dEmi").Value IsNot Nothing AndAlso p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("cobr").Elements("dup").First.Elements("dVenc").Value IsNot Nothing Then
                             dtPer = fnConverterData(CDate(p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("ide").Elements("dEmi").Value))
                             dtHoje = fnConverterData(CDate(p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("cobr").Elements("dup").First.Elements("dVenc").Value))
                             ' This is the number of days from emission to the first due date. For
                             ' example, emitted on 01/03 and due on 31/03 gives 30.
                             dblDiasPer = DateDiff(DateInterval.Day, fnConverterData(dtPer), fnConverterData(dtHoje))
-                        ElseIf p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("ide").Elements("dhEmi").Value IsNot Nothing Then
+                        ElseIf p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("ide").Elements("dhEmi").Value IsNot Nothing AndAlso p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("cobr").Elements("dup").First.Elements("dVenc").Value IsNot Nothing Then
                             dtPer = fnConverterData(CDate(p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("ide").Elements("dhEmi").Value))
                             dtHoje = fnConverterData(CDate(p_xmlEntrada.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("cobr").Elements("dup").First.Elements("dVenc").Value))
                             dblDiasPer = DateDiff(DateInterval.Day, fnConverterData(dtPer), fnConverterData(dtHoje))

@@ -79,4 +79,26 @@ Public Class DanfeNFeTests
         Assert.Contains("42,50", strTexto)
     End Sub
 
+    ''' <summary>Uma venda à vista sem data de saída e com a duplicata sem vencimento, as duas tags opcionais.</summary>
+    <Fact>
+    Public Sub DanfeAVistaSemSaidaNemVencimento()
+        Dim xmlNFe As XElement = fnNFe()
+        Dim xmlInf As XElement = xmlNFe.Element(NS + "infNFe")
+        xmlInf.Element(NS + "ide").Element(NS + "dhSaiEnt").Remove()
+        xmlInf.Element(NS + "transp").AddAfterSelf(New XElement(NS + "cobr", New XElement(NS + "dup", New XElement(NS + "nDup", "001"), New XElement(NS + "vDup", "42.50"))))
+        xmlInf.Element(NS + "pag").Element(NS + "detPag").AddFirst(New XElement(NS + "indPag", "0"))
+
+        Dim strTexto As String = fnTextoDoDanfe(xmlNFe)
+        Assert.Contains("DESTINATARIO DANFE LTDA", strTexto)
+        Assert.DoesNotContain("01/01/0001", strTexto)
+    End Sub
+
+    ''' <summary>O texto do DANFE em PDF que DanfeNFe gera da nota p_xmlNFe com o protocolo.</summary>
+    Private Shared Function fnTextoDoDanfe(p_xmlNFe As XElement) As String
+        Dim strPdf As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".pdf")
+        Dim strRetorno As String = New DanfeNFe().fnGerarPDF("1", "TESTE", New XElement(NS + "nfeProc", New XAttribute("versao", "4.00"), p_xmlNFe, fnProtocolo()).ToString, "", strPdf)
+        Assert.Contains("<SITUACAO>00</SITUACAO>", strRetorno)
+        Return DanfeTests.fnTextoDoPdf(strPdf)
+    End Function
+
 End Class
