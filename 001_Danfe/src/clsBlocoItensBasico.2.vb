@@ -371,8 +371,8 @@ Partial Friend Class clsBlocoItensBasico
                                     Me.objDados.Valor("strValorBaseICMSItem").Add("0,00")
                                 End If
 
-                                If p_xmlEntrada.Elements("Itens").Elements("det")(intI).Elements("imposto").Elements("ICMS").Elements("ICMSST").Elements("vICMSSTRet").Value IsNot Nothing Then
-                                    Me.objDados.Valor("strAliquotaICMSItem").Add(Globais.fnFormataValorMonetario(p_xmlEntrada.Elements("Itens").Elements("det")(intI).Elements("imposto").Elements("ICMS").Elements("ICMSST").Elements("vICMSSTRet").Value.Trim, False, False))
+                                If p_xmlEntrada.Elements("Itens").Elements("det")(intI).Elements("imposto").Elements("ICMS").Elements("ICMSST").Elements("pST").Value IsNot Nothing Then
+                                    Me.objDados.Valor("strAliquotaICMSItem").Add(Globais.fnFormataValorMonetario(p_xmlEntrada.Elements("Itens").Elements("det")(intI).Elements("imposto").Elements("ICMS").Elements("ICMSST").Elements("pST").Value.Trim, False, False))
                                 Else
                                     Me.objDados.Valor("strAliquotaICMSItem").Add("0,00")
                                 End If
@@ -599,7 +599,7 @@ Partial Friend Class clsBlocoItensBasico
                     'Remove o nó "det" do XML montado
                     XMLMontado.Elements("Itens").Elements("det").First.Remove()
                 Else
-                    XMLMontado.Elements("Itens").Elements("det").Remove()
+                    XMLMontado.Elements("Itens").Elements("det").First.Remove()
                 End If
             Next
 
