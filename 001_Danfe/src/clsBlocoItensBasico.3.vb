@@ -53,7 +53,7 @@ Partial Friend Class clsBlocoItensBasico
                         If gr.MeasureString(strValor & " " & strValoresDetalhe(i), ftTexto).Width <= CONS_TAMANHOMAXIMODESCRICAO Then
                             strValor &= " " & strValoresDetalhe(i)
                         Else
-                            resultados.Add(strValor)
+                            If strValor.Trim <> "" Then resultados.Add(strValor)
                             strValor = strValoresDetalhe(i)
                         End If
                     Next
@@ -105,15 +105,17 @@ Partial Friend Class clsBlocoItensBasico
                 ElseIf strValoresDetalhe.Count > 0 Then
                     strValor = strValoresDetalhe.First.Trim
 
-                    ' Here the limit counts characters, not millimetres: a 120-character word
-                    ' gives two 53-character lines and leaves a 14-character tail in strValor.
-                    If strValor.Trim.Length > CONS_TAMANHOMAXIMODESCRICAO Then
-                        While (strValor.Length > CONS_TAMANHOMAXIMODESCRICAO)
-                            resultados.Add(strValor.Substring(0, CONS_TAMANHOMAXIMODESCRICAO))
-                            strValor = strValor.Substring(CONS_TAMANHOMAXIMODESCRICAO)
+                    ' Here the limit is measured in millimetres: a word wider than the column is
+                    ' cut into measured lines and the last piece is left in strValor.
+                    If gr.MeasureString(strValor.Trim, ftTexto).Width > CONS_TAMANHOMAXIMODESCRICAO Then
+                        While (gr.MeasureString(strValor, ftTexto).Width > CONS_TAMANHOMAXIMODESCRICAO)
+                            Dim qtde As Integer = fnQtdeCaracteresNaColuna(gr, ftTexto, strValor)
+                            resultados.Add(strValor.Substring(0, qtde))
+                            strValor = strValor.Substring(qtde)
                         End While
                     Else
                         resultados.Add(strValor)
+                        strValor = ""
                     End If
                 End If
 
@@ -236,6 +238,7 @@ Partial Friend Class clsBlocoItensBasico
                             End While
                         Else
                             resultados.Add(strValor)
+                            strValor = ""
                         End If
                     End If
 
@@ -263,6 +266,10 @@ Partial Friend Class clsBlocoItensBasico
                 End If
             End If
 
+            ftTexto.Dispose()
+            gr.Dispose()
+            p.Dispose()
+
             Return resultados
 
         Catch ex As Exception
@@ -283,11 +290,26 @@ Partial Friend Class clsBlocoItensBasico
             gr = p.CreateGraphics
             gr.PageUnit = GraphicsUnit.Millimeter
             ft = New Font(CONS_FONTEITENS, 8, FontStyle.Regular)
-            Return ft.GetHeight(gr)
+            Dim altura As Double = ft.GetHeight(gr)
+            ft.Dispose()
+            gr.Dispose()
+            p.Dispose()
+            Return altura
 
         Catch ex As Exception
             Throw (ex)
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Number of leading characters of p_texto that fit the description column, at least one.
+    ''' </summary>
+    Private Function fnQtdeCaracteresNaColuna(ByVal p_gr As Graphics, ByVal p_ft As Font, ByVal p_texto As String) As Integer
+        Dim qtde As Integer = 1
+        While qtde < p_texto.Length AndAlso p_gr.MeasureString(p_texto.Substring(0, qtde + 1), p_ft).Width <= CONS_TAMANHOMAXIMODESCRICAO
+            qtde += 1
+        End While
+        Return qtde
     End Function
 
 #End Region

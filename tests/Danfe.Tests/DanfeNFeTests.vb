@@ -93,6 +93,21 @@ Public Class DanfeNFeTests
         Assert.DoesNotContain("01/01/0001", strTexto)
     End Sub
 
+    ''' <summary>Um item com o ICMS retido antes (grupo ICMSST) e outro com uma informação adicional de uma palavra.</summary>
+    <Fact>
+    Public Sub ItensTrazAliquotaDoSTEInformacaoAdicionalUmaVez()
+        Dim xmlNFe As XElement = fnNFe()
+        Dim lstItens As List(Of XElement) = xmlNFe.Element(NS + "infNFe").Elements(NS + "det").ToList
+        lstItens(0).Add(New XElement(NS + "infAdProd", "NOVO"))
+        lstItens(1).Element(NS + "imposto").Element(NS + "ICMS").ReplaceNodes(XElement.Parse("<ICMSST xmlns=""http://www.portalfiscal.inf.br/nfe""><orig>0</orig><CST>60</CST>" &
+            "<vBCSTRet>12.50</vBCSTRet><pST>18.00</pST><vICMSSTRet>2.25</vICMSSTRet><vBCSTDest>0.00</vBCSTDest><vICMSSTDest>0.00</vICMSSTDest></ICMSST>"))
+
+        Dim strTexto As String = fnTextoDoDanfe(xmlNFe)
+        Assert.Contains("18,00", strTexto)
+        Assert.Contains("NOVO", strTexto)
+        Assert.Equal(strTexto.IndexOf("NOVO"), strTexto.LastIndexOf("NOVO"))
+    End Sub
+
     ''' <summary>O texto do DANFE em PDF que DanfeNFe gera da nota p_xmlNFe com o protocolo.</summary>
     Private Shared Function fnTextoDoDanfe(p_xmlNFe As XElement) As String
         Dim strPdf As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".pdf")
