@@ -251,9 +251,8 @@ Partial Friend Class clsBlocoItensBasico
             For intLinha As Integer = 0 To objDados.Valor("strValorBaseICMSItem").Count - 1
                 objSaidaBloco.sbAdicionaValorAColuna("VALORBASEICMSITEM", objDados.Valor("strValorBaseICMSItem")(intLinha).Trim)
             Next
-            ' This loop's bound is the count of strValorBaseICMSItem while it reads
-            ' strValorValorICMSItem, so both lists must have the same length.
-            For intLinha As Integer = 0 To objDados.Valor("strValorBaseICMSItem").Count - 1
+            ' This loop's bound is the count of strValorValorICMSItem, the list it reads.
+            For intLinha As Integer = 0 To objDados.Valor("strValorValorICMSItem").Count - 1
                 objSaidaBloco.sbAdicionaValorAColuna("VALORVALORICMSITEM", objDados.Valor("strValorValorICMSItem")(intLinha).Trim)
             Next
             For intLinha As Integer = 0 To objDados.Valor("strAliquotaICMSItem").Count - 1
@@ -273,10 +272,9 @@ Partial Friend Class clsBlocoItensBasico
 
             'Pega a Quantidade de Linhas Disponível  
             Dim intDisponivel As Double = (dblAlturaAtual - 10) / dblAltura
-            ' CType from Double to Integer rounds to the nearest whole number, with halves going
-            ' to even, rather than truncating. For example, if the font height is 3.5, then 47.5 /
-            ' 4 = 11.875 gives 12 rows.
-            intQuantidadeMaximaDados = CType(intDisponivel, Integer)
+            ' Math.Floor drops the fractional part, so only whole rows are counted. For example,
+            ' if the font height is 3.5, then 47.5 / 4 = 11.875 gives 11 rows.
+            intQuantidadeMaximaDados = CType(Math.Floor(intDisponivel), Integer)
         Catch ex As Exception
             Throw ex
         End Try
