@@ -463,8 +463,8 @@ Partial Friend Class clsBlocoItensComIPI
                                 End If
 
                                 'VALOR ALIQUOTA DO ICMS NORMAL
-                                If Not p_xmlEntrada.<Itens>.<det>(intI).<imposto>.<ICMS>.<ICMSST>.<vICMSSTRet>.Value Is Nothing Then
-                                    objDados("strAliquotaICMSItem").Add(Globais.fnFormataValorMonetario(p_xmlEntrada.<Itens>.<det>(intI).<imposto>.<ICMS>.<ICMSST>.<vICMSSTRet>.Value.Trim(), False, False))
+                                If Not p_xmlEntrada.<Itens>.<det>(intI).<imposto>.<ICMS>.<ICMSST>.<pST>.Value Is Nothing Then
+                                    objDados("strAliquotaICMSItem").Add(Globais.fnFormataValorMonetario(p_xmlEntrada.<Itens>.<det>(intI).<imposto>.<ICMS>.<ICMSST>.<pST>.Value.Trim(), False, False))
                                 Else
                                     objDados("strAliquotaICMSItem").Add("0,00")
                                 End If
@@ -766,9 +766,9 @@ Partial Friend Class clsBlocoItensComIPI
                     xmlDoc.<Itens>.<det>.First().Remove()
 
                 Else
-                    ' A det without prod removes every remaining det from the copy. After that the
-                    ' returned document holds no items, so no later page receives any.
-                    xmlDoc.<Itens>.<det>.Remove()
+                    ' A det without prod is removed from the copy without printing a row, so the
+                    ' following items stay in the returned document.
+                    xmlDoc.<Itens>.<det>.First().Remove()
                 End If
             Next
 
