@@ -58,7 +58,7 @@ Partial Friend Class clsBlocoItensComIPI
                         If l_tamDesc <= CONS_TAMANHOMAXIMODESCRICAO Then
                             l_Descricao += " " + l_ListDesc(i)
                         Else
-                            e_DescProduto.Add(l_Descricao)
+                            If l_Descricao.Trim <> "" Then e_DescProduto.Add(l_Descricao)
                             l_Descricao = l_ListDesc(i)
                         End If
                     Next
@@ -102,14 +102,14 @@ Partial Friend Class clsBlocoItensComIPI
                     l_ListDesc = p_xmlItem.<det>.<infAdProd>.Value.Trim.Split.ToList
                 End If
                 ' Two or more tokens are wrapped at spaces. A single token takes the ElseIf branch
-                ' and is cut at a fixed character count.
+                ' and is cut into pieces measured against the column.
                 If l_ListDesc.Count > 1 Then
                     For i = 0 To l_ListDesc.Count - 1
-                        Dim l_tamDesc As Integer
+                        Dim l_tamDesc As Double
 
-                        ' This measures characters, not printed width, so a line of wide letters
-                        ' can pass this check and still be wider than the column.
-                        l_tamDesc = (l_Descricao + " " + l_ListDesc(i)).Length
+                        ' This measures the printed width in millimetres, the same unit as
+                        ' CONS_TAMANHOMAXIMODESCRICAO.
+                        l_tamDesc = l_Grafico.MeasureString(l_Descricao + " " + l_ListDesc(i), l_Fonte).Width
 
                         If l_tamDesc <= CONS_TAMANHOMAXIMODESCRICAO Then
                             l_Descricao += " " + l_ListDesc(i)
@@ -120,21 +120,25 @@ Partial Friend Class clsBlocoItensComIPI
                     Next
                 ElseIf l_ListDesc.Count > 0 Then
                     l_Descricao = l_ListDesc.First.Trim
-                    If l_Descricao.Trim.Length > CONS_TAMANHOMAXIMODESCRICAO Then
-                        ' Fixed 56-character cuts. For example, a 130-character token gives two
-                        ' lines of 56 characters, and the last 18 characters stay in l_Descricao
-                        ' for the width check below.
-                        Do Until l_Descricao.Length <= CONS_TAMANHOMAXIMODESCRICAO
-                            e_DescProduto.Add(l_Descricao.Substring(0, CONS_TAMANHOMAXIMODESCRICAO))
-                            l_Descricao = l_Descricao.Substring(CONS_TAMANHOMAXIMODESCRICAO)
+                    If l_Grafico.MeasureString(l_Descricao, l_Fonte).Width > CONS_TAMANHOMAXIMODESCRICAO Then
+                        ' Each piece holds as many characters as fit the column, at least one; the
+                        ' last piece, which fits, stays in l_Descricao for the check below.
+                        Do Until l_Grafico.MeasureString(l_Descricao, l_Fonte).Width <= CONS_TAMANHOMAXIMODESCRICAO
+                            Dim l_Qtde As Integer = 1
+                            Do While l_Qtde < l_Descricao.Length AndAlso l_Grafico.MeasureString(l_Descricao.Substring(0, l_Qtde + 1), l_Fonte).Width <= CONS_TAMANHOMAXIMODESCRICAO
+                                l_Qtde += 1
+                            Loop
+                            e_DescProduto.Add(l_Descricao.Substring(0, l_Qtde))
+                            l_Descricao = l_Descricao.Substring(l_Qtde)
                         Loop
                     Else
                         e_DescProduto.Add(l_Descricao)
+                        l_Descricao = ""
                     End If
                 End If
 
                 ' Same millimetre-based fallback as for xProd. It applies to whatever the
-                ' character-count wrap left in l_Descricao.
+                ' wrap left in l_Descricao.
                 If l_Descricao.Trim <> "" Then
                     Dim l_Tamanho As Double
                     l_Tamanho = l_Grafico.MeasureString(l_Descricao.Trim, l_Fonte).Width
@@ -252,11 +256,11 @@ Partial Friend Class clsBlocoItensComIPI
                     l_ListDesc = New List(Of String)
                     ' The heading line is added only when a description exists, so the heading and
                     ' its wrapped text appear together.
-                    If p_xmlItem.<det>.<arma>.<descr>.Value IsNot Nothing Then
+                    If p_xmlItem.<det>.<prod>.<arma>.<descr>.Value IsNot Nothing Then
                         e_DescProduto.Add("Descrição da arma:")
-                        l_ListDesc = p_xmlItem.<det>.<arma>.<descr>.Value.Trim.Split.ToList
+                        l_ListDesc = p_xmlItem.<det>.<prod>.<arma>.<descr>.Value.Trim.Split.ToList
                     End If
-                    ' Same wrapping rules as the additional info: word wrap by character count,
+                    ' Wrapping rules: word wrap by character count,
                     ' then a fixed cut for a single token, then a millimetre check on the
                     ' remainder.
                     If l_ListDesc.Count > 1 Then
@@ -281,6 +285,7 @@ Partial Friend Class clsBlocoItensComIPI
                             Loop
                         Else
                             e_DescProduto.Add(l_Descricao)
+                            l_Descricao = ""
                         End If
                     End If
 
@@ -318,6 +323,9 @@ Partial Friend Class clsBlocoItensComIPI
             End If
 
 
+            l_Fonte.Dispose()
+            l_Grafico.Dispose()
+            l_PainelControle1.Dispose()
             Return e_DescProduto
         Catch ex As Exception
             Throw ex
@@ -339,6 +347,9 @@ Partial Friend Class clsBlocoItensComIPI
             Dim l_Fonte As New Drawing.Font(CONS_FONTEITENS, 7, FontStyle.Regular)
 
             fnAlturaFonte = l_Fonte.GetHeight(l_Grafico)
+            l_Fonte.Dispose()
+            l_Grafico.Dispose()
+            l_PainelControle1.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
