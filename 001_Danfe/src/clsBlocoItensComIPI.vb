@@ -181,7 +181,7 @@ Partial Friend Class clsBlocoItensComIPI
             For intCont As Integer = 0 To objDados.Valor("strValorBaseICMSItem").Count - 1
                 objSaidaBloco.sbAdicionaValorAColuna("VALORBASEICMSITEM", objDados.Valor("strValorBaseICMSItem")(intCont).Trim)
             Next
-            For intCont As Integer = 0 To objDados.Valor("strValorBaseICMSItem").Count - 1
+            For intCont As Integer = 0 To objDados.Valor("strValorValorICMSItem").Count - 1
                 objSaidaBloco.sbAdicionaValorAColuna("VALORVALORICMSITEM", objDados.Valor("strValorValorICMSItem")(intCont).Trim)
             Next
             For intCont As Integer = 0 To objDados.Valor("strValorIPIItem").Count - 1
@@ -211,10 +211,10 @@ Partial Friend Class clsBlocoItensComIPI
             ' The first 10 units of height are held back for the title and the header band, so
             ' only the rest is split into rows of font height plus spacing.
             Dim dblQuantidadeLinhas As Double = (dblAlturaAtual - 10) / dblAlturaFonte
-            ' Assigning the Double to an Integer rounds to the nearest whole number, with halves
-            ' going to the even one; it does not truncate. For example, with 57.5 of height and a
-            ' row pitch of 3 (font height 2.5 plus 0.5), (57.5 - 10) / 3 = 15.83 gives 16 rows.
-            intQuantidadeMaximaDados = dblQuantidadeLinhas
+            ' Math.Floor drops the fractional part, so only whole rows are counted. For example,
+            ' with 57.5 of height and a row pitch of 3 (font height 2.5 plus 0.5), (57.5 - 10) / 3
+            ' = 15.83 gives 15 rows.
+            intQuantidadeMaximaDados = Math.Floor(dblQuantidadeLinhas)
 
         Catch ex As Exception
             Throw ex
