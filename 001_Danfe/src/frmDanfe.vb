@@ -618,7 +618,15 @@ Friend Class frmDanfe
                 If IO.File.Exists(openFileDialog1.FileName) Then
                     ' The chosen image replaces the logo loaded in sbCarregar. It is used for
                     ' every preview, print and PDF made on this screen afterwards.
-                    pctLogotipo.Image = Image.FromFile(openFileDialog1.FileName)
+                    Dim imgAnterior As Image = pctLogotipo.Image
+                    Using fsArquivo As New IO.FileStream(openFileDialog1.FileName, IO.FileMode.Open, IO.FileAccess.Read)
+                        Using imgArquivo As Image = Image.FromStream(fsArquivo)
+                            pctLogotipo.Image = New Bitmap(imgArquivo)
+                        End Using
+                    End Using
+                    If imgAnterior IsNot Nothing Then
+                        imgAnterior.Dispose()
+                    End If
                 End If
             End If
 
