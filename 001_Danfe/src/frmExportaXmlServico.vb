@@ -204,7 +204,7 @@ Class frmExportaXmlServico
 
             ' If no rows are ticked, nothing is shown and no folder is asked for.
             If objListaExportar.Count > 0 Then
-                Dim objlocal As New FolderBrowserDialog
+                Using objlocal As New FolderBrowserDialog
                 objlocal.Description = "Selecione a pasta para salvar o(s) Xml(s)."
                 If objlocal.ShowDialog() = DialogResult.OK Then
                     objNegocio.sbExportarXml(objListaExportar, objlocal.SelectedPath)
@@ -213,7 +213,7 @@ Class frmExportaXmlServico
                     ' A cancelled folder dialog exports nothing.
                     MostraMsg.sbMsgOk("Exportação não concluída.", "Xml de Serviço", ImagemMsg.Informacao)
                 End If
-                objlocal = Nothing
+                End Using
             End If
         Catch ex As Exception
             Throw New Exception("Erro ao exportar.", ex)
