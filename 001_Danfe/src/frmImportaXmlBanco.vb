@@ -57,13 +57,14 @@ Public Class frmImportaXmlBanco
 #Region " Abrir Tela "
     Private Sub sbAbrirXml()
         Try
-            ' A new dialog replaces the field before it is shown, so cancelling drops any earlier
-            ' selection and a later import fails on an empty file name.
-            objDialogo = New OpenFileDialog
-            objDialogo.Title = "Abrir XML"
-            objDialogo.Filter = "Xml de NF-e|*.xml"
+            ' The field is replaced only when a file is chosen, so cancelling keeps any earlier
+            ' selection.
+            Dim objNovoDialogo As New OpenFileDialog
+            objNovoDialogo.Title = "Abrir XML"
+            objNovoDialogo.Filter = "Xml de NF-e|*.xml"
 
-            If objDialogo.ShowDialog() = DialogResult.OK Then
+            If objNovoDialogo.ShowDialog() = DialogResult.OK Then
+                objDialogo = objNovoDialogo
                 If System.IO.File.Exists(objDialogo.FileName) Then
                     Label1.Text = "Arquivo carregado."
                 Else
@@ -95,7 +96,8 @@ Public Class frmImportaXmlBanco
             ' shows.
             strConteudoProt = objXml.Element(XName.Get("nfeProc", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("protNFe", "http://www.portalfiscal.inf.br/nfe")).ToString()
             strChave = objXml.Element(XName.Get("nfeProc", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("protNFe", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("infProt", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("chNFe", "http://www.portalfiscal.inf.br/nfe")).Value
-            ' CInt throws when cNF is not numeric or exceeds the Integer range.
+            ' cNF carries the document's Seq (fnEnviaEmissao sends Seq as CNF), which sbGravaXmlNFE
+            ' looks up. CInt throws when cNF is not numeric or exceeds the Integer range.
             intNotaFiscal = CInt(objXml.Element(XName.Get("nfeProc", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("NFe", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("infNFe", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("ide", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("cNF", "http://www.portalfiscal.inf.br/nfe")).Value)
 
 
