@@ -179,7 +179,7 @@ Friend Class frmVisualizar
 
     Private Sub sbGerarPdf()
         Try
-            Dim fdNomeArquivo As New SaveFileDialog
+            Using fdNomeArquivo As New SaveFileDialog
 
             fdNomeArquivo.Title = "Salvar PDF."
             fdNomeArquivo.Filter = "PDF|*.pdf"
@@ -194,7 +194,7 @@ Friend Class frmVisualizar
                 Call sa_glo_Componentes.MostraMsg.sbMsgOk("Pdf gerado com sucesso." & vbNewLine & fdNomeArquivo.FileName, "Veisualizar", sa_glo_Componentes.ImagemMsg.Informacao)
             End If
 
-            fdNomeArquivo = Nothing
+            End Using
 
         Catch ex As Exception
             Throw New Exception("Erro ao gerar o PDF.", ex)
@@ -323,6 +323,15 @@ Friend Class frmVisualizar
         Try
             ' Removes the previous page's box, so the panel always holds exactly one PictureBox at
             ' 0,0.
+            For i As Integer = pnlVisualizar.Controls.Count - 1 To 0 Step -1
+                Dim ctlAntigo As Control = pnlVisualizar.Controls(i)
+                If TypeOf ctlAntigo Is PictureBox AndAlso DirectCast(ctlAntigo, PictureBox).Image IsNot Nothing Then
+                    Dim imgAntiga As Image = DirectCast(ctlAntigo, PictureBox).Image
+                    DirectCast(ctlAntigo, PictureBox).Image = Nothing
+                    imgAntiga.Dispose()
+                End If
+                ctlAntigo.Dispose()
+            Next
             pnlVisualizar.Controls.Clear()
 
             ' Builds a basImpressao that holds only the current page's entry, so fnVisualizarImage
