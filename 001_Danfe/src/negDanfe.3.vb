@@ -61,8 +61,8 @@ Partial Public Class negDanfe
             ' e.g. "NFe123" becomes "123".
             strCHVNFE = strCHVNFE.Trim.ToUpper.Replace("NFE", "")
 
-            ' Only the first row is read below, so an empty result ends in the catch that returns
-            ' the input.
+            ' Only the first row is read below, so an empty result ends in the catch, which passes
+            ' the error to the caller.
             ds = objRepositorio.fnBuscaDadosProtocolo(Configuracao.Config.Empresa, strCHVNFE)
 
 
@@ -135,9 +135,9 @@ Partial Public Class negDanfe
 
             Return Resultado
         Catch ex As Exception
-            ' Any failure, including missing protocol rows or a missing element, returns the
-            ' submission unchanged instead of raising.
-            Return p_xmlentrada
+            ' Any failure, including missing protocol rows or a missing element, is passed to
+            ' the caller.
+            Throw
         End Try
 
 
