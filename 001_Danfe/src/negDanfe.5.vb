@@ -44,8 +44,8 @@ Partial Public Class negDanfe
         ' buyer can only come from CPFCNPJFC.
         Dim objCliente As basCliente = Nothing
         Dim objNegCliente As negCliente
-        ' Both codes start empty and are filled only inside the client branch below. Without a
-        ' found client they stay empty, and so do the CODMUN tags built from them.
+        ' Both codes start empty. The issuer's code is looked up for every sale, while the
+        ' buyer's code is filled only inside the client branch below.
         Dim strCodMunEmitente As String = ""
         Dim strCodMunDestinatario As String = ""
         ' This is set only for clients whose Uf is "EX". The country code and name sent for them
@@ -83,16 +83,19 @@ Partial Public Class negDanfe
             End If
 
             '-
+            '- Busca codigo do municipio do emitente
+            strCodMunEmitente = New sa_glo_PaisesCidades.negCEP(Config.Empresa, Config.Usuario).fnBuscaCodIBGE(p_objEmpresa.Codcidade)
+
+            '-
             '- Verifica destinatario
             If Not objCliente Is Nothing Then
 
                 '-
                 '- Busca codigo do municipio do destinatario
                 With New sa_glo_PaisesCidades.negCEP(Config.Empresa, Config.Usuario)
-                    ' These lookups and the two checks after them run only when a client record
+                    ' This lookup and the two checks after it run only when a client record
                     ' was found.
                     strCodMunDestinatario = .fnBuscaCodIBGE(objCliente.Codcidade)
-                    strCodMunEmitente = .fnBuscaCodIBGE(p_objEmpresa.Codcidade)
                 End With
 
                 '-
@@ -1283,11 +1286,11 @@ Partial Public Class negDanfe
                                                 New XElement("NUMEROAUTORIZACAO", objCredito.Xmlcupom.Elements("XmlCupom").Elements("Cartao").Elements("CupomCartao").Elements("NSU").Value)
                                                  ))
 
-                        ElseIf objCredito.Xmlcupom.Elements("XmlCupom").Elements("Cartao").Elements("CupomCartao").Elements("TipoFianciamento").FirstOrDefault.Value.Trim = "A" Then
+                        ElseIf objCredito.Xmlcupom.Elements("XmlCupom").Elements("Cartao").Elements("CupomCartao").Elements("TipoFianciamento").FirstOrDefault.Value.Trim.ToUpper <> "L" Then
 
-                            ' "03" is also used for TipoFianciamento "A". Any other non-blank
-                            ' value with a nonzero Numparc adds no PAGAMENTO, so the payments sent
-                            ' can add up to less than the credits.
+                            ' "03" is also used for TipoFianciamento "A" and for any other
+                            ' non-blank value with a nonzero Numparc. The instalments of an "L"
+                            ' credit add none: its Numparc 0 credit above carries the whole value.
                             xmlReturn.Elements("ENTRADA").Elements("DADOS").Elements("REG").Elements("NFE").First.
                             Add(New XElement("PAGAMENTO",
                                              New XElement("TIPOPAGAMENTO", "03"),
