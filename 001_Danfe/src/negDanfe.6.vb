@@ -129,8 +129,8 @@ Partial Public Class negDanfe
             Dim strMsg As String
 
             sValores = pCodUF.Trim
-            ' These messages are built but are never returned or thrown, so invalid input still
-            ' produces a key.
+            ' If any field is invalid, the last message built is thrown, so invalid input does not
+            ' produce a key.
             If Val(pCodUF.Trim) = 0 Then
                 strMsg = "99/Campo Código do UF  do Emitente com conteúdo invalido (" & pCodUF.Trim & ")"
             End If
@@ -153,6 +153,9 @@ Partial Public Class negDanfe
             If Val(pMODELO) = 0 Then
                 strMsg = "99/Campo MODELO do Documento com conteúdo invalido (" & Val(pMODELO) & ")"
             End If
+            If strMsg <> "" Then
+                Throw New Exception(strMsg)
+            End If
 
 
             ' PadLeft fills short values and Right keeps only the last digits of long ones. For
@@ -168,6 +171,9 @@ Partial Public Class negDanfe
             Dim sCalculaMODMOD11ChaveNFE As String
 
             sCalculaMODMOD11ChaveNFE = CStr(fnCalculaMOD11ChaveNFe(Trim(sValores)))
+            If Not sCalculaMODMOD11ChaveNFE.StartsWith("00/") Then
+                Throw New Exception(sCalculaMODMOD11ChaveNFE)
+            End If
 
             ' The "00/" prefix is three characters, so position 4 holds the check digit. The
             ' result is the 43 characters plus that digit, 44 in all.

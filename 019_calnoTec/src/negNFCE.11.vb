@@ -47,6 +47,9 @@ Partial Public Class negNFCE
             If Val(pMODELO) = 0 Then
                 sMensagem = "99/Campo MODELO do Documento com conteúdo invalido (" & Val(pMODELO) & ")"
             End If
+            If sMensagem <> "" Then
+                Throw New Exception(sMensagem)
+            End If
             ' Pads to 3 and keeps the rightmost 3, so "1" becomes "001" and longer values lose
             ' their leading characters. The same rule applies below with 9 and 8.
             sNumero += Right(Trim(pSerieNF).PadLeft(3, "0"), 3)
@@ -54,6 +57,9 @@ Partial Public Class negNFCE
             sNumero += pTipoEmissao.Trim
             sNumero += Right(Trim(pNumeroDoc).PadLeft(8, "0"), 8)
             Dim sDigito As String = fnCalculaMOD11ChaveNFe(Trim(sNumero))
+            If Left(sDigito, 3) <> "00/" Then
+                Throw New Exception(sDigito)
+            End If
             ' Character 4 is the digit that follows the "00/" prefix returned by
             ' fnCalculaMOD11ChaveNFe, giving a 44-character key.
             Return sNumero + Mid(sDigito, 4, 1)
