@@ -123,9 +123,9 @@ Partial Public Class negDanfe
                             objDocumentoCompleto = New sa_log_Documento.negDocumento(Config.Empresa, Config.Usuario).fnConsultaDocumentoCompleto(Config.Empresa, p_intSeq)
                             p_xmlEntrada = fnConsultaProtocoloNCFe(objDocumentoCompleto)
                             If p_xmlEntrada.<SITUACAO>.Value = 0 Then ' Autorizada
-                                ' Only the XMLNFE element of the lookup reply becomes the invoice
+                                ' Only the content of the XMLNFE element of the lookup reply becomes the invoice
                                 ' document, and it still goes through the validation below.
-                                p_xmlEntrada = New XDocument(p_xmlEntrada.<RETORNO>.<DADOS>.<XMLNFE>)
+                                p_xmlEntrada = New XDocument(p_xmlEntrada.<RETORNO>.<DADOS>.<XMLNFE>.Elements().First())
                             Else
                                 Throw New Exception("Xml sem protocolo de de autorização de uso da Sefaz.")
                             End If
