@@ -564,7 +564,7 @@ Public Class negDanfeNFSE
             Try
                 objRetorno.Textos.Last.sbAdicionaValor(fnFormataValorMonetario(fnToDbl(p_objDanfeNFSE.Cabecalho.ValorTotalServicos)))
             Catch ex As Exception
-                objRetorno.Textos.Last.sbAdicionaValor(p_objDanfeNFSE.Cabecalho.ValorServicos)
+                objRetorno.Textos.Last.sbAdicionaValor(p_objDanfeNFSE.Cabecalho.ValorTotalServicos)
             End Try
             objRetorno.sbAdicionaTexto(Drawing.Color.Black, "MICROSOFT SANS SERIF", 8, 180, 75.5, FontStyle.Regular, , , 2, , , )
             objRetorno.Textos.Last.sbAdicionaValor("VALOR TOTAL DA NOTA")
