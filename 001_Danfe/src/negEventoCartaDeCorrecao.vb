@@ -55,9 +55,11 @@ Public Class negEventoCartaDeCorrecao
 
             Dim negCartaCorrecaoEletronica = New negRelatorioCartaCorrecaoEeletronica()
             Dim basBasecartaCorrecaoEletronica = New basCartaCorrecaoEeletronica()
-            ' fnMontaCartaCartaCorrecao returns Nothing when any lookup fails, so Nothing can be
-            ' added here.
-            basBasecartaCorrecaoEletronica.Dados.Add(fnMontaCartaCartaCorrecao(p_XmlEntrada))
+            ' fnMontaCartaCartaCorrecao returns Nothing when any lookup fails; the error is already
+            ' logged there, so nothing is printed or sent in that case.
+            Dim dadosCarta = fnMontaCartaCartaCorrecao(p_XmlEntrada)
+            If dadosCarta Is Nothing Then Exit Sub
+            basBasecartaCorrecaoEletronica.Dados.Add(dadosCarta)
             Dim caminhoDoPdf As String
             Dim chaveDeAcesso As String
             Dim numeroNf As String
@@ -132,7 +134,7 @@ Public Class negEventoCartaDeCorrecao
                                                                         New XElement("Senha", DadosEmail.Senha)),
                                                         New XElement("CaminhoAnexo", DadosEmail.AnexoPdf),
                                                         New XElement("CaminhoAnexo", DadosEmail.AnexoXml),
-                                                        New XElement("TipoHTML", New XText("NAO"), ">"),
+                                                        New XElement("TipoHTML", New XText("NAO")),
                                                         New XElement("Assunto", DadosEmail.Assunto),
                                                         New XElement("CorpoEmail", DadosEmail.CorpoEmail),
                                                         New XElement("Origem",
