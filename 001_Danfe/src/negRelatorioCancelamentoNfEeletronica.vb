@@ -108,47 +108,26 @@ Public Class negRelatorioCancelamentoNfEeletronica
             For intCont As Integer = 0 To p_objCancelamentoNfEeletronica.Dados.Count - 1
 
                 Dim strDados As String = p_objCancelamentoNfEeletronica.Dados(intCont).DadosMODELO & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosSERIE & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosNumero & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosMesAnoEmissao & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosChaveAcesso & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosOrgao & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosAmbiente & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosDataHoraEvento & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosStatus & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosProtocolo & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosDataHoraDoRegistro & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosNomeRazaoSocial & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosCNPJCPF & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosEndereco & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosBairro & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosCep & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosMunicipio & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosFoneFax & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosEstado & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosInscricaoEstadual & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosDataHoraImpressao & p_chrSeparador
-                objStream.WriteLine(strDados)
                 strDados &= p_objCancelamentoNfEeletronica.Dados(intCont).DadosMotivoCancelamento
                 objStream.WriteLine(strDados)
 
