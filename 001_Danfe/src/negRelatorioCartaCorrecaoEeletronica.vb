@@ -54,10 +54,10 @@ Public Class negRelatorioCartaCorrecaoEeletronica
     ''' p_chrSeparador.
     ''' </summary>
     Public Sub sbGerarTXT(ByVal p_objCartaCorrecaoEeletronica As basCartaCorrecaoEeletronica, ByVal p_strCaminho As String, ByVal p_chrSeparador As Char)
+        Dim stwArquivo As StreamWriter = Nothing
         Try
             Dim strCabecalho As String
             Dim strLinha As String
-            Dim stwArquivo As StreamWriter
 
             ' False overwrites an existing file. Encoding.Unicode writes UTF-16 little-endian with
             ' a byte-order mark.
@@ -73,49 +73,27 @@ Public Class negRelatorioCartaCorrecaoEeletronica
             ' With an empty Dados the file holds only the header line.
             For intIndice As Integer = 0 To p_objCartaCorrecaoEeletronica.Dados.Count - 1
                 strLinha = p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosMODELO & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosSERIE & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosNumero & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosMesAnoEmissao & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosChaveAcesso & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosOrgao & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosAmbiente & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosDataHoraEvento & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosSequenciaDoEvento & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosStatus & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosProtocolo & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosDataHoraDoRegistro & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosNomeRazaoSocial & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosCNPJCPF & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosEndereco & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosBairro & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosCep & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosMunicipio & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosFoneFax & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosEstado & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosInscricaoEstadual & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosDataHoraImpressao & p_chrSeparador
-                stwArquivo.WriteLine(strLinha)
                 strLinha = strLinha & p_objCartaCorrecaoEeletronica.Dados(intIndice).DadosDescricaoCorrecao
                 stwArquivo.WriteLine(strLinha)
             Next
@@ -123,6 +101,8 @@ Public Class negRelatorioCartaCorrecaoEeletronica
             stwArquivo.Close()
         Catch err As Exception
             Throw err
+        Finally
+            If stwArquivo IsNot Nothing Then stwArquivo.Close()
         End Try
     End Sub
 #End Region

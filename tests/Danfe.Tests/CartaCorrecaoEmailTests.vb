@@ -51,4 +51,19 @@ Public Class CartaCorrecaoEmailTests
         End Using
     End Sub
 
+    ''' <summary>The letter exported to text: the header line, then one line of all the fields per record.</summary>
+    <Fact>
+    Public Sub CartaDeCorrecaoExportadaEmUmaLinhaPorRegistro()
+        Dim strArquivo As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".txt")
+        Dim objCarta As New basCartaCorrecaoEeletronica
+        objCarta.Dados.Add(New basDadosCartaCorrecaoEeletronica With {.DadosMODELO = "55", .DadosSERIE = "1", .DadosNumero = "781", .DadosDescricaoCorrecao = "O PESO BRUTO CORRETO E 12 KG"})
+
+        Call New negRelatorioCartaCorrecaoEeletronica().sbGerarTXT(objCarta, strArquivo, ";"c)
+
+        Dim strLinhas As String() = File.ReadAllLines(strArquivo)
+        Assert.Equal(2, strLinhas.Length)
+        Assert.StartsWith("55;1;781;", strLinhas(1))
+        Assert.EndsWith(";O PESO BRUTO CORRETO E 12 KG", strLinhas(1))
+    End Sub
+
 End Class
