@@ -102,7 +102,7 @@ Public Class negRelatorioDanfeNFSECorporate
             ' Encoding.Unicode writes UTF-16 little-endian with a byte order mark, two bytes
             ' per character, and the reader must decode it that way. A path whose folder does
             ' not exist raises DirectoryNotFoundException before any line is written.
-            Dim objWriter As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using objWriter As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
 
             Dim StrLinha As String
 
@@ -139,6 +139,7 @@ Public Class negRelatorioDanfeNFSECorporate
             ' Close flushes the buffered lines. Until it runs, the file on disk may be empty
             ' or partial.
             objWriter.Close()
+            End Using
 
         Catch ex As Exception
 
@@ -1390,20 +1391,20 @@ Public Class negRelatorioDanfeNFSECorporate
                     False, _
                     0 _
                    )
-            ' The label is left-aligned at x 100; its value is centered at x 122 on the same y
-            ' 250.
+            ' The label is left-aligned at x 100; its value is right-aligned at x 198 on the
+            ' same y 250.
             objEstrutura.Textos.Last.sbAdicionaValor("VALOR TOTAL DA NOTA =")
 
             objEstrutura.sbAdicionaTexto(Color.Black, _
                         "ARIAL", _
                         9, _
-                        CONST_BordaEsquerda + 122, _
+                        CONST_BordaEsquerda + 198, _
                         CONST_BordaSuperior + 250, _
                         FontStyle.Bold, _
                         0, _
                         0, _
                         Impressao.basAlinhamento.enmAlinVertical.Centro, _
-                        Impressao.basAlinhamento.enmAlinHorizontal.Centro, _
+                        Impressao.basAlinhamento.enmAlinHorizontal.Direita, _
                         0, _
                         False, _
                         0 _
