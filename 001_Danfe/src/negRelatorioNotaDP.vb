@@ -413,6 +413,8 @@ Public Class negRelatorioNotaDP
                 'Emissão
                 objEstrutura.sbAdicionaTexto(Color.Black, "MICROSOFT SANS SERIF", 8, 111, 36.5, FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, enm_AlinVertical:=basAlinhamento.enmAlinVertical.Centro)
                 objEstrutura.Textos.Last().sbAdicionaValor("DATA EMISSÃO:")
+                objEstrutura.sbAdicionaTexto(Color.Black, "MICROSOFT SANS SERIF", 8, 134, 36.5, FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, enm_AlinVertical:=basAlinhamento.enmAlinVertical.Centro)
+                objEstrutura.Textos.Last().sbAdicionaValor(Globais.fnFormatarData(p_objNotaDP.Cabecalho.DataEmissao))
 
                 'Vias
                 objEstrutura.sbAdicionaTexto(Color.Black, "MICROSOFT SANS SERIF", 7, 155, 21, FontStyle.Regular, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Esquerda, enm_AlinVertical:=basAlinhamento.enmAlinVertical.Centro)

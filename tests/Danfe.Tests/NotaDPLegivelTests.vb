@@ -16,4 +16,14 @@ Partial Public Class DanfeTests
         Assert.Matches("(?m)^CO-RESPONSÁVEL *$", strTexto)
     End Sub
 
+    ''' <summary>A fatura da Rádio Brividor Clube traz a data de emissão ao lado do seu título.</summary>
+    <Fact>
+    Public Sub NotaDPRadioBrividorClubeTrazDataDeEmissao()
+        Dim strPdf As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".pdf")
+
+        Call New negRelatorioNotaDP().sbGerarPDF(New basNotaDP(XDocument.Parse(fnNotaDP("ANUNCIANTE_BRIVIDOR_NOTADP"))), enm_TipoNotaDp.RADIO_BRIVIDOR_CLUBE, strPdf)
+
+        Assert.Matches("DATA EMISSÃO: +10/12/2026", fnTextoDoPdf(strPdf))
+    End Sub
+
 End Class
