@@ -337,6 +337,7 @@ Class MainWindow
 
         Try
 
+            e.Handled = True
             sbLimparRecentes()
 
         Catch ex As Exception
@@ -553,9 +554,14 @@ Class MainWindow
 
                     Next
 
-                    cmbEmpresa.SelectedIndex = 0
+                    If intContEmpresa > 0 Then
+                        cmbEmpresa.SelectedIndex = 0
 
-                    objNegocio.sbAlteraEmpresa(intCodEmp)
+                        objNegocio.sbAlteraEmpresa(intCodEmp)
+                    Else
+                        blnContinua = False
+                        sbSair(True)
+                    End If
 
                 End If
 
@@ -1407,9 +1413,9 @@ Class MainWindow
 
             If strVersao.Trim <> "" Then
                 lblMensagem.Content = sa_glo_FuncoesGlobais.Globais.fnFormatarData(Now) & "  |  " & "Versão: " & strVersao & "  |  " & "Usuário: " & Config.Usuario
-            End If
 
-            Mensagem.MostraMsg.sbMsgOk("Banco de dados atualizado.", sa_glo_ElroroGold.negElroroGold.NomeAplicacao, Mensagem.ImagemMsg.Sucesso)
+                Mensagem.MostraMsg.sbMsgOk("Banco de dados atualizado.", sa_glo_ElroroGold.negElroroGold.NomeAplicacao, Mensagem.ImagemMsg.Sucesso)
+            End If
 
         Catch ex As Exception
             Throw New Exception("Erro ao atualizar a versão do banco de dados.", ex)
