@@ -53,6 +53,7 @@ Public Class frmREsultadoBusca
     'Ativa a opção ao clicar
     Private Sub txtNomePesquisa_MouseDown(sender As Object, e As MouseButtonEventArgs) Handles lblNomePesquisa.MouseDown
         Try
+            e.Handled = True
             sbAtivar()
         Catch ex As Exception
             Mensagem.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
@@ -61,6 +62,7 @@ Public Class frmREsultadoBusca
 
     Private Sub lblNomePesquisa_TouchDown(sender As Object, e As TouchEventArgs) Handles lblNomePesquisa.TouchDown
         Try
+            e.Handled = True
             sbAtivar()
         Catch ex As Exception
             Mensagem.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
