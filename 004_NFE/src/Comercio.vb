@@ -62,8 +62,8 @@ Public Class Comercio
             Dim objNegXmlAssinado As New NFE.negXmlAssinado(p_strEmpresa, p_strUsuario)
             Dim listXmlAssinado As List(Of basXmlAssinado) = objNegXmlAssinado.fnConsulta01(p_strChaveNFE)
 
-            listXmlAssinado.First.Campo_xml = xml
             If Not listXmlAssinado Is Nothing AndAlso listXmlAssinado.Count > 0 Then
+                listXmlAssinado.First.Campo_xml = xml
                 objNegXmlAssinado.sbPersistir(listXmlAssinado.First)
             End If
 
