@@ -30,6 +30,7 @@ Public Class FacNegWebService
             End Select
 
         Catch ex As Exception
+            Throw
 
         End Try
 
