@@ -55,12 +55,14 @@ Public Class FrmImp
 
     Private Sub FrmImp_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         Try
-            Dim myPen As Pen
-            myPen = New Pen(CType(New System.Drawing.ColorConverter().ConvertFromString("128;128;255"), System.Drawing.Color), 6)
+            Using myPen As Pen = New Pen(CType(New System.Drawing.ColorConverter().ConvertFromString("128;128;255"), System.Drawing.Color), 6)
 
             ' The 6-pixel frame is redrawn on every Paint, because the borderless form has no
             ' frame of its own. Drawing errors are swallowed so painting never raises.
-            System.Drawing.Graphics.FromHwnd(Me.Handle).DrawRectangle(myPen, 0, 0, Me.Width, Me.Height)
+                Using v_Graphics As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(Me.Handle)
+                    v_Graphics.DrawRectangle(myPen, 0, 0, Me.Width, Me.Height)
+                End Using
+            End Using
 
         Catch ex As Exception
 
