@@ -70,10 +70,11 @@ Public Class FrmNFSE
             ' "128;128;255" parses only where that separator is ";". Elsewhere it throws, the
             ' empty Catch swallows it and no border is drawn.
             Dim nCor As System.Drawing.Color = CType(objCor.ConvertFromString("128;128;255"), System.Drawing.Color)
-            Dim nCanetaCor As New Pen(nCor, 6)
-            ' The 6 pixel pen is centred on the rectangle edges, so 3 pixels of border show inside
-            ' each side of the borderless form.
-            Graphics.FromHwnd(Me.Handle).DrawRectangle(nCanetaCor, 0, 0, Me.Width, Me.Height)
+            Using nCanetaCor As New Pen(nCor, 6), gTela As Graphics = Graphics.FromHwnd(Me.Handle)
+                ' The 6 pixel pen is centred on the rectangle edges, so 3 pixels of border show inside
+                ' each side of the borderless form.
+                gTela.DrawRectangle(nCanetaCor, 0, 0, Me.Width, Me.Height)
+            End Using
         Catch
         End Try
     End Sub
