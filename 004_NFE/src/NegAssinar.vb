@@ -115,6 +115,7 @@ Public Class NegAssinar
             ' validOnly is False, so expired certificates or ones failing chain validation still
             ' match. The first match is used.
             Dim certCollection As X509Certificate2Collection = storeMy.Certificates.Find(X509FindType.FindBySubjectDistinguishedName, strNome, False)
+            storeMy.Close()
 
             If certCollection.Count = 0 Then
                 Throw New Exception("Problemas no certificado digital")
@@ -269,6 +270,7 @@ Public Class NegAssinar
             Dim storeMy As X509Store = New X509Store("MY", StoreLocation.CurrentUser)
             storeMy.Open(OpenFlags.OpenExistingOnly)
             Dim certCollection As X509Certificate2Collection = storeMy.Certificates.Find(X509FindType.FindBySubjectDistinguishedName, strNome, False)
+            storeMy.Close()
 
             If certCollection.Count = 0 Then
                 Throw New Exception("Problemas no certificado digital")
@@ -357,6 +359,7 @@ Public Class NegAssinar
                 ocertificado2 = pcollection.Item(0)
                 pCertificado = ocertificado2
             End If
+            store.Close()
 
         Catch ex As Exception
             Throw ex
@@ -383,6 +386,7 @@ Public Class NegAssinar
             Dim pcollection As X509Certificates.X509Certificate2Collection = CType(store.Certificates, X509Certificates.X509Certificate2Collection)
             Dim pcollection1 As X509Certificates.X509Certificate2Collection = pcollection.Find(X509Certificates.X509FindType.FindByTimeValid, DateTime.Now, False)
             Dim pcollection2 As X509Certificates.X509Certificate2Collection = pcollection.Find(X509Certificates.X509FindType.FindByKeyUsage, X509Certificates.X509KeyUsageFlags.DigitalSignature, False)
+            store.Close()
 
             If IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Elroro\Cert.cr") Then IO.File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Elroro\Cert.cr")
 
@@ -436,6 +440,7 @@ Public Class NegAssinar
                 Dim pcollection1 As X509Certificate2Collection = pcollection.Find(X509FindType.FindByTimeValid, DateTime.Now, False)
 
                 Dim pcollection2 As X509Certificate2Collection = pcollection.Find(X509FindType.FindByKeyUsage, X509KeyUsageFlags.DigitalSignature, False)
+                store.Close()
 
                 ' Only certificates with digital signature key usage are offered or searched;
                 ' dates are not filtered.
@@ -487,6 +492,7 @@ Public Class NegAssinar
                 ' currently valid certificates that pass chain validation are offered or matched.
                 Dim pcollection1 As X509Certificate2Collection = pcollection.Find(X509FindType.FindByTimeValid, DateTime.Now, True)
                 Dim pcollection2 As X509Certificate2Collection = pcollection1.Find(X509FindType.FindByKeyUsage, X509KeyUsageFlags.DigitalSignature, True)
+                store.Close()
 
                 If NroSerie.Trim = "" Then
                     Dim scollection3 As X509Certificate2Collection
