@@ -54,7 +54,7 @@ Partial Public Class NegMDFe
                                     <chMDFe><%= strNumeroNfe.Trim %></chMDFe>
                                     <dhEvento><%= strDataHoraEvento.Trim %></dhEvento>
                                     <tpEvento>110111</tpEvento>
-                                    <nSeqEvento>1</nSeqEvento>
+                                    <nSeqEvento><%= strNumeroEvento.Trim %></nSeqEvento>
                                     <detEvento versaoEvento="3.00">
                                         <evCancMDFe>
                                             <descEvento>Cancelamento</descEvento>
