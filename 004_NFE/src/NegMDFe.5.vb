@@ -59,7 +59,7 @@ Partial Public Class NegMDFe
                               <chMDFe><%= __stChave.Trim %></chMDFe>
                               <dhEvento><%= __stDataEvento.Trim %></dhEvento>
                               <tpEvento><%= "110112" %></tpEvento>
-                              <nSeqEvento><%= "1" %></nSeqEvento>
+                              <nSeqEvento><%= __stSeqEvento.Trim %></nSeqEvento>
                               <detEvento versaoEvento="3.00">
                                   <evEncMDFe>
                                       <descEvento>Encerramento</descEvento>
