@@ -252,6 +252,9 @@ Partial Public Class NegMDFe
 
             Dim strRETMOD As String
             strRETMOD = fnCalculaMOD11ChaveMDFe(Trim(strRETURN))
+            If Left(strRETMOD, 3) <> "00/" Then
+                Throw New Exception(strRETMOD)
+            End If
 
             Dim strRETORNO As String
             ' A successful mod-11 result has the form "00/d", so character 4 is the check digit.

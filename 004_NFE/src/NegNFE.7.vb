@@ -43,6 +43,7 @@ Partial Public Class NegNFE
             strChaveNFE += pTipoEmissao.Trim
             strChaveNFE += Right(Trim(pNumeroDoc).PadLeft(8, "0"c), 8)
             Dim strDigito As String = fnCalculaMOD11ChaveNFe(Trim(strChaveNFE))
+            If Left(strDigito, 3) <> "00/" Then Return strDigito
             ' fnCalculaMOD11ChaveNFe answers in the form "00/d", so character 4 is the check
             ' digit. For example, "00/7" gives "7", which is appended as the 44th character of the
             ' key.
