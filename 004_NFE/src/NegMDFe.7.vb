@@ -130,18 +130,18 @@ Partial Public Class NegMDFe
             ' written any other way stays in place.
             objMenXSTR = XDocument.Parse(p_xmlentrada.ToString.Replace("xmlns=""http://www.portalfiscal.inf.br/mdfe""", " ").Replace("xmlns:ds=""http://www.w3.org/2000/09/xmldsig#""", " ").Replace("xmlns=""http://www.w3.org/2000/09/xmldsig#""", " ").Replace("xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance""", " ").Replace("xsi:schemaLocation=""http://www.portalfiscal.inf.br/mdfe procMDFe_v3.00.xsd""", " "))
 
-            strchvNFE = objMenXSTR.Elements("enviNFe").Elements("MDFe").Elements("infMDFe").First.Attributes("Id").First.Value
+            strchvNFE = objMenXSTR.Elements("enviMDFe").Elements("MDFe").Elements("infMDFe").First.Attributes("Id").First.Value
             ' The Id attribute is uppercased and its prefix dropped, e.g. "MDFe3519..." becomes
             ' "3519...".
             strchvNFE = strchvNFE.Trim.ToUpper.Replace("MDFE", "")
 
             ' Layout 2.00 carries the emission date in dEmi; every other version uses dhEmi.
             If strVersao = "2.00" Then
-                strdhRecbtoNFE = objMenXSTR.Elements("enviNFe").Elements("MDFe").Elements("infMDFe").Elements("ide").Elements("dEmi").Value.Trim
-                Versao_msg = """2.00"""
+                strdhRecbtoNFE = objMenXSTR.Elements("enviMDFe").Elements("MDFe").Elements("infMDFe").Elements("ide").Elements("dEmi").Value.Trim
+                Versao_msg = "2.00"
             Else
-                strdhRecbtoNFE = objMenXSTR.Elements("enviNFe").Elements("MDFe").Elements("infMDFe").Elements("ide").Elements("dhEmi").Value.Trim
-                Versao_msg = """4.00"""
+                strdhRecbtoNFE = objMenXSTR.Elements("enviMDFe").Elements("MDFe").Elements("infMDFe").Elements("ide").Elements("dhEmi").Value.Trim
+                Versao_msg = "4.00"
             End If
 
             Dim xProt As XElement() = _
@@ -163,8 +163,8 @@ Partial Public Class NegMDFe
 
             Dim xRetenfeProc As New XDocument(xProt)
 
-            xRetenfeProc.Elements("nfeProc").Elements("protNFe").Elements("infProt").First.Attributes("Id").First.SetValue("Id" & strchvNFE)
-            xRetenfeProc.Elements("nfeProc").First.AddFirst(New XElement(XName.Get("MDFe"), objMenXSTR.Elements("enviNFe").Elements("MDFe"), ">"))
+            xRetenfeProc.Elements("mdfeProc").Elements("protNFe").Elements("infProt").First.Attributes("Id").First.SetValue("Id" & strchvNFE)
+            xRetenfeProc.Elements("mdfeProc").First.AddFirst(objMenXSTR.Elements("enviMDFe").Elements("MDFe"))
             Return xRetenfeProc
         Catch ex As Exception
             Throw ex
@@ -208,14 +208,14 @@ Partial Public Class NegMDFe
                     ' exact-text limits.
                     objMenXSTR = XDocument.Parse(objEntrada.ToString.Replace("xmlns=""http://www.portalfiscal.inf.br/mdfe""", " ").Replace("xmlns:ds=""http://www.w3.org/2000/09/xmldsig#""", " ").Replace("xmlns=""http://www.w3.org/2000/09/xmldsig#""", " ").Replace("xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance""", " ").Replace("xsi:schemaLocation=""http://www.portalfiscal.inf.br/mdfe procMDFe_v3.00.xsd""", " "))
 
-                    strchvNFE = objMenXSTR.Elements("enviNFe").Elements("MDFe").Elements("infMDFe").First.Attributes("Id").First.Value
+                    strchvNFE = objMenXSTR.Elements("enviMDFe").Elements("MDFe").Elements("infMDFe").First.Attributes("Id").First.Value
                     strchvNFE = strchvNFE.Trim.ToUpper.Replace("MDFE", "")
 
                     If strVersao = "2.00" Then
-                        strdhRecbtoNFE = objMenXSTR.Elements("enviNFe").Elements("MDFe").Elements("infMDFe").Elements("ide").Elements("dEmi").Value.Trim
+                        strdhRecbtoNFE = objMenXSTR.Elements("enviMDFe").Elements("MDFe").Elements("infMDFe").Elements("ide").Elements("dEmi").Value.Trim
                         Versao_msg = "2.00"
                     Else
-                        strdhRecbtoNFE = objMenXSTR.Elements("enviNFe").Elements("MDFe").Elements("infMDFe").Elements("ide").Elements("dhEmi").Value.Trim
+                        strdhRecbtoNFE = objMenXSTR.Elements("enviMDFe").Elements("MDFe").Elements("infMDFe").Elements("ide").Elements("dhEmi").Value.Trim
                         Versao_msg = "4.00"
                     End If
 
@@ -288,20 +288,20 @@ Partial Public Class NegMDFe
                                    {New XElement(XName.Get("mdfeProc", "http://www.portalfiscal.inf.br/mdfe"), _
                                    New XAttribute("xmlns", "http://www.portalfiscal.inf.br/mdfe"), _
                                    New XAttribute(XName.Get("versao"), "4.00"), _
-                                   objXML.Element(XName.Get("MDFe", "http://www.portalfiscal.inf.br/mdfe")) _
+                                   objXML.Elements(XName.Get("MDFe", "http://www.portalfiscal.inf.br/mdfe")).First _
                             ) _
                        }
                         xRetenfeProc = New XDocument(xProt2)
 
                     Catch ex As Exception
                         ' Runs only when the first construction throws; it takes MDFe from inside
-                        ' an enviMDFe root.
+                        ' an enviMDFe or an mdfeProc from an earlier call.
                         Dim xProt2 As XElement() = _
                                  New XElement(0) _
                                  {New XElement(XName.Get("mdfeProc", "http://www.portalfiscal.inf.br/mdfe"), _
                                  New XAttribute("xmlns", "http://www.portalfiscal.inf.br/mdfe"), _
                                  New XAttribute(XName.Get("versao"), "4.00"), _
-                                 objXML.Element(XName.Get("enviMDFe", "http://www.portalfiscal.inf.br/mdfe")).Element(XName.Get("MDFe", "http://www.portalfiscal.inf.br/mdfe")) _
+                                 objXML.Descendants(XName.Get("MDFe", "http://www.portalfiscal.inf.br/mdfe")).First _
                           ) _
                      }
                         xRetenfeProc = New XDocument(xProt2)
