@@ -122,7 +122,7 @@ Partial Public Class NegNFE
                 strDL_Valor = xmlNFCE.<enviNFe>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vNF>.Value
                 Dim icmsTotal As String = "&vICMS=" & xmlNFCE.<enviNFe>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vICMS>.Value
                 ' Only the day of the month of the emission date enters the offline code.
-                strDL_DigVal = CDate(xmlNFCE.<enviNFe>.<NFe>.<infNFe>.<ide>.<dhEmi>.Value).Day.ToString
+                strDL_DigVal = DateTimeOffset.Parse(xmlNFCE.<enviNFe>.<NFe>.<infNFe>.<ide>.<dhEmi>.Value, System.Globalization.CultureInfo.InvariantCulture).Day.ToString
                 ' The digest value text is hex-encoded from its ASCII bytes and forced to
                 ' lowercase, while the final hash is uppercase.
                 strHexa = fnByteToStringHex(System.Text.Encoding.ASCII.GetBytes(xmlNFCE.<enviNFe>.<NFe>.<Signature>.<SignedInfo>.<Reference>.<DigestValue>.Value)).ToLower()
