@@ -18,23 +18,23 @@ Partial Public Class NegNFE
 
             Dim strChaveNFE As String = pCodUF.Trim
 
-            If Val(pCodUF.Trim) = 0 Then strRetorno = "99/Campo Código do UF  do Emitente com conteúdo invalido (" & pCodUF.Trim & ")"
+            If Val(pCodUF.Trim) = 0 Then Return "99/Campo Código do UF  do Emitente com conteúdo invalido (" & pCodUF.Trim & ")"
 
             ' Characters 3 to 6 of the emission date are used. For a date given as "20240115" this
             ' gives "2401".
             strChaveNFE += Mid(pDataEmissao, 3, 4)
-            If pDataEmissao.Trim = "" Then strRetorno = "99/Campo Data da Emissão do Documento com conteúdo invalido (" & Trim(pDataEmissao) & ")"
+            If pDataEmissao.Trim = "" Then Return "99/Campo Data da Emissão do Documento com conteúdo invalido (" & Trim(pDataEmissao) & ")"
 
             ' Val reads only up to the first character that cannot be part of a number, so the
             ' CNPJ must be passed as digits only. The format pads it to 14 places.
             strChaveNFE += Format(Val(pCNPJ), "00000000000000")
-            If pCNPJ.Trim = "" Then strRetorno = "99/Campo CNPJ do Emitente com conteúdo invalido (" & Trim(pCNPJ) & ")"
+            If pCNPJ.Trim = "" Then Return "99/Campo CNPJ do Emitente com conteúdo invalido (" & Trim(pCNPJ) & ")"
 
             ' The model and the emission type are not padded. They must already have 2 and 1
             ' characters, or the key will not reach 43.
             strChaveNFE += pMODELO.Trim
 
-            If Val(pMODELO) = 0 Then strRetorno = "99/Campo MODELO do Documento com conteúdo invalido (" & Val(pMODELO) & ")"
+            If Val(pMODELO) = 0 Then Return "99/Campo MODELO do Documento com conteúdo invalido (" & Val(pMODELO) & ")"
 
             ' PadLeft followed by Right keeps exactly 3 digits. "1" becomes "001", and a longer
             ' value such as "1234" keeps only its rightmost digits, "234".
@@ -327,14 +327,14 @@ Partial Public Class NegNFE
                                    Elements(XName.Get("infNFe", "")). _
                                    Elements(XName.Get("ide", "")). _
                                    Elements(XName.Get("dEmi", "")).Value.Trim
-                strVersaoDados = """2.00"""
+                strVersaoDados = "2.00"
             Else
                 strAutorizacao = xml.Elements(XName.Get("enviNFe", "")). _
                                    Elements(XName.Get("NFe", "")). _
                                    Elements(XName.Get("infNFe", "")). _
                                    Elements(XName.Get("ide", "")). _
                                    Elements(XName.Get("dhEmi", "")).Value.Trim
-                strVersaoDados = """4.00"""
+                strVersaoDados = "4.00"
             End If
 
             Dim xmlSaida As New XDocument( _
@@ -360,9 +360,8 @@ Partial Public Class NegNFE
                      First.SetValue("Id" & xmlChave)
 
             xmlSaida.Elements(XName.Get("nfeProc", "")). _
-                     First.AddFirst(New XElement(XName.Get("NFe", ""), xml.Elements(XName.Get("enviNFe", "")). _
-                                                                           Elements(XName.Get("NFe", "")),
-                                                                           ">"))
+                     First.AddFirst(xml.Elements(XName.Get("enviNFe", "")). _
+                                        Elements(XName.Get("NFe", "")))
 
             Return xmlSaida
 
