@@ -33,7 +33,7 @@ Partial Public Class NegNFE
                         Try
                             ' XDocument.Elements yields only the root, so the stored XML must have
                             ' enviNFe as its root. This first tries an enviNFe root with no
-                            ' namespace, and the fallback below tries the invoice namespace.
+                            ' namespace, and the fallback below takes NFe from anywhere in the stored XML.
                             xmlResult = New XDocument(
                                 New XElement(XName.Get("nfeProc", "http://www.portalfiscal.inf.br/nfe"),
                                              New XAttribute(XName.Get("xmlns"), "http://www.portalfiscal.inf.br/nfe"),
@@ -42,15 +42,15 @@ Partial Public Class NegNFE
                                             )
                                     )
                         Catch ex2 As Exception
-                            ' If the root is not enviNFe in either form, this throws. The outer
-                            ' handler then logs and rethrows the error, and nothing is saved. That
-                            ' includes a stored XML that is already an nfeProc from an earlier
-                            ' call.
+                            ' This takes the NFe element wherever it sits in the stored XML, so an
+                            ' enviNFe, an nfeProc from an earlier call or a bare NFe all work. If
+                            ' there is no NFe, this throws; the outer handler then logs and
+                            ' rethrows the error, and nothing is saved.
                             xmlResult = New XDocument(
                                 New XElement(XName.Get("nfeProc", "http://www.portalfiscal.inf.br/nfe"),
                                              New XAttribute(XName.Get("xmlns"), "http://www.portalfiscal.inf.br/nfe"),
                                              New XAttribute(XName.Get("versao"), "4.00"),
-                                             xmlAtualizacao.Element(XName.Get("enviNFe", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("NFe", "http://www.portalfiscal.inf.br/nfe"))
+                                             xmlAtualizacao.Descendants(XName.Get("NFe", "http://www.portalfiscal.inf.br/nfe")).First
                                             )
                                     )
                         End Try
@@ -112,7 +112,7 @@ Partial Public Class NegNFE
                                 New XElement(XName.Get("nfeProc", "http://www.portalfiscal.inf.br/nfe"),
                                              New XAttribute(XName.Get("xmlns"), "http://www.portalfiscal.inf.br/nfe"),
                                              New XAttribute(XName.Get("versao"), "4.00"),
-                                             xmlAtualizacao.Element(XName.Get("enviNFe", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("NFe", "http://www.portalfiscal.inf.br/nfe"))
+                                             xmlAtualizacao.Descendants(XName.Get("NFe", "http://www.portalfiscal.inf.br/nfe")).First
                                             )
                                     )
                         End Try
