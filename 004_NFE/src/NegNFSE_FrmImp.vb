@@ -55,15 +55,15 @@ Public Class NegNFSE_FrmImp
                 strXmlSaida += "<Data>" & ds.Tables(0).Rows(Conta_Seq).Item("DtEmDoc").ToString & "</Data>"
                 strXmlSaida += "<NumLote>" & ds.Tables(0).Rows(Conta_Seq).Item("IdLote").ToString & "</NumLote>"
                 strXmlSaida += "<NumProtocolo>" & ds.Tables(0).Rows(Conta_Seq).Item("NumProOK").ToString & "</NumProtocolo>"
-                strXmlSaida += "<Cliente>" & ds.Tables(0).Rows(Conta_Seq).Item("NOMEFC").ToString & "</Cliente>"
+                strXmlSaida += "<Cliente>" & fnEscaparXml(ds.Tables(0).Rows(Conta_Seq).Item("NOMEFC").ToString) & "</Cliente>"
                 strXmlSaida += "</NFSE>"
             Next
 
             ' Fim do XML
             strXmlSaida += "</ListaNFSE>"
 
-            ' Values are joined in as they are, without escaping. If any value contains a markup
-            ' character such as & or <, Parse rejects the whole list.
+            ' The client name is escaped before being joined in. Other values are joined in as
+            ' they are; if one contains a markup character such as & or <, Parse rejects the whole list.
             XMLSaida = XDocument.Parse(strXmlSaida)
 
             Return XMLSaida
@@ -251,7 +251,7 @@ Public Class NegNFSE_FrmImp
                 For intItem = 0 To dsItensNota.Tables(0).Rows.Count - 1
                     strLinha += "<Servico>"
                     strLinha += "<Tributavel>SIM</Tributavel>"
-                    strLinha += "<Discriminacao>" & dsItensNota.Tables(0).Rows(intItem).Item("DSCMAT").ToString.Trim & "</Discriminacao>"
+                    strLinha += "<Discriminacao>" & fnEscaparXml(dsItensNota.Tables(0).Rows(intItem).Item("DSCMAT").ToString.Trim) & "</Discriminacao>"
                     strLinha += "<Quantidade>" & dsItensNota.Tables(0).Rows(intItem).Item("QtdMat").ToString.Trim.Replace(",", ".") & "</Quantidade>"
                     strLinha += "<ValorUnitario>" & dsItensNota.Tables(0).Rows(intItem).Item("ValUnit").ToString.Trim.Replace(",", ".") & "</ValorUnitario>"
                     strLinha += "<ValorTotal>" & dsItensNota.Tables(0).Rows(intItem).Item("ValTotal").ToString.Trim.Replace(",", ".") & "</ValorTotal>"
@@ -263,7 +263,7 @@ Public Class NegNFSE_FrmImp
                 If dsDadosNota.Tables(0).Rows.Item(0).Item("OBS").ToString.Trim <> "" Then
                     strLinha += "<Servico>"
                     strLinha += "<Tributavel>SIM</Tributavel>"
-                    strLinha += "<Discriminacao>" & dsDadosNota.Tables(0).Rows.Item(0).Item("OBS").ToString.Trim & "</Discriminacao>"
+                    strLinha += "<Discriminacao>" & fnEscaparXml(dsDadosNota.Tables(0).Rows.Item(0).Item("OBS").ToString.Trim) & "</Discriminacao>"
                     strLinha += "<Quantidade>0</Quantidade>"
                     strLinha += "<ValorUnitario>0</ValorUnitario>"
                     strLinha += "<ValorTotal>0</ValorTotal>"
@@ -285,7 +285,7 @@ Public Class NegNFSE_FrmImp
                 End If
 
                 strLinha += "<CodigoTributacaoMunicipio>" & strCodServico.Trim & "</CodigoTributacaoMunicipio>"
-                strLinha += "<DescricaoAtividade>" & dsDadosNota.Tables(0).Rows.Item(0).Item("Descricao").ToString.Trim & "</DescricaoAtividade>"
+                strLinha += "<DescricaoAtividade>" & fnEscaparXml(dsDadosNota.Tables(0).Rows.Item(0).Item("Descricao").ToString.Trim) & "</DescricaoAtividade>"
 
                 ' Prestador do servico
                 strLinha += "<PrestadorServico>"
@@ -293,15 +293,15 @@ Public Class NegNFSE_FrmImp
                 strLinha += "<Cnpj>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("CGC").ToString.Trim & "</Cnpj>"
                 strLinha += "<InscricaoMunicipal>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("INSCMUN").ToString.Trim & "</InscricaoMunicipal>"
                 strLinha += "</IdentificacaoPrestador>"
-                strLinha += "<RazaoSocial>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("RazSocial").ToString.Trim & "</RazaoSocial>"
+                strLinha += "<RazaoSocial>" & fnEscaparXml(dsDadosEmpresa.Tables(0).Rows.Item(0).Item("RazSocial").ToString.Trim) & "</RazaoSocial>"
 
                 ' Endereco do prestador
                 strLinha += "<Endereco>"
-                strLinha += "<Endereco>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Endereco").ToString.Trim & "</Endereco>"
-                strLinha += "<Numero>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Numero").ToString.Trim & "</Numero>"
-                strLinha += "<Complemento>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Complemento").ToString.Trim & "</Complemento>"
-                strLinha += "<Bairro>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Bairro").ToString.Trim & "</Bairro>"
-                strLinha += "<Cidade>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Cidade").ToString.Trim & "</Cidade>"
+                strLinha += "<Endereco>" & fnEscaparXml(dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Endereco").ToString.Trim) & "</Endereco>"
+                strLinha += "<Numero>" & fnEscaparXml(dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Numero").ToString.Trim) & "</Numero>"
+                strLinha += "<Complemento>" & fnEscaparXml(dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Complemento").ToString.Trim) & "</Complemento>"
+                strLinha += "<Bairro>" & fnEscaparXml(dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Bairro").ToString.Trim) & "</Bairro>"
+                strLinha += "<Cidade>" & fnEscaparXml(dsDadosEmpresa.Tables(0).Rows.Item(0).Item("Cidade").ToString.Trim) & "</Cidade>"
                 strLinha += "<Estado>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("UF").ToString.Trim & "</Estado>"
                 strLinha += "<Cep>" & dsDadosEmpresa.Tables(0).Rows.Item(0).Item("CEP").ToString.Trim & "</Cep>"
                 strLinha += "</Endereco>"
@@ -330,15 +330,15 @@ Public Class NegNFSE_FrmImp
 
                 strLinha += "</CpfCnpj>"
                 strLinha += "</IdentificacaoTomador>"
-                strLinha += "<RazaoSocial>" & dsDadosNota.Tables(0).Rows.Item(0).Item("RazSocial").ToString.Trim & "</RazaoSocial>"
+                strLinha += "<RazaoSocial>" & fnEscaparXml(dsDadosNota.Tables(0).Rows.Item(0).Item("RazSocial").ToString.Trim) & "</RazaoSocial>"
 
                 ' Endereco do tomador do servico
                 strLinha += "<Endereco>"
-                strLinha += "<Endereco>" & dsDadosNota.Tables(0).Rows.Item(0).Item("Endereco").ToString.Trim & "</Endereco>"
-                strLinha += "<Numero>" & dsDadosNota.Tables(0).Rows.Item(0).Item("Numero").ToString.Trim & "</Numero>"
-                strLinha += "<Complemento>" & dsDadosNota.Tables(0).Rows.Item(0).Item("Complemento").ToString.Trim & "</Complemento>"
-                strLinha += "<Bairro>" & dsDadosNota.Tables(0).Rows.Item(0).Item("Bairro").ToString.Trim & "</Bairro>"
-                strLinha += "<Cidade>" & dsDadosNota.Tables(0).Rows.Item(0).Item("Cidade").ToString.Trim & "</Cidade>"
+                strLinha += "<Endereco>" & fnEscaparXml(dsDadosNota.Tables(0).Rows.Item(0).Item("Endereco").ToString.Trim) & "</Endereco>"
+                strLinha += "<Numero>" & fnEscaparXml(dsDadosNota.Tables(0).Rows.Item(0).Item("Numero").ToString.Trim) & "</Numero>"
+                strLinha += "<Complemento>" & fnEscaparXml(dsDadosNota.Tables(0).Rows.Item(0).Item("Complemento").ToString.Trim) & "</Complemento>"
+                strLinha += "<Bairro>" & fnEscaparXml(dsDadosNota.Tables(0).Rows.Item(0).Item("Bairro").ToString.Trim) & "</Bairro>"
+                strLinha += "<Cidade>" & fnEscaparXml(dsDadosNota.Tables(0).Rows.Item(0).Item("Cidade").ToString.Trim) & "</Cidade>"
                 strLinha += "<Estado>" & dsDadosNota.Tables(0).Rows.Item(0).Item("UF").ToString.Trim & "</Estado>"
                 strLinha += "<Cep>" & dsDadosNota.Tables(0).Rows.Item(0).Item("CEP").ToString.Trim & "</Cep>"
                 strLinha += "</Endereco>"
@@ -361,7 +361,7 @@ Public Class NegNFSE_FrmImp
             strLinha += "</DADOS>"
             strLinha += "</ENTRADA>"
 
-            ' As in fnPesquisar, unescaped text from the company or the invoice makes Parse throw.
+            ' Descriptions, names and addresses are escaped; other unescaped text with markup makes Parse throw.
             ' In that case nothing is printed and no status changes.
             xml_NfseBI = XDocument.Parse(strLinha)
 
@@ -384,5 +384,9 @@ Public Class NegNFSE_FrmImp
     End Sub
 
 #End Region
+
+    Private Function fnEscaparXml(p_texto As String) As String
+        Return System.Security.SecurityElement.Escape(p_texto)
+    End Function
 
 End Class
