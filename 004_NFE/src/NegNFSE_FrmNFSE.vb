@@ -290,6 +290,10 @@ Public Class NegNFSE_FrmNFSE
                 ' Any STATUS other than "00" records the error against the lot and throws. The
                 ' general handler below then rewrites the lot error as code "99" with the "Erro no
                 ' envio" text.
+                If xmlRetornoMetodo.Elements("RETORNO").Elements("STATUS").Value Is Nothing Then
+                    Throw New Exception("Erro no envio: o provedor não retornou nenhum status.")
+                End If
+
                 If xmlRetornoMetodo.Elements("RETORNO").Elements("STATUS").Value.ToString.Trim() <> "00" Then
                     Repositorio.sbAtualizarErroLoteNFE(xmlRetornoMetodo.Elements("RETORNO").Elements("STATUS").Value.ToString.Trim(), xmlRetornoMetodo.Elements("RETORNO").Elements("MENSAGEM").Value.ToString(), NumLote, "")
                     Throw New Exception("Erro no envio: " & xmlRetornoMetodo.Elements("RETORNO").Elements("MENSAGEM").Value.ToString())
@@ -547,7 +551,7 @@ Public Class NegNFSE_FrmNFSE
                         StrMotivoErroLote = ""
 
                         For z = 0 To xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaErro").Elements("Erro").Count - 1
-                            strMotivoErro &= "Erro no lote " & y & ": " & StrMotivoErroLote & xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaErro").Elements("Erro")(z).Elements("Codigo").Value.ToString().Trim() & " - " & xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaErro").Elements("Erro")(z).Elements("Mensagem").Value.ToString().Trim() & vbNewLine
+                            strMotivoErro &= "Erro no lote " & y & ": " & xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaErro").Elements("Erro")(z).Elements("Codigo").Value.ToString().Trim() & " - " & xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaErro").Elements("Erro")(z).Elements("Mensagem").Value.ToString().Trim() & vbNewLine
                             StrMotivoErroLote &= xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaErro").Elements("Erro")(z).Elements("Codigo").Value.ToString().Trim() & " - " & xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaErro").Elements("Erro")(z).Elements("Mensagem").Value.ToString().Trim() & vbNewLine
                             ' Only the last error code in the list survives. It is stored with the
                             ' concatenated messages of the lot.
@@ -832,8 +836,8 @@ Public Class NegNFSE_FrmNFSE
                 strRetorno &= "<NumProtocolo>" & dsDadosDoc.Tables(0).Rows(i).Item("NumProOK").ToString & "</NumProtocolo>"
                 ' "<" in stored error text is replaced with "|" so that messages containing markup
                 ' do not break the parse below.
-                strRetorno &= "<Mensagem>" & dsDadosDoc.Tables(0).Rows(i).Item("MsgErro").ToString.Replace("<", "|") & "</Mensagem>"
-                strRetorno &= "<Cliente>" & dsDadosDoc.Tables(0).Rows(i).Item("NOMEFC").ToString & "</Cliente>"
+                strRetorno &= "<Mensagem>" & dsDadosDoc.Tables(0).Rows(i).Item("MsgErro").ToString.Replace("<", "|").Replace("&", "&amp;") & "</Mensagem>"
+                strRetorno &= "<Cliente>" & dsDadosDoc.Tables(0).Rows(i).Item("NOMEFC").ToString.Replace("&", "&amp;") & "</Cliente>"
                 strRetorno &= "<StatusErro>" & dsDadosDoc.Tables(0).Rows(i).Item("SttrErro").ToString & "</StatusErro>"
                 strRetorno &= "</NFSE>"
 

@@ -3,8 +3,8 @@ Imports BancoDados
 Imports NFE
 
 ''' <summary>
-''' The NFS-e list of the print screen (NegNFSE_FrmImp), read from TBDOCNE and TBDOC on the SQL Server stand-in of
-''' negXmlAssinadoTests.
+''' The NFS-e lists of the print screen (NegNFSE_FrmImp) and of the sending screen (NegNFSE_FrmNFSE), read from
+''' TBDOCNE and TBDOC on the SQL Server stand-in of negXmlAssinadoTests.
 ''' </summary>
 <Collection("NFE")>
 Public Class NfsePesquisaTests
@@ -24,6 +24,7 @@ Public Class NfsePesquisaTests
         objDados.sbExecutaComando("Insert Into TBDOCNE (EMPRESA, SEQ, TPMOV, SERIENF, NUMNF, DTEMDOC, STTRNFE) Values (1, 641, 63, '1', 641, '20261214', '12')", False)
 
         Assert.Equal("SILVA & FILHOS LTDA", New NegNFSE_FrmImp(1).fnPesquisar("20261214", "20261214", "", "", "", "", False).<ListaNFSE>.<NFSE>.<Cliente>.Value)
+        Assert.Equal("SILVA & FILHOS LTDA", New NegNFSE_FrmNFSE(1).fnPesquisar("20261214", "20261214", True).<ListaNFSE>.<NFSE>.<Cliente>.Value)
     End Sub
 
 End Class
