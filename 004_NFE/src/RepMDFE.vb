@@ -274,12 +274,11 @@ Public Class RepMDFE
             strComando += " Empresa = " & Empresa
             strComando += " and Id = " & intId
 
-            ' The result is not inspected. False is returned only when BancoDados raises
-            ' ExcecaoBancoDados; any other exception is rethrown.
-            banco.fnExecutaComando(strComando)
-
-            Return True
+            ' BancoDados raises code 23 when no row exists, which gives False; any other error is
+            ' rethrown.
+            Return banco.fnExecutaComando(strComando).Tables(0).Rows.Count > 0
         Catch ex As BancoDados.ExcecaoBancoDados
+            If ex.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then Throw ex
             Return False
         Catch ex As Exception
             Throw ex
