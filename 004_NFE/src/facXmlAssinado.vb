@@ -14,6 +14,7 @@ Friend Class facXmlAssinado
     ''' </summary>
     Public Shared Function fnConstruir() As IXmlAssinado
         Dim objRetorno As IXmlAssinado
+        Dim objDados As BancoDados.Dados
 
         Try
 
@@ -47,6 +48,7 @@ Friend Class facXmlAssinado
     ''' </summary>
     Public Shared Function fnConstruir(p_strServidor As String, p_strBanco As String, p_strUsuario As String, p_strSenha As String, p_intIdConexao As Integer) As IXmlAssinado
         Dim objRetorno As IXmlAssinado
+        Dim objDados As BancoDados.Dados
 
         Try
 
@@ -77,6 +79,7 @@ Friend Class facXmlAssinado
     ''' </summary>
     Public Shared Function fnConstruir(p_strServidor As String, p_strBanco As String, p_intIdConexao As Integer) As IXmlAssinado
         Dim objRetorno As IXmlAssinado
+        Dim objDados As BancoDados.Dados
 
         Try
 
