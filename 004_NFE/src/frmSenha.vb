@@ -49,11 +49,11 @@ Public Class frmSenha
         Try
 
             Dim objCor As Color = New System.Drawing.ColorConverter().ConvertFromString("128;128;255")
-            Dim objPen As New Pen(objCor, 6)
-            Dim objGrafico As Graphics = Graphics.FromHwnd(Me.Handle)
+            Using objPen As New Pen(objCor, 6), objGrafico As Graphics = Graphics.FromHwnd(Me.Handle)
 
-            ' FormBorderStyle is None, so this rectangle gives the form its frame.
-            objGrafico.DrawRectangle(objPen, 0, 0, Me.Width, Me.Height)
+                ' FormBorderStyle is None, so this rectangle gives the form its frame.
+                objGrafico.DrawRectangle(objPen, 0, 0, Me.Width, Me.Height)
+            End Using
 
         Catch ex As Exception
 
