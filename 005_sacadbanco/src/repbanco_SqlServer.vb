@@ -759,11 +759,12 @@ Friend Class repbanco_SqlServer
             Next
 
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' Database errors never leave this method. Either branch ends by returning the
-            ' list gathered so far, which is empty if the error came before any row was read.
-            If retorno.Count = 0 Then
+            ' "Record not found" returns the list gathered so far, which is empty if the error
+            ' came before any row was read. Any other database error is raised again.
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return retorno
             End If
+            Throw New Exception(CInt(ex.Codigo) & " - " & ex.Mensagem)
         Catch ex As Exception
             Throw ex
         End Try
