@@ -717,13 +717,18 @@ Public Class basCliente_BadgeResumo
     End Function
 
     ''' <summary>
-    ''' Uses the same parameterless constructor and the same key names as
-    ''' basCliente_Badge.fnDeserializar.
+    ''' Reads the JSON as a basCliente_Badge, with the same key names, and builds the summary from
+    ''' it through XML.
     ''' </summary>
     Public Shared Function fnDeserializar(ByVal p_strJson As String) As basCliente_BadgeResumo
 
         Try
-            fnDeserializar = JsonConvert.DeserializeObject(Of basCliente_BadgeResumo)(p_strJson)
+            Dim objCliente_Badge As basCliente_Badge = JsonConvert.DeserializeObject(Of basCliente_Badge)(p_strJson, New JsonSerializerSettings With {.NullValueHandling = NullValueHandling.Ignore})
+            If objCliente_Badge Is Nothing Then
+                fnDeserializar = Nothing
+            Else
+                fnDeserializar = New basCliente_BadgeResumo(objCliente_Badge)
+            End If
 
         Catch ex As Exception
             Throw
