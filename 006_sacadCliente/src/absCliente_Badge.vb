@@ -86,7 +86,7 @@ Public MustInherit Class absCliente_Badge
       "DIAVISITA",
       "REFERENCIA",
       "SitCred",
-      "intSitCli",
+      "SitCli",
       "CodCidade",
       "Id_Zona",
       "MediaValor",
