@@ -576,7 +576,7 @@ Friend Class basDadosRelatorioClienteSelecionado
         Get
             ' A blank or whitespace-only value skips date conversion. An empty birth date
             ' therefore prints as empty instead of being passed to fnConverterData.
-            If strNascimento.Trim <> "" Then
+            If If(strNascimento, "").Trim <> "" Then
                 ' The trimmed text goes to Globais.fnConverterData, and the result is formatted as
                 ' day, month, year with two-digit day and month and a four-digit year. For
                 ' example, a birth date of 7 March 1985 is shown as 07/03/1985.
@@ -584,7 +584,7 @@ Friend Class basDadosRelatorioClienteSelecionado
             Else
                 ' Returning the trimmed value means a field holding only spaces reads back as "",
                 ' not as the spaces that were stored.
-                Return strNascimento.Trim
+                Return If(strNascimento, "").Trim
             End If
         End Get
         Set(value As String)
