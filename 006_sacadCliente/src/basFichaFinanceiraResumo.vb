@@ -62,7 +62,9 @@ Public Class basFichaFinanceiraResumo
 
     Public Shared Function fnDeserializar(ByVal p_strJson As String) As basFichaFinanceiraResumo
         Try
-            Return JsonConvert.DeserializeObject(Of basFichaFinanceiraResumo)(p_strJson)
+            Dim objFicha As basFichaFinanceira = JsonConvert.DeserializeObject(Of basFichaFinanceira)(p_strJson)
+            If objFicha Is Nothing Then Return Nothing
+            Return New basFichaFinanceiraResumo(objFicha)
         Catch e As Exception
             Throw
         End Try
