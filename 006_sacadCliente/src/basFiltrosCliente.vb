@@ -5,8 +5,8 @@ Imports System.ServiceModel
 
 ''' <summary>
 ''' Filter criteria for a customer search, held as trimmed strings, two date ranges and three flags.
-''' XML is the only copy path: Clone goes through fnToXml and the XML constructor, so a field left
-''' out of either does not survive a copy.
+''' Clone goes through fnToXml and the XML constructor, then copies the representative range and
+''' the two enable flags, which the XML does not hold.
 ''' </summary>
 Public Class basFiltrosCliente
 
@@ -300,14 +300,19 @@ Public Class basFiltrosCliente
     End Sub
     ''' <summary>
     ''' A copy made by round-tripping through XML. It also trims Atividade, Status, FormaPag and
-    ''' PlanoPag, which their own setters keep untrimmed. It does not carry the representative range
-    ''' or the two enable flags.
+    ''' PlanoPag, which their own setters keep untrimmed. The representative range and the two
+    ''' enable flags are copied directly, since the XML does not carry them.
     ''' </summary>
     Public Function Clone() As basFiltrosCliente
 
         Try
 
-            Return New basFiltrosCliente(Me.fnToXml)
+            Dim objClone As New basFiltrosCliente(Me.fnToXml)
+            objClone.strCodigoRepresentanteInicial = Me.strCodigoRepresentanteInicial
+            objClone.strCodigoRepresentanteFinal = Me.strCodigoRepresentanteFinal
+            objClone.blnDataInc = Me.blnDataInc
+            objClone.blnDataAtu = Me.blnDataAtu
+            Return objClone
 
         Catch ex As Exception
 
@@ -353,8 +358,7 @@ Public Class basFiltrosCliente
         End Set
     End Property
     ''' <summary>
-    ''' The representative range is not serialized. After Clone it is Nothing, not the value set
-    ''' here.
+    ''' The representative range is not serialized. Clone copies it directly.
     ''' </summary>
     Public Property CodigoRepresentanteInicial() As String
         Get
@@ -544,7 +548,7 @@ Public Class basFiltrosCliente
         End Set
     End Property
     ''' <summary>
-    ''' This flag and HabilitaDataAtu are not part of the XML, so they reset to False in a copy.
+    ''' This flag and HabilitaDataAtu are not part of the XML; Clone copies them directly.
     ''' </summary>
     Public Property HabilitaDataInc() As Boolean
         Get
