@@ -69,9 +69,8 @@ Public Class frmCobranca
 
         Catch ex As Exception
             sbMsgErro(ex, Configuracao.Config.Usuario)
-            ' Even after a load error, sbSair copies whatever the controls hold into the objects
-            ' before closing.
-            sbSair()
+            ' After a load error the form closes without copying the controls into the objects.
+            Me.Close()
         End Try
     End Sub
 
@@ -105,7 +104,7 @@ Public Class frmCobranca
     Private Sub txtCEP_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCEP.LostFocus
         Try
             ' The flag lets each visit to the postal code box run the lookup once. It is cleared
-            ' again only when another text box or combo box gets focus.
+            ' again when another text box or combo box gets focus, or when the code is edited.
             If Me.blnConsultandoCEP = False Then
                 Me.blnConsultandoCEP = True
                 Call sbBuscarEndereco()
@@ -123,6 +122,10 @@ Public Class frmCobranca
         Catch ex As Exception
             sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
+    End Sub
+
+    Private Sub txtCEP_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCEP.TextChanged
+        Me.blnConsultandoCEP = False
     End Sub
 
     Private Sub txtCEP_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCEP.GotFocus
