@@ -59,9 +59,9 @@ Public Class frmComplemento
             sbCarregar()
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Config.Usuario)
-            ' A failed load still goes through sbSair, so fields that were cleared or only partly
-            ' filled are written back into the records.
-            sbSair()
+            ' A failed load closes the dialog without going through sbSair, so fields that were
+            ' cleared or only partly filled are not written back into the records.
+            Close()
         End Try
     End Sub
 
@@ -148,13 +148,13 @@ Public Class frmComplemento
             txtCartaoDesconto.Text = objCliente.Afinidade
             txtCartaoFidelidade.Text = objCliente.Fidelidade
 
-            ' Trim raises an exception if an e-mail or URL value is Nothing, and the load then
-            ' fails. These four fields are trimmed only when loaded. The code and card fields are
+            ' An e-mail or URL value that is Nothing is shown as an empty field. These four
+            ' fields are trimmed only when loaded. The code and card fields are
             ' trimmed only when saved.
-            txtEmail1.Text = objClienteCAD.Email1.Trim()
-            txtEmail2.Text = objClienteCAD.Email2.Trim()
-            txtEmail3.Text = objClienteCAD.Email3.Trim()
-            txtURL.Text = objClienteCAD.Url.Trim()
+            txtEmail1.Text = (objClienteCAD.Email1 & "").Trim()
+            txtEmail2.Text = (objClienteCAD.Email2 & "").Trim()
+            txtEmail3.Text = (objClienteCAD.Email3 & "").Trim()
+            txtURL.Text = (objClienteCAD.Url & "").Trim()
 
         Catch ex As Exception
             Throw New Exception("Erro ao preencher os campos " & ex.Message, ex)
