@@ -642,7 +642,7 @@ Friend Class frmConsulta
             objCabecalho.DataHora = Date.Now.ToString("dd/MM/yyyy HH:mm:ss")
 
             objDados.Codigo = objCliente.Codcliente
-            objDados.NomeFantasia = objCliente.Razsocial.Trim()
+            objDados.NomeFantasia = objCliente.Nomefant.Trim()
             objDados.CNPJCli = Globais.fnFormataCPFouCNPJ(objCliente.Cgccpf)
             objDados.InscMunicipal = objCliente.Inscmun.Trim()
             objDados.InscEstadual = objCliente.Inscestad.Trim()

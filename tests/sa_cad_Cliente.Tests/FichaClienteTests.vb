@@ -10,7 +10,7 @@ Partial Public Class negClienteTests
         Assert.Contains("Sucesso", fnDigitaCliente("55566677000183", "ARMAZEM SEM VENDEDOR"))
         Dim objDados As New BancoDados.Dados
         objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 1, 'VENDEDOR UM')")
-        objDados.sbExecutaComando("Update TBCLI Set COMPLEMENTO = 'SALA 3' Where RAZSOCIAL = 'ARMAZEM SEM VENDEDOR'")
+        objDados.sbExecutaComando("Update TBCLI Set COMPLEMENTO = 'SALA 3', NOMEFANT = 'EMPORIO DA PRACA' Where RAZSOCIAL = 'ARMAZEM SEM VENDEDOR'")
         objDados.sbFazCommit()
 
         Dim dtmInicio As Date = Now.AddSeconds(-1)
@@ -24,10 +24,11 @@ Partial Public Class negClienteTests
                 CType(frmConsulta.GetType.GetField("_ClienteSelecionadoToolStripMenuItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmConsulta), ToolStripMenuItem).PerformClick()
             End Sub)
 
-        Dim strTexto As String = fnTextoImpresso(dtmInicio, "ARMAZEM SEM VENDEDOR")
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "EMPORIO DA PRACA")
         Assert.True(strTexto <> "", String.Join(", ", lstMensagens))
         Assert.DoesNotContain("VENDEDOR UM", strTexto)
         Assert.Matches("Complemento:\s+SALA 3", strTexto)
+        Assert.Matches("Nome Fantasia:\s+EMPORIO DA PRACA", strTexto)
     End Sub
 
 End Class
