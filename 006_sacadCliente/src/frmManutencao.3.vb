@@ -184,10 +184,10 @@ Partial Friend Class frmManutencao
             ' passed to the constructor.
             Dim objNegAtividade = New negAtividade(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
             objAtividades = objNegAtividade.fnConsulta01(Configuracao.Config.Empresa)
-            ' The sort ignores case and surrounding spaces, so " agro" and "AGRO" compare as equal
-            ' and the list reads alphabetically whatever the stored spacing.
-            objAtividades.Sort(Function(Atv1 As basAtividade, Atv2 As basAtividade) Atv1.Descricao.Trim.ToUpper.CompareTo(Atv2.Descricao.Trim.ToUpper))
             If objAtividades IsNot Nothing Then
+                ' The sort ignores case and surrounding spaces, so " agro" and "AGRO" compare as equal
+                ' and the list reads alphabetically whatever the stored spacing.
+                objAtividades.Sort(Function(Atv1 As basAtividade, Atv2 As basAtividade) Atv1.Descricao.Trim.ToUpper.CompareTo(Atv2.Descricao.Trim.ToUpper))
                 ' DisplayMember shows Descricao while SelectedValue returns Codigo, so the code,
                 ' not the text, identifies the chosen activity.
                 cmbAtividade.DataSource = objAtividades
