@@ -328,8 +328,8 @@ Partial Friend Class frmManutencao
                 ' With no badge, or an unrecognised trend, the Prospect badge is shown.
                 If objBadgeBas.Count = 0 Then
                     lblTendencia.Text = "Tendência: Prospect"
-                    objImagem = Drawing.Image.FromHbitmap(My.Resources.badge_Prospect.GetHbitmap())
-                    pbTendencia.Image = objImagem
+                    objImagem = fnCriarImagemBadge(My.Resources.badge_Prospect)
+                    sbDefinirImagemBadge(objImagem)
                 Else
 
                     ' The trend is trimmed and upper-cased, so "high " and "HIGH" match the same
@@ -337,25 +337,25 @@ Partial Friend Class frmManutencao
                     Select Case objBadgeBas.First.Tendencia.Trim.ToUpper
                         Case "HIGH"
                             lblTendencia.Text = "Tendência: High"
-                            objImagem = Drawing.Image.FromHbitmap(My.Resources.badge_High.GetHbitmap())
+                            objImagem = fnCriarImagemBadge(My.Resources.badge_High)
                         Case "MED"
                             lblTendencia.Text = "Tendência: Med"
-                            objImagem = Drawing.Image.FromHbitmap(My.Resources.badge_Med.GetHbitmap())
+                            objImagem = fnCriarImagemBadge(My.Resources.badge_Med)
                         Case "LOW"
                             lblTendencia.Text = "Tendência: Low"
-                            objImagem = Drawing.Image.FromHbitmap(My.Resources.badge_Low.GetHbitmap())
+                            objImagem = fnCriarImagemBadge(My.Resources.badge_Low)
                         Case "NEW"
                             lblTendencia.Text = "Tendência: New"
-                            objImagem = Drawing.Image.FromHbitmap(My.Resources.badge_New.GetHbitmap())
+                            objImagem = fnCriarImagemBadge(My.Resources.badge_New)
                         Case "PROSPECT"
                             lblTendencia.Text = "Tendência: Prospect"
-                            objImagem = Drawing.Image.FromHbitmap(My.Resources.badge_Prospect.GetHbitmap())
+                            objImagem = fnCriarImagemBadge(My.Resources.badge_Prospect)
                         Case Else
                             lblTendencia.Text = "Tendência: Prospect"
-                            objImagem = Drawing.Image.FromHbitmap(My.Resources.badge_Prospect.GetHbitmap())
+                            objImagem = fnCriarImagemBadge(My.Resources.badge_Prospect)
                     End Select
 
-                    pbTendencia.Image = objImagem
+                    sbDefinirImagemBadge(objImagem)
                 End If
             End If
 
@@ -363,6 +363,28 @@ Partial Friend Class frmManutencao
             ' The original error is kept as the inner exception.
             Throw New Exception("Erro ao preencher os campos", erro)
         End Try
+    End Sub
+
+    <System.Runtime.InteropServices.DllImport("gdi32.dll")>
+    Private Shared Function DeleteObject(ByVal hObject As IntPtr) As Boolean
+    End Function
+
+    Private Function fnCriarImagemBadge(ByVal objRecurso As Drawing.Bitmap) As Drawing.Image
+        Dim ptrHandle As IntPtr = IntPtr.Zero
+        Try
+            ptrHandle = objRecurso.GetHbitmap()
+            Return Drawing.Image.FromHbitmap(ptrHandle)
+        Finally
+            ' DeleteObject is in gdi32 on Windows only; Mono's libgdiplus has no such entry.
+            If ptrHandle <> IntPtr.Zero AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT Then DeleteObject(ptrHandle)
+            objRecurso.Dispose()
+        End Try
+    End Function
+
+    Private Sub sbDefinirImagemBadge(ByVal objImagem As Drawing.Image)
+        Dim objAnterior As Drawing.Image = pbTendencia.Image
+        pbTendencia.Image = objImagem
+        If objAnterior IsNot Nothing AndAlso objAnterior IsNot objImagem Then objAnterior.Dispose()
     End Sub
 
     Private Sub sbSair()
