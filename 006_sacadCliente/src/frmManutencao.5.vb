@@ -243,7 +243,7 @@ Partial Friend Class frmManutencao
             End If
 
             ' só valida, caso existam itens no combo
-            If cmbCidade.SelectedIndex < 0 AndAlso cmbUF.Items.Count > 1 Then
+            If cmbCidade.SelectedIndex < 0 AndAlso cmbCidade.Items.Count > 1 Then
                 MostraMsg.sbMsgOk("Favor selecionar a Cidade", "Atenção", ImagemMsg.Alerta)
                 cmbCidade.Focus()
                 Exit Try
@@ -357,9 +357,11 @@ Partial Friend Class frmManutencao
 
                 MostraMsg.sbIniciaMsgAguarde(-1, -1, "Consultando o CNPJ na SEFAZ")
 
-                xml = objConsultaCNPJ.fnConsultaCNPJSincrono(strCNPj)
-
-                MostraMsg.sbFinalizaMsgAguarde()
+                Try
+                    xml = objConsultaCNPJ.fnConsultaCNPJSincrono(strCNPj)
+                Finally
+                    MostraMsg.sbFinalizaMsgAguarde()
+                End Try
 
                 ' "00" is the success status. Any other status shows the returned MENSAGEM and
                 ' changes no field.
