@@ -483,8 +483,7 @@ Partial Friend Class frmManutencao
     End Function
 
     ''' <summary>
-    ''' A non-numeric code is cleared. Lookup errors are swallowed, so a failed lookup leaves the
-    ''' name as it was.
+    ''' A non-numeric code is cleared. A failed lookup is reported and the name is cleared.
     ''' </summary>
     Private Sub txtCodRepresentanteCom_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCodRepresentanteCom.LostFocus
         Try
@@ -494,7 +493,8 @@ Partial Friend Class frmManutencao
                 txtCodRepresentanteCom.Text = ""
             End If
         Catch ex As Exception
-
+            txtNomeRepresentante.Text = ""
+            MostraMsg.sbMsgErro(ex, Config.Usuario)
         End Try
     End Sub
 
@@ -507,7 +507,8 @@ Partial Friend Class frmManutencao
                 txtNomeVendedor.Text = ""
             End If
         Catch ex As Exception
-
+            txtNomeVendedor.Text = ""
+            MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
 
