@@ -130,8 +130,9 @@ Public Class frmRelatorioCompactado
                 Dim strAux As String = ""
                 Dim contato As basContato
                 ' When the client's activity has no match in the list, Find returns Nothing and
-                ' reading Descricao throws, so the report is not printed.
-                strAux = objAtividades.Find(Function(atv As basAtividade) atv.Codigo = fnToDbl(cli.Atividade)).Descricao.Trim
+                ' the activity is printed as blank.
+                Dim atividade As basAtividade = objAtividades.Find(Function(atv As basAtividade) atv.Codigo = fnToDbl(cli.Atividade))
+                strAux = If(atividade IsNot Nothing, atividade.Descricao.Trim, "")
                 ' Code 0 matches the placeholder inserted at load, which is printed as blank.
                 dadosImprimir.txtAtividade = IIf(strAux.Trim = "Selecione", "", strAux)
                 dadosImprimir.txtCodigo = cli.Codcliente
@@ -155,10 +156,10 @@ Public Class frmRelatorioCompactado
                 dadosImprimir.txtEndereco1 = IIf(fnRetiraMascara(strAux.Trim) = "", "", strAux)
                 strAux = fnFormataTelefone(cli.Telefone1.Trim) + " / " + fnFormataTelefone(cli.Ramal1)
                 dadosImprimir.txtFoneRamalFax = IIf(fnRetiraMascara(strAux.Trim) = "", "", strAux)
-                ' The stored code is offset by one to skip "Selecione", and only the last word of
-                ' the entry is printed: code 12 yields "Boleto". A code outside -1..15 throws
+                ' The stored code is offset by one to skip "Selecione", and the entry is printed
+                ' without its code prefix: code 12 yields "Boleto". A code outside -1..15 throws
                 ' IndexOutOfRangeException and stops the whole print.
-                dadosImprimir.txtFormaPag = strFormaPag(cli.Formapgto + 1).Split(" "c).Last
+                dadosImprimir.txtFormaPag = strFormaPag(cli.Formapgto + 1).Split(New Char() {" "c}, 3).Last
                 dadosImprimir.txtInscEstadual = cli.Inscestad
                 dadosImprimir.txtLimiteCred = "R$ " + fnFormataValorMonetario(cli.Limcred, False, False)
                 dadosImprimir.txtNomeFantasia = cli.Nomefant
