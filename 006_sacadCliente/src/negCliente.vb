@@ -139,7 +139,7 @@ Public Class negCliente
                                          ByVal p_strUsuario As String, _
                                          p_objCliente As basCliente)
         Try
-            Dim tela As New frmAgenda(Configuracao.Config.Empresa, Configuracao.Config.Usuario, p_objCliente)
+            Dim tela As New frmAgenda(p_intEmpresa, p_strUsuario, p_objCliente)
 
             tela.ShowDialog()
             tela.Dispose()
@@ -163,7 +163,7 @@ Public Class negCliente
     Public Shared Sub sbRelatorioCompactado(ByVal p_intEmpresa As Integer, _
                                          ByVal p_strUsuario As String)
         Try
-            Dim tela As New frmRelatorioCompactado(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
+            Dim tela As New frmRelatorioCompactado(p_intEmpresa, p_strUsuario)
             tela.ShowDialog()
             tela.Dispose()
         Catch err As Exception
@@ -517,7 +517,7 @@ Public Class negCliente
                     objNegCadastroGeral = New negCAD(0, "")
                     objNegCadastroGeral.sbPersistir(p_objCAD)
                 Catch ex1 As Exception
-
+                    Throw
                 End Try
             End If
 
@@ -527,7 +527,7 @@ Public Class negCliente
                     objNegCadastroCB = New negClienteCB(0, "")
                     objNegCadastroCB.sbPersistir(p_objCliCB)
                 Catch ex1 As Exception
-
+                    Throw
                 End Try
             End If
 
@@ -540,7 +540,7 @@ Public Class negCliente
                     objNegCadastroGeral.sbPersistir(p_objCAD)
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
 
             Try
@@ -549,7 +549,7 @@ Public Class negCliente
                     objNegCadastroCB.sbPersistir(p_objCliCB)
                 End If
             Catch ex1 As Exception
-
+                Throw
             End Try
 
             If Configuracao.Config.IN_EmpresaGera.Count > 0 Then
@@ -563,7 +563,7 @@ Public Class negCliente
                             objNegCadastroGeral.sbPersistir(p_objCAD)
                         End If
                     Catch ex As Exception
-
+                        Throw
                     End Try
 
                     Try
@@ -572,7 +572,7 @@ Public Class negCliente
                             objNegCadastroCB.sbPersistir(p_objCliCB)
                         End If
                     Catch ex1 As Exception
-
+                        Throw
                     End Try
                 Next
             End If
@@ -618,7 +618,7 @@ Public Class negCliente
                                 Dim objNegCadastroGeral As New negCAD(0, "")
                                 objNegCadastroGeral.sbPersistir(p_objCAD)
                             Catch ex As Exception
-
+                                Throw
                             End Try
                         End If
 
@@ -628,7 +628,7 @@ Public Class negCliente
                                 Dim objNegClienteCB As New negClienteCB(0, "")
                                 objNegClienteCB.sbPersistir(p_objCliCB)
                             Catch ex As Exception
-
+                                Throw
                             End Try
                         End If
                     Catch errr As Exception
@@ -641,7 +641,7 @@ Public Class negCliente
                                         Dim objNegCadastroGeral As New negCAD(0, "")
                                         objNegCadastroGeral.sbPersistir(p_objCAD)
                                     Catch ex As Exception
-
+                                        Throw
                                     End Try
                                 End If
 
@@ -651,7 +651,7 @@ Public Class negCliente
                                         Dim objNegClienteCB As New negClienteCB(0, "")
                                         objNegClienteCB.sbPersistir(p_objCliCB)
                                     Catch ex As Exception
-
+                                        Throw
                                     End Try
                                 End If
                             Else
@@ -848,7 +848,7 @@ Public Class negCliente
     ''' <remarks></remarks>
     Public Function fnConsultaRota(ByVal p_intEmpresa As Integer, ByVal p_intIdRota As Integer) As List(Of basCliente)
         Try
-            Return objRepositorio.fnconsultarota(Configuracao.Config.Empresa, p_intIdRota)
+            Return objRepositorio.fnconsultarota(p_intEmpresa, p_intIdRota)
         Catch err As Exception
             Throw err
         End Try
