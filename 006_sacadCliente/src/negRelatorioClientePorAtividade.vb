@@ -72,9 +72,9 @@ Public Class negRelatorioClientePorAtividade
     ''' Writes one header line, then one line per record in Dados order.
     ''' </summary>
     Friend Sub sbGerarTXT(ByVal p_objRelatorioClientePorAtividade As basRelatorioClientePorAtividade, ByVal p_strCaminho As String, ByVal p_chrSeparador As Char)
+        Dim objLeitor As StreamWriter = Nothing
         Try
 
-            Dim objLeitor As StreamWriter
             ' Encoding.Unicode writes UTF-16 little-endian with a byte order mark; False
             ' overwrites any existing file at p_strCaminho.
             objLeitor = New StreamWriter(p_strCaminho, False, Encoding.Unicode)
@@ -120,6 +120,10 @@ Public Class negRelatorioClientePorAtividade
         Catch ex As Exception
 
             Throw ex
+
+        Finally
+
+            If objLeitor IsNot Nothing Then objLeitor.Close()
 
         End Try
 
@@ -233,7 +237,7 @@ Public Class negRelatorioClientePorAtividade
             objEstruturaPars.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 8, 76, 6, Drawing.FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             objEstruturaPars.Textos.Last.sbAdicionaValor(p_objRelatorioClientePorAtividade.Cabecalho.NomeEmpresa)
 
-            objEstruturaPars.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 8, 76, 11, Drawing.FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+            objEstruturaPars.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 8, 76, 16, Drawing.FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
             objEstruturaPars.Textos.Last.sbAdicionaValor(p_objRelatorioClientePorAtividade.Cabecalho.InscEstad)
 
             objEstruturaPars.sbAdicionaTexto(Drawing.Color.Black, "ARIAL", 8, 249.5, 11, Drawing.FontStyle.Regular, 0, 0, basAlinhamento.enmAlinVertical.Superior, basAlinhamento.enmAlinHorizontal.Esquerda, 0)
