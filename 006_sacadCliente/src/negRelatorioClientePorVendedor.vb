@@ -377,6 +377,16 @@ Public Class negRelatorioClientePorVendedor
                     ' Seta o vendedor do grupo
                     strVendedor = p_objRelatorioClientePorVendedor.Dados.Item(counter).Vendedor
 
+                    ' Verifica se precisa criar uma nova página antes do cabeçalho do vendedor.
+                    If intNumLinhas >= CONST_IntQtdLinhas Then
+                        ' Incrementa o número da página.
+                        intNumPagina += 1
+                        ' Criar uma nova página.
+                        objDadosRelatorio.Add(fnMontaPagina(p_objRelatorioClientePorVendedor, intNumPagina))
+                        ' Resseta o contador.
+                        intNumLinhas = 0
+                    End If
+
                     ' Cria uma linha acima do novo vendedor
                     If counter > 0 Then
                         ' The very first row gets no separator above it. Every later group does,
@@ -389,10 +399,9 @@ Public Class negRelatorioClientePorVendedor
                     ' Cria uma linha com o vendedor
                     objDadosRelatorio.Last.sbAdicionaValorAColuna("RAZAOSOCIAL", p_objRelatorioClientePorVendedor.Dados.Item(counter).Vendedor, Color.Black, FontStyle.Bold, objLinhaVendendor)
                     ' The group header takes one whole row, with empty cells in the other columns,
-                    ' and counts toward CONST_IntQtdLinhas. It is added before the page-break
-                    ' check. So when the previous customer filled a page to 30 rows, the header
-                    ' becomes row 31 of that page and the group's first customer opens the next
-                    ' page.
+                    ' and counts toward CONST_IntQtdLinhas. When the previous customer filled a page
+                    ' to 30 rows, a new page is opened first, so the header and the group's first
+                    ' customer go on the next page.
                     objDadosRelatorio.Last.sbAdicionaValorAColuna("ENDERECO", "")
                     objDadosRelatorio.Last.sbAdicionaValorAColuna("NUMERO", "")
                     objDadosRelatorio.Last.sbAdicionaValorAColuna("COMPLEMENTO", "")
