@@ -65,7 +65,7 @@ Public Class negRelatorioRelatorioClienteMalaDireta
         Try
             ' False overwrites any existing file. Encoding.Unicode writes UTF-16 little-endian
             ' with a byte order mark.
-            Dim objStreamWriter As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using objStreamWriter As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
             Dim strLinha As String
 
             ' Header of 10 field names. Each data line below must keep the same order and count.
@@ -110,6 +110,7 @@ Public Class negRelatorioRelatorioClienteMalaDireta
             Next
 
             objStreamWriter.Close()
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
