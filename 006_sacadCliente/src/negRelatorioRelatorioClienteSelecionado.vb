@@ -75,7 +75,7 @@ Public Class negRelatorioRelatorioClienteSelecionado
             ' False overwrites any existing file at the path rather than appending.
             ' Encoding.Unicode writes UTF-16 little-endian with a byte order mark, so readers
             ' of the file must expect that encoding.
-            Dim objWriter As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using objWriter As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
             Dim strlinha As String
 
             ' Header names follow the same order as the values appended in the loop, so a
@@ -86,99 +86,54 @@ Public Class negRelatorioRelatorioClienteSelecionado
             ' With an empty list only the header line is written.
             For x As Integer = 0 To (p_objRelatorioClienteSelecionado.Dados.Count - 1)
                 strlinha = p_objRelatorioClienteSelecionado.Dados(x).Codigo & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).NomeFantasia & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).CNPJCli & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).InscMunicipal & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).EnderecoCli & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Complemento & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).CidadeCli & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).CEPCli & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Fone & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).CidadeCob & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).EndCobranca & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).CEPCob & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Banco & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Vendedor & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Classificacao & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Profissao & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Situacao & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Naturalidade & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).EstadoCivil & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Observacao & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).InscEstadual & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).CtaContabil & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Numero & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).BairroCli & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).PaisCli & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).CaixaPostalCli & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Ramal2 & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).BairroCob & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).PaisCob & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).CaixaPostalCob & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Agencia & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).RepresComercial & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Nascimento & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Escolaridade & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Nacionalidade & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Cancelamento & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Email & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Url & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Fone2 & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Fone3 & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Fone4 & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Email2 & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Email3 & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Ramal & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Ramal3 & p_chrSeparador
-                objWriter.WriteLine(strlinha)
                 strlinha = strlinha & p_objRelatorioClienteSelecionado.Dados(x).Ramal4
                 objWriter.WriteLine(strlinha)
             Next
-            objWriter.Close()
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
