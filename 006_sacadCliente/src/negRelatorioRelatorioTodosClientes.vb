@@ -62,7 +62,7 @@ Public Class negRelatorioRelatorioTodosClientes
                           ByVal p_strCaminho As String,
                           ByVal p_chrSeparador As Char)
 
-        Dim objArquivoTexto As StreamWriter
+        Dim objArquivoTexto As StreamWriter = Nothing
         Dim strLinha As String
         Dim intLinha As Integer
 
@@ -97,6 +97,10 @@ Public Class negRelatorioRelatorioTodosClientes
 
         Catch ex As Exception
             Throw ex
+        Finally
+            If objArquivoTexto IsNot Nothing Then
+                objArquivoTexto.Close()
+            End If
         End Try
 
     End Sub
