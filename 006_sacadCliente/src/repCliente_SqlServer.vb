@@ -406,7 +406,7 @@ Friend Class repCliente_SqlServer
             Comando &= " AND CODCLIENTE = '" & p_objFiltros.CodigoFinal.Trim.Replace("'", "''") & "'"
         End If
 
-        If p_objFiltros.CodigoVendedorInicial <> "" AndAlso p_objFiltros.CodigoVendedorFinal.Trim <> "" Then
+        If p_objFiltros.CodigoVendedorInicial.Trim <> "" AndAlso p_objFiltros.CodigoVendedorFinal.Trim <> "" Then
             Comando &= "  AND CODVEND BETWEEN '" & p_objFiltros.CodigoVendedorInicial.Trim.Replace("'", "''") & "' AND '" & p_objFiltros.CodigoVendedorFinal.Trim.Replace("'", "''") & "'"
         ElseIf p_objFiltros.CodigoVendedorInicial.Trim <> "" Then
             Comando &= " AND CODVEND = '" & p_objFiltros.CodigoVendedorInicial.Trim.Replace("'", "''") & "'"
@@ -414,7 +414,7 @@ Friend Class repCliente_SqlServer
             Comando &= " AND CODVEND = '" & p_objFiltros.CodigoVendedorFinal.Trim.Replace("'", "''") & "'"
         End If
 
-        If p_objFiltros.CodigoRepresentanteInicial <> "" AndAlso p_objFiltros.CodigoRepresentanteFinal.Trim <> "" Then
+        If p_objFiltros.CodigoRepresentanteInicial.Trim <> "" AndAlso p_objFiltros.CodigoRepresentanteFinal.Trim <> "" Then
             Comando &= "  AND CODREPCOM BETWEEN '" & p_objFiltros.CodigoRepresentanteInicial.Trim.Replace("'", "''") & "' AND '" & p_objFiltros.CodigoRepresentanteFinal.Trim.Replace("'", "''") & "'"
         ElseIf p_objFiltros.CodigoRepresentanteInicial.Trim <> "" Then
             Comando &= " AND CODREPCOM = '" & p_objFiltros.CodigoRepresentanteInicial.Trim.Replace("'", "''") & "'"
@@ -1519,6 +1519,9 @@ Friend Class repCliente_SqlServer
 
             ' Each state is trimmed, upper-cased and quoted. The closing parenthesis is appended
             ' after the last item. Example: {" sp", "rj"} gives UF in ('SP', 'RJ').
+            If p_strUFs.Count = 0 Then
+                Comando &= "NULL)"
+            End If
             For i = 0 To p_strUFs.Count - 1
                 Comando &= "'" & p_strUFs.Item(i).Trim.ToUpper.Replace("'", "''") & "'"
 
@@ -2261,9 +2264,9 @@ Friend Class repCliente_SqlServer
         Comando &= " NATURAL = '" & p_Cliente.Natural.Replace("'", "''") & "',"
         Comando &= " ESTCIVIL = " & p_Cliente.Estcivil & ","
         Comando &= " OBS = '" & p_Cliente.Obs.Replace("'", "''") & "',"
-        Comando &= " LIMCRED = " & p_Cliente.Limcred & ","
+        Comando &= " LIMCRED = " & p_Cliente.Limcred.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando &= " FORMAPGTO = " & p_Cliente.Formapgto & ","
-        Comando &= " PERCDESC = " & p_Cliente.Percdesc & ","
+        Comando &= " PERCDESC = " & p_Cliente.Percdesc.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando &= " PLANOPGTO = " & p_Cliente.Planopgto & ","
         Comando &= " STTR = " & p_Cliente.Sttr & ","
         Comando &= " DTATCLI = '" & Replace(p_Cliente.Dtatcli, "'", "''") & "',"
@@ -2458,9 +2461,9 @@ Friend Class repCliente_SqlServer
         Comando &= "'" & p_Cliente.Natural.Replace("'", "''") & "',"
         Comando &= p_Cliente.Estcivil & ","
         Comando &= "'" & p_Cliente.Obs.Replace("'", "''") & "',"
-        Comando &= p_Cliente.Limcred & ","
+        Comando &= p_Cliente.Limcred.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando &= p_Cliente.Formapgto & ","
-        Comando &= p_Cliente.Percdesc & ","
+        Comando &= p_Cliente.Percdesc.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando &= p_Cliente.Planopgto & ","
         Comando &= p_Cliente.Sttr & ","
         Comando &= "'" & Replace(p_Cliente.Dtatcli, "'", "''") & "',"

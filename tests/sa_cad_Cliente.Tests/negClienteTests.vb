@@ -90,6 +90,20 @@ Public Class negClienteTests
     End Sub
 
     <Fact>
+    Public Sub Limite_de_credito_com_centavos_gravado_e_lido()
+        ' The decimal comma of pt-BR stays out of the SQL.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
+        Dim objNegocio As New negCliente(1, "ADMIN")
+        Dim objCliente As basCliente = fnNovoCliente("33444555000166", "EMPORIO DOS CENTAVOS")
+        objCliente.Limcred = 1500.5
+        objCliente.Percdesc = 2.5
+        objNegocio.sbPersistir(objCliente)
+        Dim objLido As basCliente = objNegocio.fnConsultaUnico(1, objCliente.Codcliente.ToString)
+        Assert.Equal(1500.5, objLido.Limcred)
+        Assert.Equal(2.5, objLido.Percdesc)
+    End Sub
+
+    <Fact>
     Public Sub Consulta_do_menu_lista_os_clientes()
         Dim objNegocio As New negCliente(1, "ADMIN")
         objNegocio.sbPersistir(fnNovoCliente("44555666000172", "PADARIA CENTRAL"))
