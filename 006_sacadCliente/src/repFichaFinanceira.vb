@@ -365,9 +365,9 @@ Friend Class repFichaFinanceira_SqlServer
             Comando += " empresa = " & p_intEmpresa & vbNewLine
             Comando += " And CodCliente = " & p_intCodcliente & vbNewLine
             ' This adds an exact equality test on MaiorCompra on top of the company and
-            ' customer filters. The Double is written into the text through the default string
-            ' conversion.
-            Comando += " And MaiorCompra = " & p_dblMaiorcompra & vbNewLine
+            ' customer filters. The Double is written into the text with the invariant culture,
+            ' so the decimal separator is always a point.
+            Comando += " And MaiorCompra = " & p_dblMaiorcompra.ToString(System.Globalization.CultureInfo.InvariantCulture) & vbNewLine
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch exDados As BancoDados.ExcecaoBancoDados
             If exDados.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
