@@ -274,7 +274,7 @@ Public Class Fornecedor
         Catch ex As Exception
             fnConsulta01 = "<RETORNO>"
             fnConsulta01 = fnConsulta01 & "<SITUACAO>99</SITUACAO>"
-            fnConsulta01 = fnConsulta01 & "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnConsulta01 = fnConsulta01 & "<MENSAGEM>" & fnEscaparTexto(ex.Message) & "</MENSAGEM>"
             fnConsulta01 = fnConsulta01 & "</RETORNO>"
         End Try
 
@@ -356,7 +356,7 @@ Public Class Fornecedor
         Catch ex As Exception
             fnConsulta02 = "<RETORNO>"
             fnConsulta02 = fnConsulta02 & "<SITUACAO>99</SITUACAO>"
-            fnConsulta02 = fnConsulta02 & "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnConsulta02 = fnConsulta02 & "<MENSAGEM>" & fnEscaparTexto(ex.Message) & "</MENSAGEM>"
             fnConsulta02 = fnConsulta02 & "</RETORNO>"
         End Try
 
@@ -433,7 +433,7 @@ Public Class Fornecedor
         Catch ex As Exception
             fnConsulta03 = "<RETORNO>"
             fnConsulta03 = fnConsulta03 & "<SITUACAO>99</SITUACAO>"
-            fnConsulta03 = fnConsulta03 & "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnConsulta03 = fnConsulta03 & "<MENSAGEM>" & fnEscaparTexto(ex.Message) & "</MENSAGEM>"
             fnConsulta03 = fnConsulta03 & "</RETORNO>"
         End Try
 
@@ -511,7 +511,7 @@ Public Class Fornecedor
         Catch ex As Exception
             fnConsulta04 = "<RETORNO>"
             fnConsulta04 = fnConsulta04 & "<SITUACAO>99</SITUACAO>"
-            fnConsulta04 = fnConsulta04 & "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnConsulta04 = fnConsulta04 & "<MENSAGEM>" & fnEscaparTexto(ex.Message) & "</MENSAGEM>"
             fnConsulta04 = fnConsulta04 & "</RETORNO>"
         End Try
 
@@ -585,7 +585,7 @@ Public Class Fornecedor
         Catch ex As Exception
             fnAlterar = "<RETORNO>"
             fnAlterar = fnAlterar & "<SITUACAO>99</SITUACAO>"
-            fnAlterar = fnAlterar & "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnAlterar = fnAlterar & "<MENSAGEM>" & fnEscaparTexto(ex.Message) & "</MENSAGEM>"
             fnAlterar = fnAlterar & "</RETORNO>"
         End Try
     End Function
@@ -655,7 +655,7 @@ Public Class Fornecedor
         Catch ex As Exception
             fnInserir = "<RETORNO>"
             fnInserir = fnInserir & "<SITUACAO>99</SITUACAO>"
-            fnInserir = fnInserir & "<MENSAGEM>" & ex.Message & "</MENSAGEM>"
+            fnInserir = fnInserir & "<MENSAGEM>" & fnEscaparTexto(ex.Message) & "</MENSAGEM>"
             fnInserir = fnInserir & "</RETORNO>"
         End Try
     End Function
@@ -1077,144 +1077,144 @@ Public Class Fornecedor
                 ' String fields that are Nothing concatenate as empty text, so every tag is always
                 ' written. Reading such a reply back through fnXmlParaClasse gives "" rather than
                 ' Nothing for those fields.
-                strRetorno = strRetorno & p_EntradaCls(i).Fisjurid
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Fisjurid)
                 strRetorno = strRetorno & "</FISJURID>"
 
                 strRetorno = strRetorno & "<RAZSOCIAL>"
-                strRetorno = strRetorno & p_EntradaCls(i).Razsocial
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Razsocial)
                 strRetorno = strRetorno & "</RAZSOCIAL>"
 
                 strRetorno = strRetorno & "<NOMEFANT>"
-                strRetorno = strRetorno & p_EntradaCls(i).Nomefant
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Nomefant)
                 strRetorno = strRetorno & "</NOMEFANT>"
 
                 strRetorno = strRetorno & "<ENDERECO>"
-                strRetorno = strRetorno & p_EntradaCls(i).Endereco
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Endereco)
                 strRetorno = strRetorno & "</ENDERECO>"
 
                 strRetorno = strRetorno & "<BAIRRO>"
-                strRetorno = strRetorno & p_EntradaCls(i).Bairro
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Bairro)
                 strRetorno = strRetorno & "</BAIRRO>"
 
                 strRetorno = strRetorno & "<CIDADE>"
-                strRetorno = strRetorno & p_EntradaCls(i).Cidade
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Cidade)
                 strRetorno = strRetorno & "</CIDADE>"
 
                 strRetorno = strRetorno & "<UF>"
-                strRetorno = strRetorno & p_EntradaCls(i).Uf
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Uf)
                 strRetorno = strRetorno & "</UF>"
 
 
                 strRetorno = strRetorno & "<PAIS>"
-                strRetorno = strRetorno & p_EntradaCls(i).Pais
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Pais)
                 strRetorno = strRetorno & "</PAIS>"
 
                 strRetorno = strRetorno & "<CEP>"
-                strRetorno = strRetorno & p_EntradaCls(i).Cep
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Cep)
                 strRetorno = strRetorno & "</CEP>"
 
                 strRetorno = strRetorno & "<CXAPOSTAL>"
-                strRetorno = strRetorno & p_EntradaCls(i).Cxapostal
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Cxapostal)
                 strRetorno = strRetorno & "</CXAPOSTAL>"
 
                 strRetorno = strRetorno & "<TIPO1>"
-                strRetorno = strRetorno & p_EntradaCls(i).Tipo1
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Tipo1)
                 strRetorno = strRetorno & "</TIPO1>"
 
 
                 strRetorno = strRetorno & "<DDI1>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ddi1
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ddi1)
                 strRetorno = strRetorno & "</DDI1>"
 
                 strRetorno = strRetorno & "<DDD1>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ddd1
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ddd1)
                 strRetorno = strRetorno & "</DDD1>"
 
                 strRetorno = strRetorno & "<TELEFONE1>"
-                strRetorno = strRetorno & p_EntradaCls(i).Telefone1
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Telefone1)
                 strRetorno = strRetorno & "</TELEFONE1>"
 
                 strRetorno = strRetorno & "<RAMAL1>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ramal1
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ramal1)
                 strRetorno = strRetorno & "</RAMAL1>"
 
 
                 strRetorno = strRetorno & "<TIPO2>"
-                strRetorno = strRetorno & p_EntradaCls(i).Tipo2
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Tipo2)
                 strRetorno = strRetorno & "</TIPO2>"
 
 
                 strRetorno = strRetorno & "<DDI2>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ddi2
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ddi2)
                 strRetorno = strRetorno & "</DDI2>"
 
                 strRetorno = strRetorno & "<DDD2>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ddd2
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ddd2)
                 strRetorno = strRetorno & "</DDD2>"
 
                 strRetorno = strRetorno & "<TELEFONE2>"
-                strRetorno = strRetorno & p_EntradaCls(i).Telefone2
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Telefone2)
                 strRetorno = strRetorno & "</TELEFONE2>"
 
                 strRetorno = strRetorno & "<RAMAL2>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ramal2
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ramal2)
                 strRetorno = strRetorno & "</RAMAL2>"
 
                 strRetorno = strRetorno & "<TIPO3>"
-                strRetorno = strRetorno & p_EntradaCls(i).Tipo3
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Tipo3)
                 strRetorno = strRetorno & "</TIPO3>"
 
 
                 strRetorno = strRetorno & "<DDI3>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ddi3
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ddi3)
                 strRetorno = strRetorno & "</DDI3>"
 
                 strRetorno = strRetorno & "<DDD3>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ddd3
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ddd3)
                 strRetorno = strRetorno & "</DDD3>"
 
                 strRetorno = strRetorno & "<TELEFONE3>"
-                strRetorno = strRetorno & p_EntradaCls(i).Telefone3
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Telefone3)
                 strRetorno = strRetorno & "</TELEFONE3>"
 
                 strRetorno = strRetorno & "<RAMAL3>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ramal3
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ramal3)
                 strRetorno = strRetorno & "</RAMAL3>"
 
                 strRetorno = strRetorno & "<TIPO4>"
-                strRetorno = strRetorno & p_EntradaCls(i).Tipo4
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Tipo4)
                 strRetorno = strRetorno & "</TIPO4>"
 
                 strRetorno = strRetorno & "<DDI4>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ddi4
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ddi4)
                 strRetorno = strRetorno & "</DDI4>"
 
                 strRetorno = strRetorno & "<DDD4>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ddd4
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ddd4)
                 strRetorno = strRetorno & "</DDD4>"
 
                 strRetorno = strRetorno & "<TELEFONE4>"
-                strRetorno = strRetorno & p_EntradaCls(i).Telefone4
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Telefone4)
                 strRetorno = strRetorno & "</TELEFONE4>"
 
                 strRetorno = strRetorno & "<RAMAL4>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ramal4
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ramal4)
                 strRetorno = strRetorno & "</RAMAL4>"
 
                 strRetorno = strRetorno & "<ATIVIDADE>"
-                strRetorno = strRetorno & p_EntradaCls(i).Atividade
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Atividade)
                 strRetorno = strRetorno & "</ATIVIDADE>"
 
                 strRetorno = strRetorno & "<CGCCPF>"
-                strRetorno = strRetorno & p_EntradaCls(i).Cgccpf
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Cgccpf)
                 strRetorno = strRetorno & "</CGCCPF>"
 
                 strRetorno = strRetorno & "<INSCESTAD>"
-                strRetorno = strRetorno & p_EntradaCls(i).Inscestad
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Inscestad)
                 strRetorno = strRetorno & "</INSCESTAD>"
 
                 strRetorno = strRetorno & "<INSCMUN>"
-                strRetorno = strRetorno & p_EntradaCls(i).Inscmun
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Inscmun)
                 strRetorno = strRetorno & "</INSCMUN>"
 
                 strRetorno = strRetorno & "<CODCOMPR>"
@@ -1222,35 +1222,35 @@ Public Class Fornecedor
                 strRetorno = strRetorno & "</CODCOMPR>"
 
                 strRetorno = strRetorno & "<NOMECOMPR>"
-                strRetorno = strRetorno & p_EntradaCls(i).Nomecompr
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Nomecompr)
                 strRetorno = strRetorno & "</NOMECOMPR>"
 
                 strRetorno = strRetorno & "<CTACONTAB>"
-                strRetorno = strRetorno & p_EntradaCls(i).Ctacontab
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Ctacontab)
                 strRetorno = strRetorno & "</CTACONTAB>"
 
                 strRetorno = strRetorno & "<CLASSABC>"
-                strRetorno = strRetorno & p_EntradaCls(i).Classabc
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Classabc)
                 strRetorno = strRetorno & "</CLASSABC>"
 
                 strRetorno = strRetorno & "<TIPODOC>"
-                strRetorno = strRetorno & p_EntradaCls(i).Tipodoc
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Tipodoc)
                 strRetorno = strRetorno & "</TIPODOC>"
 
                 strRetorno = strRetorno & "<CODBCO>"
-                strRetorno = strRetorno & p_EntradaCls(i).Codbco
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Codbco)
                 strRetorno = strRetorno & "</CODBCO>"
 
                 strRetorno = strRetorno & "<CODAGE>"
-                strRetorno = strRetorno & p_EntradaCls(i).Codage
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Codage)
                 strRetorno = strRetorno & "</CODAGE>"
 
                 strRetorno = strRetorno & "<CODCTA>"
-                strRetorno = strRetorno & p_EntradaCls(i).Codcta
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Codcta)
                 strRetorno = strRetorno & "</CODCTA>"
 
                 strRetorno = strRetorno & "<OBS>"
-                strRetorno = strRetorno & p_EntradaCls(i).Obs
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Obs)
                 strRetorno = strRetorno & "</OBS>"
 
                 strRetorno = strRetorno & "<FLAGIPI>"
@@ -1272,7 +1272,7 @@ Public Class Fornecedor
                 strRetorno = strRetorno & "</LIMCRED>"
 
                 strRetorno = strRetorno & "<AUTORIZALD>"
-                strRetorno = strRetorno & p_EntradaCls(i).Autorizald
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Autorizald)
                 strRetorno = strRetorno & "</AUTORIZALD>"
 
                 strRetorno = strRetorno & "<CODCIDADE>"
@@ -1280,28 +1280,28 @@ Public Class Fornecedor
                 strRetorno = strRetorno & "</CODCIDADE>"
 
                 strRetorno = strRetorno & "<INSCESTIND>"
-                strRetorno = strRetorno & p_EntradaCls(i).Inscestind
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Inscestind)
                 strRetorno = strRetorno & "</INSCESTIND>"
 
                 strRetorno = strRetorno & "<SIMPLES>"
-                strRetorno = strRetorno & p_EntradaCls(i).Simples
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Simples)
                 strRetorno = strRetorno & "</SIMPLES>"
 
                 strRetorno = strRetorno & "<INSCREDCOM>"
-                strRetorno = strRetorno & p_EntradaCls(i).Inscredcom
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Inscredcom)
                 strRetorno = strRetorno & "</INSCREDCOM>"
 
 
                 strRetorno = strRetorno & "<INSCREDIND>"
-                strRetorno = strRetorno & p_EntradaCls(i).Inscredind
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Inscredind)
                 strRetorno = strRetorno & "</INSCREDIND>"
 
                 strRetorno = strRetorno & "<NUMERO>"
-                strRetorno = strRetorno & p_EntradaCls(i).Numero
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Numero)
                 strRetorno = strRetorno & "</NUMERO>"
 
                 strRetorno = strRetorno & "<COMPLEMENTO>"
-                strRetorno = strRetorno & p_EntradaCls(i).Complemento
+                strRetorno = strRetorno & fnEscaparTexto(p_EntradaCls(i).Complemento)
                 strRetorno = strRetorno & "</COMPLEMENTO>"
 
                 strRetorno = strRetorno & "</TBFOR>"
@@ -1316,6 +1316,13 @@ Public Class Fornecedor
             Throw ex
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' Returns the text with the XML markup characters replaced by entities; Nothing stays Nothing.
+    ''' </summary>
+    Private Function fnEscaparTexto(ByVal p_strTexto As String) As String
+        Return System.Security.SecurityElement.Escape(p_strTexto)
     End Function
 #End Region
 
