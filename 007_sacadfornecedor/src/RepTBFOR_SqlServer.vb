@@ -168,7 +168,7 @@ Friend Class RepTBFOR_SqlServer
             Throw ex
         End Try
 
-        Return Retorno.ToList
+        Return If(Retorno Is Nothing, New List(Of basTBFOR), Retorno.ToList)
 
     End Function
 
@@ -1534,7 +1534,7 @@ Friend Class RepTBFOR_SqlServer
         Comando += " INSCESTAD = '" & fnEscapa(p_TBFOR.Inscestad) & "',"
         Comando += " INSCMUN = '" & fnEscapa(p_TBFOR.Inscmun) & "',"
         ' Numeric fields are written without quotes. Their text form must therefore be a valid SQL
-        ' number, which depends on the culture's decimal separator for LIMCRED.
+        ' number, so LIMCRED is written with the invariant culture's decimal separator.
         Comando += " CODCOMPR = " & p_TBFOR.Codcompr & ","
         Comando += " NOMECOMPR = '" & fnEscapa(p_TBFOR.Nomecompr) & "',"
         Comando += " CTACONTAB = '" & fnEscapa(p_TBFOR.Ctacontab) & "',"
@@ -1546,7 +1546,7 @@ Friend Class RepTBFOR_SqlServer
         Comando += " OBS = '" & fnEscapa(p_TBFOR.Obs) & "',"
         Comando += " FLAGIPI = " & p_TBFOR.Flagipi & ","
         Comando += " STTR = " & p_TBFOR.Sttr & ","
-        Comando += " LIMCRED = " & p_TBFOR.Limcred & ","
+        Comando += " LIMCRED = " & Convert.ToString(p_TBFOR.Limcred, System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando += " AUTORIZALD = '" & fnEscapa(p_TBFOR.Autorizald) & "',"
         Comando += " CODCIDADE = " & p_TBFOR.Codcidade & ","
         Comando += " INSCESTIND = '" & fnEscapa(p_TBFOR.Inscestind) & "',"
@@ -1693,7 +1693,7 @@ Friend Class RepTBFOR_SqlServer
         Comando += "'" & fnEscapa(p_TBFOR.Obs) & "',"
         Comando += p_TBFOR.Flagipi & ","
         Comando += p_TBFOR.Sttr & ","
-        Comando += p_TBFOR.Limcred & ","
+        Comando += Convert.ToString(p_TBFOR.Limcred, System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando += "'" & fnEscapa(p_TBFOR.Autorizald) & "',"
         Comando += p_TBFOR.Codcidade & ","
         Comando += "'" & fnEscapa(p_TBFOR.Inscestind) & "',"

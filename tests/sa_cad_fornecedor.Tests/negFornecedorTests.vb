@@ -12,6 +12,8 @@ Public Class negFornecedorTests
         Environment.SetEnvironmentVariable("SQLSERVER_STANDIN_DIR", Path.Combine(Path.GetTempPath, "sa_cad_fornecedor.Tests", Guid.NewGuid.ToString("N")))
         Config.IN_ProvedorBanco = "SqlServer.SqlServerFactory, SqlServer"
         Config.IN_Banco = "Elroro"
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("pt-BR")
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
         Call New allaZo.negPririLio().fnExecutaUpdate(False, True)
     End Sub
 
@@ -134,6 +136,17 @@ Public Class negFornecedorTests
         Assert.Single(objNegocio.fnConsultarTodos(1).Where(Function(f) f.Cgccpf.Trim = "11444777000161"))
         Assert.Equal("FORNECEDOR ALTERADO", objNegocio.fnConsultarFornecedor(1, objFornecedor.Codforn).Razsocial.Trim)
         Assert.Equal("novo@fornecedor.com.br", objNegocio.fnConsultaCPFCNPJ("11444777000161").DadosComplementares.Email1)
+    End Sub
+
+    <Fact>
+    Public Sub Limite_de_credito_com_centavos_volta_como_foi_gravado()
+        ' Under pt-BR the decimal separator is a comma; the limit goes into the SQL and through the record's XML copies.
+        Dim objNegocio As New negFornecedor(1, "ADMIN")
+        Dim objFornecedor As basTBFORExtendido = fnFornecedor("12345678000195", "LIMITE COM CENTAVOS")
+        objFornecedor.Limcred = 1500.5
+        objFornecedor.Codforn = objNegocio.fnPegaCodFor()
+        objNegocio.sbPersistir(objFornecedor)
+        Assert.Equal(1500.5, objNegocio.fnConsultarFornecedor(1, objFornecedor.Codforn).Limcred)
     End Sub
 
     <Fact>
