@@ -299,9 +299,9 @@ Public MustInherit Class absTBFOR
             strObs = p_xmlentrada.<TBFOR>.<Obs>.Value
             intFlagipi = CInt(p_xmlentrada.<TBFOR>.<Flagipi>.Value)
             intSttr = CInt(p_xmlentrada.<TBFOR>.<Sttr>.Value)
-            ' Limcred is written by LINQ to XML from a Double and read back with CDbl. Keep these
+            ' Limcred is written by LINQ to XML from a Double and read back with XmlConvert. Keep these
             ' two conversions in step when changing its format.
-            douLimcred = CDbl(p_xmlentrada.<TBFOR>.<Limcred>.Value)
+            douLimcred = System.Xml.XmlConvert.ToDouble(If(p_xmlentrada.<TBFOR>.<Limcred>.Value, "0"))
             strAutorizald = p_xmlentrada.<TBFOR>.<Autorizald>.Value
             intCodcidade = CInt(p_xmlentrada.<TBFOR>.<Codcidade>.Value)
             strInscestind = p_xmlentrada.<TBFOR>.<Inscestind>.Value
