@@ -213,9 +213,9 @@ Public Class basTBFORExtendido
             strObs = p_xmlentrada.Elements("TBFOR").Elements("Obs").Value
             intFlagipi = CInt(p_xmlentrada.Elements("TBFOR").Elements("Flagipi").Value)
             intSttr = CInt(p_xmlentrada.Elements("TBFOR").Elements("Sttr").Value)
-            ' CDbl parses the text with the current culture's number format. Text that does
-            ' not parse throws, and the whole load fails.
-            douLimcred = CDbl(p_xmlentrada.Elements("TBFOR").Elements("Limcred").Value)
+            ' The text is parsed with the invariant XML number format that fnToXml writes. Text
+            ' that does not parse throws, and the whole load fails.
+            douLimcred = System.Xml.XmlConvert.ToDouble(If(p_xmlentrada.Elements("TBFOR").Elements("Limcred").Value, "0"))
             strAutorizald = p_xmlentrada.Elements("TBFOR").Elements("Autorizald").Value
             intCodcidade = CInt(p_xmlentrada.Elements("TBFOR").Elements("Codcidade").Value)
             strInscestind = p_xmlentrada.Elements("TBFOR").Elements("Inscestind").Value
