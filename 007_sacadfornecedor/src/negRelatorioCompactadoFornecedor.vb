@@ -302,12 +302,15 @@ Public Class negRelatorioCompactadoFornecedor
                     For intCont = 0 To CInt(IIf(lstQuebraTextoObs.Count < 3, lstQuebraTextoObs.Count - 1, CONST_IntQtdLinhas - 3))
                         Select Case intCont
                             ' Index 0 maps to OBS, 1 to OBS2 and 2 to OBS3. Only the third piece
-                            ' carries objLinha, as OBS3 does on the short path, so the rule is
-                            ' drawn only when the wrap yields three or more pieces.
+                            ' carries objLinha, as OBS3 does on the short path; a two-piece wrap
+                            ' gets an empty OBS3 with the rule after the loop.
                             Case 2 : objListaDados.Last.sbAdicionaValorAColuna(CStr("OBS" & IIf(intCont > 0, intCont + 1, "")), lstQuebraTextoObs(intCont), objLinha)
                             Case Else : objListaDados.Last.sbAdicionaValorAColuna(CStr("OBS" & IIf(intCont > 0, intCont + 1, "")), lstQuebraTextoObs(intCont))
                         End Select
                     Next
+                    If lstQuebraTextoObs.Count = 2 Then
+                        objListaDados.Last.sbAdicionaValorAColuna("OBS3", "", objLinha)
+                    End If
                 Else
                     objListaDados.Last.sbAdicionaValorAColuna("OBS", p_objRelatorioCompactadoFornecedor.Dados(intLinha).Obs)
                     objListaDados.Last.sbAdicionaValorAColuna("OBS2", p_objRelatorioCompactadoFornecedor.Dados(intLinha).Obs2)
@@ -348,7 +351,7 @@ Public Class negRelatorioCompactadoFornecedor
             objDadosPagina.sbAdicionaColuna("INSCESTADUAL", Color.Black, "ARIAL", 8, 187, 83, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Baixo, basAlinhamento.enmAlinHorizontal.Centro)
             objDadosPagina.sbAdicionaColuna("LIMITECRED", Color.Black, "ARIAL", 8, 187, 88, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Baixo, basAlinhamento.enmAlinHorizontal.Centro)
             objDadosPagina.sbAdicionaColuna("ENDERECO", Color.Black, "ARIAL", 8, 21, 78, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Baixo, basAlinhamento.enmAlinHorizontal.Esquerda)
-            objDadosPagina.sbAdicionaColuna("OBS2", Color.Black, "ARIAL", 8, 21, 88, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Baixo, basAlinhamento.enmAlinHorizontal.Esquerda)
+            objDadosPagina.sbAdicionaColuna("OBS2", Color.Black, "ARIAL", 8, 21, 104, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Baixo, basAlinhamento.enmAlinHorizontal.Esquerda)
             objDadosPagina.sbAdicionaColuna("OBS3", Color.Black, "ARIAL", 8, 21, 109, FontStyle.Regular, 0, 40, basAlinhamento.enmAlinVertical.Baixo, basAlinhamento.enmAlinHorizontal.Esquerda)
 
             ' The page number differs per page, so it is built here rather than in
