@@ -97,12 +97,11 @@ Public Class negRelatorioCompactadoFornecedor
     ''' </summary>
     Friend Sub sbGerar(ByVal p_objRelatorioCompactadoFornecedor As basRelatorioCompactadoFornecedor, ByVal p_strCaminho As String, ByVal p_chrSeparador As Char)
         Try
-            Dim objArquivo As StreamWriter
             Dim strLinha As String
 
             ' False overwrites any existing file. Encoding.Unicode writes UTF-16 little-endian
             ' with a byte order mark.
-            objArquivo = New StreamWriter(p_strCaminho, False, Encoding.Unicode)
+            Using objArquivo As New StreamWriter(p_strCaminho, False, Encoding.Unicode)
 
             ' The header order must match the field order written for each row below, or the
             ' columns are mislabelled.
@@ -133,6 +132,7 @@ Public Class negRelatorioCompactadoFornecedor
             Next
 
             objArquivo.Close()
+            End Using
 
         Catch ex As Exception
             Throw ex

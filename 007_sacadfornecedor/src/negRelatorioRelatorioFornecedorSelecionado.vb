@@ -96,7 +96,7 @@ Public Class negRelatorioRelatorioFornecedorSelecionado
             ' False overwrites an existing file instead of appending. Encoding.Unicode writes
             ' UTF-16 little-endian with a byte order mark, and whatever reads the file must expect
             ' that.
-            Dim objStream As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using objStream As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
             Dim strLinha As String
 
             ' This header order must match the order in which fields are appended below, one name
@@ -260,6 +260,7 @@ Public Class negRelatorioRelatorioFornecedorSelecionado
             Next
 
             objStream.Close()
+            End Using
 
         Catch oErro As Exception
 
