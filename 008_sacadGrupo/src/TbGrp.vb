@@ -69,7 +69,7 @@ Public Class TbGrp
     Catch Exception As Exception
       Dim strT As String = "<RETORNO>"
       strT &= "<SITUACAO>99</SITUACAO>"
-      strT &= "<MENSAGEM>" & Exception.Message & "</MENSAGEM>"
+      strT &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(Exception.Message) & "</MENSAGEM>"
       strT &= "</RETORNO>"
       Return strT
     End Try
@@ -112,7 +112,7 @@ Public Class TbGrp
     Catch Exception As Exception
       Dim strT As String = "<RETORNO>"
       strT &= "<SITUACAO>99</SITUACAO>"
-      strT &= "<MENSAGEM>" & Exception.Message & "</MENSAGEM>"
+      strT &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(Exception.Message) & "</MENSAGEM>"
       strT &= "</RETORNO>"
       Return strT
     End Try
@@ -154,7 +154,7 @@ Public Class TbGrp
     Catch Exception As Exception
       Dim strT As String = "<RETORNO>"
       strT &= "<SITUACAO>99</SITUACAO>"
-      strT &= "<MENSAGEM>" & Exception.Message & "</MENSAGEM>"
+      strT &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(Exception.Message) & "</MENSAGEM>"
       strT &= "</RETORNO>"
       Return strT
     End Try
@@ -195,7 +195,7 @@ Public Class TbGrp
     Catch Exception As Exception
       Dim strT As String = "<RETORNO>"
       strT &= "<SITUACAO>99</SITUACAO>"
-      strT &= "<MENSAGEM>" & Exception.Message & "</MENSAGEM>"
+      strT &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(Exception.Message) & "</MENSAGEM>"
       strT &= "</RETORNO>"
       Return strT
     End Try
@@ -239,7 +239,7 @@ Public Class TbGrp
     Catch Exception As Exception
       Dim strTb As String = "<RETORNO>"
       strTb &= "<SITUACAO>" + "99" + "</SITUACAO>"
-      strTb &= "<MENSAGEM>" + Exception.Message + "</MENSAGEM>"
+      strTb &= "<MENSAGEM>" + System.Security.SecurityElement.Escape(Exception.Message) + "</MENSAGEM>"
       strTb &= "</RETORNO>"
       Return strTb
     End Try
@@ -277,7 +277,7 @@ Public Class TbGrp
     Catch Exception As Exception
       Dim strTb As String = "<RETORNO>"
       strTb &= "<SITUACAO>" + "99" + "</SITUACAO>"
-      strTb &= "<MENSAGEM>" + Exception.Message + "</MENSAGEM>"
+      strTb &= "<MENSAGEM>" + System.Security.SecurityElement.Escape(Exception.Message) + "</MENSAGEM>"
       strTb &= "</RETORNO>"
       Return strTb
     End Try
