@@ -132,7 +132,7 @@ Public Class basNivel
 
             ' Cut to the stored length of 15. For example, a 17-character description keeps its
             ' first 15 characters.
-            If value.Length > 15 Then
+            If value IsNot Nothing AndAlso value.Length > 15 Then
                 strDscgrp = value.Substring(0, 15)
             Else
                 strDscgrp = value
@@ -149,7 +149,7 @@ Public Class basNivel
         Set(ByVal value As String)
 
             ' Stored length is 1, so only the first character is kept.
-            If value.Length > 1 Then
+            If value IsNot Nothing AndAlso value.Length > 1 Then
                 strTamgrp = value.Substring(0, 1)
             Else
                 strTamgrp = value
@@ -166,7 +166,7 @@ Public Class basNivel
         Set(ByVal value As String)
 
             ' Dates are kept to 8 characters and times to 6, and any extra characters are dropped.
-            If value.Length > 8 Then
+            If value IsNot Nothing AndAlso value.Length > 8 Then
                 strDtinc = value.Substring(0, 8)
             Else
                 strDtinc = value
@@ -182,7 +182,7 @@ Public Class basNivel
         End Get
         Set(ByVal value As String)
 
-            If value.Length > 6 Then
+            If value IsNot Nothing AndAlso value.Length > 6 Then
                 strHrinc = value.Substring(0, 6)
             Else
                 strHrinc = value
@@ -198,7 +198,7 @@ Public Class basNivel
         End Get
         Set(ByVal value As String)
 
-            If value.Length > 8 Then
+            If value IsNot Nothing AndAlso value.Length > 8 Then
                 strDtatu = value.Substring(0, 8)
             Else
                 strDtatu = value
@@ -214,7 +214,7 @@ Public Class basNivel
         End Get
         Set(ByVal value As String)
 
-            If value.Length > 6 Then
+            If value IsNot Nothing AndAlso value.Length > 6 Then
                 strHratu = value.Substring(0, 6)
             Else
                 strHratu = value
@@ -231,7 +231,7 @@ Public Class basNivel
         Set(ByVal value As String)
 
             ' Both status fields are cut to 10 characters.
-            If value.Length > 10 Then
+            If value IsNot Nothing AndAlso value.Length > 10 Then
                 strStatuscalces = value.Substring(0, 10)
             Else
                 strStatuscalces = value
@@ -247,7 +247,7 @@ Public Class basNivel
         End Get
         Set(ByVal value As String)
 
-            If value.Length > 10 Then
+            If value IsNot Nothing AndAlso value.Length > 10 Then
                 strStatusvertis = value.Substring(0, 10)
             Else
                 strStatusvertis = value
