@@ -1,6 +1,6 @@
 Imports Newtonsoft.Json
 ''' <summary>
-''' Short form of a level. Only CODIGO, TIPO, DSCGRP and TAMGRP are exposed, all read-only, and they
+''' Short form of a level. Only CODIGO, TIPO, DSCGRP and TAMGRP are exposed, all read-only to callers, and they
 ''' use the same JSON names as basNivel.
 ''' </summary>
 Public Class basNivelResumo
@@ -81,31 +81,43 @@ Public Class basNivelResumo
     End Function
 
     <JsonProperty("CODIGO")> _
-    Public ReadOnly Property Codigo() As Int32
+    Public Property Codigo() As Int32
         Get
             Return intCodigo
         End Get
+        Private Set(value As Int32)
+            intCodigo = value
+        End Set
     End Property
 
     <JsonProperty("TIPO")> _
-    Public ReadOnly Property Tipo() As Int32
+    Public Property Tipo() As Int32
         Get
             Return intTipo
         End Get
+        Private Set(value As Int32)
+            intTipo = value
+        End Set
     End Property
 
     <JsonProperty("DSCGRP")> _
-    Public ReadOnly Property Descricao() As String
+    Public Property Descricao() As String
         Get
             Return strDscgrp
         End Get
+        Private Set(value As String)
+            strDscgrp = value
+        End Set
     End Property
 
     <JsonProperty("TAMGRP")> _
-    Public ReadOnly Property Tamanho() As String
+    Public Property Tamanho() As String
         Get
             Return strTamgrp
         End Get
+        Private Set(value As String)
+            strTamgrp = value
+        End Set
     End Property
 
 End Class

@@ -144,6 +144,15 @@ Public Class NegGrupoTests
         Assert.Empty(objNeg.fnConsulta01(1, 3, "3003"))
     End Sub
 
+    ''' <summary>A level's short form comes back from its own JSON, and a level from JSON with a null text field.</summary>
+    <Fact>
+    Public Sub Nivel_e_resumo_voltam_do_json()
+        Dim objNivel As New basNivel() With {.Empresa = 1, .Tipo = 2, .Codigo = 7, .Dscgrp = "NIVEL 7", .Tamgrp = "3"}
+        Dim objResumo As basNivelResumo = basNivelResumo.fnDeserializar(New basNivelResumo(objNivel).fnSerializar)
+        Assert.Equal({"7", "2", "NIVEL 7", "3"}, {CStr(objResumo.Codigo), CStr(objResumo.Tipo), objResumo.Descricao, objResumo.Tamanho})
+        Assert.Equal("NIVEL 7", basNivel.fnDeserializar("{""CODIGO"":7,""DSCGRP"":""NIVEL 7"",""DTATU"":null}").Dscgrp)
+    End Sub
+
     <Fact>
     Public Sub Estrutura_de_niveis_inclui_recusa_repetido_altera_e_exclui()
         Dim strGravado As String = ""
