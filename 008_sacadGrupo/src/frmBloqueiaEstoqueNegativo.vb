@@ -126,8 +126,9 @@ Public Class frmBloqueiaEstoqueNegativo
 
             ' Date and time are read once so the product update, the audit log and the group
             ' update all carry the same stamp: an 8-digit yyyyMMdd date and a 6-digit HHmmss time.
-            _strData = Date.Now.ToString("yyyyMMdd")
-            _strHora = Date.Now.ToString("HHmmss")
+            Dim _dtAgora As Date = Date.Now
+            _strData = _dtAgora.ToString("yyyyMMdd")
+            _strHora = _dtAgora.ToString("HHmmss")
 
             ' The group code is checked first, so a code that does not exist only shows a warning.
             If fnVerificarExistenciaDeGrupo() Then
