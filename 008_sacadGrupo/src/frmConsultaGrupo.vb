@@ -158,6 +158,7 @@ Friend Class frmConsultaGrupo
                                     ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) _
                                     Handles grdGrupos.CellClick
         Try
+            If grdGrupos.CurrentRow Is Nothing Then Exit Sub
             Dim intIdx As Int32 = grdGrupos.CurrentRow.Index
             Dim objItensGrid As List(Of basGrupoExtendido) = objDataViewSource.FindAll(Function(objItem As basGrupoExtendido) objItem.Tpnivel = "A")
 
