@@ -204,8 +204,9 @@ Public Class frmConsultaMultiplaGrupo
 
                 ' The current grid row index is used as an index into objGruposTela. This holds
                 ' because the grid is bound to that list in the same order. The duplicate check
-                ' compares Codigo only, across all types.
-                If objGruposSelecionados.Find(Function(Item) Item.Codigo.Trim = objGruposTela(grdGrupos.CurrentRow.Index).Codigo.Trim) Is Nothing Then
+                ' compares Codigo and Tipo.
+                If objGruposSelecionados.Find(Function(Item) Item.Codigo.Trim = objGruposTela(grdGrupos.CurrentRow.Index).Codigo.Trim _
+                                                             AndAlso Item.Tipo = CInt(objGruposTela(grdGrupos.CurrentRow.Index).Tipo.Trim)) Is Nothing Then
 
                     ' basGrupoResumo.Tipo is text, so it is trimmed and converted before comparing
                     ' with basGrupo.Tipo.
@@ -227,7 +228,7 @@ Public Class frmConsultaMultiplaGrupo
             End If
 
         Catch ex As Exception
-            Throw New Exception("Erro ao Selecionar Grupo.")
+            Throw New Exception("Erro ao Selecionar Grupo.", ex)
         End Try
 
     End Sub
@@ -260,7 +261,7 @@ Public Class frmConsultaMultiplaGrupo
             End If
 
         Catch ex As Exception
-            Throw New Exception("Erro ao Selecionar todos os Grupos.")
+            Throw New Exception("Erro ao Selecionar todos os Grupos.", ex)
         End Try
 
     End Sub
@@ -272,10 +273,11 @@ Public Class frmConsultaMultiplaGrupo
 
         Try
 
-            If objGruposSelecionados.Count > 0 Then
+            If objGruposTelaSelecionados.Count > 0 Then
 
-                ' The group is found by Codigo only.
-                Dim objItem As basGrupo = objGruposSelecionados.Find(Function(Item) Item.Codigo.Trim = objGruposTelaSelecionados(grdGruposSelecionados.CurrentRow.Index).Codigo.Trim)
+                ' The group is found by Codigo and Tipo.
+                Dim objItem As basGrupo = objGruposSelecionados.Find(Function(Item) Item.Codigo.Trim = objGruposTelaSelecionados(grdGruposSelecionados.CurrentRow.Index).Codigo.Trim _
+                                                                         AndAlso Item.Tipo = CInt(objGruposTelaSelecionados(grdGruposSelecionados.CurrentRow.Index).Tipo.Trim))
 
                 objGruposSelecionados.Remove(objItem)
                 objGrupos.Add(objItem)
@@ -492,7 +494,7 @@ Public Class frmConsultaMultiplaGrupo
             End If
 
         Catch ex As Exception
-
+            MostraMsg.sbMsgErro(ex, Config.Usuario)
         End Try
 
     End Sub
