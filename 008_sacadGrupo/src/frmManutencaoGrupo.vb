@@ -577,6 +577,8 @@ Public Class frmManutencaoGrupo
                             .Mpdobem = 2
                         ElseIf chkMPBemUnico.Checked = True Then
                             .Mpdobem = 3
+                        Else
+                            .Mpdobem = 0
                         End If
                         ' ContaCliente stores the combo index (NÃO 0, PRODUTO 1, ADICIONAL 2),
                         ' matching fnRetornarContaCliente.
@@ -791,8 +793,15 @@ Public Class frmManutencaoGrupo
             OpenFileDialog1.Filter = "Image Files (*.ico, *.bmp, *.jpg)|*.ico;*.bmp;*.jpg"
             OpenFileDialog1.InitialDirectory = "C:/elroro/fotos/"
             If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
-                Dim fileImage As System.Drawing.Image = Bitmap.FromFile(OpenFileDialog1.FileName)
+                Dim fileImage As System.Drawing.Image
+                Using objImagemArquivo As System.Drawing.Image = Bitmap.FromFile(OpenFileDialog1.FileName)
+                    fileImage = New Bitmap(objImagemArquivo)
+                End Using
+                Dim objImagemAnterior As System.Drawing.Image = PictureBox1.Image
                 PictureBox1.Image = fileImage
+                If objImagemAnterior IsNot Nothing Then
+                    objImagemAnterior.Dispose()
+                End If
                 ' Only the file name of this path is saved, and reading a group back prefixes
                 ' C:/elroro/fotos/. The stored name therefore points back to this file only when
                 ' it lies in that folder.

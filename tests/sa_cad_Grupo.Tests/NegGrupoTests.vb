@@ -130,6 +130,8 @@ Public Class NegGrupoTests
                 intLinhas = CType(fnControle(frmTela, "grdGrupos"), DataGridView).Rows.Count
                 sbClicaLinha(frmTela, "3002")
                 fnControle(frmTela, "txtNome").Text = "GRUPO ESCOLHIDO"
+                ' With no MP box checked the group is saved with MP do bem 0.
+                CType(fnControle(frmTela, "chkMPBemItens"), CheckBox).Checked = False
                 sbClica(frmTela, "btnAlterar")
             End Sub,
             Sub(frmTela)
@@ -140,6 +142,7 @@ Public Class NegGrupoTests
         Assert.Equal({"Grupo alterado com sucesso.", "Grupo excluído com sucesso."}, lstMensagens.ToArray)
         Assert.Equal(objNeg.fnConsultaTipo(1, 3).Count + 1, intLinhas)
         Assert.Equal("GRUPO ESCOLHIDO", objNeg.fnConsulta01(1, 3, "3002").Single.Dscgrp)
+        Assert.Equal(0, objNeg.fnConsulta01(1, 3, "3002").Single.Mpdobem)
         Assert.Equal("GRUPO 3001", objNeg.fnConsulta01(1, 3, "3001").Single.Dscgrp)
         Assert.Empty(objNeg.fnConsulta01(1, 3, "3003"))
     End Sub
