@@ -228,9 +228,10 @@ Public Class frmRelatorioGrupo
 
         Try
 
-            ' This compares the texts, not numbers. An empty initial level always passes, but an
-            ' initial level with an empty final level is rejected.
-            If txtInicial.Text > txtFinal.Text Then
+            ' This compares the levels as numbers, and only when both boxes are filled. A single
+            ' filled box always passes.
+            If txtInicial.Text <> "" AndAlso txtFinal.Text <> "" AndAlso _
+               Val(txtInicial.Text) > Val(txtFinal.Text) Then
                 blnRetorno = False
 
                 sa_glo_Componentes.MostraMsg.sbMsgOk( _
