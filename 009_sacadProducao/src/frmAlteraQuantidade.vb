@@ -118,13 +118,12 @@ Friend Class frmAlteraQuantidade
             ' CInt rounds half to even, so a typed 0.4 or 0.5 counts as zero and falls back to the
             ' original quantity.
             If CInt(Globais.fnToDbl(txtQuantidade.Text)) = 0 Then
-                ' Writing the text raises TextChanged again, so this method re-enters before the
-                ' assignment below runs.
-                txtQuantidade.Text = intQuantidadeOriginal
-            End If
-
+                ' The text box is left as typed so editing is not interrupted.
+                intNovaQuantidade = intQuantidadeOriginal
+            Else
 			' The Double is narrowed to Int32 with the same rounding: 2.5 stores 2, 3.5 stores 4.
 			intNovaQuantidade = Globais.fnToDbl(txtQuantidade.Text)
+            End If
 
 		Catch ex As Exception
             Throw New Exception("Erro ao alterar a quantidade.", ex)
