@@ -691,6 +691,8 @@ Friend Class frmConfiguracao
 
 					lblEstoque.Text = ""
 
+					strEstoque = ""
+
 				End If
 
 			Else
@@ -864,6 +866,8 @@ Friend Class frmConfiguracao
 				Else
 
 					lblCFOPSaida.Text = sa_glo_FuncoesGlobais.Globais.fnVerificaCFOP(txtCFOPSaida.Text)
+
+					strCFOPSaida = ""
 
 					If lblCFOPSaida.Text.Trim <> "" Then
 
