@@ -95,7 +95,7 @@ Friend Class frmConsulta
 
         Catch ex As Exception
 
-            Throw ex
+            MostraMsg.sbMsgErro(ex, Config.Usuario)
 
         End Try
 
@@ -446,7 +446,7 @@ Friend Class frmConsulta
         Try
 
             ' Verifica Modo de abertura
-            If blnModoCaptura = False Then
+            If blnModoCaptura = False AndAlso p_intIndex <> -1 Then
 
                 ' The form is reopened for editing only when not capturing. After the dialog
                 ' closes the search is rerun so the changes appear, which also reloads the items
@@ -630,7 +630,7 @@ Friend Class frmConsulta
 
         Catch ex As Exception
 
-            Throw New Exception("Erro ao exibir detalhes do item.")
+            Throw New Exception("Erro ao exibir detalhes do item.", ex)
 
         End Try
 
