@@ -518,7 +518,7 @@ Friend Class frmDigitacao
                 txtCliente.Text = objCliente.Codcliente.ToString
                 lblCliente.Text = objCliente.Razsocial
 
-                strCodClienteAnt = objCliente.Razsocial.Trim()
+                strCodClienteAnt = objCliente.Codcliente.ToString.Trim()
             End If
 
         Catch ex As Exception
@@ -1384,7 +1384,7 @@ Friend Class frmDigitacao
                         lblCliente.Text = objCliente.Razsocial.Trim
                         blnOk = True
                     Else
-                        txtProduto.Text = ""
+                        txtCliente.Text = ""
                     End If
 
                     ' Remembered whether or not the client was found.

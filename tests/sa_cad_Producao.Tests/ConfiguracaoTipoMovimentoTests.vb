@@ -48,4 +48,50 @@ Partial Public Class negProducaoLoteTests
         Assert.Equal("620", strEscolhido)
     End Sub
 
+    ''' <summary>Digitação: a client code that does not exist is cleared when the box is left, so no lot is created for it
+    ''' once the product and quantity are typed.</summary>
+    <Fact>
+    Public Sub Digitacao_nao_cria_lote_para_cliente_inexistente()
+        Configuracao.Config.Empresa = 1
+        Configuracao.Config.GLO_ConfiguracaoProducao.Idestoque = "1" : Configuracao.Config.GLO_ConfiguracaoProducao.Idvendedor = "0"
+        Configuracao.Config.GLO_ConfiguracaoProducao.Fornecedor = "502" : Configuracao.Config.GLO_ConfiguracaoProducao.Cliente = "501"
+        Configuracao.Config.GLO_ConfiguracaoProducao.Cfopentrada = "1949" : Configuracao.Config.GLO_ConfiguracaoProducao.Cfopsaida = "5949"
+        Configuracao.Config.GLO_ConfiguracaoProducao.Tpmoventrada = "1" : Configuracao.Config.GLO_ConfiguracaoProducao.Tpmovsaida = "2"
+        Dim objCampoTexto As Reflection.FieldInfo = Nothing
+        Dim lstMensagens As New List(Of String)
+        Dim blnDigitado As Boolean = False
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     ' Mono's message box keeps its text in the field msgbox_text; it is answered with OK.
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         objCampoTexto = frmTela.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                         If objCampoTexto Is Nothing Then Continue For
+                                         lstMensagens.Add(CStr(objCampoTexto.GetValue(frmTela)))
+                                         frmTela.Controls.OfType(Of Button).First.PerformClick()
+                                         Return
+                                     Next
+                                     Dim frmDigitacao As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "frmDigitacao")
+                                     If frmDigitacao Is Nothing Then Return
+                                     If blnDigitado Then frmDigitacao.Close() : Return
+                                     blnDigitado = True
+                                     frmDigitacao.BeginInvoke(New Action(Sub()
+                                                                             Dim txtCliente As Control = frmDigitacao.Controls.Find("txtCliente", True)(0)
+                                                                             txtCliente.Text = "98765"
+                                                                             GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(txtCliente, {EventArgs.Empty})
+                                                                             frmDigitacao.Controls.Find("txtProduto", True)(0).Text = "PC01"
+                                                                             frmDigitacao.Controls.Find("txtQtd", True)(0).Text = "1"
+                                                                             CType(frmDigitacao.Controls.Find("btnCriarLote", True)(0), sa_glo_Componentes.Botao).PerformClick()
+                                                                         End Sub))
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negProducaoLote.sbChamarTelaDigitacao(1, "TESTE")
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Assert.Equal({"Cliente não encontrado, favor informar um cliente válido."}, lstMensagens.ToArray)
+        Assert.Equal(0, CInt(fnValor("Select Count(*) From SATBCAD_PRODUCAO_LOTE Where CODCLIENTE = 98765")))
+    End Sub
+
 End Class
