@@ -114,7 +114,7 @@ Friend Class frmEditarItem
                 sbRemoverItem(e.RowIndex)
             End If
         Catch ex As Exception
-            MostraMsg.sbMsgErro(ex, Config.Empresa)
+            MostraMsg.sbMsgErro(ex, Config.Usuario)
         End Try
     End Sub
 
