@@ -204,9 +204,13 @@ Friend Class frmImprimeSolicitacao
         Try
 
             Dim negEmp As New negEmpresa(Config.Empresa, Config.Usuario)
-            Dim empEmp As basEmpresa = negEmp.fnConsulta(Config.Empresa)
-            ' The company lookup is disposed as soon as its data has been read.
-            negEmp.Dispose()
+            Dim empEmp As basEmpresa = Nothing
+            Try
+                empEmp = negEmp.fnConsulta(Config.Empresa)
+            Finally
+                ' The company lookup is disposed as soon as its data has been read.
+                negEmp.Dispose()
+            End Try
 
             Dim impSol As New basSolicitacaoPerifericos()
             Dim negSol As New negRelatorioSolicitacaoPerifericos()
