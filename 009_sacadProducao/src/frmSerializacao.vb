@@ -9,6 +9,7 @@ Friend Class frmSerializacao
     Private objNegocio As negProducaoLote
     Private strSeries As List(Of String)
     Private blnRetorno As Boolean
+    Private intLinhaRetorno As Integer
 
 #End Region
 
@@ -35,7 +36,7 @@ Friend Class frmSerializacao
             sbCarregar()
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
-            sbSair()
+            Me.Close()
         End Try
     End Sub
 
@@ -44,11 +45,10 @@ Friend Class frmSerializacao
             If blnRetorno Then
 
                 blnRetorno = False
-                ' After a rejected serial, the grid moves on to the next row. This pulls the cell
-                ' back to the row above, which is the rejected one. The flag is cleared first
-                ' because setting CurrentCell raises RowEnter again. On row 0 the index is -1, and
-                ' the error is swallowed.
-                grdSerie.CurrentCell = grdSerie(0, e.RowIndex - 1)
+                ' After a rejected serial, the grid moves on to another row. This pulls the cell
+                ' back to the rejected row, once the row change has finished. The flag is cleared first
+                ' because setting CurrentCell raises RowEnter again.
+                Me.BeginInvoke(New MethodInvoker(Sub() grdSerie.CurrentCell = grdSerie(0, intLinhaRetorno)))
 
             End If
         Catch ex As Exception
@@ -128,14 +128,18 @@ Friend Class frmSerializacao
     Private Sub sbConfirmar()
         Try
 
-            ' Grid row i is written to objPerifericos(i) by position. This matches only when every
-            ' item had Serializa "SIM", so each one got a grid row.
+            ' Grid rows hold only the items with Serializa "SIM", in list order, so a separate
+            ' row counter follows them.
+            Dim intLinha As Integer = 0
             For inti As Integer = 0 To objPerifericos.Count - 1
 
-                If grdSerie.Rows(inti).Cells(0).Value IsNot Nothing Then
-                    objPerifericos(inti).Serie = grdSerie.Rows(inti).Cells(0).Value.ToString
-                Else
-                    objPerifericos(inti).Serie = ""
+                If objPerifericos(inti).Serializa.Trim.ToUpper = "SIM" Then
+                    If grdSerie.Rows(intLinha).Cells(0).Value IsNot Nothing Then
+                        objPerifericos(inti).Serie = grdSerie.Rows(intLinha).Cells(0).Value.ToString
+                    Else
+                        objPerifericos(inti).Serie = ""
+                    End If
+                    intLinha += 1
                 End If
             Next
         Catch ex As Exception
@@ -153,6 +157,7 @@ Friend Class frmSerializacao
         Try
             Dim strSerie As String
             Dim blnContinua As Boolean = True
+            intLinhaRetorno = p_intIndex
 
             If grdSerie.Rows(p_intIndex).Cells(0).Value IsNot Nothing Then
 
@@ -163,9 +168,8 @@ Friend Class frmSerializacao
                     'Verifica se já existe
                     For i As Integer = 0 To grdSerie.Rows.Count - 1
                         If i <> p_intIndex Then
-                            ' This comparison counts case and spaces, unlike the lot check below,
-                            ' which trims and uppercases both sides.
-                            If grdSerie.Rows(i).Cells(0).Value.ToString = strSerie Then
+                            ' Like the lot check below, this trims and uppercases both sides.
+                            If grdSerie.Rows(i).Cells(0).Value.ToString.Trim.ToUpper = strSerie.Trim.ToUpper Then
                                 grdSerie.Rows(p_intIndex).Cells(0).Value = ""
                                 MostraMsg.sbMsgOk("Número de série já listado.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
                                 grdSerie.Rows(p_intIndex).Selected = True
@@ -180,7 +184,7 @@ Friend Class frmSerializacao
                     'Verifica se em todos os lotes já existe
                     If blnContinua And objPerifericos.Count <> objNegocio.LoteCarregado.Perifericos.Count Then
                         If objNegocio.LoteCarregado.Perifericos.FindAll(Function(periferico As basProducaoPeriferico) periferico.Codmat.Trim.ToUpper = objPerifericos.First.Codmat.Trim.ToUpper) _
-                                                                .FindAll(Function(Periferico As basProducaoPeriferico) strSerie.Trim.ToUpper = Periferico.Serie.Trim.ToUpper _
+                                                                .FindAll(Function(Periferico As basProducaoPeriferico) Periferico.Serie IsNot Nothing AndAlso strSerie.Trim.ToUpper = Periferico.Serie.Trim.ToUpper _
                                                                                 And Periferico.Iditem <> objPerifericos.First.Iditem).Count > 0 Then
                             grdSerie.Rows(p_intIndex).Cells(0).Value = ""
                             MostraMsg.sbMsgOk("Número de série já adiciondo a outro item.", negProducaoLote.NomeAplicacao, ImagemMsg.Alerta)
@@ -208,7 +212,7 @@ Friend Class frmSerializacao
 
     Private Sub sbSair()
         Try
-            ' Esc, the Sair button and a failed load all pass through here. Grid values are always
+            ' Esc and the Sair button pass through here. Grid values are always
             ' copied into the list that the Perifericos property returns.
             sbConfirmar()
             Me.Close()
