@@ -63,7 +63,6 @@ Public Class negRelatorioDeGrupo
                           ByVal p_strCaminho As String, _
                           ByVal p_chrSeparador As Char)
 
-        Dim objStreamWriterArquivo As IO.StreamWriter
         Dim strTexto As String
         Dim intI As Integer
 
@@ -71,7 +70,7 @@ Public Class negRelatorioDeGrupo
         ' at p_strCaminho. Readers of this file must expect that encoding, not ANSI or UTF-8.
         Try
             'abre o arquivo    
-            objStreamWriterArquivo = New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using objStreamWriterArquivo As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
 
             'adiciona o cabecalho
             strTexto = "Codigo" & p_chrSeparador & _
@@ -109,7 +108,7 @@ Public Class negRelatorioDeGrupo
             Next
 
             'fecha o arquivo
-            objStreamWriterArquivo.Close()
+            End Using
 
         Catch ex As Exception
             Throw ex

@@ -79,7 +79,7 @@ Public Class negRelatorioSolicitacaoPerifericos
         Try
             ' Append is False, so an existing file is overwritten. Encoding.Unicode writes UTF-16
             ' little-endian with a byte order mark.
-            Dim s As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using s As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
 
             ' The header column order must stay in step with the field order built for each row
             ' below.
@@ -98,7 +98,7 @@ Public Class negRelatorioSolicitacaoPerifericos
                 strLinha = strLinha & p_objSolicitacaoPerifericos.Dados(intI).Quantidade
                 s.WriteLine(strLinha)
             Next
-            s.Close()
+            End Using
 
         Catch ex As Exception
             Throw ex
