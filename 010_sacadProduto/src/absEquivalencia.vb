@@ -146,8 +146,7 @@ Public MustInherit Class absEquivalencia
 
     ''' <summary>
     ''' The child element names written here must match those read in sbMontaPorXml, or the values
-    ''' are lost on a round trip. intItemProducao is neither written nor read, so it comes back as
-    ''' 0.
+    ''' are lost on a round trip. intItemProducao is written and read as the ItemProducao element.
     ''' </summary>
     Public Function fnToXml() As XDocument
 
@@ -200,7 +199,8 @@ Public MustInherit Class absEquivalencia
             xmlSaida.Elements("Equivalencia").First.Add(New XElement("Chavereg", strChavereg))
             xmlSaida.Elements("Equivalencia").First.Add(New XElement("Qtdmat", dblQtdmat))
             xmlSaida.Elements("Equivalencia").First.Add(New XElement("ValAumentado", dblValAumentado))
-            ' ItemProducao has no element. Only the three wholesale values follow ValAumentado.
+            ' ItemProducao follows ValAumentado, ahead of the three wholesale values.
+            xmlSaida.Elements("Equivalencia").First.Add(New XElement("ItemProducao", intItemProducao))
             xmlSaida.Elements("Equivalencia").First.Add(New XElement("ValAtacado", dblValAtacado))
             xmlSaida.Elements("Equivalencia").First.Add(New XElement("QtdAtacado", intQtdAtacado))
             xmlSaida.Elements("Equivalencia").First.Add(New XElement("PercValAtacado", dblPercValAtacado))
@@ -271,6 +271,7 @@ Public MustInherit Class absEquivalencia
             strChavereg = p_xmlEntrada.Elements("Equivalencia").<Chavereg>.Value
             dblQtdmat = fnToDbl(p_xmlEntrada.Elements("Equivalencia").<Qtdmat>.Value)
             dblValAumentado = fnToDbl(p_xmlEntrada.Elements("Equivalencia").<ValAumentado>.Value)
+            intItemProducao = fnToDbl(p_xmlEntrada.Elements("Equivalencia").<ItemProducao>.Value)
             dblValAtacado = fnToDbl(p_xmlEntrada.Elements("Equivalencia").<ValAtacado>.Value)
             ' This value is converted straight from the element text, not through fnToDbl. A
             ' missing element gives 0. Text that is empty or not numeric throws
