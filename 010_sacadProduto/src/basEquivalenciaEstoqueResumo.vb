@@ -102,8 +102,8 @@ Public Class basEquivalenciaEstoqueResumo
         Get
             Try
                 ' Margin over PrcItem in percent, e.g. PrcItem 40 and cost 30 give (40 - 30) / 40
-                ' * 100 = 25. Blank when the package cost or PrcItem4 is zero.
-                If (dblUltCValor * dblQtdund) <> 0 And dblPrcItem4 <> 0 Then
+                ' * 100 = 25. Blank when the package cost or PrcItem is zero.
+                If (dblUltCValor * dblQtdund) <> 0 And dblPrcItem <> 0 Then
                     Return Format((dblPrcItem - (dblUltCValor * dblQtdund)) / dblPrcItem * 100,
                                   "#########0.0000")
                 Else
@@ -132,7 +132,7 @@ Public Class basEquivalenciaEstoqueResumo
     Public ReadOnly Property CUSTOMEDIOcase11 As String
         Get
             Try
-                If (dblCustMed * dblQtdund) <> 0 And dblPrcItem4 <> 0 Then
+                If (dblCustMed * dblQtdund) <> 0 And dblPrcItem <> 0 Then
                     ' Unlike the sibling margins, this result is not passed through Format, so its
                     ' decimals come from the plain Double-to-String conversion.
                     Return (dblPrcItem - (dblCustMed * dblQtdund)) / dblPrcItem * 100
@@ -161,8 +161,8 @@ Public Class basEquivalenciaEstoqueResumo
     Public ReadOnly Property PRECOCUSTOcase11 As String
         Get
             Try
-                ' Blank when PrcItem4 or Qtdund is zero, since either makes the package cost zero.
-                If (dblPrcItem4 * dblQtdund) <> 0 And dblPrcItem4 <> 0 Then
+                ' Blank when the package cost or PrcItem is zero.
+                If (dblPrcItem4 * dblQtdund) <> 0 And dblPrcItem <> 0 Then
                     Return Format((dblPrcItem - (dblPrcItem4 * dblQtdund)) / dblPrcItem * 100,
                                   "###0.0000")
                 Else

@@ -12,4 +12,16 @@ Partial Public Class negProdutoTests
         Assert.Equal(1, New basEquivalencia With {.Codequiv = "000901", .ItemProducao = 1}.Clone.ItemProducao)
     End Sub
 
+    ''' <summary>
+    ''' The lookup's margins over the sale price are blank, not infinite, for an item without a sale price (PRCITEM 0) that
+    ''' has a cost price, an average cost and a last cost.
+    ''' </summary>
+    <Fact>
+    Public Sub Margens_da_pesquisa_ficam_em_branco_sem_preco_de_venda()
+        Dim objEstoque As New basEquivalenciaEstoque(New basEquivalencia With {.Codequiv = "000902", .Qtdund = 1}) With {.PrcItem = 0, .PrcItem4 = 2, .CustMed = 1.5, .lUltCValor = 3}
+        Dim objResumo As New basEquivalenciaEstoqueResumo(objEstoque)
+
+        Assert.Equal({"", "", ""}, {objResumo.ULTIMOPRECOcase11, objResumo.CUSTOMEDIOcase11, objResumo.PRECOCUSTOcase11})
+    End Sub
+
 End Class
