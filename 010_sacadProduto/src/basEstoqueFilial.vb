@@ -40,9 +40,9 @@ Public Class basEstoqueFilial
                     New XElement(XName.Get("EstoqueFilial", ""), ""))
 
             Xdoc.Elements(XName.Get("EstoqueFilial", "")).First.Add(New XElement(XName.Get("Empresa", ""), intEmpresa))
-            ' Trim fails on Nothing, so RazaoSocial must be set to a string before export. The
+            ' A RazaoSocial of Nothing is exported as an empty string. The
             ' parameterless constructor starts it as "".
-            Xdoc.Elements(XName.Get("EstoqueFilial", "")).First.Add(New XElement(XName.Get("RazaoSocial", ""), strRazaoSocial.Trim))
+            Xdoc.Elements(XName.Get("EstoqueFilial", "")).First.Add(New XElement(XName.Get("RazaoSocial", ""), If(strRazaoSocial, "").Trim))
             ' ToString uses the current culture, so a comma decimal is turned into a dot to keep
             ' the XML the same on any machine, e.g. 12,5 is written as 12.5.
             Xdoc.Elements(XName.Get("EstoqueFilial", "")).First.Add(New XElement(XName.Get("Preco", ""), dblPreco.ToString.Replace(",", ".")))
