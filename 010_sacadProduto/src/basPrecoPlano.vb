@@ -37,9 +37,9 @@ Public Class basPrecoPlano
       Dim elem As XElement
 
       elem = New XElement("Descricao")
-      ' Descricao is trimmed on output, so a Clone of " Plano A " holds "Plano A". It must not
-      ' be Nothing here.
-      elem.Add(strDescricao.Trim)
+      ' Descricao is trimmed on output, so a Clone of " Plano A " holds "Plano A". Nothing is
+      ' written as an empty string.
+      elem.Add(If(strDescricao, "").Trim)
       xmlPai.Add(elem)
 
       elem = New XElement("Preco")
