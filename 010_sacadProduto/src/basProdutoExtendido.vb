@@ -87,10 +87,12 @@ Public Class basProdutoExtendido
         MyBase.New(p_objProduto.fnToXml)
         Try
 
-            ' The source must carry a group because Clone is called on it directly; Nothing throws
-            ' NullReferenceException. Its Equivalencias list must also be non-Nothing for the loop
+            ' A missing group in the source stays Nothing here instead of being cloned. Its
+            ' Equivalencias list must be non-Nothing for the loop
             ' below.
-            Me.objGrupo = p_objProduto.Grupo.Clone
+            If p_objProduto.Grupo IsNot Nothing Then
+                Me.objGrupo = p_objProduto.Grupo.Clone
+            End If
             Me.objEquivalencias = New List(Of basEquivalencia)
             ' Each item is cloned so the two records do not share equivalence objects.
             For Each objequivalencia As basEquivalencia In p_objProduto.Equivalencias
@@ -152,6 +154,9 @@ Public Class basProdutoExtendido
             ' comparison is on whole strings, so any difference inside the XML, even element
             ' order, counts.
             Dim blnRetorno As Boolean = False
+            If obj Is Nothing Then
+                Return False
+            End If
             'verifica se é do tipo basProdutoExtendido
             If obj.GetType() Is GetType(basProdutoExtendido) Then
 

@@ -24,4 +24,18 @@ Partial Public Class negProdutoTests
         Assert.Equal({"", "", ""}, {objResumo.ULTIMOPRECOcase11, objResumo.CUSTOMEDIOcase11, objResumo.PRECOCUSTOcase11})
     End Sub
 
+    ''' <summary>
+    ''' Saving a product without a group copies the screen record into a new one, with no group; that record differs from
+    ''' Nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub Produto_sem_grupo_e_copiado_da_tela_para_salvar()
+        Dim objTela As New basProdutoExtendidoTela(New basProdutoExtendido(New basProduto With {.Coditem = "000903", .Dscitem = "SEM GRUPO"}))
+        Dim objProduto As New basProdutoExtendido(objTela)
+
+        Assert.Null(objProduto.Grupo)
+        Assert.Equal("SEM GRUPO", objProduto.Dscitem.Trim)
+        Assert.False(objProduto.Equals(Nothing))
+    End Sub
+
 End Class
