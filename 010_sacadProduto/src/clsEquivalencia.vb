@@ -599,6 +599,8 @@ Public Class basEquivalenciaTela
 
     Sub New()
         MyBase.new()
+        Me.blnChkDataInicioPromo = (Me.strDtiprom <> "")
+        Me.blnChkDataFimPromo = (Me.strDtfprom <> "")
         ' Desconto is not stored; it is derived from the sign of the loaded percentage. Zero or
         ' negative counts as a discount, so a record with no percentage starts in discount mode.
         ' Every constructor repeats this check so the flag matches the data.
@@ -614,6 +616,8 @@ Public Class basEquivalenciaTela
     End Sub
     Sub New(p_xmlEntrada As XDocument)
         MyBase.New(p_xmlEntrada)
+        Me.blnChkDataInicioPromo = (Me.strDtiprom <> "")
+        Me.blnChkDataFimPromo = (Me.strDtfprom <> "")
         Try
             If Me.dblPervalor > 0 Then
                 Me.blnDesconto = False
@@ -626,6 +630,8 @@ Public Class basEquivalenciaTela
     End Sub
     Sub New(p_objEquivalencia As basEquivalencia)
         MyBase.new(p_objEquivalencia.fnToXml)
+        Me.blnChkDataInicioPromo = (Me.strDtiprom <> "")
+        Me.blnChkDataFimPromo = (Me.strDtfprom <> "")
 
         Try
             If Me.dblPervalor > 0 Then
@@ -640,6 +646,8 @@ Public Class basEquivalenciaTela
 
     Sub New(p_objEquivalenciaResumo As basEquivalenciaResumo)
         MyBase.new(p_objEquivalenciaResumo.fnToXml)
+        Me.blnChkDataInicioPromo = (Me.strDtiprom <> "")
+        Me.blnChkDataFimPromo = (Me.strDtfprom <> "")
 
         Try
             If Me.dblPervalor > 0 Then
@@ -656,7 +664,7 @@ Public Class basEquivalenciaTela
 
         Try
             ' The copy is rebuilt from fnToXml, so only state carried in that XML survives.
-            ' Desconto is re-derived from the percentage sign, and the check flags start False.
+            ' Desconto is re-derived from the percentage sign, and the check flags from the dates.
             Return New basEquivalenciaTela(Me.fnToXml)
 
         Catch ex As Exception
@@ -696,8 +704,8 @@ Public Class basEquivalenciaTela
     End Property
 
     ''' <summary>
-    ''' No constructor sets the check flags, so they start False even when the loaded record has
-    ''' promotion dates. The date getters still return those stored dates.
+    ''' Every constructor sets the check flags from the loaded dates, so a record with promotion
+    ''' dates starts with them checked. The date getters return those stored dates.
     ''' </summary>
     Private blnChkDataInicioPromo As Boolean
     Public Property CheckInicioPromocao() As Boolean

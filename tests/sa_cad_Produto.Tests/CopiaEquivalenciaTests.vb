@@ -38,4 +38,18 @@ Partial Public Class negProdutoTests
         Assert.False(objProduto.Equals(Nothing))
     End Sub
 
+    ''' <summary>
+    ''' An equivalence with promotion dates, opened on the equivalence screen, keeps them when the screen's date pickers
+    ''' write the dates they show back.
+    ''' </summary>
+    <Fact>
+    Public Sub Equivalencia_na_tela_mantem_as_datas_da_promocao()
+        Dim objTela As New basEquivalenciaTela(New basEquivalencia With {.Codequiv = "000904", .Dtiprom = "20240501", .Dtfprom = "20240531"})
+        objTela.Dtiprom = objTela.Dtiprom
+        objTela.Dtfprom = objTela.Dtfprom
+
+        Dim objEquivalencia As New basEquivalencia(objTela)
+        Assert.Equal("20240501 20240531", objEquivalencia.Dtiprom & " " & objEquivalencia.Dtfprom)
+    End Sub
+
 End Class
