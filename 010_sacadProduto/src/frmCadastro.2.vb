@@ -89,7 +89,7 @@ Partial Public Class frmCadastro
             Me.objTiposDePreco = objNegocio.NegocioTipoPreco.fnConsultaEmpresa(Configuracao.Config.Empresa)
             ' When no item matches the code, an empty product is used instead, so the wrapper
             ' created next never receives Nothing.
-            If Me.objProduto Is Nothing Then Me.objProduto = New basProdutoExtendidoTela
+            If Me.objProduto Is Nothing Then Me.objProduto = New basProdutoExtendido
             Me.objProdutoTela = New basProdutoExtendidoTela(objProduto)
             Me.objUnidades = objNegocio.NegocioUnidade.fnConsultaEmpresa(Configuracao.Config.Empresa)
         Catch ex As Exception
