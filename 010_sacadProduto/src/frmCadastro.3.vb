@@ -523,7 +523,7 @@ Partial Public Class frmCadastro
         Try
             If objDataBiding IsNot Nothing Then objDataBiding.EndEdit()
         Catch ex As Exception
-
+            MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
 

@@ -294,7 +294,7 @@ Public Class frmEquivalencias
                 objDataBiding.EndEdit()
             End If
         Catch ex As Exception
-
+            Call MostraMsg.sbMsgErro(ex, Config.Usuario)
         End Try
     End Sub
 
