@@ -270,7 +270,7 @@ Partial Class frmConsulta
         'PorParteDoCódigoDeEquivalênciaToolStripMenuItem
         '
         Me.PorParteDoCódigoDeEquivalênciaToolStripMenuItem.Name = "PorParteDoCódigoDeEquivalênciaToolStripMenuItem"
-        Me.PorParteDoCódigoDeEquivalênciaToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.T), System.Windows.Forms.Keys)
+        Me.PorParteDoCódigoDeEquivalênciaToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Y), System.Windows.Forms.Keys)
         Me.PorParteDoCódigoDeEquivalênciaToolStripMenuItem.Size = New System.Drawing.Size(308, 22)
         Me.PorParteDoCódigoDeEquivalênciaToolStripMenuItem.Text = "Por Parte do Código de Equivalência"
         '
