@@ -185,6 +185,8 @@ Public Class frmConsultaProdutosAgrupados
 
             End If
 
+            objfrmQtdAgrupamento.Dispose()
+
             ' The form is disposed whether or not a quantity was entered. The caller reads the
             ' result properties afterwards, since they are plain fields.
             Me.Dispose()
