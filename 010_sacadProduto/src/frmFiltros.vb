@@ -10,8 +10,7 @@ Public Class frmFiltros
     Private objNegGrupo As sa_cad_Grupo.NegGrupo
     Private objNegFornecedor As sa_cad_fornecedor.negFornecedor
     ''' <summary>
-    ''' Starts from an empty basFiltros; any exception here is swallowed, so the form can open half
-    ''' set up.
+    ''' Starts from an empty basFiltros; any exception here is passed on to the caller.
     ''' </summary>
     Public Sub New(ByVal p_intEmpresa As Integer, ByVal p_strUsuario As String)
 
@@ -38,7 +37,7 @@ Public Class frmFiltros
             ' only added on Load.
             objBindingFiltros.ResetBindings(False)
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -399,6 +398,7 @@ Public Class frmFiltros
             If sender.checked = False Then
                 sender.tag.tag.text = ""
                 sender.tag.text = ""
+                CType(sender.tag, TextBox).DataBindings("Text").WriteValue()
             End If
         Catch ex As Exception
             Throw
