@@ -59,6 +59,7 @@ Public Class frmPesquisaEstoqueFilial
 
     Private Sub frmPesquisaEstoqueFilial_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
+            Me.KeyPreview = True
             Call sbCarregaTela()
 
         Catch ex As Exception
