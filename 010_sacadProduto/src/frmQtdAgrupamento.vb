@@ -47,7 +47,7 @@ Public Class frmQtdAgrupamento
             End If
 
         Catch ex As Exception
-            Throw ex
+            MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
 
