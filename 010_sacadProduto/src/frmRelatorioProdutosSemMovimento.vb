@@ -283,9 +283,10 @@ Public Class frmRelatorioProdutosSemMovimento
             ' is passed as chosen.
             objProdutoResumo = objNegocioProduto.fnConsultarRelatorioProdutosSemMovimento(Configuracao.Config.Empresa, strDataInicial, strDataFinal)
             objBinding = New BindingSource()
-            ' With zero results only a message is shown. The grid and the count label keep
+            ' With zero results the grid is cleared and a message is shown. The count label keeps
             ' whatever the previous query left.
             If objProdutoResumo.Count = 0 Then
+                grdProdutosRelatorio.DataSource = Nothing
                 sa_glo_Componentes.MostraMsg.sbMsgOk("Nenhum registro encontrado", "Elroro")
             Else
 
