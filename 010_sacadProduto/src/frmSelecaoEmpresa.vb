@@ -40,7 +40,7 @@ Public Class frmSelecaoEmpresa
             ' before the user changes anything.
             intEmpresasSelecionadas = New List(Of Integer)
             intEmpresasSelecionadas.AddRange(Me.intEmpresas)
-            strTexto = p_intEmpresa
+            strTexto = p_strTexto
         Catch ex As Exception
             Throw ex
         End Try
@@ -143,7 +143,7 @@ Public Class frmSelecaoEmpresa
     Private Sub sbCarregaTela()
         Try
             If strTexto.Trim() <> "" Then
-                Me.lblEmpresas.Text = strTexto
+                Me.lblMensagem.Text = strTexto
             End If
             lblEmpresas.Text = String.Join(", ", intEmpresas)
             txtEmpresas.Text = String.Join(", ", intEmpresas)
@@ -170,6 +170,7 @@ Public Class frmSelecaoEmpresa
             Dim empresas As List(Of sa_cad_Empresa.basEmpresa)
             empresas = sa_cad_Empresa.negEmpresa.sbChamaTelaCapturaMultipla(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
             Me.intEmpresasSelecionadas = empresas.Where(Function(empresa) empresa.Empresa <> Configuracao.Config.Empresa).Select(Function(empresa) empresa.Empresa).ToList
+            If empresas.Count > 0 Then txtEmpresas.Text = String.Join(", ", Me.intEmpresasSelecionadas)
             sbTrataEmpresas()
         Catch ex As Exception
             Throw New Exception("Erro ao capturar as empreas ")
@@ -197,12 +198,13 @@ Public Class frmSelecaoEmpresa
         Try
             Dim blnOk As Boolean = False
             If radSelecionar.Checked Then
-                ' Empty text blocks confirmation. Otherwise the text is parsed again so edits made
-                ' without leaving the box still count.
+                ' Empty text or an empty parsed selection blocks confirmation. The text is parsed
+                ' again so edits made without leaving the box still count.
                 If txtEmpresas.Text.Trim() <> "" Then
                     sbTrataEmpresas()
-                    blnOk = True
-                Else
+                    blnOk = intEmpresasSelecionadas.Count > 0
+                End If
+                If Not blnOk Then
                     MostraMsg.sbMsgOk("Nenhuma empresa selecionada, favor selecionar as empresas.",
                                       "Produto", sa_glo_Componentes.ImagemMsg.Alerta)
                 End If
