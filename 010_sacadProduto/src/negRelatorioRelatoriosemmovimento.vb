@@ -57,7 +57,7 @@ Public Class negRelatorioRelatoriosemmovimento
         Try
             ' False overwrites any existing file. Encoding.Unicode writes UTF-16
             ' little-endian.
-            Dim sw As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using sw As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
             ' The header names match the property names, in the same order as the fields on
             ' each data line.
             Dim strLinha As String = "Coditem2" & p_chrSeparador & "Dscitem2" & p_chrSeparador & "DEstoque" & p_chrSeparador & "DVenda" & p_chrSeparador & "DCusto" & p_chrSeparador & "DValorCusto" & p_chrSeparador & "DValorVenda"
@@ -73,7 +73,7 @@ Public Class negRelatorioRelatoriosemmovimento
                 strLinha &= p_objRelatoriosemmovimento.Dados(linha).DValorVenda
                 sw.WriteLine(strLinha)
             Next
-            sw.Close()
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
