@@ -40,6 +40,17 @@ Friend MustInherit Class absBlocoDanfe
 
     End Sub
 
+    ''' <summary>
+    ''' Number of leading characters of p_texto that fit a column p_dblLargura wide, at least one.
+    ''' </summary>
+    Protected Shared Function fnQtdeCaracteresNaColuna(ByVal p_gr As Graphics, ByVal p_ft As Font, ByVal p_texto As String, ByVal p_dblLargura As Double) As Integer
+        Dim qtde As Integer = 1
+        While qtde < p_texto.Length AndAlso p_gr.MeasureString(p_texto.Substring(0, qtde + 1), p_ft).Width <= p_dblLargura
+            qtde += 1
+        End While
+        Return qtde
+    End Function
+
     Public Property Campos() As sa_glo_FuncoesGlobais.clsDicionario Implements IBlocoDanfe.Campos
         Get
             Return objCampos

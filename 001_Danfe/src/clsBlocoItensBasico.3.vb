@@ -109,7 +109,7 @@ Partial Friend Class clsBlocoItensBasico
                     ' cut into measured lines and the last piece is left in strValor.
                     If gr.MeasureString(strValor.Trim, ftTexto).Width > CONS_TAMANHOMAXIMODESCRICAO Then
                         While (gr.MeasureString(strValor, ftTexto).Width > CONS_TAMANHOMAXIMODESCRICAO)
-                            Dim qtde As Integer = fnQtdeCaracteresNaColuna(gr, ftTexto, strValor)
+                            Dim qtde As Integer = fnQtdeCaracteresNaColuna(gr, ftTexto, strValor, CONS_TAMANHOMAXIMODESCRICAO)
                             resultados.Add(strValor.Substring(0, qtde))
                             strValor = strValor.Substring(qtde)
                         End While
@@ -299,17 +299,6 @@ Partial Friend Class clsBlocoItensBasico
         Catch ex As Exception
             Throw (ex)
         End Try
-    End Function
-
-    ''' <summary>
-    ''' Number of leading characters of p_texto that fit the description column, at least one.
-    ''' </summary>
-    Private Function fnQtdeCaracteresNaColuna(ByVal p_gr As Graphics, ByVal p_ft As Font, ByVal p_texto As String) As Integer
-        Dim qtde As Integer = 1
-        While qtde < p_texto.Length AndAlso p_gr.MeasureString(p_texto.Substring(0, qtde + 1), p_ft).Width <= CONS_TAMANHOMAXIMODESCRICAO
-            qtde += 1
-        End While
-        Return qtde
     End Function
 
 #End Region

@@ -124,10 +124,7 @@ Partial Friend Class clsBlocoItensComIPI
                         ' Each piece holds as many characters as fit the column, at least one; the
                         ' last piece, which fits, stays in l_Descricao for the check below.
                         Do Until l_Grafico.MeasureString(l_Descricao, l_Fonte).Width <= CONS_TAMANHOMAXIMODESCRICAO
-                            Dim l_Qtde As Integer = 1
-                            Do While l_Qtde < l_Descricao.Length AndAlso l_Grafico.MeasureString(l_Descricao.Substring(0, l_Qtde + 1), l_Fonte).Width <= CONS_TAMANHOMAXIMODESCRICAO
-                                l_Qtde += 1
-                            Loop
+                            Dim l_Qtde As Integer = fnQtdeCaracteresNaColuna(l_Grafico, l_Fonte, l_Descricao, CONS_TAMANHOMAXIMODESCRICAO)
                             e_DescProduto.Add(l_Descricao.Substring(0, l_Qtde))
                             l_Descricao = l_Descricao.Substring(l_Qtde)
                         Loop
