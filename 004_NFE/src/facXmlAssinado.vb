@@ -6,8 +6,6 @@ Friend Class facXmlAssinado
     Private Sub New()
     End Sub
 
-    Private Shared objDados As BancoDados.Dados
-
     ''' <summary>
     ''' Uses the repository's default connection. The type comes from a new Dados, and a type other
     ''' than SQL Server, MySQL or Oracle returns Nothing.
