@@ -255,6 +255,22 @@ Public Class negProdutoTests
     End Sub
 
     ''' <summary>
+    ''' A lot with a fractional quantity (pt-BR writes 2,5) is inserted and changed with its quantities as given.
+    ''' </summary>
+    <Fact>
+    Public Sub Lote_com_quantidade_fracionada_incluido_e_alterado()
+        Dim objNegocio As New negMaterialLote(9, "TESTE")
+        Dim objLote As New basMaterialLote With {.Empresa = 9, .Coditem = "000901", .Numlote = "L1", .Serie = "S1", .Datafab = "20240101", .Dataval = "20251231",
+                                                 .Qtditatu = 2.5, .Qtditbloq = 0.5, .Usuario = "TESTE", .Data = "20240101", .Hora = "120000", .Status = "A"}
+        objNegocio.sbInserir(objLote)
+        Assert.Equal(2.5, objNegocio.fnConsulta01(9, "000901").Single.Qtditatu)
+
+        objLote.Qtditatu = 1.75
+        objNegocio.sbAlterar(objLote)
+        Assert.Equal({1.75, 0.5}, objNegocio.fnConsulta01(9, "000901").Select(Function(l) {l.Qtditatu, l.Qtditbloq}).Single)
+    End Sub
+
+    ''' <summary>
     ''' The product register (opened from the lookup on a product) shows the product.
     ''' </summary>
     <Fact>
