@@ -22,7 +22,7 @@ Partial Friend Class repProduto_SqlServer
                     ' zeros to "000042". With no numeric code for the company, max is NULL,
                     ' the whole expression is NULL, and isnull gives the first code "000001".
                     Comando = "Select " & _
-                    "isnull((Select replicate('0', " & Configuracao.Config.IN_TamCodigoItem & " - len(cast(max(Coditem) as bigint) + 1)) + cast((cast(max(Coditem) as bigint) + 1) as varchar) " & _
+                    "isnull((Select replicate('0', " & Configuracao.Config.IN_TamCodigoItem & " - len(max(cast(Coditem as bigint)) + 1)) + cast((max(cast(Coditem as bigint)) + 1) as varchar) " & _
                     "from TBMAT where Empresa = " & p_Produto.Empresa & " and ISNUMERIC(Coditem) = 1) , replicate('0', " & Configuracao.Config.IN_TamCodigoItem & " - 1) + '1')  " & _
                     "as Coditem"
                 Else
@@ -30,7 +30,7 @@ Partial Friend Class repProduto_SqlServer
                     ' when the company has no numeric code yet. Codes where ISNUMERIC is not 1
                     ' never take part in the max.
                     Comando = " Select " & _
-                        "isnull((Select cast(max(Coditem) as bigint) + 1 from TBMAT where Empresa = " & p_Produto.Empresa & " and ISNUMERIC(Coditem) = 1) , '1') " & _
+                        "isnull((Select max(cast(Coditem as bigint)) + 1 from TBMAT where Empresa = " & p_Produto.Empresa & " and ISNUMERIC(Coditem) = 1) , '1') " & _
                         "as Coditem"
                 End If
                 _daTabela = objDados.fnExecutaComando(Comando)

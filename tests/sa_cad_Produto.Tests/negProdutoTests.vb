@@ -204,6 +204,18 @@ Public Class negProdutoTests
     End Sub
 
     ''' <summary>
+    ''' Codes of different widths ("9" and "10") are compared as numbers: the next code of the company is 11.
+    ''' </summary>
+    <Fact>
+    Public Sub Produto_novo_recebe_o_codigo_seguinte_ao_maior_numero()
+        sbProduto(7, "9", 1, 1, 1)
+        sbProduto(7, "10", 1, 1, 1)
+        Dim objProduto As New basProduto With {.Empresa = 7, .Coditem = "", .Dscitem = "ARRUELA", .Unditem = "UN", .Dtinc = "20240101", .Dtatu = "20240101", .Hratu = "120000"}
+
+        Assert.Equal("000011", New negProduto(7, "TESTE").fnPersistir(objProduto))
+    End Sub
+
+    ''' <summary>
     ''' The product lookup the other parts open (negProduto.fnChamarTelaCaptura) lists the company's equivalences and
     ''' hands back the one the user captures.
     ''' </summary>
