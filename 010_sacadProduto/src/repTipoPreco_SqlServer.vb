@@ -335,8 +335,8 @@ Friend Class repTipoPreco_SqlServer
     Public Sub sbAlterar(p_TipoPreco As basTipoPreco) Implements ITipoPreco.sbAlterar
 
         Comando = "Update TBMATTP SET"
-        Comando = Comando & " PERCDESC = " & p_TipoPreco.Percdesc & ","
-        Comando = Comando & " QTDUNID = " & p_TipoPreco.Qtdunid & ","
+        Comando = Comando & " PERCDESC = " & Convert.ToString(p_TipoPreco.Percdesc, System.Globalization.CultureInfo.InvariantCulture) & ","
+        Comando = Comando & " QTDUNID = " & Convert.ToString(p_TipoPreco.Qtdunid, System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando = Comando & " UND = '" & fnTrataTexto(p_TipoPreco.Und) & "',"
         Comando = Comando & " TIPOZERADO = '" & fnTrataTexto(p_TipoPreco.Tipozerado) & "',"
         Comando = Comando & " CAMPOLIVRE1 = '" & fnTrataTexto(p_TipoPreco.Campolivre1) & "',"
@@ -395,8 +395,8 @@ Friend Class repTipoPreco_SqlServer
         Comando = Comando & " Values ("
         Comando = Comando & p_TipoPreco.Tipo & ","
         Comando = Comando & p_TipoPreco.Empresa & ","
-        Comando = Comando & p_TipoPreco.Percdesc & ","
-        Comando = Comando & p_TipoPreco.Qtdunid & ","
+        Comando = Comando & Convert.ToString(p_TipoPreco.Percdesc, System.Globalization.CultureInfo.InvariantCulture) & ","
+        Comando = Comando & Convert.ToString(p_TipoPreco.Qtdunid, System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando = Comando & "'" & fnTrataTexto(p_TipoPreco.Und) & "',"
         Comando = Comando & "'" & fnTrataTexto(p_TipoPreco.Tipozerado) & "',"
         Comando = Comando & "'" & fnTrataTexto(p_TipoPreco.Campolivre1) & "',"
