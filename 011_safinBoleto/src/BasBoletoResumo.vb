@@ -49,10 +49,12 @@ Public Class basBoletoResumo
 
     Public Shared Function fnDeserializar(p_strJson As String) As basBoletoResumo
         Try
-            ' None of these properties has a setter, so the deserializer cannot write JSON
-            ' values through them. To change values, edit a basBoleto and build a new summary
-            ' from it.
-            Return JsonConvert.DeserializeObject(Of basBoletoResumo)(p_strJson)
+            ' None of these properties has a setter, so the JSON is read into a basBoleto, which
+            ' uses the same keys, and the summary is built from it. To change values, edit a
+            ' basBoleto and build a new summary from it.
+            Dim objBoleto As basBoleto = JsonConvert.DeserializeObject(Of basBoleto)(p_strJson)
+            If objBoleto Is Nothing Then Return Nothing
+            Return New basBoletoResumo(objBoleto)
         Catch ex As Exception
             Throw
         End Try

@@ -57,12 +57,14 @@ Public Class clsDuplicataResumo
     End Function
 
     ''' <summary>
-    ''' Json.NET does not fill properties that have no setter, so only SELECAO is read back. The
-    ''' other values keep what the parameterless constructor leaves.
+    ''' Json.NET does not fill properties that have no setter, so the JSON is read as a
+    ''' clsDuplicata, which uses the same keys, and the summary is built from it.
     ''' </summary>
     Public Shared Function fnDeserializar(p_strJson As String) As clsDuplicataResumo
         Try
-            Return JsonConvert.DeserializeObject(Of clsDuplicataResumo)(p_strJson)
+            Dim objDuplicata As clsDuplicata = clsDuplicata.fnDeserializar(p_strJson)
+            If objDuplicata Is Nothing Then Return Nothing
+            Return New clsDuplicataResumo(objDuplicata)
         Catch ex As Exception
             Throw
         End Try

@@ -468,12 +468,15 @@ Public Class clsBoletoRemessaResumo : Inherits absBoletoRemessa
     End Function
 
     ''' <summary>
-    ''' Only SELECAO is applied. The other properties are read-only, so Json.NET leaves their fields
-    ''' at the defaults. Empresa, NossoNumero and Descricao are never written to this JSON at all.
+    ''' The other properties are read-only, so the JSON is read as a clsBoletoRemessa, which uses
+    ''' the same keys, and the summary is built from it. Empresa, NossoNumero and Descricao are
+    ''' never written to this JSON at all.
     ''' </summary>
     Public Shared Function fnDeserializar(p_strJson As String) As clsBoletoRemessaResumo
         Try
-            Return JsonConvert.DeserializeObject(Of clsBoletoRemessaResumo)(p_strJson)
+            Dim objRemessa As clsBoletoRemessa = clsBoletoRemessa.fnDeserializar(p_strJson)
+            If objRemessa Is Nothing Then Return Nothing
+            Return New clsBoletoRemessaResumo(objRemessa)
         Catch ex As Exception
             Throw
         End Try
