@@ -22,7 +22,7 @@ Public Class Boleto
 
             NegLog.sbGravaLog("joao", "boleto corporate", "dpsneg", "sa_fin_boleto", "antesdoneg", False, 0L)
 
-            Dim fdlgSelecao As New System.Windows.Forms.OpenFileDialog
+            Using fdlgSelecao As New System.Windows.Forms.OpenFileDialog
 
             NegLog.sbGravaLog("joao", "boleto corporate", "filedialog", "sa_fin_boleto", "antesdoneg", False, 0L)
 
@@ -50,12 +50,12 @@ Public Class Boleto
 
             NegLog.sbGravaLog("joao", "boleto corporate", "vai consultar", "sa_fin_boleto", "antesdoneg", False, 0L)
 
-            For Each tit In listaTit
+            For idx As Integer = 0 To listaTit.Count - 1
+                Dim tit = listaTit(idx)
 
-                ' FindIndex returns the first trimmed match. A repeated idtitulo therefore always
-                ' gets the company of its first REG. tit comes from listaTit itself, so a match
-                ' always exists.
-                Dim i = listaEmp(listaTit.FindIndex(Function(s) s.Trim = tit.Trim))
+                ' The company is taken from the same position as the title, so a repeated
+                ' idtitulo keeps the company of its own REG.
+                Dim i = listaEmp(idx)
 
 
                 Dim dupcorporate As basBoletoSimples
@@ -93,6 +93,8 @@ Public Class Boleto
                     Next
                 End If
             End If
+
+            End Using
 
             l_resultado = l_strResultado
 
