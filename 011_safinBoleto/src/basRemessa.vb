@@ -34,9 +34,9 @@ Public Class basRemessa
             Return strNumdup
         End Get
         Set(ByVal Value As String)
-            ' Value must not be Nothing, because its Length is read first. A longer value is cut,
+            ' Nothing is stored as given. A longer value is cut,
             ' not rejected: 35 characters keep the first 30.
-            If Value.Length > 30 Then
+            If Value IsNot Nothing AndAlso Value.Length > 30 Then
                 strNumdup = Value.Substring(0, 30)
             Else
                 strNumdup = Value
@@ -61,7 +61,7 @@ Public Class basRemessa
         End Get
         Set(ByVal Value As String)
             ' Limit 3 characters; "00123" becomes "001".
-            If Value.Length > 3 Then
+            If Value IsNot Nothing AndAlso Value.Length > 3 Then
                 strCodbco = Value.Substring(0, 3)
             Else
                 strCodbco = Value
@@ -75,7 +75,7 @@ Public Class basRemessa
             Return strCodage
         End Get
         Set(ByVal Value As String)
-            If Value.Length > 5 Then
+            If Value IsNot Nothing AndAlso Value.Length > 5 Then
                 strCodage = Value.Substring(0, 5)
             Else
                 strCodage = Value
@@ -89,7 +89,7 @@ Public Class basRemessa
             Return strCodcta
         End Get
         Set(ByVal Value As String)
-            If Value.Length > 12 Then
+            If Value IsNot Nothing AndAlso Value.Length > 12 Then
                 strCodcta = Value.Substring(0, 12)
             Else
                 strCodcta = Value
@@ -114,7 +114,7 @@ Public Class basRemessa
         End Get
         Set(ByVal Value As String)
             ' Limit 8 characters; no format is checked, only the length.
-            If Value.Length > 8 Then
+            If Value IsNot Nothing AndAlso Value.Length > 8 Then
                 strDtgeracao = Value.Substring(0, 8)
             Else
                 strDtgeracao = Value
@@ -129,7 +129,7 @@ Public Class basRemessa
         End Get
         Set(ByVal Value As String)
             ' Limit 6 characters; no format is checked, only the length.
-            If Value.Length > 6 Then
+            If Value IsNot Nothing AndAlso Value.Length > 6 Then
                 strHrgeracao = Value.Substring(0, 6)
             Else
                 strHrgeracao = Value
@@ -163,7 +163,7 @@ Public Class basRemessa
             Return strNossonum
         End Get
         Set(ByVal Value As String)
-            If Value.Length > 30 Then
+            If Value IsNot Nothing AndAlso Value.Length > 30 Then
                 strNossonum = Value.Substring(0, 30)
             Else
                 strNossonum = Value
@@ -178,7 +178,7 @@ Public Class basRemessa
         End Get
         Set(ByVal Value As String)
             ' Only the first character is kept; "AB" becomes "A".
-            If Value.Length > 1 Then
+            If Value IsNot Nothing AndAlso Value.Length > 1 Then
                 strTiporemessa = Value.Substring(0, 1)
             Else
                 strTiporemessa = Value
@@ -192,7 +192,7 @@ Public Class basRemessa
             Return strSituacaorecebimento
         End Get
         Set(ByVal Value As String)
-            If Value.Length > 1 Then
+            If Value IsNot Nothing AndAlso Value.Length > 1 Then
                 strSituacaorecebimento = Value.Substring(0, 1)
             Else
                 strSituacaorecebimento = Value
@@ -207,7 +207,7 @@ Public Class basRemessa
         End Get
         Set(ByVal Value As String)
             ' Limit 1000 characters.
-            If Value.Length > 1000 Then
+            If Value IsNot Nothing AndAlso Value.Length > 1000 Then
                 strOcorrenciaretorno = Value.Substring(0, 1000)
             Else
                 strOcorrenciaretorno = Value
@@ -221,7 +221,7 @@ Public Class basRemessa
             Return strUsuario
         End Get
         Set(ByVal Value As String)
-            If Value.Length > 20 Then
+            If Value IsNot Nothing AndAlso Value.Length > 20 Then
                 strUsuario = Value.Substring(0, 20)
             Else
                 strUsuario = Value
