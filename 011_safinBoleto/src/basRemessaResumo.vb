@@ -191,11 +191,13 @@ Public Class basRemessaResumo
     End Function
 
     ''' <summary>
-    ''' Properties here have no setters, so JSON values have no property to be written through.
+    ''' Properties here have no setters, so the JSON is read as a basRemessa and copied from it.
     ''' </summary>
     Public Overloads Shared Function fnDeserializar(p_strJson As String) As basRemessaResumo
         Try
-            Return JsonConvert.DeserializeObject(Of basRemessaResumo)(p_strJson)
+            Dim objRemessa As basRemessa = JsonConvert.DeserializeObject(Of basRemessa)(p_strJson)
+            If objRemessa Is Nothing Then Return Nothing
+            Return New basRemessaResumo(objRemessa)
         Catch ex As Exception
             Throw
         End Try
