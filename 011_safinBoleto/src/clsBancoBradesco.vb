@@ -28,7 +28,7 @@ Public Class clsBancoBradesco
 
                 ' Appended only once, since the path keeps the separator for later iterations.
                 If Not p_strCaminho.EndsWith("\") Then p_strCaminho += "\"
-                _strNomeArquivo = p_strCaminho & _objBoleto.NumeroDuplicata & "_" & _objBoleto.RazaoSocialDoCliente & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
+                _strNomeArquivo = p_strCaminho & _objBoleto.NumeroDuplicata & "_" & String.Join("_", _objBoleto.RazaoSocialDoCliente.Split(Path.GetInvalidFileNameChars())) & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
 
                 If _objBoleto.NossoNumero.Trim = "" Then
                     ' The counter lives on p_objBanco and is saved after each slip at 71, so every
@@ -126,12 +126,14 @@ Public Class clsBancoBradesco
 
             ' The counter is threaded through so sequence numbers run header 1, details 2 to n+1,
             ' trailer n+2.
-            _Linhas = fnEscreverHeader(p_objBanco, _Linhas, _ArquivoRemessa)
-            _Linhas = fnEscreverDetalhes(p_objBanco, p_objDados, _Linhas, _ArquivoRemessa)
-            _Linhas = fnEscreverTrailer(_Linhas, _ArquivoRemessa)
-
-            _ArquivoRemessa.Close()
-            _ArquivoRemessa.Dispose()
+            Try
+                _Linhas = fnEscreverHeader(p_objBanco, _Linhas, _ArquivoRemessa)
+                _Linhas = fnEscreverDetalhes(p_objBanco, p_objDados, _Linhas, _ArquivoRemessa)
+                _Linhas = fnEscreverTrailer(_Linhas, _ArquivoRemessa)
+            Finally
+                _ArquivoRemessa.Close()
+                _ArquivoRemessa.Dispose()
+            End Try
             _ArquivoRemessa = Nothing
 
             Return _objDadosRemessa

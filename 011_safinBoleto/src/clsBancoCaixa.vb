@@ -29,7 +29,7 @@ Public Class clsBancoCaixa
                 If Not p_strCaminho.EndsWith("\") Then p_strCaminho &= "\"
                 ' The PDF name is built from unformatted data and ends with a timestamp to the
                 ' second.
-                strArquivoPdf = p_strCaminho & objBoleto.NumeroDuplicata & "_" & objBoleto.RazaoSocialDoCliente & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
+                strArquivoPdf = p_strCaminho & objBoleto.NumeroDuplicata & "_" & String.Join("_", objBoleto.RazaoSocialDoCliente.Split(Path.GetInvalidFileNameChars())) & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
                 If objBoleto.NossoNumero.Trim = "" Then
                     ' Incrementing p_objBanco makes the next slip in this loop continue from the
                     ' new value.
@@ -114,14 +114,16 @@ Public Class clsBancoCaixa
             objArquivo = New StreamWriter(p_strCaminho, False, Encoding.Default)
             ' Each writer receives the running line count and returns it updated. Both trailers
             ' write counts derived from it, so the order of these calls must stay as it is.
-            intLinhas = fnEscreverHeaderArquivo(p_objBanco, intLinhas, objArquivo)
-            intLinhas = fnEscreverHeader(p_objBanco, intLinhas, objArquivo)
-            intLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intLinhas, objArquivo)
-            intLinhas = fnEscreverTrailer(p_objBanco, intLinhas, objArquivo)
-            intLinhas = fnEscreverTrailerArquivo(intLinhas, objArquivo)
-
-            objArquivo.Close()
-            objArquivo.Dispose()
+            Try
+                intLinhas = fnEscreverHeaderArquivo(p_objBanco, intLinhas, objArquivo)
+                intLinhas = fnEscreverHeader(p_objBanco, intLinhas, objArquivo)
+                intLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intLinhas, objArquivo)
+                intLinhas = fnEscreverTrailer(p_objBanco, intLinhas, objArquivo)
+                intLinhas = fnEscreverTrailerArquivo(intLinhas, objArquivo)
+            Finally
+                objArquivo.Close()
+                objArquivo.Dispose()
+            End Try
             objArquivo = Nothing
 
             Return lstRemessa
@@ -390,7 +392,7 @@ Public Class clsBancoCaixa
             'POS 054-058 / Agência Det. Operação
             sbTexto.Append(Right(New String("0", 5) & p_objBanco.Agencia.Trim, 5))
             'POS 059-059 / Dígito da Agência
-            sbTexto.Append(Globais.fnCalculaMOD10(p_objBanco.Conta.Trim))
+            sbTexto.Append(clsCalculos.Calcula_MOD11(p_objBanco.Agencia.Trim))
             'POS 060-065 / Número da Cobrança
             sbTexto.Append(Right(New String("0", 6) & p_objBanco.CodigoUsuarioRemessa.Trim, 6))
             'POS 066-072 / Brancos
@@ -761,7 +763,7 @@ Public Class clsBancoCaixa
             'POS 067-074 / Número de dias
             sbTexto.Append(CDate(p_objDados.DataVencimento).AddDays(1).ToString("ddMMyyyy"))
             'POS 075-089 / Valor/Percentual a Ser Aplicado
-            sbTexto.Append((p_objBanco.Multa * 100).ToString.PadLeft(15, "0"))
+            sbTexto.Append(Format(p_objBanco.Multa * 100, New String("0", 15)))
             'POS 090-099 / Brancos
             sbTexto.Append(New String(" ", 10))
             'POS 100-139 / Mensagem no Corpo do Carnê

@@ -31,7 +31,7 @@ Public Class clsBancoDoBrasil
                 ' This changes the parameter, so the separator is added on the first pass
                 ' only.
                 If Not p_strCaminho.EndsWith("\") Then p_strCaminho = p_strCaminho & "\"
-                strNomeArquivo = p_strCaminho & objBoleto.NumeroDuplicata & "_" & objBoleto.RazaoSocialDoCliente & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
+                strNomeArquivo = p_strCaminho & objBoleto.NumeroDuplicata & "_" & String.Join("_", objBoleto.RazaoSocialDoCliente.Split(Path.GetInvalidFileNameChars())) & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
 
                 'incrementar nosso número
                 If objBoleto.NossoNumero.Trim() = "" Then
@@ -171,18 +171,21 @@ Public Class clsBancoDoBrasil
             ' single bytes. Append is False, so an existing file at the path is replaced.
             Dim objArquivo As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Default)
 
-            intLinhas = fnEscreverHeader(p_objBanco, intLinhas, objArquivo)
+            Try
+                intLinhas = fnEscreverHeader(p_objBanco, intLinhas, objArquivo)
 
-            ' This moves past the header so the first detail is record 2.
-            intLinhas += 1
+                ' This moves past the header so the first detail is record 2.
+                intLinhas += 1
 
-            intLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intLinhas, objArquivo)
+                intLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intLinhas, objArquivo)
 
-            intLinhas = fnEscreverTrailer(intLinhas, objArquivo)
+                intLinhas = fnEscreverTrailer(intLinhas, objArquivo)
 
-            ' Close flushes the buffered records to the file.
-            objArquivo.Close()
-            objArquivo.Dispose()
+            Finally
+                ' Close flushes the buffered records to the file.
+                objArquivo.Close()
+                objArquivo.Dispose()
+            End Try
             objArquivo = Nothing
 
 

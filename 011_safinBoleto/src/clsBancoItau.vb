@@ -37,7 +37,7 @@ Public Class clsBancoItau
                 End If
 
                 'Nome do arquivo
-                Dim fileName As String = p_strCaminho & objBoleto.NumeroDuplicata & "_" & objBoleto.RazaoSocialDoCliente & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
+                Dim fileName As String = p_strCaminho & objBoleto.NumeroDuplicata & "_" & String.Join("_", objBoleto.RazaoSocialDoCliente.Split(IO.Path.GetInvalidFileNameChars())) & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
 
                 'Gerando nosso número
                 If objBoleto.NossoNumero.Trim = "" Then
@@ -150,17 +150,20 @@ Public Class clsBancoItau
             ' characters: header 1, details 2 to n + 1, trailer n + 2.
             objArquivo = New IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Default)
 
-            'Gerando linha de Header
-            intLinha = fnEscreverHeader(p_objBanco, intLinha, objArquivo)
+            Try
+                'Gerando linha de Header
+                intLinha = fnEscreverHeader(p_objBanco, intLinha, objArquivo)
 
-            'Gerando linha de Detalhe
-            intLinha = fnEscreverDetalhes(p_objBanco, p_objDados, intLinha, objArquivo)
+                'Gerando linha de Detalhe
+                intLinha = fnEscreverDetalhes(p_objBanco, p_objDados, intLinha, objArquivo)
 
-            'Gerando linha de Trailer
-            intLinha = fnEscreverTrailer(intLinha, objArquivo)
+                'Gerando linha de Trailer
+                intLinha = fnEscreverTrailer(intLinha, objArquivo)
 
-            objArquivo.Close()
-            objArquivo.Dispose()
+            Finally
+                objArquivo.Close()
+                objArquivo.Dispose()
+            End Try
             objArquivo = Nothing
 
             Return lstRemessa

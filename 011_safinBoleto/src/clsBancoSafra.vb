@@ -31,9 +31,9 @@ Public Class clsBancoSafra
                 If Not p_strCaminho.EndsWith("\") Then
                     p_strCaminho = p_strCaminho + "\"
                 End If
-                ' The timestamp has one-second resolution, and the client name goes into the file
-                ' name as it stands.
-                strNomeEstacao = p_strCaminho & objBoleto.NumeroDuplicata & "_" & objBoleto.RazaoSocialDoCliente & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
+                ' The timestamp has one-second resolution, and characters not valid in a file name
+                ' are replaced in the client name with an underscore.
+                strNomeEstacao = p_strCaminho & objBoleto.NumeroDuplicata & "_" & String.Join("_", objBoleto.RazaoSocialDoCliente.Split(Path.GetInvalidFileNameChars())) & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
 
                 ' A blank number takes the next value of the bank counter. The counter lives on
                 ' p_objBanco, so later slips in the same list keep counting from it.
@@ -157,13 +157,15 @@ Public Class clsBancoSafra
             ' The header returns 1 and adding 1 gives 2. The details add one per boleto and return
             ' one less, and the trailer adds one. With 3 boletos the count goes 1, 2, 4, 5, the
             ' number of lines written.
-            intTotalLinhas = fnEscreverHeader(p_objBanco, intTotalLinhas, objArquivo)
-            intTotalLinhas += 1
-            intTotalLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intTotalLinhas, objArquivo)
-            intTotalLinhas = fnEscreverTrailer(intTotalLinhas, objArquivo)
-
-            objArquivo.Close()
-            objArquivo.Dispose()
+            Try
+                intTotalLinhas = fnEscreverHeader(p_objBanco, intTotalLinhas, objArquivo)
+                intTotalLinhas += 1
+                intTotalLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intTotalLinhas, objArquivo)
+                intTotalLinhas = fnEscreverTrailer(intTotalLinhas, objArquivo)
+            Finally
+                objArquivo.Close()
+                objArquivo.Dispose()
+            End Try
             objArquivo = Nothing
             Return objBase
         Catch ex As Exception

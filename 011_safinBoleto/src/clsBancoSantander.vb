@@ -722,7 +722,7 @@ Public Class clsBancoSantander
             ' year at month end.
             strLinha.Append(CDate(p_objDados.DataVencimento).AddDays(1).ToString("ddMMyyyy")) 'Posições 67 a 74 Data da multa
             ' Multa multiplied by 100, e.g. 2 becomes 000000000000200.
-            strLinha.Append((CDbl(p_objBanco.Multa) * 100).ToString.PadLeft(15, "0")) 'Posições 75 a 89 Valor ou percentual
+            strLinha.Append(Format(CDbl(p_objBanco.Multa) * 100, New String("0", 15))) 'Posições 75 a 89 Valor ou percentual
             strLinha.Append(New String(" ", 10))                   'Posições 90 a 99 Uso exclusivo FEBRABAN
             ' A message longer than 40 characters keeps only its first 40.
             If p_objBanco.Mensagem.Length <= 40 Then

@@ -25,6 +25,28 @@ Partial Public Class negFinBoletoTests
         Assert.Equal("4", fnValor("Select Lote From SATBFIN_REMESSA Where Empresa = 1 And CodBco = '" & p_strBanco & "' And NumDup = '0" & p_intCliente & "001'"))
     End Sub
 
+    ''' <summary>Boleto de cliente S/A (conta 4321): a barra do nome não vira pasta, e o PDF fica na pasta escolhida.</summary>
+    <Theory>
+    <InlineData("104", "1", "123456", 71)>
+    <InlineData("004", "21", "123", 72)>
+    <InlineData("033", "101", "1234567", 73)>
+    <InlineData("422", "1", "12345", 74)>
+    Public Sub Boleto_de_cliente_S_A_gravado_em_pdf(ByVal p_strBanco As String, ByVal p_strCarteira As String, ByVal p_strCodigoRemessa As String, ByVal p_intCliente As Integer)
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("Insert Into TBBAN (EMPRESA, CODBCO, CODAGE, CODCTA, NOMBCO, NOMAGE, DIGAGE, DIGCTA, ESPECIE, MOEDA, NOSSONUM, CARTEIRA, CODUSUREM, LOTE, MENSAGEM, TPMORA, MORA, MULTA, INSTRUCAO, TIPOREMESSA, IDCOBR, PRAZOPROT) " &
+                                  "Values (1, '" & p_strBanco & "', '4321', '56789', 'BANCO " & p_strBanco & "', 'CENTRO', '1', '5', 'DM', '9', '800', '" & p_strCarteira & "', '" & p_strCodigoRemessa & "', '3', ';;;', '0', 0, 0, '0000', 1, '0', '0')", False)
+        objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, ENDERECO, NUMERO, BAIRRO, CIDADE, UF, CEP, CGCCPF) " &
+                                  "Values (1, " & p_intCliente & ", 'J', 'CLIENTE S/A', 'RUA DAS FLORES', 100, 'CENTRO', 'SAO PAULO', 'SP', '01001000', '11444777000161')", False)
+        objDados.sbExecutaComando("Insert Into TBDUP (EMPRESA, DTEMISS, NUMDUP, TPCODIGO, TPDUP, ACCDOC, CODIGO, DTVENCTO, DTPRORR, NUMNF, SITDUP, VALDUP, VALTOTAL, VALDESCCOND, VALDESC, VALABATEM, VALOUTDED, VALMULTA, VALJUROS, VALMORADIA, VALPARCIAL, VALOUTACR) " &
+                                  "Values (1, '20241101', '0" & p_intCliente & "001', 1, 1, 55, '" & p_intCliente & "', '20261231', '', 55, '0', 40, 40, 0, 0, 0, 0, 0, 0, 0, 0, 0)", False)
+        objDados.sbFechaBanco()
+        Dim objNegocio As New negFinBoleto(1, "TESTE")
+        Dim strPastaPdf As String = fnNovaPasta("pdfSA" & p_strBanco)
+        objNegocio.sbGerarBoleto(p_strBanco, "4321", "56789", objNegocio.fnConsultarDuplicatas(New clsFiltrosBoleto With {.CodigoCliente = CStr(p_intCliente)}, False), True, strPastaPdf)
+
+        Assert.StartsWith("0" & p_intCliente & "001_CLIENTE S_A_", Path.GetFileName(Assert.Single(Directory.GetFiles(strPastaPdf, "*.pdf"))))
+    End Sub
+
     ''' <summary>Safra (422): cada detalhe traz o nosso número do seu título e o seu número de linha.</summary>
     <Fact>
     Public Sub Remessa_do_Safra_traz_o_numero_e_a_linha_de_cada_titulo()
