@@ -539,8 +539,8 @@ Public Class clsBancoBradesco
     End Function
 
     ''' <summary>
-    ''' With fewer than four parts the Split index throws, and the whole message, semicolons
-    ''' included, goes to the first line: "A;B" gives Instrucao01 = "A;B". Parts after the fourth
+    ''' With fewer than four parts the parts present fill the first lines and the rest stay
+    ''' blank: "A;B" gives Instrucao01 = "A" and Instrucao02 = "B". Parts after the fourth
     ''' are dropped.
     ''' </summary>
     Private Function fnCarregaInstrucoes(p_objBoleto As clsBoletoImp, p_strMensagem As String) As clsBoletoImp
@@ -551,9 +551,10 @@ Public Class clsBancoBradesco
             p_objBoleto.Instrucao04 = p_strMensagem.Split(";")(3)
 
         Catch ex As IndexOutOfRangeException
-            p_objBoleto.Instrucao01 = p_strMensagem
-            p_objBoleto.Instrucao02 = ""
-            p_objBoleto.Instrucao03 = ""
+            Dim strPartes() As String = p_strMensagem.Split(";")
+            p_objBoleto.Instrucao01 = strPartes(0)
+            p_objBoleto.Instrucao02 = If(strPartes.Length > 1, strPartes(1), "")
+            p_objBoleto.Instrucao03 = If(strPartes.Length > 2, strPartes(2), "")
             p_objBoleto.Instrucao04 = ""
         End Try
         Return p_objBoleto

@@ -943,16 +943,17 @@ Public Class clsBancoCaixa
     Private Function fnCarregaInstrucoes(p_objBoleto As clsBoletoImp, p_strMensagem As String) As clsBoletoImp
         Try
             ' With fewer than four ';'-separated parts, an IndexOutOfRangeException is raised. The
-            ' handler then puts the whole message, semicolons included, in Instrucao01 and clears
-            ' the rest, so "A;B" shows as one line "A;B". Parts after the fourth are dropped.
+            ' handler then fills the first lines with the parts present and clears the rest, so
+            ' "A;B" shows as "A" and "B". Parts after the fourth are dropped.
             p_objBoleto.Instrucao01 = p_strMensagem.Split(";")(0)
             p_objBoleto.Instrucao02 = p_strMensagem.Split(";")(1)
             p_objBoleto.Instrucao03 = p_strMensagem.Split(";")(2)
             p_objBoleto.Instrucao04 = p_strMensagem.Split(";")(3)
         Catch ex As IndexOutOfRangeException
-            p_objBoleto.Instrucao01 = p_strMensagem
-            p_objBoleto.Instrucao02 = ""
-            p_objBoleto.Instrucao03 = ""
+            Dim strPartes() As String = p_strMensagem.Split(";")
+            p_objBoleto.Instrucao01 = strPartes(0)
+            p_objBoleto.Instrucao02 = If(strPartes.Length > 1, strPartes(1), "")
+            p_objBoleto.Instrucao03 = If(strPartes.Length > 2, strPartes(2), "")
             p_objBoleto.Instrucao04 = ""
         End Try
         Return p_objBoleto

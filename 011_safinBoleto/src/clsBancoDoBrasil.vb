@@ -1186,12 +1186,12 @@ Public Class clsBancoDoBrasil
             p_objBoleto.Instrucao04 = CType(p_strMensagem.Split(";")(3), String)
 
         Catch ex As IndexOutOfRangeException
-            ' With fewer than four parts, the whole message goes to the first line with its
-            ' semicolons, and the other lines are cleared. This overwrites any lines assigned
-            ' before the index failed. A Nothing message is not caught here.
-            p_objBoleto.Instrucao01 = p_strMensagem
-            p_objBoleto.Instrucao02 = ""
-            p_objBoleto.Instrucao03 = ""
+            ' With fewer than four parts, the parts present fill the first lines and the other
+            ' lines are cleared. A Nothing message is not caught here.
+            Dim strPartes() As String = p_strMensagem.Split(";")
+            p_objBoleto.Instrucao01 = strPartes(0)
+            p_objBoleto.Instrucao02 = If(strPartes.Length > 1, strPartes(1), "")
+            p_objBoleto.Instrucao03 = If(strPartes.Length > 2, strPartes(2), "")
             p_objBoleto.Instrucao04 = ""
         End Try
 

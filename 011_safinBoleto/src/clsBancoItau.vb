@@ -365,8 +365,8 @@ Public Class clsBancoItau
 
     ''' <summary>
     ''' Splits p_strMensagem on ";" into four instructions, and segments past the fourth are
-    ''' dropped. With fewer than four segments the index throws, and the whole message, semicolons
-    ''' included, goes to Instrucao01: "A;B" gives Instrucao01 = "A;B" and the rest blank. A Nothing
+    ''' dropped. With fewer than four segments the index throws, and the segments present fill the
+    ''' first lines: "A;B" gives Instrucao01 = "A", Instrucao02 = "B" and the rest blank. A Nothing
     ''' message is not caught here.
     ''' </summary>
     Private Function fnCarregaInstrucoes(ByVal p_objBoleto As clsBoletoImp, p_strMensagem As String) As clsBoletoImp
@@ -377,9 +377,10 @@ Public Class clsBancoItau
             p_objBoleto.Instrucao04 = p_strMensagem.Split(";")(3)
 
         Catch ex As System.IndexOutOfRangeException
-            p_objBoleto.Instrucao01 = p_strMensagem
-            p_objBoleto.Instrucao02 = ""
-            p_objBoleto.Instrucao03 = ""
+            Dim strPartes() As String = p_strMensagem.Split(";")
+            p_objBoleto.Instrucao01 = strPartes(0)
+            p_objBoleto.Instrucao02 = If(strPartes.Length > 1, strPartes(1), "")
+            p_objBoleto.Instrucao03 = If(strPartes.Length > 2, strPartes(2), "")
             p_objBoleto.Instrucao04 = ""
         End Try
 

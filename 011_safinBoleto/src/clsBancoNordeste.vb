@@ -22,9 +22,9 @@ Public Class clsBancoNordeste
                 ' Appending once lets the concatenation below work whether or not the caller ends
                 ' the folder with a backslash.
                 If Not p_strCaminho.EndsWith("\") Then p_strCaminho &= "\"
-                ' The client name goes into the file name unchanged, so it must contain only
-                ' characters valid in a Windows file name.
-                Dim strArquivo As String = p_strCaminho & objBoleto.NumeroDuplicata & "_" & objBoleto.RazaoSocialDoCliente & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
+                ' Characters not valid in a Windows file name are replaced in the client name
+                ' with an underscore.
+                Dim strArquivo As String = p_strCaminho & objBoleto.NumeroDuplicata & "_" & String.Join("_", objBoleto.RazaoSocialDoCliente.Split(Path.GetInvalidFileNameChars())) & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
 
                 'Caso o Script/proc não coloque o nosso numero.
                 'Necessário identificar o proximo NN para utilização
@@ -119,14 +119,16 @@ Public Class clsBancoNordeste
             ' page, and on a single-byte code page each 400-character record is 400 bytes.
             objArquivo = New StreamWriter(p_strCaminho, False, System.Text.Encoding.Default)
 
-            ' The counter threads through all three writers and becomes the sequence number in
-            ' columns 395-400: header 1, details 2 to n+1, trailer n+2.
-            intLinhas = fnEscreverHeader(p_objBanco, intLinhas, objArquivo)
-            intLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intLinhas, objArquivo)
-            intLinhas = fnEscreverTrailer(intLinhas, objArquivo)
-
-            objArquivo.Close()
-            objArquivo.Dispose()
+            Try
+                ' The counter threads through all three writers and becomes the sequence number in
+                ' columns 395-400: header 1, details 2 to n+1, trailer n+2.
+                intLinhas = fnEscreverHeader(p_objBanco, intLinhas, objArquivo)
+                intLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intLinhas, objArquivo)
+                intLinhas = fnEscreverTrailer(intLinhas, objArquivo)
+            Finally
+                objArquivo.Close()
+                objArquivo.Dispose()
+            End Try
             objArquivo = Nothing
 
             Return ListaBasRemessa
@@ -352,10 +354,9 @@ Public Class clsBancoNordeste
                     objLinha.Append(p_objBanco.Carteira.Trim) 'Carteira: 108 – 108 (001);001;108 – 108;108;N
                 End If
                 objLinha.Append("01") 'Identificação da Ocorrência: 109 – 110 (002);002;109 – 110;110;N;Caráter - Código ocorrência - Tabela
-                ' Taken from the bank record's counter, not from objBoleto, so every detail in one
-                ' file carries the same value. PadRight followed by Left gives exactly 10
-                ' characters.
-                objLinha.Append(Left(p_objBanco.NossoNumero.ToString.Trim.PadRight(10, " "), 10)) 'Nº do Documento: 111 – 120 (010);010;111 – 120;120;N;Caráter-Identificação do título conforme KAE/DV
+                ' Taken from objBoleto, so each detail carries its own slip's value. PadRight
+                ' followed by Left gives exactly 10 characters.
+                objLinha.Append(Left(objBoleto.NossoNumero.ToString.Trim.PadRight(10, " "), 10)) 'Nº do Documento: 111 – 120 (010);010;111 – 120;120;N;Caráter-Identificação do título conforme KAE/DV
                 ' CDate parses the stored date with the current culture.
                 objLinha.Append(CDate(objBoleto.DataVencimento).ToString("ddMMyy")) 'Data de Vencimento do Título: 121 – 126 (006);006;121 – 126;126;N;Caráter
                 ' Same cents rule as fnFormatarDados: "1.234,56" becomes "0000000123456".
@@ -515,11 +516,12 @@ Public Class clsBancoNordeste
 
         Catch ex As IndexOutOfRangeException
 
-            ' With fewer than four parts, the earlier assignments are overwritten. For example,
-            ' "A;B" puts "A;B" in Instrucao01 and blanks the rest.
-            p_objBoleto.Instrucao01 = p_strMensagem
-            p_objBoleto.Instrucao02 = ""
-            p_objBoleto.Instrucao03 = ""
+            ' With fewer than four parts, the parts present fill the first instructions. For
+            ' example, "A;B" puts "A" in Instrucao01, "B" in Instrucao02 and blanks the rest.
+            Dim strPartes() As String = p_strMensagem.Split(";")
+            p_objBoleto.Instrucao01 = strPartes(0)
+            p_objBoleto.Instrucao02 = If(strPartes.Length > 1, strPartes(1), "")
+            p_objBoleto.Instrucao03 = If(strPartes.Length > 2, strPartes(2), "")
             p_objBoleto.Instrucao04 = ""
         End Try
 

@@ -552,8 +552,8 @@ Public Class clsBancoSafra
 
     ''' <summary>
     ''' The message is split on ";" into up to four instructions, and parts past the fourth are
-    ''' dropped. With fewer than four parts the catch overrides everything: the whole message,
-    ''' separators included, goes to Instrucao01.
+    ''' dropped. With fewer than four parts the catch fills the first instructions with the parts
+    ''' present and blanks the rest.
     ''' </summary>
     Private Function fnCarregaInstrucoes(p_objBoleto As clsBoletoImp, p_strMensagem As String) As clsBoletoImp
         Try
@@ -562,9 +562,10 @@ Public Class clsBancoSafra
             p_objBoleto.Instrucao03 = p_strMensagem.Split(";")(2)
             p_objBoleto.Instrucao04 = p_strMensagem.Split(";")(3)
         Catch ex As IndexOutOfRangeException
-            p_objBoleto.Instrucao01 = p_strMensagem
-            p_objBoleto.Instrucao02 = ""
-            p_objBoleto.Instrucao03 = ""
+            Dim strPartes() As String = p_strMensagem.Split(";")
+            p_objBoleto.Instrucao01 = strPartes(0)
+            p_objBoleto.Instrucao02 = If(strPartes.Length > 1, strPartes(1), "")
+            p_objBoleto.Instrucao03 = If(strPartes.Length > 2, strPartes(2), "")
             p_objBoleto.Instrucao04 = ""
         End Try
         Return p_objBoleto
