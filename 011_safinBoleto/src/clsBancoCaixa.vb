@@ -768,9 +768,9 @@ Public Class clsBancoCaixa
             sbTexto.Append(New String(" ", 10))
             'POS 100-139 / Mensagem no Corpo do Carnê
             If p_objBanco.Mensagem.Length <= 40 Then
-                ' PadLeft right-aligns a short message within the 40 positions, and longer ones
+                ' PadRight left-aligns a short message within the 40 positions, and longer ones
                 ' keep their first 40 characters.
-                sbTexto.Append(p_objBanco.Mensagem.PadLeft(40, " "))
+                sbTexto.Append(p_objBanco.Mensagem.PadRight(40, " "))
             Else
                 sbTexto.Append(p_objBanco.Mensagem.Substring(0, 40))
             End If

@@ -32,7 +32,7 @@ Public Class clsBancoSantander
                     p_strCaminho = p_strCaminho & "\"
                 End If
                 'montando o nome do arquivo para salvar
-                strArquivo = p_strCaminho & objBoleto.NumeroDuplicata & "_" & objBoleto.RazaoSocialDoCliente & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
+                strArquivo = p_strCaminho & objBoleto.NumeroDuplicata & "_" & String.Join("_", (objBoleto.RazaoSocialDoCliente & "").Split(Path.GetInvalidFileNameChars())) & "_" & Now.ToString("yyyyMMddHHmmss") & ".pdf"
                 'Gerando o nosso numero
                 If objBoleto.NossoNumero.Trim = "" Then
                     ' A number is taken only when the duplicate has none yet, so reprinting keeps
@@ -107,18 +107,21 @@ Public Class clsBancoSantander
             'Instanciando o objeto
             objArquivo = New StreamWriter(strCaminhoCompleto, False, Encoding.Default)
 
-            ' Running line count: 1 after the file header, 2 after the lot header, then one per
-            ' detail segment. Both trailers take their record counts from it, so these calls must
-            ' stay in this order.
-            intLinhas = fnEscreverHeaderArquivo(p_objBanco, intLinhas, objArquivo)
-            intLinhas = fnEscreverHeader(p_objBanco, intLinhas, objArquivo)
-            intLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intLinhas, objArquivo)
-            intLinhas = fnEscreverTrailer(intLinhas, objArquivo)
+            Try
+                ' Running line count: 1 after the file header, 2 after the lot header, then one per
+                ' detail segment. Both trailers take their record counts from it, so these calls must
+                ' stay in this order.
+                intLinhas = fnEscreverHeaderArquivo(p_objBanco, intLinhas, objArquivo)
+                intLinhas = fnEscreverHeader(p_objBanco, intLinhas, objArquivo)
+                intLinhas = fnEscreverDetalhes(p_objBanco, p_objDados, intLinhas, objArquivo)
+                intLinhas = fnEscreverTrailer(intLinhas, objArquivo)
 
-            intLinhas = fnEscreverTrailerArquivo(intLinhas, objArquivo)
-            'Fechando arquivo
-            objArquivo.Close()
-            objArquivo.Dispose()
+                intLinhas = fnEscreverTrailerArquivo(intLinhas, objArquivo)
+            Finally
+                'Fechando arquivo
+                objArquivo.Close()
+                objArquivo.Dispose()
+            End Try
             objArquivo = Nothing
 
             Return objRemessa
@@ -191,7 +194,7 @@ Public Class clsBancoSantander
             ' Padded to 12 and cut to the first 12, then its check digit is appended, giving 13
             ' digits.
             strNossoNum = objDados.NossoNumero.Trim.PadLeft(12, "0"c).Substring(0, 12)
-            strNossoNum = strNossoNum.Trim & clsCalculos.Calcula_MOD11(strNossoNum.Trim)
+            strNossoNum = strNossoNum.Trim & clsCalculos.Calcula_MOD11Santander(strNossoNum.Trim)
 
             ' The free field is 25 digits: "9", the 7-digit user code, the 12-digit nosso número
             ' plus its check digit, "0" and the 3-digit carteira (1 + 7 + 13 + 1 + 3 = 25).
@@ -329,7 +332,7 @@ Public Class clsBancoSantander
                             .PadRight(30, " ") _
                             .Substring(0, 30))                      'Posições 73 a 102    Nome do Cedente
             strLinha.Append("Banco Santander" _
-                            .PadRight(30, "0") _
+                            .PadRight(30, " ") _
                             .Substring(0, 30))                      'Posições 103 a 132   Nome do Banco
             strLinha.Append(New String(" ", 10))                    'Posições 133 a 142   Uso da FEBRABAN
             strLinha.Append("1")                                    'Posições 143 a 143   Código da Remessa  1 Remessa 2 Retorno
@@ -726,7 +729,7 @@ Public Class clsBancoSantander
             strLinha.Append(New String(" ", 10))                   'Posições 90 a 99 Uso exclusivo FEBRABAN
             ' A message longer than 40 characters keeps only its first 40.
             If p_objBanco.Mensagem.Length <= 40 Then
-                strLinha.Append(p_objBanco.Mensagem.PadLeft(40, " "))  'Posições 100 a 139    Mensagem
+                strLinha.Append(p_objBanco.Mensagem.PadRight(40, " "))  'Posições 100 a 139    Mensagem
             Else
                 strLinha.Append(p_objBanco.Mensagem.Substring(0, 40))  'Posições 100 a 139    Mensagem
             End If
@@ -896,12 +899,13 @@ Public Class clsBancoSantander
     Private Function fnCarregaInstrucoes(p_objBoleto As clsBoletoImp, p_strMensagem As String) As clsBoletoImp
         Try
             ' The message is split on ";" into four instruction lines. With fewer than four parts
-            ' the index fails, and the catch puts the whole message, semicolons included, on the
-            ' first line: "A;B" gives Instrucao01 = "A;B". Parts after the fourth are dropped.
-            p_objBoleto.Instrucao01 = p_strMensagem.Split(";"c)(0)
-            p_objBoleto.Instrucao02 = p_strMensagem.Split(";"c)(1)
-            p_objBoleto.Instrucao03 = p_strMensagem.Split(";"c)(2)
-            p_objBoleto.Instrucao04 = p_strMensagem.Split(";"c)(3)
+            ' the remaining lines are left empty: "A;B" gives Instrucao01 = "A" and
+            ' Instrucao02 = "B". Parts after the fourth are dropped.
+            Dim strPartes As String() = p_strMensagem.Split(";"c)
+            p_objBoleto.Instrucao01 = strPartes(0)
+            p_objBoleto.Instrucao02 = If(strPartes.Length > 1, strPartes(1), "")
+            p_objBoleto.Instrucao03 = If(strPartes.Length > 2, strPartes(2), "")
+            p_objBoleto.Instrucao04 = If(strPartes.Length > 3, strPartes(3), "")
         Catch ex As System.IndexOutOfRangeException
             p_objBoleto.Instrucao01 = p_strMensagem
             p_objBoleto.Instrucao02 = ""
