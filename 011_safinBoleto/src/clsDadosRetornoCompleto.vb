@@ -354,13 +354,15 @@ Public Class clsDadosRetornoResumo
     End Function
 
     ''' <summary>
-    ''' The properties have no setters, so Json.NET cannot assign them. Every field of the
-    ''' result stays empty as set by the parameterless constructor, whatever the JSON holds.
-    ''' clsDadosRetorno.fnDeserializar reads the same keys into settable properties.
+    ''' The properties have no setters, so Json.NET cannot assign them directly. The JSON is
+    ''' read by clsDadosRetorno.fnDeserializar, which uses the same keys with settable
+    ''' properties, and the result is converted through XML, so values come back trimmed.
     ''' </summary>
     Public Shared Function fnDeserializar(ByVal p_strJson As String) As clsDadosRetornoResumo
         Try
-            Return JsonConvert.DeserializeObject(Of clsDadosRetornoResumo)(p_strJson)
+            Dim objDados As clsDadosRetorno = clsDadosRetorno.fnDeserializar(p_strJson)
+            If objDados Is Nothing Then Return Nothing
+            Return New clsDadosRetornoResumo(objDados)
         Catch ex As Exception
             Throw
         End Try
