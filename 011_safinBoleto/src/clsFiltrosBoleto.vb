@@ -82,9 +82,9 @@ Public Class clsFiltrosBoleto
         Try
 
             ' Value on the element sequence gives the first match, or Nothing when the element is
-            ' missing. A missing element therefore leaves the field Nothing, and a later fnToXml
-            ' then fails on Trim.
-            strCodigoBanco = p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("CodigoBanco", "")).Value
+            ' missing. A missing element is therefore stored as an empty string, so a later
+            ' fnToXml can Trim it.
+            strCodigoBanco = If(p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("CodigoBanco", "")).Value, "")
 
             objTiposDuplicata = New List(Of clsTipoDuplicata)
             ' Only children named TiposDuplicata are read back, so a round trip keeps an item only
@@ -97,13 +97,13 @@ Public Class clsFiltrosBoleto
                                                                  Elements(XName.Get("TiposDuplicata", "")).ElementAtOrDefault(I))))
             Next
 
-            strCodigoCliente = p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("CodigoCliente", "")).Value
-            strDataEmissaoIni = p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DataEmissaoIni", "")).Value
-            strDataEmissaoFim = p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DataEmissaoFim", "")).Value
-            strDataVencimentoIni = p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DataVencimentoIni", "")).Value
-            strDataVencimentoFim = p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DataVencimentoFim", "")).Value
-            strDuplicataIni = p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DuplicataIni", "")).Value
-            strDuplicataFim = p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DuplicataFim", "")).Value
+            strCodigoCliente = If(p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("CodigoCliente", "")).Value, "")
+            strDataEmissaoIni = If(p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DataEmissaoIni", "")).Value, "")
+            strDataEmissaoFim = If(p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DataEmissaoFim", "")).Value, "")
+            strDataVencimentoIni = If(p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DataVencimentoIni", "")).Value, "")
+            strDataVencimentoFim = If(p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DataVencimentoFim", "")).Value, "")
+            strDuplicataIni = If(p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DuplicataIni", "")).Value, "")
+            strDuplicataFim = If(p_xmlEntrada.Elements(XName.Get("FiltrosBoleto", "")).Elements(XName.Get("DuplicataFim", "")).Value, "")
 
         Catch ex As Exception
             Throw
