@@ -6,8 +6,8 @@ Friend Class facRemessa
     Private Sub New()
     End Sub
     ''' <summary>
-    ''' This field is shared across calls. Each overload sets it to a new Dados and clears it to
-    ''' Nothing after its inner call returns.
+    ''' This field is shared across calls. Each overload declares its own local Dados of the same name
+    ''' and clears it to Nothing after its inner call returns.
     ''' </summary>
     Private Shared objDados As BancoDados.Dados
     ''' <summary>
@@ -57,7 +57,7 @@ Friend Class facRemessa
         Try
             ' Dados supplies only the database type. The caller's server, database and credentials
             ' are used as given.
-            objDados = New BancoDados.Dados
+            Dim objDados As New BancoDados.Dados
             fnConstruir = fnConstruir(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, objDados.TipoBanco)
             objDados = Nothing
         Catch ExpObject As BancoDados.ExcecaoBancoDados
@@ -69,7 +69,7 @@ Friend Class facRemessa
     Public Shared Function fnConstruir(ByVal p_strServidor As String, ByVal p_strBanco As String, ByVal p_strUsuario As String, ByVal p_strSenha As String, ByVal p_intIdConexao As Integer) As IRemessa
         Try
             ' The id and credentials come from the caller. The type is the configured one.
-            objDados = New BancoDados.Dados
+            Dim objDados As New BancoDados.Dados
             fnConstruir = fnConstruir(p_strServidor, p_strBanco, p_strUsuario, p_strSenha, p_intIdConexao, objDados.TipoBanco)
             objDados = Nothing
         Catch ExpObject As BancoDados.ExcecaoBancoDados
@@ -84,7 +84,7 @@ Friend Class facRemessa
     Public Shared Function fnConstruir(ByVal p_strServidor As String, ByVal p_strBanco As String, ByVal p_intIdConexao As Integer) As IRemessa
         Try
             fnConstruir = Nothing
-            objDados = New BancoDados.Dados
+            Dim objDados As New BancoDados.Dados
             fnConstruir = fnConstruir(p_strServidor, p_strBanco, objDados.Usuario, objDados.Senha, p_intIdConexao, objDados.TipoBanco)
             objDados = Nothing
         Catch ExpObject As BancoDados.ExcecaoBancoDados
@@ -99,7 +99,7 @@ Friend Class facRemessa
     Public Shared Function fnConstruir(ByVal p_strServidor As String, ByVal p_strBanco As String) As IRemessa
         Try
             fnConstruir = Nothing
-            objDados = New BancoDados.Dados
+            Dim objDados As New BancoDados.Dados
             fnConstruir = fnConstruir(p_strServidor, p_strBanco, objDados.Usuario, objDados.Senha, objDados.TipoBanco)
             objDados = Nothing
         Catch ExpObject As BancoDados.ExcecaoBancoDados
@@ -114,7 +114,7 @@ Friend Class facRemessa
     Public Shared Function fnConstruir(ByVal p_intIdConexao As Integer) As IRemessa
         Try
             fnConstruir = Nothing
-            objDados = New BancoDados.Dados
+            Dim objDados As New BancoDados.Dados
             fnConstruir = fnConstruir(objDados.Servidor, objDados.Banco, objDados.Usuario, objDados.Senha, p_intIdConexao, objDados.TipoBanco)
             objDados = Nothing
         Catch ExpObject As BancoDados.ExcecaoBancoDados
@@ -130,7 +130,7 @@ Friend Class facRemessa
     Public Shared Function fnConstruir(ByVal p_enmTipoBanco As BancoDados.Dados.enmTipoBanco) As IRemessa
         Try
             fnConstruir = Nothing
-            objDados = New BancoDados.Dados
+            Dim objDados As New BancoDados.Dados
             fnConstruir = fnConstruir(objDados.Servidor, objDados.Banco, objDados.Usuario, objDados.Senha, 0, p_enmTipoBanco)
             objDados = Nothing
         Catch ExpObject As BancoDados.ExcecaoBancoDados
@@ -145,7 +145,7 @@ Friend Class facRemessa
     Public Shared Function fnConstruir() As IRemessa
         Try
             fnConstruir = Nothing
-            objDados = New BancoDados.Dados
+            Dim objDados As New BancoDados.Dados
             fnConstruir = fnConstruir(objDados.Servidor, objDados.Banco, objDados.Usuario, objDados.Senha, objDados.TipoBanco)
             objDados = Nothing
         Catch ExpObject As BancoDados.ExcecaoBancoDados
