@@ -67,7 +67,7 @@ Public Class frmBoleto
 
     Private Sub btnPesquisar_Click(sender As Object, e As EventArgs) Handles btnPesquisar.Click
         Try
-            ' The wait message closes only after the search returns normally.
+            ' The wait message closes whether the search returns normally or fails.
             Call MostraMsg.sbIniciaMsgAguarde(-1, -1, "")
 
             If chkBoletosImpressos.Checked = True Then
@@ -79,6 +79,7 @@ Public Class frmBoleto
             Call MostraMsg.sbFinalizaMsgAguarde()
 
         Catch Exception As Exception
+            Call MostraMsg.sbFinalizaMsgAguarde()
             Call MostraMsg.sbMsgErro(Exception, Config.Usuario)
         End Try
     End Sub
@@ -556,6 +557,10 @@ Public Class frmBoleto
                 objListaDuplicatas = New List(Of clsDuplicataResumo)
                 objDataBind.DataSource = objListaDuplicatas
                 Call sbCarregarGridTitulos()
+                lblQuantidadeEncontrados.Text = "Quantidade Encontrados:  0"
+                lblValorTotalEncontrados.Text = "Valor Total Encontrados:  0"
+                lblQuantidadeSelecionados.Text = "Quantidade Selecionados:  0"
+                lblValorTotalSelecionados.Text = "Valor Total Selecionados:  0"
             End If
 
             ' This re-applies the current "select all" state to whatever rows were just loaded.
