@@ -57,7 +57,7 @@ Public Class negRelatorioImpArquivoRetorno
         Try
             ' False overwrites any existing file. Unicode here means UTF-16 little-endian, so
             ' whatever reads the file must expect that encoding.
-            Dim objStreamWriter As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using objStreamWriter As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
             ' The header holds the field names in the same order as the values written in the
             ' loop. Values are joined as they are, without quoting, so this order and the loop
             ' must change together.
@@ -91,6 +91,7 @@ Public Class negRelatorioImpArquivoRetorno
                 objStreamWriter.WriteLine(strMontaCabecalho)
             Next
             objStreamWriter.Close()
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
