@@ -2,10 +2,10 @@ Public Class negTelas
 
     Public Sub sbChamaTelaBoleto(ByVal empresa As Integer, ByVal usuario As String)
         Try
-            Dim frm As New frmBoleto(empresa, usuario)
-            ' Blocks until the slip window closes, so the caller resumes only afterwards.
-            frm.ShowDialog()
-            frm.Dispose()
+            Using frm As New frmBoleto(empresa, usuario)
+                ' Blocks until the slip window closes, so the caller resumes only afterwards.
+                frm.ShowDialog()
+            End Using
         Catch ex As Exception
             ' A bare Throw keeps the original stack trace for the caller.
             Throw
@@ -14,9 +14,9 @@ Public Class negTelas
 
     Public Sub sbChamaTelaRemessa(ByVal empresa As Integer, ByVal usuario As String)
         Try
-            Dim frm As New frmRemessa(empresa, usuario)
-            frm.ShowDialog()
-            frm.Dispose()
+            Using frm As New frmRemessa(empresa, usuario)
+                frm.ShowDialog()
+            End Using
         Catch ex As Exception
             Throw
         End Try
@@ -24,9 +24,9 @@ Public Class negTelas
 
     Public Sub sbChamaTelaRetorno(ByVal empresa As Integer, ByVal usuario As String)
         Try
-            Dim frm As New frmRetorno(empresa, usuario)
-            frm.ShowDialog()
-            frm.Dispose()
+            Using frm As New frmRetorno(empresa, usuario)
+                frm.ShowDialog()
+            End Using
         Catch ex As Exception
             Throw
         End Try
