@@ -183,7 +183,7 @@ Public Class repFinBoleto
             objRetorno = Nothing
 
             strSQL = "SELECT T1.ACCDOC, T1.TPCODIGO, T1.NUMDUP, T2.CODCLIENTE, T2.RAZSOCIAL," & vbCrLf &
-                " T3.Descricao, T1.VALDUP, T4.valorliquido, case when rtrim(ltrim(T1.DTPRORR)) <> '' then T1.DTPRORR else T1.DTVENCTO end as DTPRORR, T1.DTEMISS, T4.LINHADIG ,T4.NOSSONUM , T4.CODBARRA ,  " & vbCrLf &
+                " T3.Descricao, T1.VALDUP, isnull(T4.valorliquido, T1.VALTOTAL) as valorliquido, case when rtrim(ltrim(T1.DTPRORR)) <> '' then T1.DTPRORR else T1.DTVENCTO end as DTPRORR, T1.DTEMISS, T4.LINHADIG ,T4.NOSSONUM , T4.CODBARRA ,  " & vbCrLf &
                 " T1.VALDESCCOND, T1.VALDESC, T1.VALABATEM,  T1.VALOUTDED, T1.VALMULTA, T1.VALJUROS, T1.VALMORADIA, T1.VALPARCIAL, T1.VALOUTACR " & vbCrLf &
                 " FROM TBDUP T1" & vbTab & "INNER JOIN TBCLI T2 " & vbCrLf &
                 " ON T1.EMPRESA = T2.EMPRESA AND T1.CODIGO = T2.CODCLIENTE " & vbCrLf &
@@ -199,8 +199,8 @@ Public Class repFinBoleto
             objDs = objDados.fnExecutaComando(strSQL)
 
             ' The net value comes from the SATBFIN_BOLETO row, not from TBDUP.VALTOTAL as in
-            ' the list queries. A title without a boleto row gives an empty value here, which
-            ' FormatNumber cannot convert.
+            ' the list queries. A title without a boleto row falls back to TBDUP.VALTOTAL,
+            ' the value the list queries show.
             objRetorno = (New clsDuplicata With
                         {.NumeroDocumento = CInt(objDs.Tables(0).Rows(0)("ACCDOC").ToString()),
                         .CodigoTipoDuplicata = CInt(objDs.Tables(0).Rows(0)("TPCODIGO").ToString()),
