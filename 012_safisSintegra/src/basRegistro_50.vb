@@ -212,7 +212,7 @@ Class basRegistro_50
                 If value.Trim = "" Then value = "0"
                 ' A long number keeps its rightmost six characters before parsing, so "1234567"
                 ' becomes "234567".
-                If value.Trim.Length > 6 Then value = value.Substring(value.Length - 6)
+                If value.Trim.Length > 6 Then value = value.Trim.Substring(value.Trim.Length - 6)
                 ' Zero-filled on the left, so "42" becomes "000042".
                 value = Format(CDbl(value.Replace(".", ",")), "000000")
                 value = value.Replace(",", "")

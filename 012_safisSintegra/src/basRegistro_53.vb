@@ -210,7 +210,7 @@ Friend Class basRegistro_53
                 ' Keeps the last six characters before conversion, so 1234567 becomes 234567.
                 ' Cutting only after Format would keep the leftmost digits instead.
                 If value.Trim.Length > 6 Then
-                    value = value.Substring(value.Length - 6)
+                    value = value.Trim.Substring(value.Trim.Length - 6)
                 End If
 
                 value = Format(CDbl(value.Replace(".", ",")), "000000")

@@ -243,10 +243,9 @@ Friend Class basRegistro_70
                     Value = "0"
                 End If
                 ' A number longer than 6 keeps its rightmost six characters, so 1234567 gives
-                ' 234567. The cut below keeps the leftmost six instead. The slice counts from the
-                ' end of the untrimmed value.
+                ' 234567. The cut below keeps the leftmost six instead.
                 If Value.Trim.Length > 6 Then
-                    Value = Value.Substring(Value.Length - 6)
+                    Value = Value.Trim.Substring(Value.Trim.Length - 6)
                 End If
                 Value = Format(CDbl(Value.Replace(".", ",")), "000000")
                 Value = Value.Replace(",", "")

@@ -277,7 +277,7 @@ Friend Class basRegistro_71
                 If Value.Trim = "" Then Value = "0"
                 ' Only the last six characters of a longer value are kept, so "0012345678" is
                 ' written as "345678".
-                If Value.Trim.Length > 6 Then Value = Value.Substring(Value.Length - 6)
+                If Value.Trim.Length > 6 Then Value = Value.Trim.Substring(Value.Trim.Length - 6)
 
                 Value = Format(CDbl(Value.Replace(".", ",")), "000000")
                 Value = Value.Replace(",", "")

@@ -205,9 +205,8 @@ Class basRegistro_76
             Try
                 If Value.Trim = "" Then Value = "0"
                 ' Keeps the last six characters before parsing so the low-order digits survive:
-                ' "1234567" becomes "234567". The length test trims but the cut does not, so
-                ' trailing spaces count among the six kept.
-                If Value.Trim.Length > 6 Then Value = Value.Substring(Value.Length - 6)
+                ' "1234567" becomes "234567".
+                If Value.Trim.Length > 6 Then Value = Value.Trim.Substring(Value.Trim.Length - 6)
                 Value = Format((CDbl(Value.Replace(".", ","))), "000000")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")

@@ -155,8 +155,7 @@ Class basRegistro_77
             Try
                 If Value.Trim = "" Then Value = "0"
                 ' Keeps the last six characters before parsing: "1234567" becomes "234567".
-                ' Trailing spaces count among the six, because the cut uses the untrimmed value.
-                If Value.Trim.Length > 6 Then Value = Value.Substring(Value.Length - 6)
+                If Value.Trim.Length > 6 Then Value = Value.Trim.Substring(Value.Trim.Length - 6)
                 Value = Format((CDbl(Value.Replace(".", ","))), "000000")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
