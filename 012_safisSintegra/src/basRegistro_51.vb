@@ -238,7 +238,7 @@ Class basRegistro_51
                 If value.Trim = "" Then value = "0"
                 ' A long number keeps its rightmost six characters before parsing, so "9876543"
                 ' becomes "876543".
-                If value.Trim.Length > 6 Then value = value.Substring(value.Length - 6)
+                If value.Trim.Length > 6 Then value = value.Trim.Substring(value.Trim.Length - 6)
 
                 value = Format(CDbl(value.Replace(".", ",")), "000000")
                 value = value.Replace(",", "")
