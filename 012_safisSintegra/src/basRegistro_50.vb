@@ -239,7 +239,7 @@ Class basRegistro_50
                 If value.Trim = "" Then value = "0"
                 ' Pass the four digits only. The mask has no decimals, so any fraction is rounded
                 ' off.
-                value = Format(CDbl(value.Replace(".", ",")), "0000")
+                value = Format(CDbl(value.Replace(".", "")), "0000")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 4 Then

@@ -236,9 +236,9 @@ Friend Class basRegistro_53
         Set(value As String)
             Try
                 If value.Trim = "" Then value = "0"
-                ' Four digits. Under a comma culture a dotted code such as 5.102 is read as a
-                ' decimal and written as "0005".
-                value = Format(CDbl(value.Replace(".", ",")), "0000")
+                ' Four digits. Dots are removed first, so a dotted code such as 5.102 is read as
+                ' 5102 under any culture.
+                value = Format(CDbl(value.Replace(".", "")), "0000")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 4 Then
@@ -287,7 +287,7 @@ Friend Class basRegistro_53
                 ' then "0000000123450". An amount with more than 11 integer digits gives a longer
                 ' string, and the cut below keeps the leftmost 13 characters, which drops the low
                 ' digits.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(CDbl(value.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator).Replace(",", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 13 Then

@@ -273,9 +273,9 @@ Friend Class basRegistro_70
                 If Value.Trim = "" Then
                     Value = "0"
                 End If
-                ' CFOP must arrive as plain digits, as 5102, because a dot is taken as a decimal
-                ' mark before parsing. Shorter numbers are zero-filled on the left to 4.
-                Value = Format(CDbl(Value.Replace(".", ",")), "0000")
+                ' Dots are dropped first, so 5.102 gives 5102. Shorter numbers are zero-filled on
+                ' the left to 4.
+                Value = Format(CDbl(Value.Replace(".", "")), "0000")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 4 Then

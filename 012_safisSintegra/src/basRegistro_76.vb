@@ -228,7 +228,7 @@ Class basRegistro_76
         Set(ByVal Value As String)
             Try
                 If Value.Trim = "" Then Value = "0"
-                Value = Format((CDbl(Value.Replace(".", ","))), "0000")
+                Value = Format((CDbl(Value.Replace(".", ""))), "0000")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 4 Then

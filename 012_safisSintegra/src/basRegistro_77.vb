@@ -178,7 +178,7 @@ Class basRegistro_77
             Try
                 If Value.Trim = "" Then Value = "0"
                 ' Four-digit number. A fraction is rounded away by the mask.
-                Value = Format((CDbl(Value.Replace(".", ","))), "0000")
+                Value = Format((CDbl(Value.Replace(".", ""))), "0000")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 4 Then
