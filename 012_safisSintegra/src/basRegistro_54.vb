@@ -166,9 +166,9 @@ Friend Class basRegistro_54
         Set(value As String)
             Try
                 If value.Trim = "" Then value = "0"
-                ' Four digits. Under a comma culture a dotted code such as 5.102 is read as a
-                ' decimal and written as "0005".
-                value = Format(CDbl(value.Replace(".", ",")), "0000")
+                ' Four digits. Dots are dropped before conversion, so a dotted code such as 5.102
+                ' is written as "5102".
+                value = Format(CDbl(value.Replace(".", "")), "0000")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 4 Then
