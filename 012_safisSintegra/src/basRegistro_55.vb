@@ -222,9 +222,9 @@ Friend Class basRegistro_55
         Set(ByVal Value As String)
             Try
                 If Value.Trim = "" Then Value = "0"
-                ' The value passes through a Double, so it is exact only up to about 15
-                ' significant digits. Longer guide numbers do not keep all their digits.
-                Value = Format(CDbl(Value.Replace(".", ",")), "00000000000000000000")
+                ' The value passes through a Decimal, so all 20 digits of a guide number are
+                ' kept exactly.
+                Value = Format(CDec(Value.Replace(".", ",")), "00000000000000000000")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 20 Then
