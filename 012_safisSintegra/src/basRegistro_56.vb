@@ -2,8 +2,8 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' Builds one type-56 record line. Set field widths add up to 116 characters:
-''' 2+14+2+3+6+4+3+3+14+1+14+4+7+39.
+''' Builds one type-56 record line. Set field widths add up to 126 characters:
+''' 2+14+2+3+6+4+3+3+14+1+14+4+17+39.
 ''' </summary>
 Friend Class basRegistro_56
     Private aTipo As String
@@ -312,11 +312,11 @@ Friend Class basRegistro_56
             Try
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
-                If Value.Length > 7 Then
-                    Value = Value.Substring(0, 7)
-                ElseIf Value.Length < 7 Then
-                    ' Only 7 characters are kept, cut or space-padded.
-                    Value = Value.PadRight(7)
+                If Value.Length > 17 Then
+                    Value = Value.Substring(0, 17)
+                ElseIf Value.Length < 17 Then
+                    ' Only 17 characters are kept, cut or space-padded.
+                    Value = Value.PadRight(17)
                 End If
                 aChassi = Value
             Catch ex As Exception
