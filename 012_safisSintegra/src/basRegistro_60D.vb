@@ -236,10 +236,12 @@ Friend Class basRegistro_60D
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
-                ' Unlike the 60A setter, every short code is space-padded on the right, numeric
-                ' ones included, so "7" gives "7   ".
+                ' As in the 60A setter, a numeric rate is zero-filled on the left, so "7.00"
+                ' gives "0700"; other short codes are space-padded on the right.
                 If value.Length > 4 Then
                     value = value.Substring(0, 4)
+                ElseIf value.Length < 4 AndAlso IsNumeric(value) Then
+                    value = value.PadLeft(4, "0")
                 ElseIf value.Length < 4 Then
                     value = value.PadRight(4)
                 End If
