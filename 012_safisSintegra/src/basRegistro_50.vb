@@ -286,7 +286,7 @@ Class basRegistro_50
                 ' The amount becomes 11 integer digits and 2 decimals, and then the separator is
                 ' removed, leaving two implied decimals. For example, "1234.5" becomes
                 ' "0000000123450". More than two decimals are rounded to two.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -310,7 +310,7 @@ Class basRegistro_50
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 13-digit layout with two implied decimals as ValTotal.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 13 Then
@@ -333,7 +333,7 @@ Class basRegistro_50
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 13-digit layout with two implied decimals as ValTotal.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -357,7 +357,7 @@ Class basRegistro_50
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 13-digit layout with two implied decimals as ValTotal.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -382,7 +382,7 @@ Class basRegistro_50
                 If value.Trim = "" Then value = "0"
 
                 ' Same 13-digit layout with two implied decimals as ValTotal.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -410,7 +410,7 @@ Class basRegistro_50
                 ' The rate is a percentage with two implied decimals, so 17 becomes "1700" and 7.5
                 ' becomes "0750". Below 100 the mask already gives four digits, so no padding step
                 ' is needed.
-                value = Format(CDbl(value.Replace(".", ",")), "00.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 

@@ -291,7 +291,7 @@ Class basRegistro_51
                 If value.Trim = "" Then value = "0"
                 ' The amount becomes 13 digits whose last two are decimals, so "250" becomes
                 ' "0000000025000". More than two decimals are rounded to two.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 13 Then
@@ -314,7 +314,7 @@ Class basRegistro_51
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 13-digit layout with two implied decimals as ValTotal.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -338,7 +338,7 @@ Class basRegistro_51
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 13-digit layout with two implied decimals as ValTotal.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -364,7 +364,7 @@ Class basRegistro_51
                 If value.Trim = "" Then value = "0"
 
                 ' Same 13-digit layout with two implied decimals as ValTotal.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 

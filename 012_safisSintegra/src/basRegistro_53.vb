@@ -311,7 +311,7 @@ Friend Class basRegistro_53
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 13-digit implied-decimal layout as BaseICMSS.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 13 Then
@@ -335,7 +335,7 @@ Friend Class basRegistro_53
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 13-digit implied-decimal layout as BaseICMSS.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 13 Then

@@ -265,7 +265,7 @@ Friend Class basRegistro_54
                 If value.Trim = "" Then value = "0"
                 ' Three decimals are kept and the separator removed: 2.5 gives "00000002,500",
                 ' then "00000002500".
-                value = Format(CDbl(value.Replace(".", ",")), "00000000.000")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000.000")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 11 Then
@@ -291,7 +291,7 @@ Friend Class basRegistro_54
                 ' Two decimals are kept and the separator removed: 99.9 gives "0000000099,90",
                 ' then "000000009990". Amounts with more than 10 integer digits lose their low
                 ' digits at the cut below.
-                value = Format(CDbl(value.Replace(".", ",")), "0000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "0000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 12 Then
@@ -315,7 +315,7 @@ Friend Class basRegistro_54
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 12-digit implied-decimal layout as ValProduto.
-                value = Format(CDbl(value.Replace(".", ",")), "0000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "0000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 12 Then
@@ -339,7 +339,7 @@ Friend Class basRegistro_54
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 12-digit implied-decimal layout as ValProduto.
-                value = Format(CDbl(value.Replace(".", ",")), "0000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "0000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 12 Then
@@ -363,7 +363,7 @@ Friend Class basRegistro_54
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 12-digit implied-decimal layout as ValProduto.
-                value = Format(CDbl(value.Replace(".", ",")), "0000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "0000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 12 Then
@@ -387,7 +387,7 @@ Friend Class basRegistro_54
             Try
                 If value.Trim = "" Then value = "0"
                 ' Same 12-digit implied-decimal layout as ValProduto.
-                value = Format(CDbl(value.Replace(".", ",")), "0000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "0000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 12 Then
@@ -413,7 +413,7 @@ Friend Class basRegistro_54
                 ' Rounded to two decimals, then written without the separator: 18 becomes "1800"
                 ' and 7.456 becomes "0746". A rate of 100 gives "10000", which the cut below turns
                 ' into "1000".
-                value = Format(CDbl(value.Replace(".", ",")), "00.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 4 Then

@@ -249,7 +249,7 @@ Friend Class basRegistro_55
                 If Value.Trim = "" Then Value = "0"
                 ' Two implied decimals. Example: 1234.5 formats to "00000001234,50", and removing
                 ' the separator gives "0000000123450", 13 digits.
-                Value = Format(CDbl(Value.Replace(".", ",")), "00000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 ' Amounts of 100000000000 or more produce more than 13 digits and lose their

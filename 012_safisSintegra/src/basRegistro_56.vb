@@ -287,7 +287,7 @@ Friend Class basRegistro_56
                 If Value.Trim = "" Then Value = "0"
                 ' Two implied decimals. Example: 5.5 becomes "05,50", then "0550". 12 becomes
                 ' "1200".
-                Value = Format(CDbl(Value.Replace(".", ",")), "00.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 ' A rate of 100 or more formats to 5 digits and is cut to its first 4. For

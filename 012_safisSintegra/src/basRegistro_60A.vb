@@ -146,7 +146,7 @@ Friend Class basRegistro_60A
 
                 ' This holds two implied decimals in 12 digits. "99.9" becomes "0000000099,90",
                 ' then "000000009990".
-                value = Format(CDbl(value.Replace(".", ",")), "0000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "0000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 

@@ -150,7 +150,7 @@ Friend Class basRegistro_60D
 
                 ' This holds three implied decimals. "2.5" becomes "0000000002,500", then
                 ' "0000000002500", 13 characters.
-                value = Format(CDbl(value.Replace(".", ",")), "0000000000.000")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "0000000000.000")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -179,7 +179,7 @@ Friend Class basRegistro_60D
 
                 ' This holds two implied decimals in 16 digits, as the 60M amounts do: "10" gives
                 ' "0000000000001000".
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -208,7 +208,7 @@ Friend Class basRegistro_60D
                 If value.Trim = "" Then value = "0"
 
                 ' This uses the same 16-digit layout as ValProduto.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -264,7 +264,7 @@ Friend Class basRegistro_60D
                 If value.Trim = "" Then value = "0"
 
                 ' This holds two implied decimals in 13 digits: "1.8" gives "0000000000180".
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 

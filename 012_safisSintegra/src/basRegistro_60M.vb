@@ -313,7 +313,7 @@ Friend Class basRegistro_60M
                 ' Two decimals are kept and the separator is then removed, so the last two digits
                 ' are implied cents. "1234.5" becomes "00000000001234,50", then
                 ' "0000000000123450", 16 characters.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 
@@ -344,7 +344,7 @@ Friend Class basRegistro_60M
                 If value.Trim = "" Then value = "0"
 
                 ' This uses the same 16-digit implied-cents layout as ValorVendaBruta.
-                value = Format(CDbl(value.Replace(".", ",")), "00000000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
 

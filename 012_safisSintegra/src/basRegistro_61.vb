@@ -269,12 +269,13 @@ Friend Class basRegistro_61
                 If Value.Trim = "" Then
                     Value = "0"
                 End If
-                ' "1234.56" becomes 1234,56 and formats as 00000001234,56. With the comma removed
-                ' it becomes 0000000123456: 11 integer digits and 2 cents in 13 positions. A value
+                ' "1234.56" or "1234,56" is read as 1234.56 in any culture and formats as
+                ' 00000001234,56. With the decimal mark removed it becomes 0000000123456: 11
+                ' integer digits and 2 cents in 13 positions. A value
                 ' of 100 billion or more gives more than 13 digits, and the cut drops the trailing
                 ' cents. A minus sign also takes a position. BaseICMS, ValIsentoICMS and Outras
                 ' follow the same rule.
-                Value = Format(CDbl(Value.Replace(".", ",")), "00000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 13 Then
@@ -298,7 +299,7 @@ Friend Class basRegistro_61
                 If Value.Trim = "" Then
                     Value = "0"
                 End If
-                Value = Format(CDbl(Value.Replace(".", ",")), "00000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 13 Then
@@ -324,7 +325,7 @@ Friend Class basRegistro_61
                 End If
                 ' This field is one position narrower: 10 integer digits and 2 cents in 12
                 ' positions. For example, 1234.56 gives 000000123456.
-                Value = Format(CDbl(Value.Replace(".", ",")), "0000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "0000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 12 Then
@@ -348,7 +349,7 @@ Friend Class basRegistro_61
                 If Value.Trim = "" Then
                     Value = "0"
                 End If
-                Value = Format(CDbl(Value.Replace(".", ",")), "00000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 13 Then
@@ -372,7 +373,7 @@ Friend Class basRegistro_61
                 If Value.Trim = "" Then
                     Value = "0"
                 End If
-                Value = Format(CDbl(Value.Replace(".", ",")), "00000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 13 Then
@@ -398,7 +399,7 @@ Friend Class basRegistro_61
                 End If
                 ' A rate with two decimals in 4 positions: 18 gives 1800, and 7.5 gives 0750. A
                 ' rate of 100 gives 10000, which the cut turns into 1000.
-                Value = Format(CDbl(Value.Replace(".", ",")), "00.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 4 Then

@@ -301,7 +301,7 @@ Friend Class basRegistro_70
                 End If
                 ' 13 positions: 11 integer digits and 2 cents. For example, 1234.56 gives
                 ' 0000000123456. From 100 billion upward, the cut drops the trailing cents.
-                Value = Format(CDbl(Value.Replace(".", ",")), "00000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 13 Then
@@ -329,7 +329,7 @@ Friend Class basRegistro_70
                 ' digits and 2 cents. For example, 1234.56 gives 00000000123456. From 1 trillion
                 ' upward, the cut drops the trailing cents. ValICMS, ValIsentoICMS and Outras
                 ' follow the same rule.
-                Value = Format(CDbl(Value.Replace(".", ",")), "000000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "000000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 14 Then
@@ -353,7 +353,7 @@ Friend Class basRegistro_70
                 If Value.Trim = "" Then
                     Value = "0"
                 End If
-                Value = Format(CDbl(Value.Replace(".", ",")), "000000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "000000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 14 Then
@@ -377,7 +377,7 @@ Friend Class basRegistro_70
                 If Value.Trim = "" Then
                     Value = "0"
                 End If
-                Value = Format(CDbl(Value.Replace(".", ",")), "000000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "000000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 14 Then
@@ -401,7 +401,7 @@ Friend Class basRegistro_70
                 If Value.Trim = "" Then
                     Value = "0"
                 End If
-                Value = Format(CDbl(Value.Replace(".", ",")), "000000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "000000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 14 Then

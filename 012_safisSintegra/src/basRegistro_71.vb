@@ -493,7 +493,7 @@ Friend Class basRegistro_71
                 ' digits with the cents implied: "1234.5" becomes 1234.5, then "000000001234,50",
                 ' then "00000000123450". Digits beyond the second decimal place are rounded by
                 ' Format.
-                Value = Format(CDbl(Value.Replace(".", ",")), "000000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "000000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
 

@@ -113,7 +113,7 @@ Friend Class basRegistro_74
                 If Value.Trim = "" Then Value = "0"
                 ' Three decimal places with the thousandths implied: 2.5 becomes "0000000002,500",
                 ' then "0000000002500", which is 13 digits.
-                Value = Format(CDbl(Value.Replace(".", ",")), "0000000000.000")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "0000000000.000")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
 
@@ -141,7 +141,7 @@ Friend Class basRegistro_74
                 If Value.Trim = "" Then Value = "0"
                 ' Eleven integer places and two decimal places leave 13 digits once the separator
                 ' is removed. For example, 1500 becomes "0000000150000".
-                Value = Format(CDbl(Value.Replace(".", ",")), "00000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
 

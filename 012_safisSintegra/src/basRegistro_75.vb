@@ -216,7 +216,7 @@ Friend Class basRegistro_75
                 ' Three integer places and two decimal places: a rate of 12 becomes "012,00", then
                 ' "01200". The mask always gives at least five digits, so the padding branch
                 ' leaves the value as it is.
-                Value = Format(CDbl(Value.Replace(".", ",")), "000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
 
@@ -245,7 +245,7 @@ Friend Class basRegistro_75
                 If Value.Trim = "" Then Value = "0"
                 ' Two integer places: 18 gives "1800". A rate of 100 or more gives five digits and
                 ' is cut to the leftmost four, so 100 becomes "1000".
-                Value = Format(CDbl(Value.Replace(".", ",")), "00.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
 
@@ -274,7 +274,7 @@ Friend Class basRegistro_75
                 If Value.Trim = "" Then Value = "0"
                 ' This field uses the same five-digit layout as AliquotaIPI. For example, 33.33
                 ' gives "03333".
-                Value = Format(CDbl(Value.Replace(".", ",")), "000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
 
@@ -304,7 +304,7 @@ Friend Class basRegistro_75
                 If Value.Trim = "" Then Value = "0"
                 ' Eleven integer places and two decimal places give 13 digits, so the padding
                 ' branch below leaves the value as it is.
-                Value = Format(CDbl(Value.Replace(".", ",")), "00000000000.00")
+                Value = Format(Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
 

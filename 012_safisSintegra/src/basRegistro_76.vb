@@ -324,7 +324,7 @@ Class basRegistro_76
                 ' Two decimals are kept and the separator removed, whichever one the culture
                 ' writes. This gives an implied-decimal field: 1234.56 becomes "00000001234,56",
                 ' then "0000000123456". That is 11 integer digits plus 2 decimals.
-                Value = Format((CDbl(Value.Replace(".", ","))), "00000000000.00")
+                Value = Format((Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 13 Then
@@ -347,7 +347,7 @@ Class basRegistro_76
             Try
                 If Value.Trim = "" Then Value = "0"
                 ' Same 13-digit implied-decimal layout as ValTotal.
-                Value = Format((CDbl(Value.Replace(".", ","))), "00000000000.00")
+                Value = Format((Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)), "00000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 13 Then
@@ -371,7 +371,7 @@ Class basRegistro_76
                 If Value.Trim = "" Then Value = "0"
                 ' One integer digit fewer than ValTotal, giving 12 digits in all. For example, 5
                 ' becomes "000000000500".
-                Value = Format((CDbl(Value.Replace(".", ","))), "0000000000.00")
+                Value = Format((Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)), "0000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 12 Then
@@ -394,7 +394,7 @@ Class basRegistro_76
             Try
                 If Value.Trim = "" Then Value = "0"
                 ' Same 12-digit implied-decimal layout as ValIsentoICMS.
-                Value = Format((CDbl(Value.Replace(".", ","))), "0000000000.00")
+                Value = Format((Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)), "0000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 12 Then

@@ -252,7 +252,7 @@ Class basRegistro_77
                 If Value.Trim = "" Then Value = "0"
                 ' Three decimals are kept and the separator removed: 2.5 becomes "0000000002,500",
                 ' then "0000000002500". That is 10 integer digits plus 3 decimals, 13 in all.
-                Value = Format((CDbl(Value.Replace(".", ","))), "0000000000.000")
+                Value = Format((Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)), "0000000000.000")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 13 Then
@@ -276,7 +276,7 @@ Class basRegistro_77
             Try
                 If Value.Trim = "" Then Value = "0"
                 ' Two implied decimals in 12 digits: 99.9 becomes "000000009990".
-                Value = Format((CDbl(Value.Replace(".", ","))), "0000000000.00")
+                Value = Format((Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)), "0000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 12 Then
@@ -298,7 +298,7 @@ Class basRegistro_77
             Try
                 If Value.Trim = "" Then Value = "0"
                 ' Same 12-digit implied-decimal layout as ValServ.
-                Value = Format((CDbl(Value.Replace(".", ","))), "0000000000.00")
+                Value = Format((Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)), "0000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 12 Then
@@ -320,7 +320,7 @@ Class basRegistro_77
             Try
                 If Value.Trim = "" Then Value = "0"
                 ' Same 12-digit implied-decimal layout as ValServ.
-                Value = Format((CDbl(Value.Replace(".", ","))), "0000000000.00")
+                Value = Format((Double.Parse(Value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)), "0000000000.00")
                 Value = Value.Replace(",", "")
                 Value = Value.Replace(".", "")
                 If Value.Length > 12 Then
