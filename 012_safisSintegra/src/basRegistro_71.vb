@@ -366,7 +366,7 @@ Friend Class basRegistro_71
                     Value = Value.PadRight(14)
                 End If
 
-                aInscEstDestinatario = Value.Trim.ToUpper
+                aInscEstDestinatario = Value.ToUpper
             Catch ex As Exception
                 Throw ex
             End Try
