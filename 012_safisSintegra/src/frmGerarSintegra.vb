@@ -176,11 +176,13 @@ Public Class frmGerarSintegra
                     ' False overwrites an existing file instead of appending.
                     strArquivo = New System.IO.StreamWriter(Save_File_Dialog.FileName, False)
 
-                    For intLoop As Integer = 0 To lstCriticas.Items.Count - 1
-                        strArquivo.WriteLine(lstCriticas.Items(intLoop).ToString)
-                    Next
-
-                    strArquivo.Close()
+                    Try
+                        For intLoop As Integer = 0 To lstCriticas.Items.Count - 1
+                            strArquivo.WriteLine(lstCriticas.Items(intLoop).ToString)
+                        Next
+                    Finally
+                        strArquivo.Close()
+                    End Try
 
                     MostraMsg.sbMsgOk("Críticas salvas." & vbNewLine & Save_File_Dialog.FileName, "Escrituração", ImagemMsg.Informacao)
 
