@@ -50,7 +50,7 @@ Public Class negRelatorioFornecedoresPorCompra
         Try
             ' Encoding.Unicode writes UTF-16 little-endian with a byte order mark. False
             ' overwrites any existing file at the path.
-            Dim strArquivo As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using strArquivo As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
             Dim strLinha As String
 
             strLinha = "Código" & p_chrSeparador & "Fornecedor" & p_chrSeparador &
@@ -82,6 +82,7 @@ Public Class negRelatorioFornecedoresPorCompra
             strArquivo.WriteLine(strLinha)
 
             strArquivo.Close()
+            End Using
 
         Catch ex As Exception
             Throw ex
