@@ -62,6 +62,7 @@ Public MustInherit Class absbasRelatorioPorCompra
 			xml.Elements("basRelatorioPorCompra").First().Add(New XElement("Fornecedor", strFornecedor))
 			xml.Elements("basRelatorioPorCompra").First().Add(New XElement("Qtdnotas", intQtdnotas))
 			xml.Elements("basRelatorioPorCompra").First().Add(New XElement("Valortotal", dblValortotal))
+			xml.Elements("basRelatorioPorCompra").First().Add(New XElement("RazSocial", strRazSocial))
 
 
 			Return xml
@@ -79,6 +80,7 @@ Public MustInherit Class absbasRelatorioPorCompra
 			strFornecedor = p_xmlEntrada.Elements("basRelatorioPorCompra").Elements("Fornecedor").Value
 			intQtdnotas = CInt(fnToDbl(p_xmlEntrada.Elements("basRelatorioPorCompra").Elements("Qtdnotas").Value))
 			dblValortotal = fnToDbl(p_xmlEntrada.Elements("basRelatorioPorCompra").Elements("Valortotal").Value)
+			strRazSocial = p_xmlEntrada.Elements("basRelatorioPorCompra").Elements("RazSocial").Value
 
 
 		Catch ex As Exception
