@@ -52,7 +52,7 @@ Public Class negRelatorioFornecedoresPorVenda
         Try
             ' Encoding.Unicode writes UTF-16 little-endian with a byte order mark. False
             ' overwrites any existing file at p_strCaminho.
-            Dim objTexto As New StreamWriter(p_strCaminho, False, Encoding.Unicode)
+            Using objTexto As New StreamWriter(p_strCaminho, False, Encoding.Unicode)
 
             Dim strLinha As String
 
@@ -78,6 +78,7 @@ Public Class negRelatorioFornecedoresPorVenda
             strLinha = "Total:" & p_chrSeparador & p_chrSeparador & strValorTotal & p_chrSeparador & "100%"
             objTexto.WriteLine(strLinha)
             objTexto.Close()
+            End Using
 
         Catch ex As Exception
             Throw ex
