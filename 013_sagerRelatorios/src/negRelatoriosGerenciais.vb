@@ -26,10 +26,10 @@ Public Class negRelatoriosGerenciais
     Public Sub sbChamarTelaMelhoresFornecedoresPorCompra(ByVal p_Empresa As Integer, ByVal p_Usuario As String)
         Try
 
-            Dim frmTela As New frmRelatorioMelhoresFornecedoresPorCompra(p_Empresa, p_Usuario)
+            Using frmTela As New frmRelatorioMelhoresFornecedoresPorCompra(p_Empresa, p_Usuario)
 
-            frmTela.ShowDialog()
-            frmTela.Dispose()
+                frmTela.ShowDialog()
+            End Using
 
         Catch ex As Exception
             Throw (ex)
@@ -38,10 +38,10 @@ Public Class negRelatoriosGerenciais
     Public Sub sbChamarTelaMelhoresFornecedoresPorVenda(ByVal p_Empresa As Integer, ByVal p_Usuario As String)
         Try
 
-            Dim frmTela As New frmRelatorioMelhoresFornecedoresPorVenda(p_Empresa, p_Usuario)
+            Using frmTela As New frmRelatorioMelhoresFornecedoresPorVenda(p_Empresa, p_Usuario)
 
-            frmTela.ShowDialog()
-            frmTela.Dispose()
+                frmTela.ShowDialog()
+            End Using
 
         Catch ex As Exception
             Throw (ex)
