@@ -172,7 +172,7 @@ Class repMelhoresFornecedoresPorVenda_SqlServer
             Comando += " T4.RazSocial," & vbCrLf
             Comando += " T5.RazSocial" & vbCrLf
             Comando += " ORDER BY" & vbCrLf
-            Comando += " SUM((T2.ValUnit * T2.QTDMAT) - T2.ValDesc) DESC" & vbCrLf
+            Comando += " SUM(((T2.ValUnit * T2.QTDMAT) - T2.ValDesc) + T2.ValICMSS) DESC" & vbCrLf
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ExBanco As BancoDados.ExcecaoBancoDados
             If ExBanco.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -196,7 +196,7 @@ Class repMelhoresFornecedoresPorVenda_SqlServer
             Comando += " RazSocial = '" & Replace(p_MelhoresFornecedoresPorVenda.Razsocial, "'", "''") & "'"
             Comando += " And Codigo = " & p_MelhoresFornecedoresPorVenda.Codigo
             Comando += " And Fornecedor = '" & Replace(p_MelhoresFornecedoresPorVenda.Fornecedor, "'", "''") & "'"
-            Comando += " And Valor = " & p_MelhoresFornecedoresPorVenda.Valor
+            Comando += " And Valor = " & p_MelhoresFornecedoresPorVenda.Valor.ToString(System.Globalization.CultureInfo.InvariantCulture)
             objDados.sbExecutaComando(Comando)
             objDados.sbFazCommit()
         Catch ExBanco As BancoDados.ExcecaoBancoDados
@@ -219,7 +219,7 @@ Class repMelhoresFornecedoresPorVenda_SqlServer
             Comando += "'" & Replace(p_MelhoresFornecedoresPorVenda.Razsocial, "'", "''") & "',"
             Comando += p_MelhoresFornecedoresPorVenda.Codigo & ","
             Comando += "'" & Replace(p_MelhoresFornecedoresPorVenda.Fornecedor, "'", "''") & "',"
-            Comando += p_MelhoresFornecedoresPorVenda.Valor & ","
+            Comando += p_MelhoresFornecedoresPorVenda.Valor.ToString(System.Globalization.CultureInfo.InvariantCulture) & ","
             Comando = Comando.Substring(0, Comando.Length - 1) & ")"
             ' Each insert is committed at once, so several inserts are not one unit.
             objDados.sbExecutaComando(Comando)

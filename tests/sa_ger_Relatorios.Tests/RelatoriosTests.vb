@@ -99,6 +99,15 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
+    Public Sub Melhores_fornecedores_por_venda_gravam_valor_com_centavos()
+        ' In the program's culture (comma decimals) a value with cents is stored as it is.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
+        Call New negMelhoresFornecedoresPorVenda().sbInserir(New basMelhoresFornecedoresPorVenda With {.Razsocial = "EMPRESA", .Codigo = 40, .Fornecedor = "DELTA", .Valor = 47.5})
+
+        Assert.Equal(47.5, New negMelhoresFornecedoresPorVenda().fnConsultaTodos().Single(Function(r) r.Codigo = 40).Valor)
+    End Sub
+
+    <Fact>
     Public Sub Captura_de_tipos_de_movimento_de_entrada_para_compra_e_de_saida_para_venda()
         ' The purchase screen asks (True, False), the sales screen (False, True).
         Dim objTipos As New sa_cad_TipoMovimento.negTipoMovimento(1, "ADMIN")
