@@ -149,7 +149,7 @@ Class repRelatorioMelhoresPorVenda_SqlServer
     Public Overridable Sub sbAlterar(ByVal p_RelatorioMelhoresPorVenda As basRelatorioMelhoresPorVenda) Implements IRelatorioMelhoresPorVenda.sbAlterar
         Try
             Comando = "Update RelatorioMelhoresPorVenda SET"
-            Comando += " Valor = " & p_RelatorioMelhoresPorVenda.Valor & ","
+            Comando += " Valor = " & Convert.ToString(p_RelatorioMelhoresPorVenda.Valor, System.Globalization.CultureInfo.InvariantCulture) & ","
             ' Cuts the trailing comma after the last SET assignment.
             Comando = Comando.Substring(0, Comando.Length - 1)
             Comando += " Where"
@@ -177,7 +177,7 @@ Class repRelatorioMelhoresPorVenda_SqlServer
             Comando += " Values ("
             Comando += p_RelatorioMelhoresPorVenda.Codigo & ","
             Comando += "'" & Replace(p_RelatorioMelhoresPorVenda.Fornecedor, "'", "''") & "',"
-            Comando += p_RelatorioMelhoresPorVenda.Valor & ","
+            Comando += Convert.ToString(p_RelatorioMelhoresPorVenda.Valor, System.Globalization.CultureInfo.InvariantCulture) & ","
             Comando = Comando.Substring(0, Comando.Length - 1) & ")"
             objDados.sbExecutaComando(Comando)
             objDados.sbFazCommit()
