@@ -292,7 +292,7 @@ Friend Class repRelatorioPorCompra_SqlServer
                                                                                                                    .Fornecedor = Registro("Fornecedor").ToString,
                                                                                                                    .Qtdnotas = IIf(Registro("QtdNotas").ToString <> "", Registro("QtdNotas").ToString, 0),
                                                                                                                    .Valortotal = IIf(Registro("ValorTotal").ToString <> "", Registro("ValorTotal").ToString, 0),
-                                                                                                                   .RazSocial = Registro("RazSocial").ToString}).ToList
+                                                                                                                   .RazSocial = If(Registro.Table.Columns.Contains("RazSocial"), Registro("RazSocial").ToString, "")}).ToList
 
         Catch ex As Exception
             Throw ex

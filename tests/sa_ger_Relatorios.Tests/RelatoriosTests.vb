@@ -87,6 +87,13 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
+    Public Sub Melhores_fornecedores_por_compra_listam_a_tabela_gravada()
+        Call New negRelatorioPorCompra().sbInserir(New basRelatorioPorCompra With {.Codigo = 40, .Fornecedor = "DELTA", .Qtdnotas = 2, .Valortotal = 12})
+
+        Assert.Equal("DELTA", New negRelatorioPorCompra().fnConsultaTodos().Single(Function(r) r.Codigo = 40).Fornecedor)
+    End Sub
+
+    <Fact>
     Public Sub Melhores_fornecedores_por_venda_pelo_ultimo_fornecedor_do_produto()
         Dim lstRelatorio = New negMelhoresFornecedoresPorVenda().fnConsulta01(5, "2,4", "20240101", "20240131", "", "", "", "")
 
