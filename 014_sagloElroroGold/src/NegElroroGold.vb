@@ -20,6 +20,7 @@ Public Class negElroroGold
     Private objEmpresaAtual As basEmpresa
     Private objFachadaVB6 As sa_glo_FacGold.Fachada
     Private strAuxPatch As String
+    Private strUsuarioEmpresas As String
 
     Private Const Const_TentativasConexao As Integer = 3
     Private Const Const_IntervaloTentativas As Integer = 5
@@ -869,14 +870,16 @@ Public Class negElroroGold
     End Sub
 
     ''' <summary>
-    ''' The company list is loaded only while objTodasEmpresas is Nothing. Later calls reuse it, so
-    ''' after a change of user the list still holds the companies allowed to the user who first
-    ''' loaded it.
+    ''' The company list is loaded while objTodasEmpresas is Nothing or when the user differs from
+    ''' the one who loaded it. Later calls by the same user reuse it.
     ''' </summary>
     Private Sub sbSelecionaEmpresa()
         Try
             'carrega todas as empresas (se for necessário)
-            If objTodasEmpresas Is Nothing Then sbCarregaTodasEmpresas()
+            If objTodasEmpresas Is Nothing OrElse strUsuarioEmpresas <> Usuario Then
+                sbCarregaTodasEmpresas()
+                strUsuarioEmpresas = Usuario
+            End If
 
             'seleciona empresa selecionada
             If (objTodasEmpresas IsNot Nothing) AndAlso objTodasEmpresas.Count > 0 Then
