@@ -1902,9 +1902,9 @@ Friend NotInheritable Class clsUpdate_06044001
             '--------------------------
             sql = sql & "        isnull(D.ImpCofins,0) as ImpCofins," & vbNewLine
             '--------------------------
-            sql = sql & "        (select sum(i2.ValDifAliquota) from VwFiscalItem i2 where i2.Empresa = D.EMPRESA and i2.Seq = D.SEQ and i2.PERCICMS = I.PERCICMS and i2.NatOper = I.NatOper and i2.SitTrib = I.SITTRIB) as ValDifAliquota," & vbNewLine
+            sql = sql & "        (select sum(i2.ValDifAliquota) from VwFiscalItem i2 where i2.Empresa = D.EMPRESA and i2.Seq = D.SEQ and i2.PERCICMS = I.PERCICMS and i2.NatOper = (case when I.NatOper <> 0 then I.NatOper else D.NATOPER end) and i2.SitTrib = I.SITTRIB) as ValDifAliquota," & vbNewLine
             '--------------------------
-            sql = sql & "        (select sum(i2.isentivoFiscal) from VwFiscalItem i2 where i2.Empresa = D.EMPRESA and i2.Seq = D.SEQ and i2.PERCICMS = I.PERCICMS and i2.NatOper = I.NatOper and i2.SitTrib = I.SITTRIB) as isentivoFiscal," & vbNewLine
+            sql = sql & "        (select sum(i2.isentivoFiscal) from VwFiscalItem i2 where i2.Empresa = D.EMPRESA and i2.Seq = D.SEQ and i2.PERCICMS = I.PERCICMS and i2.NatOper = (case when I.NatOper <> 0 then I.NatOper else D.NATOPER end) and i2.SitTrib = I.SITTRIB) as isentivoFiscal," & vbNewLine
             '--------------------------
             sql = sql & "        TipoFrete = case when D.RESFRETE = 0 then 'CIF' else  'FOB' end" & vbNewLine
             '--------------------------
@@ -2290,29 +2290,29 @@ Friend NotInheritable Class clsUpdate_06044001
             sql += "     DECLARE @HORA       VARCHAR(6)"
             sql += "     DECLARE @STATUS     VARCHAR(7)"
             sql += " "
-            sql += "     SELECT      @EMPRESA    = EMPRESA,"
-            sql += "                 @CODITEM    = CODITEM,"
-            sql += "                 @NUMLOTE    = NUMLOTE,"
-            sql += "                 @SERIE      = SERIE,"
-            sql += "                 @DATAFAB    = DATAFAB,"
-            sql += "                 @DATAVAL    = DATAVAL,"
-            sql += "                 @QTDITATU   = QTDITATU,"
-            sql += "                 @QTDITBLOQ  = QTDITBLOQ,"
-            sql += "                 @IDENDERECO = IDENDERECO,"
-            sql += "                 @USUARIO    = USUARIO,"
-            sql += "                 @DATA       = DATA,"
-            sql += "                 @HORA       = HORA,"
-            sql += "                 @STATUS     = STATUS"
+            sql += "     INSERT INTO SATBGLD_MATLOTE_EXTRATO"
+            sql += "     SELECT      EMPRESA,"
+            sql += "                 CODITEM,"
+            sql += "                 NUMLOTE,"
+            sql += "                 SERIE,"
+            sql += "                 DATAFAB,"
+            sql += "                 DATAVAL,"
+            sql += "                 QTDITATU,"
+            sql += "                 QTDITBLOQ,"
+            sql += "                 IDENDERECO,"
+            sql += "                 USUARIO,"
+            sql += "                 DATA,"
+            sql += "                 HORA,"
+            sql += "                 STATUS"
             ' DELETED holds the rows as they stood before the UPDATE. The history table therefore
             ' receives the previous quantities, user, date, time and status, not the values just
             ' written.
             sql += "         From DELETED"
-            ' Positional VALUES with thirteen items. SQL Server fills IDEXTRATO itself because it
-            ' is an identity column, so the items must follow the other SATBGLD_MATLOTE_EXTRATO
-            ' columns in table order. If a column is added to the history table and this list is
-            ' not changed, the INSERT fails. The trigger runs inside the UPDATE that fired it, so
-            ' that UPDATE fails too.
-            sql += "         INSERT INTO SATBGLD_MATLOTE_EXTRATO VALUES (@EMPRESA,@CODITEM,@NUMLOTE,@SERIE,@DATAFAB,@DATAVAL,@QTDITATU,      @QTDITBLOQ,@IDENDERECO,@USUARIO,@DATA,@HORA,@STATUS)"
+            ' The INSERT above takes a positional select list with thirteen items. SQL Server
+            ' fills IDEXTRATO itself because it is an identity column, so the items must follow
+            ' the other SATBGLD_MATLOTE_EXTRATO columns in table order. If a column is added to
+            ' the history table and this list is not changed, the INSERT fails. The trigger runs
+            ' inside the UPDATE that fired it, so that UPDATE fails too.
             sql += "  END"
 
             objRepositorio.sbExecutar(sql)
@@ -2336,8 +2336,11 @@ Friend NotInheritable Class clsUpdate_06044001
             ' The repository name is strVersao with "1" appended; if strVersao is "06044001", the
             ' name is "060440011".
             Dim repAda As New repPririLio(String.Concat(strVersao, "1"))
-            Me.sbExecutarArquivos(repAda)
-            repAda.Dispose()
+            Try
+                Me.sbExecutarArquivos(repAda)
+            Finally
+                repAda.Dispose()
+            End Try
             repAda = Nothing
 
         Catch ex As Exception

@@ -857,6 +857,12 @@ Friend Class DdlTSql
                             Dim strValor As String = LoteTSql.fnJunta(e.GetRange(2, e.Count - 2), Function(x) If(x.Tipo = "P"c AndAlso p_lstColunas.Exists(Function(n) n.Equals(x.Nome, StringComparison.OrdinalIgnoreCase)), strPrefixo & fnAspas(x.Nome), fnTroca(x)))
                             sbAtribui(p_dicValores, e(0).Texto, strValor, p_strCondicao)
                         Next
+                    ElseIf t(0).fnEh("INSERT") AndAlso t.Count > 3 AndAlso t(t.Count - 2).fnEh("FROM") AndAlso t(t.Count - 1).fnEh("INSERTED", "DELETED") AndAlso Not t.GetRange(0, t.Count - 1).Exists(Function(x) x.fnEh("INSERTED", "DELETED")) Then
+                        ' INSERT ... SELECT columns FROM inserted/deleted: each row writes one row, its columns read as NEW/OLD.
+                        Dim blnNovo As Boolean = t(t.Count - 1).fnEh("INSERTED")
+                        If p_strEvento = If(blnNovo, "DELETE", "INSERT") Then Continue For
+                        Dim strPrefixo As String = If(blnNovo, "NEW.", "OLD.")
+                        p_lstSaida.Add(fnGuarda(t.GetRange(0, t.Count - 2), Function(x) If(x.Tipo = "P"c AndAlso p_lstColunas.Exists(Function(n) n.Equals(x.Nome, StringComparison.OrdinalIgnoreCase)), strPrefixo & fnAspas(x.Nome), fnTroca(x)), p_strCondicao))
                     ElseIf t(0).fnEh("INSERT", "UPDATE", "DELETE") Then
                         If t.Exists(Function(x) x.fnEh("INSERTED", "DELETED")) Then Throw New SqlServerException(50000, "A trigger statement over inserted/deleted is not supported by the SQL Server stand-in.")
                         p_lstSaida.Add(fnGuarda(t, fnTroca, p_strCondicao))
