@@ -274,9 +274,12 @@ Friend NotInheritable Class clsUpdate_06044200
             ' The secondary scripts are looked up under the version with the character 1
             ' appended. For example, "06044200" becomes "060442001".
             objUpdateDB = New repPririLio(strVersao & "1")
-            sbExecutarArquivos(objUpdateDB)
-            objUpdateDB.Dispose()
-            objUpdateDB = Nothing
+            Try
+                sbExecutarArquivos(objUpdateDB)
+            Finally
+                objUpdateDB.Dispose()
+                objUpdateDB = Nothing
+            End Try
 
         Catch ex As Exception
             sbGravaLog("Erro ao executar processo assincrono.", ex)
