@@ -240,15 +240,18 @@ Friend NotInheritable Class clsUpdate_06044201
     Protected Overrides Sub sbExecutarTarefas()
         Try
             Dim sSQL As String
-            ' These inserts have no existence check, unlike the table and column steps. Every
-            ' run of this method issues all three again for company 1.
-            sSQL = "INSERT INTO TBAPM(EMPRESA, PROJETO,CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES(1,'PJOLEFAT','MPRESU','Abertura de Caixa sem gerar Mapa Resumo','Não','@','Não','Não')"
+            ' Each insert runs only when company 1 has no row for that project and code, so a
+            ' second run skips rows that already exist.
+            sSQL = "IF NOT EXISTS(SELECT * FROM TBAPM WHERE EMPRESA=1 AND PROJETO='PJOLEFAT' AND CODAPM='MPRESU')"
+            sSQL &= " INSERT INTO TBAPM(EMPRESA, PROJETO,CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES(1,'PJOLEFAT','MPRESU','Abertura de Caixa sem gerar Mapa Resumo','Não','@','Não','Não')"
             objRepositorio.sbExecutar(sSQL)
 
-            sSQL = "INSERT INTO TBAPM(EMPRESA, PROJETO,CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES(1,'XMLNFE','IFOXML','Inclusão automática de fornecedores pelo importador de XML','Não','','Não','Não')"
+            sSQL = "IF NOT EXISTS(SELECT * FROM TBAPM WHERE EMPRESA=1 AND PROJETO='XMLNFE' AND CODAPM='IFOXML')"
+            sSQL &= " INSERT INTO TBAPM(EMPRESA, PROJETO,CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES(1,'XMLNFE','IFOXML','Inclusão automática de fornecedores pelo importador de XML','Não','','Não','Não')"
             objRepositorio.sbExecutar(sSQL)
 
-            sSQL = "INSERT INTO TBAPM(EMPRESA, PROJETO,CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES(1,'PJOLEFAT','CUPRNF','FLoja-Recebimento Não Fiscal','Não','','Não','Não')"
+            sSQL = "IF NOT EXISTS(SELECT * FROM TBAPM WHERE EMPRESA=1 AND PROJETO='PJOLEFAT' AND CODAPM='CUPRNF')"
+            sSQL &= " INSERT INTO TBAPM(EMPRESA, PROJETO,CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG) VALUES(1,'PJOLEFAT','CUPRNF','FLoja-Recebimento Não Fiscal','Não','','Não','Não')"
             objRepositorio.sbExecutar(sSQL)
 
         Catch ex As Exception
@@ -277,9 +280,12 @@ Friend NotInheritable Class clsUpdate_06044201
             ' The repository is opened for this version string with "1" appended, so
             ' "06044201" becomes "060442011". It is disposed once sbExecutarArquivos returns.
             Dim objRepPririLio As New repPririLio(strVersao & "1")
-            sbExecutarArquivos(objRepPririLio)
-            objRepPririLio.Dispose()
-            objRepPririLio = Nothing
+            Try
+                sbExecutarArquivos(objRepPririLio)
+            Finally
+                objRepPririLio.Dispose()
+                objRepPririLio = Nothing
+            End Try
         Catch ex As Exception
             sbGravaLog("Erro ao executar processo assincrono.", ex)
         End Try
