@@ -567,9 +567,9 @@ Friend NotInheritable Class clsUpdate_06044202
         Try
             Dim strSQL As String
 
-            ' This runs first in the method and has no existence check. An error here skips every
-            ' later statement of this method, including the codes and counts below.
-            strSQL = " INSERT INTO TBSTSTR VALUES ('0535','Lib p alt o STAT ped USO') "
+            ' This runs first in the method and inserts only when the code is not yet present. An
+            ' error here skips every later statement of this method, including the codes and counts below.
+            strSQL = " IF NOT EXISTS(SELECT * FROM TBSTSTR WHERE Transacao='0535') INSERT INTO TBSTSTR VALUES ('0535','Lib p alt o STAT ped USO') "
             objRepositorio.sbExecutar(strSQL)
 
             ' Inserts only if TBSTSTR is a user table and the code is not yet present. The
@@ -592,12 +592,11 @@ Friend NotInheritable Class clsUpdate_06044202
             strSQL &= "  END"
             objRepositorio.sbExecutar(strSQL)
 
-            ' The whole batch runs only when none of these 13 codes exists for any company. If one
-            ' company already has even one of them, no company receives any. The NOT EXISTS on
-            ' each insert then guards per company.
+            ' The whole batch runs when some company lacks at least one of these 13 codes. The
+            ' NOT EXISTS on each insert then guards per company.
             strSQL = "DECLARE @EMPRESA AS SMALLINT"
             strSQL &= "  "
-            strSQL &= "  IF (SELECT COUNT(*) FROM TBNOP WHERE CODIGO IN ('1128', '1360', '1934', '2128', '2934', '3128', '5360', '5667', '5934', '6360', '6667', '6934', '7667')) = 0"
+            strSQL &= "  IF EXISTS (SELECT * FROM TBPAR P WHERE (SELECT COUNT(*) FROM TBNOP N WHERE N.EMPRESA = P.EMPRESA AND N.CODIGO IN ('1128', '1360', '1934', '2128', '2934', '3128', '5360', '5667', '5934', '6360', '6667', '6934', '7667')) < 13)"
             strSQL &= "  BEGIN"
             strSQL &= "     DECLARE CUR_EMPRESA CURSOR FOR SELECT EMPRESA FROM TBPAR"
             strSQL &= "     OPEN CUR_EMPRESA"
@@ -783,8 +782,11 @@ Friend NotInheritable Class clsUpdate_06044202
             ' The asynchronous file run uses its own repository, opened with "1" appended to the
             ' version, instead of objRepositorio.
             Dim Repositorio As repPririLio = New repPririLio(strVersao & "1")
-            sbExecutarArquivos(Repositorio)
-            Repositorio.Dispose()
+            Try
+                sbExecutarArquivos(Repositorio)
+            Finally
+                Repositorio.Dispose()
+            End Try
             Repositorio = Nothing
         Catch ex As Exception
             sbGravaLog("Erro ao executar processo assincrono.", ex)
