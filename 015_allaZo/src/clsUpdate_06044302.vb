@@ -325,13 +325,14 @@ Friend NotInheritable Class clsUpdate_06044302
             ' This uses a repository of its own, built from strVersao with "1" appended, rather
             ' than objRepositorio.
             Dim objRepPririLio As New repPririLio(strVersao & "1")
-
-            'Executar processo de atualização dos arquivos de verificação de versão.-----------
-            sbExecutarArquivos(objRepPririLio)
-            '------------------------------------------------------------------------------------
-
-            objRepPririLio.Dispose()
-            objRepPririLio = Nothing
+            Try
+                'Executar processo de atualização dos arquivos de verificação de versão.-----------
+                sbExecutarArquivos(objRepPririLio)
+                '------------------------------------------------------------------------------------
+            Finally
+                objRepPririLio.Dispose()
+                objRepPririLio = Nothing
+            End Try
         Catch excErro As Exception
             sbGravaLog("Erro ao executar processo assincrono.", excErro)
         End Try
