@@ -701,7 +701,7 @@ Friend NotInheritable Class clsUpdate_06044303
             strComando += "   Declare @AuxComando varchar(100)"
             ' NCM is part of the primary key, so the key constraint has to be dropped before the
             ' column can be altered.
-            strComando += "   select @AuxComando = ('ALTER TABLE satbfis_Material_Situacao DROP CONSTRAINT ' + Name) from sysobjects where id in (select constid from sysconstraints where id = object_id('satbfis_Material_Situacao'))"
+            strComando += "   select @AuxComando = ('ALTER TABLE satbfis_Material_Situacao DROP CONSTRAINT ' + Name) from sysobjects where id in (select constid from sysconstraints where id = object_id('satbfis_Material_Situacao')) and xtype = 'PK'"
             strComando += "   EXECUTE sp_sqlexec @AuxComando"
             ' Isatbfis_Material_Situacao1 is on NCM, so it is dropped before the ALTER COLUMN and
             ' rebuilt right after it.
@@ -892,7 +892,7 @@ Friend NotInheritable Class clsUpdate_06044303
             strComando = "INSERT INTO TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) VALUES(1,'CALNOTEC','SUPRI','Suprimento','Não',' ','Não','Não', 'PENDENTE', 'PENDENTE')"
             objRepositorio.sbExecutar(strComando)
 
-            strComando = "INSERT INTO TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) VALUES(1,'CALNOTEC','Devolucao','Sangria','Não',' ','Não','Não', 'PENDENTE', 'PENDENTE')"
+            strComando = "INSERT INTO TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) VALUES(1,'CALNOTEC','Devolucao','Devolucao','Não',' ','Não','Não', 'PENDENTE', 'PENDENTE')"
             objRepositorio.sbExecutar(strComando)
 
             strComando = "INSERT INTO TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) VALUES(1,'DOCUMENTO','DEVENT','Abrir tela de devolução entrada de documento','Não',' ','Não','Não', 'PENDENTE', 'PENDENTE')"
@@ -1041,17 +1041,19 @@ Friend NotInheritable Class clsUpdate_06044303
     ''' instance and not the one used by the other phases.
     ''' </summary>
     Protected Overrides Sub sbExecutarAssincrono()
+        Dim objRepositorio As repPririLio = Nothing
         Try
             'cria repositório Mestre
-            Dim objRepositorio As New repPririLio(strVersao & "1")
+            objRepositorio = New repPririLio(strVersao & "1")
             sbExecutarArquivos(objRepositorio)
-            ' Dispose runs only when sbExecutarArquivos returns without throwing.
-            objRepositorio.Dispose()
+        Catch ex As Exception
+            sbGravaLog("Erro ao executar processo assincrono.", ex)
+        Finally
+            ' Dispose runs whether or not sbExecutarArquivos throws.
+            If objRepositorio IsNot Nothing Then objRepositorio.Dispose()
 
 
             objRepositorio = Nothing
-        Catch ex As Exception
-            sbGravaLog("Erro ao executar processo assincrono.", ex)
         End Try
     End Sub
 
