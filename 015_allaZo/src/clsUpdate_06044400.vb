@@ -666,9 +666,9 @@ Friend NotInheritable Class clsUpdate_06044400
 
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "If exists(Select * from syscolumns where id = object_id('TBAPM') and name = 'MODULO' and length < 100)" & vbCrLf
+            strSQL = "If exists(Select * from syscolumns where id = object_id('TBAPM') and name = 'MODULO' and length < 200)" & vbCrLf
             strSQL += " begin" & vbCrLf
-            strSQL += " alter table TBAPM alter column MODULO varchar(100)" & vbCrLf
+            strSQL += " alter table TBAPM alter column MODULO varchar(200)" & vbCrLf
             strSQL += " End" & vbCrLf
 
             objRepositorio.sbExecutar(strSQL)
@@ -1333,8 +1333,8 @@ Friend NotInheritable Class clsUpdate_06044400
             ' one; if it is missing, this CREATE VIEW fails. They match on the same rate,
             ' NatOper and SitTrib used as group keys, so each output row receives only its own
             ' group's total.
-            strSQL += " (select sum(i2.ValDifAliquota) from VwFiscalItem i2 where i2.Empresa = D.EMPRESA and i2.Seq = D.SEQ and i2.PERCICMS = I.PERCICMS and i2.NatOper = I.NatOper and i2.SitTrib = I.SITTRIB) as ValDifAliquota," & vbCrLf
-            strSQL += " (select sum(i2.isentivoFiscal) from VwFiscalItem i2 where i2.Empresa = D.EMPRESA and i2.Seq = D.SEQ and i2.PERCICMS = I.PERCICMS and i2.NatOper = I.NatOper and i2.SitTrib = I.SITTRIB) as isentivoFiscal," & vbCrLf
+            strSQL += " (select sum(i2.ValDifAliquota) from VwFiscalItem i2 where i2.Empresa = D.EMPRESA and i2.Seq = D.SEQ and i2.PERCICMS = I.PERCICMS and i2.NatOper = (case when I.NatOper <> 0 then I.NatOper else D.NATOPER end) and i2.SitTrib = I.SITTRIB) as ValDifAliquota," & vbCrLf
+            strSQL += " (select sum(i2.isentivoFiscal) from VwFiscalItem i2 where i2.Empresa = D.EMPRESA and i2.Seq = D.SEQ and i2.PERCICMS = I.PERCICMS and i2.NatOper = (case when I.NatOper <> 0 then I.NatOper else D.NATOPER end) and i2.SitTrib = I.SITTRIB) as isentivoFiscal," & vbCrLf
             strSQL += " TipoFrete = case when D.RESFRETE = 0 then 'CIF' else  'FOB' end," & vbCrLf
             strSQL += " HoraNf = D.hratDoc," & vbCrLf
             ' TBDOCNE is a left join, so a note without a TBDOCNE row reads 'NAO' here and ''
@@ -1433,13 +1433,13 @@ Friend NotInheritable Class clsUpdate_06044400
             strSQL += "isnull(max(D.valtotnota), 0) as MaiorCompra," & vbCrLf
             strSQL += "isnull(min(D.valtotnota), 0) as MenorCompra," & vbCrLf
             strSQL += "isnull(avg(D.valtotnota), 0) as CompraMedia," & vbCrLf
-            ' Each difference runs from the due date to the payment date: a payment 3 days
-            ' late gives 3, and one 2 days early gives −2. Each of the three columns returns
+            ' Each difference runs from the payment date to the due date: a payment 3 days
+            ' late gives −3, and one 2 days early gives 2. Each of the three columns returns
             ' its aggregate only when it is negative, and 0 otherwise. With no paid title, all
             ' three are 0.
-            strSQL += "MaiorAtraso = case when isnull(min(datediff(DAY, convert(date, TP.DTVENCTO, 127), convert(date, TP.DTPGTO, 127))) ,0) < 0 then isnull(min(datediff(DAY, convert(date, TP.DTVENCTO, 127), convert(date, TP.DTPGTO, 127))) ,0) else 0 end," & vbCrLf
-            strSQL += "MenorAtraso = case when isnull(max(datediff(DAY, convert(date, TP.DTVENCTO, 127), convert(date, TP.DTPGTO, 127))) ,0) < 0 then isnull(max(datediff(DAY, convert(date, TP.DTVENCTO, 127), convert(date, TP.DTPGTO, 127))) ,0) else 0 end," & vbCrLf
-            strSQL += "AtrasoMedio = case when isnull(avg(datediff(DAY, convert(date, TP.DTVENCTO, 127), convert(date, TP.DTPGTO, 127))) ,0) < 0 then isnull(avg(datediff(DAY, convert(date, TP.DTVENCTO, 127), convert(date, TP.DTPGTO, 127))) ,0) else 0 end," & vbCrLf
+            strSQL += "MaiorAtraso = case when isnull(min(datediff(DAY, convert(date, TP.DTPGTO, 127), convert(date, TP.DTVENCTO, 127))) ,0) < 0 then isnull(min(datediff(DAY, convert(date, TP.DTPGTO, 127), convert(date, TP.DTVENCTO, 127))) ,0) else 0 end," & vbCrLf
+            strSQL += "MenorAtraso = case when isnull(max(datediff(DAY, convert(date, TP.DTPGTO, 127), convert(date, TP.DTVENCTO, 127))) ,0) < 0 then isnull(max(datediff(DAY, convert(date, TP.DTPGTO, 127), convert(date, TP.DTVENCTO, 127))) ,0) else 0 end," & vbCrLf
+            strSQL += "AtrasoMedio = case when isnull(avg(datediff(DAY, convert(date, TP.DTPGTO, 127), convert(date, TP.DTVENCTO, 127))) ,0) < 0 then isnull(avg(datediff(DAY, convert(date, TP.DTPGTO, 127), convert(date, TP.DTVENCTO, 127))) ,0) else 0 end," & vbCrLf
             strSQL += "C.LIMCRED as LimiteDeCredito," & vbCrLf
             ' Example: a LIMCRED of 5000 with 3000 open and 1000 of that paid in part gives
             ' 3000. A client with a limit but no open title gets NULL here, because only
