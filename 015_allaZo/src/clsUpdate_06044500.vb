@@ -433,13 +433,13 @@ Friend NotInheritable Class clsUpdate_06044500
             'TABELA Alterada de lugar na documentação
             strSQL = "if exists (select * from TBCLI where DTINCCLI is null)" & vbCrLf
             strSQL += " begin" & vbCrLf
-            ' Every row of TBCLI is rewritten, not only the null ones; the outer check only
+            ' Only rows of TBCLI whose dtinccli is null are rewritten; the outer check only
             ' decides whether the update runs at all. Each client gets the smallest dtatdoc among
             ' its TBDOC rows in the same empresa with tipofc = 1 and codfc equal to its
             ' codcliente. ISNULL falls back to the client's own dtatcli only when MIN finds no
             ' row. MIN compares the stored strings, so of '20140102' and '20150310' it picks
             ' '20140102'.
-            strSQL += " update tbcli set dtinccli = (select isnull(min(y.dtatdoc), x.dtatcli) from tbdoc y where y.empresa = x.empresa and y.tipofc = 1 and y.codfc = x.codcliente) from tbcli x " & vbCrLf
+            strSQL += " update tbcli set dtinccli = (select isnull(min(y.dtatdoc), x.dtatcli) from tbdoc y where y.empresa = x.empresa and y.tipofc = 1 and y.codfc = x.codcliente) from tbcli x where x.dtinccli is null " & vbCrLf
             strSQL += " End" & vbCrLf
 
             objRepositorio.sbExecutar(strSQL)
@@ -519,7 +519,7 @@ Friend NotInheritable Class clsUpdate_06044500
             'TABELA Alterada de lugar na documentação
             strSQL = " if not exists (select * from syscolumns where id = object_id('TBICMUF') and name = 'INSCESTAD')"
             strSQL += " begin"
-            strSQL += " alter table TBICMUF add INSCESTAD varchar null"
+            strSQL += " alter table TBICMUF add INSCESTAD varchar(20) null"
             strSQL += " End"
 
             objRepositorio.sbExecutar(strSQL)
@@ -853,69 +853,69 @@ Friend NotInheritable Class clsUpdate_06044500
             objRepositorio.sbExecutar(strSQL)
 
 
-            ' Unlike the guarded inserts above, these TBAPM inserts run with no existence check.
-            ' If any of them raises an error, for example a key violation on a rerun, control
+            ' Like the guarded inserts above, each TBAPM insert first checks PROJETO and CODAPM.
+            ' If any of them raises an error, control
             ' jumps to the Catch. None of the later statements in this method then run, including
             ' the card-acquirer and PJOLEFOR seeds, and only that first error is logged.
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'ABRIR', 'Abrir o NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'ABRIR' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'ABRIR', 'Abrir o NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'ALTVALITEM', 'NFCE - Altera Valor Unitario do Item', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'ALTVALITEM' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'ALTVALITEM', 'NFCE - Altera Valor Unitario do Item', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'CANCIT', 'Cancelar Item NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'CANCIT' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'CANCIT', 'Cancelar Item NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'CANCNF', 'Cancelar NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'CANCNF' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'CANCNF', 'Cancelar NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'CONFIG', 'Configuracao NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'CONFIG' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'CONFIG', 'Configuracao NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'CONTINGENCIA', 'Modo de contingencia da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'CONTINGENCIA' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'CONTINGENCIA', 'Modo de contingencia da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'DEVOLUCAO', 'Devolução da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'DEVOLUCAO' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'DEVOLUCAO', 'Devolução da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'FECHAR', 'Fechar o NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'FECHAR' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'FECHAR', 'Fechar o NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'SANG', 'Sangria da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'SANG' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'SANG', 'Sangria da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'STKNEG', 'Liberar Estoque Negativo da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'STKNEG' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'STKNEG', 'Liberar Estoque Negativo da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'SUPRI', 'Suprimento da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'SUPRI' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'SUPRI', 'Suprimento da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'TURNO', 'Trocar turno da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'TURNO' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'TURNO', 'Trocar turno da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
             'Funcionalidades pendentes de programação
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'DESCMAX', 'Desconto máximo na NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PENDENTE')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'DESCMAX' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'DESCMAX', 'Desconto máximo na NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PENDENTE')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'DESCIT', 'Desconto no item da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PENDENTE')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'DESCIT' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'DESCIT', 'Desconto no item da NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PENDENTE')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'RELMOV', 'Relatório Movimentação NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PENDENTE')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'RELMOV' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'RELMOV', 'Relatório Movimentação NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PENDENTE')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'GAVETA', 'Abrir a gaveta NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PENDENTE')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'GAVETA' and PROJETO = 'CALNOTEC') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALNOTEC', 'GAVETA', 'Abrir a gaveta NFCE', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PENDENTE')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'SA_PDV_PDV', 'LIB', 'Liberar PDV em uso NFCE', 'Não', '', 'Não', 'Não', 'PROCESSADO', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'LIB' and PROJETO = 'SA_PDV_PDV') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'SA_PDV_PDV', 'LIB', 'Liberar PDV em uso NFCE', 'Não', '', 'Não', 'Não', 'PROCESSADO', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'SA_PDV_PDV', 'SALVAR', 'Salvar PDV NFCE', 'Não', '', 'Não', 'Não', 'PROCESSADO', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'SALVAR' and PROJETO = 'SA_PDV_PDV') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'SA_PDV_PDV', 'SALVAR', 'Salvar PDV NFCE', 'Não', '', 'Não', 'Não', 'PROCESSADO', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'SA_PDV_PDV', 'ABRIR', 'Abrir Cadastro PDV NFCE', 'Não', '', 'Não', 'Não', 'PROCESSADO', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'ABRIR' and PROJETO = 'SA_PDV_PDV') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'SA_PDV_PDV', 'ABRIR', 'Abrir Cadastro PDV NFCE', 'Não', '', 'Não', 'Não', 'PROCESSADO', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
-            strSQL = "Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALCULO', 'ENTRIB', 'Abrir tela de tributação ou situação', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
+            strSQL = "If Not exists(select * from TBAPM where CODAPM = 'ENTRIB' and PROJETO = 'CALCULO') Insert Into TBAPM(EMPRESA, PROJETO, CODAPM, MODULO, BLOQUEIO, CLASSE, CARTAO, SEQOBRIG, StatusCalces, StatusVertis) Values('1', 'CALCULO', 'ENTRIB', 'Abrir tela de tributação ou situação', 'Não', '', 'Não', 'Não', 'PENDENTE', 'PROCESSADO')"
             objRepositorio.sbExecutar(strSQL)
 
             ' The four acquirer rows are inserted together, and only when EMPRESA 1 has no
@@ -1001,9 +1001,11 @@ Friend NotInheritable Class clsUpdate_06044500
             ' "06044500", this would give "060445001".
             Dim objRepositorioADA As New repPririLio(strVersao & "1")
 
-            sbExecutarArquivos(objRepositorioADA)
-
-            objRepositorioADA.Dispose()
+            Try
+                sbExecutarArquivos(objRepositorioADA)
+            Finally
+                objRepositorioADA.Dispose()
+            End Try
             objRepositorioADA = Nothing
 
         Catch ex As Exception

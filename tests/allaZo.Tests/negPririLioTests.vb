@@ -69,6 +69,22 @@ Public Class negPririLioTests
     End Sub
 
     <Fact>
+    Public Sub Script_executado_de_novo_preenche_so_a_data_de_inclusao_vazia()
+        sbNovoBanco()
+        Assert.Equal("06044500", New allaZo.negPririLio().fnExecutaUpdate(False, True))
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("INSERT INTO TBCLI (EMPRESA, CODCLIENTE, DTATCLI, DTINCCLI) VALUES (1, 1, '20200101', '20190505')")
+        objDados.sbExecutaComando("INSERT INTO TBCLI (EMPRESA, CODCLIENTE, DTATCLI) VALUES (1, 2, '20210101')")
+        objDados.sbFazCommit()
+        objDados.sbFechaBanco()
+
+        Assert.Equal("06044500", New allaZo.negPririLio().fnExecutaUpdate(True, True))
+
+        Dim dtsClientes As DataSet = New Dados().fnExecutaComando("SELECT DTINCCLI FROM TBCLI ORDER BY CODCLIENTE")
+        Assert.Equal({"20190505", "20210101"}, dtsClientes.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)
+    End Sub
+
+    <Fact>
     Public Sub Script_que_falha_para_a_atualizacao_com_seu_erro()
         sbNovoBanco("ALTER TABLE TBADA ADD CONSTRAINT CK_TESTE_VERSAO CHECK (VERSAO <> '06044301')")
         Dim objAtualiza As New allaZo.negPririLio
