@@ -252,7 +252,7 @@ Public Class clsMenu
             End If
             ' Duplo is true only for the text "true" in any letter case, ignoring surrounding
             ' spaces.
-            blnDuplo = IIf(p_xmlEntrada.Elements("Menu").Elements("Duplo").Value.Trim.ToUpper = "TRUE", True, False)
+            blnDuplo = IIf(If(p_xmlEntrada.Elements("Menu").Elements("Duplo").Value, "").Trim.ToUpper = "TRUE", True, False)
             ' Submenus are loaded before the image so that the fallback below can tell a
             ' branch, which gets Estrutura, from a leaf, which gets Vazio. Each child gets Me
             ' as its parent, so parent links exist as soon as loading ends.
