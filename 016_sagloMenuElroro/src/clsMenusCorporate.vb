@@ -114,8 +114,8 @@ Public Class basMenuCorporate
                 Me.objItens.Add(New basItemMenuCorporate(New XDocument(p_xmlEntrada.Elements("BarraMenu").Elements("Itens").Elements("Item")(intcont))))
             Next
 
-            ' If ArquivoOrigem is absent, this leaves Nothing rather than an empty string.
-            Me.strArquivoOrigem = p_xmlEntrada.Elements("BarraMenu").Elements("Itens").<ArquivoOrigem>.Value
+            ' If ArquivoOrigem is absent, this leaves an empty string.
+            Me.strArquivoOrigem = If(p_xmlEntrada.Elements("BarraMenu").Elements("Itens").<ArquivoOrigem>.Value, "")
         Catch ex As Exception
             Throw ex
         End Try
@@ -270,8 +270,8 @@ Public Class basItemMenuCorporate
 
     ''' <summary>
     ''' Only direct Item children are read here, and deeper levels are read by each sub-item's
-    ''' constructor. A missing Descricao, Classe or Link leaves Nothing, which a later fnToXml
-    ''' cannot trim.
+    ''' constructor. A missing Descricao, Classe or Link leaves an empty string, which a later
+    ''' fnToXml can trim.
     ''' </summary>
     Private Sub sbMontaPorXml(ByVal p_xmlEntrada As XDocument)
         Try
@@ -281,9 +281,9 @@ Public Class basItemMenuCorporate
                 Me.objSubMenus.Add(New basItemMenuCorporate(New XDocument(p_xmlEntrada.Elements("Item").Elements("Item")(intcont))))
             Next intcont
 
-            Me.strLink = p_xmlEntrada.Elements("Item").Elements("Atributos").<Link>.Value
-            Me.strClasse = p_xmlEntrada.Elements("Item").Elements("Atributos").<Classe>.Value
-            Me.strDescricao = p_xmlEntrada.Elements("Item").Elements("Atributos").<Descricao>.Value
+            Me.strLink = If(p_xmlEntrada.Elements("Item").Elements("Atributos").<Link>.Value, "")
+            Me.strClasse = If(p_xmlEntrada.Elements("Item").Elements("Atributos").<Classe>.Value, "")
+            Me.strDescricao = If(p_xmlEntrada.Elements("Item").Elements("Atributos").<Descricao>.Value, "")
 
         Catch ex As Exception
             Throw ex
