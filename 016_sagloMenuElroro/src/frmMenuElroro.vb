@@ -440,9 +440,9 @@ Friend Class frmMenuElroro
                 ' and sets blnAlterado even when nothing was edited.
                 sbLimparSelecao()
 
-                ' Classes are marked only when the last entry has classes. In that case the
-                ' classes of the other selected menus are marked as well.
-                If objMenusSelecionados.Last.Classes.Count > 0 Then
+                ' Classes are marked when any selected menu has classes. In that case the
+                ' classes of all selected menus are marked.
+                If objMenusSelecionados.Exists(Function(menuSelecionado) menuSelecionado.Classes.Count > 0) Then
                     sbMarcaClasses()
                 End If
             Else
@@ -566,7 +566,7 @@ Friend Class frmMenuElroro
             If p_chkEstado = CheckState.Checked Then
                 objUsuariosPorClasse = New List(Of basUsuario)
                 objUsuariosSelecionados = New List(Of basUsuario)
-                objUsuariosPorClasse = objUsuarios.FindAll(Function(usuario) (usuario.Clasusr.Trim.ToUpper.IndexOf(lstClasses.Items(p_intIndex).Codcls) <> -1))
+                objUsuariosPorClasse = objUsuarios.FindAll(Function(usuario) (usuario.Clasusr.Trim.ToUpper.IndexOf(lstClasses.Items(p_intIndex).Codcls.Trim.ToUpper) <> -1))
                 objUsuariosSelecionados.AddRange(objUsuariosPorClasse)
             Else
                 Me.objUsuariosSelecionados = New List(Of basUsuario)
@@ -576,7 +576,7 @@ Friend Class frmMenuElroro
                 For intChecked As Integer = 0 To (lstClasses.CheckedIndices.Count - 1)
                     If lstClasses.CheckedIndices(intChecked) <> p_intIndex Then
                         ' Filtra os usuários por classe
-                        objUsuariosPorClasse = objUsuarios.FindAll(Function(usuario) (usuario.Clasusr.Trim.ToUpper.IndexOf(lstClasses.Items(lstClasses.CheckedIndices(intChecked)).Codcls) <> -1))
+                        objUsuariosPorClasse = objUsuarios.FindAll(Function(usuario) (usuario.Clasusr.Trim.ToUpper.IndexOf(lstClasses.Items(lstClasses.CheckedIndices(intChecked)).Codcls.Trim.ToUpper) <> -1))
                         objUsuariosSelecionados.AddRange(objUsuariosPorClasse)
                     End If
                 Next
