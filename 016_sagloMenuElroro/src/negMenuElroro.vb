@@ -253,11 +253,11 @@ Public Class negMenuElroro
 
     Private Function fnMesclarMenus(p_objMenu1 As clsMenu, p_objMenu2 As clsMenu) As clsMenu
         Try
-            ' The structure comes from the file menu, which is changed in place. Only the Classes
+            ' The structure comes from a copy of the file menu. Only the Classes
             ' of matching IDs are taken from the stored menu, and only when that entry has at
             ' least one class.
-            Dim returnClsMenu As clsMenu = p_objMenu1
-            Dim list As List(Of clsMenu) = p_objMenu1.fnListaFlat
+            Dim returnClsMenu As clsMenu = New clsMenu(XDocument.Parse(p_objMenu1.fnToXml().ToString))
+            Dim list As List(Of clsMenu) = returnClsMenu.fnListaFlat
             For iCount As Integer = 0 To list.Count - 1
                 Dim entrada As clsMenu = p_objMenu2.fnBuscaMenu(list(iCount).ID)
                 If entrada IsNot Nothing Then
