@@ -55,7 +55,7 @@ Public MustInherit Class absMenuElroro
             Dim xmlRetorno As New XDocument(<MenuElroro></MenuElroro>)
             xmlRetorno.Elements("MenuElroro").First.Add(<Empresa><%= intEmpresa %></Empresa>)
             xmlRetorno.Elements("MenuElroro").First.Add(<Menu></Menu>)
-            xmlRetorno.Elements("MenuElroro").First.Add(objMenu.fnToXml.Elements)
+            xmlRetorno.Elements("MenuElroro").First.Element("Menu").Add(objMenu.fnToXml.Elements)
             xmlRetorno.Elements("MenuElroro").First.Add(<Datacriacao><%= strDatacriacao %></Datacriacao>)
             xmlRetorno.Elements("MenuElroro").First.Add(<Horacriacao><%= strHoracriacao %></Horacriacao>)
             xmlRetorno.Elements("MenuElroro").First.Add(<Dataalteracao><%= strDataalteracao %></Dataalteracao>)
