@@ -388,8 +388,8 @@ Class repDocumentoLotes_SqlServer
         ' convert to the column type.
         Comando += " DTFAB = '" & Replace(p_DocumentoLotes.Dtfab, "'", "''") & "',"
         Comando += " DTVAL = '" & Replace(p_DocumentoLotes.Dtval, "'", "''") & "',"
-        Comando += " QTDITEM = " & p_DocumentoLotes.Qtditem & ","
-        Comando += " PRECOMAX = " & p_DocumentoLotes.Precomax & ","
+        Comando += " QTDITEM = " & Convert.ToString(p_DocumentoLotes.Qtditem, System.Globalization.CultureInfo.InvariantCulture) & ","
+        Comando += " PRECOMAX = " & Convert.ToString(p_DocumentoLotes.Precomax, System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando += " TIPOPROD = " & p_DocumentoLotes.Tipoprod & ","
         Comando += " INDSUB = " & p_DocumentoLotes.Indsub & ","
         Comando += " STATUS = " & p_DocumentoLotes.Status & ","
@@ -459,8 +459,8 @@ Class repDocumentoLotes_SqlServer
         ' As in the update, the dates are sent as text literals for SQL Server to convert.
         Comando += "'" & Replace(p_DocumentoLotes.Dtfab, "'", "''") & "',"
         Comando += "'" & Replace(p_DocumentoLotes.Dtval, "'", "''") & "',"
-        Comando += p_DocumentoLotes.Qtditem & ","
-        Comando += p_DocumentoLotes.Precomax & ","
+        Comando += Convert.ToString(p_DocumentoLotes.Qtditem, System.Globalization.CultureInfo.InvariantCulture) & ","
+        Comando += Convert.ToString(p_DocumentoLotes.Precomax, System.Globalization.CultureInfo.InvariantCulture) & ","
         Comando += p_DocumentoLotes.Tipoprod & ","
         Comando += p_DocumentoLotes.Indsub & ","
         Comando += p_DocumentoLotes.Status & ","

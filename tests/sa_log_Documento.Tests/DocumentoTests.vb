@@ -50,6 +50,11 @@ Public Class DocumentoTests
         Assert.Single(lstLotes)
         Assert.Equal(5.0, lstLotes(0).Qtditem)
         Assert.Equal("L1", lstLotes(0).Lote.Trim)
+
+        ' Uma quantidade fracionada (com vírgula na cultura pt-BR) vai ao comando como número.
+        objLote.Qtditem = 2.5
+        objNegocio.sbPersistir(objLote)
+        Assert.Equal(2.5, objNegocio.fnConsulta01(1, 2, 77).Single.Qtditem)
     End Sub
 
     <Fact>
