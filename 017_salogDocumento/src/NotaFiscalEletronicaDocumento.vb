@@ -39,9 +39,9 @@ Public Class NotaFiscalEletronicaDocumento
             ' An empty result is not an error: it answers "23" and leaves DADOS empty.
             If objRetorno1.Count > 0 Then
                 For i As Integer = 0 To objRetorno1.Count - 1
-                    ' Each record's child elements go directly under RETORNO, after MENSAGEM, not
-                    ' inside DADOS as in the seven-argument overload.
-                    objRetorno2.Elements("RETORNO").First.Add(objRetorno1(i).fnToXml.Elements)
+                    ' Each record's child elements are nested inside DADOS, as in the seven-argument
+                    ' overload.
+                    objRetorno2.Elements("RETORNO").Elements("DADOS").First.Add(objRetorno1(i).fnToXml.Elements)
                 Next i
                 ' On a list of elements, Value reads and writes only the first match, so these
                 ' lines set the single SITUACAO and MENSAGEM nodes.
