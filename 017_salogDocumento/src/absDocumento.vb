@@ -324,6 +324,7 @@ Public MustInherit Class absDocumento
             xml.Elements("Documento").First.Add(New XElement("Mensagemvertis", strMensagemvertis))
             xml.Elements("Documento").First.Add(New XElement("Codigovertis", intCodigovertis))
             xml.Elements("Documento").First.Add(New XElement("Valoricmstotal", dblValoricmstotal))
+            xml.Elements("Documento").First.Add(New XElement("Cpfcnpjfc", strCpfcnpjfc))
             ' This is the last element written by the base class. Any field added to the class
             ' needs a matching line here and in sbMontaPorXml to take part in the round trip.
             xml.Elements("Documento").First.Add(New XElement("SeqOriginal", intSeqOriginal))
@@ -442,6 +443,7 @@ Public MustInherit Class absDocumento
             strMensagemvertis = p_xmlEntrada.<Documento>.<Mensagemvertis>.Value
             intCodigovertis = fnToDbl(p_xmlEntrada.<Documento>.<Codigovertis>.Value)
             dblValoricmstotal = fnToDbl(p_xmlEntrada.<Documento>.<Valoricmstotal>.Value)
+            strCpfcnpjfc = p_xmlEntrada.<Documento>.<Cpfcnpjfc>.Value
             ' Mirrors the last element of fnToXml. Keep the two lists in step when adding or
             ' renaming a field.
             intSeqOriginal = fnToDbl(p_xmlEntrada.<Documento>.<SeqOriginal>.Value)
