@@ -99,7 +99,7 @@ Public MustInherit Class absXmlNFE
                                          </XmlNFE>)
 
             ' When the payload is Nothing the element stays empty but is still written. Reading it
-            ' back finds Count > 0 and gives a document with no root, not Nothing.
+            ' back finds no child element and gives Nothing.
             If Not xmlXmlnfe Is Nothing Then
                 xmlDocumento.<XmlNFE>.<Xmlnfe>.First().Add(xmlXmlnfe.Elements)
             End If
@@ -125,7 +125,7 @@ Public MustInherit Class absXmlNFE
             intSeq = fnToDbl(p_xmlEntrada.<XmlNFE>.<Seq>.Value)
             strNumnf = p_xmlEntrada.<XmlNFE>.<Numnf>.Value
             strSerienf = p_xmlEntrada.<XmlNFE>.<Serienf>.Value
-            If p_xmlEntrada.<XmlNFE>.<Xmlnfe>.Count > 0 Then
+            If p_xmlEntrada.<XmlNFE>.<Xmlnfe>.Elements.Count > 0 Then
                 ' XDocument allows one root, so Xmlnfe may hold at most one child element. fnToXml
                 ' writes only the payload's root, which meets this.
                 xmlXmlnfe = New XDocument(p_xmlEntrada.<XmlNFE>.<Xmlnfe>.Elements)
@@ -139,7 +139,7 @@ Public MustInherit Class absXmlNFE
             strDatainclusao = p_xmlEntrada.<XmlNFE>.<Datainclusao>.Value
             strHorainclusao = p_xmlEntrada.<XmlNFE>.<Horainclusao>.Value
             strUsuario = p_xmlEntrada.<XmlNFE>.<Usuario>.Value
-            If p_xmlEntrada.<XmlNFE>.<Conciliacao>.Count > 0 Then
+            If p_xmlEntrada.<XmlNFE>.<Conciliacao>.Elements.Count > 0 Then
                 ' Same one-child rule as Xmlnfe.
                 xmlConciliacao = New XDocument(p_xmlEntrada.<XmlNFE>.<Conciliacao>.Elements)
             Else
