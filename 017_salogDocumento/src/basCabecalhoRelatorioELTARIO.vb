@@ -169,7 +169,7 @@ Friend Class basCabecalhoRelatorioELTARIO
 
     Property Formatacao() As Boolean
         Get
-            Return blnFormatacao
+            Return Not String.IsNullOrEmpty(blnFormatacao) AndAlso CBool(blnFormatacao)
         End Get
 
         Set(ByVal oValue As Boolean)
