@@ -232,10 +232,10 @@ Public Class basCupomBoleto
             Throw ex
         End Try
     End Sub
-    Public Function Clone() As basCupomCartao
+    Public Function Clone() As basCupomBoleto
         Try
-            Dim vloClupomCartao As basCupomCartao = New basCupomCartao(Me.fnToXml)
-            Return vloClupomCartao
+            Dim vloCupomBoleto As basCupomBoleto = New basCupomBoleto(Me.fnToXml)
+            Return vloCupomBoleto
         Catch ex As Exception
             Throw ex
         End Try
