@@ -14,8 +14,8 @@ Friend Class basDadosRelatorioELTARIO
     Private strtxtSifrao As String
     Private strtxtCPFCNPJ As String
     ''' <summary>
-    ''' This is set only through txtTransacao. sbMontaPorXml and fnToXml leave it out, so an item
-    ''' built from XML or cloned has no transaction code.
+    ''' This is set through txtTransacao and carried by sbMontaPorXml and fnToXml, so an item
+    ''' built from XML or cloned keeps its transaction code.
     ''' </summary>
     Private strTransacao As String
 #End Region
@@ -70,6 +70,7 @@ Friend Class basDadosRelatorioELTARIO
             strtxtDescricaoCliente = p_xmlEntrada.Elements("Dado").Elements("txtDescricaoCliente").Value
             strtxtSifrao = p_xmlEntrada.Elements("Dado").Elements("txtSifrao").Value
             strtxtCPFCNPJ = p_xmlEntrada.Elements("Dado").Elements("txtCPFCNPJ").Value
+            strTransacao = p_xmlEntrada.Elements("Dado").Elements("txtTransacao").Value
 
         Catch ex As Exception
             Throw ex
@@ -91,6 +92,7 @@ Friend Class basDadosRelatorioELTARIO
             fnToXml.Elements("Dado").First.Add(New XElement("txtDescricaoCliente", strtxtDescricaoCliente))
             fnToXml.Elements("Dado").First.Add(New XElement("txtSifrao", strtxtSifrao))
             fnToXml.Elements("Dado").First.Add(New XElement("txtCPFCNPJ", strtxtCPFCNPJ))
+            fnToXml.Elements("Dado").First.Add(New XElement("txtTransacao", strTransacao))
         Catch ex As Exception
             Throw ex
         End Try
