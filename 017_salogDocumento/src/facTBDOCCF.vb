@@ -9,9 +9,10 @@ Friend Class facTBDOCCF
 #Region "Atributos"
 
 	''' <summary>
-	''' Shared by all overloads: each call assigns a new Dados, reads the configured values it
-	''' needs and sets the field back to Nothing.
+	''' Shared by all overloads on the same thread: each call assigns a new Dados, reads the
+	''' configured values it needs and sets the field back to Nothing.
 	''' </summary>
+	<System.ThreadStatic()>
 	Private Shared objDados As Dados
 
 #End Region
