@@ -25,6 +25,7 @@ Friend Class facXmlNFE
 
 		' Each repository is built with its own no-argument constructor.
 		Dim objRetorno As IXmlNFE
+		Dim objDados As Dados
 
 		Try
 
@@ -69,6 +70,7 @@ Friend Class facXmlNFE
 		) As IXmlNFE
 
 		Dim objRetorno As IXmlNFE
+		Dim objDados As Dados
 
 		Try
 
@@ -103,6 +105,7 @@ Friend Class facXmlNFE
 		) As IXmlNFE
 
 		Dim objRetorno As IXmlNFE
+		Dim objDados As Dados
 
 		Try
 			objRetorno = Nothing
