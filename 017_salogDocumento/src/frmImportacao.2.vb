@@ -432,7 +432,7 @@ Partial Public Class frmImportacao
             ' rewritten through Globais.fnFormataValor with 2 as its second argument.
             DirectCast(sender, TextBox).Text = Globais.fnFormataValor(CDbl(DirectCast(sender, TextBox).Text), 2)
         Catch ex As Exception
-            Throw
+            MostraMsg.sbMsgErro(ex, Config.Usuario)
         End Try
     End Sub
 
