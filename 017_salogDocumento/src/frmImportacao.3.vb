@@ -99,7 +99,7 @@ Partial Public Class frmImportacao
                 If txtCFOP.Text.StartsWith("1") OrElse txtCFOP.Text.StartsWith("2") OrElse txtCFOP.Text.StartsWith("3") Then
 
                     ' Verificar se o tipo de movimento tem obrigações
-                    If objTipoMovimento.CFOP.FindAll(Function(Item) Item.Cfop = objDocumento.Natoper).Count > 0 Then
+                    If objTipoMovimento IsNot Nothing AndAlso objTipoMovimento.CFOP.FindAll(Function(Item) Item.Cfop = objDocumento.Natoper).Count > 0 Then
 
                         objDocumento.Nomenop = strCFOP
 
@@ -113,7 +113,7 @@ Partial Public Class frmImportacao
                     Else
 
                         ' Verificar se não tem obrigações no tipo de movimento
-                        If objTipoMovimento.CFOP.Count = 0 Then
+                        If objTipoMovimento IsNot Nothing AndAlso objTipoMovimento.CFOP.Count = 0 Then
 
                             objDocumento.Nomenop = strCFOP
 
@@ -205,9 +205,9 @@ Partial Public Class frmImportacao
                 objItem.Qtdund = p_objProduto.Equivalencias.First.Qtdund                                                    ' Quantidade da unidade
                 objItem.Undmat = p_objProduto.Equivalencias.First.Unditem                                                   ' Unidade
                 objItem.Dscmat = p_objProduto.Dscitem.Trim                                                                  ' Descrição do item
-                ' The number is the next position in the grid list. With 3 items already listed,
-                ' the new item is numbered 4.
-                objItem.Item = objItens.Count + 1                                                                           ' Número sequencial do item
+                ' The number is one above the highest item number in the list. With items 1, 2 and 3
+                ' already listed, the new item is numbered 4.
+                objItem.Item = If(objDocumento.Itens.Count > 0, objDocumento.Itens.Max(Function(Item) Item.Item), 0) + 1 ' Número sequencial do item
                 objItem.Codmat2 = p_objProduto.Coditem.Trim                                                                 ' Código do item
                 objItem.Codmat = p_objProduto.Equivalencias.First.Codequiv                                                  ' Código do equivalente
                 objItem.Natoper = p_objProduto.Natoper
@@ -264,7 +264,7 @@ Partial Public Class frmImportacao
                 If txtItemCFOP.Text.StartsWith("1") OrElse txtItemCFOP.Text.StartsWith("2") OrElse txtItemCFOP.Text.StartsWith("3") Then
 
                     ' Verificar se o tipo de movimento tem obrigações
-                    If objTipoMovimento.CFOP.FindAll(Function(Item) Item.Cfop = objItem.Natoper).Count > 0 Then
+                    If objTipoMovimento IsNot Nothing AndAlso (objTipoMovimento.CFOP.FindAll(Function(Item) Item.Cfop = objItem.Natoper).Count > 0 OrElse objTipoMovimento.CFOP.Count = 0) Then
 
                         Exit Sub
 
@@ -373,9 +373,8 @@ Partial Public Class frmImportacao
     Private Sub sbValidarValorDesconto()
         Try
 
-            ' Val reads only the leading number in the text and treats only "." as a decimal
-            ' separator. For example, "150,75" compares as 150.
-            If Val(txtDesconto.Text) > Val(txtTotalNota.Text) Then
+            ' fnToDbl reads the decimal comma, so "150,75" compares as 150.75.
+            If fnToDbl(txtDesconto.Text) > fnToDbl(txtTotalNota.Text) Then
                 MostraMsg.sbMsgOk("O valor máximo de desconto não pode ser maior que nota.", negDocumento.NomeDaAplicacao, ImagemMsg.Alerta)
                 ' An excessive discount is reset to 0, not capped at the note total. The footer
                 ' totals are not recalculated on this path.
