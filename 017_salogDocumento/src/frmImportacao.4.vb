@@ -79,9 +79,11 @@ Partial Public Class frmImportacao
             ' The count comes from objDocumento.Itens, not objItens, which fed the sums above.
             objDocumento.Totitens = objDocumento.Itens.Count
 
-            ' Only products, freight, other expenses and insurance are added, then the discount is
-            ' taken off. For example, 1000 + 50 + 20 + 10 - 30 = 1050.
+            ' Products, freight, other expenses, insurance, IPI and substituted ICMS are added, then
+            ' the discount is taken off. For example, 1000 + 50 + 20 + 10 + 0 + 0 - 30 = 1050.
             objDocumento.Valtotnota = fnToDbl(objDocumento.Valtotprod) +
+                fnToDbl(objDocumento.Valipi) +
+                fnToDbl(objDocumento.Valicmssub) +
                 fnToDbl(objDocumento.Valfrete) +
                 fnToDbl(objDocumento.Valdespacess) +
                 fnToDbl(objDocumento.Valseguro) -
