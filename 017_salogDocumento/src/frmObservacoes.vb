@@ -91,9 +91,9 @@ Public Class frmObservacoes
 
         Try
 
-            ' Both boxes are joined with one space, so two empty boxes give " ". Next time the
+            ' Both boxes are joined with one space and trimmed, so two empty boxes give "". Next time the
             ' whole text opens in the first box.
-            strObservacoes = txtObs1.Text & " " & txtObs2.Text
+            strObservacoes = (txtObs1.Text & " " & txtObs2.Text).Trim()
 
             sbSair()
 
