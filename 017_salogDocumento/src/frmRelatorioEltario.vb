@@ -96,7 +96,7 @@ Public Class frmRelatorioEltario
 
                     ' With several companies, the header shows the raw comma list. The store
                     ' identifier is taken from the first row only.
-                    objRelatorioEltario.Cabecalho = New basCabecalhoRelatorioELTARIO With {.txtEmpresa = IIf(strEmpresas.Contains(","), strEmpresas, strEmpresas + " - " + objNegEmpresa.fnConsulta(Configuracao.Config.Empresa).Razsocial),
+                    objRelatorioEltario.Cabecalho = New basCabecalhoRelatorioELTARIO With {.txtEmpresa = If(strEmpresas.Contains(","), strEmpresas, strEmpresas + " - " + objNegEmpresa.fnConsulta(CInt(strEmpresas)).Razsocial),
                                                                                          .txtGrupos = "",
                                                                                          .txtPeriodo = sa_glo_FuncoesGlobais.Globais.fnConverterData(strDataInicial) + " à " + sa_glo_FuncoesGlobais.Globais.fnConverterData(strDataFinal),
                                                                                          .txtLoja = sa_glo_FuncoesGlobais.Globais.fnFormataCPFouCNPJ(objListaSELLOUT_R.First.CodigoLoja),
@@ -104,8 +104,8 @@ Public Class frmRelatorioEltario
                                                                                          .txtHora = sa_glo_FuncoesGlobais.Globais.fnFormatarHora(DateTime.Now),
                                                                                          .Formatacao = chFormatacao.Checked}
 
-                    ' IIf evaluates both branches whatever the checkbox says, so the division and
-                    ' the raw value are always computed. With formatting on, Quantidade "1500"
+                    ' If evaluates only the branch the checkbox selects, so the division runs
+                    ' only with formatting on. With formatting on, Quantidade "1500"
                     ' becomes 1.5 (divided by 1000) and ValLiqTotal "12345" becomes 123.45
                     ' (divided by 100).
                     objRelatorioEltario.Dados = (From Item In objListaSELLOUT_R
@@ -113,8 +113,8 @@ Public Class frmRelatorioEltario
                                            .txtCodBarra = Item.NumCodBarra,
                                            .txtDataTransacao = sa_glo_FuncoesGlobais.Globais.fnConverterData(Item.DataTransacao),
                                            .txtDescricaoCliente = Item.DescCliente,
-                                           .txtQuantidade = IIf(chFormatacao.Checked, sa_glo_FuncoesGlobais.Globais.fnFormataValorMonetario(Item.Quantidade / 1000, False, False), Item.Quantidade),
-                                           .txtValorLiquidoTotal = IIf(chFormatacao.Checked, sa_glo_FuncoesGlobais.Globais.fnFormataValorMonetario(Item.ValLiqTotal / 100, False, False), Item.ValLiqTotal),
+                                           .txtQuantidade = If(chFormatacao.Checked, sa_glo_FuncoesGlobais.Globais.fnFormataValorMonetario(Item.Quantidade / 1000, False, False), Item.Quantidade),
+                                           .txtValorLiquidoTotal = If(chFormatacao.Checked, sa_glo_FuncoesGlobais.Globais.fnFormataValorMonetario(Item.ValLiqTotal / 100, False, False), Item.ValLiqTotal),
                                            .txtCPFCNPJ = sa_glo_FuncoesGlobais.Globais.fnFormataCPFouCNPJ(Item.IdentificadorCliente),
                                            .txtSifrao = IIf(Item.ValLiqTotal <> "", "R$", ""),
                                            .txtTransacao = Item.TipoTransacao,
