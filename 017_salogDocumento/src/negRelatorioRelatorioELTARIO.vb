@@ -64,7 +64,7 @@ Public Class negRelatorioRelatorioELTARIO
                           ByVal p_strCaminho As String,
                           ByVal p_chrSeparador As Char)
 
-        Dim arq As System.IO.StreamWriter
+        Dim arq As System.IO.StreamWriter = Nothing
         Dim strLinha As String
         Try
             ' False overwrites any existing file. Encoding.Unicode writes UTF-16 little-endian
@@ -95,9 +95,10 @@ Public Class negRelatorioRelatorioELTARIO
                 arq.WriteLine(strLinha)
             Next
 
-            arq.Close()
         Catch ex As Exception
             Throw ex
+        Finally
+            If arq IsNot Nothing Then arq.Close()
         End Try
     End Sub
 
