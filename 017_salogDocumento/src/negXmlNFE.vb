@@ -42,9 +42,10 @@ Public Class negXmlNFE
                 strLockConfig = Configuracao.Config.fnAtivarLock()
             End If
             ' The repository is built after the lock step. If building fails, any lock already
-            ' taken stays recorded in strLockConfig.
+            ' taken by this instance is released before the exception propagates.
             objRepositorio = facXmlNFE.fnConstruir()
         Catch ex As Exception
+            sbFechaConexao()
             Throw ex
 
         End Try
@@ -65,6 +66,7 @@ Public Class negXmlNFE
             End If
             objRepositorio = facXmlNFE.fnConstruir(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenhaBanco, p_intIdConexao)
         Catch ex As Exception
+            sbFechaConexao()
             Throw ex
 
         End Try
@@ -85,6 +87,7 @@ Public Class negXmlNFE
             End If
             objRepositorio = facXmlNFE.fnConstruir(p_strServidor, p_strBanco, p_intIdConexao)
         Catch ex As Exception
+            sbFechaConexao()
             Throw ex
 
         End Try
@@ -100,6 +103,7 @@ Public Class negXmlNFE
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            sbFechaConexao()
         Catch ex As Exception
             'nao faz nada
         End Try
