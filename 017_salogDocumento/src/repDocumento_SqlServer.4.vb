@@ -184,7 +184,7 @@ Partial Friend Class repDocumento_SqlServer
         If p_objFiltrosNota.Nota <> "" AndAlso p_objFiltrosNota.Nota <> "0" Then
             Comando &= " And T1.NUMNF = '" & p_objFiltrosNota.Nota.Trim.Replace("'", "''") & "'" & vbCrLf
         End If
-        If p_objFiltrosNota.Cliente <> "" AndAlso p_objFiltrosNota.Cliente <> "0" Then
+        If Trim(p_objFiltrosNota.Cliente) <> "" AndAlso Trim(p_objFiltrosNota.Cliente) <> "0" Then
             Comando &= " And T1.CODFC = " & fnValorNumerico(p_objFiltrosNota.Cliente)
         End If
         If p_objFiltrosNota.NomeCliente <> "" Then
@@ -254,7 +254,7 @@ Partial Friend Class repDocumento_SqlServer
         If p_objFiltrosNota.Nota.Trim <> "" AndAlso p_objFiltrosNota.Nota.Trim <> "0" Then
             Comando &= " And T1.NUMNF = '" & p_objFiltrosNota.Nota.Trim.Replace("'", "''") & "'"
         End If
-        If p_objFiltrosNota.Cliente <> "" AndAlso p_objFiltrosNota.Cliente <> "0" Then
+        If p_objFiltrosNota.Cliente.Trim <> "" AndAlso p_objFiltrosNota.Cliente.Trim <> "0" Then
             Comando &= " And T1.CODFC = " & fnValorNumerico(p_objFiltrosNota.Cliente.Trim)
         End If
         If p_objFiltrosNota.NomeCliente.Trim <> "" Then
