@@ -26,8 +26,8 @@ Friend Class repSELLOUT_SqlServer : Implements ISELLOUT
         Comando += " t7.CGC, "
         Comando += " t4.CGCCPF, "
         Comando += " t2.CODMAT, "
-        Comando += " t2.QTDUND * t2.QTDMAT as 'Quantidade',"
-        Comando += " t2.Valtotal as 'ValLiquidoTotal',"
+        Comando += " sum(t2.QTDUND * t2.QTDMAT) as 'Quantidade',"
+        Comando += " sum(t2.Valtotal) as 'ValLiquidoTotal',"
         Comando += " t1.NumNf,"
         Comando += " t1.DtEsDoc,"
 
