@@ -192,6 +192,10 @@ Partial Class frmOrdemServico
 
                     objEquivalencia = objNegEquivalencia.fnConsultaCodEquiv(Empresa, i.CodProduto).FirstOrDefault
 
+                    If objEquivalencia Is Nothing Then
+                        Continue For
+                    End If
+
                     objProduto = objNegProduto.fnConsulta01(Empresa, objEquivalencia.Coditem).FirstOrDefault
 
                     ' An item whose product isn't found is skipped here, while sbPreencherValor
@@ -296,12 +300,12 @@ Partial Class frmOrdemServico
     Private Sub sbChamaTelaIpem()
         Try
 
-            Dim frm As New frmIpem(objOrdemServico)
-            frm.ShowDialog()
-            ' ShowDialog blocks until frmIpem closes, so the order read back here holds whatever
-            ' that screen left in it. It then replaces the form's own reference.
-            objOrdemServico = frm.objOrdemServico
-            frm.Dispose()
+            Using frm As New frmIpem(objOrdemServico)
+                frm.ShowDialog()
+                ' ShowDialog blocks until frmIpem closes, so the order read back here holds whatever
+                ' that screen left in it. It then replaces the form's own reference.
+                objOrdemServico = frm.objOrdemServico
+            End Using
 
         Catch ex As Exception
             Throw
