@@ -68,7 +68,7 @@ Public MustInherit Class absordemServico
             strUsuario = ""
             strDtabertura = ""
             strHrabertura = ""
-            strRetorno = ""
+            strOsRef = ""
             ' The integer 0 is converted to the string "0" here, so a new instance writes
             ' <empresa>0</empresa> and not an empty element.
             strEmpresa = 0
