@@ -139,7 +139,7 @@ Friend Class basDadosOsSaida
             strsolucao2 = p_xmlEntrada.<Dado>.<solucao2>.Value
             strsolucao3 = p_xmlEntrada.<Dado>.<solucao3>.Value
             strsolucao4 = p_xmlEntrada.<Dado>.<solucao4>.Value
-            strCodVendedor = p_xmlEntrada.<Dado>.<CodVendedeor>.Value
+            strCodVendedor = p_xmlEntrada.<Dado>.<CodVendedor>.Value
             strCodAtendente = p_xmlEntrada.<Dado>.<CodAtendente>.Value
         Catch ex As System.Exception
             Throw ex
