@@ -5,7 +5,7 @@ Imports BancoDados
 ''' shared fnConstruir overloads are used, and every overload ends in the six-argument one.
 ''' </summary>
 Friend Class facCentroCusto
-    Private Shared objDados As Dados
+    <System.ThreadStatic()> Private Shared objDados As Dados
     Private Sub New()
     End Sub
 
@@ -92,7 +92,7 @@ Friend Class facCentroCusto
                                 ByVal p_strUsuario As String, _
                                 ByVal p_strSenha As String) As ICentroCusto
         Try
-            ' objDados is shared by every call of this class and is set back to Nothing once the
+            ' objDados is kept per thread for the calls of this class and is set back to Nothing once the
             ' repository is built.
             objDados = New Dados
 
