@@ -187,7 +187,7 @@ Partial Friend Class frmCondPag
                                   mtbDtPag.GotFocus, mtbDtPag2.GotFocus, mtbDtPag3.GotFocus, mtbDtPag4.GotFocus, _
                                   mtbDtPag5.GotFocus, mtbDtPag6.GotFocus, mtbDtPag7.GotFocus, mtbDtPag8.GotFocus, _
                                   mtbDtPag9.GotFocus, mtbDtPag10.GotFocus
-        Dim i As Integer
+        Dim i As Integer = objmtbDtPag.IndexOf(CType(sender, MaskedTextBox))
 
         Try
 
@@ -206,13 +206,13 @@ Partial Friend Class frmCondPag
                                    mtbDtPag3.LostFocus, mtbDtPag4.LostFocus, mtbDtPag5.LostFocus, _
                                    mtbDtPag6.LostFocus, mtbDtPag7.LostFocus, mtbDtPag8.LostFocus, _
                                    mtbDtPag9.LostFocus, mtbDtPag10.LostFocus
-        Dim i As String
+        Dim i As Integer = objmtbDtPag.IndexOf(CType(sender, MaskedTextBox))
         Try
 
             Dim strDataCliente As String = objmtbDtPag(i).Text.Trim
             Dim strDataAtual As String = Me.strDataAtual
 
-            If objmtbDtPag(i).Text.Trim = "" And objmtbDtPag(i).Text.Trim = " / / " Then
+            If objmtbDtPag(i).Text.Trim <> "" And objmtbDtPag(i).Text.Trim <> " / / " Then
                 If IsDate(strDataCliente) Then
 
                     If DateDiff("d", strDataAtual, strDataCliente) > 0 Then
@@ -240,7 +240,7 @@ Partial Friend Class frmCondPag
                                     Handles mtbQtdDias.GotFocus, mtbQtdDias2.GotFocus, mtbQtdDias3.GotFocus, _
                                     mtbQtdDias4.GotFocus, mtbQtdDias5.GotFocus, mtbQtdDias6.GotFocus, _
                                     mtbQtdDias7.GotFocus, mtbQtdDias8.GotFocus, mtbQtdDias9.GotFocus, mtbQtdDias10.GotFocus
-        Dim i As Integer
+        Dim i As Integer = objmtbQtdDias.IndexOf(CType(sender, MaskedTextBox))
         Try
             objmtbQtdDias(i).SelectionStart = 0
             objmtbQtdDias(i).SelectionLength = Len(objmtbQtdDias(i).Text)
@@ -314,7 +314,7 @@ Partial Friend Class frmCondPag
                                   Handles txtValor.GotFocus, txtValor2.GotFocus, txtValor3.GotFocus, txtValor4.GotFocus, _
                                   txtValor5.GotFocus, txtValor6.GotFocus, txtValor7.GotFocus, txtValor8.GotFocus, _
                                   txtValor9.GotFocus, txtValor10.GotFocus
-        Dim i As Integer
+        Dim i As Integer = objtxtValor.IndexOf(CType(sender, TextBox))
         Try
             objtxtValor(i).SelectionStart = 0
             objtxtValor(i).SelectionLength = Len(objtxtValor(i).Text)
@@ -330,7 +330,7 @@ Partial Friend Class frmCondPag
                                    Handles txtValor.LostFocus, txtValor2.LostFocus, txtValor3.LostFocus, _
                                    txtValor4.LostFocus, txtValor5.LostFocus, txtValor6.LostFocus, txtValor7.LostFocus, _
                                    txtValor8.LostFocus, txtValor9.LostFocus, txtValor10.LostFocus
-        Dim i As Integer
+        Dim i As Integer = objtxtValor.IndexOf(CType(sender, TextBox))
         Try
 
 
@@ -899,7 +899,7 @@ Partial Friend Class frmCondPag
 
                     ' A date shown as 99/99/9999 is treated as having no due date. The date and
                     ' weekday are cleared, and the message appears only for the first row.
-                    If CDbl(objmtbQtdDias(i).Text.Trim) <> 0 And objmtbDtPag(i).Text <> "99/99/9999" Then
+                    If (objmtbQtdDias(i).Text.Trim = "" OrElse CDbl(objmtbQtdDias(i).Text.Trim) <> 0) And objmtbDtPag(i).Text <> "99/99/9999" Then
 
                         strData = Globais.fnFormatarData(objCRE.Dataparc)
 
