@@ -151,11 +151,11 @@ Public Class frmConsultarOrdemServico
         Try
             Select Case e.KeyCode
                 Case Keys.Right
-                    ' The Right arrow opens the product lookup. Any error raised there is ignored.
+                    ' The Right arrow opens the product lookup. Any error raised there is shown to the user.
                     sbConsultaProdutos()
             End Select
         Catch ex As Exception
-
+            sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
 
@@ -446,7 +446,9 @@ Public Class frmConsultarOrdemServico
     Private Sub sbCapturarTela()
         Try
             objCapturado = objNegCentroCusto.fnChamaCaptura()
-            txtCCusto.Text = objCapturado.Ccusto.ToString
+            If objCapturado IsNot Nothing Then
+                txtCCusto.Text = objCapturado.Ccusto.ToString
+            End If
         Catch ex As Exception
             Throw ex
         End Try
