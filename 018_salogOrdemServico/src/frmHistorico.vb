@@ -75,16 +75,17 @@ Public Class frmHistorico
             'ordena a lista
             objListaHistorico = objListaHistorico.OrderByDescending(Function(H) H.Dtinc).ThenByDescending(Function(H) H.Hrinc).ToList
 
-            ' Rows are added in the sorted list order, so a grid row index is also the index into
-            ' objListaHistorico. Reordering the grid or the list alone would open the wrong entry.
+            ' Rows are added in the sorted list order, and each row keeps its own entry in Tag, so
+            ' sorting the grid still opens the matching entry.
             For intConRegistros = 0 To objListaHistorico.Count - 1
                 ' Values must follow the column order set in sbMontaGrid: date, time, user,
                 ' status, description.
-                grdHistorico.Rows.Add(fnFormatarData(objListaHistorico(intConRegistros).Dtinc),
+                Dim intLinha As Integer = grdHistorico.Rows.Add(fnFormatarData(objListaHistorico(intConRegistros).Dtinc),
                                       fnFormatarHora(objListaHistorico(intConRegistros).Hrinc),
                                       objListaHistorico(intConRegistros).Usuario,
                                       objListaHistorico(intConRegistros).Status,
                                       objListaHistorico(intConRegistros).Descricao)
+                grdHistorico.Rows(intLinha).Tag = objListaHistorico(intConRegistros)
             Next
         Catch ex As Exception
             Throw
@@ -112,8 +113,8 @@ Public Class frmHistorico
 
     Public Sub sbChamaTelaInfoHistorico(p_index As Integer)
         Try
-            ' p_index is a grid row index and depends on the grid and list sharing one order.
-            Dim objFrmInfoHis As New frmInfoHistorico(objListaHistorico(p_index))
+            ' p_index is a grid row index; the row's Tag holds its history entry.
+            Dim objFrmInfoHis As New frmInfoHistorico(CType(grdHistorico.Rows(p_index).Tag, basordemServicoHistorico))
             objFrmInfoHis.ShowDialog()
             objFrmInfoHis.Dispose()
         Catch ex As Exception
