@@ -61,8 +61,8 @@ Friend Class frmInformacao
 
     Private Sub sbCarregarTela()
         Try
-            ' Closing saves the box text, so an empty Material is written back as this
-            ' placeholder, even in read-only mode.
+            ' Closing saves the box text; this placeholder, shown for an empty Material, is not
+            ' written back.
             If objOrdemServico.Material <> "" Then txtProblema.Text = objOrdemServico.Material Else txtProblema.Text = "(Sem Infomações Extras)"
 
             ' Only an exact, case-sensitive "CADASTRAR" allows editing; any other mode, or
@@ -96,7 +96,7 @@ Friend Class frmInformacao
 
     Private Sub sbSalvar()
         Try
-            ordemServico.Material = txtProblema.Text
+            If Not (ordemServico.Material = "" AndAlso txtProblema.Text = "(Sem Infomações Extras)") Then ordemServico.Material = txtProblema.Text
         Catch ex As Exception
             Throw
         End Try
