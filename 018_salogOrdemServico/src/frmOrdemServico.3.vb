@@ -94,13 +94,13 @@ Partial Class frmOrdemServico
             ' Escape goes through sbSair, which may ask for confirmation before closing.
             If e.KeyCode = Keys.Escape And e.Modifiers = Keys.None Then sbSair()
 
-            If e.KeyCode = Keys.A And e.Control = True And btnAlterar.Enabled = True Then sbAlterarOS()
+            If e.KeyCode = Keys.A And e.Control = True And btnAlterar.Enabled = True Then btnAlterar_Click(btnAlterar, EventArgs.Empty)
 
             If e.KeyCode = Keys.I And e.Control = True And btnIncluir.Enabled = True Then fnIncluirOS()
 
             If e.KeyCode = Keys.M And e.Control = True And btnInformacao.Enabled = True Then sbChamaTelaInformacao(strModo)
 
-            If e.KeyCode = Keys.H And e.Control = True And btnHistorico.Enabled = True Then sbChamaTelaHistorico()
+            If e.KeyCode = Keys.H And e.Control = True And btnHistorico.Enabled = True Then btnHistorico_Click(btnHistorico, EventArgs.Empty)
 
             If e.KeyCode = Keys.E And e.Control = True And btnImpressao.Enabled = True Then sbImprimirEntrada()
 
