@@ -43,8 +43,14 @@ Partial Class frmOrdemServico
 
                     ' Phone slots 1 to 4 are read in order. Type "0" fills the first phone set and
                     ' type "5" fills the second. A later slot of the same type overwrites an
-                    ' earlier one, and other types are ignored. A set that no slot matches keeps
-                    ' whatever text it held before.
+                    ' earlier one, and other types are ignored. Both sets are cleared first, so a
+                    ' set that no slot matches stays empty.
+                    txtDDD1.Text = ""
+                    txtTelefone1.Text = ""
+                    txtRamal1.Text = ""
+                    txtDDD2.Text = ""
+                    txtTelefone2.Text = ""
+                    txtRamal2.Text = ""
                     If objCliente.Tipo1 = "0" Then
                         txtDDD1.Text = (objCliente.Ddd1)
                         txtTelefone1.Text = (objCliente.Telefone1)
@@ -346,10 +352,9 @@ Partial Class frmOrdemServico
         Try
             Sbvalidacampos = True
 
-            ' The retorno check uses index 1, not the "SIM" text. While index 1 is selected, only
-            ' the return OS number is checked, because the remaining checks sit in the same ElseIf
-            ' chain.
-            If cmbRetorno.SelectedIndex = 1 Then
+            ' The retorno check uses index 1, not the "SIM" text. Once the return OS number is
+            ' filled, the remaining checks in the ElseIf chain still run.
+            If cmbRetorno.SelectedIndex = 1 And txtRetorno.Text = "" Then
                 If txtRetorno.Text = "" Then
                     txtRetorno.Focus()
                     Call sbMsgOk("Favor preencher O.S de Retorno.", "Ordem de Serviço", ImagemMsg.Alerta, ImagemMsg.Nenhuma)
@@ -394,9 +399,13 @@ Partial Class frmOrdemServico
             Else
                 p_objItem.Situacaolacre = cmbLacre.SelectedItem.ToString
             End If
-            ' The serial situation is read here, before sbValidaCampos forces the combo to "SEM
-            ' SERIE" in workshop mode. Only the seal situation is forced at this point.
-            p_objItem.Situacaoserie = cmbSerie.SelectedItem.ToString
+            ' In workshop mode the serial situation is forced here as well, matching the value
+            ' sbValidaCampos sets on the combo.
+            If Config.GLO_ConfiguracaoOS.OficinaSelecionada = "SIM" Then
+                p_objItem.Situacaoserie = "SEM SERIE"
+            Else
+                p_objItem.Situacaoserie = cmbSerie.SelectedItem.ToString
+            End If
 
 
             sbVerificaData()
@@ -412,8 +421,8 @@ Partial Class frmOrdemServico
             objOrdemServico.Dtabertura = fnConverterData(dtpDataCriacao.Value)
             ' This gives eight digits, year then month then day.
             objOrdemServico.Dtinc = Format(Now, "yyyyMMdd")
-            ' "hh" is the 12-hour hour, so 3:04:05 PM is stored as 030405.
-            objOrdemServico.Hrinc = Format(Now, "hhmmss")
+            ' "HH" is the 24-hour hour, so 3:04:05 PM is stored as 150405.
+            objOrdemServico.Hrinc = Format(Now, "HHmmss")
             objOrdemServico.Empresa = Config.Empresa
             objOrdemServico.Retorno = cmbRetorno.SelectedItem.ToString
             objOrdemServico.Status = cmbStatus.SelectedItem.ToString
