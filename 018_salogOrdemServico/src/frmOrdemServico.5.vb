@@ -34,8 +34,8 @@ Partial Friend Class frmOrdemServico
                 Me.objOrdemServico.Idordemservico = Me.txtCodigo.Text
                 Me.objOrdemServico.Dtabertura = sa_glo_FuncoesGlobais.Globais.fnConverterData(Me.dtpDataCriacao.Value)
                 Me.objOrdemServico.Dtatu = Format(Now, "yyyyMMdd")
-                ' hh is the 12-hour clock, so 14:05:09 is stored as 020509.
-                Me.objOrdemServico.Hratu = Format(Now, "hhmmss")
+                ' HH is the 24-hour clock, so 14:05:09 is stored as 140509.
+                Me.objOrdemServico.Hratu = Format(Now, "HHmmss")
                 Me.objOrdemServico.Retorno = Me.cmbRetorno.SelectedItem.ToString
                 Me.objOrdemServico.Categoria = Me.cmbCategoria.SelectedItem.ToString
                 Me.objOrdemServico.Empresa = Config.Empresa
@@ -85,7 +85,7 @@ Partial Friend Class frmOrdemServico
                             objHistoricoNegocio.sbInserir(objHistoricoBas)
                             MostraMsg.sbMsgOk("O.S. Atualizada com Sucesso.", "Ordem de Serviço", ImagemMsg.Sucesso)
                             Me.sbCarregarTela()
-                        ElseIf Me.cmbStatus.SelectedItem.ToString = "ENTREGUE" Or Me.cmbStatus.SelectedItem.ToString = "ENTREGUE CONCLUIDO" And Me.objNegocio.objOrdemServico.Status.Trim <> "ENTREGUE" And Me.objNegocio.objOrdemServico.Status.Trim <> "ENTREGUE CONCLUIDO" Then
+                        ElseIf (Me.cmbStatus.SelectedItem.ToString = "ENTREGUE" Or Me.cmbStatus.SelectedItem.ToString = "ENTREGUE CONCLUIDO") And Me.objNegocio.objOrdemServico.Status.Trim <> "ENTREGUE" And Me.objNegocio.objOrdemServico.Status.Trim <> "ENTREGUE CONCLUIDO" Then
                             ' Delivery is blocked until fnVerificaPagamento succeeds. The screen
                             ' is reloaded on either outcome.
                             If Me.objNegocio.fnVerificaPagamento(Me.objOrdemServico) Then
