@@ -144,7 +144,7 @@ Partial Friend Class frmOrdemServico
 
                 ' A missing technician is left locked for the delivered and cancelled statuses
                 ' and unlocked for all others.
-                If p_ordemServico.Status = "ENTREGUE" Then
+                If p_ordemServico.Status.Trim = "ENTREGUE" Then
                 ElseIf p_ordemServico.Status.Trim = "CANCELADA" Then
                 ElseIf p_ordemServico.Status.Trim = "ENTREGUE CANCELADO" Then
                 Else
