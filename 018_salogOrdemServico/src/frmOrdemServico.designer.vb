@@ -349,6 +349,7 @@ Partial Class frmOrdemServico
         Me.txtDDD1.Enabled = False
         Me.txtDDD1.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.txtDDD1.Location = New System.Drawing.Point(110, 112)
+        Me.txtDDD1.Mask = "000"
         Me.txtDDD1.Name = "txtDDD1"
         Me.txtDDD1.PromptChar = Global.Microsoft.VisualBasic.ChrW(32)
         Me.txtDDD1.Size = New System.Drawing.Size(33, 21)
