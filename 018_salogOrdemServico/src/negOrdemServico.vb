@@ -81,6 +81,7 @@ Public Class negordemServico
                                            Configuracao.Config.Usuario)
 
             Dim objEmpresa As sa_cad_Empresa.basEmpresa = objNegEmpresa.fnConsulta(Configuracao.Config.Empresa)
+            objNegEmpresa.Dispose()
 
             If objEmpresa Is Nothing Then
                 Throw New Exception("Empresa " & Configuracao.Config.Empresa & " não encontrada.")
@@ -1042,6 +1043,7 @@ Public Class negordemServico
             Dim negProd As New negProduto(Configuracao.Config.Empresa, _
                                Configuracao.Config.Usuario)
             Dim objEmpresa As sa_cad_Empresa.basEmpresa = negEmpresa.fnConsulta(Configuracao.Config.Empresa)
+            negEmpresa.Dispose()
 
             If objEmpresa Is Nothing Then
                 Throw New Exception("Empresa " & Configuracao.Config.Empresa & " não encontrada.")
@@ -2242,7 +2244,7 @@ Public Class negordemServico
 
                     If objHist Is Nothing Then
 
-                        objDoc = objNegDoc.fnConsulta01(Configuracao.Config.Empresa, objOrdemServico.SeqDocServico).First
+                        objDoc = objNegDoc.fnConsulta01(Configuracao.Config.Empresa, objOrdemServico.SeqDocServico).FirstOrDefault
                         'Status    0- Normal
                         '           2- Cancelado
                         '           3- Rejeitado, 
@@ -2275,7 +2277,7 @@ Public Class negordemServico
                     Next
 
                     If objHist Is Nothing Then
-                        objDoc = objNegDoc.fnConsulta01(Configuracao.Config.Empresa, objOrdemServico.SeqDocComercio).First
+                        objDoc = objNegDoc.fnConsulta01(Configuracao.Config.Empresa, objOrdemServico.SeqDocComercio).FirstOrDefault
                         'Status    0- Normal
                         '           2- Cancelado
                         '           3- Rejeitado, 
@@ -2308,7 +2310,7 @@ Public Class negordemServico
             objNeg = New sa_cad_Vendedor.negVendedor(p_intEmpresa, Configuracao.Config.Usuario)
 
             If IsNumeric(p_strCodVendedor) Then
-                objVendedor = objNeg.fnConsulta01(p_intEmpresa, CInt(p_strCodVendedor)).First
+                objVendedor = objNeg.fnConsulta01(p_intEmpresa, CInt(p_strCodVendedor)).FirstOrDefault
                 If objVendedor IsNot Nothing Then
                     'Vendedor encontrado.
                     p_blnOK = True
@@ -2532,7 +2534,7 @@ Public Class negordemServico
     ''' Writes receivable instalments for the document of the current step, with Numped set to the
     ''' service order ID. With more than one instalment, one row is written per instalment: for
     ''' example, 3 × 100 gives rows numbered 1, 2 and 3 with the dialog dates. Otherwise a single
-    ''' row carries the whole total and intNumParc as its number. Errors are shown, not thrown.
+    ''' row carries the whole total and intNumParc as its number. Errors are shown and then rethrown.
     ''' </summary>
     Public Sub sbInseriTbCre()
         Try
@@ -2588,6 +2590,7 @@ Public Class negordemServico
 
         Catch ex As Exception
             sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
+            Throw
         End Try
     End Sub
 
