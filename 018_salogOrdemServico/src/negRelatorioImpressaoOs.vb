@@ -86,7 +86,7 @@ Public Class negRelatorioImpressaoOs
             Dim strLinha As String
             ' False overwrites an existing file. Encoding.Unicode writes UTF-16 little-endian with
             ' a byte order mark, so the reader must expect that encoding.
-            Dim txtEscritor As New System.IO.StreamWriter(p_strCaminho, False, Encoding.Unicode)
+            Using txtEscritor As New System.IO.StreamWriter(p_strCaminho, False, Encoding.Unicode)
 
             ' These header names and their order must match the fields written for each row below,
             ' nine in all, because a reader maps columns by position.
@@ -115,6 +115,7 @@ Public Class negRelatorioImpressaoOs
             ' Close flushes the buffered rows. Without it, the end of the file may never be
             ' written.
             txtEscritor.Close()
+            End Using
 
         Catch excecao As Exception
 
