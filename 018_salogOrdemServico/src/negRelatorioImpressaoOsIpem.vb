@@ -56,7 +56,7 @@ Public Class negRelatorioImpressaoOsIpem
         Try
             ' False overwrites an existing file at p_strCaminho. Encoding.Unicode writes UTF-16
             ' little-endian with a byte-order mark, so whatever reads the file must expect UTF-16.
-            Dim objTxt As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using objTxt As New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
             Dim strLinha As String
 
             ' The header has 33 names, joined by 32 separators, with no separator after the last
@@ -104,75 +104,44 @@ Public Class negRelatorioImpressaoOsIpem
                 ' or a line break splits the row, and later columns stop lining up with the
                 ' header.
                 strLinha = p_objImpressaoOsIpem.Dados(index).clienteNome & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).clienteEndereco & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).balancaIventario & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).balancaFabricante & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).balancaNumeroSerie & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).etiquetasRetiradas & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).balancaNumeroPortaria & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).etiquetasFixadas & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).lacre01Retiradas & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).lacre01Fixadas & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).lacre02Retiradas & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).lacre02Fixadas & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).tecnicoResponsavel & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).RGResponsavel & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).rodape01 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).rodape02 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).rodape03 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).rodape04 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).clienteCPF & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).balancaModelo & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).dataDataDoReparo & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).numeroOS & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).clienteEndereco02 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).localizacaoServicoCliente & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).localizacaoServicoOficina & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).condicaoRecebimento & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).condicaoRecebimento02 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).condicaoRecebimento03 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).condicaoRecebimento04 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).servicoEfetuado & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).servicoEfetuado02 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 strLinha &= p_objImpressaoOsIpem.Dados(index).servicoEfetuado03 & p_chrSeparador
-                objTxt.WriteLine(strLinha)
                 ' The last field takes no trailing separator, matching the header line.
                 strLinha &= p_objImpressaoOsIpem.Dados(index).servicoEfetuado04
                 objTxt.WriteLine(strLinha)
             Next
 
             objTxt.Close()
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
