@@ -86,100 +86,37 @@ Public Class negRelatorioOsSaida
             'Preenche o corpo do arquivo.
             For i As Integer = 0 To p_objOsSaida.Dados.Count - 1
                 strLinha = p_objOsSaida.Dados.Item(i).cliente & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).endereco & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).bairro & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).cidade & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).telefone & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).celular & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).cnpjcpf & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).usuario & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).categoria & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).nserie & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).produto1 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).produto2 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).produto3 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).produto4 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).material2 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).material3 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).material4 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).material5 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).material6 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).defeito1 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).defeito3 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).defeito4 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).defeito5 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).defeito6 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).defeito2 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).dataEntrega & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).clienteAss & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).dataCompleta & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).numeroOrdem & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).solucao1 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).solucao2 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
-
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).solucao3 & p_chrSeparador
-                objStreamWriter.WriteLine(strLinha)
 
                 strLinha = strLinha & p_objOsSaida.Dados.Item(i).solucao4
                 objStreamWriter.WriteLine(strLinha)
@@ -371,10 +308,16 @@ Public Class negRelatorioOsSaida
                 ' The first line is cut at the first space at or after position 104. For
                 ' example, a 150-character text with a space at 110 prints characters 0 to 109
                 ' here.
-                objEstrutura.Textos.Last.sbAdicionaValor(observacao.Substring(0, observacao.IndexOf(" ", 104)))
+                Dim intCorte As Integer = observacao.IndexOf(" ", 104)
+                Dim intInicioResto As Integer = intCorte + 1
+                If intCorte < 0 Then
+                    intCorte = 120
+                    intInicioResto = 120
+                End If
+                objEstrutura.Textos.Last.sbAdicionaValor(observacao.Substring(0, intCorte))
                 ' The rest starts after that space. In the 150-character example it holds the
                 ' remaining 39 characters, which fit on the second line.
-                observacao = observacao.Substring(observacao.IndexOf(" ", 104) + 1)
+                observacao = observacao.Substring(intInicioResto)
 
                 observacao = If(observacao Is Nothing, "", observacao)
 
@@ -389,8 +332,14 @@ Public Class negRelatorioOsSaida
                     objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 10, 218, FontStyle.Bold)
                     ' The second line is cut with the same rule as the first, at the first
                     ' space at or after position 104 of the remainder.
-                    objEstrutura.Textos.Last.sbAdicionaValor(observacao.Substring(0, observacao.IndexOf(" ", 104)))
-                    observacao = observacao.Substring(observacao.IndexOf(" ", 104) + 1)
+                    intCorte = observacao.IndexOf(" ", 104)
+                    intInicioResto = intCorte + 1
+                    If intCorte < 0 Then
+                        intCorte = 120
+                        intInicioResto = 120
+                    End If
+                    objEstrutura.Textos.Last.sbAdicionaValor(observacao.Substring(0, intCorte))
+                    observacao = observacao.Substring(intInicioResto)
 
                     ' Whatever is left goes on the third line, whatever its length. No further
                     ' split is made.

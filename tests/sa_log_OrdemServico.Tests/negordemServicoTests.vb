@@ -320,6 +320,28 @@ Public Class negordemServicoTests
         End Try
     End Sub
 
+    ''' <summary>Impressão de saída: uma declaração de entrega longa, sem espaço depois da posição 104 (termina num e-mail), sai
+    ''' inteira em duas linhas.</summary>
+    <Fact>
+    Public Sub Recibo_de_saida_com_declaracao_longa_sem_espaco_no_fim()
+        Dim strDeclaracao As String = Config.GLO_ConfiguracaoOS.DeclaracaoEntrega
+        Config.GLO_ConfiguracaoOS.DeclaracaoEntrega = "Declaro ter recebido o equipamento em perfeitas condições, conforme o serviço descrito. Contato: suporte.tecnico@assistencia-exemplo.com.br"
+        Try
+            Dim objNegocio As New negordemServico(1, "TESTE")
+            Dim objOrdem As basordemServico = fnNovaOrdem("NAO LIGA")
+            objOrdem.CodAtendente = 7
+            Dim intId As Integer = CInt(objNegocio.fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-89")}))
+            Dim objCompleta As basOrdemServicoCompleta = objNegocio.fnConsultaOS("Codigo da O.S.", CStr(intId)).Single
+
+            Dim strTexto As String = fnImprimeNoPdf(Sub() objNegocio.sbImprimirOsSaida(objCompleta, ""), "SER-89")
+            Assert.NotNull(strTexto)
+            Assert.Contains("Declaro ter recebido o equipamento", strTexto)
+            Assert.Contains("ncia-exemplo.com.br", strTexto)
+        Finally
+            Config.GLO_ConfiguracaoOS.DeclaracaoEntrega = strDeclaracao
+        End Try
+    End Sub
+
     ''' <summary>Histórico: a lista da ordem, e o duplo clique numa linha abre a entrada com a descrição inteira.</summary>
     <Fact>
     Public Sub Historico_abre_a_entrada_escolhida()
