@@ -60,11 +60,10 @@ Public Class negRelatorioOsSaida
     ''' </summary>
     Friend Sub sbGerarTXT(p_objOsSaida As basOsSaida, p_strCaminho As String, p_chrSeparador As Char)
         Try
-            Dim objStreamWriter As StreamWriter
             Dim strLinha As String
             ' The False argument overwrites any existing file at the path instead of
             ' appending. Encoding.Unicode writes UTF-16 little-endian with a byte order mark.
-            objStreamWriter = New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using objStreamWriter As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
 
             'Preenche o cabeçalho do Arquivo.
             strLinha = "cliente" & p_chrSeparador & "endereco" & p_chrSeparador & "bairro" & p_chrSeparador &
@@ -123,6 +122,7 @@ Public Class negRelatorioOsSaida
 
             Next
             objStreamWriter.Close()
+            End Using
         Catch ex As Exception
             Throw ex
         End Try

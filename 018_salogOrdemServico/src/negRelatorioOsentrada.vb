@@ -76,7 +76,7 @@ Public Class negRelatorioOsentrada
 
             ' An existing file at the path is overwritten, not appended. Encoding.Unicode writes
             ' UTF-16 little-endian with a byte order mark, so readers must expect that encoding.
-            Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using sw As System.IO.StreamWriter = New System.IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
             Dim strLinha As String
 
 
@@ -120,93 +120,64 @@ Public Class negRelatorioOsentrada
             For i As Integer = 0 To p_objOsentrada.Dados.Count - 1
 
                 strLinha = p_objOsentrada.Dados(i).cliente & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).endereco & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).bairro & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).cidade & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).telefone & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).celular & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).cnpjcpf & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).usuario & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).categoria & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).nserie & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).produto1 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).produto2 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).produto3 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).produto4 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).material2 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).material3 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).material4 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).material5 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).material6 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).defeito1 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).defeito3 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).defeito4 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).defeito5 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).defeito6 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).defeito2 & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).dataEntrega & p_chrSeparador
-                sw.WriteLine(strLinha)
 
 
                 strLinha &= p_objOsentrada.Dados(i).previsao & p_chrSeparador
-                sw.WriteLine(strLinha)
 
 
                 strLinha &= p_objOsentrada.Dados(i).clienteAss & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).dataCompleta & p_chrSeparador
-                sw.WriteLine(strLinha)
 
                 strLinha &= p_objOsentrada.Dados(i).numeroOrdem
                 sw.WriteLine(strLinha)
@@ -214,6 +185,7 @@ Public Class negRelatorioOsentrada
             Next
 
             sw.Close()
+            End Using
 
         Catch ex As Exception
 
@@ -483,9 +455,10 @@ Public Class negRelatorioOsentrada
                 End If
 
 
-                objRetorno.Last.sbAdicionaValorAColuna("PRODUTO2", p_objOsentrada.Dados(i).produto1)
-                objRetorno.Last.sbAdicionaValorAColuna("PRODUTO3", p_objOsentrada.Dados(i).produto2)
-                objRetorno.Last.sbAdicionaValorAColuna("PRODUTO4", p_objOsentrada.Dados(i).produto3)
+                objRetorno.Last.sbAdicionaValorAColuna("PRODUTO1", p_objOsentrada.Dados(i).produto1)
+                objRetorno.Last.sbAdicionaValorAColuna("PRODUTO2", p_objOsentrada.Dados(i).produto2)
+                objRetorno.Last.sbAdicionaValorAColuna("PRODUTO3", p_objOsentrada.Dados(i).produto3)
+                objRetorno.Last.sbAdicionaValorAColuna("PRODUTO4", p_objOsentrada.Dados(i).produto4)
 
                 objRetorno.Last.sbAdicionaValorAColuna("MATERIAL2", p_objOsentrada.Dados(i).material2)
                 objRetorno.Last.sbAdicionaValorAColuna("MATERIAL3", p_objOsentrada.Dados(i).material3)
@@ -493,11 +466,12 @@ Public Class negRelatorioOsentrada
                 objRetorno.Last.sbAdicionaValorAColuna("MATERIAL5", p_objOsentrada.Dados(i).material5)
                 objRetorno.Last.sbAdicionaValorAColuna("MATERIAL6", p_objOsentrada.Dados(i).material6)
 
-                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO2", p_objOsentrada.Dados(i).defeito1)
-                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO3", p_objOsentrada.Dados(i).defeito2)
-                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO4", p_objOsentrada.Dados(i).defeito3)
-                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO5", p_objOsentrada.Dados(i).defeito4)
-                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO6", p_objOsentrada.Dados(i).defeito5)
+                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO1", p_objOsentrada.Dados(i).defeito1)
+                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO2", p_objOsentrada.Dados(i).defeito2)
+                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO3", p_objOsentrada.Dados(i).defeito3)
+                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO4", p_objOsentrada.Dados(i).defeito4)
+                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO5", p_objOsentrada.Dados(i).defeito5)
+                objRetorno.Last.sbAdicionaValorAColuna("DEFEITO6", p_objOsentrada.Dados(i).defeito6)
                 objRetorno.Last.sbAdicionaValorAColuna("DATAENTREGA", p_objOsentrada.Dados(i).dataEntrega)
                 objRetorno.Last.sbAdicionaValorAColuna("PREVISAO", p_objOsentrada.Dados(i).previsao)
                 ' The workshop layout puts the technician labels at y 287, next to where this
