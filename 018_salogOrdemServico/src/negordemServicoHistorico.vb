@@ -59,7 +59,7 @@ strEmpresa = p_intEmpresa
 			If ex.Message.Length >= 3 Then
 				If ex.Message.Substring(0, 2) = "23" Then
 					Try
-						objRepositorio.sbInserir(p_objEntrada)
+						sbInserir(p_objEntrada)
 					Catch ex2 As Exception
 						Throw ex2
 					End Try
