@@ -15,6 +15,7 @@ Public Class MsgProdutoInexistente
     Dim FonteTitulo As Font
     Dim AlinhamentoTitulo As StringFormat
     Dim xx As Integer, yy As Integer
+    Dim Arrastando As Boolean
 
     Public Sub New(p_Mensagem As String,
                    p_titulo As String)
@@ -372,6 +373,7 @@ Public Class MsgProdutoInexistente
     Private Sub sbMoverMouseDown(X As Single, Y As Single)
         Try
             ' Only a grab in the top 30 pixels, the painted title bar, starts a move.
+            Arrastando = False
             If Y <= 30 Then
                 If WindowState <> FormWindowState.Maximized Then
                     Me.Cursor = Cursors.SizeAll
@@ -379,6 +381,7 @@ Public Class MsgProdutoInexistente
                     ' under the cursor.
                     xx = X
                     yy = Y
+                    Arrastando = True
                 End If
             End If
         Catch ex As Exception
@@ -386,7 +389,7 @@ Public Class MsgProdutoInexistente
     End Sub
     Private Sub sbMoverMouseMove(X As Single, Y As Single)
         Try
-            If Y <= 30 Then
+            If Arrastando AndAlso Y <= 30 Then
                 If WindowState <> FormWindowState.Maximized Then
 
                     ' Moves the form by the cursor's offset from the grab point. For example, with
@@ -401,6 +404,7 @@ Public Class MsgProdutoInexistente
     End Sub
     Private Sub sbMoverMouseUp()
         Try
+            Arrastando = False
             If WindowState <> FormWindowState.Maximized Then
                 Cursor = Cursors.Default
             End If
@@ -483,12 +487,13 @@ Public Class MsgProdutoInexistente
             ' The result is at most 1500 characters: the first 1497 plus "...".
             If Primeira.Length > 1500 Then Primeira = Primeira.Substring(0, 1500 - 3) + "..."
 
-            ' Each piece is wrapped on its own and the results are concatenated. The 50-character
+            ' Each piece is wrapped on its own and the results are joined with vbCrLf. The 50-character
             ' limit therefore restarts in each piece.
-            Quebras = Primeira.Split(vbCrLf)
+            Quebras = Primeira.Split(New String() {vbCrLf}, StringSplitOptions.None)
 
             If Quebras IsNot Nothing Then
                 For i As Integer = 0 To Quebras.Length - 1
+                    If i > 0 Then Resposta += vbCrLf
                     Primeira = Quebras(i)
                     Resposta += fnQuebraDePalavra(Primeira)
                 Next
