@@ -88,9 +88,9 @@ Friend Class basCabecalhoNFCERelatorio
             p_xmlSaida.<Cabecalho>.First.Add(<EmpInscEst><%= strEmpInscEst %></EmpInscEst>)
             p_xmlSaida.<Cabecalho>.First.Add(<EmpEndereco1><%= strEmpEndereco1 %></EmpEndereco1>)
             p_xmlSaida.<Cabecalho>.First.Add(<EmpEndereco2><%= strEmpEndereco2 %></EmpEndereco2>)
-            ' ToString needs a value. A Nothing Operacao, as after reading XML without Opracao,
-            ' makes fnToXml throw, while the other fields just become empty elements.
-            p_xmlSaida.<Cabecalho>.First.Add(<Opracao><%= strOperacao.ToString %></Opracao>)
+            ' A Nothing Operacao, as after reading XML without Opracao, becomes an empty
+            ' element, like the other fields.
+            p_xmlSaida.<Cabecalho>.First.Add(<Opracao><%= strOperacao %></Opracao>)
             p_xmlSaida.<Cabecalho>.First.Add(<DataProtocolo><%= strDataProtocolo %></DataProtocolo>)
             p_xmlSaida.<Cabecalho>.First.Add(<PDV><%= strPDV %></PDV>)
             p_xmlSaida.<Cabecalho>.First.Add(<Usuario><%= strUsuario %></Usuario>)
@@ -111,8 +111,9 @@ Friend Class basCabecalhoNFCERelatorio
     ''' <returns>Cópia deste objeto</returns>
     Public Function Clone() As basCabecalhoNFCERelatorio
         Try
-            ' The copy goes through fnToXml, so Data is not carried over.
+            ' The copy goes through fnToXml, which omits Data, so Data is copied directly.
             Clone = New basCabecalhoNFCERelatorio(fnToXml)
+            Clone.Data = strData
         Catch ex As Exception
             Throw ex
 
@@ -131,9 +132,9 @@ Friend Class basCabecalhoNFCERelatorio
     Public Property Cliente As String
         Get
             ' Only the returned text is cut to 33 characters; the stored value and the XML keep
-            ' the full name. A 40-character name reads back as its first 33 characters. Needs
-            ' strCliente to be non-Nothing, so XML without Cliente makes this getter throw.
-            If strCliente.Length > 33 Then
+            ' the full name. A 40-character name reads back as its first 33 characters. A
+            ' Nothing value, as after XML without Cliente, is returned as is.
+            If strCliente IsNot Nothing AndAlso strCliente.Length > 33 Then
                 Return (strCliente.Substring(0, 33))
             Else
                 Return (strCliente)
@@ -225,7 +226,7 @@ Friend Class basCabecalhoNFCERelatorio
         End Set
     End Property
     ''' <summary>
-    ''' Data is neither written by fnToXml nor read back, so Clone and any XML round trip drop it.
+    ''' Data is neither written by fnToXml nor read back, so any XML round trip drops it; Clone copies it directly.
     ''' After building from XML it is Nothing.
     ''' </summary>
     Public Property Data As String
