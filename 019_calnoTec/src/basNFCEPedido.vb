@@ -3,7 +3,7 @@ Imports Newtonsoft.Json
 ''' <summary>
 ''' Adds the order data to the invoice. Each string setter cuts its input to a fixed maximum
 ''' length. For every property that has one, the setter reads value.Length, so a Nothing value
-''' fails there.
+''' fails there, except in Observacao, which stores Nothing as it is.
 ''' </summary>
 Public Class basNFCEPedido
     Inherits absNFCE
@@ -556,7 +556,7 @@ Public Class basNFCEPedido
         Set(value As String)
             ' Observacao allows the longest text, 500 characters. For example, a 520-character
             ' note loses its last 20.
-            If value.Length > 500 Then
+            If value IsNot Nothing AndAlso value.Length > 500 Then
                 strObservacao = value.Substring(0, 500)
             Else
                 strObservacao = value
