@@ -87,8 +87,8 @@ Public Class clsDadosExtrasImpNFCE
 
             Dim Troco As XElement = New XElement("Troco")
             ' The Double is written in XML number format, with a period as the decimal separator.
-            ' The reader converts it back using the current culture, so both sides must agree on
-            ' that separator.
+            ' The reader converts it back using the invariant culture, which uses the same
+            ' separator.
             Troco.Add(dblTroco)
             p_xmlSaida.Elements("DadosExtrasImpNFCE").First.Add(Troco)
 
@@ -127,9 +127,9 @@ Public Class clsDadosExtrasImpNFCE
             End If
 
             strProtocoloCancelamento = p_xmlEntrada.Elements("DadosExtrasImpNFCE").Elements("ProtocoloCancelamento").Value
-            ' This converts through Visual Basic string-to-Double rules, so text that does not
-            ' parse as a number throws here.
-            dblTroco = p_xmlEntrada.Elements("DadosExtrasImpNFCE").Elements("Troco").Value
+            ' This parses with invariant culture rules, so text that does not parse as a number
+            ' throws here. A missing element reads as 0.
+            dblTroco = Double.Parse(If(p_xmlEntrada.Elements("DadosExtrasImpNFCE").Elements("Troco").Value, "0"), System.Globalization.CultureInfo.InvariantCulture)
             strVendedor = p_xmlEntrada.Elements("DadosExtrasImpNFCE").Elements("Vendedor").Value
             strDataHoraCancelamento = p_xmlEntrada.Elements("DadosExtrasImpNFCE").Elements("DataHoraCancelamento").Value
         Catch ex As Exception
