@@ -44,13 +44,13 @@ Public Class clsFiltrosPedido
             Dim xmlRetorno As XDocument = New XDocument(<FiltrosContaCliente></FiltrosContaCliente>)
 
             ' Integer filters are written as plain numbers and need no trimming. Only the string
-            ' filters can be Nothing, and they must be set before this runs.
+            ' filters can be Nothing, and a Nothing filter is written as empty text.
             xmlRetorno.<FiltrosContaCliente>.First.Add(New XElement("Comanda", intComanda))
-            xmlRetorno.<FiltrosContaCliente>.First.Add(New XElement("NomeCliente", strNomeCliente.Trim()))
+            xmlRetorno.<FiltrosContaCliente>.First.Add(New XElement("NomeCliente", If(strNomeCliente, "").Trim()))
             xmlRetorno.<FiltrosContaCliente>.First.Add(New XElement("NumeroPedido", intNumeroPedido))
             xmlRetorno.<FiltrosContaCliente>.First.Add(New XElement("NumeroNFCE", intNumeroNFCE))
-            xmlRetorno.<FiltrosContaCliente>.First.Add(New XElement("DataInicial", strDataInicial.Trim()))
-            xmlRetorno.<FiltrosContaCliente>.First.Add(New XElement("DataFinal", strDataFinal.Trim()))
+            xmlRetorno.<FiltrosContaCliente>.First.Add(New XElement("DataInicial", If(strDataInicial, "").Trim()))
+            xmlRetorno.<FiltrosContaCliente>.First.Add(New XElement("DataFinal", If(strDataFinal, "").Trim()))
 
             Return xmlRetorno
         Catch ex As Exception
