@@ -47,11 +47,14 @@ Public Class frmAlteraTurno
 
     Private Sub sbAlteraTurno()
         Try
-            If sbMsgSimNao("Deseja mesmo " & IIf(operacao = 0, "iniciar", "finalizar") & " o turno de número " & IIf(operacao = 0, objNegPdv.PdvSelecionado.Turno + 1, objNegPdv.PdvSelecionado.Turno) & "?", "Turno", 0) = MsgBoxResult.Yes Then
+            Dim blnNovoDia As Boolean = operacao = 0 AndAlso fnNovodiaTurno()
+            If sbMsgSimNao("Deseja mesmo " & IIf(operacao = 0, "iniciar", "finalizar") & " o turno de número " & IIf(operacao = 0, IIf(blnNovoDia, 1, objNegPdv.PdvSelecionado.Turno + 1), objNegPdv.PdvSelecionado.Turno) & "?", "Turno", 0) = MsgBoxResult.Yes Then
+                Dim turnoAnterior = objNegPdv.PdvSelecionado.Turno
+                Dim statusAnterior = objNegPdv.PdvSelecionado.StatusTurno
                 If operacao = 0 Then
                     ' On a new day, numbering restarts at shift 1 rather than following the
                     ' previous day's count.
-                    If fnNovodiaTurno() Then
+                    If blnNovoDia Then
                         objNegPdv.PdvSelecionado.Turno = 1
                     Else
                         objNegPdv.PdvSelecionado.Turno = objNegPdv.PdvSelecionado.Turno + 1
@@ -62,8 +65,14 @@ Public Class frmAlteraTurno
                 End If
 
                 ' Turno and StatusTurno are already changed on the shared register object, so a
-                ' failing save leaves them changed in memory.
-                objNegPdv.sbAlterar(objNegPdv.PdvSelecionado, objNegPdv.PdvSelecionado.Operador, objNegPdv.PdvSelecionado.Numeropdv)
+                ' failing save restores their previous values in memory.
+                Try
+                    objNegPdv.sbAlterar(objNegPdv.PdvSelecionado, objNegPdv.PdvSelecionado.Operador, objNegPdv.PdvSelecionado.Numeropdv)
+                Catch ex As Exception
+                    objNegPdv.PdvSelecionado.Turno = turnoAnterior
+                    objNegPdv.PdvSelecionado.StatusTurno = statusAnterior
+                    Throw
+                End Try
                 sbMsgOk("Turno atualizado", "Turno")
                 sbSair()
             Else
