@@ -362,7 +362,7 @@ Public Class frmConfiguracaoNFCE
                 End Select
                 txtTipoMovimentoNFe.Text = Config.IN_TipoMovimentoNFE
                 txtTPMovRecebimentoDiverso.Text = Config.IN_TipoMovimentoRecebimentosDiversos
-                Dim blnExigeCliente500NFCE As Boolean = Config.IN_ExigeCliente500NFCE
+                blnExigeCliente500NFCE = Config.IN_ExigeCliente500NFCE
 
                 ' The stored value is compared with the text "True", which is how the Boolean
                 ' saved by sbSalvar converts to a string.
@@ -416,9 +416,9 @@ Public Class frmConfiguracaoNFCE
             Dim listTipoMovReceb = New List(Of basTipoMovimento)
             Dim objNegTipoMovimento = New negTipoMovimento(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
 
-            listTipoMov = objNegTipoMovimento.fnConsulta01(Configuracao.Config.Empresa, CInt(txtTipoMov.Text))
+            If txtTipoMov.Text.Trim <> "" Then listTipoMov = objNegTipoMovimento.fnConsulta01(Configuracao.Config.Empresa, CInt(txtTipoMov.Text))
 
-            listTipoMovReceb = objNegTipoMovimento.fnConsulta01(Configuracao.Config.Empresa, CInt(txtTPMovRecebimentoDiverso.Text))
+            If txtTPMovRecebimentoDiverso.Text.Trim <> "" Then listTipoMovReceb = objNegTipoMovimento.fnConsulta01(Configuracao.Config.Empresa, CInt(txtTPMovRecebimentoDiverso.Text))
             If txtTipoMov.Text.Trim <> "" Then
                 ' A movement type is accepted only if Nfemiss is "65" and Tipodoc is "5". The
                 ' check runs only when the code was found, so a code with no match passes this
@@ -449,11 +449,11 @@ Public Class frmConfiguracaoNFCE
                 ' Position 0 is the "Padrão" entry added on load and is stored as an empty name.
                 ' Any other entry is stored trimmed, so it matches the trimmed installed-printer
                 ' names on the next load.
-                If cmbImpressora.SelectedIndex <> 0 Then
+                If cmbImpressora.SelectedIndex > 0 Then
                     Config.IN_ImpressoraNFCE = cmbImpressora.SelectedItem.ToString.Trim
 
 
-                Else
+                ElseIf cmbImpressora.SelectedIndex = 0 Then
                     Config.IN_ImpressoraNFCE = ""
                 End If
                 ' Position 0 ("1 - Produção") is stored as 1 and position 1 as 2. Loading treats

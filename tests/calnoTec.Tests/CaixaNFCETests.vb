@@ -177,6 +177,36 @@ Public Class CaixaNFCETests
     End Sub
 
     <Fact>
+    Public Sub Configuracao_da_nfce_salva_como_carregada_guarda_a_confirmacao_e_mantem_o_cliente_obrigatorio()
+        ' The settings screen saved as it loads: the new-receipt confirmation is stored as SIM and the "customer required
+        ' from 500" flag, which the screen shows no box for, stays as it was.
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, RECEMISS, TIPODOC) Values (1, 653, '2', '65', '1', '5')", False)
+        objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, RECEMISS, TIPODOC) Values (1, 551, '2', '55', '1', '1')", False)
+        Config.Empresa = 1
+        Config.IN_TpMovNFCE = "653" : Config.IN_TpMovDevolucaoNFCE = "653" : Config.IN_TipoMovimentoNFE = "551"
+        Config.IN_ClienteAvulsoNFCE = "500" : Config.IN_TipoMovimentoRecebimentosDiversos = "653" : Config.IN_UtilizaWebServiceNFCE = False
+        Config.IN_ConfirmacaoNovoCupom = "sim" : Config.IN_ExigeCliente500NFCE = True
+        Dim blnSalvo As Boolean = False
+        Dim tmrTela As New Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If TypeOf frmTela Is calnoTec.frmConfiguracaoNFCE AndAlso Not blnSalvo Then
+                                             blnSalvo = True
+                                             CType(frmTela.Controls.Find("btnSalvar", True).First, Button).PerformClick()
+                                         Else
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        calnoTec.negNFCE.sbAbreTelaConfiguracao(1, "TESTE")
+        tmrTela.Stop()
+        Assert.Equal("SIM", Config.IN_ConfirmacaoNovoCupom)
+        Assert.True(Config.IN_ExigeCliente500NFCE)
+    End Sub
+
+    <Fact>
     Public Sub Comprovante_de_sangria_impresso_dentro_da_pagina_uma_linha_por_valor()
         ' On the default printer (the CUPS PDF printer of .ci/printers.sh): the header set at 1 mm and the rows stand whole
         ' inside the receipt's width, one row per withdrawal (the PDF's text beyond the page is not read).
