@@ -131,6 +131,7 @@ Class frmConsulta
             Else
                 lblDescricao.Text = "Produto não encontrado."
                 lblPreco.Text = ""
+                lblQtdProdutosEstoque.Text = ""
             End If
 
             ' The box is cleared after every lookup, so Escape reports only a code typed but not
@@ -151,11 +152,12 @@ Class frmConsulta
             'Se encontrar produto
             If CodigoEquivalencia IsNot Nothing Then
 
-                ' This local hides the field, so a product picked from the search screen leaves
-                ' ProdutoSelecionado and the stock quantity showing the previous lookup.
-                Dim objAuxProduto As sa_cad_Produto.basProdutoCompleto = objNegocio.fnBuscaEquivalencia(CodigoEquivalencia.Codequiv.Trim)
+                ' The result is stored in the field, so ProdutoSelecionado and the stock quantity
+                ' follow the product picked from the search screen.
+                objAuxProduto = objNegocio.fnBuscaEquivalencia(CodigoEquivalencia.Codequiv.Trim)
 
                 If objAuxProduto IsNot Nothing Then
+                    lblQtdProdutosEstoque.Text = objAuxProduto.Qtditatu
                     lblDescricao.Text = CodigoEquivalencia.Codequiv.Trim.PadLeft(Config.IN_TamanhoCodigo, "0") + vbNewLine + vbNewLine + objAuxProduto.Dscitem.Trim
 
                     If (objAuxProduto.Equivalencias.First.Dtiprom.Trim <> "" AndAlso
@@ -168,6 +170,7 @@ Class frmConsulta
                 Else
                     lblDescricao.Text = "Produto não encontrado."
                     lblPreco.Text = ""
+                    lblQtdProdutosEstoque.Text = ""
                 End If
 
 
