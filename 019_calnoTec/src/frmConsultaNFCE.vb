@@ -66,7 +66,7 @@ Public Class frmConsultaNFCE
             ' Pesquisar, Reimprimir and Cancelar.
             If e.KeyCode = Keys.Escape And e.Modifiers = Keys.None Or e.Modifiers = Keys.Control And e.KeyCode = Keys.S Then
                 sbSair(False)
-            ElseIf e.Modifiers = Keys.Control And e.KeyCode = Keys.C Then
+            ElseIf blnModoCaptura AndAlso e.Modifiers = Keys.Control And e.KeyCode = Keys.C Then
                 sbCapturar()
             ElseIf e.Modifiers = Keys.Control And e.KeyCode = Keys.P Then
                 sbPesquisar()
@@ -212,11 +212,11 @@ Public Class frmConsultaNFCE
                 Dim objNFCE As New basNFCE(objAuxNFCE)
 
                 ' Capture is disabled for invoices already Ok or Cancelado and enabled for any
-                ' other status. This overrides the initial setting taken from blnModoCaptura.
+                ' other status in capture mode. In standalone mode it stays disabled.
                 If objNFCE.Status = enm_StatusNFCE.Ok Or objNFCE.Status = enm_StatusNFCE.Cancelado Then
                     btnCapturar.Enabled = False
                 Else
-                    btnCapturar.Enabled = True
+                    btnCapturar.Enabled = blnModoCaptura
                 End If
             End If
         Catch ex As Exception
@@ -446,7 +446,7 @@ Public Class frmConsultaNFCE
             If p_objTBPNF.First.Nfemiss.Trim = "65" AndAlso DateDiff(DateInterval.Minute, fnConverterData(objAuxNotaCompleta.Data, objAuxNotaCompleta.Hora), Now) < 30 Then
                 Return True
 
-            ElseIf p_objTBPNF.First.Nfemiss.Trim = "65" AndAlso DateDiff(DateInterval.Minute, fnConverterData(objAuxNotaCompleta.Data, objAuxNotaCompleta.Hora), Now) > 30 Then
+            ElseIf p_objTBPNF.First.Nfemiss.Trim = "65" AndAlso DateDiff(DateInterval.Minute, fnConverterData(objAuxNotaCompleta.Data, objAuxNotaCompleta.Hora), Now) >= 30 Then
                 MostraMsg.sbMsgOk("Prazo de cancelamento ultrapassado (30 Minutos).", "NFC-e", ImagemMsg.Alerta)
                 Return False
 
@@ -522,8 +522,8 @@ Public Class frmConsultaNFCE
                                 Try
                                     Try
                                         ' Runs before the cancel request, and its return value is
-                                        ' not used here. If it throws, the handler below voids the
-                                        ' number just as it does for a failed cancel.
+                                        ' not used here. If it throws, the handler below asks before
+                                        ' voiding the number, as it does for a failed cancel.
                                         objNegocio.fnConsultaProtocoloNCFe(objNotaAtualCompleta, Config.IN_AmbienteNFCE)
                                         If objNegocio.fnCancelarNFCESefaz(objNotaAtualCompleta, strMotivo, imgLogotipo, True) Then
 
@@ -563,13 +563,14 @@ Public Class frmConsultaNFCE
                                     Catch ex As Exception
                                         ' The 501 rejection is recognised only by this exact
                                         ' message text. Any other wording, and any other exception
-                                        ' from the protocol query or the cancel call, goes on to
-                                        ' void the number without asking. Exit Sub still runs the
+                                        ' from the protocol query or the cancel call, asks before
+                                        ' voiding the number. Exit Sub still runs the
                                         ' outer Finally, which closes the wait message.
                                         If ex.Message = "Erro no cancelamento de NFCE 501 - Rejeicao: Prazo de Cancelamento Superior ao Previsto na Legislacao" Then
                                             MostraMsg.sbMsgErro(ex, Config.Usuario)
+                                            imgLogotipo.Dispose()
                                             Exit Sub
-                                        Else
+                                        ElseIf MostraMsg.sbMsgSimNao("Erro no cancelamento: " & ex.Message & vbNewLine & "Deseja inutilizar a numeração?", "", 0) = MsgBoxResult.Yes Then
 
                                             Try
                                                 objNegocio.fnInutilizarNumeracao(objNotaAtualCompleta.Seqdoc, objNotaAtualCompleta.Numnfce, objNotaAtualCompleta.Serienfce)
@@ -581,6 +582,8 @@ Public Class frmConsultaNFCE
                                             Catch ex2 As Exception
                                                 blnRetorno = False
                                             End Try
+                                        Else
+                                            blnErroCancelamento = True
                                         End If
                                     End Try
                                 Catch ex As Exception
@@ -599,6 +602,7 @@ Public Class frmConsultaNFCE
                                 End Try
 
                                 MostraMsg.sbFinalizaMsgAguarde()
+                                imgLogotipo.Dispose()
 
                                 If blnErroCancelamento = False Then
                                     If blnRetorno = True Then
@@ -685,7 +689,7 @@ Public Class frmConsultaNFCE
                     ' Seq 0 means there is no document to cancel, so only the local record is
                     ' cancelled.
                     MostraMsg.sbIniciaMsgAguarde(-1, -1, "Cancelando...")
-                    objNegocio.fnCancelarNFCE(Config.Empresa, objNotaAtual.Id, objNotaAtual.PDV)
+                    blnRetorno = objNegocio.fnCancelarNFCE(Config.Empresa, objNotaAtual.Id, objNotaAtual.PDV)
                     MostraMsg.sbFinalizaMsgAguarde()
                     If blnRetorno = True Then
                         MostraMsg.sbMsgOk("Cancelamento efetuado com sucesso.", "NFC-e")
@@ -723,7 +727,7 @@ Public Class frmConsultaNFCE
                     ' Seq 0 means there is no document to cancel, so only the local record is
                     ' cancelled.
                     MostraMsg.sbIniciaMsgAguarde(-1, -1, "Cancelando...")
-                    objNegocio.fnCancelarNFCE(Config.Empresa, objNotaAtual.Id, objNotaAtual.PDV)
+                    blnRetorno = objNegocio.fnCancelarNFCE(Config.Empresa, objNotaAtual.Id, objNotaAtual.PDV)
                     MostraMsg.sbFinalizaMsgAguarde()
                     If blnRetorno = True Then
                         MostraMsg.sbMsgOk("Cancelamento efetuado com sucesso.", "NFC-e")
@@ -970,6 +974,7 @@ Public Class frmConsultaNFCE
                             If blnCompro = True Then
                                 objNegocio.sbImprimeComprovantes(objAuxComp, objNotaSelecionada.Numeropdv, imgLogotipo, True, New basNFCEExtendida(objNotaSelecionada))
                             End If
+                            imgLogotipo.Dispose()
 
                             MostraMsg.sbFinalizaMsgAguarde()
                             MostraMsg.sbMsgOk("Impressão finalizada com sucesso.", "NFC-e")
