@@ -19,6 +19,7 @@ Class frmDesconto
     Private dblValorDesconto As Double
     Private blnPercentual As Boolean
     Private blnRateio As Boolean
+    Private blnItemComDesconto As Boolean
 
 
     ''' <summary>
@@ -54,7 +55,7 @@ Class frmDesconto
             Me.blnRateio = p_blnRateio
 
             'Se algum item já teve desconto não será possível realizar o rateio
-            p_objNota.Itens.ForEach(Function(item) item.Valordesconto = 0)
+            blnItemComDesconto = p_objNota.Itens.Exists(Function(item) item.Valordesconto <> 0)
         Catch ex As Exception
             Throw ex
         End Try
@@ -201,7 +202,9 @@ Class frmDesconto
                 objDesconto = objNegogio.fnVerificaDescontos(Config.Empresa, objNota.Vendedor, 0)
                 'Não pode verificar se o item tem algum desconto, somente pelo percentual já validado em tela verificar se ultrapassa do escolhido
 
-                If dblValor < objNota.ValorBruto Then
+                If blnItemComDesconto Then
+                    MostraMsg.sbMsgOk("Já existe item com desconto, não é possível realizar o rateio", "NFC-e", ImagemMsg.Alerta)
+                ElseIf dblValor < objNota.ValorBruto Then
                     ' Only the first nonzero limit applies: the seller limit, then the store
                     ' setting. When neither is set, nothing is released and the dialog stays open.
                     If objDesconto.DescontoVendedor > 0 Then
