@@ -124,7 +124,7 @@ Public Class frmFiltroRelatorioMovimentacao
 
             If IsNumeric(txtTurnoInicial.Text.Replace(" ", "")) Then
 
-                intTurnoInicial = Integer.Parse(txtTurnoInicial.Text)
+                intTurnoInicial = Integer.Parse(txtTurnoInicial.Text.Replace(" ", ""))
 
             Else
 
@@ -135,7 +135,7 @@ Public Class frmFiltroRelatorioMovimentacao
 
             If IsNumeric(txtTurnoFinal.Text.Replace(" ", "")) Then
 
-                intTurnoFinal = Integer.Parse(txtTurnoFinal.Text)
+                intTurnoFinal = Integer.Parse(txtTurnoFinal.Text.Replace(" ", ""))
 
             Else
 
