@@ -62,6 +62,7 @@ Public Class frmInformaClienteContingencia
                 ' KeyPreview is on, so the Right arrow opens the customer search from any control
                 ' in the dialog.
                 sbCapturarCliente()
+                e.Handled = True
 
             End If
 
@@ -136,7 +137,7 @@ Public Class frmInformaClienteContingencia
 
         Try
 
-            Dim blnValCpfCnpj As String = True
+            Dim blnValCpfCnpj As Boolean = p_blnOk AndAlso (txtCpfCnpj.Text.Trim = "" OrElse sbValidarCpfCnpj())
 
             ' The cancel path copies nothing from the screen, so the properties keep their earlier
             ' values.
@@ -150,14 +151,17 @@ Public Class frmInformaClienteContingencia
 
                 ' The code stays "0" when the number was typed in rather than picked from the
                 ' register.
-                If objCliente IsNot Nothing Then
+                If objCliente IsNot Nothing AndAlso objCliente.Cgccpf = strCpfCnpf Then
                     strCodCliente = objCliente.Codcliente
+                Else
+                    strCodCliente = "0"
                 End If
 
 
                 Me.DialogResult = Windows.Forms.DialogResult.OK
 
             ElseIf p_blnOk = True AndAlso blnValCpfCnpj = False Then
+                blnStatusOk = False
                 MostraMsg.sbMsgOk("CPF/CNPJ Inválido digite novamente!", "Erro", ImagemMsg.Erro)
             End If
 
