@@ -82,12 +82,12 @@ Public Class frmMenu
 
                             imgImagem.Save(objMemoria, System.Drawing.Imaging.ImageFormat.Png)
 
+                            objMemoria.Seek(0, System.IO.SeekOrigin.Begin)
+
                             objBitMap = New System.Windows.Media.Imaging.BitmapImage()
                             objBitMap.BeginInit()
                             objBitMap.StreamSource = objMemoria
                             objBitMap.EndInit()
-
-                            objMemoria.Seek(0, System.IO.SeekOrigin.Begin)
 
                             objMenus.Last.Image = objBitMap
 
