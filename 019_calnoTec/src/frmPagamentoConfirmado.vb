@@ -90,7 +90,7 @@ Public Class frmPagamentoConfirmado
             ' grid has focus. Esc and Ctrl+S both leave with Cancel.
             If (e.KeyCode = Keys.Escape And e.Modifiers = Keys.None) Or (e.Modifiers = Keys.Control And e.KeyCode = Keys.S) Then
                 sbSair(False)
-            ElseIf e.Modifiers = Keys.Control And e.KeyCode = Keys.C Then
+            ElseIf blnModoCaptura AndAlso (e.Modifiers = Keys.Control And e.KeyCode = Keys.C) Then
                 sbCapturar()
             ElseIf e.Modifiers = Keys.Control And e.KeyCode = Keys.P Then
                 sbPesquisar()
