@@ -384,6 +384,7 @@ Public Class frmPedido
             Me.stkPedidos.Children.Clear()
             ' The item list is cleared because the selection it belonged to is no longer listed.
             Me.stkItens.Children.Clear()
+            objDocumentoSelecionado = New basDocumentoExtendido
 
             ' A fresh list is built on every load. Old tarjas leave the panel, but their handlers
             ' are not removed.
