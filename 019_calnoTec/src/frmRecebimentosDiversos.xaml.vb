@@ -6,6 +6,7 @@ Imports Configuracao
 Public Class frmRecebimentosDiversos
 
     Private objItens As New List(Of uscTarjaItem)
+    Private intUltimoItem As Integer = 0
     ''' <summary>
     ''' Returns the live list, so changes by the caller show up here.
     ''' </summary>
@@ -132,11 +133,11 @@ Public Class frmRecebimentosDiversos
 
             If txtNumDoc.Text <> "" Then
                 ' A blank number skips the entry. An amount or type that CDbl or CInt cannot
-                ' convert throws, and the empty Catch drops the entry with no message. Item
-                ' numbers follow the list count: with two entries, the next gets 3.
+                ' convert throws, and the Catch shows the error without adding the entry. Item
+                ' numbers come from a running counter, so a cancelled entry's number is not reused.
                 Dim objItem = New sa_log_Documento.basItemDocumento() With {
                     .Valtotal = CDbl(txtValorDoc.Text),
-                    .Item = objItens.Count + 1,
+                    .Item = Threading.Interlocked.Increment(intUltimoItem),
                     .Dscmat = txtNumDoc.Text,
                     .Tpmov = CInt(cbTiposRec.SelectedItem)
                 }
@@ -149,6 +150,8 @@ Public Class frmRecebimentosDiversos
             End If
 
         Catch ex As Exception
+
+            MostraMsg.sbMsgErro(ex, Config.Usuario)
 
         End Try
 
