@@ -149,7 +149,9 @@ Class frmSuprimento
         Dim objcaixa As basCaixa
 
         Try
-            If fnCriticaCampos() Then
+            If blnSuprimentoRealizado Then
+                Call sbSair()
+            ElseIf fnCriticaCampos() Then
 
                 objcaixa = New basCaixa
                 objcaixa.Empresa = Configuracao.Config.Empresa
