@@ -64,7 +64,7 @@ Partial Public Class frmVenda
 
                             objCliente = New basCliente() With {.Cgccpf = obj.CPFCNPJ}
 
-                        ElseIf (obj.DialogResult = System.Windows.Forms.DialogResult.Abort) Then
+                        Else
 
                             objCliente = Nothing
 
@@ -168,7 +168,7 @@ Partial Public Class frmVenda
             If objNota.Transacoes.Count > 0 Then
                 Dim objCaixa As New negCAIXA(Config.Empresa, Config.Usuario)
                 objCaixa.sbDeletar(objNota.Empresa, objNota.Id_caixa, objNota.Numeropdv)
-                objNota.Transacoes = Nothing
+                objNota.Transacoes.Clear()
             End If
 
             If enmModoTela = enm_ModoTela.PedidoCapturado Then

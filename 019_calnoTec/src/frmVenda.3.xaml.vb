@@ -174,11 +174,11 @@ Partial Public Class frmVenda
                                 Exit Do
                             End If
                         Loop
-                        ' OK puts the typed document on a new client. Abort drops it and leaves
-                        ' the note's client as it was.
+                        ' OK puts the typed document on a new client. Any other close drops it and
+                        ' leaves the note's client as it was.
                         If (frm.DialogResult = Forms.DialogResult.OK) Then
                             objCliente = New basCliente With {.Cgccpf = frm.CPFCNPJ}
-                        ElseIf (frm.DialogResult = Forms.DialogResult.Abort) Then
+                        Else
                             objCliente = Nothing
                         End If
 
