@@ -365,6 +365,19 @@ Public Class negRelatorioClientePorVendedor
             objLinhaVendedorTopo.PontoA.Y = -3
             objLinhaVendedorTopo.PontoB.Y = -3
 
+            ' Opens a new page when the current one is full: before a salesperson's header and before
+            ' each customer row.
+            Dim sbQuebraPaginaCheia As Action = Sub()
+                                                     If intNumLinhas >= CONST_IntQtdLinhas Then
+                                                         ' Incrementa o número da página.
+                                                         intNumPagina += 1
+                                                         ' Criar uma nova página.
+                                                         objDadosRelatorio.Add(fnMontaPagina(p_objRelatorioClientePorVendedor, intNumPagina))
+                                                         ' Resseta o contador.
+                                                         intNumLinhas = 0
+                                                     End If
+                                                 End Sub
+
             ' Percorre toda a coleta de dados para inclusão linha a linha.
             For counter = 0 To p_objRelatorioClientePorVendedor.Dados.Count - 1
 
@@ -378,14 +391,7 @@ Public Class negRelatorioClientePorVendedor
                     strVendedor = p_objRelatorioClientePorVendedor.Dados.Item(counter).Vendedor
 
                     ' Verifica se precisa criar uma nova página antes do cabeçalho do vendedor.
-                    If intNumLinhas >= CONST_IntQtdLinhas Then
-                        ' Incrementa o número da página.
-                        intNumPagina += 1
-                        ' Criar uma nova página.
-                        objDadosRelatorio.Add(fnMontaPagina(p_objRelatorioClientePorVendedor, intNumPagina))
-                        ' Resseta o contador.
-                        intNumLinhas = 0
-                    End If
+                    sbQuebraPaginaCheia()
 
                     ' Cria uma linha acima do novo vendedor
                     If counter > 0 Then
@@ -417,14 +423,7 @@ Public Class negRelatorioClientePorVendedor
                 End If
 
                 ' Verifica se precisa criar uma nova página.
-                If intNumLinhas >= CONST_IntQtdLinhas Then
-                    ' Incrementa o número da página.
-                    intNumPagina += 1
-                    ' Criar uma nova página.
-                    objDadosRelatorio.Add(fnMontaPagina(p_objRelatorioClientePorVendedor, intNumPagina))
-                    ' Resseta o contador.
-                    intNumLinhas = 0
-                End If
+                sbQuebraPaginaCheia()
 
                 objDadosRelatorio.Last.sbAdicionaValorAColuna("CODIGO", p_objRelatorioClientePorVendedor.Dados.Item(counter).Codigo)
                 objDadosRelatorio.Last.sbAdicionaValorAColuna("RAZAOSOCIAL", p_objRelatorioClientePorVendedor.Dados.Item(counter).RazaoSocial)
