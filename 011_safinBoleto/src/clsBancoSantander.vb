@@ -897,21 +897,14 @@ Public Class clsBancoSantander
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function fnCarregaInstrucoes(p_objBoleto As clsBoletoImp, p_strMensagem As String) As clsBoletoImp
-        Try
-            ' The message is split on ";" into four instruction lines. With fewer than four parts
-            ' the remaining lines are left empty: "A;B" gives Instrucao01 = "A" and
-            ' Instrucao02 = "B". Parts after the fourth are dropped.
-            Dim strPartes As String() = p_strMensagem.Split(";"c)
-            p_objBoleto.Instrucao01 = strPartes(0)
-            p_objBoleto.Instrucao02 = If(strPartes.Length > 1, strPartes(1), "")
-            p_objBoleto.Instrucao03 = If(strPartes.Length > 2, strPartes(2), "")
-            p_objBoleto.Instrucao04 = If(strPartes.Length > 3, strPartes(3), "")
-        Catch ex As System.IndexOutOfRangeException
-            p_objBoleto.Instrucao01 = p_strMensagem
-            p_objBoleto.Instrucao02 = ""
-            p_objBoleto.Instrucao03 = ""
-            p_objBoleto.Instrucao04 = ""
-        End Try
+        ' The message is split on ";" into four instruction lines. With fewer than four parts
+        ' the remaining lines are left empty: "A;B" gives Instrucao01 = "A" and
+        ' Instrucao02 = "B". Parts after the fourth are dropped.
+        Dim strPartes As String() = p_strMensagem.Split(";"c)
+        p_objBoleto.Instrucao01 = strPartes(0)
+        p_objBoleto.Instrucao02 = If(strPartes.Length > 1, strPartes(1), "")
+        p_objBoleto.Instrucao03 = If(strPartes.Length > 2, strPartes(2), "")
+        p_objBoleto.Instrucao04 = If(strPartes.Length > 3, strPartes(3), "")
 
         Return p_objBoleto
     End Function
