@@ -6,11 +6,6 @@ Friend Class facRemessa
     Private Sub New()
     End Sub
     ''' <summary>
-    ''' This field is shared across calls. Each overload declares its own local Dados of the same name
-    ''' and clears it to Nothing after its inner call returns.
-    ''' </summary>
-    Private Shared objDados As BancoDados.Dados
-    ''' <summary>
     ''' An id of 0 uses the repository constructors without a connection id. A database type outside
     ''' the three checked leaves the result as Nothing.
     ''' </summary>

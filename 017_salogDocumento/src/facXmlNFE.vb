@@ -8,8 +8,6 @@ Friend Class facXmlNFE
 
 #Region "Atributos"
 
-	Private Shared objDados As Dados
-
 #End Region
 
 #Region "Construtores"
