@@ -287,7 +287,7 @@ Friend Class basRegistro_53
                 ' then "0000000123450". An amount with more than 11 integer digits gives a longer
                 ' string, and the cut below keeps the leftmost 13 characters, which drops the low
                 ' digits.
-                value = Format(CDbl(value.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator).Replace(",", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)), "00000000000.00")
+                value = Format(Double.Parse(value.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), "00000000000.00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
                 If value.Length > 13 Then
