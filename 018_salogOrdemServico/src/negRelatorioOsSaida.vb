@@ -307,17 +307,9 @@ Public Class negRelatorioOsSaida
                 objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 10, 212, FontStyle.Bold)
                 ' The first line is cut at the first space at or after position 104. For
                 ' example, a 150-character text with a space at 110 prints characters 0 to 109
-                ' here.
-                Dim intCorte As Integer = observacao.IndexOf(" ", 104)
-                Dim intInicioResto As Integer = intCorte + 1
-                If intCorte < 0 Then
-                    intCorte = 120
-                    intInicioResto = 120
-                End If
-                objEstrutura.Textos.Last.sbAdicionaValor(observacao.Substring(0, intCorte))
-                ' The rest starts after that space. In the 150-character example it holds the
-                ' remaining 39 characters, which fit on the second line.
-                observacao = observacao.Substring(intInicioResto)
+                ' here, and the rest, which starts after that space, holds the remaining 39
+                ' characters, which fit on the second line.
+                objEstrutura.Textos.Last.sbAdicionaValor(fnCortaLinha(observacao))
 
                 observacao = If(observacao Is Nothing, "", observacao)
 
@@ -332,14 +324,7 @@ Public Class negRelatorioOsSaida
                     objEstrutura.sbAdicionaTexto(Color.Black, "ARIAL", 10, 10, 218, FontStyle.Bold)
                     ' The second line is cut with the same rule as the first, at the first
                     ' space at or after position 104 of the remainder.
-                    intCorte = observacao.IndexOf(" ", 104)
-                    intInicioResto = intCorte + 1
-                    If intCorte < 0 Then
-                        intCorte = 120
-                        intInicioResto = 120
-                    End If
-                    objEstrutura.Textos.Last.sbAdicionaValor(observacao.Substring(0, intCorte))
-                    observacao = observacao.Substring(intInicioResto)
+                    objEstrutura.Textos.Last.sbAdicionaValor(fnCortaLinha(observacao))
 
                     ' Whatever is left goes on the third line, whatever its length. No further
                     ' split is made.
@@ -353,6 +338,21 @@ Public Class negRelatorioOsSaida
         Catch ex As Exception
             Throw ex
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Returns the declaration's line up to the first space at or after position 104, or its first
+    ''' 120 characters when no space follows there, and leaves the rest after it in p_strTexto.
+    ''' </summary>
+    Private Shared Function fnCortaLinha(ByRef p_strTexto As String) As String
+        Dim intCorte As Integer = p_strTexto.IndexOf(" ", 104)
+        Dim intInicioResto As Integer = intCorte + 1
+        If intCorte < 0 Then
+            intCorte = 120
+            intInicioResto = 120
+        End If
+        fnCortaLinha = p_strTexto.Substring(0, intCorte)
+        p_strTexto = p_strTexto.Substring(intInicioResto)
     End Function
 
     ''' <summary>
