@@ -165,7 +165,7 @@ Partial Public Class frmVenda
                 stkItens.Children.Add(objListaItens.Last)
                 objListaItens.Last.Visibility = Visibility.Visible
 
-                If dblDescontoAtacado > 0 Then
+                If dblDescontoAtacado > 0 AndAlso Not (p_blnPedido = True AndAlso objNota.Itens.Last.Valordesconto <> 0) Then
                     Call sbAplicaDescontoAtacado(p_objProduto)
                 End If
 
@@ -224,6 +224,8 @@ Partial Public Class frmVenda
                 equivalencias.Add(New basEquivalencia() With
                     {
                         .Empresa = frmTelaAgrupamento.AgrupamentoSelecionado.Empresa,
+                        .Codequiv = frmTelaAgrupamento.AgrupamentoSelecionado.Codequiv,
+                        .Coditem = frmTelaAgrupamento.AgrupamentoSelecionado.Coditem,
                         .Unditem = frmTelaAgrupamento.AgrupamentoSelecionado.Unditem,
                         .Qtdund = frmTelaAgrupamento.AgrupamentoSelecionado.Qtdund,
                         .Qtdmat = frmTelaAgrupamento.AgrupamentoSelecionado.Qtd,
@@ -286,12 +288,12 @@ Partial Public Class frmVenda
             ' This returns the wholesale percentage once the summed quantity of this product in
             ' the invoice reaches QtdAtacado, and 0 otherwise.
             Dim intQuantidadeParaDesconto As Integer = p_objProduto.Equivalencias.First.QtdAtacado
-            Dim intQuantidadeNaNota As Integer = 0
+            Dim intQuantidadeNaNota As Double = 0
 
             For Each item In objNota.Itens
                 If item.Codequiv = p_objProduto.Equivalencias.First.Codequiv Then
-                    ' Adding a Double to an Integer rounds the sum to the nearest even integer at
-                    ' each step. For example, two items of 0.5 each leave the total at 0.
+                    ' Fractional quantities are summed as they are. For example, two items of 0.5
+                    ' each give a total of 1.
                     intQuantidadeNaNota += item.Quantidade
                 End If
             Next
