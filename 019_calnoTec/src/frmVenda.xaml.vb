@@ -412,8 +412,8 @@ Partial Public Class frmVenda
             ' Withdrawal of leftover cash is only required when the last movement was before
             ' today.
             If fnFormatarData(dtaUltimaData) < Now.Date() Then
-                ' The list is queried again after each pass, so the loop ends only when no open
-                ' cash is left for that day.
+                ' The list is queried again after each pass, so the loop ends when no open cash is
+                ' left for that day, or when the withdrawal cannot be made here.
                 While listCaixaUltimoDia.Count > 0
 
 
@@ -432,9 +432,12 @@ Partial Public Class frmVenda
                         Else
 
                             sbMsgOk("Usuário sem permissão.", "NFC-e", ImagemMsg.Erro)
+                            Exit Sub
 
                         End If
 
+                    Else
+                        Exit Sub
                     End If
 
                     ' This query uses the shift now stored on the terminal, not the one the
@@ -622,9 +625,9 @@ Partial Public Class frmVenda
             imagem.StreamSource = mstImage
             imagem.EndInit()
 
-            ' The height comes from the embedded logo's dimensions even when a custom logo is
-            ' shown.
-            imgProduto.Height = fnAlturaProprocional(My.Resources.Logotipo.Width, imgProduto.Width, My.Resources.Logotipo.Height)
+            ' The height comes from the dimensions of the logo that is shown.
+            imgProduto.Height = fnAlturaProprocional(logo.Width, imgProduto.Width, logo.Height)
+            logo.Dispose()
 
             imgProduto.Source = imagem
 
@@ -695,12 +698,12 @@ Partial Public Class frmVenda
                         Dim msNormal As MemoryStream = New MemoryStream()
                         img.Save(msNormal, ImageFormat.Png)
 
+                        msNormal.Seek(0, SeekOrigin.Begin)
+
                         Dim imagemNormal As BitmapImage = New BitmapImage()
                         imagemNormal.BeginInit()
                         imagemNormal.StreamSource = msNormal
                         imagemNormal.EndInit()
-
-                        msNormal.Seek(0, SeekOrigin.Begin)
 
                         objMenus.Last.Image = imagemNormal
 
