@@ -293,7 +293,7 @@ Public Class negCupomDevolucaoNFCE
             objEstrutura.Textos.Last.sbAdicionaValor("NÃO É DOCUMENTO FISCAL")
 
             'Montando linha que irá indicar a área de observações e os totais
-            intQtdList = p_objCupomDevolucaoNFCE.Dados.Count
+            intQtdList = Math.Min(p_objCupomDevolucaoNFCE.Dados.Count, CONST_IntQtdLinhas)
             ' intIncremento stays 0 unless this branch runs.
             If intQtdList > 1 Then
                 intIncremento = 6
@@ -301,8 +301,8 @@ Public Class negCupomDevolucaoNFCE
             ' The footer moves down 6 units per item, but only when there are two or more items.
             ' With 0 or 1 items the offset is 0, so the total line stays at 101. With 3 items the
             ' offset is 18: the total line sits at 119, the total at 123, the system line at 128,
-            ' PDV/shift at 132 and date/time at 136. The offset counts every item in the receipt,
-            ' not just the items on one page.
+            ' PDV/shift at 132 and date/time at 136. The offset counts at most CONST_IntQtdLinhas
+            ' items, the most that one page holds.
             objEstrutura.sbAdicionaLinha(Color.Black, 0, 0, (101 + (intQtdList * intIncremento)), 76, (101 + (intQtdList * intIncremento))) 'linha horizontal Total
 
             ' Same x (72.5) and alignment value (2) as the VALORTOTALITEM column, so the receipt
