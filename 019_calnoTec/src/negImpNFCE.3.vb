@@ -109,9 +109,9 @@ Partial Public Class negImpNFCE
 
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value IsNot Nothing Then
                     Try
-                        ' Same fallback as the CNPJ: the raw IE is printed when formatting throws,
-                        ' and a missing IE prints as empty.
-                        IE = Globais.fnFormataCPFouCNPJ(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value)
+                        ' The raw IE from the XML is printed, and a missing IE prints as
+                        ' empty.
+                        IE = p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value
                     Catch ex As Exception
                         IE = p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value
                     End Try
@@ -265,7 +265,7 @@ Partial Public Class negImpNFCE
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="ACRÉSCIMOS (R$)")
                 .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=73, Top:=sngVariante, enm_AlinHorizontal:=basAlinhamento.enmAlinHorizontal.Direita)
 
-                If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vDesc>.Value IsNot Nothing Then
+                If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vOutro>.Value IsNot Nothing Then
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=Globais.fnFormataValorMonetario(Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vOutro>.Value)))
                 Else
                     .Dados.Last.Textos.Last.sbAdicionaValor(Valor:="0,00")
@@ -456,7 +456,7 @@ Partial Public Class negImpNFCE
                 p_objImpressao = fnChecaVariante(p_objImpressao, 3, 3)
 
                 Dim dblAliquota As Double
-                If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vTotTrib>.Value IsNot Nothing Then
+                If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vTotTrib>.Value IsNot Nothing AndAlso Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vNF>.Value) <> 0 Then
                     ' The tax share is vTotTrib over vNF as a percentage. For example, 12,50 of
                     ' taxes on a 50,00 note gives 25. It is printed after the tax amount, in
                     ' parentheses.

@@ -60,12 +60,10 @@ Partial Public Class negImpNFCE
             Catch ex As Exception
                 strValor &= p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<CNPJ>.Value
             End Try
-            ' IE is optional and is appended only when the element exists. The same formatter is
-            ' tried first, with the raw text as the fallback. The Nothing test sits inside the
-            ' Try, so only a formatting failure reaches the catch.
+            ' IE is optional and is appended, as the XML holds it, only when the element exists.
             Try
                 If Not p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value Is Nothing Then
-                    strValor &= " IE:" & sa_glo_FuncoesGlobais.Globais.fnFormataCPFouCNPJ(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value)
+                    strValor &= " IE:" & p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value
                 End If
             Catch ex As Exception
                 strValor &= " IE:" & p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value
@@ -863,8 +861,10 @@ Partial Public Class negImpNFCE
             ' is used.
             If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vTotTrib>.Value IsNot Nothing Then
                 ' The percentage is vTotTrib divided by vNF times 100. For example, 12,50 of taxes
-                ' on a 50,00 invoice gives 25.
-                dblPercTrib = sa_glo_FuncoesGlobais.Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vTotTrib>.Value) / sa_glo_FuncoesGlobais.Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vNF>.Value) * 100
+                ' on a 50,00 invoice gives 25. A zero vNF leaves it at 0.
+                If sa_glo_FuncoesGlobais.Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vNF>.Value) <> 0 Then
+                    dblPercTrib = sa_glo_FuncoesGlobais.Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vTotTrib>.Value) / sa_glo_FuncoesGlobais.Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vNF>.Value) * 100
+                End If
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<total>.<ICMSTot>.<vTotTrib>.Value IsNot Nothing Then
                     ' The 25-character label is followed by the amount and percentage padded to
                     ' 30, which reaches 55 columns when the text fits.

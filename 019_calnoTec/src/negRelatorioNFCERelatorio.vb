@@ -252,10 +252,9 @@ Public Class negRelatorioNFCERelatorio
                         lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 48, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
                         Dim strEmpInscEst As String = ""
-                        ' EmpInscEst also goes through the CPF/CNPJ formatter. On failure the raw
-                        ' value is printed.
+                        ' EmpInscEst is printed as stored.
                         Try
-                            strEmpInscEst = Globais.fnFormataCPFouCNPJ(p_objNFCERelatorio.Cabecalho.EmpInscEst)
+                            strEmpInscEst = p_objNFCERelatorio.Cabecalho.EmpInscEst
                         Catch ex As Exception
                             strEmpInscEst = p_objNFCERelatorio.Cabecalho.EmpInscEst
                         End Try
