@@ -32,7 +32,7 @@ Partial Public Class negImpNFCE
                     ' The EAN is printed only when it is present, non-empty and not "SEM GTIN".
                     ' Otherwise cProd is used, and then the unpadded nItem.
                     objImpressao.Dados.Last.sbAdicionaValorAColuna("CODITEM", p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det")(i).Elements("prod").Elements("cEAN").Value)
-                ElseIf p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det")(i).Elements("prod").Elements("cProd").Value IsNot Nothing OrElse p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det")(i).Elements("prod").Elements("cProd").Value <> "" Then
+                ElseIf p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det")(i).Elements("prod").Elements("cProd").Value IsNot Nothing AndAlso p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det")(i).Elements("prod").Elements("cProd").Value <> "" Then
                     objImpressao.Dados.Last.sbAdicionaValorAColuna("CODITEM", p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det")(i).Elements("prod").Elements("cProd").Value)
                 Else
                     objImpressao.Dados.Last.sbAdicionaValorAColuna("CODITEM", p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det")(i).Attribute("nItem").Value)
@@ -119,7 +119,7 @@ Partial Public Class negImpNFCE
                     objImpressao.Dados.Last.sbAdicionaValorAColuna("CODITEM", "")
                     ' The discount text is padded on the left to 26 characters so it lines up
                     ' within the description column.
-                    objImpressao.Dados.Last.sbAdicionaValorAColuna("DESCRICAOITEM", ".        DESCONTO" & "-" & fnFormataValorMonetario(fnToDbl(p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det")(i).Elements("prod").Elements("vDesc").Value), False, False).PadLeft(26))
+                    objImpressao.Dados.Last.sbAdicionaValorAColuna("DESCRICAOITEM", (".        DESCONTO" & "-" & fnFormataValorMonetario(fnToDbl(p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det")(i).Elements("prod").Elements("vDesc").Value), False, False)).PadLeft(26))
                     objImpressao.Dados.Last.sbAdicionaValorAColuna("COMPLEMENTOITEM", "")
 
                     objImpressao.Dados.Last.sbAdicionaValorAColuna("QUANTIDADEITEM", "")

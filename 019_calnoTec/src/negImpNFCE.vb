@@ -170,7 +170,7 @@ Partial Public Class negImpNFCE
                                                                       .AlinhamentoHorizontal = Impressao.basAlinhamento.enmAlinHorizontal.Esquerda,
                                                                       .PularLinha = False,
                                                                       .Valor = (p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<det>(intCont).<prod>.<cEAN>.Value.PadLeft(14, "0") & " ")})
-                    ElseIf p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<det>(intCont).<prod>.<cProd>.Value IsNot Nothing OrElse p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<det>(intCont).<prod>.<cProd>.Value <> "" Then
+                    ElseIf p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<det>(intCont).<prod>.<cProd>.Value IsNot Nothing AndAlso p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<det>(intCont).<prod>.<cProd>.Value <> "" Then
                         lstValoresTermica.Add(New Impressao.basValorTermica With {.Negrito = False,
                                                                       .Condensado = True,
                                                                       .Tipo = Impressao.enm_TipoValorTermica.Texto,
