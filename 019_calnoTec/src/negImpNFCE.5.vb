@@ -61,11 +61,11 @@ Partial Public Class negImpNFCE
             Dim strDest As String
             strDest = ""
             ' cDest takes CNPJ first, then CPF, then idEstrangeiro. If none of them is present,
-            ' Value is Nothing and the parameter becomes an empty "&cDest=".
+            ' the parameter is left out.
             If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<CNPJ>.Value Is Nothing Then
                 If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<CPF>.Value IsNot Nothing Then
                     strDest = ("&cDest=" & p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<CPF>.Value)
-                Else
+                ElseIf Not String.IsNullOrEmpty(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<idEstrangeiro>.Value) Then
                     strDest = ("&cDest=" & p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<dest>.<idEstrangeiro>.Value)
                 End If
             Else
