@@ -76,6 +76,7 @@ Partial Public Class negImpNFCE
                 End If
 
                 objRelatorio.sbImprimir(objNFCERelatorio, objImagem, False)
+                objImagem.Dispose()
 
             Else
                 Dim objPrint As New Impressao.basImpressaoTermica
@@ -182,6 +183,7 @@ Partial Public Class negImpNFCE
                 End If
 
                 objRelatorio.sbImprimir(objNFCERelatorio, objImagem, False)
+                objImagem.Dispose()
             Else
                 Dim objPrint As New Impressao.basImpressaoTermica
                 objPrint.EspacamentoPadrao = 5
@@ -300,6 +302,7 @@ Partial Public Class negImpNFCE
                 If objNFCERelatorio.Dados.Count > 0 Then
                     objRelatorio.sbImprimir(objNFCERelatorio, objImagem, False)
                 End If
+                objImagem.Dispose()
 
                 objRelatorio = Nothing
             Else
