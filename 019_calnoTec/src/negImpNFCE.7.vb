@@ -88,6 +88,7 @@ Partial Public Class negImpNFCE
                 End If
 
                 objNegNFCERelatorio = Nothing
+                objImagem.Dispose()
             Else
 
                 Dim objImpressao As New basImpressaoTermica
@@ -379,7 +380,9 @@ Partial Public Class negImpNFCE
             Dim objnegDocumento As New sa_log_Documento.negDocumento(Config.Empresa, Config.Usuario)
             Dim objDados As New basCupomDevolucaoNFCE
             Dim objnegCupomDevolucaoNFCE As New negCupomDevolucaoNFCE
-            Dim objEmpresa As basEmpresa = New negEmpresa(Config.Empresa, Config.Usuario).fnConsulta(Config.Empresa)
+            Dim objNegEmpresa As New negEmpresa(Config.Empresa, Config.Usuario)
+            Dim objEmpresa As basEmpresa = objNegEmpresa.fnConsulta(Config.Empresa)
+            objNegEmpresa.Dispose()
             Dim objnegDevolucao As New negDEVOLUCAO(Config.Empresa, Config.Usuario)
             Dim objnegfornecedor As New negFornecedor(Config.Empresa, Config.Usuario)
             Dim objClienteFornecedor As New basTBFOR
@@ -448,7 +451,9 @@ Partial Public Class negImpNFCE
             Dim objnegDocumento As New sa_log_Documento.negDocumento(Config.Empresa, Config.Usuario)
             Dim objDados As New basCupomDevolucaoNFCE
             Dim objnegCupomDevolucaoNFCE As New negCupomDevolucaoNFCE
-            Dim objEmpresa As basEmpresa = New negEmpresa(Config.Empresa, Config.Usuario).fnConsulta(Config.Empresa)
+            Dim objNegEmpresa As New negEmpresa(Config.Empresa, Config.Usuario)
+            Dim objEmpresa As basEmpresa = objNegEmpresa.fnConsulta(Config.Empresa)
+            objNegEmpresa.Dispose()
             Dim objnegDevolucao As New negDEVOLUCAO(Config.Empresa, Config.Usuario)
             Dim objnegfornecedor As New negFornecedor(Config.Empresa, Config.Usuario)
             Dim objClienteFornecedor As New basTBFOR
