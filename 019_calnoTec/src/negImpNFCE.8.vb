@@ -80,11 +80,11 @@ Partial Public Class negImpNFCE
                 Else
                     objImpressaoTermica.Valores.Add(New basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = item.NumItem.PadRight(2, " ") & item.CodItem.Trim & " " & item.DescricaoItem.Trim}) 'DESCRICAO
                 End If
-                ' PadRight only pads and never cuts. A quantity longer than 3 characters, a
-                ' unit longer than 16 or a unit price longer than 15 pushes the later columns
-                ' to the right. For example, "2" becomes "2" plus 2 spaces, and "UN" becomes
-                ' "UN" plus 14 spaces.
-                objImpressaoTermica.Valores.Add(New basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "    " & item.QuantidadeItem.PadRight(3, " ") & item.UnidadeItem.PadRight(16, " ") & item.ValorUnitItem.PadRight(15, " ") & item.ValorTotalItem})
+                ' PadRight only pads and never cuts. A quantity longer than 6 characters, a
+                ' unit longer than 8 or a unit price longer than 15 pushes the later columns
+                ' to the right. For example, "2" becomes "2" plus 5 spaces, and "UN" becomes
+                ' "UN" plus 6 spaces.
+                objImpressaoTermica.Valores.Add(New basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda, .Tipo = enm_TipoValorTermica.Texto, .Valor = "    " & item.QuantidadeItem.PadRight(6, " ") & item.UnidadeItem.PadRight(8, " ") & item.ValorUnitItem.PadRight(15, " ") & item.ValorTotalItem})
             Next
 
             objImpressaoTermica.Valores.Add(New basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Centro, .Tipo = enm_TipoValorTermica.Texto, .Valor = "--------------------------"})
