@@ -251,7 +251,7 @@ Partial Public Class negImpNFCE
                                                                                         .Valor = ("Cliente: ").PadRight(11, ChrW(32)) & clientes(0).Nome.Substring(0, 35)})
                                 Else
                                     objImpTermica.Valores.Add(New basValorTermica With {.Negrito = False, .Condensado = True, .AlinhamentoHorizontal = enmAlinHorizontal.esquerda, .Tipo = enm_TipoValorTermica.texto, _
-                                                                                        .Valor = ("Cliente: ").PadRight(11, ChrW(32)) & clientes(0).Nome.PadLeft(35, ChrW(32))})
+                                                                                        .Valor = ("Cliente: ").PadRight(11, ChrW(32)) & clientes(0).Nome.Trim.PadLeft(35, ChrW(32))})
                                 End If
                             End If
                         End If

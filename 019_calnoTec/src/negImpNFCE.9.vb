@@ -196,7 +196,7 @@ Partial Public Class negImpNFCE
                                                                   .Condensado = True,
                                                                   .AlinhamentoHorizontal = basAlinhamento.enmAlinHorizontal.Esquerda,
                                                                   .Tipo = enm_TipoValorTermica.Texto,
-                                                                  .Valor = "Cliente: ".PadRight(11, " "c) + lstCliente.First.Nome.PadLeft(35, " "c)
+                                                                  .Valor = "Cliente: ".PadRight(11, " "c) + lstCliente.First.Nome.Trim.PadLeft(35, " "c)
                                                                   })
                             End If
                         End If
