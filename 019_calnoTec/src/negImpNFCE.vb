@@ -87,7 +87,7 @@ Partial Public Class negImpNFCE
                 strValor &= " - " & p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<enderEmit>.<xCpl>.Value
             End If
             If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<enderEmit>.<xBairro>.Value IsNot Nothing AndAlso p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<enderEmit>.<xBairro>.Value <> "" Then
-                strValor &= p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<enderEmit>.<xBairro>.Value
+                strValor &= " - " & p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<enderEmit>.<xBairro>.Value
             End If
             If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<enderEmit>.<xMun>.Value IsNot Nothing AndAlso p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<enderEmit>.<xMun>.Value <> "" Then
                 strValor &= " - " & p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<enderEmit>.<xMun>.Value
@@ -267,7 +267,7 @@ Partial Public Class negImpNFCE
                                                                   .Tipo = Impressao.enm_TipoValorTermica.Texto,
                                                                   .AlinhamentoHorizontal = Impressao.basAlinhamento.enmAlinHorizontal.Esquerda,
                                                                   .PularLinha = True,
-                                                                  .Valor = "      DESCONTO -" & sa_glo_FuncoesGlobais.Globais.fnFormataValorMonetario(sa_glo_FuncoesGlobais.Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<det>(intCont).<prod>.<vProd>.Value) - sa_glo_FuncoesGlobais.Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<det>(intCont).<prod>.<vDesc>.Value), False, False).PadLeft(39, " ")})
+                                                                  .Valor = "      DESCONTO -" & sa_glo_FuncoesGlobais.Globais.fnFormataValorMonetario(sa_glo_FuncoesGlobais.Globais.fnToDbl(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<det>(intCont).<prod>.<vDesc>.Value), False, False).PadLeft(39, " ")})
                     End If
                 Next
                 ' Closes the item block; it is only emitted together with the items.
@@ -326,8 +326,8 @@ Partial Public Class negImpNFCE
             If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<detPag>.Value IsNot Nothing Then
 
                 ' This loop runs only when at least one detPag exists, because .Value on the
-                ' sequence reads the first detPag. An absent pag group, or one with no detPag,
-                ' prints only the payment header. Each detPag is then visited by index in document
+                ' sequence reads the first detPag. An absent pag group, or one with neither detPag
+                ' nor vPag, prints only the payment header. Each detPag is then visited by index in document
                 ' order.
                 For intCont As Integer = 0 To (From p_pag In p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<detPag> Select p_pag).Count - 1
                     ' A detPag without vPag is skipped silently: no row and no error.
@@ -464,7 +464,7 @@ Partial Public Class negImpNFCE
                         End Select
                     End If
                 Next
-            ElseIf p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<detPag>.Value IsNot Nothing Then
+            ElseIf p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>.<vPag>.Value IsNot Nothing Then
                 For intCont As Integer = 0 To (From p_pag In p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag> Select p_pag).Count - 1
                     If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>(intCont).<vPag>.Value IsNot Nothing Then
                         Select Case p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<pag>(intCont).<tPag>.Value.Trim

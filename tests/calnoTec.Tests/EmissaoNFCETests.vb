@@ -124,6 +124,43 @@ Public Class EmissaoNFCETests
     End Sub
 
     <Fact>
+    Public Sub Cupom_da_termica_traz_bairro_desconto_do_item_pagamento_sem_detpag_e_qrcode_sem_consumidor()
+        ' A receipt of the layout whose pag holds tPag and vPag itself, reprinted from its XML on the thermal printer: an
+        ' item of 25,00 with 1,50 off, paid 23,50 in cash, to an unidentified consumer.
+        Dim xmlNota As XDocument =
+            <?xml version="1.0" encoding="UTF-8"?>
+            <nfeProc>
+                <NFe>
+                    <infNFe>
+                        <ide><cNF>00000001</cNF><serie>1</serie><nNF>321</nNF><dhEmi>2026-12-15T10:00:00-03:00</dhEmi></ide>
+                        <emit><CNPJ>11222333000181</CNPJ><IE>111222333444</IE>
+                            <enderEmit><xLgr>RUA A</xLgr><nro>10</nro><xBairro>CENTRO</xBairro><xMun>SAO PAULO</xMun><UF>SP</UF></enderEmit>
+                        </emit>
+                        <det nItem="1"><prod><cProd>000010</cProd><cEAN>SEM GTIN</cEAN><xProd>PARAFUSO</xProd><qCom>2.0000</qCom><uCom>UN</uCom>
+                                <vUnCom>12.50</vUnCom><vProd>25.00</vProd><vDesc>1.50</vDesc></prod></det>
+                        <total><ICMSTot><vDesc>1.50</vDesc><vNF>23.50</vNF><vICMS>0.00</vICMS><vTotTrib>0.00</vTotTrib></ICMSTot></total>
+                        <pag><tPag>01</tPag><vPag>23.50</vPag></pag>
+                    </infNFe>
+                </NFe>
+                <protNFe><infProt><tpAmb>2</tpAmb><chNFe>35261211222333000181650010000003211000000017</chNFe><nProt>135260000000321</nProt><digVal>ZGlnZXN0</digVal></infProt></protNFe>
+            </nfeProc>
+        Dim lngTermica As Long = New FileInfo("/tmp/termica.bin").Length
+        Config.IN_TipoImpressoraNFCE = enm_TipoImpressoraNFCE.TermicaBematech
+        Try
+            Call New calnoTec.negImpNFCE().sbImprimirTermica(xmlNota, True, New calnoTec.clsDadosExtrasImpNFCE With {.EnderecoSEFAZqrcode = "http://127.0.0.1/qrcode?", .CSC = "0123456789ABCDEF"})
+        Finally
+            Config.IN_TipoImpressoraNFCE = enm_TipoImpressoraNFCE.Jato
+        End Try
+        Thread.Sleep(1000)
+        Dim strTermica As String = Text.Encoding.GetEncoding(850).GetString(File.ReadAllBytes("/tmp/termica.bin").Skip(CInt(lngTermica)).ToArray)
+        Assert.Contains("RUA A, 10 - CENTRO - SAO PAULO - SP", strTermica)
+        Assert.Matches("DESCONTO -\s+1,50", strTermica)
+        Assert.Matches("Dinheiro\s+23,50", strTermica)
+        ' No consumer: the QR code goes without cDest.
+        Assert.Contains("chNFe=35261211222333000181650010000003211000000017&nVersao=100&tpAmb=2&dhEmi=", strTermica)
+    End Sub
+
+    <Fact>
     Public Sub Nfce_cancelada_na_sefaz_cancela_o_documento_e_devolve_o_estoque()
         Using objSefaz As Sefaz.ServidorSefaz = fnSefaz()
                 Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
