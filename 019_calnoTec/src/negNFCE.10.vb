@@ -303,9 +303,8 @@ Partial Public Class negNFCE
                                 ' below carry it whatever the re-send left in Numnfe.
                                 objDodcumento.NotaFiscalEletronica.Numnfe = strNumeroNFE
 
-                                ' There is no Else here. When the re-send's SITUACAO is not 00,
-                                ' nothing is saved and the caller still gets the SITUACAO and
-                                ' message set from the consult.
+                                ' When the re-send's SITUACAO is not 00, nothing is saved and
+                                ' the caller gets the SITUACAO and message of the re-send.
                                 If CStr(xmlResposta2.Elements("RETORNO").Elements("SITUACAO").Value) = "00" Then
 
                                     ' On the path for the five codes, the re-sent nfeProc gets the
@@ -524,6 +523,9 @@ Partial Public Class negNFCE
                                         End If
                                     End If
 
+                                Else
+                                    XMLResposta.Elements("RETORNO").Elements("SITUACAO").First.Value = xmlResposta2.Elements("RETORNO").Elements("SITUACAO").Value
+                                    XMLResposta.Elements("RETORNO").Elements("MENSAGEM").First.Value = xmlResposta2.Elements("RETORNO").Elements("MENSAGEM").Value
                                 End If
 
                             End If
