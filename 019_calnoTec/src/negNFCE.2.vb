@@ -134,6 +134,10 @@ Partial Public Class negNFCE
           Dim objCliente As sa_cad_Cliente.basCliente
           objCliente = objNegCliente.fnConsultaUnico(Configuracao.Config.Empresa, Configuracao.Config.IN_ClienteAvulsoNFCE)
 
+          If objCliente Is Nothing Then
+            Throw New Exception("Cliente avulso não cadastrado")
+          End If
+
           objDocumento.Nomefc = objCliente.Razsocial
           objDocumento.Endereco = objCliente.Endereco
           objDocumento.Bairro = objCliente.Bairro
@@ -147,6 +151,10 @@ Partial Public Class negNFCE
       Else
 
         objDocumento = Me.objNegocioDocumento.fnConsultaDocumentoCompleto(Config.Empresa, p_objNFCE.Seqdoc)
+
+        If objDocumento Is Nothing Then
+          Throw New Exception("Dorcumento: " & p_objNFCE.Seqdoc & " não encontrado.")
+        End If
 
         ' The seller stored on the document is kept when the sale has none.
         If p_objNFCE.Vendedor = 0 And objDocumento.Vendedor <> 0 Then
@@ -192,10 +200,6 @@ Partial Public Class negNFCE
 
         ' The header CFOP is taken from the first item; First throws on an empty item list.
         objDocumento.Natoper = objDocumento.Itens.First.Natoper
-
-        If objDocumento Is Nothing Then
-          Throw New Exception("Dorcumento: " & p_objNFCE.Seqdoc & " não encontrado.")
-        End If
 
       End If
       'este filtro tem como objetivo realizar o cálculo dos impostos dos itens que possuem agrupamento
@@ -471,21 +475,25 @@ Partial Public Class negNFCE
               NegLog.sbGravaLog(Config.Usuario, ex)
             End Try
 
+            imgLogotipo.Dispose()
+
           End If
           'executa o financeiro, caso dê erro no financeiro não pode dar erro na nfc-e
+          Dim negFin As sa_fin_Financeiro.negFinanceiro = Nothing
           Try
             ' The document is reloaded after the status updates above, so the financial entries
             ' are generated from the stored state.
             objDocumento = Me.objNegocioDocumento.fnConsultaDocumentoCompleto(objDocumento.Empresa, objDocumento.Seq)
 
-            Dim negFin As New sa_fin_Financeiro.negFinanceiro(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
+            negFin = New sa_fin_Financeiro.negFinanceiro(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
             negFin.sbGeraFinanceiro(objDocumento)
-            negFin.Dispose()
           Catch ex As Exception
             xmlRetorno.<RETORNO>.<SITUACAO>.Value = "23"
             ' The message is appended so an earlier printing message is kept.
             xmlRetorno.<RETORNO>.<MENSAGEM>.Value = xmlRetorno.<RETORNO>.<MENSAGEM>.Value & vbNewLine & "Nota finalizada porém com erro no financeiro faver verificar log."
             NegLog.sbGravaLog(Config.Usuario, ex)
+          Finally
+            If negFin IsNot Nothing Then negFin.Dispose()
           End Try
 
 
@@ -589,16 +597,18 @@ Partial Public Class negNFCE
             Me.objNegocioDocumento.sbAtualizarStatus(Configuracao.Config.Empresa, p_objNFCE.Seqdoc, "G")
             Me.objNegocioDocumento.sbAtualizarStatusAcessorios(Config.Empresa, p_objNFCE.Seqdoc, 0, "1")
 
+            Dim negFin As sa_fin_Financeiro.negFinanceiro = Nothing
             Try
 
 
-              Dim negFin As New sa_fin_Financeiro.negFinanceiro(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
+              negFin = New sa_fin_Financeiro.negFinanceiro(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
               negFin.sbGeraFinanceiro(objDocumento)
-              negFin.Dispose()
             Catch ex As Exception
               xmlRetorno.<RETORNO>.<SITUACAO>.Value = "23"
               xmlRetorno.<RETORNO>.<MENSAGEM>.Value = "Nota finalizada porém com erro no financeiro faver verificar log."
               NegLog.sbGravaLog(Config.Usuario, ex)
+            Finally
+              If negFin IsNot Nothing Then negFin.Dispose()
             End Try
 
           Else

@@ -226,4 +226,20 @@ Public Class EmissaoNFCETests
         End Using
     End Sub
 
+    ''' <summary>A sale with no client (0) while the walk-in client of the settings is not registered: refused with the
+    ''' message that says so.</summary>
+    <Fact>
+    Public Sub Nfce_sem_cliente_com_o_cliente_avulso_nao_cadastrado_e_recusada_com_a_mensagem()
+        Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+        Dim objNota As calnoTec.basNFCEExtendida = fnNota(objNegocio, "000010", "PARAFUSO")
+        objNota.Cliente = 0
+        objNegocio.fnPersistir(objNota)
+        Config.IN_ClienteAvulsoNFCE = "999"
+        Try
+            Assert.Equal("Cliente avulso não cadastrado", Assert.ThrowsAny(Of Exception)(Function() objNegocio.fnEmitirNFCE(objNota, False, True, "OBRIGADO", "", "", "")).Message)
+        Finally
+            Config.IN_ClienteAvulsoNFCE = "500"
+        End Try
+    End Sub
+
 End Class
