@@ -641,9 +641,12 @@ Public Class frmConsultaNFCE
 
                     Try
                         Dim objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                        objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
-                        objNegFin.sbCancelarFinanceiro(objDocAux)
-                        objNegFin.Dispose()
+                        Try
+                            objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
+                            objNegFin.sbCancelarFinanceiro(objDocAux)
+                        Finally
+                            objNegFin.Dispose()
+                        End Try
                     Catch ex As Exception
                         Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                     End Try
@@ -670,9 +673,12 @@ Public Class frmConsultaNFCE
 
                     Try
                         Dim objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                        objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
-                        objNegFin.sbCancelarFinanceiro(objDocAux)
-                        objNegFin.Dispose()
+                        Try
+                            objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
+                            objNegFin.sbCancelarFinanceiro(objDocAux)
+                        Finally
+                            objNegFin.Dispose()
+                        End Try
                     Catch ex As Exception
                         Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                     End Try
@@ -708,9 +714,12 @@ Public Class frmConsultaNFCE
 
                     Try
                         Dim objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                        objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
-                        objNegFin.sbCancelarFinanceiro(objDocAux)
-                        objNegFin.Dispose()
+                        Try
+                            objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
+                            objNegFin.sbCancelarFinanceiro(objDocAux)
+                        Finally
+                            objNegFin.Dispose()
+                        End Try
                     Catch ex As Exception
                         Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                     End Try

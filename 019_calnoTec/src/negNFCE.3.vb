@@ -50,15 +50,19 @@ Partial Public Class negNFCE
                 ' The complete document is reloaded after the cancellation and numbering steps
                 ' have run, so the financial cancellation receives the document as those steps
                 ' left it.
-                objDocumento = objNegocioDocumento.fnConsultaDocumentoCompleto(Config.Empresa, p_intSeq)
-                objNegFinanceiro.sbCancelarFinanceiro(objDocumento)
-                objNegFinanceiro.Dispose()
+                Try
+                    objDocumento = objNegocioDocumento.fnConsultaDocumentoCompleto(Config.Empresa, p_intSeq)
+                    objNegFinanceiro.sbCancelarFinanceiro(objDocumento)
+                Finally
+                    objNegFinanceiro.Dispose()
+                End Try
             Catch ex As Exception
                 ' This wrapped exception never leaves the method, because the outer Catch
                 ' converts it into a False return.
                 Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
             End Try
         Catch ex As Exception
+            NegLog.sbGravaLog(Config.Usuario, "Erro no cancelamento de documento", ex.ToString, "NFCE", "fnCancelarDocumento", True, 0)
             fnCancelarDocumento = False
         End Try
     End Function
@@ -66,17 +70,23 @@ Partial Public Class negNFCE
     Public Sub sbImprimeComprovantes(ByVal p_objImpressoes As List(Of basNFCEImpressoes), ByVal p_intNumPDV As Integer, ByVal p_strAuxImagem As String, p_blnReimpressao As Boolean, p_objNFCE As basNFCEExtendida)
         Try
             Dim imgImagem As System.Drawing.Image
+            Dim blnImagemArquivo As Boolean = False
             ' p_strAuxImagem must not be Nothing. A blank or missing path falls back to the
             ' embedded logo.
             If p_strAuxImagem.Trim <> "" AndAlso System.IO.File.Exists(p_strAuxImagem) Then
                 ' A Bitmap loaded from a file keeps that file locked for as long as the image
                 ' exists.
                 imgImagem = New System.Drawing.Bitmap(p_strAuxImagem)
+                blnImagemArquivo = True
             Else
                 imgImagem = My.Resources.Logotipo
             End If
 
-            sbImprimeComprovantes(p_objImpressoes, p_intNumPDV, imgImagem, p_blnReimpressao, p_objNFCE)
+            Try
+                sbImprimeComprovantes(p_objImpressoes, p_intNumPDV, imgImagem, p_blnReimpressao, p_objNFCE)
+            Finally
+                If blnImagemArquivo Then imgImagem.Dispose()
+            End Try
         Catch ex As Exception
             Throw ex
         End Try
@@ -201,8 +211,11 @@ Partial Public Class negNFCE
                             objNegDoc.fnCancelarDoc(objDoc.Seq)
                             Try
                                 Dim objNegFinanceiro As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                                objNegFinanceiro.sbCancelarFinanceiro(objDoc)
-                                objNegFinanceiro.Dispose()
+                                Try
+                                    objNegFinanceiro.sbCancelarFinanceiro(objDoc)
+                                Finally
+                                    objNegFinanceiro.Dispose()
+                                End Try
                             Catch ex As Exception
                                 Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                             End Try
@@ -241,7 +254,7 @@ Partial Public Class negNFCE
                             ' the local clock, not a time taken from the reply.
                             objDoc.NotaFiscalEletronica.Nprocaninu = ""
                             objDoc.NotaFiscalEletronica.Sttrcaninu = CType(strStatus, Integer)
-                            objDoc.NotaFiscalEletronica.Sttrnfe = enm_RespostaSefaz.Denegada
+                            objDoc.NotaFiscalEletronica.Sttrnfe = enm_RespostaSefaz.Cancelada
                             objDoc.NotaFiscalEletronica.Datanfe = fnConverterData(Now())
                             objDoc.NotaFiscalEletronica.Horanfe = fnConverterHora(Now())
                             strDataCancelamento = fnFormatarData(objDoc.NotaFiscalEletronica.Datanfe) & " " & fnFormatarHora(objDoc.NotaFiscalEletronica.Horanfe)
@@ -250,8 +263,11 @@ Partial Public Class negNFCE
                             objNegDoc.fnCancelarDoc(objDoc.Seq)
                             Try
                                 Dim objNegFinanceiro As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                                objNegFinanceiro.sbCancelarFinanceiro(objDoc)
-                                objNegFinanceiro.Dispose()
+                                Try
+                                    objNegFinanceiro.sbCancelarFinanceiro(objDoc)
+                                Finally
+                                    objNegFinanceiro.Dispose()
+                                End Try
                             Catch ex As Exception
                                 Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                             End Try
@@ -275,11 +291,13 @@ Partial Public Class negNFCE
                             Else
                                 strVendedor = ""
                             End If
-                            ' This branch prints without checking p_blnImprimir.
-                            If objDoc.TipoMovimento.Nfemiss.Trim = "65" Then
-                                sbImprimir(objDoc.XmlNFE.Xmlnfe, True, False, True, objDoc.NotaFiscalEletronica.Nprocaninu, "", strDataCancelamento, p_imgLogotipo, strVendedor)
-                            Else
-                                sbImprimirNFE(objDoc.XmlNFE.Xmlnfe, Nothing, objDoc.Seq)
+                            ' This branch prints only when p_blnImprimir is set.
+                            If p_blnImprimir Then
+                                If objDoc.TipoMovimento.Nfemiss.Trim = "65" Then
+                                    sbImprimir(objDoc.XmlNFE.Xmlnfe, True, False, True, objDoc.NotaFiscalEletronica.Nprocaninu, "", strDataCancelamento, p_imgLogotipo, strVendedor)
+                                Else
+                                    sbImprimirNFE(objDoc.XmlNFE.Xmlnfe, Nothing, objDoc.Seq)
+                                End If
                             End If
                             blnRet = True
                         ElseIf strStatus = "501" Then
@@ -318,15 +336,21 @@ Partial Public Class negNFCE
                             ByVal p_strVendedor As String)
         Try
             Dim imgImagem As System.Drawing.Image
+            Dim blnImagemArquivo As Boolean = False
             ' p_strImagemLogo must not be Nothing. A blank or missing path falls back to the
             ' embedded logo.
             If p_strImagemLogo.Trim <> "" AndAlso System.IO.File.Exists(p_strImagemLogo) Then
                 imgImagem = New System.Drawing.Bitmap(p_strImagemLogo)
+                blnImagemArquivo = True
             Else
                 imgImagem = My.Resources.Logotipo
             End If
 
-            sbImprimir(p_intSEQ, p_strNumNF, p_blnCompleta, p_blnReimpressao, p_blnCancelada, p_strProtocoloCancelamento, p_strMensagem, p_DataHoraCancelamento, imgImagem, p_strVendedor)
+            Try
+                sbImprimir(p_intSEQ, p_strNumNF, p_blnCompleta, p_blnReimpressao, p_blnCancelada, p_strProtocoloCancelamento, p_strMensagem, p_DataHoraCancelamento, imgImagem, p_strVendedor)
+            Finally
+                If blnImagemArquivo Then imgImagem.Dispose()
+            End Try
         Catch ex As Exception
             Throw ex
         End Try
