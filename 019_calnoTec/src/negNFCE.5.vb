@@ -144,6 +144,7 @@ Partial Public Class negNFCE
 
                         NegLog.sbGravaLog(Config.Usuario, ex)
                     End Try
+                    bmLogotipo.Dispose()
                 End If
 
             ElseIf xmlRetorno.<RETORNO>.<SITUACAO>.Value = "150" Then
@@ -226,19 +227,22 @@ Partial Public Class negNFCE
 
                         NegLog.sbGravaLog(Config.Usuario, ex)
                     End Try
+                    bmLogotipo.Dispose()
                 End If
                 ' Financial entries are created only on the "150" path. A failure appends to the
                 ' existing message, so earlier print messages are kept.
+                Dim _objFin As sa_fin_Financeiro.negFinanceiro = Nothing
                 Try
-                    Dim _objFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
+                    _objFin = New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
                     _objFin.sbGeraFinanceiro(_objDocumento)
-                    _objFin.Dispose()
                 Catch ex As Exception
 
                     xmlRetorno.<RETORNO>.<SITUACAO>.Value = "23"
                     xmlRetorno.<RETORNO>.<MENSAGEM>.Value = xmlRetorno.<RETORNO>.<MENSAGEM>.Value & vbNewLine & "Nota finalizada porém com erro no financeiro faver verificar log."
 
                     NegLog.sbGravaLog(Config.Usuario, ex)
+                Finally
+                    If _objFin IsNot Nothing Then _objFin.Dispose()
                 End Try
 
             Else
