@@ -419,9 +419,9 @@ Partial Public Class negNFCE
                             mListEnvio.Last.Valparc = Trans.Valortransacao
                             mListEnvio.Last.Tipoped = enmTipoNota.cupomFiscal
                             If p_objNFCE.Status <> enm_StatusNFCE.RecebimentosDiversos Then
-                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU <> 0, xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_0", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Numnfce.PadLeft(8, "0") & "_0")
+                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU.Trim <> "0", xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_0", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Numnfce.PadLeft(8, "0") & "_0")
                             Else
-                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU <> 0, xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_0", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Id.ToString.PadLeft(8, "0") & "_0")
+                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU.Trim <> "0", xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_0", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Id.ToString.PadLeft(8, "0") & "_0")
                             End If
                             mListEnvio.Last.Seq = p_objNFCE.Seqdoc
                             mListEnvio.Last.Sequenciatrans = Trans.Sequencial
@@ -445,9 +445,9 @@ Partial Public Class negNFCE
                             mListEnvio.Last.Sequenciatrans = Trans.Sequencial
                             mListEnvio.Last.Codtrans = Trans.Codigotransacao
                             If p_objNFCE.Status <> enm_StatusNFCE.RecebimentosDiversos Then
-                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU <> 0, xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_1", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Numnfce.PadLeft(8, "0") & "_" & Trans.Sequencial)
+                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU.Trim <> "0", xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_1", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Numnfce.PadLeft(8, "0") & "_" & Trans.Sequencial)
                             Else
-                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU <> 0, xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_1", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Id.ToString.PadLeft(8, "0") & "_" & Trans.Sequencial)
+                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU.Trim <> "0", xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_1", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Id.ToString.PadLeft(8, "0") & "_" & Trans.Sequencial)
                             End If
 
                             mListEnvio.Last.Seq = p_objNFCE.Seqdoc
@@ -468,9 +468,9 @@ Partial Public Class negNFCE
                             mListEnvio.Last.Sequenciatrans = Trans.Sequencial
                             mListEnvio.Last.Codtrans = Trans.Codigotransacao
                             If p_objNFCE.Status <> enm_StatusNFCE.RecebimentosDiversos Then
-                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU <> 0, xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_1", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Numnfce.PadLeft(8, "0") & "_" & Trans.Sequencial)
+                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU.Trim <> "0", xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_1", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Numnfce.PadLeft(8, "0") & "_" & Trans.Sequencial)
                             Else
-                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU <> 0, xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_1", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Id.ToString.PadLeft(8, "0") & "_" & Trans.Sequencial)
+                                mListEnvio.Last.Numdup = IIf(xmlCupom.Cartao.Last.NSU.Trim <> "0", xmlCupom.Cartao.Last.NSU.PadLeft(12, "0") & "_1", p_objNFCE.Numeropdv.ToString.PadLeft(3, "0") & p_objNFCE.Id.ToString.PadLeft(8, "0") & "_" & Trans.Sequencial)
                             End If
 
                             mListEnvio.Last.Seq = p_objNFCE.Seqdoc
@@ -486,7 +486,7 @@ Partial Public Class negNFCE
                 If mCheque.Count > 0 Then
                     For Each Trans In mCheque
                         xmlCupom = New basXmlCupom
-                        xmlCupom.Tipo = If(Trans.Codigotransacao = enmTipoTransacao.rcvMoneyCheque, enmTipoXmlCupom.ChequeAVista, enmTipoXmlCupom.ChequePresente)
+                        xmlCupom.Tipo = If(Trans.Tipotransacao = enmTipoTransacao.rcvMoneyCheque, enmTipoXmlCupom.ChequeAVista, enmTipoXmlCupom.ChequePresente)
                         xmlCupom.CodPlan = Trans.Codigoplano
                         xmlCupom.Cheque.Add(New basCupomCheque)
                         xmlCupom.Cheque.Last.Banco = Trans.Banco
