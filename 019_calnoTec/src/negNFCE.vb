@@ -164,6 +164,10 @@ Partial Public Class negNFCE
                 objNegocioEquivalencia.Dispose()
                 objNegocioEquivalencia = Nothing
             End If
+            If objNegocioProduto IsNot Nothing Then
+                objNegocioProduto.Dispose()
+                objNegocioProduto = Nothing
+            End If
             If objNegocioItens IsNot Nothing Then
                 objNegocioItens.Dispose()
                 objNegocioItens = Nothing
