@@ -20,7 +20,7 @@ Public Class negRelatorioNFCERelatorio
     Private Const CONST_LarguraPagina As Single = 76.0!
 
     ''' <summary>
-    ''' Height per counted line, used only for the single-page footer estimate.
+    ''' Height per counted line, used for the footer estimate.
     ''' </summary>
     Private Const CONST_AlturaLinhaItem As Single = 4.55!
     Private Const CONST_AlturaLinhaPagamento As Single = 1.0!
@@ -128,14 +128,17 @@ Public Class negRelatorioNFCERelatorio
 
             'Adicionando dados 
             sngVariante = 1
-            ' The cursor value the header leaves inside fnMontaDados is discarded here. The footer
-            ' position comes only from intQtdLinhaDados.
+            ' fnMontaDados leaves the cursor after the header it draws on the first page.
             objImpressao.Dados = fnMontaDados(p_objNFCERelatorio, sngVariante)
+            Dim sngAlturaPrimeiraPagina As Single = 0
             If objImpressao.Dados.Count > 1 Then
-                ' With several pages the footer start is the last page's line count plus 10, not
-                ' scaled by line height. The counter restarts on each new page, so this reflects
+                ' Every page gets the same height, so it must also hold a full first page: the
+                ' header the cursor stands after, then CONST_IntQtdLinhas + 1 lines.
+                sngAlturaPrimeiraPagina = sngVariante + CONST_AlturaLinhaItem * (CONST_IntQtdLinhas + 1)
+                ' With several pages the footer start is the last page's line count scaled by line
+                ' height, plus 10. The counter restarts on each new page, so this reflects
                 ' only the last page.
-                sngVariante = intQtdLinhaDados + 10
+                sngVariante = CONST_AlturaLinhaItem * intQtdLinhaDados + 10
             Else
                 ' Single page: the footer starts at 1 + 4.55 per counted line + 2. With 10
                 ' one-line items intQtdLinhaDados is 17, so the start is 1 + 77.35 + 2 = 80.35.
@@ -198,8 +201,9 @@ Public Class negRelatorioNFCERelatorio
             sngVariante = sngVariante + 3
 
             objImpressao.Dados.Last.sbAdicionaLinha(Color.Black, 0, CONST_BordaEsquerda, CONST_BordaSuperior + sngVariante, CONST_BordaEsquerda + CONST_LarguraPagina, CONST_BordaSuperior + sngVariante)
-            ' These 10 units become the bottom margin, since the final cursor is the page height.
-            sngVariante = sngVariante + 10
+            ' These 10 units become the bottom margin, since the final cursor is the page height,
+            ' unless a full first page needs more.
+            sngVariante = Math.Max(sngVariante + 10, sngAlturaPrimeiraPagina)
 
             Return objImpressao
 

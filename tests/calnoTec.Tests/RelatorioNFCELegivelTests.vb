@@ -22,6 +22,23 @@ Partial Public Class CaixaNFCETests
         Assert.Matches("Data\\Hora: +\d\d/\d\d/\d{4} \d\d:\d\d:\d\d", strTexto)
     End Sub
 
+    ''' <summary>An order's separation slip (frmPedido's Separação) too long for one page: the first page holds all of its
+    ''' lines, and the last ends with the order's lines and then the footer, which starts below them instead of over them.</summary>
+    <Fact>
+    Public Sub Separacao_em_duas_paginas_imprime_o_rodape_abaixo_dos_itens()
+        Config.Empresa = 1
+        Config.Usuario = "TESTE"
+        Dim objDocumento As New sa_log_Documento.basDocumentoExtendido With {.Empresa = 1, .Seq = 9871, .Numped = 5551}
+        For intItem As Integer = 1 To 30
+            objDocumento.Itens.Add(New sa_log_Documento.basItemDocumento With {.Empresa = 1, .Codmat = "SEP" & intItem, .Dscmat = "ITEM " & intItem, .Qtdmat = 1, .Valunit = 2, .Valtotal = 2})
+        Next
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+        Call New calnoTec.negImpNFCE().sbImprimirSeparacao(objDocumento, 0)
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "Pedido: 5551")
+        Assert.Matches("Doc\.: 9871\s[\s\S]*Operador", strTexto)
+        Assert.Contains("SEP20 - ITEM 20", strTexto)
+    End Sub
+
     ''' <summary>The text (pdftotext -layout) of the first PDF printed since p_dtmInicio that holds p_strMarca.</summary>
     Private Shared Function fnTextoImpresso(p_dtmInicio As Date, p_strMarca As String) As String
         For i = 1 To 120
