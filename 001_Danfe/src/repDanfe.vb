@@ -212,7 +212,7 @@ Public Class repDanfe
     End Function
 
     ''' <summary>
-    ''' Sums p_dlbValorTotal * ALIQNAC / 100 over the matching rows, with each term rounded to 2
+    ''' p_dlbValorTotal * ALIQNAC / 100 of the most specific matching row, rounded to 2
     ''' decimals. Example: a total of 200 and ALIQNAC 13.45 give 26.90. Any error, including a
     ''' non-number result, returns 0.
     ''' </summary>
@@ -222,16 +222,17 @@ Public Class repDanfe
             Dim strComando = " select"
             ' Double.ToString uses the current culture, so a decimal comma is turned into a
             ' dot to make a valid SQL number.
-            strComando = strComando & " ISNULL(SUM(CAST((( " & p_dlbValorTotal.ToString.Replace(",", ".") & " * (ALIQNAC / 100)))  AS DECIMAL(10,2))),0)  AS 'IMPOSTO_IBPT_ITEM'"
+            strComando = strComando & " TOP 1 ISNULL(CAST((( " & p_dlbValorTotal.ToString.Replace(",", ".") & " * (ALIQNAC / 100)))  AS DECIMAL(10,2)),0)  AS 'IMPOSTO_IBPT_ITEM'"
             strComando = strComando & " From"
             strComando = strComando & " SATBCAD_IBPT"
             strComando = strComando & " Where"
             strComando = strComando & " TABELA = '0'"
             ' left(CODIGO, len(CODIGO)) is CODIGO itself, so a row matches when its CODIGO is
             ' a prefix of the NCM. Example: CODIGO '8471' matches NCM '84713012'. When several
-            ' prefix lengths are present, all of them are summed.
+            ' prefix lengths are present, only the longest is used.
             strComando = strComando & " AND left(CODIGO, len(CODIGO)) = left('" & p_strNCM.Trim.Replace("'", "''") & "',len(CODIGO))"
             strComando = strComando & " AND ISNULL(EX,0) = 0"
+            strComando = strComando & " ORDER BY len(CODIGO) DESC"
             Dim dstRetorno = objBanco.fnExecutaComando(strComando)
             fnConsultaValorImpostos = sa_glo_FuncoesGlobais.Globais.fnToDbl(dstRetorno.Tables(0).Rows(0).Item("IMPOSTO_IBPT_ITEM").ToString)
 

@@ -122,21 +122,22 @@ Partial Friend Class repNFCE_SqlServer
             dblRetorno = 0
 
             Dim Comando As String = " select"
-            ' Each matching row contributes total × ALIQNAC / 100, rounded to two decimals,
-            ' and the results are summed. For example, 59.9 with ALIQNAC 31.45 gives 18.83855,
+            ' The most specific matching row gives total × ALIQNAC / 100, rounded to two
+            ' decimals. For example, 59.9 with ALIQNAC 31.45 gives 18.83855,
             ' which rounds to 18.84. The decimal comma from culture-dependent ToString is
-            ' swapped for a dot so SQL reads it as a number. ISNULL turns "no matching row"
+            ' swapped for a dot so SQL reads it as a number. ISNULL turns a null rate
             ' into 0.
-            Comando += " ISNULL(SUM(CAST((( " + p_dlbValorTotal.ToString.Replace(",", ".") + " * (ALIQNAC / 100)))  AS DECIMAL(10,2))),0)  AS 'IMPOSTO_IBPT_ITEM'"
+            Comando += " TOP 1 ISNULL(CAST((( " + p_dlbValorTotal.ToString.Replace(",", ".") + " * (ALIQNAC / 100)))  AS DECIMAL(10,2)),0)  AS 'IMPOSTO_IBPT_ITEM'"
             Comando += " From"
             Comando += " SATBCAD_IBPT"
             Comando += " Where"
             Comando += " TABELA = '0'"
             ' left(CODIGO, len(CODIGO)) is CODIGO itself, so this keeps rows whose CODIGO is a
             ' prefix of the given NCM. For example, CODIGO '2202' matches NCM '22021000'. When
-            ' several prefixes match, all of them are added into the sum.
+            ' several prefixes match, only the longest one is used.
             Comando += " AND left(CODIGO, len(CODIGO)) = left('" + Replace(p_strNCM.Trim, "'", "''") + "',len(CODIGO))"
             Comando += " AND ISNULL(EX,0) = 0"
+            Comando += " ORDER BY len(CODIGO) DESC"
 
             dblRetorno = fnToDbl(objDados.fnExecutaComando(Comando).Tables(0).Rows(0).Item("IMPOSTO_IBPT_ITEM").ToString)
 
