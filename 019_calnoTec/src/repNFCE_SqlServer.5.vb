@@ -516,6 +516,7 @@ Partial Friend Class repNFCE_SqlServer
             ElseIf p_intTurnoInicial <> 0 Then
                 Comando &= " and N.TURNO = " & p_intTurnoInicial
             End If
+            Comando &= " group by N.STATUS" & vbCrLf
 
             Try
                 objDataSet = objDados.fnExecutaComando(Comando)

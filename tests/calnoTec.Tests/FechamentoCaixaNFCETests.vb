@@ -33,4 +33,22 @@ Partial Public Class PagamentoContingenciaNFCETests
         Assert.Contains("__________", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes("/tmp/termica.bin").Skip(CInt(lngTermica)).ToArray))
     End Sub
 
+    ''' <summary>The closing report of a terminal that took two returns (notes of status Devolução, as Vendas.xaml writes
+    ''' them): one line for the returns' total.</summary>
+    <Fact>
+    Public Sub Fechamento_de_caixa_com_duas_devolucoes_traz_uma_linha_de_devolucoes()
+        Dim strHoje As String = sa_glo_FuncoesGlobais.Globais.fnConverterData(Now)
+        Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+        For intDevolucao = 1 To 2
+            objNegocio.fnInserir(New calnoTec.basNFCE With {.Empresa = 1, .Numeropdv = 16, .Turno = 1, .Status = calnoTec.enm_StatusNFCE.Devolução, .Tipomovimento = 652,
+                                                           .Numnfce = "0", .Datainicio = strHoje, .Horainicio = "100000", .Operador = "TESTE", .Statusvertis = "PENDENTE",
+                                                           .Statuscalces = "PENDENTE", .Tipo = "DEVOLUCAO", .Valorprodutos = 5, .Valortotal = 5})
+        Next
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+
+        objNegocio.sbRelatorioFechamentoCaixa(strHoje, strHoje, 16, "", 0, 0)
+
+        Assert.Equal(1, Text.RegularExpressions.Regex.Matches(EmissaoNFCETests.fnTextoImpresso(dtmInicio, "Total Devolucoes"), "Total Devolucoes").Count)
+    End Sub
+
 End Class
