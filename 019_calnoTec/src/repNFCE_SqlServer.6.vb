@@ -74,6 +74,9 @@ Partial Class repNFCE_SqlServer
                     NegLog.sbGravaLog(Config.Usuario, "Rotina: fnBuscaDadosCartao", ex)
                     Throw ex
                 End If
+            Else
+                NegLog.sbGravaLog(Config.Usuario, "Rotina: fnBuscaDadosCartao", ex)
+                Throw ex
             End If
         Catch ex As Exception
             NegLog.sbGravaLog(Config.Usuario, "Rotina: fnBuscaDadosCartao", ex)
@@ -274,14 +277,14 @@ Partial Class repNFCE_SqlServer
 
     ''' <summary>
     ''' Turns a filter value into a SQL literal. A value made only of digits (no sign, spaces or
-    ''' separators) goes in unquoted: "12345" gives 12345. Anything else is quoted with inner quotes
+    ''' separators) is quoted as is: "12345" gives '12345'. Anything else is quoted with inner quotes
     ''' doubled: o'x gives 'o''x'.
     ''' </summary>
     Private Function fnLiteralData(p_strValor As String) As String
         Dim strValor As String = p_strValor.Trim
         Dim lngValor As Long
         If Long.TryParse(strValor, System.Globalization.NumberStyles.None, System.Globalization.CultureInfo.InvariantCulture, lngValor) Then
-            Return strValor
+            Return "'" & strValor & "'"
         End If
         ' A value that arrives already quoted is unwrapped and its doubled quotes undone first, so
         ' 'abc' gives 'abc' and not '''abc'''.
