@@ -61,6 +61,7 @@ Public Class uscTarjaCabecalho
         Try
             sbCarregarTela()
         Catch ex As Exception
+            sa_glo_Componentes.MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)
         End Try
     End Sub
 
@@ -86,6 +87,7 @@ Public Class uscTarjaCabecalho
             ' The bitmap is re-encoded as PNG in memory so WPF can load it through a BitmapImage.
             Dim objMemStream As New MemoryStream
             bmpImagem.Save(objMemStream, ImageFormat.Png)
+            bmpImagem.Dispose()
             ' Save leaves the stream positioned at its end, so it must be rewound before
             ' BitmapImage reads it.
             objMemStream.Seek(0, SeekOrigin.Begin)
