@@ -95,6 +95,7 @@ Public Class uscTarjaPedido
     Private Sub uscTarjaProduto_LostFocus(sender As Object, e As RoutedEventArgs) Handles Me.LostFocus
         Try
 
+            lblValorTotal.Visibility = Visibility.Visible
             Call sbSelecionar(False)
 
         Catch ex As Exception
@@ -136,8 +137,6 @@ Public Class uscTarjaPedido
 
             If Not Me.IsFocused Then
                 Call sbSelecionar(True)
-
-                RaiseEvent evSelecionar(Me)
             End If
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Config.Usuario)
