@@ -39,9 +39,9 @@ Public Class basPdv
             Dim xmlRetorno As New System.Xml.Linq.XDocument(New Object() {New System.Xml.Linq.XElement("Pdv", "")})
 
             xmlRetorno.Elements("Pdv").First.Add(New System.Xml.Linq.XElement("Codigo", intCodigo))
-            ' Descricao must not be Nothing here or Trim throws. A missing <Descricao> on load
+            ' Descricao may be Nothing here and is then written as empty. A missing <Descricao> on load
             ' leaves it Nothing.
-            xmlRetorno.Elements("Pdv").First.Add(New System.Xml.Linq.XElement("Descricao", strDescricao.Trim))
+            xmlRetorno.Elements("Pdv").First.Add(New System.Xml.Linq.XElement("Descricao", If(strDescricao, "").Trim))
 
             Return xmlRetorno
 
