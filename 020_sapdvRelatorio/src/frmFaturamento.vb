@@ -286,6 +286,8 @@ Public Class frmFaturamento
                 ' Selecting the first row after each bind gives btnNota a movement without a
                 ' click.
                 Call sbCapturar(0)
+            Else
+                objMovimentoSelecionado = Nothing
             End If
 
         Catch ex As Exception

@@ -265,4 +265,33 @@ Public Class RelatorioPdvTests
         Assert.Contains("Documento " & dtrNota("SEQ").ToString & " gerado com sucesso.", lstMensagens)
     End Sub
 
+    ''' <summary>A search that finds no receipt leaves none selected: Nota then builds no document from the receipt of the search before.</summary>
+    <Fact>
+    Public Sub Menu_faturamento_pesquisa_vazia_nao_gera_nota_da_anterior()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+        Dim lstMensagens As New List(Of String)
+        Dim intPesquisas As Integer = 0
+
+        fnNaTela(Sub() objNegocio.sbChamaMenu("MNU_FATURAMENTONFCE"),
+                 Sub(frmTela)
+                     Select Case frmTela.GetType.FullName
+                         Case "sa_pdv_Relatorio.frmFiltros"
+                             ' The second search asks for a receipt number that no receipt has.
+                             intPesquisas += 1
+                             If intPesquisas = 2 Then frmTela.Controls.Find("txtNumeroNota", True).First.Text = "999"
+                             CType(frmTela.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
+                         Case "sa_pdv_Relatorio.frmFaturamento"
+                             CType(frmTela.Controls.Find("btnPesquisarMovimentos", True).First, Button).PerformClick()
+                             CType(frmTela.Controls.Find("btnPesquisarMovimentos", True).First, Button).PerformClick()
+                             CType(frmTela.Controls.Find("btnNota", True).First, Button).PerformClick()
+                             frmTela.Close()
+                     End Select
+                 End Sub,
+                 Sub(frmMensagem) lstMensagens.Add(CStr(frmMensagem.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(frmMensagem))))
+
+        Assert.Contains("Nenhum Produto selecionado.", lstMensagens)
+        Assert.Equal(0, CInt(New Dados().fnExecutaComando("Select Count(*) From TBDOC Where EMPRESA = 1 And SEQRELACIONADO = 1").Tables(0).Rows(0)(0)))
+    End Sub
+
 End Class
