@@ -77,13 +77,13 @@ Public Class frmFiltros
 
             ' The hour is read as the number HHmm: "2400" gives 2400, which is above 2359 and is
             ' rejected.
-            If Me.txtHoraInicial.Text.Replace(" ", "") <> "" AndAlso CDbl(Me.txtHoraInicial.Text.Replace(" ", "")) > 2359 Then
+            If Me.txtHoraInicial.Text.Replace(" ", "") <> "" AndAlso (CDbl(Me.txtHoraInicial.Text.Replace(" ", "")) > 2359 OrElse CDbl(Me.txtHoraInicial.Text.Replace(" ", "")) Mod 100 > 59) Then
                 Throw New Exception("Hora inicial inválida.")
             End If
 
             ' The two hours are compared as text. Four-digit values order like times, "0830"
-            ' before "1700". A blank hour counts as lower than any filled one.
-            If Me.txtHoraInicial.Text > Me.txtHoraFinal.Text Then
+            ' before "1700". The check is skipped when the end hour is blank.
+            If Me.txtHoraFinal.Text.Replace(" ", "") <> "" AndAlso Me.txtHoraInicial.Text > Me.txtHoraFinal.Text Then
                 Throw New Exception("Hora inicial não pode ser maior que hora final.")
             End If
 
@@ -91,13 +91,13 @@ Public Class frmFiltros
                 Throw New Exception("Hora Final inválida.")
             End If
 
-            If Me.txtHoraFinal.Text.Replace(" ", "") <> "" AndAlso CDbl(Me.txtHoraFinal.Text.Replace(" ", "")) > 2359 Then
+            If Me.txtHoraFinal.Text.Replace(" ", "") <> "" AndAlso (CDbl(Me.txtHoraFinal.Text.Replace(" ", "")) > 2359 OrElse CDbl(Me.txtHoraFinal.Text.Replace(" ", "")) Mod 100 > 59) Then
                 Throw New Exception("Hora final inválida.")
             End If
 
 
             ' Turnos are also compared as text after removing spaces.
-            If Me.txtTurnoInicial.Text.Replace(" ", "") > Me.txtTurnoFinal.Text.Replace(" ", "") Then
+            If Me.txtTurnoFinal.Text.Replace(" ", "") <> "" AndAlso Me.txtTurnoInicial.Text.Replace(" ", "") > Me.txtTurnoFinal.Text.Replace(" ", "") Then
                 Throw New Exception("Turno inicial não pode ser maior que turno final.")
             End If
 
