@@ -102,7 +102,7 @@ Public Class negRelatorioCaixaDetalhadoNFCE
 
             ' False overwrites any existing file. Encoding.Unicode writes UTF-16 little-endian
             ' with a byte order mark.
-            Dim writer As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using writer As New StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
 
             Dim strLinha As String
 
@@ -139,6 +139,8 @@ Public Class negRelatorioCaixaDetalhadoNFCE
             Next
 
             writer.Close()
+
+            End Using
 
         Catch ex As Exception
             Throw ex
@@ -485,8 +487,16 @@ Public Class negRelatorioCaixaDetalhadoNFCE
 
             ' Pads the last page with blank rows until 49 have been counted, so the three totals
             ' rows sit at the bottom. With 10 detail rows the loop adds 39 blanks (10 to 48) and
-            ' the totals take rows 50 to 52. When 49 or more lines are already counted, no padding
-            ' is added. The totals are then appended to the last page without a page-break check.
+            ' the totals take rows 50 to 52. When exactly 49 lines are already counted, no padding
+            ' is added. When more are counted, the totals move to a new page padded the same way.
+            If intNumeroDeLinhas > 49 Then
+
+                intNumPagina = intNumPagina + 1
+                fnMontaDados.Add(fnMontaPagina(p_objRelatorioCaixaDetalhadoNFCE, intNumPagina))
+                intNumeroDeLinhas = 0
+
+            End If
+
             For intIndice As Integer = intNumeroDeLinhas To 48
 
                 fnMontaDados.Last.sbAdicionaValorAColuna("PDV", "")

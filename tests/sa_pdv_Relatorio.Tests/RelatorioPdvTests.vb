@@ -153,6 +153,38 @@ Public Class RelatorioPdvTests
         Assert.Empty(objNegocio.fnConsultaCaixaDetalhadoNFCE(1, "", "", "", "", "20000101", "20000101", "", "", New List(Of Integer), 3, True, 0))
     End Sub
 
+    ''' <summary>A first page filled with detail rows: the totals go to a page of their own rather than below its frame.</summary>
+    <Fact>
+    Public Sub Caixa_detalhado_de_pagina_cheia_imprime_os_totais()
+        Dim objDados As New Dados
+        ' A receipt of 02/01/2020 paid in 52 parts of 1,00.
+        objDados.sbExecutaComando("Insert Into SATBPDV_NFCE (EMPRESA, ID, NUMEROPDV, NUMNFCE, TURNO, DATA, HORA, DATAINICIO, HORAINICIO, STATUS, ID_CAIXA, VENDEDOR, TIPOMOVIMENTO, " &
+                                  "VALORPRODUTOS, VALORTOTAL, VALORDESCONTO, VALORACRESCIMO, SEQDOC, SERIENFCE, CHAVENFCE, CLIENTE, CARTAOFIDELIDADE, CARTAODESCONTO, OPERADOR, STATUSVERTIS, STATUSCALCES) " &
+                                  "Values (1, 5, 3, '105', 1, '20200102', '101500', '20200102', '101500', 3, 20, 0, 50, 52, 52, 0, 0, 5, '1', '', 0, '', '', 'ADMIN', '', '')", False)
+        For intSequencial = 1 To 52
+            objDados.sbExecutaComando("Insert Into SATBPDV_CAIXA (EMPRESA, ID, NUMEROPDV, SEQUENCIAL, TURNO, DATA, HORA, TIPOTRANSACAO, DESCRICAO, VALORTRANSACAO, QTDPARCELAS, NSU, NUMEROCHEQUE, OPERACAO, CODIGOTRANSACAO, " &
+                                      "CODIGOADM, CODIGOPLANO, EMPRESADEVOLUCAO, NUMEROPDVDEVOLUCAO, NUMERODEVOLUCAO, REDECARTAO, TIPOTRANSACAOCARTAO, TIPOFINANCIAMENTO, BANCO, AGENCIA, CONTA, DATACHEQUE, ORDEMDEFRETE, OPERADOR, STATUSCALCES, STATUSVERTIS) " &
+                                      "Values (1, 20, 3, @SEQ, 1, '20200102', '101500', '1', 'DINHEIRO', 1, 0, '', '', 'D', 1, '', 0, 0, 0, 0, '', '', '', '', '', '', '', '', 'ADMIN', '', '')",
+                                      New Dictionary(Of String, Object) From {{"@SEQ", intSequencial}})
+        Next
+        objDados.sbFazCommit()
+        Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
+        objNegocio.sbConfiguraEmpresaUsuario(1, "ADMIN")
+        Dim dtmInicio As Date = Date.Now.AddSeconds(-1)
+
+        fnNaTela(Sub() objNegocio.sbChamaMenu("MNU_CAIXADETALHADO"),
+                 Sub(frmTela)
+                     If frmTela.GetType.FullName <> "sa_pdv_Relatorio.frmCaixaDetalhadoNFCE" Then Exit Sub
+                     CType(frmTela.Controls.Find("dtpDataInicial", True).First, DateTimePicker).Value = New Date(2020, 1, 2)
+                     CType(frmTela.Controls.Find("dtpDataFinal", True).First, DateTimePicker).Value = New Date(2020, 1, 2)
+                     CType(frmTela.Controls.Find("btnPesquisar", True).First, Button).PerformClick()
+                     CType(frmTela.Controls.Find("btnImprimir", True).First, Button).PerformClick()
+                     frmTela.Close()
+                 End Sub)
+
+        Assert.Matches("VALOR LÍQUIDO\s+52,00", fnTextoImpresso(dtmInicio, "CAIXA DETALHADO NFCE"))
+    End Sub
+
     <Fact>
     Public Sub Menu_movimentacao_de_caixa_totaliza_e_imprime_o_fechamento()
         Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
