@@ -68,7 +68,7 @@ Public Class negRelatorioFaturamentoNFCEPorData
 
             ' Encoding.Unicode writes UTF-16 little-endian with a byte order mark. False
             ' overwrites any existing file at p_strCaminho.
-            Dim objArquivo As New IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
+            Using objArquivo As New IO.StreamWriter(p_strCaminho, False, System.Text.Encoding.Unicode)
 
             Dim strLinha As String
 
@@ -108,6 +108,8 @@ Public Class negRelatorioFaturamentoNFCEPorData
             Next
 
             objArquivo.Close()
+
+            End Using
 
         Catch ex As Exception
             Throw ex
@@ -286,7 +288,7 @@ Public Class negRelatorioFaturamentoNFCEPorData
 
                 End If
 
-                objRetorno.Last.sbAdicionaValorAColuna("NUMEROPAGINA", p_objRelatorioFaturamentoNFCEPorData.Dados(intIndex).NumeroPagina)
+                If intQtdLinhasPagina = 0 Then objRetorno.Last.sbAdicionaValorAColuna("NUMEROPAGINA", p_objRelatorioFaturamentoNFCEPorData.Dados(intIndex).NumeroPagina)
                 objRetorno.Last.sbAdicionaValorAColuna("PDV", p_objRelatorioFaturamentoNFCEPorData.Dados(intIndex).PDV)
                 objRetorno.Last.sbAdicionaValorAColuna("DATA", p_objRelatorioFaturamentoNFCEPorData.Dados(intIndex).Data)
                 objRetorno.Last.sbAdicionaValorAColuna("TOTALINTES", p_objRelatorioFaturamentoNFCEPorData.Dados(intIndex).TotalIntes)
