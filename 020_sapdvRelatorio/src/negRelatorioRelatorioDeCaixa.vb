@@ -68,7 +68,7 @@ Public Class negRelatorioRelatorioDeCaixa
     ''' <param name="p_strCaminho">Local do arquivo</param>
     ''' <param name="p_chrSeparador">Caracter separador do arquivo</param>
     Friend Sub sbGerarTXT(ByVal p_objRelatorioDeCaixa As basRelatorioDeCaixa, ByVal p_strCaminho As String, ByVal p_chrSeparador As Char)
-        Dim swArquivo As IO.StreamWriter
+        Dim swArquivo As IO.StreamWriter = Nothing
         Dim strTexto As String
 
         Try
@@ -120,6 +120,8 @@ Public Class negRelatorioRelatorioDeCaixa
 
             Throw ex
 
+        Finally
+            If swArquivo IsNot Nothing Then swArquivo.Close()
         End Try
     End Sub
 #End Region
@@ -329,6 +331,7 @@ Public Class negRelatorioRelatorioDeCaixa
                 .sbAdicionaColuna("VALORFISICO", Drawing.Color.Black, "ARIAL", 10, 25 + 100 + 80, 35, Drawing.FontStyle.Regular, 0, 1.5, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0)
 
                 .sbAdicionaColuna("PAGINA", Drawing.Color.Black, "ARIAL", 10, 160, 17, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda, 0)
+                .sbAdicionaValorAColuna("PAGINA", p_intNumPagina.ToString())
 
                 ' The y 199 matches the VALOR LÍQUIDO label, between the rules at y 195 and 202.
                 .sbAdicionaColuna("VALORLIQUIDO", Drawing.Color.Black, "ARIAL", 10, 25 + 100, 199, Drawing.FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Centro, Impressao.basAlinhamento.enmAlinHorizontal.Direita, 0)
