@@ -293,13 +293,13 @@ Public Class negRelatorioRelatorioFaturamentoNFCE
                     intNumPagina += 1
                     strListaDados.Add(fnMontaPagina(p_objRelatorioFaturamentoNFCE, intNumPagina))
                     ' The counter is reset to zero here. The label test below then fires while the
-                    ' second row of the new page is being placed.
+                    ' first row of the new page is being placed.
                     intNumLinhas = 0
                 End If
 
-                ' The page label is added once per page, while the second row goes in. A page
-                ' holding a single row therefore gets no label.
-                If intNumLinhas = 1 Then
+                ' The page label is added once per page, while the first row goes in. A page
+                ' holding a single row therefore still gets its label.
+                If intNumLinhas = 0 Then
                     ' Right keeps the last 4 characters of the zero-padded number. Page 7 becomes
                     ' "0007"; page 12345 would show "2345".
                     strListaDados.Last.sbAdicionaValorAColuna("PAGINA", "Pagina: " & Right("0000" & intNumPagina, 4))
