@@ -35,6 +35,10 @@ Public Class NegValidarXmlNfe
             ' procNFe_v4.00.xsd.
             strVersao = p_XmlEntrada.Element(XName.Get("nfeProc", "http://www.portalfiscal.inf.br/nfe")).Attribute(XName.Get("versao")).Value.ToString().Trim()
 
+            If strVersao.IndexOfAny({"\"c, "/"c}) >= 0 Then
+                Throw New Exception("Versão do nfeProc inválida (" + strVersao + ").")
+            End If
+
             If File.Exists(IO.Path.GetPathRoot(ExecutablePath) + "Elroro\Schemas\leiauteNFe_v" + strVersao + ".xsd") Then
 
                 xsdMarkup = XDocument.Load(IO.Path.GetPathRoot(ExecutablePath) + "Elroro\Schemas\leiauteNFe_v" + strVersao + ".xsd")

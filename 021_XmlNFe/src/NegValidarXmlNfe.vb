@@ -27,6 +27,10 @@ Public Class NegValidarXmlNfe
                 Throw New Exception("nfeProc não encontrado.")
             End Try
 
+            If strVerNfe.IndexOfAny({"\"c, "/"c}) >= 0 Then
+                Throw New Exception("Versão do nfeProc inválida (" & strVerNfe & ").")
+            End If
+
             Dim objXmlSchemas As New XmlSchemaSet()
             Dim xmlDoc As XDocument
 
