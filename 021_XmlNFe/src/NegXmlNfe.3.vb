@@ -247,6 +247,7 @@ Partial Public Class NegXmlNfe
 
                     If p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS10>.<pMVAST>.Value IsNot Nothing Then
                         vntValor = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS10>.<pMVAST>.Value.ToString.Replace(".", ","))
+                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
                     Else
                         ' A zero sum or a zero ST base sets Percicmss to 0 and skips the division,
                         ' which would otherwise divide by zero or yield −100.
@@ -293,6 +294,7 @@ Partial Public Class NegXmlNfe
 
                     If p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS30>.<pMVAST>.Value IsNot Nothing Then
                         vntValor = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS30>.<pMVAST>.Value.ToString.Replace(".", ","))
+                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
                     Else
                         If (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi) = 0 Or arrItens(vntItem).Baseicmssub = 0 Then
                             arrItens(vntItem).Percicmss = 0
@@ -377,6 +379,7 @@ Partial Public Class NegXmlNfe
 
                     If p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS70>.<pMVAST>.Value IsNot Nothing Then
                         vntValor = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS70>.<pMVAST>.Value.ToString.Replace(".", ","))
+                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
                     Else
                         If (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi) = 0 Or arrItens(vntItem).Baseicmssub = 0 Then
                             arrItens(vntItem).Percicmss = 0
@@ -427,6 +430,7 @@ Partial Public Class NegXmlNfe
                     arrItens(vntItem).AliquotaICMSSub = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMSPart>.<pICMSST>.Value.ToString.Replace(".", ","))
                     If p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMSPart>.<pMVAST>.Value IsNot Nothing Then
                         vntValor = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMSPart>.<pMVAST>.Value.ToString.Replace(".", ","))
+                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
                     Else
                         If (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi) = 0 Or arrItens(vntItem).Baseicmssub = 0 Then
                             arrItens(vntItem).Percicmss = 0

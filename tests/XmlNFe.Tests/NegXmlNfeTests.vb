@@ -197,4 +197,16 @@ Public Class NegXmlNfeTests
         Assert.Equal({"000123 2,5 10", "000124 7 3"}, lstItens)
     End Sub
 
+    <Fact>
+    Public Sub Item_com_substituicao_tributaria_e_margem_na_nota_leva_o_percentual_da_st()
+        ' The note's item under ICMS 10 with the ST margin it was taxed on (pMVAST 40) and the ST rate (18): 40% of 18%.
+        Dim xmlNFe As XDocument = XDocument.Parse(fnNFe().ToString.Replace(CHAVE, CHAVE.Replace("1234", "1238")))
+        xmlNFe.Descendants(xmlNFe.Root.Name.Namespace + "ICMS00").Single.ReplaceWith(XElement.Parse(
+            "<ICMS10 xmlns=""http://www.portalfiscal.inf.br/nfe""><orig>0</orig><CST>10</CST><modBC>3</modBC><vBC>25.00</vBC><pICMS>18.00</pICMS><vICMS>4.50</vICMS>" &
+            "<modBCST>4</modBCST><pMVAST>40.00</pMVAST><vBCST>35.00</vBCST><pICMSST>18.00</pICMSST><vICMSST>1.80</vICMSST></ICMS10>"))
+        Dim objItem As PedidoCompra.clsPecIt = New NegXmlNfe(1, "ADMIN").fnCriaPedido(xmlNFe, 1, 1, False, Nothing, False, "", 1).Itens(0)
+        Assert.Equal(7.2, objItem.Percicmss, 6)
+        Assert.Equal(7.2, objItem.Per3, 6)
+    End Sub
+
 End Class
