@@ -62,8 +62,8 @@ Partial Public Class NegXmlNfe
                         strCodMat = lstItemAssocFiltro(0).CodigoMaterial
                     End If
 
-                    lstItemAssocFiltro.AddRange(lstItemAssocFor)
-                    lstItemAssocFiltro.AddRange(lstItemAssoc.FindAll(Function(x) x.CodigoFornecedor = _Fornecedor.Codforn And x.CodigoMaterial = p_Entrada.Itens(i).Codmat.Trim))
+                    lstItemAssocFiltro.AddRange(lstItemAssocFor.Except(lstItemAssocFiltro).ToList)
+                    lstItemAssocFiltro.AddRange(lstItemAssoc.FindAll(Function(x) x.CodigoFornecedor = _Fornecedor.Codforn And x.CodigoMaterial = p_Entrada.Itens(i).Codmat.Trim).Except(lstItemAssocFiltro).ToList)
 
                     _ItensPossiveis = lstItemAssocFiltro.ToArray
                 Else
@@ -103,10 +103,13 @@ Partial Public Class NegXmlNfe
                     p_Entrada.Associacoes(i).CFOPSelecionado = 0
                 Else
                     ' Index 6 only makes sense against the 8-entry fallback list from fnBuscaCFOP,
-                    ' where it holds the type digit followed by "556", for example "1556". Any
-                    ' other list length selects the second entry instead.
+                    ' where it holds the type digit followed by "556", for example "1556". In the
+                    ' 9-entry fallback list for 101 and 102 that code is at index 7. Any other
+                    ' list length selects the second entry instead.
                     If p_Entrada.Associacoes(i).CFOPsPossiveis.Length = 8 Then
                         p_Entrada.Associacoes(i).CFOPSelecionado = 6
+                    ElseIf p_Entrada.Associacoes(i).CFOPsPossiveis.Length = 9 AndAlso Not (p_Entrada.Pedido.Tpmov > 0) Then
+                        p_Entrada.Associacoes(i).CFOPSelecionado = 7
                     Else
                         p_Entrada.Associacoes(i).CFOPSelecionado = 1
                     End If
