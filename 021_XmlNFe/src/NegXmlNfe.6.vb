@@ -146,15 +146,16 @@ Partial Public Class NegXmlNfe
             'Criação do Pedido no banco de dados
             PedidoImp.Pedido.Natoper = PedidoImp.Itens(0).Natoper
             Dim PecTemp As PedidoCompra.clsPec = RepositorioPec.fnConsultaUltimo(Configuracao.Config.Empresa)
+            Dim strUltimoNum As String
             If Not PecTemp Is Nothing Then
-                strNumPed = PecTemp.Numped
+                strUltimoNum = PecTemp.Numped
             Else
-                strNumPed = CStr(0)
+                strUltimoNum = CStr(0)
             End If
 
             ' The next number is the company's last order number plus one, or 1 when none exists.
             ' For example, last "1523" gives "1524". Numped must hold numeric text for CDbl.
-            strNumPed = CStr(CDbl(strNumPed) + 1)
+            strNumPed = CStr(CDbl(strUltimoNum) + 1)
             PedidoImp.Pedido.Numped = strNumPed
             PedidoImp.Pedido.Numcomp = strNumPed
             PedidoImp.Pedido.Origemped = p_intNumPedOrigem
@@ -185,7 +186,7 @@ Partial Public Class NegXmlNfe
             ' The legacy result starts with a two-character status. "99" means the release failed,
             ' and throwing sends control to the catch, which cancels the order just inserted.
             If strRetorno.Substring(0, 2) = "99" Then
-                Throw New Exception(strMensagemErroImp)
+                Throw New Exception(strRetorno)
             End If
             ' Skips the status and one separator character. For example, "00-45" leaves "45",
             ' which is stored as the XML record's Seq.
@@ -202,7 +203,7 @@ Partial Public Class NegXmlNfe
             strMensagemErroImp = strNumPed & "," & strRetorno
             Return strMensagemErroImp
         Catch ex As Exception
-            ' strNumPed is set as soon as the last number is read. Any failure after that point
+            ' strNumPed is set once the new number is computed. Any failure after that point
             ' asks the repository to cancel that number, even if the header insert had not run
             ' yet.
             If strNumPed <> "" Then
@@ -393,9 +394,10 @@ Partial Public Class NegXmlNfe
                                 p_itens(intItem).Qtdrec = 0
                             Else
                                 ' Ordered 5 and received 8: the order line closes and the invoice
-                                ' item's Qtdmat gets the surplus 3. Its Qtdrec is left as is in
-                                ' this branch.
+                                ' item's Qtdmat gets the surplus 3. Its Qtdrec also gets the
+                                ' surplus in this branch.
                                 p_itens(intItem).Qtdmat = p_itens(intItem).Qtdrec - PedidosRetorno(intPedido).Itens(int2).Qtdmat
+                                p_itens(intItem).Qtdrec = p_itens(intItem).Qtdmat
                                 PedidosRetorno(intPedido).Itens(int2).Qtdmat = 0
                                 PedidosRetorno(intPedido).Itens(int2).Qtdrec = 0
                                 PedidosRetorno(intPedido).Itens(int2).Valrec = 0

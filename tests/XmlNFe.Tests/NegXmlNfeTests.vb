@@ -209,4 +209,24 @@ Public Class NegXmlNfeTests
         Assert.Equal(7.2, objItem.Per3, 6)
     End Sub
 
+    <Fact>
+    Public Sub Conciliacao_leva_a_sobra_de_uma_linha_do_pedido_para_a_seguinte()
+        ' An open order of the product in two lines, 5 and 10, as the order search gives it; the note brings 8.
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("INSERT INTO TBPEC (EMPRESA, NUMPED, DATAPED, DTEMISS, CODFOR, NOMEFOR, STATUS, TOTITENS, VALPED, TPMOV) VALUES (1, 610, @D, @D, 77, 'FORNECEDOR TESTE LTDA', '2', 2, 37.5, 1)",
+                                  New Dictionary(Of String, Object) From {{"@D", Format(Now, "yyyyMMdd")}})
+        For Each objLinha In {New Object() {1, 5}, New Object() {2, 10}}
+            objDados.sbExecutaComando("INSERT INTO TBPECIT (EMPRESA, NUMPED, ITEM, CODMAT, CODMAT2, DSCMAT, UNDMAT, GRPMAT, QTDMAT, QTDREC, VALUNIT, VALTOTAL) VALUES (1, 610, @ITEM, '000123', '000123', 'PARAFUSO 10MM', 'UN', '01', @QTD, 0, 2.5, 0)",
+                                      New Dictionary(Of String, Object) From {{"@ITEM", objLinha(0)}, {"@QTD", objLinha(1)}})
+        Next
+        objDados.sbFazCommit()
+        Dim objNegocio As New NegXmlNfe(1, "ADMIN")
+        Dim objPedidos() As clsPedidoCompra = objNegocio.fnBuscaPedidos(Today, Today, "610", "610", "77")
+        ' The note's item as the conciliation hands it on, under the product it is associated with.
+        Dim objItemNota As New PedidoCompra.clsPecIt With {.Codmat = "000123", .Codmat2 = "000123", .Undmat = "UN", .Qtdmat = 8, .Qtdrec = 8}
+        objPedidos = objNegocio.fnCalculaConciliacao(objPedidos, {objItemNota})
+        ' The first line takes 5 of the 8 and the second the 3 left, so 7 of its 10 stay open.
+        Assert.Equal({0.0, 7.0}, objPedidos(0).Itens.Select(Function(i) i.Qtdmat).ToArray)
+    End Sub
+
 End Class
