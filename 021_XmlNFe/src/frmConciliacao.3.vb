@@ -104,7 +104,7 @@ Partial Public Class frmConciliacao
                     For intIndex = 0 To xmlConciliacao.Elements("Conciliacao").Elements("ItensNaoPedidos").Elements("Item").Count - 1
                         grdSobra.Rows.Add(1)
                         grdSobra.Rows(intIndex).Cells(0).Value = xmlConciliacao.Elements("Conciliacao").Elements("ItensNaoPedidos").Elements("Item")(intIndex).Elements("Codigo").Value.Trim
-                        grdSobra.Rows(intIndex).Cells(1).Value = xmlConciliacao.Elements("Conciliacao").Elements("ItensNaoPedidos").Elements("Item")(intIndex).Elements("Codigo").Value.Trim
+                        grdSobra.Rows(intIndex).Cells(1).Value = xmlConciliacao.Elements("Conciliacao").Elements("ItensNaoPedidos").Elements("Item")(intIndex).Elements("Descricao").Value.Trim
                         grdSobra.Rows(intIndex).Cells(2).Value = Globais.fnToDbl(xmlConciliacao.Elements("Conciliacao").Elements("ItensNaoPedidos").Elements("Item")(intIndex).Elements("QuantidadeRecebida").Value.Trim)
                         grdSobra.Rows(intIndex).Cells(3).Value = Globais.fnToDbl(xmlConciliacao.Elements("Conciliacao").Elements("ItensNaoPedidos").Elements("Item")(intIndex).Elements("ValorUnitarioRecebido").Value.Trim)
                         grdSobra.Rows(intIndex).Cells(4).Value = Globais.fnToDbl(xmlConciliacao.Elements("Conciliacao").Elements("ItensNaoPedidos").Elements("Item")(intIndex).Elements("ValorTotalRecebido").Value.Trim)
@@ -180,6 +180,7 @@ Partial Public Class frmConciliacao
                             ' the loop goes to the unordered grid.
                             objNFeAuxiliar.Itens(intIndexItemNFe) = Nothing
                             booEncontrou = True
+                            Exit For
 
                         End If
                     End If
