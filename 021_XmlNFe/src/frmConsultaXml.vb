@@ -245,11 +245,10 @@ Public Class frmConsultaXml
                     ' Column headers are set by position, so this must run after every rebind.
                     sbFormataGrid()
                 Else
+                    grdXmls.DataSource = Nothing
+                    grdXmls.Rows.Clear()
                     If p_blnMensagem Then
                         sbMsgOk("Não houve resultados para esta consulta.", "Consulta de Xml NFe.", CType(6, sa_glo_Componentes.ImagemMsg))
-                    Else
-                        grdXmls.Rows.Clear()
-                        grdXmls.DataSource = Nothing
                     End If
                 End If
 
@@ -335,6 +334,7 @@ Public Class frmConsultaXml
             txtNumNfInicial.Text = ""
             txtNumNfFinal.Text = ""
             txtFornecedores.Text = ""
+            txtChaveNfe.Text = ""
             ' By default the search covers the year up to now. For example, a search run on the
             ' 10th of March covers the 10th of March of the previous year up to the current
             ' moment.
