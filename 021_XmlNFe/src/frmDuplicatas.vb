@@ -341,7 +341,6 @@ Friend Class frmDuplicatas
                 ' decimals. The last one takes what is left. For 100,00 in 3 installments: 33,33,
                 ' 33,33 and 33,34.
                 dParcela = fnTruncar(dValorTotalPedido / Val(txQtdParcelas.Text))
-                oHoje = dpDataInicial.Value
                 dData = dpDataInicial.Value
                 If dData < oHoje Then oHoje = dData
                 ' ReDim Preserve keeps the old objects so their ValParc can be read before each
@@ -383,6 +382,8 @@ Friend Class frmDuplicatas
 
                 'Encerrando todos os pagamentos na primeira parcela:
                 ReDim Preserve oDuplicatas(0 To 0)
+                ReDim objDuplicatasDt(0 To 0)
+                objDuplicatasDt(0) = New basTbCreDt()
                 If p_CalculaValor = False And oDuplicatas(0) IsNot Nothing Then
                     dValorAux = oDuplicatas(0).ValParc
                 End If
@@ -400,6 +401,7 @@ Friend Class frmDuplicatas
                 End If
 
             End If
+            iDuplicataSelecionada = -1
             sbCarregaGrid()
             sbSomaTotal()
         Catch Exc As Exception
@@ -730,11 +732,11 @@ Friend Class frmDuplicatas
         Dim dDataCalculada As DateTime
 
         Try
-            ' Typed days are added to the start date. A result outside the picker's neighbour
+            ' Typed days are added to the emission date. A result outside the picker's neighbour
             ' bounds puts back the days of the current date instead.
-            dDataCalculada = DateAdd(DateInterval.Day, Val(txDiasDuplicata.Text), dpDataInicial.Value)
+            dDataCalculada = DateAdd(DateInterval.Day, Val(txDiasDuplicata.Text), oHoje)
             If dDataCalculada > dpDataDuplicata.MaxDate Or dDataCalculada < dpDataDuplicata.MinDate Then
-                txDiasDuplicata.Text = DateDiff(DateInterval.Day, dpDataInicial.Value, dpDataDuplicata.Value)
+                txDiasDuplicata.Text = DateDiff(DateInterval.Day, oHoje, dpDataDuplicata.Value)
             Else
                 dpDataDuplicata.Value = dDataCalculada
                 sbMudaDataDuplicata()
