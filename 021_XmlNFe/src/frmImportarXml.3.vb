@@ -201,14 +201,14 @@ Partial Class frmImportarXml
 
             Next
 
-            ' UsuarioAbatimento is recorded, and the all-items check is made, only when more than
+            ' UsuarioAbatimento is recorded, and the all-items check is made, only when at least
             ' one row is marked.
-            If TotalItemAbatimento > 1 Then
+            If TotalItemAbatimento > 0 Then
 
                 oPedidoCompra.Pedido.UsuarioAbatimento = Config.Usuario
 
-                ' Confirmation is refused when the marked count equals RowCount - 1.
-                If TotalItemAbatimento = grdItens.RowCount - 1 Then
+                ' Confirmation is refused when the marked count equals RowCount.
+                If TotalItemAbatimento = grdItens.RowCount Then
                     MostraMsg.sbMsgOk("Não é possível marcar todos os itens como ""Remessa Garantia"" .", "Importador de NF-e")
                     blnretorno = False
                 End If
@@ -263,7 +263,7 @@ Partial Class frmImportarXml
             oPedidoCompra = Nothing
             ' Messages starting with "FORNECEDOR" in any case are shown to the user as they are
             ' instead of being wrapped.
-            If ex.Message.Substring(0, 10).ToUpper = "FORNECEDOR" Then
+            If ex.Message.ToUpper.StartsWith("FORNECEDOR", StringComparison.Ordinal) Then
                 MostraMsg.sbMsgErro(ex.Message, "Importador de NF-e", Config.Usuario)
             Else
                 Throw New Exception("Erro ao abrir o Xml.", ex)

@@ -102,6 +102,26 @@ Public Class NegXmlNfeTests
     End Sub
 
     <Fact>
+    Public Sub Confirmar_com_todos_os_itens_em_remessa_garantia_e_recusado()
+        ' The note of the first test under another key on the importer screen (one grid row an item); its only item is marked.
+        Dim objPedido As clsPedidoCompra = New NegXmlNfe(1, "ADMIN").fnCriaPedido(XDocument.Parse(fnNFe().ToString.Replace(CHAVE, CHAVE.Replace("1234", "1238"))), 1, 1, False, Nothing, False, "", 1)
+        Using frmImportador As Form = CType(Activator.CreateInstance(GetType(NegXmlNfe).Assembly.GetType("XmlNFe.frmImportarXml"), 1, "ADMIN"), Form)
+            Dim fnMetodo = Function(p_strNome As String) frmImportador.GetType.GetMethod(p_strNome, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            frmImportador.GetType.GetField("oPedidoCompra", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmImportador, objPedido)
+            Dim grdItens As DataGridView = frmImportador.Controls.Find("grdItens", True).First
+            grdItens.Rows.Add(objPedido.Itens.Length)
+            grdItens.Rows(0).Cells("chkRemessaGarantia").Value = True
+
+            Dim blnConfirma As Boolean = True
+            Dim lstMensagens = fnConduz(Sub() blnConfirma = fnMetodo("sbVerificaAbatimento").Invoke(frmImportador, {}),
+                                        fnPasso("MessageBoxForm", Sub(f) sbClica(f, "OK")))
+            Assert.False(blnConfirma)
+            Assert.Equal({"Não é possível marcar todos os itens como ""Remessa Garantia"" ."}, lstMensagens)
+            Assert.Equal(25.0, objPedido.Pedido.ValorAbatimento)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Calculo_do_item_usa_a_tributacao_da_situacao_do_produto_e_do_cfop()
         Dim objDados As New Dados
         ' Taxations with ICMS 12, 18 and 7%; situations (id, taxation, default, score, CFOP): 1 is the entries' default,
