@@ -177,7 +177,7 @@ Partial Friend Class frmImportarXml
                 Else
                     grdItens.Sort(grdItens.Columns(10), ListSortDirection.Ascending)
                     grdItens.Columns(0).HeaderCell.SortGlyphDirection = SortOrder.Ascending
-                    OrdenacaoImagem = 0
+                    OrdenacaoImagem = 1
                 End If
             Else
                 OrdenacaoImagem = -1
