@@ -511,7 +511,7 @@ Partial Class frmImportarXmlSimplificado
         Try
             sbCalculaXml()
         Catch ex As Exception
-            Throw ex
+            MostraMsg.sbMsgErro(ex, Config.Usuario)
         End Try
     End Sub
 
