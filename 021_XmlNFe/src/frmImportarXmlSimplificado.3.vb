@@ -40,12 +40,12 @@ Partial Friend Class frmImportarXmlSimplificado
 
             Next
 
-            ' The user is recorded, and the all-items check runs, only when the count of flagged
-            ' items is greater than 1.
-            If intQtdItensAbatimento > 1 Then
+            ' The user is recorded, and the all-items check runs, only when at least one item
+            ' is flagged.
+            If intQtdItensAbatimento > 0 Then
                 oPedidoCompra.Pedido.UsuarioAbatimento = objConfig.Usuario
 
-                If intQtdItensAbatimento = grdItens.RowCount - 1 Then
+                If intQtdItensAbatimento = grdItens.RowCount Then
                     MostraMsg.sbMsgOk("Não é possível marcar todos os itens como ""Remessa Garantia"" .", "Importador de NF-e", ImagemMsg.Alerta)
                     blnVerifica = False
                 End If
@@ -96,7 +96,7 @@ Partial Friend Class frmImportarXmlSimplificado
 
             ' Errors whose message starts with "FORNECEDOR" are shown to the user. All other
             ' errors are wrapped and rethrown.
-            If ERR.Message.Substring(0, 10).ToUpper = "FORNECEDOR" Then
+            If ERR.Message.ToUpper.StartsWith("FORNECEDOR", StringComparison.Ordinal) Then
                 MostraMsg.sbMsgErro(ERR.Message, "Importador de NF-e", objConfig.Usuario)
             Else
                 Throw New Exception("Erro ao abrir o Xml.", ERR)
