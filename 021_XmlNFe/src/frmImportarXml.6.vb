@@ -61,7 +61,7 @@ Partial Class frmImportarXml
                     Case 4
                         strAviso = strAviso & "Situação tributária deveria ser: S - ISS" & vbNewLine
                     Case Else
-                        strAviso = strAviso & "Situação tributária deveria ser: " & p_objItemAssociado.SitTrib & vbNewLine
+                        strAviso = strAviso & "Situação tributária deveria ser: " & p_ItemNota.Sittrib & vbNewLine
                 End Select
             End If
 

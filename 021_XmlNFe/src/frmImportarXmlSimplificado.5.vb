@@ -311,7 +311,7 @@ Partial Friend Class frmImportarXmlSimplificado
                     Case 4
                         auxResultado = auxResultado & "Situação tributária deveria ser: S - ISS" + vbNewLine
                     Case Else
-                        auxResultado = auxResultado & "Situação tributária deveria ser: " & p_objItemAssociado.SitTrib & vbNewLine
+                        auxResultado = auxResultado & "Situação tributária deveria ser: " & p_ItemNota.Sittrib & vbNewLine
                 End Select
             End If
             ' Sittrib 3 is the substitution case, so its ICMS ST rate is checked against CodICMSS
@@ -411,8 +411,13 @@ Partial Friend Class frmImportarXmlSimplificado
             If oPedidoCompra IsNot Nothing AndAlso New sa_seg_Seguranca.negTarefa(Configuracao.Config.Empresa, Configuracao.Config.Usuario).fnConsulta01(Configuracao.Config.Empresa, "XmlNFe") IsNot Nothing Then
                 If sa_seg_Seguranca.negSeguranca.fnChecaSeguranca(Configuracao.Config.Empresa, Configuracao.Config.Usuario, "XmlNFe", "NFeSim") Then
                     If MostraMsg.sbMsgSimNao("Alteração de valores pode causar problemas na geração do documento de compra. Deseja realmente desbloquear os campos de CST, ICMS Sub. e Total da Nota ?", "Atenção", ImagemMsg.Alerta, 1) = vbYes Then
-                        Dim AuxNeg As New NegXmlNfe(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
-                        AuxNeg.sbAbreTelaImportadorXmlSimlificado(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
+                        txBaseICMSSItem.ReadOnly = False
+                        txValorICMSSItem.ReadOnly = False
+                        txCSTItem.ReadOnly = False
+                        txBaseICMSSTotal.ReadOnly = False
+                        txValorICMSSTotal.ReadOnly = False
+                        txValorTotalNota.ReadOnly = False
+                        blnAjusteManualICMSS = True
                     End If
 
                 End If
