@@ -462,11 +462,17 @@ Partial Friend Class frmImportarXmlSimplificado
             Throw New Exception("Erro no tratamento da entrada do valor", ex)
         End Try
     End Function
+    Private Function fnEhCampoTotalNota(ByVal p_txt As TextBox) As Boolean
+        Return p_txt Is txValorTotalNota OrElse p_txt Is txBaseIcmsTotal OrElse p_txt Is txValICMSTotal OrElse _
+            p_txt Is txBaseICMSSTotal OrElse p_txt Is txValorICMSSTotal OrElse p_txt Is txBaseIPITotal OrElse _
+            p_txt Is txValorIPITotal OrElse p_txt Is txValorPISTotal OrElse p_txt Is txValorCofinsTotal OrElse _
+            p_txt Is txFrete OrElse p_txt Is txSeguro OrElse p_txt Is txDesconto OrElse p_txt Is txAcrescimo
+    End Function
     Private Sub sbFormataEntradaValor(ByVal p_txt As TextBox)
         Try
-            ' This guard applies to every field, including the note totals. With no item selected,
-            ' the text is left as typed and is only converted by the caller.
-            If ItemSelecionado = -1 Then Exit Sub
+            ' This guard applies to the item fields only; the note totals are always formatted.
+            ' With no item selected, an item field is left as typed and is only converted by the caller.
+            If ItemSelecionado = -1 AndAlso Not fnEhCampoTotalNota(p_txt) Then Exit Sub
             ' Callers only pass text that IsNumeric accepted, so the trimmed text is never empty
             ' here. Substring on an empty string would throw.
             If p_txt.Text.Trim.Substring(0, 1) = "," Then
