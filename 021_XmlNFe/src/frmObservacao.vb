@@ -35,9 +35,10 @@ Public Class frmObservacao
         End Set
     End Property
 
-    Private Sub frmObservacao_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmObservacao_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
         Try
-            ' Runs on every activation, so values set through the properties before the form is
+            If Not Me.Visible Then Return
+            ' Runs each time the form is shown, so values set through the properties before the form is
             ' shown again are reloaded into the boxes.
             txtObsNota.Text = strObsNota
             ' MaxLength 50 limits only typing, so a longer note passed in is shown in full.

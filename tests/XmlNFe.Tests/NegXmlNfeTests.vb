@@ -122,6 +122,24 @@ Public Class NegXmlNfeTests
     End Sub
 
     <Fact>
+    Public Sub Observacao_digitada_fica_ao_voltar_a_tela_e_sai_com_ela()
+        Using frmObs As New frmObservacao("", "NOTA 1")
+            ' Each activation as a window manager gives it (here there is none).
+            Dim sbAtiva = Sub() frmObs.GetType.GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmObs, {EventArgs.Empty})
+            frmObs.Show()
+            sbAtiva()
+            Dim txtObsNota As Control = frmObs.Controls.Find("txtObsNota", True).First
+            Assert.Equal("NOTA 1", txtObsNota.Text)
+            txtObsNota.Text = "ENTREGA NA PORTARIA"
+            ' The user goes to another window and comes back to the still open dialog.
+            sbAtiva()
+            Assert.Equal("ENTREGA NA PORTARIA", txtObsNota.Text)
+            CType(frmObs.Controls.Find("btSair", True).First, IButtonControl).PerformClick()
+            Assert.Equal("ENTREGA NA PORTARIA", frmObs.Observacao_Nota)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Calculo_do_item_usa_a_tributacao_da_situacao_do_produto_e_do_cfop()
         Dim objDados As New Dados
         ' Taxations with ICMS 12, 18 and 7%; situations (id, taxation, default, score, CFOP): 1 is the entries' default,
