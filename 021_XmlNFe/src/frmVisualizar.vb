@@ -312,19 +312,19 @@ Public Class frmVisualizar
 
     Private Sub sbSalvarXml()
         Try
-            Dim ofd As New SaveFileDialog
-            ofd.Title = "Salvar XML NFe"
-            ofd.Filter = "XML NFe (*.xml)|*.xml"
-            ofd.DefaultExt = "xml"
-            ' The suggested file name is built from the trimmed invoice key.
-            ofd.FileName = "NFE_" & objXmlNfe.Chvnfe.Trim & ".xml"
-            If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
-                ' Saves the XML document held by the invoice object, not the values shown on
-                ' screen.
-                objXmlNfe.Xmlnfe.Save(ofd.FileName)
-                Call MostraMsg.sbMsgOk("XML Salvo com sucesso.", "Visualizador de Xml NFe importado.")
-            End If
-            ofd = Nothing
+            Using ofd As New SaveFileDialog
+                ofd.Title = "Salvar XML NFe"
+                ofd.Filter = "XML NFe (*.xml)|*.xml"
+                ofd.DefaultExt = "xml"
+                ' The suggested file name is built from the trimmed invoice key.
+                ofd.FileName = "NFE_" & objXmlNfe.Chvnfe.Trim & ".xml"
+                If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    ' Saves the XML document held by the invoice object, not the values shown on
+                    ' screen.
+                    objXmlNfe.Xmlnfe.Save(ofd.FileName)
+                    Call MostraMsg.sbMsgOk("XML Salvo com sucesso.", "Visualizador de Xml NFe importado.")
+                End If
+            End Using
         Catch ex As Exception
             Throw New Exception("Erro ao salvar Xml de NFe.", ex)
         End Try
