@@ -48,7 +48,9 @@ Partial Public Class frmVenda
 
             Dim objListaNota As New List(Of basNFCE)
 
-            objListaNota = objNegocio.fnConsultaPorDocumento(Configuracao.Config.Empresa, objTelaPedido.Pedido.Seq)
+            If objTelaPedido.Pedido IsNot Nothing Then
+                objListaNota = objNegocio.fnConsultaPorDocumento(Configuracao.Config.Empresa, objTelaPedido.Pedido.Seq)
+            End If
 
             ' A new NFC-e is built only when the order has none yet or its latest one was
             ' cancelled. Otherwise the user is sent to the NFC-e query module.
@@ -162,11 +164,11 @@ Partial Public Class frmVenda
                         MostraMsg.sbMsgOk("Valor superior à " & fnFormataValorMonetario(Configuracao.Config.IN_ExigeClienteValorNFCE, 2, False, False) & " reais. Por favor, informe o Cliente.", "NFCE", ImagemMsg.Alerta)
                         Dim frm As New frmInformaCPFCNPJ(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
                         ' The dialog is shown again until the value passes either the CPF or the
-                        ' CNPJ validator, and only then does the loop end.
+                        ' CNPJ validator, or the dialog is left without OK, and only then does the loop end.
                         Do
 
                             frm.ShowDialog()
-                            If (fnValidaCPF(frm.CPFCNPJ) = False And fnValidaCNPJ(frm.CPFCNPJ) = False) Then
+                            If (frm.DialogResult = Forms.DialogResult.OK AndAlso fnValidaCPF(frm.CPFCNPJ) = False And fnValidaCNPJ(frm.CPFCNPJ) = False) Then
 
                                 MostraMsg.sbMsgOk("CPF/CNPJ Inválido digite novamente!", "Erro", ImagemMsg.Alerta)
 
@@ -389,6 +391,7 @@ Partial Public Class frmVenda
                     sbMudaModoTela(enm_ModoTela.PagamentoRealizado, True)
                 End If
             End If
+            objTela.Dispose()
             objTela = Nothing
         Catch ex As Exception
             Throw New Exception("Erro ao abrir consulta NFCE.", ex)
