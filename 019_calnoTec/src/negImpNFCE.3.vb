@@ -105,19 +105,8 @@ Partial Public Class negImpNFCE
                 .Dados.Last.sbAdicionaTexto(ForeColor:=Color.Black, Font:="LUCIDA SANS UNICODE", FontSize:=8, Left:=48, Top:=sngVariante)
                 ' IE
 
-                Dim IE As String = ""
-
-                If p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value IsNot Nothing Then
-                    Try
-                        ' The raw IE from the XML is printed, and a missing IE prints as
-                        ' empty.
-                        IE = p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value
-                    Catch ex As Exception
-                        IE = p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value
-                    End Try
-                Else
-                    IE = ""
-                End If
+                ' The raw IE from the XML is printed, and a missing IE prints as empty.
+                Dim IE As String = If(p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value, "")
 
                 .Dados.Last.Textos.Last.sbAdicionaValor(Valor:=IE)
 

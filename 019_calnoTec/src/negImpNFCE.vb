@@ -61,13 +61,9 @@ Partial Public Class negImpNFCE
                 strValor &= p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<CNPJ>.Value
             End Try
             ' IE is optional and is appended, as the XML holds it, only when the element exists.
-            Try
-                If Not p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value Is Nothing Then
-                    strValor &= " IE:" & p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value
-                End If
-            Catch ex As Exception
+            If Not p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value Is Nothing Then
                 strValor &= " IE:" & p_xmlNFCE.<nfeProc>.<NFe>.<infNFe>.<emit>.<IE>.Value
-            End Try
+            End If
             lstValoresTermica.Add(New Impressao.basValorTermica With {.Negrito = False,
                                                                       .Condensado = True,
                                                                       .Tipo = Impressao.enm_TipoValorTermica.Texto,

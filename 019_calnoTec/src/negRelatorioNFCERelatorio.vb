@@ -255,14 +255,8 @@ Public Class negRelatorioNFCERelatorio
 
                         lisDadoPagina.Last.sbAdicionaTexto(Color.Black, "LUCIDA SANS UNICODE", 8, CONST_BordaEsquerda + 48, sngVariante, FontStyle.Regular, 0, 0, Impressao.basAlinhamento.enmAlinVertical.Superior, Impressao.basAlinhamento.enmAlinHorizontal.Esquerda)
 
-                        Dim strEmpInscEst As String = ""
                         ' EmpInscEst is printed as stored.
-                        Try
-                            strEmpInscEst = p_objNFCERelatorio.Cabecalho.EmpInscEst
-                        Catch ex As Exception
-                            strEmpInscEst = p_objNFCERelatorio.Cabecalho.EmpInscEst
-                        End Try
-                        lisDadoPagina.Last.Textos.Last.sbAdicionaValor(strEmpInscEst)
+                        lisDadoPagina.Last.Textos.Last.sbAdicionaValor(p_objNFCERelatorio.Cabecalho.EmpInscEst)
 
                         sngVariante = sngVariante + 4
 
