@@ -640,13 +640,10 @@ Public Class frmConsultaNFCE
                     blnRetorno = objLogDocumento.fnCancelarDoc(objNotaAtual.Seq)
 
                     Try
-                        Dim objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                        Try
+                        Using objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
                             objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
                             objNegFin.sbCancelarFinanceiro(objDocAux)
-                        Finally
-                            objNegFin.Dispose()
-                        End Try
+                        End Using
                     Catch ex As Exception
                         Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                     End Try
@@ -672,13 +669,10 @@ Public Class frmConsultaNFCE
                     objNegocio.fnPersistir(objNotaAtualCompleta)
 
                     Try
-                        Dim objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                        Try
+                        Using objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
                             objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
                             objNegFin.sbCancelarFinanceiro(objDocAux)
-                        Finally
-                            objNegFin.Dispose()
-                        End Try
+                        End Using
                     Catch ex As Exception
                         Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                     End Try
@@ -713,13 +707,10 @@ Public Class frmConsultaNFCE
                     objNegocio.fnCancelarNFCE(Config.Empresa, objNotaAtual.Id, objNotaAtual.PDV)
 
                     Try
-                        Dim objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                        Try
+                        Using objNegFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
                             objDocAux = objLogDocumento.fnConsultaDocumentoCompleto(Config.Empresa, objNotaAtual.Seq)
                             objNegFin.sbCancelarFinanceiro(objDocAux)
-                        Finally
-                            objNegFin.Dispose()
-                        End Try
+                        End Using
                     Catch ex As Exception
                         Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                     End Try

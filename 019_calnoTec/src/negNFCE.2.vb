@@ -479,21 +479,19 @@ Partial Public Class negNFCE
 
           End If
           'executa o financeiro, caso dê erro no financeiro não pode dar erro na nfc-e
-          Dim negFin As sa_fin_Financeiro.negFinanceiro = Nothing
           Try
             ' The document is reloaded after the status updates above, so the financial entries
             ' are generated from the stored state.
             objDocumento = Me.objNegocioDocumento.fnConsultaDocumentoCompleto(objDocumento.Empresa, objDocumento.Seq)
 
-            negFin = New sa_fin_Financeiro.negFinanceiro(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
-            negFin.sbGeraFinanceiro(objDocumento)
+            Using negFin As New sa_fin_Financeiro.negFinanceiro(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
+              negFin.sbGeraFinanceiro(objDocumento)
+            End Using
           Catch ex As Exception
             xmlRetorno.<RETORNO>.<SITUACAO>.Value = "23"
             ' The message is appended so an earlier printing message is kept.
             xmlRetorno.<RETORNO>.<MENSAGEM>.Value = xmlRetorno.<RETORNO>.<MENSAGEM>.Value & vbNewLine & "Nota finalizada porém com erro no financeiro faver verificar log."
             NegLog.sbGravaLog(Config.Usuario, ex)
-          Finally
-            If negFin IsNot Nothing Then negFin.Dispose()
           End Try
 
 
@@ -597,18 +595,16 @@ Partial Public Class negNFCE
             Me.objNegocioDocumento.sbAtualizarStatus(Configuracao.Config.Empresa, p_objNFCE.Seqdoc, "G")
             Me.objNegocioDocumento.sbAtualizarStatusAcessorios(Config.Empresa, p_objNFCE.Seqdoc, 0, "1")
 
-            Dim negFin As sa_fin_Financeiro.negFinanceiro = Nothing
             Try
 
 
-              negFin = New sa_fin_Financeiro.negFinanceiro(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
-              negFin.sbGeraFinanceiro(objDocumento)
+              Using negFin As New sa_fin_Financeiro.negFinanceiro(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
+                negFin.sbGeraFinanceiro(objDocumento)
+              End Using
             Catch ex As Exception
               xmlRetorno.<RETORNO>.<SITUACAO>.Value = "23"
               xmlRetorno.<RETORNO>.<MENSAGEM>.Value = "Nota finalizada porém com erro no financeiro faver verificar log."
               NegLog.sbGravaLog(Config.Usuario, ex)
-            Finally
-              If negFin IsNot Nothing Then negFin.Dispose()
             End Try
 
           Else

@@ -46,16 +46,13 @@ Partial Public Class negNFCE
                 fnCancelarDocumento = False
             End Try
             Try
-                Dim objNegFinanceiro As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                ' The complete document is reloaded after the cancellation and numbering steps
-                ' have run, so the financial cancellation receives the document as those steps
-                ' left it.
-                Try
+                Using objNegFinanceiro As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
+                    ' The complete document is reloaded after the cancellation and numbering steps
+                    ' have run, so the financial cancellation receives the document as those steps
+                    ' left it.
                     objDocumento = objNegocioDocumento.fnConsultaDocumentoCompleto(Config.Empresa, p_intSeq)
                     objNegFinanceiro.sbCancelarFinanceiro(objDocumento)
-                Finally
-                    objNegFinanceiro.Dispose()
-                End Try
+                End Using
             Catch ex As Exception
                 ' This wrapped exception never leaves the method, because the outer Catch
                 ' converts it into a False return.
@@ -70,14 +67,12 @@ Partial Public Class negNFCE
     Public Sub sbImprimeComprovantes(ByVal p_objImpressoes As List(Of basNFCEImpressoes), ByVal p_intNumPDV As Integer, ByVal p_strAuxImagem As String, p_blnReimpressao As Boolean, p_objNFCE As basNFCEExtendida)
         Try
             Dim imgImagem As System.Drawing.Image
-            Dim blnImagemArquivo As Boolean = False
             ' p_strAuxImagem must not be Nothing. A blank or missing path falls back to the
             ' embedded logo.
             If p_strAuxImagem.Trim <> "" AndAlso System.IO.File.Exists(p_strAuxImagem) Then
                 ' A Bitmap loaded from a file keeps that file locked for as long as the image
                 ' exists.
                 imgImagem = New System.Drawing.Bitmap(p_strAuxImagem)
-                blnImagemArquivo = True
             Else
                 imgImagem = My.Resources.Logotipo
             End If
@@ -85,7 +80,7 @@ Partial Public Class negNFCE
             Try
                 sbImprimeComprovantes(p_objImpressoes, p_intNumPDV, imgImagem, p_blnReimpressao, p_objNFCE)
             Finally
-                If blnImagemArquivo Then imgImagem.Dispose()
+                imgImagem.Dispose()
             End Try
         Catch ex As Exception
             Throw ex
@@ -210,12 +205,9 @@ Partial Public Class negNFCE
                             objNegNfeDoc.sbPersistir(objDoc.NotaFiscalEletronica)
                             objNegDoc.fnCancelarDoc(objDoc.Seq)
                             Try
-                                Dim objNegFinanceiro As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                                Try
+                                Using objNegFinanceiro As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
                                     objNegFinanceiro.sbCancelarFinanceiro(objDoc)
-                                Finally
-                                    objNegFinanceiro.Dispose()
-                                End Try
+                                End Using
                             Catch ex As Exception
                                 Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                             End Try
@@ -262,12 +254,9 @@ Partial Public Class negNFCE
                             objNegNfeDoc.sbPersistir(objDoc.NotaFiscalEletronica)
                             objNegDoc.fnCancelarDoc(objDoc.Seq)
                             Try
-                                Dim objNegFinanceiro As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                                Try
+                                Using objNegFinanceiro As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
                                     objNegFinanceiro.sbCancelarFinanceiro(objDoc)
-                                Finally
-                                    objNegFinanceiro.Dispose()
-                                End Try
+                                End Using
                             Catch ex As Exception
                                 Throw New Exception("Nota finalizada porém com erro no financeiro faver verificar log.", ex)
                             End Try
@@ -336,12 +325,10 @@ Partial Public Class negNFCE
                             ByVal p_strVendedor As String)
         Try
             Dim imgImagem As System.Drawing.Image
-            Dim blnImagemArquivo As Boolean = False
             ' p_strImagemLogo must not be Nothing. A blank or missing path falls back to the
             ' embedded logo.
             If p_strImagemLogo.Trim <> "" AndAlso System.IO.File.Exists(p_strImagemLogo) Then
                 imgImagem = New System.Drawing.Bitmap(p_strImagemLogo)
-                blnImagemArquivo = True
             Else
                 imgImagem = My.Resources.Logotipo
             End If
@@ -349,7 +336,7 @@ Partial Public Class negNFCE
             Try
                 sbImprimir(p_intSEQ, p_strNumNF, p_blnCompleta, p_blnReimpressao, p_blnCancelada, p_strProtocoloCancelamento, p_strMensagem, p_DataHoraCancelamento, imgImagem, p_strVendedor)
             Finally
-                If blnImagemArquivo Then imgImagem.Dispose()
+                imgImagem.Dispose()
             End Try
         Catch ex As Exception
             Throw ex

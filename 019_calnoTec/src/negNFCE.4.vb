@@ -24,13 +24,11 @@ Partial Public Class negNFCE
 
         Try
             Dim p_bmpImagemLogo As Drawing.Image
-            Dim blnLogoArquivo As Boolean = False
 
             ' A blank path or a file that does not exist falls back to the built-in logo, so
             ' printing never stops for lack of a logo.
             If p_strImagemLogo.Trim() <> "" AndAlso File.Exists(p_strImagemLogo) Then
                 p_bmpImagemLogo = New Bitmap(p_strImagemLogo)
-                blnLogoArquivo = True
             Else
                 p_bmpImagemLogo = My.Resources.Logotipo
             End If
@@ -39,7 +37,7 @@ Partial Public Class negNFCE
             Try
                 Call sbImprimir(p_xmlNFCE, p_blnCompleta, p_blnReimpressao, p_blnCancelada, p_strProtocoloCancelamento, p_strMensagem, p_DataHoraCancelamento, p_bmpImagemLogo, p_strVendedor)
             Finally
-                If blnLogoArquivo Then p_bmpImagemLogo.Dispose()
+                p_bmpImagemLogo.Dispose()
             End Try
 
         Catch ex As Exception

@@ -231,18 +231,16 @@ Partial Public Class negNFCE
                 End If
                 ' Financial entries are created only on the "150" path. A failure appends to the
                 ' existing message, so earlier print messages are kept.
-                Dim _objFin As sa_fin_Financeiro.negFinanceiro = Nothing
                 Try
-                    _objFin = New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
-                    _objFin.sbGeraFinanceiro(_objDocumento)
+                    Using _objFin As New sa_fin_Financeiro.negFinanceiro(Config.Empresa, Config.Usuario)
+                        _objFin.sbGeraFinanceiro(_objDocumento)
+                    End Using
                 Catch ex As Exception
 
                     xmlRetorno.<RETORNO>.<SITUACAO>.Value = "23"
                     xmlRetorno.<RETORNO>.<MENSAGEM>.Value = xmlRetorno.<RETORNO>.<MENSAGEM>.Value & vbNewLine & "Nota finalizada porém com erro no financeiro faver verificar log."
 
                     NegLog.sbGravaLog(Config.Usuario, ex)
-                Finally
-                    If _objFin IsNot Nothing Then _objFin.Dispose()
                 End Try
 
             Else
