@@ -114,8 +114,6 @@ Public Class negRelatorioRelatorioDeCaixa
                 swArquivo.WriteLine(strTexto)
             Next
 
-            swArquivo.Close()
-
         Catch ex As Exception
 
             Throw ex
