@@ -217,7 +217,7 @@ Partial Public Class negNFCE
                             ' Only entries with Tipotransacao 3 count. The change is the first
                             ' such entry's value, or 0 when there is none.
                             objCaixa = (From caixa In objCaixa
-                                        Where caixa.Tipotransacao = 3).Select(Function(caixa) New basCaixa(caixa.fnToXml())).ToList
+                                        Where caixa.Tipotransacao = enmTipoTransacao.Troco).Select(Function(caixa) New basCaixa(caixa.fnToXml())).ToList
                             If objCaixa.Count > 0 Then
                                 ' dblTroco is a field, so it keeps the value from the last
                                 ' successful cancellation. A failed or rejected call leaves it
@@ -268,7 +268,7 @@ Partial Public Class negNFCE
                             objNegCaixa.sbDeletar(Config.Empresa, p_objNFCE.Id_caixa, p_objNFCE.Numeropdv)
                             objCaixa = objNegCaixa.fnConsulta01(Config.Empresa, p_objNFCE.Id_caixa, p_objNFCE.Numeropdv)
                             objCaixa = (From caixa In objCaixa
-                                        Where caixa.Tipotransacao = 3).Select(Function(caixa) New basCaixa(caixa.fnToXml())).ToList
+                                        Where caixa.Tipotransacao = enmTipoTransacao.Troco).Select(Function(caixa) New basCaixa(caixa.fnToXml())).ToList
                             If objCaixa.Count > 0 Then
                                 dblTroco = objCaixa.First.Valortransacao
                             Else

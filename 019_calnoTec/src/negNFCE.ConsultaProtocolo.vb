@@ -170,7 +170,7 @@ Partial Public Class negNFCE
                                     strDigVal = objRetorno.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}protNFe").Element("{http://www.portalfiscal.inf.br/nfe}infProt").Element("{http://www.portalfiscal.inf.br/nfe}digVal").Value.Trim
                                     ' A value of 12 is what later selects enm_StatusNFCE.Ok and
                                     ' sale status 4.
-                                    intStatus = 12
+                                    intStatus = enm_RespostaSefaz.Autorizada
 
                                     XMLResposta.Elements("RETORNO").Elements("SITUACAO").First.Value = "00"
                                     XMLResposta.Elements("RETORNO").Elements("MENSAGEM").First.Value = strmotivo
@@ -187,7 +187,7 @@ Partial Public Class negNFCE
                                     Dim strHoraEnvio As String = Now.ToString("HH:mm:ss")
                                     strProtocoloCons = "9999999999"
                                     strDigVal = ""
-                                    intStatus = 15
+                                    intStatus = enm_RespostaSefaz.Cancelada
                                     ' For 101 each read sits in its own Try, so a missing part
                                     ' keeps the value set above: protocol 9999999999, the
                                     ' consult's xMotivo, and the current date and time.
@@ -310,7 +310,7 @@ Partial Public Class negNFCE
                                     ' On the path for the five codes, the re-sent nfeProc gets the
                                     ' consult's protocol, digest and key, and the sale ends
                                     ' cancelled.
-                                    If intStatus = 15 Then
+                                    If intStatus = enm_RespostaSefaz.Cancelada Then
                                         ' These chains throw if the re-sent XML lacks
                                         ' nfeProc/protNFe/infProt under XMLNFE.
                                         xmlResposta2.Elements("RETORNO").Elements("DADOS").Elements("XMLNFE").First.Element("{http://www.portalfiscal.inf.br/nfe}nfeProc").Element("{http://www.portalfiscal.inf.br/nfe}protNFe").Element("{http://www.portalfiscal.inf.br/nfe}infProt").Element("{http://www.portalfiscal.inf.br/nfe}nProt").Value = strProtocoloCons
@@ -346,7 +346,7 @@ Partial Public Class negNFCE
 
                                         objNegocioDocumento.NegXmlNFE.sbPersistir(objXML)
 
-                                        If intStatus = 12 Then
+                                        If intStatus = enm_RespostaSefaz.Autorizada Then
                                             p_objNFCE.Status = enm_StatusNFCE.Ok
                                         Else
                                             p_objNFCE.Status = enm_StatusNFCE.Cancelado
@@ -361,7 +361,7 @@ Partial Public Class negNFCE
                                         fnPersistir(p_objNFCE)
 
 
-                                        If intStatus = 12 Then
+                                        If intStatus = enm_RespostaSefaz.Autorizada Then
                                             objNegocioDocumento.sbAtualizarStatus(Configuracao.Config.Empresa, p_objNFCE.Seqdoc, "4")
                                             objNegocioDocumento.sbAtualizarStatusAcessorios(Configuracao.Config.Empresa, p_objNFCE.Seqdoc, 0, "1")
                                         Else
@@ -377,7 +377,7 @@ Partial Public Class negNFCE
 
 
                                     Else
-                                        If intStatus <> 12 Then
+                                        If intStatus <> enm_RespostaSefaz.Autorizada Then
                                             If MostraMsg.sbMsgSimNao("NFC-e não encontrada na base da SEFAZ, Deseja Cancelar?", "NFC-e", ImagemMsg.Pergunta) = MsgBoxResult.Yes Then
                                                 xmlResposta2.Elements("RETORNO").Elements("DADOS").Elements("XMLNFE").First.Element("{http://www.portalfiscal.inf.br/nfe}nfeProc").Element("{http://www.portalfiscal.inf.br/nfe}protNFe").Element("{http://www.portalfiscal.inf.br/nfe}infProt").Element("{http://www.portalfiscal.inf.br/nfe}nProt").Value = strProtocoloCons
                                                 xmlResposta2.Elements("RETORNO").Elements("DADOS").Elements("XMLNFE").First.Element("{http://www.portalfiscal.inf.br/nfe}nfeProc").Element("{http://www.portalfiscal.inf.br/nfe}protNFe").Element("{http://www.portalfiscal.inf.br/nfe}infProt").Element("{http://www.portalfiscal.inf.br/nfe}digVal").Value = strDigVal
@@ -407,7 +407,7 @@ Partial Public Class negNFCE
                                                 objNegocioDocumento.NegXmlNFE.sbPersistir(objXML)
 
 
-                                                If intStatus = 12 Then
+                                                If intStatus = enm_RespostaSefaz.Autorizada Then
                                                     p_objNFCE.Status = enm_StatusNFCE.Ok
                                                 Else
                                                     p_objNFCE.Status = enm_StatusNFCE.Cancelado
@@ -419,7 +419,7 @@ Partial Public Class negNFCE
                                                 fnPersistir(p_objNFCE)
 
 
-                                                If intStatus = 12 Then
+                                                If intStatus = enm_RespostaSefaz.Autorizada Then
                                                     objNegocioDocumento.sbAtualizarStatus(Configuracao.Config.Empresa, p_objNFCE.Seqdoc, "4")
                                                     objNegocioDocumento.sbAtualizarStatusAcessorios(Configuracao.Config.Empresa, p_objNFCE.Seqdoc, 0, "1")
                                                 Else
@@ -490,7 +490,7 @@ Partial Public Class negNFCE
                                             objNegocioDocumento.NegXmlNFE.sbPersistir(objXML)
 
 
-                                            If intStatus = 12 Then
+                                            If intStatus = enm_RespostaSefaz.Autorizada Then
                                                 p_objNFCE.Status = enm_StatusNFCE.Ok
                                             Else
                                                 p_objNFCE.Status = enm_StatusNFCE.Cancelado
@@ -502,7 +502,7 @@ Partial Public Class negNFCE
                                             fnPersistir(p_objNFCE)
 
 
-                                            If intStatus = 12 Then
+                                            If intStatus = enm_RespostaSefaz.Autorizada Then
                                                 ' For an authorized sale, the document status
                                                 ' becomes 4 and the accessories 1.
                                                 objNegocioDocumento.sbAtualizarStatus(Configuracao.Config.Empresa, p_objNFCE.Seqdoc, "4")

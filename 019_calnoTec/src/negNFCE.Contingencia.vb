@@ -51,7 +51,7 @@ Partial Public Class negNFCE
 
             ' Only "00" and "150" are treated as success. Any other SITUACAO, including an empty
             ' one, takes the error branch at the end.
-            Dim xmlRetorno As XDocument = fnEnviaEmissao(_objDocumento, False, 9, p_objNFCE, "")
+            Dim xmlRetorno As XDocument = fnEnviaEmissao(_objDocumento, False, EnumModoEletronicoCertificado.Contigencia, p_objNFCE, "")
             If xmlRetorno.<RETORNO>.<SITUACAO>.Value = "00" Then
 
                 Dim objxmlnfe As New basXmlNFE

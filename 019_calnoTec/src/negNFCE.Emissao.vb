@@ -346,7 +346,7 @@ Partial Public Class negNFCE
 
         If p_objNFCE.Status <> enm_StatusNFCE.RecebimentosDiversos Then
           ' Contingency "SIM" sends True with 9; anything else sends False with 1.
-          xmlRetorno = Me.fnEnviaEmissao(objDocumento, IIf(p_objNFCE.contingencia = "SIM", True, False), IIf(p_objNFCE.contingencia = "SIM", 9, 1), p_objNFCE, p_strObservacaoAdicional)
+          xmlRetorno = Me.fnEnviaEmissao(objDocumento, IIf(p_objNFCE.contingencia = "SIM", True, False), IIf(p_objNFCE.contingencia = "SIM", EnumModoEletronicoCertificado.Contigencia, EnumModoEletronicoCertificado.Normal), p_objNFCE, p_strObservacaoAdicional)
         End If
 
         ' The flag is reset so a later emission on this instance does not remove items again.

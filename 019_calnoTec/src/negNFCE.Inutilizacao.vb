@@ -98,7 +98,7 @@ Partial Public Class negNFCE
                 End If
 
                 'chamando método para inutilizar
-                l_xmlRetorno = l_negNfe.fnExecutarNfe(l_xmlServico, CType(7, NFE.NegGeral.enm_MetodoNfe))
+                l_xmlRetorno = l_negNfe.fnExecutarNfe(l_xmlServico, NFE.NegGeral.enm_MetodoNfe.NfeInutilizacao)
 
             End If
 
@@ -140,7 +140,7 @@ Partial Public Class negNFCE
                         ' several exist. When there are none, only the document is changed.
                         If lista.Count > 0 Then
 
-                            lista.First.Status = CType("4", enm_StatusNFCE)
+                            lista.First.Status = enm_StatusNFCE.Cancelado
                             ' There is no separator between the code and "Mensagem". For
                             ' example, "Código : 102Mensagem : ..." is stored.
                             lista.First.Mensagem = String.Concat("Código : ", cstat, "Mensagem : ", xmotivo)
@@ -379,7 +379,7 @@ Partial Public Class negNFCE
 
             Else
 
-                l_xmlRetorno = New NFE.NegNFE(Configuracao.Config.Empresa, Configuracao.Config.Usuario, True).fnExecutarNfe(l_xmlServico, CType(9, NFE.NegGeral.enm_MetodoNfe))
+                l_xmlRetorno = New NFE.NegNFE(Configuracao.Config.Empresa, Configuracao.Config.Usuario, True).fnExecutarNfe(l_xmlServico, NFE.NegGeral.enm_MetodoNfe.NfeStatusServico)
 
                 'verificando o retorno do xml
                 If CStr(l_xmlRetorno.<RETORNO>.<SITUACAO>.Value) = "00" Then
