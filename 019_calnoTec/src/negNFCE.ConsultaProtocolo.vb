@@ -141,9 +141,9 @@ Partial Public Class negNFCE
 
 
                         ' Value on the element sequence gives the first SITUACAO, or Nothing when
-                        ' there is none. CStr of Nothing is an empty string, so a reply without
+                        ' there is none. Nothing compares as an empty string, so a reply without
                         ' SITUACAO goes to the 99 branch.
-                        If CStr(objRetorno.Elements("RETORNO").Elements("SITUACAO").Value) = "00" Then
+                        If objRetorno.Elements("RETORNO").Elements("SITUACAO").Value = "00" Then
 
                             Dim strsituacao As String = ""
                             Dim strmotivo As String = ""
@@ -305,7 +305,7 @@ Partial Public Class negNFCE
 
                                 ' When the re-send's SITUACAO is not 00, nothing is saved and
                                 ' the caller gets the SITUACAO and message of the re-send.
-                                If CStr(xmlResposta2.Elements("RETORNO").Elements("SITUACAO").Value) = "00" Then
+                                If xmlResposta2.Elements("RETORNO").Elements("SITUACAO").Value = "00" Then
 
                                     ' On the path for the five codes, the re-sent nfeProc gets the
                                     ' consult's protocol, digest and key, and the sale ends

@@ -305,7 +305,7 @@ Partial Public Class negNFCE
         ImPar = ImPar * 3
 
         'Pego o último dígito da soma dos ímpares e pares
-        Pos = CStr(Par + ImPar)
+        Pos = Par + ImPar
         Pos = Pos Mod 10
 
         ' The constant holds 10, so this is 10 minus the remainder. For the example above, 10 - 3

@@ -84,7 +84,7 @@ Partial Public Class negNFCE
             ' RETORNOSEFAZ, XMLENVIO), because all parsing below is shared.
             If Configuracao.Config.IN_UtilizaWebServiceNFCE = True Then
 
-                l_xmlRetorno = XDocument.Parse(Task.Run(Function() fnConetarWebService.fnInutilizarNumeracao(CStr(l_xmlServico.ToString))).GetAwaiter.GetResult)
+                l_xmlRetorno = XDocument.Parse(Task.Run(Function() fnConetarWebService.fnInutilizarNumeracao(l_xmlServico.ToString)).GetAwaiter.GetResult)
 
             Else
 
@@ -103,7 +103,7 @@ Partial Public Class negNFCE
             End If
 
             'verificando o retorno do xml
-            If CStr(l_xmlRetorno.<RETORNO>.<SITUACAO>.Value) = "00" Then
+            If l_xmlRetorno.<RETORNO>.<SITUACAO>.Value = "00" Then
 
                 ' First throws if RETORNOSEFAZ is absent, and a missing retInutNFe, infInut or
                 ' cStat element gives a null dereference. Either exception goes to the caller
@@ -369,9 +369,9 @@ Partial Public Class negNFCE
             ' whatever the model.
             If Configuracao.Config.IN_UtilizaWebServiceNFCE = True Then
 
-                l_xmlRetorno = XDocument.Parse(Task.Run(Function() fnConetarWebService.fnStatusServico(CStr(l_xmlServico.ToString))).GetAwaiter.GetResult)
+                l_xmlRetorno = XDocument.Parse(Task.Run(Function() fnConetarWebService.fnStatusServico(l_xmlServico.ToString)).GetAwaiter.GetResult)
 
-                If CStr(l_xmlRetorno.<RETORNO>.<SITUACAO>.Value) = "00" Then
+                If l_xmlRetorno.<RETORNO>.<SITUACAO>.Value = "00" Then
 
                     intRet = True
 
@@ -382,10 +382,10 @@ Partial Public Class negNFCE
                 l_xmlRetorno = New NFE.NegNFE(Configuracao.Config.Empresa, Configuracao.Config.Usuario, True).fnExecutarNfe(l_xmlServico, NFE.NegGeral.enm_MetodoNfe.NfeStatusServico)
 
                 'verificando o retorno do xml
-                If CStr(l_xmlRetorno.<RETORNO>.<SITUACAO>.Value) = "00" Then
+                If l_xmlRetorno.<RETORNO>.<SITUACAO>.Value = "00" Then
 
                     ' First throws if RETORNOSEFAZ is missing even though SITUACAO is "00".
-                    If CStr(l_xmlRetorno.<RETORNO>.<RETORNOSEFAZ>.First.Element(XName.Get("retConsStatServ", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("cStat", "http://www.portalfiscal.inf.br/nfe")).Value) = "107" Then
+                    If l_xmlRetorno.<RETORNO>.<RETORNOSEFAZ>.First.Element(XName.Get("retConsStatServ", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("cStat", "http://www.portalfiscal.inf.br/nfe")).Value = "107" Then
 
                         intRet = True
 
