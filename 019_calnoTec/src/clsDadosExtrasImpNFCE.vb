@@ -144,8 +144,7 @@ Public Class clsDadosExtrasImpNFCE
     Function Clone() As clsDadosExtrasImpNFCE
         Try
 
-            Dim objDadosExtrasImpNFCE As clsDadosExtrasImpNFCE = New clsDadosExtrasImpNFCE(fnToXml)
-            Return objDadosExtrasImpNFCE
+            Return New clsDadosExtrasImpNFCE(fnToXml)
         Catch ex As Exception
             Throw ex
         End Try
