@@ -48,7 +48,7 @@ Partial Public Class negNFCE
             Dim xmlCupom As basXmlCupom
             Dim dataBase As Date
             Dim mListPlanos As List(Of basPlanoVencimento)
-            Dim mPIS As Double
+            Dim mSaldo As Double
             Dim mClone As basCaixa
             Dim mSeqTrans As Integer
             Dim mListEnvio As New List(Of basCredito)
@@ -278,7 +278,7 @@ Partial Public Class negNFCE
                         ' not from the receipt's company.
                         mListPlanos = objRepositorio.fnBuscaVencimentoPlano(mBoleto(p_seq).Empresa, mBoleto(p_seq).Codigoplano)
                         dataBase = Globais.fnConverterData(p_objNFCE.Datainicio)
-                        mPIS = mBoleto(p_seq).Valortransacao
+                        mSaldo = mBoleto(p_seq).Valortransacao
                         For Each nfPagamentosPlano In mListPlanos
                             mListEnvio.Add(New basCredito)
 
@@ -297,15 +297,15 @@ Partial Public Class negNFCE
                             mListEnvio.Last.Dataparc = Globais.fnConverterData(dataBase)
 
                             ' Plan entries whose position is below QtdParcelas - 1 get an equal
-                            ' share. Every other entry gets whatever is left in mPIS, so the
+                            ' share. Every other entry gets whatever is left in mSaldo, so the
                             ' instalments add up to the transaction value. For example, 100.00 in
                             ' 3 instalments with shares of 33.33 gives 33.33, 33.33 and 34.34 is
                             ' not possible; the last one is 100.00 - 66.66 = 33.34.
                             If mListPlanos.IndexOf(nfPagamentosPlano) < xmlCupom.Boleto.QtdParcelas - 1 Then
                                 mListEnvio.Last.Valparc = Globais.fnToDbl(Globais.fnFormataValor(mBoleto(p_seq).Valortransacao / xmlCupom.Boleto.QtdParcelas, 2))
-                                mPIS -= mListEnvio.Last.Valparc
+                                mSaldo -= mListEnvio.Last.Valparc
                             Else
-                                mListEnvio.Last.Valparc = mPIS
+                                mListEnvio.Last.Valparc = mSaldo
                             End If
 
                             mListEnvio.Last.Tipoped = enmTipoNota.cupomFiscal
@@ -369,7 +369,7 @@ Partial Public Class negNFCE
                         'Tratamento de Crédito (Rotativo)
                         If xmlCupom.Cartao.First.TipoFianciamento.Trim.ToUpper = "L" Then
                             dataBase = Globais.fnConverterData(p_objNFCE.Datainicio)
-                            mPIS = Trans.Valortransacao
+                            mSaldo = Trans.Valortransacao
                             For Each nfPagamentosPlano In mListPlanos
                                 mListEnvio.Add(New basCredito)
                                 dataBase = Globais.fnConverterData(p_objNFCE.Datainicio).AddDays(nfPagamentosPlano.Dias)
@@ -388,14 +388,14 @@ Partial Public Class negNFCE
                                 End If
 
                                 ' This uses the same split as boleto. Entries below QtdParcelas -
-                                ' 1 get an equal share, and the rest get the remainder in mPIS, so
+                                ' 1 get an equal share, and the rest get the remainder in mSaldo, so
                                 ' the instalments add up to Trans.Valortransacao.
                                 If mListPlanos.IndexOf(nfPagamentosPlano) < xmlCupom.Cartao.First.QtdParcelas - 1 Then
 
                                     mListEnvio.Last.Valparc = Globais.fnToDbl(Globais.fnFormataValor(Trans.Valortransacao / xmlCupom.Cartao.First.QtdParcelas))
-                                    mPIS -= mListEnvio.Last.Valparc
+                                    mSaldo -= mListEnvio.Last.Valparc
                                 Else
-                                    mListEnvio.Last.Valparc = mPIS
+                                    mListEnvio.Last.Valparc = mSaldo
                                 End If
 
                                 mListEnvio.Last.Tipoped = enmTipoNota.cupomFiscal

@@ -13,7 +13,7 @@ Imports <xmlns:retConsReciNFe="http://www.portalfiscal.inf.br/nfe">
 
 Partial Public Class negNFCE
 
-    Private Const CONST_TENTATIVASBUSCA As Integer = 10
+    Private Const CONST_LIMITEDIGITO As Integer = 10
 
     ''' <summary>
     ''' Resends a sale's invoice and acts on the SITUACAO of the reply. "00" and "150" are treated
@@ -310,9 +310,9 @@ Partial Public Class negNFCE
 
         ' The constant holds 10, so this is 10 minus the remainder. For the example above, 10 - 3
         ' = 7. A remainder of 0 would give 10, which the next check turns into 0.
-        CalculaEAN13 = CONST_TENTATIVASBUSCA - Pos
+        CalculaEAN13 = CONST_LIMITEDIGITO - Pos
 
-        If CalculaEAN13 = CONST_TENTATIVASBUSCA Then
+        If CalculaEAN13 = CONST_LIMITEDIGITO Then
             CalculaEAN13 = 0
         End If
 

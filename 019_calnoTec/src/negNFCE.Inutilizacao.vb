@@ -27,7 +27,7 @@ Partial Public Class negNFCE
         ' document, when one exists, and in the log.
         Try
 
-            Dim IN_Ret As Boolean = False
+            Dim blnRet As Boolean = False
 
             'produção
             Dim Documento As sa_log_Documento.basDocumentoExtendido = New sa_log_Documento.negDocumento(Configuracao.Config.Empresa, Configuracao.Config.Usuario).fnConsultaDocumentoCompleto(Configuracao.Config.Empresa, CInt(p_lngSeq))
@@ -176,11 +176,11 @@ Partial Public Class negNFCE
 
 
                     'definindo a mensagem de retorno
-                    IN_Ret = True
+                    blnRet = True
 
                 Else
 
-                    IN_Ret = False
+                    blnRet = False
 
                     If lista.Count > 0 Then
                         lista.First.Mensagem = String.Concat("Erro na inutilização: " + p_strNumeracao + " serie: " + p_strSerieNFCE + " Código : " + cstat + " - " + xmotivo)
@@ -199,7 +199,7 @@ Partial Public Class negNFCE
 
                 ' On this path cstat and xmotivo were never read, so the log uses SITUACAO and
                 ' MENSAGEM from the wrapper instead.
-                IN_Ret = False
+                blnRet = False
 
                 If lista.Count > 0 Then
                     lista.First.Mensagem = String.Concat("Erro na inutilização: " + p_strNumeracao + " serie: " + p_strSerieNFCE)
@@ -214,7 +214,7 @@ Partial Public Class negNFCE
 
             End If
 
-            Return IN_Ret
+            Return blnRet
 
         Catch ex As Exception
 
@@ -336,7 +336,7 @@ Partial Public Class negNFCE
         ' Returns True when the authority's status service answers as available.
         Try
 
-            Dim intRet As Boolean = False
+            Dim blnRet As Boolean = False
 
             Dim l_xmlServico As XDocument
             Dim l_xmlRetorno As XDocument
@@ -373,7 +373,7 @@ Partial Public Class negNFCE
 
                 If l_xmlRetorno.<RETORNO>.<SITUACAO>.Value = "00" Then
 
-                    intRet = True
+                    blnRet = True
 
                 End If
 
@@ -387,7 +387,7 @@ Partial Public Class negNFCE
                     ' First throws if RETORNOSEFAZ is missing even though SITUACAO is "00".
                     If l_xmlRetorno.<RETORNO>.<RETORNOSEFAZ>.First.Element(XName.Get("retConsStatServ", "http://www.portalfiscal.inf.br/nfe")).Element(XName.Get("cStat", "http://www.portalfiscal.inf.br/nfe")).Value = "107" Then
 
-                        intRet = True
+                        blnRet = True
 
                     End If
 
@@ -399,7 +399,7 @@ Partial Public Class negNFCE
             ' exception is thrown.
             Call Configuracao.Config.fnAtivarLock()
 
-            Return intRet
+            Return blnRet
 
         Catch ex As Exception
 

@@ -95,7 +95,7 @@ Partial Public Class negNFCE
             ' of 95 gives 95 mod 11 = 7, so the digit is 4.
             iDigito = CInt(11 - lTotal Mod 11)
             ' The constant equals 10 here, so only results of 10 or 11 are reset.
-            If iDigito >= CONST_TENTATIVASBUSCA Then
+            If iDigito >= CONST_LIMITEDIGITO Then
                 iDigito = 0
             End If
             Return "00/" & iDigito.ToString
