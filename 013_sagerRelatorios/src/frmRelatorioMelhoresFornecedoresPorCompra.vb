@@ -134,7 +134,7 @@ Public Class frmRelatorioMelhoresFornecedoresPorCompra
         Dim negRelatorios As negRelatorioPorCompra
         Dim strValorTotal As String
         Dim strPorcentagemDeCompra As String
-        Dim intQtdTorentaTrotas As Integer
+        Dim intQtdNotasTotais As Integer
         Dim strTipoDeMovimentoSelecionado As String
         Dim strQtdFornecedoresSelecionado As String
         Dim sfdTipoDeArquivo As New SaveFileDialog
@@ -245,9 +245,9 @@ Public Class frmRelatorioMelhoresFornecedoresPorCompra
 
                             basRelatorioFornecedoresPorCompra.Cabecalho.QtdValorTotal = fnFormataValorMonetario(strValorTotalSetado, 2, True, True)
 
-                            intQtdTorentaTrotas = listRelatorioPorCompra.Sum(Function(f) f.Qtdnotas)
+                            intQtdNotasTotais = listRelatorioPorCompra.Sum(Function(f) f.Qtdnotas)
 
-                            basRelatorioFornecedoresPorCompra.Cabecalho.QtdNotasTotais = intQtdTorentaTrotas
+                            basRelatorioFornecedoresPorCompra.Cabecalho.QtdNotasTotais = intQtdNotasTotais
 
                             For Each item As basRelatorioPorCompra In listRelatorioPorCompra
 
@@ -286,7 +286,7 @@ Public Class frmRelatorioMelhoresFornecedoresPorCompra
                                 myStream.Close()
                                 ' The note count and total are passed on their own because the
                                 ' export writes them apart from the rows.
-                                negRelatorioFornecedoresPorCompra.sbGerarTXT(basRelatorioFornecedoresPorCompra, strCaminhoeArquivo, ";"c, intQtdTorentaTrotas, fnFormataValorMonetario(strValorTotalSetado, True, False))
+                                negRelatorioFornecedoresPorCompra.sbGerarTXT(basRelatorioFornecedoresPorCompra, strCaminhoeArquivo, ";"c, intQtdNotasTotais, fnFormataValorMonetario(strValorTotalSetado, True, False))
                                 MostraMsg.sbMsgOk("Arquivo Gerado com Sucesso", "Fornecedores por Compra", 5)
                                 End If
                             End If
