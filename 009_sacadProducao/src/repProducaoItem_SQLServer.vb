@@ -44,7 +44,7 @@ Friend Class repProducaoItem_SqlServer
 
             ' Data-layer code 23 becomes an empty list instead of an error. Any other code is
             ' rethrown as "code - message".
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoItem)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -81,7 +81,7 @@ Friend Class repProducaoItem_SqlServer
 
         Catch ex As BancoDados.ExcecaoBancoDados
 
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProducaoItem)
             Else
                 Throw New System.Exception(ex.Codigo & " - " & ex.Mensagem)

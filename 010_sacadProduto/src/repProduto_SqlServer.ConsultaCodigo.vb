@@ -140,7 +140,7 @@ Partial Class repProduto_SqlServer
             ' see it the same as no matching product. Every other database error is rethrown as a
             ' plain Exception with the text "code - message". Callers therefore cannot catch
             ' ExcecaoBancoDados from this method.
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -283,7 +283,7 @@ Partial Class repProduto_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -426,7 +426,7 @@ Partial Class repProduto_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -573,7 +573,7 @@ Partial Class repProduto_SqlServer
         Try
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basProduto)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -601,7 +601,7 @@ Partial Class repProduto_SqlServer
             Next
             Return strPercIcms
         Catch ex As BancoDados.ExcecaoBancoDados
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 ' Returning 0 from a String function yields "0", while a query that finds no rows
                 ' yields "" from the loop above. Callers must treat both as "no rate found".
                 Return 0
@@ -665,7 +665,7 @@ Partial Class repProduto_SqlServer
         Catch ex As BancoDados.ExcecaoBancoDados
             ' Error code 23 gives False, the same answer as an empty result, so the item is
             ' treated as not present at the locality.
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return False
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -695,7 +695,7 @@ Partial Class repProduto_SqlServer
             End If
         Catch ex As BancoDados.ExcecaoBancoDados
             ' Error code 23 gives False, so the product is treated as not needing lot tracking.
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Return False
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
