@@ -42,10 +42,8 @@ Public Class negProducaoPeriferico
     ''' Passes the lot straight to the repository and returns its list unchanged.
     ''' </summary>
     Public Function fnConsultaSeriesPendentes(p_intEmpresa As Integer, p_intIdlote As Integer) As List(Of basProducaoPeriferico)
-        Dim objRetorno As List(Of basProducaoPeriferico)
         Try
-            objRetorno = objRepositorio.fnConsultaSeriesPendentes(p_intEmpresa, p_intIdlote)
-            Return objRetorno
+            Return objRepositorio.fnConsultaSeriesPendentes(p_intEmpresa, p_intIdlote)
         Catch ex As Exception
             Throw ex
         End Try

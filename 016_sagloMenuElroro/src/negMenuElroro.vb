@@ -71,8 +71,7 @@ Public Class negMenuElroro
             objResutlado.sbFiltrar(objuser.Clasusr, objuser.Codusr)
 
             'Caso sejam necessárias regras específicas, como mutiplo estoque
-            Dim objRet = Me.fnFiltraRegras(objResutlado)
-            Return objRet
+            Return Me.fnFiltraRegras(objResutlado)
         Catch ex As Exception
             Throw ex
         End Try
