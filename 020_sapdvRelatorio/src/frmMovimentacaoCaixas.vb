@@ -10,9 +10,9 @@ Public Class frmMovimentacaoCaixas
     Private objFiltroCaixa As basFiltroCaixa
     Private objNegMovimentacaoCaixa As negMovimentacaoCaixa
     Private objBinding As BindingSource
-    Private lgnTotalLiquido As Double
-    Private lgnSangria As Double
-    Private lgnValorATransportar As Double
+    Private dblTotalLiquido As Double
+    Private dblSangria As Double
+    Private dblValorATransportar As Double
     Public Sub New(ByVal p_Empresa As Integer,
                    ByVal objUsuario As String)
 
@@ -27,9 +27,9 @@ Public Class frmMovimentacaoCaixas
             End Try
             objNegMovimentacaoCaixa = New negMovimentacaoCaixa
             objMovimentacaoCaixa = New List(Of basMovimentacaoCaixa)
-            lgnTotalLiquido = 0
-            lgnSangria = 0
-            lgnValorATransportar = 0
+            dblTotalLiquido = 0
+            dblSangria = 0
+            dblValorATransportar = 0
         Catch ex As Exception
             ' Errors are wrapped so the click handlers can show the inner message as detail.
             Throw New Exception("Erro no construtor", ex)
@@ -125,22 +125,22 @@ Public Class frmMovimentacaoCaixas
         Try
             ' Totals are reset on every call so repeated searches don't add onto the previous
             ' result.
-            lgnSangria = 0
-            lgnTotalLiquido = 0
-            lgnValorATransportar = 0
+            dblSangria = 0
+            dblTotalLiquido = 0
+            dblValorATransportar = 0
 
             objMovimentacaoCaixa.ForEach(Sub(mov)
-                                             lgnTotalLiquido += mov.Valor
+                                             dblTotalLiquido += mov.Valor
                                          End Sub)
 
-            txtTotalValorLiquido.Text = FormatNumber(lgnTotalLiquido, 2)
+            txtTotalValorLiquido.Text = FormatNumber(dblTotalLiquido, 2)
 
-            lgnSangria = objNegMovimentacaoCaixa.fnConsultaSangria(objFiltroCaixa)
+            dblSangria = objNegMovimentacaoCaixa.fnConsultaSangria(objFiltroCaixa)
             ' Amount to carry over is the net total minus withdrawals, e.g. movements 1500 and
             ' -200 give 1300, and withdrawals of 300 leave 1000.
-            lgnValorATransportar = lgnTotalLiquido - lgnSangria
+            dblValorATransportar = dblTotalLiquido - dblSangria
 
-            txtTotalValorATransportar.Text = FormatNumber(lgnValorATransportar, 2)
+            txtTotalValorATransportar.Text = FormatNumber(dblValorATransportar, 2)
         Catch ex As Exception
 
         End Try

@@ -242,7 +242,7 @@ Public Class repMovimentacaoCaixa
             '****************************************************************************************
             'Declaração de Variáveis
             '****************************************************************************************
-            Dim lngValor As Double
+            Dim dblValor As Double
 
             '****************************************************************************************
             'Montagem do Select
@@ -315,7 +315,7 @@ Public Class repMovimentacaoCaixa
 
 
                 For Each objLinha As DataRow In objDados.fnExecutaComando(comando).Tables(0).Rows
-                    lngValor += objLinha("valor")
+                    dblValor += objLinha("valor")
                 Next
 
             Catch excecao As BancoDados.ExcecaoBancoDados
@@ -328,7 +328,7 @@ Public Class repMovimentacaoCaixa
             ' Change is queried separately, and its filters apply to N columns and N.DATAINICIO.
             ' Example: cash 15000 minus change 2000 returns 13000. If the change query fails, the
             ' cash total already read is lost.
-            Return lngValor - fnConsultaConsultaTroco(p_objFiltro)
+            Return dblValor - fnConsultaConsultaTroco(p_objFiltro)
         End Function
         ''' <summary>
         ''' Builds the list in this order: Suprimentos, Sangrias, Cancelamentos, Venda Bruta,
@@ -339,10 +339,10 @@ Public Class repMovimentacaoCaixa
             '****************************************************************************************
             'Declaração de Variáveis
             '****************************************************************************************
-            Dim lngValorSangria As Double
-            Dim lngValorCancelamento As Double
-            Dim lngValorVenda As Double
-            Dim lngValorDesconto As Double
+            Dim dblValorSangria As Double
+            Dim dblValorCancelamento As Double
+            Dim dblValorVenda As Double
+            Dim dblValorDesconto As Double
             '****************************************************************************************
             'RETORNO
             '****************************************************************************************
@@ -388,12 +388,12 @@ Public Class repMovimentacaoCaixa
             Try
 
                 For Each objLinha As DataRow In objDados.fnExecutaComando(comando).Tables(0).Rows
-                    lngValorSangria += objLinha("valor")
+                    dblValorSangria += objLinha("valor")
                 Next
 
                 ' FormatNumber turns the total into text with two decimals in the current culture.
                 ' For example, 1500 becomes "1,500.00" under en-US.
-                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorSangria, 2), .Descicao = "Suprimentos"})
+                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(dblValorSangria, 2), .Descicao = "Suprimentos"})
 
             Catch excecao As BancoDados.ExcecaoBancoDados
                 If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
@@ -459,10 +459,10 @@ Public Class repMovimentacaoCaixa
             Try
 
                 For Each objLinha As DataRow In objDados.fnExecutaComando(comando).Tables(0).Rows
-                    lngValorCancelamento += objLinha("valor")
+                    dblValorCancelamento += objLinha("valor")
                 Next
 
-                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorCancelamento, 2), .Descicao = "Cancelamentos"})
+                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(dblValorCancelamento, 2), .Descicao = "Cancelamentos"})
 
             Catch excecao As BancoDados.ExcecaoBancoDados
 
@@ -538,10 +538,10 @@ Public Class repMovimentacaoCaixa
             Try
 
                 For Each objLinha As DataRow In objDados.fnExecutaComando(comando).Tables(0).Rows
-                    lngValorVenda += objLinha("valor")
+                    dblValorVenda += objLinha("valor")
                 Next
                 ' The cash paid holds the change given back (as in fnConsultaDinherioLiquido), which is no sale.
-                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorVenda - fnConsultaConsultaTroco(p_objFiltro), 2), .Descicao = "Venda Bruta"})
+                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(dblValorVenda - fnConsultaConsultaTroco(p_objFiltro), 2), .Descicao = "Venda Bruta"})
             Catch excecao As BancoDados.ExcecaoBancoDados
                 If excecao.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                     Throw excecao
@@ -606,10 +606,10 @@ Public Class repMovimentacaoCaixa
             Try
 
                 For Each objLinha As DataRow In objDados.fnExecutaComando(comando).Tables(0).Rows
-                    lngValorDesconto += objLinha("valor")
+                    dblValorDesconto += objLinha("valor")
                 Next
 
-                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(lngValorDesconto, 2), .Descicao = "Descontos"})
+                objRegistro.Add(New basMovimentacaoCaixa() With {.Valor = FormatNumber(dblValorDesconto, 2), .Descicao = "Descontos"})
 
             Catch excecao As BancoDados.ExcecaoBancoDados
 
@@ -625,7 +625,7 @@ Public Class repMovimentacaoCaixa
             '****************************************************************************************
             'Declaração de Variáveis
             '****************************************************************************************
-            Dim lngValor As Double
+            Dim dblValor As Double
 
             '****************************************************************************************
             'Montagem do Select
@@ -671,17 +671,17 @@ Public Class repMovimentacaoCaixa
 
             Try
                 For Each objLinha As DataRow In objDados.fnExecutaComando(comando).Tables(0).Rows
-                    lngValor += objLinha("valor")
+                    dblValor += objLinha("valor")
                 Next
 
-                Return lngValor
+                Return dblValor
 
 
             Catch excecao As BancoDados.ExcecaoBancoDados
 
                 ' No records means a withdrawal total of 0.
                 If excecao.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
-                    Return lngValor
+                    Return dblValor
                 Else
                     Throw New System.Exception(excecao.Codigo & " - " & excecao.Mensagem)
                 End If
