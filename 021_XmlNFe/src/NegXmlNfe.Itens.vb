@@ -247,7 +247,7 @@ Partial Public Class NegXmlNfe
 
                     If p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS10>.<pMVAST>.Value IsNot Nothing Then
                         vntValor = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS10>.<pMVAST>.Value.ToString.Replace(".", ","))
-                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
+                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(vntValor, arrItens(vntItem).AliquotaICMSSub)
                     Else
                         ' A zero sum or a zero ST base sets Percicmss to 0 and skips the division,
                         ' which would otherwise divide by zero or yield −100.
@@ -259,7 +259,7 @@ Partial Public Class NegXmlNfe
                             ' Example: base 100, freight 10 and IPI 10 give 120; a vBCST of 168
                             ' gives (168 / 120 − 1) × 100 = 40.
                             vntValor = ((arrItens(vntItem).Baseicmssub / (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi)) - 1) * 100
-                            arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
+                            arrItens(vntItem).Percicmss = fnCalculaPecICMSS(vntValor, arrItens(vntItem).AliquotaICMSSub)
                         End If
                     End If
 
@@ -294,13 +294,13 @@ Partial Public Class NegXmlNfe
 
                     If p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS30>.<pMVAST>.Value IsNot Nothing Then
                         vntValor = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS30>.<pMVAST>.Value.ToString.Replace(".", ","))
-                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
+                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(vntValor, arrItens(vntItem).AliquotaICMSSub)
                     Else
                         If (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi) = 0 Or arrItens(vntItem).Baseicmssub = 0 Then
                             arrItens(vntItem).Percicmss = 0
                         Else
                             vntValor = ((arrItens(vntItem).Baseicmssub / (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi)) - 1) * 100
-                            arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
+                            arrItens(vntItem).Percicmss = fnCalculaPecICMSS(vntValor, arrItens(vntItem).AliquotaICMSSub)
                         End If
                     End If
 
@@ -379,13 +379,13 @@ Partial Public Class NegXmlNfe
 
                     If p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS70>.<pMVAST>.Value IsNot Nothing Then
                         vntValor = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMS70>.<pMVAST>.Value.ToString.Replace(".", ","))
-                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
+                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(vntValor, arrItens(vntItem).AliquotaICMSSub)
                     Else
                         If (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi) = 0 Or arrItens(vntItem).Baseicmssub = 0 Then
                             arrItens(vntItem).Percicmss = 0
                         Else
                             vntValor = ((arrItens(vntItem).Baseicmssub / (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi)) - 1) * 100
-                            arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
+                            arrItens(vntItem).Percicmss = fnCalculaPecICMSS(vntValor, arrItens(vntItem).AliquotaICMSSub)
                         End If
                     End If
 
@@ -430,13 +430,13 @@ Partial Public Class NegXmlNfe
                     arrItens(vntItem).AliquotaICMSSub = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMSPart>.<pICMSST>.Value.ToString.Replace(".", ","))
                     If p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMSPart>.<pMVAST>.Value IsNot Nothing Then
                         vntValor = CDbl(p_entradaXml.<nfeProc>.<NFe>.<infNFe>.<det>(vntItem).<imposto>.<ICMS>.<ICMSPart>.<pMVAST>.Value.ToString.Replace(".", ","))
-                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
+                        arrItens(vntItem).Percicmss = fnCalculaPecICMSS(vntValor, arrItens(vntItem).AliquotaICMSSub)
                     Else
                         If (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi) = 0 Or arrItens(vntItem).Baseicmssub = 0 Then
                             arrItens(vntItem).Percicmss = 0
                         Else
                             vntValor = ((arrItens(vntItem).Baseicmssub / (arrItens(vntItem).Baseicms + arrItens(vntItem).Valfrete + arrItens(vntItem).Valseguro + arrItens(vntItem).Valdespacess + arrItens(vntItem).Valipi)) - 1) * 100
-                            arrItens(vntItem).Percicmss = fnCalculaPecICMSS(CDbl(vntValor), arrItens(vntItem).AliquotaICMSSub)
+                            arrItens(vntItem).Percicmss = fnCalculaPecICMSS(vntValor, arrItens(vntItem).AliquotaICMSSub)
                         End If
                     End If
 
