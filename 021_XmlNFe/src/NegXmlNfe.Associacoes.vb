@@ -405,10 +405,7 @@ Partial Public Class NegXmlNfe
     ''' </summary>
     Public Function fnBuscaNomeComprador(ByVal p_codigo As String) As String
         Try
-            Dim _Retorno As String
-            _Retorno = RepositorioXMLNFe.fnBuscaNomeComprador(p_codigo)
-
-            Return _Retorno
+            Return RepositorioXMLNFe.fnBuscaNomeComprador(p_codigo)
 
         Catch ex As Exception
             Throw ex
@@ -420,10 +417,7 @@ Partial Public Class NegXmlNfe
     ''' </summary>
     Public Function fnBuscaDepartamento(ByVal p_CodigoComprador As String) As String
         Try
-            Dim _Retorno As String
-            _Retorno = RepositorioXMLNFe.fnBuscaDepartamentor(p_CodigoComprador)
-
-            Return _Retorno
+            Return RepositorioXMLNFe.fnBuscaDepartamentor(p_CodigoComprador)
 
         Catch ex As Exception
             Throw ex

@@ -1873,8 +1873,7 @@ Friend Class RepXmlNfe
             Dim strSql As String
             ' The result has the form "<company code> - <razão social>", upper-cased.
             strSql = "Select convert(varchar,P.EMPRESA) + ' - ' + P.RAZSOCIAL From TBPAR P where P.empresa = " & Configuracao.Config.Empresa
-            Dim strNome As String = Me.Banco.fnExecutaComando(strSql).Tables(0).Rows(0).Item(0).ToString.Trim().ToUpper()
-            Return strNome
+            Return Me.Banco.fnExecutaComando(strSql).Tables(0).Rows(0).Item(0).ToString.Trim().ToUpper()
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Throw New Exception("Erro empresa não encontrada: " & Configuracao.Config.Empresa)
