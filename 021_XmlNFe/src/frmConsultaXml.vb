@@ -248,7 +248,7 @@ Public Class frmConsultaXml
                     grdXmls.DataSource = Nothing
                     grdXmls.Rows.Clear()
                     If p_blnMensagem Then
-                        sbMsgOk("Não houve resultados para esta consulta.", "Consulta de Xml NFe.", CType(6, sa_glo_Componentes.ImagemMsg))
+                        sbMsgOk("Não houve resultados para esta consulta.", "Consulta de Xml NFe.", sa_glo_Componentes.ImagemMsg.Cancelar)
                     End If
                 End If
 
@@ -280,7 +280,7 @@ Public Class frmConsultaXml
             ' Val of an empty or blank field is 0. So an initial number with a missing final
             ' number can't fail, because the final has already been filled in.
             If Val(txtNumPedInicial.Text) > Val(txtNumPedFinal.Text) And blnOk Then
-                MostraMsg.sbMsgOk("O número do pedido inicial não pode ser maior que o final.", "Consulta de Xml NFe.", CType(6, sa_glo_Componentes.ImagemMsg))
+                MostraMsg.sbMsgOk("O número do pedido inicial não pode ser maior que o final.", "Consulta de Xml NFe.", sa_glo_Componentes.ImagemMsg.Cancelar)
                 txtNumPedFinal.Focus()
                 blnOk = False
             End If
@@ -292,7 +292,7 @@ Public Class frmConsultaXml
             End If
 
             If Val(txtNumDocInicial.Text) > Val(txtNumDocFinal.Text) And blnOk Then
-                MostraMsg.sbMsgOk("O número do documento inicial não pode ser maior que o final.", "Consulta de Xml NFe.", CType(6, sa_glo_Componentes.ImagemMsg))
+                MostraMsg.sbMsgOk("O número do documento inicial não pode ser maior que o final.", "Consulta de Xml NFe.", sa_glo_Componentes.ImagemMsg.Cancelar)
                 txtNumDocFinal.Focus()
                 blnOk = False
             End If
@@ -304,7 +304,7 @@ Public Class frmConsultaXml
             End If
 
             If Val(txtNumNfInicial.Text) > Val(txtNumNfFinal.Text) And blnOk Then
-                MostraMsg.sbMsgOk("O número da nota fiscal inicial não pode ser maior que a final.", "Consulta de Xml NFe.", CType(6, sa_glo_Componentes.ImagemMsg))
+                MostraMsg.sbMsgOk("O número da nota fiscal inicial não pode ser maior que a final.", "Consulta de Xml NFe.", sa_glo_Componentes.ImagemMsg.Cancelar)
                 txtNumNfFinal.Focus()
                 blnOk = False
             End If
@@ -312,7 +312,7 @@ Public Class frmConsultaXml
             'Validação da data:
 
             If dtpDataInicial.Value.Date > dtpDataFinal.Value.Date And blnOk Then
-                MostraMsg.sbMsgOk("A data inicial não pode ser maior que a final.", "Consulta de Xml NFe.", CType(6, sa_glo_Componentes.ImagemMsg))
+                MostraMsg.sbMsgOk("A data inicial não pode ser maior que a final.", "Consulta de Xml NFe.", sa_glo_Componentes.ImagemMsg.Cancelar)
                 dtpDataFinal.Focus()
                 blnOk = False
             End If
