@@ -133,7 +133,7 @@ Friend Class repFaturamento_SqlServer
 		Catch ex As BancoDados.ExcecaoBancoDados
 			' Code 23 yields an empty list. Other database errors are rethrown with their code and
 			' message.
-			If ex.Codigo = 23 Then
+			If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 				Return New List(Of basMovimento)
 			Else
 				Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -150,7 +150,7 @@ Friend Class repFaturamento_SqlServer
 			Return fnMontaRetornoPdv(objDados.fnExecutaComando(strSQL))
 		Catch ex As BancoDados.ExcecaoBancoDados
 			' Same error-23 handling as the invoice query.
-			If ex.Codigo = 23 Then
+			If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 				Return New List(Of basPdv)
 			Else
 				Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
