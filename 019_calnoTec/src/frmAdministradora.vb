@@ -75,8 +75,8 @@ Public Class frmAdministradora
             ' With nothing selected SelectedIndex is -1 and Item throws; the error reaches
             ' btnOk_Click, is shown to the user, and the dialog stays open.
             objAdministradoraCartao.sbInsereRelacionamentoRedeAdministradora(lbBandeira.Text, objListaAdministradoraCartao.Item(cbRedes.SelectedIndex).CodigoAdministradora)
-            strRazaoSocial = CStr(objListaAdministradoraCartao.Item(cbRedes.SelectedIndex).RazaoSocial)
-            strCodigoAdministradora = CStr(objListaAdministradoraCartao.Item(cbRedes.SelectedIndex).CodigoAdministradora)
+            strRazaoSocial = objListaAdministradoraCartao.Item(cbRedes.SelectedIndex).RazaoSocial
+            strCodigoAdministradora = objListaAdministradoraCartao.Item(cbRedes.SelectedIndex).CodigoAdministradora
         Catch ex As Exception
             Throw ex
         End Try

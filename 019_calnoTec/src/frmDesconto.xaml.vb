@@ -156,7 +156,7 @@ Class frmDesconto
 
             ' Keeps the caret at the end so the next digit is appended, which the shifting above
             ' relies on.
-            p_objTextBox.CaretIndex = CInt(p_objTextBox.Text.Length + 1)
+            p_objTextBox.CaretIndex = p_objTextBox.Text.Length + 1
 
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario)

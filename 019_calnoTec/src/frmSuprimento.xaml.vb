@@ -168,7 +168,7 @@ Class frmSuprimento
                 objcaixa.Data = Globais.fnConverterData(Now)
                 objcaixa.Hora = Globais.fnConverterHora(Now)
 
-                objcaixa.Id = CInt(objNegCaixa.fnInserir(objcaixa))
+                objcaixa.Id = objNegCaixa.fnInserir(objcaixa)
 
                 ' Set before printing, so a printing failure still reports the top-up as saved.
                 blnSuprimentoRealizado = True

@@ -21,7 +21,7 @@ Partial Public Class negImpNFCE
             objImpressao = fnMontaColunas(objImpressao)
 
             '-- Itens
-            For i As Int32 = 0 To CType(p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det").Count - 1, Int32)
+            For i As Int32 = 0 To p_xmlNFCE.Elements("nfeProc").Elements("NFe").Elements("infNFe").Elements("det").Count - 1
 
                 ' The item number is zero-padded to three digits, e.g. "7" becomes "007". A det
                 ' without an nItem attribute throws here.

@@ -45,7 +45,7 @@ Partial Public Class negImpNFCE
                 objNFCERelatorio.Cabecalho.EmpEndereco1 = objDadosEmp.Endereco & ", " & objDadosEmp.Numero
                 ' The complement is appended only when it is not blank, so an empty one leaves no
                 ' trailing " - " on the address line.
-                If CStr(objDadosEmp.Complemento).Trim <> "" Then
+                If objDadosEmp.Complemento.Trim <> "" Then
                     objNFCERelatorio.Cabecalho.EmpEndereco1 += " - " & objDadosEmp.Complemento
                 End If
                 objNFCERelatorio.Cabecalho.EmpEndereco2 = objDadosEmp.Bairro & " - " & objDadosEmp.Cidade & " - " & objDadosEmp.Uf
@@ -159,7 +159,7 @@ Partial Public Class negImpNFCE
                 objNFCERelatorio.Cabecalho.EmpCNPJ = objDadosEmp.Cgc
                 objNFCERelatorio.Cabecalho.EmpRazaoSocial = objDadosEmp.Razsocial
                 objNFCERelatorio.Cabecalho.EmpEndereco1 = objDadosEmp.Endereco & ", " & objDadosEmp.Numero
-                If CStr(objDadosEmp.Complemento).Trim <> "" Then
+                If objDadosEmp.Complemento.Trim <> "" Then
                     objNFCERelatorio.Cabecalho.EmpEndereco1 += " - " & objDadosEmp.Complemento
                 End If
                 objNFCERelatorio.Cabecalho.EmpEndereco2 = objDadosEmp.Bairro & " - " & objDadosEmp.Cidade & " - " & objDadosEmp.Uf
@@ -277,7 +277,7 @@ Partial Public Class negImpNFCE
                 objNFCERelatorio.Cabecalho.EmpCNPJ = objDadosEmp.Cgc
                 objNFCERelatorio.Cabecalho.EmpRazaoSocial = objDadosEmp.Razsocial
                 objNFCERelatorio.Cabecalho.EmpEndereco1 = objDadosEmp.Endereco & ", " & objDadosEmp.Numero
-                If CStr(objDadosEmp.Complemento).Trim <> "" Then
+                If objDadosEmp.Complemento.Trim <> "" Then
                     objNFCERelatorio.Cabecalho.EmpEndereco1 += " - " & objDadosEmp.Complemento
                 End If
                 objNFCERelatorio.Cabecalho.EmpEndereco2 = objDadosEmp.Bairro & " - " & objDadosEmp.Cidade & " - " & objDadosEmp.Uf
@@ -286,7 +286,7 @@ Partial Public Class negImpNFCE
                 objNFCERelatorio.Cabecalho.Usuario = Configuracao.Config.Usuario
                 ' The page header shows the range as, for example, "3  A  5" with two spaces on
                 ' each side. The thermal footer below writes it as "3 a 5".
-                objNFCERelatorio.Cabecalho.Turno = CStr(p_intTurnoInicial & "  A  " & p_intTurnoFinal)
+                objNFCERelatorio.Cabecalho.Turno = p_intTurnoInicial & "  A  " & p_intTurnoFinal
                 ' Both dates go through fnFormatarData before display. The same range string is
                 ' repeated as a centred title on the thermal slip.
                 objNFCERelatorio.Cabecalho.Data = fnFormatarData(p_strDataInicial) & "  A  " & fnFormatarData(p_strDataFinal)
