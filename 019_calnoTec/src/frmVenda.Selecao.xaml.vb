@@ -225,7 +225,7 @@ Partial Public Class frmVenda
 
             Dim objNegocioNFCEItem As New negNFCEITEM(Configuracao.Config.Empresa, Configuracao.Config.Usuario)
             Dim frmNovo As New frmConsultaNFCE(objNegocio, StrCaminhoLogo, objNegPdv)
-            Dim blnAzular As Boolean = False
+            Dim blnConfirmado As Boolean = False
             Dim objCadCliente As basCliente
             Dim objVendedor As basVendedor
             Dim objRecebimento As negCAIXA
@@ -240,15 +240,15 @@ Partial Public Class frmVenda
                     If MostraMsg.sbMsgSimNao("Atençao a " & If(objNota.Modelo.Trim() = "65", "NFC-e", "NF-e") & " atual será cancelado, deseja realmente iniciar uma nova NFC-e?", "NFCE", 1) = MsgBoxResult.Yes Then
 
                         sbCancelarNota(False)
-                        blnAzular = True
+                        blnConfirmado = True
 
                     End If
 
                 Else
-                    blnAzular = True
+                    blnConfirmado = True
                 End If
 
-                If blnAzular Then
+                If blnConfirmado Then
 
                     sbLimparTela()
                     Dim objNfceDevolucao As basNFCEExtendida = frmNovo.NFCESelecionado
