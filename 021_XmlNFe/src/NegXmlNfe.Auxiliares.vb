@@ -16,7 +16,7 @@ Partial Public Class NegXmlNfe
 
 
 #End Region
-#Region "sa07"
+#Region "Pedidos da conciliação"
     ''' <summary>
     ''' Each entry in p_Pedidos is matched by index to p_PedidosOrigem, so both arrays must be
     ''' in the same order and the origin array at least as long. Only orders whose received
@@ -108,7 +108,7 @@ Partial Public Class NegXmlNfe
 
 #End Region
 
-#Region "sa = 1339"
+#Region "Consulta dos XML importados"
     Public Function fnBuscaXmlNfeExibicao(p_strDtIni As String, p_strDtFim As String,
                           p_strNumNfIni As String, p_strNumNfFim As String,
                           p_strNumPedIni As String, p_strNumPedFim As String,
@@ -134,7 +134,7 @@ Partial Public Class NegXmlNfe
 
 #End Region
 
-#Region "sa = 144533"
+#Region "Associação de itens"
 
     ''' <summary>
     ''' When IN_EmpresaGera has entries, the association is stored once for each listed company.
@@ -157,7 +157,7 @@ Partial Public Class NegXmlNfe
 
 #End Region
 
-#Region "sa = 171010 346565"
+#Region "Telas"
 
     Public Sub sbAbreTelaImportadorXml(p_intEmpresa As Integer, p_strUsuario As String)
         Try
@@ -192,7 +192,7 @@ Partial Public Class NegXmlNfe
 
 #End Region
 
-#Region "sa = 346565"
+#Region "XML online"
     Public Sub sbValidaXmlOnline(p_blnXmlOnline As Boolean)
         Try
             Me.blnXmlOnline = p_blnXmlOnline

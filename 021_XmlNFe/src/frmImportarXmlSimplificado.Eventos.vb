@@ -50,7 +50,6 @@ Partial Class frmImportarXmlSimplificado
 #End Region
 
 #Region "Importar Xml"
-    'SAS-704
     Private Sub btImportar_Click(sender As System.Object, e As System.EventArgs) Handles btImportarNFE.Click
         Try
             sbAbrirXml()
@@ -214,7 +213,7 @@ Partial Class frmImportarXmlSimplificado
     ''' </summary>
     Private Sub cbCFOPItem_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cbCFOPItem.Validating
         Try
-            'SAS-703 Automatiza o calculo
+            'Automatiza o calculo
             sbAlterarCFOPSelecionado(cbCFOPItem.SelectedIndex)
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Config.Usuario)
@@ -253,7 +252,7 @@ Partial Class frmImportarXmlSimplificado
 
 #Region "Que item foi selecionado"
 
-    Private Sub grdItens_CellEnter(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdItens.CellEnter 'SAS-825
+    Private Sub grdItens_CellEnter(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdItens.CellEnter
         Try
             sbSelecionaItem(e.RowIndex)
         Catch ex As Exception
@@ -289,7 +288,7 @@ Partial Class frmImportarXmlSimplificado
     ''' </summary>
     Private Sub cbCSTPISItem_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cbCSTPISItem.Validating
         Try
-            'SAS-703 Automatiza o calculo
+            'Automatiza o calculo
             sbAlterarCSTPisSelecionado(cbCSTPISItem.SelectedIndex)
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Config.Usuario)
@@ -298,7 +297,7 @@ Partial Class frmImportarXmlSimplificado
 
     Private Sub cbCSTCofinsItem_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cbCSTCofinsItem.Validating
         Try
-            'SAS-703 Automatiza o calculo
+            'Automatiza o calculo
             sbAlterarCSTCofinsSelecionado(cbCSTCofinsItem.SelectedIndex)
         Catch ex As Exception
             MostraMsg.sbMsgErro(ex, Config.Usuario)
@@ -345,7 +344,7 @@ Partial Class frmImportarXmlSimplificado
 
 #Region "Ordenação por imagem Grid"
 
-    Private Sub grdItens_ColumnHeaderMouseClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdItens.ColumnHeaderMouseClick 'SAS-825
+    Private Sub grdItens_ColumnHeaderMouseClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdItens.ColumnHeaderMouseClick
         Try
             sbOrdenarPorImagem(e)
         Catch ex As Exception
@@ -568,7 +567,7 @@ Partial Class frmImportarXmlSimplificado
 #End Region
 
 #Region " Confirmar Importação XML "
-    'SAS-704 Usado para confirmar a importação de XML
+    'Usado para confirmar a importação de XML
     Private Sub sbConfirmarXml()
         Try
             ' With no order loaded, confirming does nothing and shows no message.
@@ -652,7 +651,7 @@ Partial Class frmImportarXmlSimplificado
                                     ' The document number is the second part of the return.
                                     ' Failures are logged and reported without undoing the order,
                                     ' and the code continues to clear the screen.
-                                    Try 'SAS-1026 atualiza com numero do Pedido
+                                    Try 'atualiza com numero do Pedido
                                         Negocio.sbInsereDocNE(strRetorno.Split(",")(1), oPedidoCompra)
                                     Catch ex As Exception
                                         MostraMsg.sbMsgOk("Erro ao gravar dados da NF-e, verificar log.", "Importador de XML de NFe", ImagemMsg.Alerta)
