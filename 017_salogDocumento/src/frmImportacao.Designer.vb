@@ -7,8 +7,8 @@ Partial Class frmImportacao
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmImportacao))
-        Me.labelablabla = New System.Windows.Forms.Label()
-        Me.label232 = New System.Windows.Forms.Label()
+        Me.lblTipoMov = New System.Windows.Forms.Label()
+        Me.lblFornecedor = New System.Windows.Forms.Label()
         Me.txtTipoMov = New System.Windows.Forms.TextBox()
         Me.txtFornecedor = New System.Windows.Forms.TextBox()
         Me.txtTipoMovDescricao = New System.Windows.Forms.TextBox()
@@ -120,23 +120,23 @@ Partial Class frmImportacao
         Me.GroupBox5.SuspendLayout()
         Me.SuspendLayout()
         '
-        'labelablabla
+        'lblTipoMov
         '
-        Me.labelablabla.AutoSize = True
-        Me.labelablabla.Location = New System.Drawing.Point(12, 68)
-        Me.labelablabla.Name = "labelablabla"
-        Me.labelablabla.Size = New System.Drawing.Size(65, 15)
-        Me.labelablabla.TabIndex = 1
-        Me.labelablabla.Text = "Tipo Mov. :"
+        Me.lblTipoMov.AutoSize = True
+        Me.lblTipoMov.Location = New System.Drawing.Point(12, 68)
+        Me.lblTipoMov.Name = "lblTipoMov"
+        Me.lblTipoMov.Size = New System.Drawing.Size(65, 15)
+        Me.lblTipoMov.TabIndex = 1
+        Me.lblTipoMov.Text = "Tipo Mov. :"
         '
-        'label232
+        'lblFornecedor
         '
-        Me.label232.AutoSize = True
-        Me.label232.Location = New System.Drawing.Point(12, 93)
-        Me.label232.Name = "label232"
-        Me.label232.Size = New System.Drawing.Size(80, 15)
-        Me.label232.TabIndex = 2
-        Me.label232.Text = "Fornecedor. :"
+        Me.lblFornecedor.AutoSize = True
+        Me.lblFornecedor.Location = New System.Drawing.Point(12, 93)
+        Me.lblFornecedor.Name = "lblFornecedor"
+        Me.lblFornecedor.Size = New System.Drawing.Size(80, 15)
+        Me.lblFornecedor.TabIndex = 2
+        Me.lblFornecedor.Text = "Fornecedor. :"
         '
         'txtTipoMov
         '
@@ -1368,8 +1368,8 @@ Partial Class frmImportacao
         Me.Controls.Add(Me.txtTipoMovDescricao)
         Me.Controls.Add(Me.txtFornecedor)
         Me.Controls.Add(Me.txtTipoMov)
-        Me.Controls.Add(Me.label232)
-        Me.Controls.Add(Me.labelablabla)
+        Me.Controls.Add(Me.lblFornecedor)
+        Me.Controls.Add(Me.lblTipoMov)
         Me.Controls.Add(Me.Titulo1)
         Me.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ForeColor = System.Drawing.Color.Navy

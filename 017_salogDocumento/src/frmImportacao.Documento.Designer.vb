@@ -2,8 +2,8 @@ Partial Class frmImportacao
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents Titulo1 As sa_glo_Componentes.Titulo
-    Friend WithEvents labelablabla As System.Windows.Forms.Label
-    Friend WithEvents label232 As System.Windows.Forms.Label
+    Friend WithEvents lblTipoMov As System.Windows.Forms.Label
+    Friend WithEvents lblFornecedor As System.Windows.Forms.Label
     Friend WithEvents txtTipoMov As System.Windows.Forms.TextBox
     Friend WithEvents txtFornecedor As System.Windows.Forms.TextBox
     Friend WithEvents txtTipoMovDescricao As System.Windows.Forms.TextBox
