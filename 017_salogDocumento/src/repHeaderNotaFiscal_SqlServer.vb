@@ -54,7 +54,7 @@ Friend Class repHeaderNotaFiscal_SqlServer
         Catch ex As ExcecaoBancoDados
             ' Data layer code 23 yields an empty list instead of an error. Other database errors
             ' become a plain Exception with the text "code - message".
-            If ex.Codigo = 23 Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basHeaderNotaFiscal)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -83,7 +83,7 @@ Friend Class repHeaderNotaFiscal_SqlServer
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
             ' Same code 23 handling as the unlimited query.
-            If ex.Codigo = 23 Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basHeaderNotaFiscal)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -111,7 +111,7 @@ Friend Class repHeaderNotaFiscal_SqlServer
             Comando &= " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = 23 Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basHeaderNotaFiscal)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -138,7 +138,7 @@ Friend Class repHeaderNotaFiscal_SqlServer
             Comando &= " Where Empresa = " & p_intEmpresa
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = 23 Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basHeaderNotaFiscal)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -168,7 +168,7 @@ Friend Class repHeaderNotaFiscal_SqlServer
             Comando &= " And TpMov = " & p_intTpmov & vbNewLine
             Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
         Catch ex As ExcecaoBancoDados
-            If ex.Codigo = 23 Then
+            If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basHeaderNotaFiscal)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
