@@ -217,7 +217,7 @@ Partial Class repDocumento_SqlServer
             ' evaluates both branches before choosing, and the chosen value is converted
             ' late-bound to the property's type. For example, EMPRESA NULL gives 0, while EMPRESA
             ' 3 gives "3", converted to the Empresa property's type.
-            Return p_dtsEntrada.Tables(0).Rows.Cast(Of Object).Select(Function(Registro) DirectCast(Registro, DataRow)) _
+            Return p_dtsEntrada.Tables(0).Rows.Cast(Of DataRow) _
                 .Select(Function(Registro) New basDocumento With {.Empresa = IIf(Registro.Item("EMPRESA").ToString <> "", Registro.Item("EMPRESA").ToString, 0),
                                                                   .Seq = IIf(Registro.Item("SEQ").ToString <> "", Registro.Item("SEQ").ToString, 0),
                                                                   .Tpmov = IIf(Registro.Item("TPMOV").ToString <> "", Registro.Item("TPMOV").ToString, 0),
