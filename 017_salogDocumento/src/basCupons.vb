@@ -56,8 +56,7 @@ Public Class basParceladoPedido
         Try
             ' Copies by XML round trip, so QtdParcelas must stay in both fnToXml and
             ' sbMontaPorXml.
-            Dim vloParceladoPedido As basParceladoPedido = New basParceladoPedido(Me.fnToXml)
-            Return vloParceladoPedido
+            Return New basParceladoPedido(Me.fnToXml)
         Catch ex As Exception
             Throw ex
         End Try
@@ -133,8 +132,7 @@ Public Class basCupomCartao
         Try
             ' The copy is an XML round trip through fnToXml and the XDocument constructor. A new
             ' field must be written and read in both places, or the copy silently drops it.
-            Dim vloClupomCartao As basCupomCartao = New basCupomCartao(Me.fnToXml)
-            Return vloClupomCartao
+            Return New basCupomCartao(Me.fnToXml)
         Catch ex As Exception
             Throw ex
         End Try
@@ -234,8 +232,7 @@ Public Class basCupomBoleto
     End Sub
     Public Function Clone() As basCupomBoleto
         Try
-            Dim vloCupomBoleto As basCupomBoleto = New basCupomBoleto(Me.fnToXml)
-            Return vloCupomBoleto
+            Return New basCupomBoleto(Me.fnToXml)
         Catch ex As Exception
             Throw ex
         End Try
@@ -314,8 +311,7 @@ Public Class basCupomCheque
     Public Function Clone() As basCupomCheque
         Try
             ' Copies by XML round trip, so string fields come back trimmed.
-            Dim vloCupomCheque As basCupomCheque = New basCupomCheque(Me.fnToXml)
-            Return vloCupomCheque
+            Return New basCupomCheque(Me.fnToXml)
         Catch ex As Exception
             Throw ex
         End Try
@@ -409,8 +405,7 @@ Public Class basCupomCartaFrete
     Public Function Clone() As basCupomCartaFrete
         Try
             ' Copies by XML round trip through fnToXml and the XDocument constructor.
-            Dim vloCupomCartaFrete As basCupomCartaFrete = New basCupomCartaFrete(Me.fnToXml)
-            Return vloCupomCartaFrete
+            Return New basCupomCartaFrete(Me.fnToXml)
         Catch ex As Exception
             Throw ex
         End Try

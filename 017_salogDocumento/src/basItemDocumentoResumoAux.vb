@@ -35,13 +35,9 @@ Public Class basItemDocumentoResumoAux
     ''' <remarks>Gerar instancia duplicada do objeto</remarks>
     Public Function Clone() As basItemDocumentoResumo
         Try
-            Dim objItemDocumentoResumo As basItemDocumentoResumo
-
             ' The copy is rebuilt from this object's XML, so only what fnToXml writes is carried
             ' over.
-            objItemDocumentoResumo = New basItemDocumentoResumo(Me.fnToXml)
-
-            Return objItemDocumentoResumo
+            Return New basItemDocumentoResumo(Me.fnToXml)
 
         Catch excErro As Exception
             Throw excErro

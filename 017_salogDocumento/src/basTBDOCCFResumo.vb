@@ -30,9 +30,7 @@ Public Class basTBDOCCFResumo
     ''' </summary>
     Public Function Clone() As basTBDOCCFResumo
         Try
-            Dim objTBDOCCFResumo As basTBDOCCFResumo = Nothing
-            objTBDOCCFResumo = New basTBDOCCFResumo(fnToXml)
-            Return objTBDOCCFResumo
+            Return New basTBDOCCFResumo(fnToXml)
         Catch ex As Exception
             Throw ex
         End Try

@@ -25,9 +25,7 @@ Public Class basXmlNFE
 
     Public Function Clone() As basXmlNFE
         Try
-            Dim objXmlNFE As basXmlNFE = Nothing
-            objXmlNFE = New basXmlNFE(fnToXml)
-            Return objXmlNFE
+            Return New basXmlNFE(fnToXml)
         Catch ex As Exception
             Throw ex
         End Try

@@ -25,9 +25,7 @@ Public Class basXmlNFEResumo
 
     Public Function Clone() As basXmlNFEResumo
         Try
-            Dim objXmlNFEResumo As basXmlNFEResumo = Nothing
-            objXmlNFEResumo = New basXmlNFEResumo(fnToXml)
-            Return objXmlNFEResumo
+            Return New basXmlNFEResumo(fnToXml)
         Catch ex As Exception
             Throw ex
         End Try

@@ -1322,9 +1322,7 @@ Public Class frmDevolucao
     Private Function fnCapturarCliente() As basCliente
         Try
             Dim objNegCliente As New negCliente(Config.Empresa, Config.Usuario)
-            Dim objCliente As basCliente
-            objCliente = objNegCliente.fnChamarTelaCaptura(Config.Empresa, Config.Usuario)
-            Return objCliente
+            Return objNegCliente.fnChamarTelaCaptura(Config.Empresa, Config.Usuario)
         Catch ex As Exception
             Throw New Exception("Erro ao capturar Cliente.", ex)
         End Try
@@ -1334,9 +1332,7 @@ Public Class frmDevolucao
 #Region "fnCapturarFornecedor()"
     Private Function fnCapturarFornecedor() As basTBFOR
         Try
-            Dim objFornecedor As basTBFOR
-            objFornecedor = negFornecedor.fnChamaTelaCapturaUnica(Config.Empresa, Config.Usuario)
-            Return objFornecedor
+            Return negFornecedor.fnChamaTelaCapturaUnica(Config.Empresa, Config.Usuario)
         Catch ex As Exception
             Throw New Exception("Erro ao capturar Fornecedor.", ex)
         End Try
