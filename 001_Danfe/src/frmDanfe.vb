@@ -818,7 +818,7 @@ Friend Class frmDanfe
         Try
             Dim txtTextBox As TextBox
 
-            txtTextBox = DirectCast(CObj(sender), System.Windows.Forms.TextBox)
+            txtTextBox = DirectCast(sender, System.Windows.Forms.TextBox)
 
             ' This allows only digits, commas and control keys. A comma cannot come first or
             ' follow another comma, so "12,," stops at "12,".
@@ -827,8 +827,8 @@ Friend Class frmDanfe
             ElseIf txtTextBox.TextLength > 0 Then
                 ' Only the last character is checked, so a repeated comma is blocked only when
                 ' typed at the end of the text.
-                If CType(txtTextBox.Text, String).Last.Equals(CType(",", Char)) Then
-                    If e.KeyChar.Equals(CType(txtTextBox.Text, String).Last) Then
+                If txtTextBox.Text.Last.Equals(CType(",", Char)) Then
+                    If e.KeyChar.Equals(txtTextBox.Text.Last) Then
                         e.KeyChar = ChrW(0)
                     End If
                 End If
