@@ -313,7 +313,7 @@ Public Class NegAssinar
         Try
             Dim store As X509Certificates.X509Store = New X509Certificates.X509Store("MY", X509Certificates.StoreLocation.CurrentUser)
             store.Open(X509Certificates.OpenFlags.ReadOnly)
-            Dim pcollection As X509Certificates.X509Certificate2Collection = CType(store.Certificates, X509Certificates.X509Certificate2Collection)
+            Dim pcollection As X509Certificates.X509Certificate2Collection = store.Certificates
             Dim pcollection1 As X509Certificates.X509Certificate2Collection = pcollection.Find(X509Certificates.X509FindType.FindByTimeValid, DateTime.Now, False)
             Dim pcollection2 As X509Certificates.X509Certificate2Collection = pcollection.Find(X509Certificates.X509FindType.FindByKeyUsage, X509Certificates.X509KeyUsageFlags.DigitalSignature, False)
 
@@ -383,7 +383,7 @@ Public Class NegAssinar
             Dim store As X509Certificates.X509Store = New X509Certificates.X509Store("MY", X509Certificates.StoreLocation.CurrentUser)
             store.Open(X509Certificates.OpenFlags.ReadOnly)
 
-            Dim pcollection As X509Certificates.X509Certificate2Collection = CType(store.Certificates, X509Certificates.X509Certificate2Collection)
+            Dim pcollection As X509Certificates.X509Certificate2Collection = store.Certificates
             Dim pcollection1 As X509Certificates.X509Certificate2Collection = pcollection.Find(X509Certificates.X509FindType.FindByTimeValid, DateTime.Now, False)
             Dim pcollection2 As X509Certificates.X509Certificate2Collection = pcollection.Find(X509Certificates.X509FindType.FindByKeyUsage, X509Certificates.X509KeyUsageFlags.DigitalSignature, False)
             store.Close()
@@ -436,7 +436,7 @@ Public Class NegAssinar
                 Dim store As X509Store = New X509Store("MY", StoreLocation.CurrentUser)
                 store.Open(OpenFlags.OpenExistingOnly)
 
-                Dim pcollection As X509Certificate2Collection = DirectCast(store.Certificates, X509Certificate2Collection)
+                Dim pcollection As X509Certificate2Collection = store.Certificates
                 Dim pcollection1 As X509Certificate2Collection = pcollection.Find(X509FindType.FindByTimeValid, DateTime.Now, False)
 
                 Dim pcollection2 As X509Certificate2Collection = pcollection.Find(X509FindType.FindByKeyUsage, X509KeyUsageFlags.DigitalSignature, False)
@@ -452,7 +452,7 @@ Public Class NegAssinar
                         pCertificado.Reset()
                         Throw New Exception("Nenhum certificado escolhido")
                     Else
-                        pCertificado = CType(scollection3(0), X509Certificate2)
+                        pCertificado = scollection3(0)
                     End If
                 Else
 
@@ -463,7 +463,7 @@ Public Class NegAssinar
                         pCertificado.Reset()
                         Throw New Exception("Nenhum certificado válido foi encontrado com o nome informado: " & Nome)
                     Else
-                        pCertificado = CType(tmp(0), X509Certificate2)
+                        pCertificado = tmp(0)
                     End If
                 End If
 
@@ -487,7 +487,7 @@ Public Class NegAssinar
 
                 Dim store As X509Store = New X509Store("MY", StoreLocation.CurrentUser)
                 store.Open(OpenFlags.OpenExistingOnly)
-                Dim pcollection As X509Certificate2Collection = DirectCast(store.Certificates, X509Certificate2Collection)
+                Dim pcollection As X509Certificate2Collection = store.Certificates
                 ' Unlike BuscaNome, both filters use validOnly True and are chained. Only
                 ' currently valid certificates that pass chain validation are offered or matched.
                 Dim pcollection1 As X509Certificate2Collection = pcollection.Find(X509FindType.FindByTimeValid, DateTime.Now, True)
@@ -502,7 +502,7 @@ Public Class NegAssinar
                         pCertificado.Reset()
                         Throw New Exception("Nenhum certificado válido foi encontrado com o número de série informado: " & NroSerie)
                     Else
-                        pCertificado = CType(scollection3(0), X509Certificate2)
+                        pCertificado = scollection3(0)
                     End If
                 Else
                     ' The serial number is matched as a hex string.
@@ -512,7 +512,7 @@ Public Class NegAssinar
                         pCertificado.Reset()
                         Throw New Exception("Nenhum certificado válido foi encontrado com o número de série informado: " & NroSerie)
                     Else
-                        pCertificado = CType(tmp(0), X509Certificate2)
+                        pCertificado = tmp(0)
                     End If
                 End If
 

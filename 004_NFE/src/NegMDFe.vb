@@ -93,10 +93,10 @@ Partial Public Class NegMDFe
             If p_xmlEntradaXml.Elements("ENTRADA").Elements("AUXILIAR").Elements("REG").Elements("CODUF").Value <> Nothing Then
                 ' CODUF under AUXILIAR takes precedence over the one under DADOS/MDFE. If neither
                 ' is present, strUF is left unchanged.
-                strUF = CStr(sa_glo_FuncoesGlobais.Globais.fnCodigoUF(CInt(p_xmlEntradaXml.Elements("ENTRADA").Elements("AUXILIAR").Elements("REG").Elements("CODUF").Value)))
+                strUF = sa_glo_FuncoesGlobais.Globais.fnCodigoUF(CInt(p_xmlEntradaXml.Elements("ENTRADA").Elements("AUXILIAR").Elements("REG").Elements("CODUF").Value))
 
             ElseIf p_xmlEntradaXml.Elements("ENTRADA").Elements("DADOS").Elements("REG").Elements("MDFE").Elements("CODUF").Value <> Nothing Then
-                strUF = CStr(sa_glo_FuncoesGlobais.Globais.fnCodigoUF(CInt(p_xmlEntradaXml.Elements("ENTRADA").Elements("DADOS").Elements("REG").Elements("MDFE").Elements("CODUF").Value)))
+                strUF = sa_glo_FuncoesGlobais.Globais.fnCodigoUF(CInt(p_xmlEntradaXml.Elements("ENTRADA").Elements("DADOS").Elements("REG").Elements("MDFE").Elements("CODUF").Value))
             End If
 
             ' If VERSAO is absent or empty, strVersao is left unchanged, which may be a value from

@@ -169,7 +169,7 @@ Public Class NegNFSE_FrmNFSE
                 strXmlEnvio &= "</TomadorServico>"
 
                 'Consultar retenções no financeiro
-                ImpostosRetidosNFSE = fnBuscaRetencao(Globais.fnToDbl(Documento.Tables(0).Rows(0).Item("VALTOTNOTA").ToString), CInt(Documento.Tables(0).Rows(0).Item("CODCLIENTE").ToString), "C", Documento.Tables(0).Rows(0).Item("DtEmDoc").ToString(), 1, CStr(Documento.Tables(0).Rows(0).Item("CODTIPODUP").ToString()))
+                ImpostosRetidosNFSE = fnBuscaRetencao(Globais.fnToDbl(Documento.Tables(0).Rows(0).Item("VALTOTNOTA").ToString), CInt(Documento.Tables(0).Rows(0).Item("CODCLIENTE").ToString), "C", Documento.Tables(0).Rows(0).Item("DtEmDoc").ToString(), 1, Documento.Tables(0).Rows(0).Item("CODTIPODUP").ToString())
 
                 '***********************************************
                 'Deverá consultar no financeiro
