@@ -287,8 +287,7 @@ Partial Public Class NegMDFe
             ' Errors come back as a "99/" string instead of an exception. The "00/" prefix is what
             ' marks success.
             If Len(Trim(pNumero)) <> 43 Then
-                Dim pErro As String = "99/Erro MOD11(Numeros de caracteres diferente de 43)"
-                Return pErro
+                Return "99/Erro MOD11(Numeros de caracteres diferente de 43)"
             End If
 
             Dim Laco_For As Integer

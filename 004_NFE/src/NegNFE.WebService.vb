@@ -274,9 +274,7 @@ Partial Public Class NegNFE
 
             ' If the service returns no node, OuterXml throws here. The error is logged and
             ' rethrown like any other failure.
-            Dim xml = XDocument.Parse(xmlNode.OuterXml)
-
-            Return xml
+            Return XDocument.Parse(xmlNode.OuterXml)
 
         Catch ex As Exception
 
