@@ -31,7 +31,7 @@ Partial Friend Class clsBlocoItensBasico
             ' The millimetre page unit makes every MeasureString width below comparable with the
             ' 53 limit.
             gr.PageUnit = GraphicsUnit.Millimeter
-            ftTexto = New Font(CONS_FONTEITENS, 8, FontStyle.Regular)
+            ftTexto = New Font(CONS_FONTEITENS, CONS_TAMANHOFONTE, FontStyle.Regular)
 
             ' Value of an empty axis is Nothing, so this tests whether prod is present; a present
             ' but empty element gives "" and passes.
@@ -289,7 +289,7 @@ Partial Friend Class clsBlocoItensBasico
 
             gr = p.CreateGraphics
             gr.PageUnit = GraphicsUnit.Millimeter
-            ft = New Font(CONS_FONTEITENS, 8, FontStyle.Regular)
+            ft = New Font(CONS_FONTEITENS, CONS_TAMANHOFONTE, FontStyle.Regular)
             Dim altura As Double = ft.GetHeight(gr)
             ft.Dispose()
             gr.Dispose()

@@ -27,7 +27,7 @@ Partial Friend Class clsBlocoItensComIPI
             ' CONS_TAMANHOMAXIMODESCRICAO.
             l_Grafico.PageUnit = GraphicsUnit.Millimeter
 
-            Dim l_Fonte As New Drawing.Font(CONS_FONTEITENS, 7, FontStyle.Regular)
+            Dim l_Fonte As New Drawing.Font(CONS_FONTEITENS, CONS_TAMANHOFONTE, FontStyle.Regular)
 
             ' The XML axis Value is Nothing when the element is absent. Each optional group below
             ' is skipped silently in that case.
@@ -341,7 +341,7 @@ Partial Friend Class clsBlocoItensComIPI
 
             ' Must match the font and size in fnMontaDescItem, or the height will not fit the
             ' wrapped lines.
-            Dim l_Fonte As New Drawing.Font(CONS_FONTEITENS, 7, FontStyle.Regular)
+            Dim l_Fonte As New Drawing.Font(CONS_FONTEITENS, CONS_TAMANHOFONTE, FontStyle.Regular)
 
             fnAlturaFonte = l_Fonte.GetHeight(l_Grafico)
             l_Fonte.Dispose()

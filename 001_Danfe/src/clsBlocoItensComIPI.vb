@@ -126,20 +126,20 @@ Partial Friend Class clsBlocoItensComIPI
             ' Columns that pass 2 are placed 0.5 inside their frame's right edge (116 + 14 - 0.5 =
             ' 129.5). DESCRICAO passes 1 and sits 0.5 inside its left edge (16 + 0.5). The rest
             ' sit at their frame's centre (73 + 10 / 2 = 78).
-            objSaidaBloco.sbAdicionaColuna("CODIGO", Color.Black, CONS_FONTEITENS, 7, 8, PosicaoY + 9.5, FontStyle.Regular, , 0.5)
-            objSaidaBloco.sbAdicionaColuna("DESCRICAO", Color.Black, CONS_FONTEITENS, 7, 16.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5, , 1)
-            objSaidaBloco.sbAdicionaColuna("NCM", Color.Black, CONS_FONTEITENS, 7, 78, PosicaoY + 9.5, FontStyle.Regular, , 0.5)
-            objSaidaBloco.sbAdicionaColuna("CSTCSOSN", Color.Black, CONS_FONTEITENS, 7, 86.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5)
-            objSaidaBloco.sbAdicionaColuna("CFOP", Color.Black, CONS_FONTEITENS, 7, 93, PosicaoY + 9.5, FontStyle.Regular, , 0.5)
-            objSaidaBloco.sbAdicionaColuna("UNID", Color.Black, CONS_FONTEITENS, 7, 100, PosicaoY + 9.5, FontStyle.Regular, , 0.5)
-            objSaidaBloco.sbAdicionaColuna("QUANTIDADE", Color.Black, CONS_FONTEITENS, 7, 115.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5, , 2)
-            objSaidaBloco.sbAdicionaColuna("VALORUNITARIOITEM", Color.Black, CONS_FONTEITENS, 7, 129.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5, , 2)
-            objSaidaBloco.sbAdicionaColuna("VALORTOTALITEM", Color.Black, CONS_FONTEITENS, 7, 143.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5, , 2)
-            objSaidaBloco.sbAdicionaColuna("VALORBASEICMSITEM", Color.Black, CONS_FONTEITENS, 7, 157.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5, , 2)
-            objSaidaBloco.sbAdicionaColuna("VALORVALORICMSITEM", Color.Black, CONS_FONTEITENS, 7, 171.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5, , 2)
-            objSaidaBloco.sbAdicionaColuna("VALORIPIITEM", Color.Black, CONS_FONTEITENS, 7, 185.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5, , 2)
-            objSaidaBloco.sbAdicionaColuna("ALIQUOTAICMSITEM", Color.Black, CONS_FONTEITENS, 7, 192.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5, , 2)
-            objSaidaBloco.sbAdicionaColuna("ALIQUOTAIPIITEM", Color.Black, CONS_FONTEITENS, 7, 199.5, PosicaoY + 9.5, FontStyle.Regular, , 0.5, , 2)
+            objSaidaBloco.sbAdicionaColuna("CODIGO", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 8, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+            objSaidaBloco.sbAdicionaColuna("DESCRICAO", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 16.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , 1)
+            objSaidaBloco.sbAdicionaColuna("NCM", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 78, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+            objSaidaBloco.sbAdicionaColuna("CSTCSOSN", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 86.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+            objSaidaBloco.sbAdicionaColuna("CFOP", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 93, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+            objSaidaBloco.sbAdicionaColuna("UNID", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 100, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO)
+            objSaidaBloco.sbAdicionaColuna("QUANTIDADE", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 115.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , 2)
+            objSaidaBloco.sbAdicionaColuna("VALORUNITARIOITEM", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 129.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , 2)
+            objSaidaBloco.sbAdicionaColuna("VALORTOTALITEM", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 143.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , 2)
+            objSaidaBloco.sbAdicionaColuna("VALORBASEICMSITEM", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 157.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , 2)
+            objSaidaBloco.sbAdicionaColuna("VALORVALORICMSITEM", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 171.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , 2)
+            objSaidaBloco.sbAdicionaColuna("VALORIPIITEM", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 185.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , 2)
+            objSaidaBloco.sbAdicionaColuna("ALIQUOTAICMSITEM", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 192.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , 2)
+            objSaidaBloco.sbAdicionaColuna("ALIQUOTAIPIITEM", Color.Black, CONS_FONTEITENS, CONS_TAMANHOFONTE, 199.5, PosicaoY + 9.5, FontStyle.Regular, , CONS_ESPACAMENTO, , 2)
 
             'Percorre os dados
             Dim dblAlturaFonte As Double = fnAlturaFonte()
@@ -151,7 +151,7 @@ Partial Friend Class clsBlocoItensComIPI
                     ' The separator y uses the same pitch as the rows (font height plus 0.5), so
                     ' it falls between rows. The first row and rows with a blank code get no line,
                     ' so those rows stay grouped with the row above.
-                    objSaidaBloco.sbAdicionaLinha(Color.LightGray, 0.1, 0, PosicaoY + 7.5 + (intCont * (dblAlturaFonte + 0.5)), 200, PosicaoY + 7.5 + (intCont * (dblAlturaFonte + 0.5)))
+                    objSaidaBloco.sbAdicionaLinha(Color.LightGray, 0.1, 0, PosicaoY + 7.5 + (intCont * (dblAlturaFonte + CONS_ESPACAMENTO)), 200, PosicaoY + 7.5 + (intCont * (dblAlturaFonte + CONS_ESPACAMENTO)))
                 End If
             Next
             For intCont As Integer = 0 To objDados.Valor("strDescricao").Count - 1
@@ -205,8 +205,8 @@ Partial Friend Class clsBlocoItensComIPI
         Try
 
             Dim dblAlturaFonte As Double = fnAlturaFonte()
-            ' CONS_ESPACAMENTO matches the 0.5 gap passed to each column and used in the separator
-            ' pitch. Changing it alone would make the row count disagree with the drawn rows.
+            ' CONS_ESPACAMENTO is also the gap passed to each column and used in the separator pitch,
+            ' so the row count agrees with the drawn rows.
             dblAlturaFonte = dblAlturaFonte + CONS_ESPACAMENTO
             ' The first 10 units of height are held back for the title and the header band, so
             ' only the rest is split into rows of font height plus spacing.
