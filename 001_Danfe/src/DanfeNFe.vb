@@ -125,7 +125,7 @@ Public Class DanfeNFe
             ' cStat is compared as a number, so a non-numeric value throws and returns 99. Only
             ' 135 or 136 trigger the print; any other status still returns 00.
             If strCanStat = 135 OrElse strCanStat = 136 Then
-                xEvento.sbImprimeCartaDeCorrecao(objXml)
+                xEvento.sbImprimeCancelamento(objXml)
             End If
 
             fnCancelamento = "<RETORNO>"

@@ -9,7 +9,7 @@ Public Class negEventoCancelamento
     ''' <summary>
     ''' Errors are logged and not rethrown, so callers cannot tell whether printing happened.
     ''' </summary>
-    Public Sub sbImprimeCartaDeCorrecao(p_XmlEntrada As XDocument)
+    Public Sub sbImprimeCancelamento(p_XmlEntrada As XDocument)
 
         Try
 
