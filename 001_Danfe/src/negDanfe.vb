@@ -101,7 +101,7 @@ Partial Public Class negDanfe
 
     Private Function fnMontaImpressao(p_xmlEntrada As XDocument, p_blnVisualizar As Boolean, p_intSeq As Integer) As basImpressao
         Try
-            Dim blnProtocoloFalsoNFE As Boolean = False
+            Dim blnXmlComProtocoloNFE As Boolean = False
             ' The protocol counts as present only when nfeProc/protNFe/infProt/nProt exists and is
             ' not blank. A missing level or a blank value sends the document to recovery.
             If p_xmlEntrada.Element(GetXmlNamespace(nfe) + "nfeProc") Is Nothing OrElse
@@ -141,7 +141,7 @@ Partial Public Class negDanfe
             Else
                 ' This is set only when the incoming XML already carried a non-blank nProt. A
                 ' protocol that was added or fetched above never leads to storage in TBXMLNFE.
-                blnProtocoloFalsoNFE = True
+                blnXmlComProtocoloNFE = True
             End If
 
             Dim myXDoc As XDocument
@@ -161,8 +161,8 @@ Partial Public Class negDanfe
                 NegValidarXmlNfe.sbValidarXmlEntrada(p_xmlEntrada, strVersao)
             End If
 
-            'Verificando se o protocolo é um protocolo artificial. Base para guardar na tabela TBXMLNFE.
-            If blnProtocoloFalsoNFE Then
+            'Verificando se o xml veio com o protocolo. Base para guardar na tabela TBXMLNFE.
+            If blnXmlComProtocoloNFE Then
                 ' Errors during storage are swallowed inside this call, so printing goes on even
                 ' if the XML cannot be saved.
                 fnVerificaTBXMLNFE(p_xmlEntrada)
