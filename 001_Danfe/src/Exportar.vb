@@ -1,5 +1,5 @@
 Public Class Exportar
-    Public Function g(ByVal p_strEmpresa As String, ByVal p_strDataInicial As String, ByVal p_strDataFinal As String, ByVal p_strNotaInicial As String, ByVal p_strNotaFinal As String) As String
+    Public Function fnExportarXML(ByVal p_strEmpresa As String, ByVal p_strDataInicial As String, ByVal p_strDataFinal As String, ByVal p_strNotaInicial As String, ByVal p_strNotaFinal As String) As String
         Try
             Dim xExportar As New negExportar
 
@@ -7,16 +7,16 @@ Public Class Exportar
             ' returned only if the export finishes without throwing.
             xExportar.sbExportarXML(p_strEmpresa, p_strDataInicial, p_strDataFinal, p_strNotaInicial, p_strNotaFinal)
 
-            g = "<RETORNO>"
-            g &= "<SITUACAO>00</SITUACAO>"
-            g &= "<MENSAGEM>Exportação realizada com sucesso.</MENSAGEM>"
-            g &= "</RETORNO>"
+            fnExportarXML = "<RETORNO>"
+            fnExportarXML &= "<SITUACAO>00</SITUACAO>"
+            fnExportarXML &= "<MENSAGEM>Exportação realizada com sucesso.</MENSAGEM>"
+            fnExportarXML &= "</RETORNO>"
 
         Catch ex As Exception
-            g = "<RETORNO>"
-            g &= "<SITUACAO>99</SITUACAO>"
-            g &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
-            g &= "</RETORNO>"
+            fnExportarXML = "<RETORNO>"
+            fnExportarXML &= "<SITUACAO>99</SITUACAO>"
+            fnExportarXML &= "<MENSAGEM>" & System.Security.SecurityElement.Escape(ex.Message) & "</MENSAGEM>"
+            fnExportarXML &= "</RETORNO>"
 
         End Try
     End Function

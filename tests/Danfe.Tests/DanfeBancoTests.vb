@@ -74,7 +74,7 @@ Public Class DanfeBancoTests
         Dim strZip As String = Path.Combine(Path.GetPathRoot(strPasta), "07-12-2026 a 07-12-2026.zip")
         Dim strRetorno As String = Nothing
 
-        DanfeTests.sbAceitandoDialogo(Sub() strRetorno = New Exportar().g("1", "20261207", "20261207", "13", "13"))
+        DanfeTests.sbAceitandoDialogo(Sub() strRetorno = New Exportar().fnExportarXML("1", "20261207", "20261207", "13", "13"))
 
         Try
             Assert.Equal("00", XDocument.Parse(strRetorno).<RETORNO>.<SITUACAO>.Value)
