@@ -218,7 +218,7 @@ Friend Class frmAtualizacao
         End Try
     End Sub
 
-    Private Sub bntListar_Click(sender As Object, e As EventArgs) Handles bntSair.Click
+    Private Sub bntSair_Click(sender As Object, e As EventArgs) Handles bntSair.Click
         Try
 
             sbfecharTela()
