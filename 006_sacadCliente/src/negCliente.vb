@@ -25,10 +25,10 @@ Public Class negCliente
         Try
             If Configuracao.Config.IN_CadastroRemoto.Trim.ToUpper = "SIM" Then
                 Dim addr As EndpointAddress = New EndpointAddress("http://" & Configuracao.Config.IN_ServidorCentral & "/WebServiceCadastro.asmx")
-                Dim xx As BasicHttpBinding = New BasicHttpBinding()
-                xx.Name = "WebService1Soap"
-                xx.Security.Mode = BasicHttpSecurityMode.None
-                objWebservice = New sa_cad_webserviceSoapClient(xx, addr)
+                Dim binding As BasicHttpBinding = New BasicHttpBinding()
+                binding.Name = "WebService1Soap"
+                binding.Security.Mode = BasicHttpSecurityMode.None
+                objWebservice = New sa_cad_webserviceSoapClient(binding, addr)
             End If
 
             Me.strLockConfig = ""
