@@ -55,10 +55,10 @@ Friend Class basCabecalhoRelatorioCompactadoCliente
 			' Element names here must match those read in sbMontaPorXml, or Clone loses the field.
 			fnToXml = New Xml.Linq.XDocument(New Xml.Linq.XElement("Cabecalho", ""))
 
-			CType(fnToXml.Elements("Cabecalho").First, Xml.Linq.XElement).Add(New Xml.Linq.XElement("txtEmpresa", strtxtEmpresa))
-			CType(fnToXml.Elements("Cabecalho").First, Xml.Linq.XElement).Add(New Xml.Linq.XElement("txtData", strtxtData))
-			CType(fnToXml.Elements("Cabecalho").First, Xml.Linq.XElement).Add(New Xml.Linq.XElement("txtHora", strtxtHora))
-			CType(fnToXml.Elements("Cabecalho").First, Xml.Linq.XElement).Add(New Xml.Linq.XElement("txtPagina", strtxtPagina))
+			fnToXml.Elements("Cabecalho").First.Add(New Xml.Linq.XElement("txtEmpresa", strtxtEmpresa))
+			fnToXml.Elements("Cabecalho").First.Add(New Xml.Linq.XElement("txtData", strtxtData))
+			fnToXml.Elements("Cabecalho").First.Add(New Xml.Linq.XElement("txtHora", strtxtHora))
+			fnToXml.Elements("Cabecalho").First.Add(New Xml.Linq.XElement("txtPagina", strtxtPagina))
 
 		Catch ex As Exception
 			Throw ex

@@ -1089,10 +1089,10 @@ Public Class basCliente
             Return strSTATUSVertis
         End Get
         Set(ByVal value As String)
-            ' CStr on a String changes nothing, so this field has no length cap and stores Nothing
-            ' as given, unlike the capped fields above. TipoInscricao, DTEMDOC, Tendencia,
-            ' Diasdesdeultimavenda and RetemImposto behave the same way.
-            strSTATUSVertis = CStr(value)
+            ' This field has no length cap and stores Nothing as given, unlike the capped fields
+            ' above. TipoInscricao, DTEMDOC, Tendencia, Diasdesdeultimavenda and RetemImposto behave
+            ' the same way.
+            strSTATUSVertis = value
         End Set
     End Property
 
@@ -1102,7 +1102,7 @@ Public Class basCliente
             Return strTipoInscricao
         End Get
         Set(ByVal value As String)
-            strTipoInscricao = CStr(value)
+            strTipoInscricao = value
         End Set
     End Property
 
@@ -1112,7 +1112,7 @@ Public Class basCliente
             Return strDtemDoc
         End Get
         Set(ByVal value As String)
-            strDtemDoc = CStr(value)
+            strDtemDoc = value
         End Set
     End Property
 
@@ -1132,7 +1132,7 @@ Public Class basCliente
             Return strTendencia
         End Get
         Set(ByVal value As String)
-            strTendencia = CStr(value)
+            strTendencia = value
         End Set
     End Property
 
@@ -1142,7 +1142,7 @@ Public Class basCliente
             Return strDiasdesdeultimavenda
         End Get
         Set(ByVal value As String)
-            strDiasdesdeultimavenda = CStr(value)
+            strDiasdesdeultimavenda = value
         End Set
     End Property
 
@@ -1152,7 +1152,7 @@ Public Class basCliente
             Return strRetemImposto
         End Get
         Set(ByVal value As String)
-            strRetemImposto = CStr(value)
+            strRetemImposto = value
         End Set
     End Property
 

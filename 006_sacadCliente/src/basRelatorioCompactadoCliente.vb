@@ -58,14 +58,14 @@ Friend Class basRelatorioCompactadoCliente
 			fnToXml = New Xml.Linq.XDocument(New Xml.Linq.XElement("RelatorioCompactadoCliente", ""))
 
 			' The header goes in before Dados, so the output order is Cabecalho, then Dados.
-			CType(fnToXml.Elements("RelatorioCompactadoCliente").First, Xml.Linq.XElement).Add(objCabecalho.fnToXml.Elements)
+			fnToXml.Elements("RelatorioCompactadoCliente").First.Add(objCabecalho.fnToXml.Elements)
 
-			With CType(fnToXml.Elements("RelatorioCompactadoCliente").First, Xml.Linq.XElement)
+			With fnToXml.Elements("RelatorioCompactadoCliente").First
 				.Add(New Xml.Linq.XElement("Dados", ""))
 			End With
 
 			For intIndice As Integer = 0 To objDados.Count - 1
-				CType(fnToXml.Elements("RelatorioCompactadoCliente").Elements("Dados").First, Xml.Linq.XElement).Add(objDados(intIndice).fnToXml.Elements)
+				fnToXml.Elements("RelatorioCompactadoCliente").Elements("Dados").First.Add(objDados(intIndice).fnToXml.Elements)
 			Next
 
 		Catch ex As Exception

@@ -110,7 +110,7 @@ Public Class frmComplemento
             Titulo.sbAlteraMensagem(2, "Operador: " & Config.Usuario)
 
             'carregar titulo
-            Titulo.Empresa = CType(Config.IN_CodEmpresa, Integer)
+            Titulo.Empresa = Config.IN_CodEmpresa
 
             ' Fields are cleared first, so if filling fails partway the fields not yet reached
             ' stay empty.

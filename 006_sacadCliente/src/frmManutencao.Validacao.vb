@@ -468,7 +468,7 @@ Partial Friend Class frmManutencao
     Private Sub sbVisualizarEndereco()
         Try
             ' The street number is not sent, so the map locates the street only.
-            Call sa_glo_Browser.negGMaps.fnChamaTelaGMaps(CInt(Configuracao.Config.IN_CodEmpresa), Configuracao.Config.Usuario, cmbPais.Text.Trim, cmbUF.Text.Trim, cmbCidade.Text.Trim, txtLogradouro.Text.Trim)
+            Call sa_glo_Browser.negGMaps.fnChamaTelaGMaps(Configuracao.Config.IN_CodEmpresa, Configuracao.Config.Usuario, cmbPais.Text.Trim, cmbUF.Text.Trim, cmbCidade.Text.Trim, txtLogradouro.Text.Trim)
         Catch ex As Exception
             ' Unlike the other methods, errors here are shown and not rethrown, so the form stays
             ' usable. A non-numeric company code also ends here.

@@ -74,7 +74,7 @@ Public Class negCliente
 
     Public Shared Sub sbChamarTelaConsulta()
         Try
-            Dim tela As New frmConsulta(CInt(Configuracao.Config.IN_CodEmpresa), Configuracao.Config.Usuario, False, False)
+            Dim tela As New frmConsulta(Configuracao.Config.IN_CodEmpresa, Configuracao.Config.Usuario, False, False)
             tela.ShowDialog()
             tela.Dispose()
         Catch err As Exception
