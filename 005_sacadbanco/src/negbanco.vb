@@ -288,9 +288,7 @@ Public Class negbanco
     ''' </summary>
     Function fnVerificarDuplicata(p_intCODBCO As String, p_intCODAGE As String, p_intEmpresa As Integer) As IList(Of String)
         Try
-            Dim Retorno As New List(Of String)
-            Retorno = objRepositorio.fnVerificarDuplicata(p_intCODBCO, p_intCODAGE, p_intEmpresa)
-            Return Retorno
+            Return objRepositorio.fnVerificarDuplicata(p_intCODBCO, p_intCODAGE, p_intEmpresa)
         Catch ex As Exception
             Throw ex
         End Try
