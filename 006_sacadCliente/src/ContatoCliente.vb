@@ -80,8 +80,7 @@ Public MustInherit Class absContato
     ''' </summary>
     Public Function fnToXml() As XDocument
         Try
-            Dim d As XDocument
-            d = New XDocument(
+            Return New XDocument(
                 New XElement("Contato",
                     New XElement("Empresa", intEmpresa),
                     New XElement("Tipo", strTipo),
@@ -105,8 +104,6 @@ Public MustInherit Class absContato
                     New XElement("Resppgto", strResppgto)
                 )
             )
-
-            Return d
         Catch ex As Exception
             Throw ex
         End Try

@@ -37,9 +37,7 @@ Public Class basFichaFinanceira
     ''' </summary>
     Public Function Clone() As basFichaFinanceira
         Try
-            Dim objRetorno As basFichaFinanceira
-            objRetorno = New basFichaFinanceira(Me.fnToXml)
-            Return objRetorno
+            Return New basFichaFinanceira(Me.fnToXml)
         Catch e As Exception
             Throw e
         End Try

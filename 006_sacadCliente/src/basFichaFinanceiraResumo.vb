@@ -32,9 +32,7 @@ Public Class basFichaFinanceiraResumo
     ''' </summary>
     Public Function Clone() As basFichaFinanceiraResumo
         Try
-            Dim objRetorno As basFichaFinanceiraResumo
-            objRetorno = New basFichaFinanceiraResumo(Me.fnToXml)
-            Return objRetorno
+            Return New basFichaFinanceiraResumo(Me.fnToXml)
         Catch e As Exception
             Throw e
         End Try

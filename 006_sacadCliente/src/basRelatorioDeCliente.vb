@@ -43,8 +43,7 @@ Public Class basRelatorioDeCliente
     Function Clone() As basRelatorioDeCliente
         Try
             ' The copy is rebuilt from XML, so it shares no objects with this one.
-            Dim objRetorno As New basRelatorioDeCliente(fnToXml())
-            Return objRetorno
+            Return New basRelatorioDeCliente(fnToXml())
         Catch ex As Exception
             Throw ex
         End Try
