@@ -1,5 +1,5 @@
 #!/bin/bash
-# The printers of this machine (issue 6): CUPS with a PDF printer as the default printer, so a printout
+# The printers of this machine: CUPS with a PDF printer as the default printer, so a printout
 # becomes a PDF in /var/spool/cups-pdf/ANONYMOUS/ (named after the job's title), and a
 # pseudo-terminal standing in for the receipt printer's serial port (/tmp/ttyTermica) that records the
 # bytes it gets in /tmp/termica.bin. Run as root; safe to run again.
