@@ -720,9 +720,9 @@ Public Class negElroroGold
         tela.Dispose()
     End Sub
     Private Sub chamaConsulta()
-        Dim telaCadastrarCEP As sa_cad_CEP.frmConsultaCEP = New sa_cad_CEP.frmConsultaCEP(Empresa, Usuario)
-        telaCadastrarCEP.ShowDialog()
-        telaCadastrarCEP.Dispose()
+        Dim telaConsultaCEP As sa_cad_CEP.frmConsultaCEP = New sa_cad_CEP.frmConsultaCEP(Empresa, Usuario)
+        telaConsultaCEP.ShowDialog()
+        telaConsultaCEP.Dispose()
     End Sub
     Private Sub chamaCadastrar()
         Dim telaCadastrarCEP As sa_cad_CEP.frmCadastrarCEP = New sa_cad_CEP.frmCadastrarCEP(Empresa, Usuario)
@@ -766,9 +766,9 @@ Public Class negElroroGold
     Private Function fnChamaDll(p_strDll As String, p_strClasse As String, p_strRotina As String, Optional p_blnParametrosPadrao As Boolean = True) As Object
         Try
             Dim objInstancia As Object = Nothing
-            Dim p_blnParametros(1) As Object
-            p_blnParametros(0) = Empresa
-            p_blnParametros(1) = Usuario
+            Dim objParametros(1) As Object
+            objParametros(0) = Empresa
+            objParametros(1) = Usuario
 
             sbVerificaDll(strAuxPatch & "Dll\" & p_strDll.Trim & ".dll")
 
@@ -781,7 +781,7 @@ Public Class negElroroGold
             End If
 
             If p_blnParametrosPadrao Then
-                objInstancia = Activator.CreateInstance(objType, p_blnParametros)
+                objInstancia = Activator.CreateInstance(objType, objParametros)
             Else
                 objInstancia = Activator.CreateInstance(objType)
             End If
@@ -797,14 +797,14 @@ Public Class negElroroGold
     ''' Loads the same way as the overload above, but the constructor arguments come from the
     ''' caller.
     ''' </summary>
-    Private Function fnChamaDll(p_strDll As String, p_strClasse As String, p_strRotina As String, p_blnParametros As Object()) As Object
+    Private Function fnChamaDll(p_strDll As String, p_strClasse As String, p_strRotina As String, p_objParametros As Object()) As Object
         Try
             sbVerificaDll(strAuxPatch & "Dll\" & p_strDll.Trim & ".dll")
 
             Dim objType As Type = Reflection.Assembly.LoadFrom(strAuxPatch & "Dll\" & p_strDll.Trim & ".dll").GetType(p_strDll.Trim & "." & p_strClasse.Trim & "")
             sbVerificaMetodo((strAuxPatch & "Dll\" & p_strDll.Trim & ".dll"), p_strRotina, objType)
 
-            Dim objInstancia As Object = System.Activator.CreateInstance(objType, p_blnParametros)
+            Dim objInstancia As Object = System.Activator.CreateInstance(objType, p_objParametros)
 
             Return objInstancia
 
