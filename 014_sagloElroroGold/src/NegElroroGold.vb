@@ -804,9 +804,7 @@ Public Class negElroroGold
             Dim objType As Type = Reflection.Assembly.LoadFrom(strAuxPatch & "Dll\" & p_strDll.Trim & ".dll").GetType(p_strDll.Trim & "." & p_strClasse.Trim & "")
             sbVerificaMetodo((strAuxPatch & "Dll\" & p_strDll.Trim & ".dll"), p_strRotina, objType)
 
-            Dim objInstancia As Object = System.Activator.CreateInstance(objType, p_objParametros)
-
-            Return objInstancia
+            Return System.Activator.CreateInstance(objType, p_objParametros)
 
         Catch ex As Exception
             Throw ex
