@@ -132,11 +132,11 @@ Public Class negElroroGold
             strRet = objAtualiza.fnVerificar()
 
             ' "00" from fnVerificar means an update is available. Shell starts AdaUpdate.exe
-            ' minimized with focus (style 2) and does not wait for it, so True only means the
+            ' minimized with focus and does not wait for it, so True only means the
             ' updater was launched.
             If strRet.Substring(0, 2) = "00" Then
                 'Atualizar o sistema
-                Shell(Path.GetPathRoot(Application.StartupPath) & "Elroro\exe\AdaUpdate.exe", 2)
+                Shell(Path.GetPathRoot(Application.StartupPath) & "Elroro\exe\AdaUpdate.exe", AppWinStyle.MinimizedFocus)
                 blnAtualizou = True
             End If
 
