@@ -348,7 +348,7 @@ Partial Public Module Config
             Return fnLerConfig("Sistema", "GOLD")
         End Get
         Set(value As String)
-            sbGravarConfig("Sistema", CStr(value))
+            sbGravarConfig("Sistema", value)
         End Set
     End Property
 
@@ -357,7 +357,7 @@ Partial Public Module Config
             Return fnLerConfig("HoraLic", "")
         End Get
         Set(value As String)
-            sbGravarConfig("HoraLic", CStr(value))
+            sbGravarConfig("HoraLic", value)
         End Set
     End Property
 
@@ -366,7 +366,7 @@ Partial Public Module Config
             Return fnLerConfig("PosicaoCanhotoDanfe", "ACIMA")
         End Get
         Set(value As String)
-            sbGravarConfig("PosicaoCanhotoDanfe", CStr(value))
+            sbGravarConfig("PosicaoCanhotoDanfe", value)
         End Set
     End Property
 
@@ -375,7 +375,7 @@ Partial Public Module Config
             Return fnLerConfig("ClienteAvulsoNFCE", "0")
         End Get
         Set(value As String)
-            sbGravarConfig("ClienteAvulsoNFCE", CStr(value))
+            sbGravarConfig("ClienteAvulsoNFCE", value)
         End Set
     End Property
 
@@ -384,7 +384,7 @@ Partial Public Module Config
             Return fnLerConfig("TpMovNFCE", "0")
         End Get
         Set(value As String)
-            sbGravarConfig("TpMovNFCE", CStr(value))
+            sbGravarConfig("TpMovNFCE", value)
         End Set
     End Property
 
@@ -393,7 +393,7 @@ Partial Public Module Config
             Return fnLerConfig("TpMovDevolucaoNFCE", "0")
         End Get
         Set(value As String)
-            sbGravarConfig("TpMovDevolucaoNFCE", CStr(value))
+            sbGravarConfig("TpMovDevolucaoNFCE", value)
         End Set
     End Property
 
@@ -402,7 +402,7 @@ Partial Public Module Config
             Return fnLerConfig("TipoMovimentoNFE", "0")
         End Get
         Set(value As String)
-            sbGravarConfig("TipoMovimentoNFE", CStr(value))
+            sbGravarConfig("TipoMovimentoNFE", value)
         End Set
     End Property
 
@@ -411,7 +411,7 @@ Partial Public Module Config
             Return fnLerConfig("TipoMovimentoRecebimentosDiversos", "0")
         End Get
         Set(value As String)
-            sbGravarConfig("TipoMovimentoRecebimentosDiversos", CStr(value))
+            sbGravarConfig("TipoMovimentoRecebimentosDiversos", value)
         End Set
     End Property
 
@@ -420,7 +420,7 @@ Partial Public Module Config
             Return fnLerConfig("ProdutoGorjetaNFCE", "")
         End Get
         Set(value As String)
-            sbGravarConfig("ProdutoGorjetaNFCE", CStr(value))
+            sbGravarConfig("ProdutoGorjetaNFCE", value)
         End Set
     End Property
 
@@ -429,7 +429,7 @@ Partial Public Module Config
             Return fnLerConfig("ProdutoRecebimentosDiversosNFCE", "")
         End Get
         Set(value As String)
-            sbGravarConfig("ProdutoRecebimentosDiversosNFCE", CStr(value))
+            sbGravarConfig("ProdutoRecebimentosDiversosNFCE", value)
         End Set
     End Property
 
@@ -438,7 +438,7 @@ Partial Public Module Config
             Return fnLerConfig("PortaImpressoraNFCE", "COM1")
         End Get
         Set(value As String)
-            sbGravarConfig("PortaImpressoraNFCE", CStr(value))
+            sbGravarConfig("PortaImpressoraNFCE", value)
         End Set
     End Property
 
@@ -447,7 +447,7 @@ Partial Public Module Config
             Return fnLerConfig("VelocidadeImpressoraNFCE", "9600")
         End Get
         Set(value As String)
-            sbGravarConfig("VelocidadeImpressoraNFCE", CStr(value))
+            sbGravarConfig("VelocidadeImpressoraNFCE", value)
         End Set
     End Property
 
@@ -456,7 +456,7 @@ Partial Public Module Config
             Return fnLerConfig("ImpressoraNFCE", "")
         End Get
         Set(value As String)
-            sbGravarConfig("ImpressoraNFCE", CStr(value))
+            sbGravarConfig("ImpressoraNFCE", value)
         End Set
     End Property
 
@@ -465,7 +465,7 @@ Partial Public Module Config
             Return fnLerConfig("NumPdvNFCE", "1")
         End Get
         Set(value As String)
-            sbGravarConfig("NumPdvNFCE", CStr(value))
+            sbGravarConfig("NumPdvNFCE", value)
         End Set
     End Property
 
@@ -474,7 +474,7 @@ Partial Public Module Config
             Return fnLerConfig("MensagemNFCE", "")
         End Get
         Set(value As String)
-            sbGravarConfig("MensagemNFCE", CStr(value))
+            sbGravarConfig("MensagemNFCE", value)
         End Set
     End Property
 
@@ -483,7 +483,7 @@ Partial Public Module Config
             Return fnLerConfig("EnderecoWebserviceNFCE", "127.0.0.1")
         End Get
         Set(value As String)
-            sbGravarConfig("EnderecoWebserviceNFCE", CStr(value))
+            sbGravarConfig("EnderecoWebserviceNFCE", value)
         End Set
     End Property
 
@@ -492,7 +492,7 @@ Partial Public Module Config
             Return fnLerConfig("CasasDecimaisQtdProduto", "2")
         End Get
         Set(value As String)
-            sbGravarConfig("CasasDecimaisQtdProduto", CStr(value))
+            sbGravarConfig("CasasDecimaisQtdProduto", value)
         End Set
     End Property
 
@@ -501,7 +501,7 @@ Partial Public Module Config
             Return fnLerConfig("ExigeClienteValorNFCE", "0")
         End Get
         Set(value As String)
-            sbGravarConfig("ExigeClienteValorNFCE", CStr(value))
+            sbGravarConfig("ExigeClienteValorNFCE", value)
         End Set
     End Property
 
@@ -510,7 +510,7 @@ Partial Public Module Config
             Return fnLerConfig("ConfirmacaoNovoCupom", "NAO")
         End Get
         Set(value As String)
-            sbGravarConfig("ConfirmacaoNovoCupom", CStr(value))
+            sbGravarConfig("ConfirmacaoNovoCupom", value)
         End Set
     End Property
 
@@ -519,7 +519,7 @@ Partial Public Module Config
             Return fnLerConfig("ExibeUnidadeProduto", "NAO")
         End Get
         Set(value As String)
-            sbGravarConfig("ExibeUnidadeProduto", CStr(value))
+            sbGravarConfig("ExibeUnidadeProduto", value)
         End Set
     End Property
 
@@ -528,7 +528,7 @@ Partial Public Module Config
             Return fnLerConfig("UtilizaSangriaCega", "NAO")
         End Get
         Set(value As String)
-            sbGravarConfig("UtilizaSangriaCega", CStr(value))
+            sbGravarConfig("UtilizaSangriaCega", value)
         End Set
     End Property
 
@@ -537,7 +537,7 @@ Partial Public Module Config
             Return fnLerConfig("EmiteSempreContingencia", "NAO")
         End Get
         Set(value As String)
-            sbGravarConfig("EmiteSempreContingencia", CStr(value))
+            sbGravarConfig("EmiteSempreContingencia", value)
         End Set
     End Property
 

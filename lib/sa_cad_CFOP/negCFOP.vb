@@ -51,7 +51,7 @@ Public Class negCFOP
     ''' <summary>The CFOP of the company with the code (an empty list when there is none).</summary>
     Public Function fnConsulta01(ByVal p_intEmpresa As Integer, ByVal p_strCodigo As String) As List(Of basCFOP)
         Return fnConsulta("Select CODIGO, DESCRICAO From TBNOP Where EMPRESA = @EMPRESA And CODIGO = @CODIGO",
-                          New Dictionary(Of String, Object) From {{"@EMPRESA", p_intEmpresa}, {"@CODIGO", CStr(p_strCodigo).Trim}})
+                          New Dictionary(Of String, Object) From {{"@EMPRESA", p_intEmpresa}, {"@CODIGO", p_strCodigo.Trim}})
     End Function
 
     ''' <summary>The company's CFOPs of the type (entry or exit), in code order.</summary>
