@@ -76,7 +76,7 @@ Friend Class repRemessa_MySql
         Catch ex As BancoDados.ExcecaoBancoDados
             ' Error code 23 returns an empty list instead of failing. Any other database error is
             ' rethrown as a plain Exception whose message reads "code - message".
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
@@ -120,7 +120,7 @@ Friend Class repRemessa_MySql
 
         Catch ex As BancoDados.ExcecaoBancoDados
             ' Handled the same way as in fnConsultaTodos: code 23 gives an empty list.
-            If ex.Codigo = 23 Then
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basRemessa)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
