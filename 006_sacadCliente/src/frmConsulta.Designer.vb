@@ -86,7 +86,7 @@ Partial Class frmConsulta
         Me.PorAtividadeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MalaDiretaToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SairToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.label564564 = New System.Windows.Forms.Label()
+        Me.lblRegistrosLocalizados = New System.Windows.Forms.Label()
         Me.lblRegistros = New System.Windows.Forms.Label()
         CType(Me.grdClientes, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.GroupBox1.SuspendLayout()
@@ -721,14 +721,14 @@ Partial Class frmConsulta
         Me.SairToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
         Me.SairToolStripMenuItem.Text = "&Sair"
         '
-        'label564564
+        'lblRegistrosLocalizados
         '
-        Me.label564564.AutoSize = True
-        Me.label564564.Location = New System.Drawing.Point(9, 658)
-        Me.label564564.Name = "label564564"
-        Me.label564564.Size = New System.Drawing.Size(132, 14)
-        Me.label564564.TabIndex = 1
-        Me.label564564.Text = "Registros Localizados:"
+        Me.lblRegistrosLocalizados.AutoSize = True
+        Me.lblRegistrosLocalizados.Location = New System.Drawing.Point(9, 658)
+        Me.lblRegistrosLocalizados.Name = "lblRegistrosLocalizados"
+        Me.lblRegistrosLocalizados.Size = New System.Drawing.Size(132, 14)
+        Me.lblRegistrosLocalizados.TabIndex = 1
+        Me.lblRegistrosLocalizados.Text = "Registros Localizados:"
         '
         'lblRegistros
         '
@@ -745,7 +745,7 @@ Partial Class frmConsulta
         Me.BackColor = System.Drawing.Color.White
         Me.ClientSize = New System.Drawing.Size(892, 696)
         Me.Controls.Add(Me.lblRegistros)
-        Me.Controls.Add(Me.label564564)
+        Me.Controls.Add(Me.lblRegistrosLocalizados)
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.grdClientes)
         Me.Controls.Add(Me.Titulo)
@@ -774,7 +774,7 @@ Partial Class frmConsulta
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents mnuPrincipal As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents SairToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents label564564 As System.Windows.Forms.Label
+    Friend WithEvents lblRegistrosLocalizados As System.Windows.Forms.Label
     Friend WithEvents CapturarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents txtClassificacaoABC As System.Windows.Forms.TextBox
     Friend WithEvents Label4 As System.Windows.Forms.Label
