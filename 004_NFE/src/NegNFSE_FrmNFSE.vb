@@ -847,8 +847,8 @@ Public Class NegNFSE_FrmNFSE
 
             xmlRetorno = XDocument.Parse(strRetorno)
         Catch ex As BancoDados.ExcecaoBancoDados
-            ' Database code 23 produces an empty ListaNFSE instead of an error.
-            If ex.Codigo = 23 Then
+            ' No rows produce an empty ListaNFSE instead of an error.
+            If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 xmlRetorno = New XDocument(New XElement("ListaNFSE", ""))
             Else
                 Throw ex
