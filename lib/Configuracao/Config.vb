@@ -357,7 +357,7 @@ Partial Public Module Config
             Return fnLerConfig("HoraLic", "")
         End Get
         Set(value As String)
-            sbGravarConfig("HoraLic", value)
+            sbGravarConfig("HoraLic", CStr(value))
         End Set
     End Property
 
