@@ -134,7 +134,7 @@ Public Class Servico
                         If _arqXML...<ENTRADA>...<DADOS>...<Chaves>...<Homologacao>.Value.ToString.ToUpper.Trim = "SIM" Then
                             _URL = "http://treinamento.dsfweb.com.br/WsNFe2/LoteRps.jws"
                         Else
-                            _URL = "http://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws"
+                            _URL = "https://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws"
                         End If
 
                         ' CaminhoXML is required. If it is missing, ToString throws and the reply
@@ -212,7 +212,7 @@ Public Class Servico
                         If _arqXML...<ENTRADA>...<DADOS>...<Chaves>...<Homologacao>.Value.ToString.ToUpper.Trim = "SIM" Then
                             _URL = "http://treinamento.dsfweb.com.br/WsNFe2/LoteRps.jws"
                         Else
-                            _URL = "http://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws"
+                            _URL = "https://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws"
                         End If
 
                         ' The query, fetch and cancel calls use the same endpoint as sending. Only
@@ -286,7 +286,7 @@ Public Class Servico
                         If _arqXML...<ENTRADA>...<DADOS>...<Chaves>...<Homologacao>.Value.ToString.ToUpper.Trim = "SIM" Then
                             _URL = "http://treinamento.dsfweb.com.br/WsNFe2/LoteRps.jws"
                         Else
-                            _URL = "http://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws"
+                            _URL = "https://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws"
                         End If
 
                         Dim objViaLoteNFSE As New NegNFSE_ViaLoteNFSE(_URL, _arqXML...<ENTRADA>...<DADOS>...<Chaves>...<CaminhoXML>.Value.ToString)
@@ -358,7 +358,7 @@ Public Class Servico
                         If _arqXML...<ENTRADA>...<DADOS>...<Chaves>...<Homologacao>.Value.ToString.ToUpper.Trim = "SIM" Then
                             _URL = "http://treinamento.dsfweb.com.br/WsNFe2/LoteRps.jws"
                         Else
-                            _URL = "http://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws"
+                            _URL = "https://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws"
                         End If
 
                         Dim objViaLoteNFSE As New NegNFSE_ViaLoteNFSE(_URL, _arqXML...<ENTRADA>...<DADOS>...<Chaves>...<CaminhoXML>.Value.ToString)
