@@ -54,9 +54,9 @@ Public Class NegNFSE_ViaIssNet
     End Sub
 
     ''' <summary>
-    ''' Builds, signs, saves and sends the invoice XML for each RPS, then maps the reply. The reply
-    ''' is either a receipt with the RPS list or a ListaErro. Errors thrown outside the reply
-    ''' handling are rethrown to the caller.
+    ''' Builds, signs and saves the invoice XML for each RPS, sends them all as one signed batch,
+    ''' then maps the reply. The reply is either a receipt with the RPS list or a ListaErro. Errors
+    ''' thrown outside the reply handling are rethrown to the caller.
     ''' </summary>
     Public Function fnEnviar(ByVal p_xmlEntrada As XDocument) As XDocument
         Dim xmlDados As XDocument = Nothing
@@ -100,8 +100,9 @@ Public Class NegNFSE_ViaIssNet
             Dim dblINSS As Double
             Dim strImpostoRetido As String
 
-            ' With no RPS element the loop is skipped and the request goes out without an Nfd
-            ' value.
+            ' Every RPS's nfd is gathered into this one tbnfd, signed and sent once after the loop.
+            ' With no RPS element the loop is skipped and an empty tbnfd goes out.
+            Dim xmlLoteNfd As New XDocument(<tbnfd></tbnfd>)
             For i As Integer = 0 To p_xmlEntrada.Elements("ENTRADA").Elements("DADOS").Elements("ListaRPS").Elements("RPS").Count - 1
                 'Begin RPS
                 Dim xmlItem0 As XElement = xmlLista.Elements("ListaNumRPS").First
@@ -212,13 +213,13 @@ Public Class NegNFSE_ViaIssNet
 
                 'assinatura XML
                 Dim xmlAssinado As XDocument = XDocument.Parse(New NegAssinar().fnAssinarXML(xmlDocNfesFinal.ToString(), "tbnfd"))
-                ' The parsed signed text replaces the built document, so the sent and saved copies
-                ' are the signed ones. Changing the document after this point breaks the
-                ' signature.
+                ' The parsed signed text replaces the built document, so the saved copy and the nfd
+                ' added to the batch are the signed ones. Changing the document after this point
+                ' breaks the signature.
                 xmlDocNfesFinal = xmlAssinado
 
-                'inserir o arquivo de envio no objeto
-                objSend.Body.Nfd = xmlDocNfesFinal.ToString()
+                'inserir a nota no lote de envio
+                xmlLoteNfd.Root.Add(xmlDocNfesFinal.Root.Elements("nfd"))
 
                 ' A failure to keep the local copy is only logged and never stops the submission.
                 ' The file name uses the RPS number plus the current date and time, so two saves
@@ -234,6 +235,9 @@ Public Class NegNFSE_ViaIssNet
                 End Try
 
             Next
+
+            'inserir o lote assinado no objeto
+            objSend.Body.Nfd = XDocument.Parse(New NegAssinar().fnAssinarXML(xmlLoteNfd.ToString(), "tbnfd")).ToString()
 
             'Efetiuar o envio
             objNfdRetorno = Task.Run(Function() objWsEntradaSoap.NfdEntrada(objSend)).GetAwaiter.GetResult

@@ -33,4 +33,23 @@ Public Class NfseIssNetTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Lote_de_duas_RPS_sai_inteiro()
+        Using objCidade As New Nfse.ServidorIssNet("https://*:443/webservice/")
+            Dim objCliente As New NegNFSE_ViaIssNet("12345678909", "senha", "4316907")
+            Dim xmlEntrada As XDocument = NfseIssDigitalTests.fnEntrada()
+            Dim xmlRps As New XElement(xmlEntrada.<ENTRADA>.<DADOS>.<ListaRPS>.<RPS>.First)
+            xmlRps.<IdentificacaoRps>.<Numero>.Value = "42"
+            xmlEntrada.<ENTRADA>.<DADOS>.<ListaRPS>.First.Add(xmlRps)
+            Dim xmlEnvio As XElement = objCliente.fnEnviar(xmlEntrada).Root.Element("DADOS")
+            Dim strRecebido() As String = xmlEnvio.Element("DataRecebimento").Value.Split("T"c)
+
+            xmlEntrada.<ENTRADA>.<DADOS>.<Chaves>.First.Add(<NumRec><%= xmlEnvio.Element("CodVerificacao").Value %></NumRec>,
+                                                             <DataNFE><%= Globais.fnConverterData(CDate(strRecebido(0))) %></DataNFE>,
+                                                             <HoraNFE><%= strRecebido(1).Replace(":", "") %></HoraNFE>, <QtdNotas>2</QtdNotas>)
+            Dim lstRps = objCliente.fnBuscaLoteNFSE(xmlEntrada).<RETORNO>.<DADOS>.<ListaNFSE>.<NFSE>.<IndentificacaoRPS>.<Numero>.Select(Function(e) e.Value)
+            Assert.Equal({"41", "42"}, lstRps)
+        End Using
+    End Sub
+
 End Class
