@@ -348,8 +348,10 @@ Public Class NegNFSE_ViaLoteNFSE
                 End If
 
                 CodigoCidadeSIAFI = CInt(p_EntradaXml.<ENTRADA>.<DADOS>.<ListaRPS>.<RPS>.ElementAtOrDefault(I).<TomadorServico>.<Endereco>.<CodSIAFI>.Value)
+                ' The city code goes to the library as a number, so a zero code stays 0 instead of
+                ' the dash the texts get.
                 If Val(CodigoCidadeSIAFI) = 0 Then
-                    CodigoCidadeSIAFI = "-"
+                    CodigoCidadeSIAFI = 0
                 End If
                 Cidade_Tomador_Descricao = p_EntradaXml.<ENTRADA>.<DADOS>.<ListaRPS>.<RPS>.ElementAtOrDefault(I).<TomadorServico>.<Endereco>.<Cidade>.Value
                 If Trim(Cidade_Tomador_Descricao) = "" Then
