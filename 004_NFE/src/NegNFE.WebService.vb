@@ -335,6 +335,11 @@ Partial Public Class NegNFE
                 strVersaoDados = "4.00"
             End If
 
+            ' Protocol number, verification code and status come from the note stored under this
+            ' key for the current company. An unknown key throws.
+            Dim objBd As New RepNFE(Config.Empresa)
+            dsRet = objBd.fnBuscaDadosCancelamento(objBd.fnBuscaSeqNFE(xmlChave))
+
             Dim xmlSaida As New XDocument( _
                     New XElement(XName.Get("nfeProc", ""), _
                                 New XElement(XName.Get("protNFe", ""), _

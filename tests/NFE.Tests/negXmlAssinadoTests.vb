@@ -44,4 +44,18 @@ Public Class negXmlAssinadoTests
         Assert.ThrowsAny(Of Exception)(Sub() objNeg.sbAdicionaTagProtNfe(strChave.Replace(strChave.Substring(30, 9), "999999999"), xmlProt.ToString))
     End Sub
 
+    <Fact>
+    Public Sub Lote_enviado_ganha_o_protocolo_gravado_da_nota()
+        Dim strChave As String = "43261211222333000181550010000007011000057011"
+        Dim objDados As New BancoDados.Dados
+        objDados.sbExecutaComando("Insert Into TBDOC (EMPRESA, SEQ, NUMNF, SERIENF, STATUS, TPMOV, DTEMDOC) Values (1, 701, 701, '1', '4', 1, '20261214')", False)
+        objDados.sbExecutaComando("Insert Into TBDOCNE (EMPRESA, SEQ, NUMNF, NUMNFE, NUMPROOK, CODVERIF, STTROK) Values (1, 701, 701, '" & strChave & "', '143260000000701', 'ABC=', 100)", False)
+        Dim xmlEnvio As XDocument = <?xml version="1.0"?><enviNFe xmlns="http://www.portalfiscal.inf.br/nfe" versao="4.00"><NFe><infNFe Id=<%= "NFe" & strChave %>>
+                                                                <ide><dhEmi>2026-12-14T10:30:00-03:00</dhEmi></ide></infNFe></NFe></enviNFe>
+
+        Dim xmlProt As XElement = New NegNFE(1, "TESTE", False).fnAdicionaProtNFE(xmlEnvio).Root.Element("protNFe").Element("infProt")
+        Assert.Equal("143260000000701", xmlProt.Element("nProt").Value)
+        Assert.Equal(strChave, xmlProt.Element("chNFe").Value)
+    End Sub
+
 End Class
