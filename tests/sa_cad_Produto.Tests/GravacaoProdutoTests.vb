@@ -1,0 +1,23 @@
+Imports sa_cad_Produto
+
+''' <summary>
+''' The product's writes in the repository and what its lookups read.
+''' </summary>
+Partial Public Class negProdutoTests
+
+    ''' <summary>A product whose description, message and note hold an apostrophe is saved and changed.</summary>
+    <Fact>
+    Public Sub Produto_com_apostrofo_na_descricao_e_salvo_e_alterado()
+        Dim objNegocio As New negProduto(59, "TESTE")
+        Dim objProduto As New basProduto With {.Empresa = 59, .Coditem = "005901", .Dscitem = "CAIXA D'AGUA", .Unditem = "UN",
+                                               .Dtinc = "20240101", .Dtatu = "20240101", .Hratu = "120000"}
+        objNegocio.fnPersistir(objProduto)
+        objProduto.Mensagem = "PINGO D'AGUA"
+        objProduto.Observacao = "SANTA BARBARA D'OESTE"
+        objNegocio.fnPersistir(objProduto)
+
+        Assert.Equal("CAIXA D'AGUA/PINGO D'AGUA/SANTA BARBARA D'OESTE",
+                     fnValor("Select DSCITEM + '/' + MENSAGEM + '/' + OBSERVACAO From TBMAT Where EMPRESA = 59 And CODITEM = '005901'"))
+    End Sub
+
+End Class
