@@ -240,19 +240,20 @@ Partial Friend Class repProduto_SqlServer
     Public Sub sbAlterarFlagGrp(ByVal p_intEmpresa As Integer, ByVal p_strCodigoGrupo As String, ByVal p_strFlaggrp As String, ByVal p_intSttr As Integer, ByVal p_strDataAtu As String, ByVal p_strHoraAtu As String) _
     Implements sa_cad_Produto.IProduto.sbAlterarFlagGrp
         Comando = "Update TBMAT SET"
-        Comando = Comando & " FlagGrp = '" & p_strFlaggrp & "',"
+        Comando = Comando & " FlagGrp = @FLAGGRP,"
         Comando = Comando & " STTR = " & p_intSttr & ","
-        Comando = Comando & " DtAtu = '" & p_strDataAtu & "',"
-        Comando = Comando & " HrAtu = '" & p_strHoraAtu & "',"
+        Comando = Comando & " DtAtu = @DTATU,"
+        Comando = Comando & " HrAtu = @HRATU,"
 
         Comando = Comando.Substring(0, Comando.Length - 1)
 
         Comando = Comando & " Where"
         Comando = Comando & " Empresa = " & p_intEmpresa
-        Comando = Comando & " And GrpItem = '" & p_strCodigoGrupo & "'"
+        Comando = Comando & " And GrpItem = @GRPITEM"
 
         Try
-            objDados.sbExecutaComando(Comando)
+            objDados.sbExecutaComando(Comando, New Dictionary(Of String, Object) From {
+                {"@FLAGGRP", p_strFlaggrp}, {"@DTATU", p_strDataAtu}, {"@HRATU", p_strHoraAtu}, {"@GRPITEM", p_strCodigoGrupo}})
             objDados.sbFazCommit()
 
         Catch ex As ExcecaoBancoDados

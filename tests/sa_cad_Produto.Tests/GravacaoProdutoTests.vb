@@ -20,4 +20,15 @@ Partial Public Class negProdutoTests
                      fnValor("Select DSCITEM + '/' + MENSAGEM + '/' + OBSERVACAO From TBMAT Where EMPRESA = 59 And CODITEM = '005901'"))
     End Sub
 
+    ''' <summary>Marking a group whose code holds an apostrophe marks its products.</summary>
+    <Fact>
+    Public Sub Grupo_com_apostrofo_marca_seus_produtos()
+        sbProduto(59, "005902", 1, 1, 1)
+        sbExecuta("Update TBMAT Set GRPITEM = 'D''A', FLAGGRP = '0' Where EMPRESA = 59 And CODITEM = '005902'")
+
+        Call New negProduto(59, "TESTE").sbAlterarFlagGrp(59, "D'A", "1", 1, "20240102", "101010")
+
+        Assert.Equal("1", fnValor("Select FLAGGRP From TBMAT Where EMPRESA = 59 And CODITEM = '005902'"))
+    End Sub
+
 End Class
