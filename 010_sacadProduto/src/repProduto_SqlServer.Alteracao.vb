@@ -79,7 +79,7 @@ Partial Friend Class repProduto_SqlServer
             Comando = Comando & " DTULTVEND = @DTULTVEND,"
             Comando = Comando & " HORAULTVEND = @HORAULTVEND,"
             Comando = Comando & " ULTNFVEND = @ULTNFVEND,"
-            Comando = Comando & " VALULTVEND = " & p_Produto.Valultvend & ","
+            Comando = Comando & " VALULTVEND = " & p_Produto.Valultvend.ToString.Replace(",", ".") & ","
             Comando = Comando & " DTBA = @DTBA,"
             Comando = Comando & " QTDITANT = " & p_Produto.Qtditant.ToString.Replace(",", ".") & ","
             Comando = Comando & " QTDITENTR = " & p_Produto.Qtditentr.ToString.Replace(",", ".") & ","

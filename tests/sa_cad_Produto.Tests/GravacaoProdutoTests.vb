@@ -20,6 +20,19 @@ Partial Public Class negProdutoTests
                      fnValor("Select DSCITEM + '/' + MENSAGEM + '/' + OBSERVACAO From TBMAT Where EMPRESA = 59 And CODITEM = '005901'"))
     End Sub
 
+    ''' <summary>A product whose last sale has cents (VALULTVEND 12,5) is changed.</summary>
+    <Fact>
+    Public Sub Produto_vendido_com_centavos_e_alterado()
+        sbProduto(59, "005905", 1, 1, 1)
+        sbExecuta("Update TBMAT Set VALULTVEND = 12.5 Where EMPRESA = 59 And CODITEM = '005905'")
+        Dim objNegocio As New negProduto(59, "TESTE")
+        Dim objProduto As basProduto = objNegocio.fnConsulta01(59, "005905").Single
+        objProduto.Dscitem = "PRODUTO VENDIDO"
+        objNegocio.fnPersistir(objProduto)
+
+        Assert.Equal("PRODUTO VENDIDO", fnValor("Select DSCITEM From TBMAT Where EMPRESA = 59 And CODITEM = '005905'"))
+    End Sub
+
     ''' <summary>Marking a group whose code holds an apostrophe marks its products.</summary>
     <Fact>
     Public Sub Grupo_com_apostrofo_marca_seus_produtos()
