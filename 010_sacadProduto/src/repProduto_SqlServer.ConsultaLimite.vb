@@ -332,14 +332,14 @@ Partial Friend Class repProduto_SqlServer
     End Function
 
     ''' <summary>
-    ''' True reads PercPrc1 and False reads UltCForn. Either value is returned converted to
-    ''' Integer.
+    ''' Both cases read UltCForn, the supplier code TBMAT keeps (that of the last purchase, which the
+    ''' supplier filter also reads). The value is returned converted to Integer.
     ''' </summary>
     Public Function fnConsultaCustoFornecedor(ByVal p_intEmpresa As Integer, ByVal p_strCodigoMat As String, ByVal p_blnUltimoFornecedor As Boolean) As Integer Implements IProduto.fnConsultaCustoFornecedor
         Try
 
             If p_blnUltimoFornecedor Then
-                Comando = "Select PercPrc1"
+                Comando = "Select UltCForn"
             Else
                 Comando = "Select UltCForn"
             End If

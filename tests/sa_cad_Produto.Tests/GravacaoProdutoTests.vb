@@ -44,4 +44,13 @@ Partial Public Class negProdutoTests
         Assert.Equal("1", fnValor("Select FLAGGRP From TBMAT Where EMPRESA = 59 And CODITEM = '005902'"))
     End Sub
 
+    ''' <summary>The cost by the last supplier reads the last supplier's code (ULTCFORN), not the price percentage.</summary>
+    <Fact>
+    Public Sub Custo_pelo_ultimo_fornecedor_le_o_ultimo_fornecedor()
+        sbProduto(59, "005904", 1, 1, 1)
+        sbExecuta("Update TBMAT Set ULTCFORN = '7', PERCPRC1 = 3 Where EMPRESA = 59 And CODITEM = '005904'")
+
+        Assert.Equal(7, New negProduto(59, "TESTE").fnConsultaCustoFornecedor(59, "005904", True))
+    End Sub
+
 End Class
