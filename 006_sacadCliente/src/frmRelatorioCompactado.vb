@@ -104,8 +104,8 @@ Public Class frmRelatorioCompactado
             Me.objBinding.EndEdit()
             objFiltros.Atividade = CStr(cbAtividade.SelectedValue)
             ' Index 0 is the "Selecione" entry, so the code is the index minus one. Index 3 ("2 -
-            ' Cheque Pre-Datado") gives "2"; indices 0 and 1 both give "0".
-            objFiltros.FormaPag = CStr(IIf(cbFormaPag.SelectedIndex - 1 > 0, cbFormaPag.SelectedIndex - 1, 0))
+            ' Cheque Pre-Datado") gives "2", index 1 ("0 - Dinheiro") "0"; index 0 gives "", no filter.
+            objFiltros.FormaPag = CStr(IIf(cbFormaPag.SelectedIndex > 0, cbFormaPag.SelectedIndex - 1, ""))
             objFiltros.PlanoPag = CStr(cbPlanoPag.SelectedValue)
             objListaClientes = objNegCliente.fnConsultaFiltros(Config.Empresa, objFiltros, 0)
             objContato = objNegContato.fnConsultaTodos()

@@ -460,13 +460,13 @@ Friend Class repCliente_SqlServer
             Comando &= " AND CIDADE = '" & p_objFiltros.Cidade.Trim.Replace("'", "''") & "'"
         End If
 
-        ' "0" counts as unset, the same as blank. FORMAPGTO and PLANOPGTO below follow the same
-        ' rule.
+        ' "0" counts as unset, the same as blank. PLANOPGTO below follows the same rule; FORMAPGTO
+        ' is unset only when blank, as its "0" is cash.
         If p_objFiltros.Atividade.Trim <> "" AndAlso p_objFiltros.Atividade.Trim <> "0" Then
             Comando &= " AND ATIVIDADE = '" & p_objFiltros.Atividade.Trim.Replace("'", "''") & "'"
         End If
 
-        If p_objFiltros.FormaPag.Trim <> "" AndAlso p_objFiltros.FormaPag.Trim <> "0" Then
+        If p_objFiltros.FormaPag.Trim <> "" Then
             Comando &= " AND FORMAPGTO = '" & p_objFiltros.FormaPag.Trim.Replace("'", "''") & "'"
         End If
 

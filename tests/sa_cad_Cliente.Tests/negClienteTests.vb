@@ -424,4 +424,26 @@ Public Class negClienteTests
         Assert.Contains("MARIA COMPRADORA", strTexto)
     End Sub
 
+    <Fact>
+    Public Sub Relatorio_compactado_em_dinheiro_deixa_fora_o_boleto()
+        Dim objNegocio As New negCliente(1, "ADMIN")
+        objNegocio.sbPersistir(fnNovoCliente("55666777000144", "EMPORIO A VISTA"))
+        Dim objBoleto As basCliente = fnNovoCliente("55666777000225", "EMPORIO A PRAZO")
+        objBoleto.Formapgto = 12
+        objNegocio.sbPersistir(objBoleto)
+        Config.IN_CodEmpresa = 1
+
+        ' The payment form "0 - Dinheiro" is chosen on the filter screen: clients paying by boleto stay out.
+        Dim dtmInicio As Date = Now.AddSeconds(-1)
+        fnImprimeDaTela(Sub() negCliente.sbRelatorioCompactado(1, "ADMIN"), "frmRelatorioCompactado",
+                        Sub(frmFiltro)
+                            CType(frmFiltro.Controls.Find("cbFormaPag", True).First, ComboBox).SelectedIndex = 1
+                            CType(frmFiltro.Controls.Find("btnImprimir", True).First, Button).PerformClick()
+                        End Sub)
+
+        Dim strTexto As String = fnTextoImpresso(dtmInicio, "EMPORIO A VISTA")
+        Assert.Contains("EMPORIO A VISTA", strTexto)
+        Assert.DoesNotContain("EMPORIO A PRAZO", strTexto)
+    End Sub
+
 End Class
