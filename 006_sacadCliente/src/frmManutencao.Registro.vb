@@ -67,6 +67,7 @@ Partial Class frmManutencao
                 If fnChecaSeguranca(Configuracao.Config.Empresa, Configuracao.Config.Usuario, "PJOLECLI", "INC") Then
                     'valida os dados do cliente
                     If fnValidarDados() Then
+                        objCliente = New basCliente
                         sbMontarCliente()
                         objCliente.STATUSCALCES = "PENDENTE"
                         objCliente.STATUSVertis = "PENDENTE"
