@@ -102,8 +102,9 @@ Partial Friend Class repProduto_SqlServer
 
 
             Catch exBancoDados As BancoDados.ExcecaoBancoDados
+                ' A product without equivalence codes finds none here; that is no failure, so the product's delete above is kept.
                 Try
-                    objDados.sbFazRollback()
+                    If exBancoDados.Codigo <> BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then objDados.sbFazRollback()
                 Catch ex As Exception
                 End Try
 
