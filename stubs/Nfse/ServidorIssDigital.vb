@@ -18,9 +18,9 @@ Public Class ServidorIssDigital
     Private ReadOnly objUltimoRps As New Dictionary(Of String, Integer)        ' provider's CNPJ -> last RPS number
     Private intLote As Integer = 0, intNota As Integer = 0
 
-    Public Sub New(ByVal p_strPrefixo As String)
+    Public Sub New(ByVal ParamArray p_strPrefixos As String())
         MyBase.New(NS_WS, "Return", "soapenv")
-        sbIniciar(p_strPrefixo)
+        sbIniciar(p_strPrefixos)
     End Sub
 
     ''' <summary>Each call carries its message as XML text in its first parameter (mensagemXml).</summary>

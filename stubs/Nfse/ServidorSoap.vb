@@ -21,9 +21,11 @@ Public MustInherit Class ServidorSoap
         strPrefixoFalha = p_strPrefixoFalha
     End Sub
 
-    ''' <summary>Starts listening on the prefix; called by the service once its own fields are set.</summary>
-    Protected Sub sbIniciar(ByVal p_strPrefixo As String)
-        objListener.Prefixes.Add(p_strPrefixo)
+    ''' <summary>Starts listening on the prefixes; called by the service once its own fields are set.</summary>
+    Protected Sub sbIniciar(ByVal ParamArray p_strPrefixos As String())
+        For Each strPrefixo As String In p_strPrefixos
+            objListener.Prefixes.Add(strPrefixo)
+        Next
         objListener.Start()
         objListener.BeginGetContext(AddressOf sbAtender, Nothing)
     End Sub
