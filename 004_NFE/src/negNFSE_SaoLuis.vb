@@ -33,7 +33,7 @@ Public Class negNFSE_SaoLuis
         If p_strCodMunicipio.Trim = "3170206" Then
             endereco = "http://udigital.uberlandia.mg.gov.br/WsNFe2/LoteRps.jws" 'Uberlandia
         Else
-            endereco = "http://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws" 'Sao Luiz
+            endereco = "https://www.issdigitalslz.com.br/WsNFe2/LoteRps.jws" 'Sao Luiz
         End If
         endereco_base_wsdl = New System.ServiceModel.EndpointAddress(endereco)
         binding_base_wsdl = New System.ServiceModel.BasicHttpBinding
@@ -44,9 +44,9 @@ Public Class negNFSE_SaoLuis
             objAssinar = New NegAssinar()
 
             binding_base_wsdl.Name = "LoteRps"
-            ' Both endpoints are plain http. Security mode None is required because
-            ' BasicHttpBinding with transport security refuses an http address.
-            binding_base_wsdl.Security.Mode = System.ServiceModel.BasicHttpSecurityMode.None
+            ' São Luís is reached over https, which needs transport security; Uberlândia is plain http, and
+            ' BasicHttpBinding with transport security refuses an http address, so it takes mode None.
+            binding_base_wsdl.Security.Mode = If(endereco.StartsWith("https:"), System.ServiceModel.BasicHttpSecurityMode.Transport, System.ServiceModel.BasicHttpSecurityMode.None)
 
             ' Each call to the service runs on a pool thread (Task.Run): under Mono the request resumes on the caller's
             ' synchronization context, and on a screen's thread, which waits for the reply, it would stay stuck until the timeout.

@@ -17,7 +17,7 @@ Public Class NfseHorarioTests
         Environment.SetEnvironmentVariable("TZ", "Etc/GMT" & If(intHoras > 0, "-", "+") & Math.Abs(intHoras))
         TimeZoneInfo.ClearCachedData()
         Try
-            Using objCidade As New Nfse.ServidorIssDigital("http://*:80/WsNFe2/")
+            Using objCidade As New Nfse.ServidorIssDigital("https://*:443/WsNFe2/")
                 Dim objCliente As New negNFSE_SaoLuis("2111300")
                 Dim strHora As String = Now.ToString("HH")
                 Dim xmlConsulta As XDocument = NfseIssDigitalTests.fnEntrada()

@@ -36,7 +36,7 @@ Public Class NfseIssDigitalTests
 
     <Fact>
     Public Sub Lote_enviado_consultado_e_nota_cancelada()
-        Using objCidade As New Nfse.ServidorIssDigital("http://*:80/WsNFe2/")
+        Using objCidade As New Nfse.ServidorIssDigital("https://*:443/WsNFe2/")
             Dim objCliente As New negNFSE_SaoLuis("2111300")
             Dim xmlEnvio As XElement = objCliente.fnEnviarLoteNFSE(fnEntrada(), False).Root
             Assert.Equal("00", xmlEnvio.Element("STATUS").Value)
