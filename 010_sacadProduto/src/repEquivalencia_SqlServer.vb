@@ -2338,6 +2338,22 @@ Friend Class repEquivalencia_SqlServer
     End Function
 
     ''' <summary>
+    ''' The text values of the equivalence that sbAlterar and sbInserir write, as parameters (@column); the
+    ''' row is found by @CHAVE_CODITEM and @CHAVE_CODEQUIV, the trimmed codes.
+    ''' </summary>
+    Private Function fnParametros(ByVal p_Equivalencia As basEquivalencia) As Dictionary(Of String, Object)
+        Return New Dictionary(Of String, Object) From {
+            {"@CODEQUIV", p_Equivalencia.Codequiv}, {"@CODITEM", p_Equivalencia.Coditem}, {"@UNDITEM", p_Equivalencia.Unditem},
+            {"@DTIPROM", p_Equivalencia.Dtiprom}, {"@DTFPROM", p_Equivalencia.Dtfprom}, {"@DSCITEM", p_Equivalencia.Dscitem},
+            {"@GRPITEM", p_Equivalencia.Grpitem}, {"@GRPITEM2", p_Equivalencia.Grpitem2}, {"@GRPITEM3", p_Equivalencia.Grpitem3},
+            {"@GRPITEM4", p_Equivalencia.Grpitem4}, {"@RAZFORNEC", p_Equivalencia.Razfornec}, {"@CODREF", p_Equivalencia.Codref},
+            {"@DISPON", p_Equivalencia.Dispon}, {"@CLASFISCAL", p_Equivalencia.Clasfiscal}, {"@SITTRIB", p_Equivalencia.Sittrib},
+            {"@FOTO", p_Equivalencia.Foto}, {"@MENSAGEM", p_Equivalencia.Mensagem}, {"@UNDPESO", p_Equivalencia.Undpeso},
+            {"@UNDGER", p_Equivalencia.Undger}, {"@UNIDCOMPRA", p_Equivalencia.Unidcompra}, {"@CHAVEREG", p_Equivalencia.Chavereg},
+            {"@CHAVE_CODITEM", p_Equivalencia.Coditem.Trim}, {"@CHAVE_CODEQUIV", p_Equivalencia.Codequiv.Trim}}
+    End Function
+
+    ''' <summary>
     ''' Altera um Registro no Banco de Dados
     ''' </summary>
     ''' <param name="p_Equivalencia">Variável que contém os dados a ser alterado</param>
@@ -2347,6 +2363,7 @@ Friend Class repEquivalencia_SqlServer
     ''' </remarks>
     Public Sub sbAlterar(ByVal p_Equivalencia As basEquivalencia, Optional ByVal p_strUsuarioLiberacao As String = "") Implements IEquivalencia.sbAlterar
         Try
+            Dim dicParametros As Dictionary(Of String, Object) = fnParametros(p_Equivalencia)
 
             'Grupo de Acesso 17/09/2009
             Dim dsAntes As DataSet = Nothing, dsDepois As DataSet
@@ -2356,77 +2373,77 @@ Friend Class repEquivalencia_SqlServer
                 Comando = "Select * From TBMATEQ WITH(NOLOCK) "
                 Comando += " Where"
                 Comando += " EMPRESA = " & p_Equivalencia.Empresa
-                Comando += " And CODITEM = '" & p_Equivalencia.Coditem.Trim & "'"
-                Comando += " And CODEQUIV = '" & p_Equivalencia.Codequiv.Trim & "'"
+                Comando += " And CODITEM = @CHAVE_CODITEM"
+                Comando += " And CODEQUIV = @CHAVE_CODEQUIV"
                 Comando += " And TIPO = " & p_Equivalencia.Tipo
 
-                dsAntes = objDados.fnExecutaComando(Comando)
+                dsAntes = objDados.fnExecutaComando(Comando, dicParametros)
             Catch ex As Exception
                 sa_glo_Componentes.NegLog.sbGravaLog(Configuracao.Config.Usuario, ex)
             End Try
 
             Comando = "Update TBMATEQ SET"
-            Comando = Comando & " CODITEM = '" & p_Equivalencia.Coditem & "',"
-            Comando = Comando & " UNDITEM = '" & p_Equivalencia.Unditem & "',"
+            Comando = Comando & " CODITEM = @CODITEM,"
+            Comando = Comando & " UNDITEM = @UNDITEM,"
             Comando = Comando & " QTDUND = " & p_Equivalencia.Qtdund.ToString.Replace(",", ".") & ","
             Comando = Comando & " VALOR = " & p_Equivalencia.Valor.ToString.Replace(",", ".") & ","
             Comando = Comando & " PERVALOR = " & p_Equivalencia.Pervalor.ToString.Replace(",", ".") & ","
             Comando = Comando & " NIVEL = " & p_Equivalencia.Nivel.ToString.Replace(",", ".") & ","
-            Comando = Comando & " DTIPROM = '" & p_Equivalencia.Dtiprom & "',"
-            Comando = Comando & " DTFPROM = '" & p_Equivalencia.Dtfprom & "',"
+            Comando = Comando & " DTIPROM = @DTIPROM,"
+            Comando = Comando & " DTFPROM = @DTFPROM,"
             Comando = Comando & " PRCPROM = " & p_Equivalencia.Prcprom.ToString.Replace(",", ".") & ","
             Comando = Comando & " STTR = " & p_Equivalencia.Sttr.ToString.Replace(",", ".") & ","
-            Comando = Comando & " DSCITEM = '" & p_Equivalencia.Dscitem & "',"
+            Comando = Comando & " DSCITEM = @DSCITEM,"
 
-            Comando = Comando & " GRPITEM = '" & p_Equivalencia.Grpitem & "',"
-            Comando = Comando & " GRPITEM2 = '" & p_Equivalencia.Grpitem2 & "',"
-            Comando = Comando & " GRPITEM3 = '" & p_Equivalencia.Grpitem3 & "',"
-            Comando = Comando & " GRPITEM4 = '" & p_Equivalencia.Grpitem4 & "',"
+            Comando = Comando & " GRPITEM = @GRPITEM,"
+            Comando = Comando & " GRPITEM2 = @GRPITEM2,"
+            Comando = Comando & " GRPITEM3 = @GRPITEM3,"
+            Comando = Comando & " GRPITEM4 = @GRPITEM4,"
 
             Comando = Comando & " ULTCFORN = " & p_Equivalencia.Ultcforn.ToString.Replace(",", ".") & ","
-            Comando = Comando & " RAZFORNEC = '" & p_Equivalencia.Razfornec & "',"
-            Comando = Comando & " CODREF = '" & p_Equivalencia.Codref & "',"
-            Comando = Comando & " DISPON = '" & p_Equivalencia.Dispon & "',"
+            Comando = Comando & " RAZFORNEC = @RAZFORNEC,"
+            Comando = Comando & " CODREF = @CODREF,"
+            Comando = Comando & " DISPON = @DISPON,"
             Comando = Comando & " IPI = " & p_Equivalencia.Ipi.ToString.Replace(",", ".") & ","
-            Comando = Comando & " CLASFISCAL = '" & p_Equivalencia.Clasfiscal & "',"
-            Comando = Comando & " SITTRIB = '" & p_Equivalencia.Sittrib & "',"
+            Comando = Comando & " CLASFISCAL = @CLASFISCAL,"
+            Comando = Comando & " SITTRIB = @SITTRIB,"
             Comando = Comando & " PERCISEN = " & p_Equivalencia.Percisen.ToString.Replace(",", ".") & ","
             Comando = Comando & " CODICMSS = " & p_Equivalencia.Codicmss.ToString.Replace(",", ".") & ","
             Comando = Comando & " PERCOMIS = " & p_Equivalencia.Percomis.ToString.Replace(",", ".") & ","
             Comando = Comando & " PERDESC = " & p_Equivalencia.Perdesc.ToString.Replace(",", ".") & ","
-            Comando = Comando & " FOTO = '" & p_Equivalencia.Foto & "',"
-            Comando = Comando & " MENSAGEM = '" & p_Equivalencia.Mensagem & "',"
+            Comando = Comando & " FOTO = @FOTO,"
+            Comando = Comando & " MENSAGEM = @MENSAGEM,"
             Comando = Comando & " TEMAUTLD = " & p_Equivalencia.Temautld.ToString.Replace(",", ".") & ","
             Comando = Comando & " PESOLIQUIDO = " & p_Equivalencia.Pesoliquido.ToString.Replace(",", ".") & ","
             Comando = Comando & " PESOBRUTO = " & p_Equivalencia.Pesobruto.ToString.Replace(",", ".") & ","
             Comando = Comando & " CODRETICMS = " & p_Equivalencia.Codreticms.ToString.Replace(",", ".") & ","
-            Comando = Comando & " UNDPESO = '" & p_Equivalencia.Undpeso & "',"
+            Comando = Comando & " UNDPESO = @UNDPESO,"
             Comando = Comando & " FATORCONVGER = " & p_Equivalencia.Fatorconvger.ToString.Replace(",", ".") & ","
-            Comando = Comando & " UNDGER = '" & p_Equivalencia.Undger & "',"
-            Comando = Comando & " UNIDCOMPRA = '" & p_Equivalencia.Unidcompra & "',"
+            Comando = Comando & " UNDGER = @UNDGER,"
+            Comando = Comando & " UNIDCOMPRA = @UNIDCOMPRA,"
             Comando = Comando & " VALREDUZIDO = " & p_Equivalencia.Valreduzido.ToString.Replace(",", ".") & ","
-            Comando = Comando & " CHAVEREG = '" & p_Equivalencia.Chavereg & "',"
+            Comando = Comando & " CHAVEREG = @CHAVEREG,"
 
             Comando = Comando.Substring(0, Comando.Length - 1)
 
             Comando += " Output Deleted.*, Inserted.*"
             Comando += " Where"
             Comando += " EMPRESA = " & p_Equivalencia.Empresa
-            Comando += " And CODITEM = '" & p_Equivalencia.Coditem.Trim & "'"
-            Comando += " And CODEQUIV = '" & p_Equivalencia.Codequiv.Trim & "'"
+            Comando += " And CODITEM = @CHAVE_CODITEM"
+            Comando += " And CODEQUIV = @CHAVE_CODEQUIV"
             Comando += " And TIPO = " & p_Equivalencia.Tipo
 
 
-            objDados.sbExecutaComando(Comando)
+            objDados.sbExecutaComando(Comando, dicParametros)
 
             'Tratar a qtde activity 22/02/2018 -  osc 1376
             Try
                 Comando = "Update TBMAT set StatusCalces = 'PENDENTE'"
                 Comando += " Where"
                 Comando += " EMPRESA = " & p_Equivalencia.Empresa
-                Comando += " And CODITEM = '" & p_Equivalencia.Coditem.Trim & "'"
+                Comando += " And CODITEM = @CHAVE_CODITEM"
 
-                objDados.sbExecutaComando(Comando)
+                objDados.sbExecutaComando(Comando, dicParametros)
 
             Catch ex As Exception
                 sa_glo_Componentes.NegLog.sbGravaLog(Configuracao.Config.Usuario, ex)
@@ -2439,11 +2456,11 @@ Friend Class repEquivalencia_SqlServer
                 Comando = "Select * From TBMATEQ WITH(NOLOCK) "
                 Comando += " Where"
                 Comando += " EMPRESA = " & p_Equivalencia.Empresa
-                Comando += " And CODITEM = '" & p_Equivalencia.Coditem.Trim & "'"
-                Comando += " And CODEQUIV = '" & p_Equivalencia.Codequiv.Trim & "'"
+                Comando += " And CODITEM = @CHAVE_CODITEM"
+                Comando += " And CODEQUIV = @CHAVE_CODEQUIV"
                 Comando += " And TIPO = " & p_Equivalencia.Tipo
 
-                dsDepois = objDados.fnExecutaComando(Comando)
+                dsDepois = objDados.fnExecutaComando(Comando, dicParametros)
 
                 sa_glo_Componentes.negLogSistema.sbGravarLogAlteracao(Configuracao.Config.Empresa, Configuracao.Config.Usuario, 9, p_Equivalencia.Codequiv, dsAntes.Tables(0), dsDepois.Tables(0), p_strUsuarioLiberacao)
             Catch ex As Exception
@@ -2471,6 +2488,7 @@ Friend Class repEquivalencia_SqlServer
     ''' </remarks>
     Public Sub sbInserir(ByVal p_Equivalencia As basEquivalencia, Optional ByVal p_strUsuarioLiberacao As String = "") Implements IEquivalencia.sbInserir
         Dim dsDepois As DataSet
+        Dim dicParametros As Dictionary(Of String, Object) = fnParametros(p_Equivalencia)
 
         Try
             Comando = "Insert Into TBMATEQ ("
@@ -2526,74 +2544,74 @@ Friend Class repEquivalencia_SqlServer
             Comando += " Values ("
             Comando += p_Equivalencia.Empresa.ToString.Replace(",", ".") & ","
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Codequiv & "',"
+            Comando += "@CODEQUIV,"
             'Concatenar com vírgula
             Comando += p_Equivalencia.Tipo.ToString.Replace(",", ".") & ","
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Coditem & "',"
+            Comando += "@CODITEM,"
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Unditem & "',"
+            Comando += "@UNDITEM,"
 
             Comando += p_Equivalencia.Qtdund.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Valor.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Pervalor.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Nivel.ToString.Replace(",", ".") & ","
-            Comando += "'" & p_Equivalencia.Dtiprom & "',"
-            Comando += "'" & p_Equivalencia.Dtfprom & "',"
+            Comando += "@DTIPROM,"
+            Comando += "@DTFPROM,"
 
             Comando += p_Equivalencia.Prcprom.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Sttr.ToString.Replace(",", ".") & ","
-            Comando += "'" & p_Equivalencia.Dscitem & "',"
+            Comando += "@DSCITEM,"
 
-            Comando += "'" & p_Equivalencia.Grpitem & "',"
-            Comando += "'" & p_Equivalencia.Grpitem2 & "',"
-            Comando += "'" & p_Equivalencia.Grpitem3 & "',"
-            Comando += "'" & p_Equivalencia.Grpitem4 & "',"
+            Comando += "@GRPITEM,"
+            Comando += "@GRPITEM2,"
+            Comando += "@GRPITEM3,"
+            Comando += "@GRPITEM4,"
 
             Comando += p_Equivalencia.Ultcforn.ToString.Replace(",", ".") & ","
-            Comando += "'" & p_Equivalencia.Razfornec & "',"
-            Comando += "'" & p_Equivalencia.Codref & "',"
+            Comando += "@RAZFORNEC,"
+            Comando += "@CODREF,"
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Dispon & "',"
+            Comando += "@DISPON,"
             Comando += p_Equivalencia.Ipi.ToString.Replace(",", ".") & ","
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Clasfiscal & "',"
+            Comando += "@CLASFISCAL,"
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Sittrib & "',"
+            Comando += "@SITTRIB,"
             Comando += p_Equivalencia.Percisen.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Codicmss.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Percomis.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Perdesc.ToString.Replace(",", ".") & ","
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Foto & "',"
+            Comando += "@FOTO,"
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Mensagem & "',"
+            Comando += "@MENSAGEM,"
             Comando += p_Equivalencia.Temautld.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Pesoliquido.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Pesobruto.ToString.Replace(",", ".") & ","
             Comando += p_Equivalencia.Codreticms.ToString.Replace(",", ".") & ","
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Undpeso & "',"
+            Comando += "@UNDPESO,"
             Comando += p_Equivalencia.Fatorconvger.ToString.Replace(",", ".") & ","
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Undger & "',"
+            Comando += "@UNDGER,"
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Unidcompra & "',"
+            Comando += "@UNIDCOMPRA,"
             Comando += p_Equivalencia.Valreduzido.ToString.Replace(",", ".") & ","
             'Concatenar com vírgula
-            Comando += "'" & p_Equivalencia.Chavereg & "',"
+            Comando += "@CHAVEREG,"
 
             Comando = Comando.Substring(0, Comando.Length - 1) & ")"
 
-            objDados.sbExecutaComando(Comando)
+            objDados.sbExecutaComando(Comando, dicParametros)
 
             'Tratar a qtde activity 22/02/2018 -  osc 1376
             Comando = "Update TBMAT set StatusCalces = 'PENDENTE'"
             Comando += " Where"
             Comando += " EMPRESA = " & p_Equivalencia.Empresa
-            Comando += " And CODITEM = '" & p_Equivalencia.Coditem.Trim & "'"
+            Comando += " And CODITEM = @CHAVE_CODITEM"
 
-            objDados.sbExecutaComando(Comando)
+            objDados.sbExecutaComando(Comando, dicParametros)
 
             objDados.sbFazCommit()
 
@@ -2601,11 +2619,11 @@ Friend Class repEquivalencia_SqlServer
             Comando = "Select * From TBMATEQ WITH(NOLOCK) "
             Comando += " Where"
             Comando += " EMPRESA = " & p_Equivalencia.Empresa
-            Comando += " And CODITEM = '" & p_Equivalencia.Coditem.Trim & "'"
-            Comando += " And CODEQUIV = '" & p_Equivalencia.Codequiv.Trim & "'"
+            Comando += " And CODITEM = @CHAVE_CODITEM"
+            Comando += " And CODEQUIV = @CHAVE_CODEQUIV"
             Comando += " And TIPO = " & p_Equivalencia.Tipo
 
-            dsDepois = objDados.fnExecutaComando(Comando)
+            dsDepois = objDados.fnExecutaComando(Comando, dicParametros)
 
             Try
                 sa_glo_Componentes.negLogSistema.sbGravarLogInclusao(Configuracao.Config.Empresa, Configuracao.Config.Usuario, 10, p_Equivalencia.Codequiv, dsDepois.Tables(0), p_strUsuarioLiberacao)
@@ -2620,11 +2638,11 @@ Friend Class repEquivalencia_SqlServer
                 'NKR183 Replicar
                 Comando = "Delete From TBMATEX Where"
                 Comando += " EMPRESA = " & p_Equivalencia.Empresa
-                Comando += " And CODITEM = '" & p_Equivalencia.Coditem.Trim & "'"
+                Comando += " And CODITEM = @CHAVE_CODITEM"
                 Comando += " And TIPO = " & p_Equivalencia.Tipo
-                Comando += " And CODEQUIV = '" & p_Equivalencia.Codequiv.Trim & "'"
+                Comando += " And CODEQUIV = @CHAVE_CODEQUIV"
 
-                objDados.sbExecutaComando(Comando)
+                objDados.sbExecutaComando(Comando, dicParametros)
 
                 objDados.sbFazCommit()
             Catch ex As Exception

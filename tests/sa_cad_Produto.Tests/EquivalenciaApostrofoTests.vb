@@ -1,0 +1,34 @@
+Imports sa_cad_Produto
+
+''' <summary>
+''' Equivalences whose texts hold an apostrophe, as a description may ("CAIXA D'AGUA"): saved, changed, and found by
+''' description, by code and by the lookup's filters, on company 1 of the register's test database.
+''' </summary>
+Partial Public Class negProdutoTests
+
+    ''' <summary>An equivalence of product 059001 whose description and message hold an apostrophe, saved as the
+    ''' equivalence screen saves it.</summary>
+    Private Shared Function fnEquivalenciaComApostrofo(ByVal p_strCodEquiv As String) As basEquivalencia
+        sbProduto(1, "059001", 0, 10, 0)
+        Dim objEquivalencia As New basEquivalencia With {.Empresa = 1, .Codequiv = p_strCodEquiv, .Tipo = 1, .Coditem = "059001", .Unditem = "UN",
+                                                         .Qtdund = 1, .Valor = 10, .Dscitem = "CAIXA D'AGUA " & p_strCodEquiv, .Mensagem = "TAMPA D'AGUA"}
+        Dim objNegocio As New negEquivalencia(1, "TESTE")
+        objNegocio.sbPersistir(objEquivalencia)
+        objNegocio.Dispose()
+        Return objEquivalencia
+    End Function
+
+    ''' <summary>A new equivalence is inserted with its apostrophes, and saved again with another description.</summary>
+    <Fact>
+    Public Sub Equivalencia_com_apostrofo_na_descricao_e_incluida_e_alterada()
+        Dim objEquivalencia As basEquivalencia = fnEquivalenciaComApostrofo("B59A01")
+        objEquivalencia.Dscitem = "COPO D'AGUA"
+        Dim objNegocio As New negEquivalencia(1, "TESTE")
+        objNegocio.sbPersistir(objEquivalencia)
+        Dim objGravada As basEquivalencia = objNegocio.fnConsulta02(1, "B59A01").Single
+        objNegocio.Dispose()
+
+        Assert.Equal("COPO D'AGUA|TAMPA D'AGUA", objGravada.Dscitem.Trim & "|" & objGravada.Mensagem.Trim)
+    End Sub
+
+End Class
