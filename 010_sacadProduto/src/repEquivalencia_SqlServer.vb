@@ -492,10 +492,10 @@ Friend Class repEquivalencia_SqlServer
         Comando += " TBMATEQ WITH(NOLOCK)"
         Comando += " Where"
         Comando += " EMPRESA = " & p_intEmpresa
-        Comando += " And DSCITEM LIKE '%" & p_strDscitem & "%'"
+        Comando += " And DSCITEM LIKE @DSCITEM"
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, New Dictionary(Of String, Object) From {{"@DSCITEM", "%" & p_strDscitem & "%"}}))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
@@ -1776,13 +1776,13 @@ Friend Class repEquivalencia_SqlServer
         Comando += " TBMATEQ WITH(NOLOCK)"
         Comando += " Where"
         Comando += " EMPRESA = " & p_intEmpresa
-        Comando += " And DSCITEM LIKE '%" & p_strDscitem & "%'"
+        Comando += " And DSCITEM LIKE @DSCITEM"
         Comando += " AND TIPO =" & Configuracao.Config.IN_PrecoVenda
         Comando += " AND Dispon = 0"
 
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, New Dictionary(Of String, Object) From {{"@DSCITEM", "%" & p_strDscitem & "%"}}))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
@@ -1858,13 +1858,13 @@ Friend Class repEquivalencia_SqlServer
         Comando += " TBMATEQ WITH(NOLOCK)"
         Comando += " Where"
         Comando += " EMPRESA = " & p_intEmpresa
-        Comando += " And DSCITEM LIKE '%" & p_strDscitem & "%'"
+        Comando += " And DSCITEM LIKE @DSCITEM"
         Comando += " AND TIPO =" & Configuracao.Config.IN_PrecoVenda
         Comando += " AND Dispon = 0"
         Comando += " AND CODITEM IN ( " & strSubEstoque & ") "
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, New Dictionary(Of String, Object) From {{"@DSCITEM", "%" & p_strDscitem & "%"}}))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)

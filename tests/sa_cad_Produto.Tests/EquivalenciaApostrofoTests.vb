@@ -31,4 +31,15 @@ Partial Public Class negProdutoTests
         Assert.Equal("COPO D'AGUA|TAMPA D'AGUA", objGravada.Dscitem.Trim & "|" & objGravada.Mensagem.Trim)
     End Sub
 
+    ''' <summary>The search by part of the description finds it by a part that holds the apostrophe.</summary>
+    <Fact>
+    Public Sub Pesquisa_por_descricao_com_apostrofo()
+        fnEquivalenciaComApostrofo("B59B01")
+        Dim objNegocio As New negEquivalencia(1, "TESTE")
+        Dim lstEquivalencias As List(Of basEquivalencia) = objNegocio.fnConsulta01(1, "D'AGUA B59B01")
+        objNegocio.Dispose()
+
+        Assert.Equal("B59B01", lstEquivalencias.Single.Codequiv.Trim)
+    End Sub
+
 End Class
