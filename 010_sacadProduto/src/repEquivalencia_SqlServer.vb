@@ -181,10 +181,10 @@ Friend Class repEquivalencia_SqlServer
         Comando += " TBMATEQ WITH(NOLOCK)" & vbCrLf
         Comando += " Where" & vbCrLf
         Comando += " EMPRESA = " & p_intEmpresa & vbCrLf
-        Comando += " And CODEQUIV between '" & p_strCodequivInicial & "' and '" & p_strCodequivFinal & "'" & vbCrLf
+        Comando += " And CODEQUIV between @CODEQUIVINICIAL and @CODEQUIVFINAL" & vbCrLf
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, New Dictionary(Of String, Object) From {{"@CODEQUIVINICIAL", p_strCodequivInicial}, {"@CODEQUIVFINAL", p_strCodequivFinal}}))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
@@ -258,10 +258,10 @@ Friend Class repEquivalencia_SqlServer
         Comando += " TBMATEQ WITH(NOLOCK)"
         Comando += " Where"
         Comando += " EMPRESA = " & p_intEmpresa
-        Comando += " And CODEQUIV = '" & p_strCodequiv & "'"
+        Comando += " And CODEQUIV = @CODEQUIV"
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, New Dictionary(Of String, Object) From {{"@CODEQUIV", p_strCodequiv}}))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
@@ -413,12 +413,12 @@ Friend Class repEquivalencia_SqlServer
         Comando += " TBMATEQ WITH(NOLOCK)"
         Comando += " Where"
         Comando += " EMPRESA = " & p_intEmpresa
-        Comando += " And CODEQUIV = '" & p_strCodequiv & "'"
+        Comando += " And CODEQUIV = @CODEQUIV"
         Comando += " And TIPO = " & p_intTipo
         Comando += " And DISPON = 0"
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, New Dictionary(Of String, Object) From {{"@CODEQUIV", p_strCodequiv}}))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
@@ -570,12 +570,12 @@ Friend Class repEquivalencia_SqlServer
         Comando += " TBMATEQ WITH(NOLOCK)"
         Comando += " Where"
         Comando += " EMPRESA = " & p_intEmpresa
-        Comando += " And CODEQUIV = '" & p_strCodequiv & "'"
+        Comando += " And CODEQUIV = @CODEQUIV"
         Comando += " And TIPO = " & p_intTipo
-        Comando += " And CODITEM = '" & p_strCoditem & "'"
+        Comando += " And CODITEM = @CODITEM"
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, New Dictionary(Of String, Object) From {{"@CODEQUIV", p_strCodequiv}, {"@CODITEM", p_strCoditem}}))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
@@ -1885,11 +1885,13 @@ Friend Class repEquivalencia_SqlServer
     ''' <returns>Variável do tipo <c>basEquivalencia</c></returns> 
     Public Function fnConsultaCodEquiv(ByVal p_intEmpresa As Integer, ByVal p_strCodequiv As String) As List(Of basEquivalencia) Implements IEquivalencia.fnConsultaCodEquiv
         Dim Comando_CodEquiv As String
+        Dim dicParametros As New Dictionary(Of String, Object)
 
         If p_strCodequiv = "" Then
             Comando_CodEquiv = ""
         Else
-            Comando_CodEquiv = " And CODEQUIV = '" & p_strCodequiv.Trim() & "'"
+            Comando_CodEquiv = " And CODEQUIV = @CODEQUIV"
+            dicParametros.Add("@CODEQUIV", p_strCodequiv.Trim())
         End If
 
         Comando = "Select"
@@ -1946,7 +1948,7 @@ Friend Class repEquivalencia_SqlServer
         Comando += " AND Dispon = 0"
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, dicParametros))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
@@ -1969,11 +1971,13 @@ Friend Class repEquivalencia_SqlServer
     ''' <remarks>OS 291</remarks>
     Public Function fnConsultaCodEquiv(ByVal p_intEmpresa As Integer, ByVal p_strCodequiv As String, p_estoque As String) As List(Of basEquivalencia) Implements IEquivalencia.fnConsultaCodEquiv
         Dim Comando_CodEquiv As String
+        Dim dicParametros As New Dictionary(Of String, Object)
 
         If p_strCodequiv = "" Then
             Comando_CodEquiv = ""
         Else
-            Comando_CodEquiv = " And CODEQUIV = '" & p_strCodequiv.Trim() & "'"
+            Comando_CodEquiv = " And CODEQUIV = @CODEQUIV"
+            dicParametros.Add("@CODEQUIV", p_strCodequiv.Trim())
         End If
 
         strEmpresa = p_intEmpresa
@@ -2037,7 +2041,7 @@ Friend Class repEquivalencia_SqlServer
         Comando += " AND CODITEM IN ( " & strSubEstoque & ") "
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, dicParametros))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basEquivalencia)
@@ -2674,46 +2678,47 @@ Friend Class repEquivalencia_SqlServer
     Public Sub sbExcluir(ByVal p_intEmpresa As Integer, ByVal p_strCodequiv As String, ByVal p_intTipo As Integer, ByVal p_strCoditem As String, Optional ByVal p_strUsuarioLiberacao As String = "") Implements IEquivalencia.sbExcluir
 
         Try
+            Dim dicParametros As New Dictionary(Of String, Object) From {{"@CODEQUIV", p_strCodequiv.Trim}, {"@CODITEM", p_strCoditem.Trim}}
             'Grupo de Acesso 17/09/2009
             Dim ds As DataSet
             Comando = "Select * From TBMATEQ "
             Comando += " Where"
             Comando += " EMPRESA = " & p_intEmpresa
-            Comando += " And CodItem = '" & p_strCoditem.Trim & "'"
-            Comando += " And CODEQUIV = '" & p_strCodequiv.Trim & "'"
+            Comando += " And CodItem = @CODITEM"
+            Comando += " And CODEQUIV = @CODEQUIV"
             Comando += " And TIPO = " & p_intTipo
 
-            ds = objDados.fnExecutaComando(Comando)
+            ds = objDados.fnExecutaComando(Comando, dicParametros)
 
             Comando = "Delete TBMATEQ "
             Comando += " Where"
             Comando += " EMPRESA = " & p_intEmpresa
-            Comando += " And CodItem = '" & p_strCoditem.Trim & "'"
-            Comando += " And CODEQUIV = '" & p_strCodequiv.Trim & "'"
+            Comando += " And CodItem = @CODITEM"
+            Comando += " And CODEQUIV = @CODEQUIV"
             Comando += " And TIPO = " & p_intTipo
 
-            objDados.sbExecutaComando(Comando)
+            objDados.sbExecutaComando(Comando, dicParametros)
 
             'Tratar a qtde activity 22/02/2018 -  osc 1376
             Comando = "Update TBMAT set StatusCalces = 'PENDENTE'"
             Comando += " Where"
             Comando += " EMPRESA = " & p_intEmpresa
-            Comando += " And CODITEM = '" & p_strCoditem.Trim & "'"
+            Comando += " And CODITEM = @CODITEM"
 
-            objDados.sbExecutaComando(Comando)
+            objDados.sbExecutaComando(Comando, dicParametros)
 
             'NKR183 Replicar
             Comando = "Insert into TBMATEX(Empresa, CodEquiv, Tipo,  CodItem,  Status,  StatusCalces, StatusVertis) "
             Comando += " Values ("
             Comando += p_intEmpresa & ", "
-            Comando += "'" & p_strCodequiv.Trim & "', "
+            Comando += "@CODEQUIV, "
             Comando += p_intTipo & ", "
-            Comando += "'" & p_strCoditem.Trim & "', "
+            Comando += "@CODITEM, "
             Comando += "0, "
             Comando += "'PENDENTE', "
             Comando += "'PENDENTE')"
 
-            objDados.sbExecutaComando(Comando)
+            objDados.sbExecutaComando(Comando, dicParametros)
             objDados.sbFazCommit()
 
             sa_glo_Componentes.negLogSistema.sbGravarLogExclusao(Configuracao.Config.Empresa, Configuracao.Config.Usuario, 8, p_strCodequiv.Trim, ds.Tables(0), p_strUsuarioLiberacao)

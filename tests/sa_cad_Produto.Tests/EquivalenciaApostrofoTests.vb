@@ -42,4 +42,15 @@ Partial Public Class negProdutoTests
         Assert.Equal("B59B01", lstEquivalencias.Single.Codequiv.Trim)
     End Sub
 
+    ''' <summary>An equivalence code typed with an apostrophe is saved and found by that code.</summary>
+    <Fact>
+    Public Sub Pesquisa_por_codigo_de_equivalencia_com_apostrofo()
+        fnEquivalenciaComApostrofo("B59'01")
+        Dim objNegocio As New negEquivalencia(1, "TESTE")
+        Dim lstEquivalencias As List(Of basEquivalencia) = objNegocio.fnConsulta02(1, "B59'01")
+        objNegocio.Dispose()
+
+        Assert.Equal("CAIXA D'AGUA B59'01", lstEquivalencias.Single.Dscitem.Trim)
+    End Sub
+
 End Class
