@@ -976,48 +976,59 @@ Friend Class repEquivalencia_SqlServer
         If p_objFiltros.Disponibilidade.Trim() = "" Then
             Comando += " and t1.Dispon = '0' "
         End If
+        Dim dicParametros As New Dictionary(Of String, Object)
         Dim Cont As Integer
         If p_objFiltros.Fornecedor.Trim <> "" Then
-            Comando += " And t1.UltCForn = '" & p_objFiltros.Fornecedor & "' order by t1.CODITEM"
+            Comando += " And t1.UltCForn = @Fornecedor order by t1.CODITEM"
+            dicParametros.Add("@Fornecedor", p_objFiltros.Fornecedor)
             Cont += 1
         End If
         If p_objFiltros.ReferenciaProduto.Trim <> "" Then
-            Comando += " And t1.CodRef = '" & p_objFiltros.ReferenciaProduto & "' order by t1.CODITEM"
+            Comando += " And t1.CodRef = @ReferenciaProduto order by t1.CODITEM"
+            dicParametros.Add("@ReferenciaProduto", p_objFiltros.ReferenciaProduto)
             Cont += 1
         End If
         If p_objFiltros.Codigo.Trim <> "" Then
-            Comando += " And t1.CodItem like '%" & p_objFiltros.Codigo & "' order by t1.CODITEM"
+            Comando += " And t1.CodItem like @Codigo order by t1.CODITEM"
+            dicParametros.Add("@Codigo", "%" & p_objFiltros.Codigo)
             Cont += 1
         End If
         If p_objFiltros.CodigoEquiv.Trim <> "" Then
-            Comando += " And t1.CodEquiv like '%" & p_objFiltros.CodigoEquiv & "' order by t1.CODITEM"
+            Comando += " And t1.CodEquiv like @CodigoEquiv order by t1.CODITEM"
+            dicParametros.Add("@CodigoEquiv", "%" & p_objFiltros.CodigoEquiv)
             Cont += 1
         End If
         If p_objFiltros.ClasseFiscal.Trim <> "" Then
-            Comando += " And t1.ClasFiscal = '" & p_objFiltros.ClasseFiscal & "' order by t1.CODITEM"
+            Comando += " And t1.ClasFiscal = @ClasseFiscal order by t1.CODITEM"
+            dicParametros.Add("@ClasseFiscal", p_objFiltros.ClasseFiscal)
             Cont += 1
         End If
         If p_objFiltros.DescricaoProduto.Trim <> "" Then
-            Comando += " And t1.DscItem like '" & p_objFiltros.DescricaoProduto & "%' order by t1.CODITEM"
+            Comando += " And t1.DscItem like @DescricaoProduto order by t1.CODITEM"
+            dicParametros.Add("@DescricaoProduto", p_objFiltros.DescricaoProduto & "%")
             Cont += 1
         End If
         If p_objFiltros.PalavraDescricao.Trim <> "" Then
-            Comando += " And t1.DscItem like '%" & p_objFiltros.PalavraDescricao & "%' order by t1.CODITEM"
+            Comando += " And t1.DscItem like @PalavraDescricao order by t1.CODITEM"
+            dicParametros.Add("@PalavraDescricao", "%" & p_objFiltros.PalavraDescricao & "%")
             Cont += 1
         End If
         If p_objFiltros.DescricaoAlternativa.Trim <> "" Then
-            Comando += " And t1.Mensagem like '" & p_objFiltros.DescricaoAlternativa & "%' order by t1.CODITEM"
+            Comando += " And t1.Mensagem like @DescricaoAlternativa order by t1.CODITEM"
+            dicParametros.Add("@DescricaoAlternativa", p_objFiltros.DescricaoAlternativa & "%")
             Cont += 1
         End If
         If p_objFiltros.PalavraDescricaoAlternativa.Trim <> "" Then
-            Comando += " And t1.Mensagem like '%" & p_objFiltros.PalavraDescricaoAlternativa & "%' order by t1.CODITEM"
+            Comando += " And t1.Mensagem like @PalavraDescricaoAlternativa order by t1.CODITEM"
+            dicParametros.Add("@PalavraDescricaoAlternativa", "%" & p_objFiltros.PalavraDescricaoAlternativa & "%")
             Cont += 1
         End If
         If p_objFiltros.NaturezaProduto.Trim <> "" Then
             Cont += 1
         End If
         If p_objFiltros.SituacaoTributaria.Trim <> "" Then
-            Comando += " And t1.SitTrib = '" & p_objFiltros.SituacaoTributaria & "' order by t1.CODITEM"
+            Comando += " And t1.SitTrib = @SituacaoTributaria order by t1.CODITEM"
+            dicParametros.Add("@SituacaoTributaria", p_objFiltros.SituacaoTributaria)
             Cont += 1
         End If
         If p_objFiltros.Grupo1.Trim <> "" Then
@@ -1052,7 +1063,7 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         Try
-            RetornoComEstoque = fnMontaRetornoComEstoque(objDados.fnExecutaComando(Comando))
+            RetornoComEstoque = fnMontaRetornoComEstoque(objDados.fnExecutaComando(Comando, dicParametros))
         Catch ex As ExcecaoBancoDados
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 RetornoComEstoque = New List(Of basEquivalenciaEstoque)
@@ -1218,40 +1229,48 @@ Friend Class repEquivalencia_SqlServer
         Comando += " Where"
         Comando += " Empresa = " & p_intEmpresa
 
+        Dim dicParametros As New Dictionary(Of String, Object)
         Dim Cont As Integer
 
         If p_objFiltros.Fornecedor.Trim <> "" Then
-            Comando += " And UltCForn = '" & p_objFiltros.Fornecedor.Trim & "'"
+            Comando += " And UltCForn = @Fornecedor"
+            dicParametros.Add("@Fornecedor", p_objFiltros.Fornecedor.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.ReferenciaProduto.Trim <> "" Then
-            Comando += " And CodRef = '" & p_objFiltros.ReferenciaProduto.Trim & "'"
+            Comando += " And CodRef = @ReferenciaProduto"
+            dicParametros.Add("@ReferenciaProduto", p_objFiltros.ReferenciaProduto.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.Codigo.Trim <> "" Then
-            Comando += " And CodItem like '%" & p_objFiltros.Codigo.Trim & "%'"
+            Comando += " And CodItem like @Codigo"
+            dicParametros.Add("@Codigo", "%" & p_objFiltros.Codigo.Trim & "%")
             Cont += 1
         End If
 
         If p_objFiltros.CodigoEquiv.Trim <> "" Then
-            Comando += " And CodEquiv like '%" & p_objFiltros.CodigoEquiv.Trim & "%'"
+            Comando += " And CodEquiv like @CodigoEquiv"
+            dicParametros.Add("@CodigoEquiv", "%" & p_objFiltros.CodigoEquiv.Trim & "%")
             Cont += 1
         End If
 
         If p_objFiltros.ClasseFiscal.Trim <> "" Then
-            Comando += " And ClasFiscal = '" & p_objFiltros.ClasseFiscal.Trim & "'"
+            Comando += " And ClasFiscal = @ClasseFiscal"
+            dicParametros.Add("@ClasseFiscal", p_objFiltros.ClasseFiscal.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoProduto.Trim <> "" Then
-            Comando += " And DscItem like '%" & p_objFiltros.DescricaoProduto.Trim & "%'"
+            Comando += " And DscItem like @DescricaoProduto"
+            dicParametros.Add("@DescricaoProduto", "%" & p_objFiltros.DescricaoProduto.Trim & "%")
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoAlternativa.Trim <> "" Then
-            Comando += " And Mensagem like '%" & p_objFiltros.DescricaoAlternativa.Trim & "%'"
+            Comando += " And Mensagem like @DescricaoAlternativa"
+            dicParametros.Add("@DescricaoAlternativa", "%" & p_objFiltros.DescricaoAlternativa.Trim & "%")
             Cont += 1
         End If
 
@@ -1260,7 +1279,8 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         If p_objFiltros.SituacaoTributaria.Trim <> "" Then
-            Comando += " And SitTrib = '" & p_objFiltros.SituacaoTributaria.Trim & "'"
+            Comando += " And SitTrib = @SituacaoTributaria"
+            dicParametros.Add("@SituacaoTributaria", p_objFiltros.SituacaoTributaria.Trim)
             Cont += 1
         End If
 
@@ -1302,7 +1322,7 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, dicParametros))
 
         Catch ex As ExcecaoBancoDados
 
@@ -1375,40 +1395,48 @@ Friend Class repEquivalencia_SqlServer
         Comando += " Where"
         Comando += " Empresa = " & p_intEmpresa
 
+        Dim dicParametros As New Dictionary(Of String, Object)
         Dim Cont As Integer
 
         If p_objFiltros.Fornecedor.Trim <> "" Then
-            Comando += " And UltCForn = '" & p_objFiltros.Fornecedor.Trim & "'"
+            Comando += " And UltCForn = @Fornecedor"
+            dicParametros.Add("@Fornecedor", p_objFiltros.Fornecedor.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.Codigo.Trim <> "" Then
-            Comando += " And CodItem = '" & p_objFiltros.Codigo.Trim & "'"
+            Comando += " And CodItem = @Codigo"
+            dicParametros.Add("@Codigo", p_objFiltros.Codigo.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.CodigoEquiv.Trim <> "" Then
-            Comando += " And CodEquiv = '" & p_objFiltros.CodigoEquiv.Trim & "'"
+            Comando += " And CodEquiv = @CodigoEquiv"
+            dicParametros.Add("@CodigoEquiv", p_objFiltros.CodigoEquiv.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.ReferenciaProduto.Trim <> "" Then
-            Comando += " And CodRef = '" & p_objFiltros.ReferenciaProduto.Trim & "'"
+            Comando += " And CodRef = @ReferenciaProduto"
+            dicParametros.Add("@ReferenciaProduto", p_objFiltros.ReferenciaProduto.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.ClasseFiscal.Trim <> "" Then
-            Comando += " And ClasFiscal = '" & p_objFiltros.ClasseFiscal.Trim & "'"
+            Comando += " And ClasFiscal = @ClasseFiscal"
+            dicParametros.Add("@ClasseFiscal", p_objFiltros.ClasseFiscal.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoProduto.Trim <> "" Then
-            Comando += " And DscItem = '" & p_objFiltros.DescricaoProduto.Trim & "'"
+            Comando += " And DscItem = @DescricaoProduto"
+            dicParametros.Add("@DescricaoProduto", p_objFiltros.DescricaoProduto.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoAlternativa.Trim <> "" Then
-            Comando += " And Mensagem = '" & p_objFiltros.DescricaoAlternativa.Trim & "'"
+            Comando += " And Mensagem = @DescricaoAlternativa"
+            dicParametros.Add("@DescricaoAlternativa", p_objFiltros.DescricaoAlternativa.Trim)
             Cont += 1
         End If
 
@@ -1417,7 +1445,8 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         If p_objFiltros.SituacaoTributaria.Trim <> "" Then
-            Comando += " And SitTrib = '" & p_objFiltros.SituacaoTributaria.Trim & "'"
+            Comando += " And SitTrib = @SituacaoTributaria"
+            dicParametros.Add("@SituacaoTributaria", p_objFiltros.SituacaoTributaria.Trim)
             Cont += 1
         End If
 
@@ -1459,7 +1488,7 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         Try
-            RetornoComEstoque = fnMontaRetornoComEstoque(objDados.fnExecutaComando(Comando))
+            RetornoComEstoque = fnMontaRetornoComEstoque(objDados.fnExecutaComando(Comando, dicParametros))
 
         Catch ex As ExcecaoBancoDados
 
@@ -3021,40 +3050,48 @@ Friend Class repEquivalencia_SqlServer
         Comando += " Where"
         Comando += " Empresa = " & p_intEmpresa
 
+        Dim dicParametros As New Dictionary(Of String, Object)
         Dim Cont As Integer
 
         If p_objFiltros.Fornecedor.Trim <> "" Then
-            Comando += " And UltCForn = '" & p_objFiltros.Fornecedor.Trim & "'"
+            Comando += " And UltCForn = @Fornecedor"
+            dicParametros.Add("@Fornecedor", p_objFiltros.Fornecedor.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.Codigo.Trim <> "" Then
-            Comando += " And CodItem = '" & p_objFiltros.Codigo.Trim & "'"
+            Comando += " And CodItem = @Codigo"
+            dicParametros.Add("@Codigo", p_objFiltros.Codigo.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.CodigoEquiv.Trim <> "" Then
-            Comando += " And CodEquiv = '" & p_objFiltros.CodigoEquiv.Trim & "'"
+            Comando += " And CodEquiv = @CodigoEquiv"
+            dicParametros.Add("@CodigoEquiv", p_objFiltros.CodigoEquiv.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.ReferenciaProduto.Trim <> "" Then
-            Comando += " And CodRef = '" & p_objFiltros.ReferenciaProduto.Trim & "'"
+            Comando += " And CodRef = @ReferenciaProduto"
+            dicParametros.Add("@ReferenciaProduto", p_objFiltros.ReferenciaProduto.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.ClasseFiscal.Trim <> "" Then
-            Comando += " And ClasFiscal = '" & p_objFiltros.ClasseFiscal.Trim & "'"
+            Comando += " And ClasFiscal = @ClasseFiscal"
+            dicParametros.Add("@ClasseFiscal", p_objFiltros.ClasseFiscal.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoProduto.Trim <> "" Then
-            Comando += " And DscItem = '" & p_objFiltros.DescricaoProduto.Trim & "'"
+            Comando += " And DscItem = @DescricaoProduto"
+            dicParametros.Add("@DescricaoProduto", p_objFiltros.DescricaoProduto.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoAlternativa.Trim <> "" Then
-            Comando += " And Mensagem = '" & p_objFiltros.DescricaoAlternativa.Trim & "'"
+            Comando += " And Mensagem = @DescricaoAlternativa"
+            dicParametros.Add("@DescricaoAlternativa", p_objFiltros.DescricaoAlternativa.Trim)
             Cont += 1
         End If
 
@@ -3063,7 +3100,8 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         If p_objFiltros.SituacaoTributaria.Trim <> "" Then
-            Comando += " And SitTrib = '" & p_objFiltros.SituacaoTributaria.Trim & "'"
+            Comando += " And SitTrib = @SituacaoTributaria"
+            dicParametros.Add("@SituacaoTributaria", p_objFiltros.SituacaoTributaria.Trim)
             Cont += 1
         End If
 
@@ -3105,7 +3143,7 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, dicParametros))
 
         Catch ex As ExcecaoBancoDados
 
@@ -3183,40 +3221,48 @@ Friend Class repEquivalencia_SqlServer
         Comando += " Where"
         Comando += " Empresa = " & p_intEmpresa
 
+        Dim dicParametros As New Dictionary(Of String, Object)
         Dim Cont As Integer
 
         If p_objFiltros.Fornecedor.Trim <> "" Then
-            Comando += " And UltCForn = '" & p_objFiltros.Fornecedor.Trim & "'"
+            Comando += " And UltCForn = @Fornecedor"
+            dicParametros.Add("@Fornecedor", p_objFiltros.Fornecedor.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.ReferenciaProduto.Trim <> "" Then
-            Comando += " And CodRef = '" & p_objFiltros.ReferenciaProduto.Trim & "'"
+            Comando += " And CodRef = @ReferenciaProduto"
+            dicParametros.Add("@ReferenciaProduto", p_objFiltros.ReferenciaProduto.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.Codigo.Trim <> "" Then
-            Comando += " And CodItem like '%" & p_objFiltros.Codigo.Trim & "%'"
+            Comando += " And CodItem like @Codigo"
+            dicParametros.Add("@Codigo", "%" & p_objFiltros.Codigo.Trim & "%")
             Cont += 1
         End If
 
         If p_objFiltros.CodigoEquiv.Trim <> "" Then
-            Comando += " And CodEquiv like '%" & p_objFiltros.CodigoEquiv.Trim & "%'"
+            Comando += " And CodEquiv like @CodigoEquiv"
+            dicParametros.Add("@CodigoEquiv", "%" & p_objFiltros.CodigoEquiv.Trim & "%")
             Cont += 1
         End If
 
         If p_objFiltros.ClasseFiscal.Trim <> "" Then
-            Comando += " And ClasFiscal = '" & p_objFiltros.ClasseFiscal.Trim & "'"
+            Comando += " And ClasFiscal = @ClasseFiscal"
+            dicParametros.Add("@ClasseFiscal", p_objFiltros.ClasseFiscal.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoProduto.Trim <> "" Then
-            Comando += " And DscItem like '%" & p_objFiltros.DescricaoProduto.Trim & "%'"
+            Comando += " And DscItem like @DescricaoProduto"
+            dicParametros.Add("@DescricaoProduto", "%" & p_objFiltros.DescricaoProduto.Trim & "%")
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoAlternativa.Trim <> "" Then
-            Comando += " And Mensagem like '%" & p_objFiltros.DescricaoAlternativa.Trim & "%'"
+            Comando += " And Mensagem like @DescricaoAlternativa"
+            dicParametros.Add("@DescricaoAlternativa", "%" & p_objFiltros.DescricaoAlternativa.Trim & "%")
             Cont += 1
         End If
 
@@ -3225,7 +3271,8 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         If p_objFiltros.SituacaoTributaria.Trim <> "" Then
-            Comando += " And SitTrib = '" & p_objFiltros.SituacaoTributaria.Trim & "'"
+            Comando += " And SitTrib = @SituacaoTributaria"
+            dicParametros.Add("@SituacaoTributaria", p_objFiltros.SituacaoTributaria.Trim)
             Cont += 1
         End If
 
@@ -3267,7 +3314,7 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, dicParametros))
 
         Catch ex As ExcecaoBancoDados
 

@@ -53,4 +53,15 @@ Partial Public Class negProdutoTests
         Assert.Equal("CAIXA D'AGUA B59'01", lstEquivalencias.Single.Dscitem.Trim)
     End Sub
 
+    ''' <summary>The lookup's filter by the whole description finds it by a description that holds the apostrophe.</summary>
+    <Fact>
+    Public Sub Filtro_por_descricao_com_apostrofo()
+        fnEquivalenciaComApostrofo("B59D01")
+        Dim objNegocio As New negEquivalencia(1, "TESTE")
+        Dim lstEquivalencias As List(Of basEquivalencia) = objNegocio.fnConsultaFiltros(1, New basFiltros With {.DescricaoProduto = "CAIXA D'AGUA B59D01"})
+        objNegocio.Dispose()
+
+        Assert.Equal("B59D01", lstEquivalencias.Single.Codequiv.Trim)
+    End Sub
+
 End Class
