@@ -1322,13 +1322,13 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         Try
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, dicParametros))
+            RetornoComEstoque = fnMontaRetorno(objDados.fnExecutaComando(Comando, dicParametros)).Select(Function(objEquivalencia) New basEquivalenciaEstoque(objEquivalencia)).ToList
 
         Catch ex As ExcecaoBancoDados
 
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
-                Retorno = New List(Of basEquivalencia)
+                RetornoComEstoque = New List(Of basEquivalenciaEstoque)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
             End If
@@ -1494,7 +1494,7 @@ Friend Class repEquivalencia_SqlServer
 
             If ex.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
 
-                Retorno = New List(Of basEquivalencia)
+                RetornoComEstoque = New List(Of basEquivalenciaEstoque)
             Else
                 Throw New Exception(ex.Codigo & " - " & ex.Mensagem)
             End If
