@@ -979,47 +979,47 @@ Friend Class repEquivalencia_SqlServer
         Dim dicParametros As New Dictionary(Of String, Object)
         Dim Cont As Integer
         If p_objFiltros.Fornecedor.Trim <> "" Then
-            Comando += " And t1.UltCForn = @Fornecedor order by t1.CODITEM"
+            Comando += " And t1.UltCForn = @Fornecedor"
             dicParametros.Add("@Fornecedor", p_objFiltros.Fornecedor)
             Cont += 1
         End If
         If p_objFiltros.ReferenciaProduto.Trim <> "" Then
-            Comando += " And t1.CodRef = @ReferenciaProduto order by t1.CODITEM"
+            Comando += " And t1.CodRef = @ReferenciaProduto"
             dicParametros.Add("@ReferenciaProduto", p_objFiltros.ReferenciaProduto)
             Cont += 1
         End If
         If p_objFiltros.Codigo.Trim <> "" Then
-            Comando += " And t1.CodItem like @Codigo order by t1.CODITEM"
+            Comando += " And t1.CodItem like @Codigo"
             dicParametros.Add("@Codigo", "%" & p_objFiltros.Codigo)
             Cont += 1
         End If
         If p_objFiltros.CodigoEquiv.Trim <> "" Then
-            Comando += " And t1.CodEquiv like @CodigoEquiv order by t1.CODITEM"
+            Comando += " And t1.CodEquiv like @CodigoEquiv"
             dicParametros.Add("@CodigoEquiv", "%" & p_objFiltros.CodigoEquiv)
             Cont += 1
         End If
         If p_objFiltros.ClasseFiscal.Trim <> "" Then
-            Comando += " And t1.ClasFiscal = @ClasseFiscal order by t1.CODITEM"
+            Comando += " And t1.ClasFiscal = @ClasseFiscal"
             dicParametros.Add("@ClasseFiscal", p_objFiltros.ClasseFiscal)
             Cont += 1
         End If
         If p_objFiltros.DescricaoProduto.Trim <> "" Then
-            Comando += " And t1.DscItem like @DescricaoProduto order by t1.CODITEM"
+            Comando += " And t1.DscItem like @DescricaoProduto"
             dicParametros.Add("@DescricaoProduto", p_objFiltros.DescricaoProduto & "%")
             Cont += 1
         End If
         If p_objFiltros.PalavraDescricao.Trim <> "" Then
-            Comando += " And t1.DscItem like @PalavraDescricao order by t1.CODITEM"
+            Comando += " And t1.DscItem like @PalavraDescricao"
             dicParametros.Add("@PalavraDescricao", "%" & p_objFiltros.PalavraDescricao & "%")
             Cont += 1
         End If
         If p_objFiltros.DescricaoAlternativa.Trim <> "" Then
-            Comando += " And t1.Mensagem like @DescricaoAlternativa order by t1.CODITEM"
+            Comando += " And t1.Mensagem like @DescricaoAlternativa"
             dicParametros.Add("@DescricaoAlternativa", p_objFiltros.DescricaoAlternativa & "%")
             Cont += 1
         End If
         If p_objFiltros.PalavraDescricaoAlternativa.Trim <> "" Then
-            Comando += " And t1.Mensagem like @PalavraDescricaoAlternativa order by t1.CODITEM"
+            Comando += " And t1.Mensagem like @PalavraDescricaoAlternativa"
             dicParametros.Add("@PalavraDescricaoAlternativa", "%" & p_objFiltros.PalavraDescricaoAlternativa & "%")
             Cont += 1
         End If
@@ -1027,25 +1027,28 @@ Friend Class repEquivalencia_SqlServer
             Cont += 1
         End If
         If p_objFiltros.SituacaoTributaria.Trim <> "" Then
-            Comando += " And t1.SitTrib = @SituacaoTributaria order by t1.CODITEM"
+            Comando += " And t1.SitTrib = @SituacaoTributaria"
             dicParametros.Add("@SituacaoTributaria", p_objFiltros.SituacaoTributaria)
             Cont += 1
         End If
         If p_objFiltros.Grupo1.Trim <> "" Then
-            Comando += " And t1.GrpItem in ('" & p_objFiltros.Grupo1 & "') order by t1.CODITEM"
+            Comando += " And t1.GrpItem in ('" & p_objFiltros.Grupo1 & "')"
             Cont += 1
         End If
         If p_objFiltros.Grupo2.Trim <> "" Then
-            Comando += " And t1.GrpItem2 in ('" & p_objFiltros.Grupo2 & "') order by t1.CODITEM"
+            Comando += " And t1.GrpItem2 in ('" & p_objFiltros.Grupo2 & "')"
             Cont += 1
         End If
         If p_objFiltros.Grupo3.Trim <> "" Then
-            Comando += " And t1.GrpItem3 in ('" & p_objFiltros.Grupo3 & "') order by t1.CODITEM"
+            Comando += " And t1.GrpItem3 in ('" & p_objFiltros.Grupo3 & "')"
             Cont += 1
         End If
         If p_objFiltros.Grupo4.Trim <> "" Then
-            Comando += " And t1.GrpItem4 in ('" & p_objFiltros.Grupo4 & "') order by t1.CODITEM"
+            Comando += " And t1.GrpItem4 in ('" & p_objFiltros.Grupo4 & "')"
             Cont += 1
+        End If
+        If Cont > 0 AndAlso p_objFiltros.Disponibilidade.Trim = "" Then
+            Comando += " order by t1.CODITEM"
         End If
         If p_objFiltros.Disponibilidade.Trim <> "" Then
             Comando += " And t1.Dispon in (" & p_objFiltros.Disponibilidade & ") order by t1.Dispon"

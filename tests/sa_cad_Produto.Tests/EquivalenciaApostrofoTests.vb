@@ -64,4 +64,18 @@ Partial Public Class negProdutoTests
         Assert.Equal("B59D01", lstEquivalencias.Single.Codequiv.Trim)
     End Sub
 
+    ''' <summary>The lookup's Filtros screen with two fields filled, description and reference, lists the product that
+    ''' matches both.</summary>
+    <Fact>
+    Public Sub Filtros_por_descricao_e_referencia_listam_o_produto()
+        Dim objEquivalencia As basEquivalencia = fnEquivalenciaComApostrofo("B59F01")
+        objEquivalencia.Codref = "REF59F"
+        Dim objNegocio As New negEquivalencia(1, "TESTE")
+        objNegocio.sbPersistir(objEquivalencia)
+        Dim lstProdutos As List(Of basEquivalenciaEstoque) = objNegocio.fnConsultaLimitadorEstoqueFiltro(1, New basFiltros With {.DescricaoProduto = "CAIXA D'AGUA B59F", .ReferenciaProduto = "REF59F"})
+        objNegocio.Dispose()
+
+        Assert.Equal("B59F01", lstProdutos.Single.Codequiv.Trim)
+    End Sub
+
 End Class
