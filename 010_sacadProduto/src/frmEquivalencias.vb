@@ -571,7 +571,7 @@ Public Class frmEquivalencias
                 If objTipoPreco(cmbTipoPreco.SelectedIndex).Percdesc > 0 Then
                     radAcrescimo.Checked = True
                 Else
-                    radAcrescimo.Checked = True
+                    radDesconto.Checked = True
                 End If
 
                 ' The price is reset to the base before sbAlteraPreco(True), so its equality check
