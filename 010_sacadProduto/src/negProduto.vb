@@ -594,9 +594,9 @@ Public Class negProduto
     Public Function fnPersistir(p_objEntrada As basProdutoExtendido, Optional p_strUsuarioLiberacao As String = "") As String
         Dim objProduto As basProduto = Nothing
         Try
-            objProduto = New basProduto(p_objEntrada)
             fnPersistir = p_objEntrada.Coditem
             p_objEntrada.Chavereg = fnHashMD5(p_objEntrada.Coditem.Trim & p_objEntrada.Dscitem.Trim & p_objEntrada.Qtditatu.ToString.Trim & p_objEntrada.Dtultvend.Trim & p_objEntrada.Dtinc.Trim & p_objEntrada.Unditem.Trim & p_objEntrada.Sittrib.Trim & p_objEntrada.Prcitem.ToString.Trim & p_objEntrada.Dtatu.Trim & p_objEntrada.Hratu.Trim)
+            objProduto = New basProduto(p_objEntrada)
             objRepositorio.sbAlterar(objProduto, p_strUsuarioLiberacao)
         Catch ex As Exception
             If ex.Message.Length >= 3 Then

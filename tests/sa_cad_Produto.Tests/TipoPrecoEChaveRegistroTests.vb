@@ -30,4 +30,16 @@ Partial Public Class negProdutoTests
         Assert.Equal("9,00 True", strPreco)
     End Sub
 
+    ''' <summary>A product saved with its equivalences is stored with the record key computed at that save.</summary>
+    <Fact>
+    Public Sub Produto_salvo_com_as_equivalencias_grava_a_chave_do_registro()
+        Dim objProduto As New basProdutoExtendido(New basProduto With {.Empresa = 1, .Coditem = "000592", .Dscitem = "PRODUTO 000592", .Unditem = "UN",
+                                                                        .Prcitem = 10, .Dtinc = "20240101", .Dtatu = "20240101", .Hratu = "120000"})
+        Dim objNegocio As New negProduto(1, "ADMIN")
+        Dim strCodigo As String = objNegocio.fnPersistir(objProduto)
+        objNegocio.Dispose()
+
+        Assert.Equal(objProduto.Chavereg, fnValor("Select CHAVEREG From TBMAT Where EMPRESA = 1 And CODITEM = '" & strCodigo & "'"))
+    End Sub
+
 End Class
