@@ -121,7 +121,7 @@ Partial Public Class negDanfe
                             TxtRet = docRetorno1.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}xMotivo").Value
                             Cria = False
 
-                            If CodRet.Trim = "100" Then
+                            If CodRet.Trim = "100" Or CodRet.Trim = "150" Then
                                 'numero do protocolo 
                                 ' ProtNFe . InfProt[cStat = 100 OU cStat = 150]//nProt OU
                                 ' infCanc [ cStat = 101 OU cStat = 155]//nProt

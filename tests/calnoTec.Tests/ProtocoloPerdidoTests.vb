@@ -1,3 +1,5 @@
+Imports System.IO
+Imports System.Threading
 Imports BancoDados
 
 ''' <summary>
@@ -25,6 +27,61 @@ Partial Public Class EmissaoNFCETests
             Assert.Equal(strProtocolo, fnValor("Select NUMPROOK From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
             Assert.Equal("12", fnValor("Select STTRNFE From TBDOCNE Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc))
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The same lost answer, where the query finds the NFC-e authorised outside the deadline (150): its protocol is
+    ''' stored as for 100, and the document is not cancelled. The stand-in answers behind a relay on the address of the
+    ''' endpoint list, which turns the 100 of its protocol query into 150 once the note is issued.
+    ''' </summary>
+    <Fact>
+    Public Sub Protocolo_autorizado_fora_de_prazo_recuperado_depois_de_resposta_perdida()
+        Dim blnForaDePrazo As Boolean = False
+        Using objSefaz As New Sefaz.ServidorSefaz("http://127.0.0.1:18919/"), objRepasse As New Net.HttpListener
+            objRepasse.Prefixes.Add("http://127.0.0.1:18914/")
+            objRepasse.Start()
+            Call New Thread(Sub() sbRepassar(objRepasse, Function() blnForaDePrazo)) With {.IsBackground = True}.Start()
+            Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+            Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(objNegocio, Nothing)
+            Dim strFiltro As String = " Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc
+            Dim strProtocolo As String = fnValor("Select NUMPROOK From TBDOCNE" & strFiltro)
+            Call New Dados().sbExecutaComando("Update TBDOCNE Set NUMNFE = '', CHAVENFE = '', NUMPROOK = '', STTRNFE = 0" & strFiltro, False)
+            blnForaDePrazo = True
+
+            Dim xmlRetorno As XDocument = New Danfe.negDanfe(1, "TESTE").fnConsultaProtocoloNCFe(New sa_log_Documento.negDocumento(1, "TESTE").fnConsultaDocumentoCompleto(1, objNota.Seqdoc))
+
+            Assert.Equal("00", xmlRetorno.<RETORNO>.<SITUACAO>.Value)
+            Assert.Equal(strProtocolo, fnValor("Select NUMPROOK From TBDOCNE" & strFiltro))
+            Assert.Equal("12", fnValor("Select STTRNFE From TBDOCNE" & strFiltro))
+            Assert.Equal("4", fnValor("Select STATUS From TBDOC" & strFiltro))
+            ' Cancelled, so that its screws go back to stock for the tests that count it.
+            Assert.True(objNegocio.fnCancelarNFCESefaz(objNota, "CANCELAMENTO DE TESTE DA NOTA", New Drawing.Bitmap(10, 10), False))
+        End Using
+    End Sub
+
+    ''' <summary>Relays each request to the stand-in at 18919, until the relay is closed.</summary>
+    Private Shared Sub sbRepassar(ByVal p_objRepasse As Net.HttpListener, ByVal p_fnForaDePrazo As Func(Of Boolean))
+        Try
+            Do
+                Dim objContexto As Net.HttpListenerContext = p_objRepasse.GetContext()
+                Try
+                    Dim strPedido As String = New StreamReader(objContexto.Request.InputStream).ReadToEnd
+                    Using objCliente As New Net.WebClient With {.Encoding = Text.Encoding.UTF8}
+                        objCliente.Headers("Content-Type") = objContexto.Request.ContentType
+                        If objContexto.Request.Headers("SOAPAction") IsNot Nothing Then objCliente.Headers("SOAPAction") = objContexto.Request.Headers("SOAPAction")
+                        Dim strResposta As String = objCliente.UploadString("http://127.0.0.1:18919" & objContexto.Request.RawUrl, strPedido)
+                        If p_fnForaDePrazo() AndAlso strPedido.Contains("consSitNFe") Then strResposta = strResposta.Replace("<cStat>100</cStat>", "<cStat>150</cStat>")
+                        Dim bytResposta As Byte() = Text.Encoding.UTF8.GetBytes(strResposta)
+                        objContexto.Response.ContentType = objCliente.ResponseHeaders("Content-Type")
+                        objContexto.Response.OutputStream.Write(bytResposta, 0, bytResposta.Length)
+                        objContexto.Response.Close()
+                    End Using
+                Catch
+                    objContexto.Response.Abort()
+                End Try
+            Loop
+        Catch
+        End Try
     End Sub
 
     ''' <summary>
