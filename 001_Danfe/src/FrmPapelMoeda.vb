@@ -120,9 +120,9 @@ Public Class frmPapelMoeda
 
                         Me.blnRetorno = True
 
-                        Me.sbSair()
-
                     Next
+
+                    Me.sbSair()
 
                 Else
                     ' Names the sequence of the first document already using the number.
