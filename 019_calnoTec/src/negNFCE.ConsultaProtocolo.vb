@@ -27,7 +27,7 @@ Partial Public Class negNFCE
     Public Function fnConsultaProtocoloNCFe(ByVal p_objNFCE As basNFCEExtendida, ByVal p_intTipoambiente As Integer) As XDocument
 
 
-        ' SITUACAO ends as 00 for cStat 100, 15 for the five codes handled together, 11 for 217
+        ' SITUACAO ends as 00 for cStat 100 or 150, 15 for the five codes handled together, 11 for 217
         ' when no prompt is shown, 16 whenever a cancel prompt was answered, the raw cStat for
         ' other codes, 99, 109, or empty when fnVerificaServico fails. The Catch only rethrows, so
         ' any failure in a lookup, XML navigation or save reaches the caller with its original
@@ -157,10 +157,10 @@ Partial Public Class negNFCE
                             'filtra retorno para verificar se efetua a emissao
                             blnEfetuaEmissao = False
 
-                            ' Only cStat 100 and the five codes of the second case set
+                            ' Only cStat 100, 150 and the five codes of the second case set
                             ' blnEfetuaEmissao. 217 and all other codes never trigger the re-send.
                             Select Case strsituacao.Trim
-                                Case "100"
+                                Case "100", "150"
                                     'Efetua emissao
                                     Dim dtEnvio As String = CDate(objRetorno.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}protNFe").Element("{http://www.portalfiscal.inf.br/nfe}infProt").Element("{http://www.portalfiscal.inf.br/nfe}dhRecbto").Value.Replace("T", " ")).ToString("yyyyMMdd")
                                     Dim strHoraEnvio As String = CDate(objRetorno.Elements("RETORNO").Elements("RETORNOSEFAZ").First.Element("{http://www.portalfiscal.inf.br/nfe}retConsSitNFe").Element("{http://www.portalfiscal.inf.br/nfe}protNFe").Element("{http://www.portalfiscal.inf.br/nfe}infProt").Element("{http://www.portalfiscal.inf.br/nfe}dhRecbto").Value.Replace("T", " ")).ToString("HH:mm:ss")

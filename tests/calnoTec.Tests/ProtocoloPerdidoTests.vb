@@ -59,6 +59,37 @@ Partial Public Class EmissaoNFCETests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The query of 019 on an issued note whose protocol was lost, where the SEFAZ answers 150 (the relay as above): the
+    ''' protocol is stored as for 100, and the authorised note is not offered for cancelling (a box left open is closed).
+    ''' </summary>
+    <Fact>
+    Public Sub Protocolo_autorizado_fora_de_prazo_guardado_pela_consulta_do_protocolo()
+        Dim blnForaDePrazo As Boolean = False
+        Using objSefaz As New Sefaz.ServidorSefaz("http://127.0.0.1:18919/"), objRepasse As New Net.HttpListener
+            objRepasse.Prefixes.Add("http://127.0.0.1:18914/")
+            objRepasse.Start()
+            Call New Thread(Sub() sbRepassar(objRepasse, Function() blnForaDePrazo)) With {.IsBackground = True}.Start()
+            Dim objNegocio As New calnoTec.negNFCE(1, "TESTE")
+            Dim objNota As calnoTec.basNFCEExtendida = fnEmitir(objNegocio, Nothing)
+            Dim strFiltro As String = " Where EMPRESA = 1 And SEQ = " & objNota.Seqdoc
+            Dim strProtocolo As String = fnValor("Select NUMPROOK From TBDOCNE" & strFiltro)
+            Call New Dados().sbExecutaComando("Update TBDOCNE Set NUMPROOK = ''" & strFiltro, False)
+            blnForaDePrazo = True
+            Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+            AddHandler tmrTela.Tick, Sub() Application.OpenForms.Cast(Of Form).ToList.ForEach(Sub(frmTela) frmTela.Close())
+            tmrTela.Start()
+
+            Dim xmlRetorno As XDocument = objNegocio.fnConsultaProtocoloNCFe(objNegocio.fnConsultaExtendido(1, objNota.Id, 11), Configuracao.Config.IN_AmbienteNFCE)
+
+            tmrTela.Stop()
+            Assert.Equal("00", xmlRetorno.<RETORNO>.<SITUACAO>.Value)
+            Assert.Equal(strProtocolo, fnValor("Select NUMPROOK From TBDOCNE" & strFiltro))
+            Assert.Equal("4", fnValor("Select STATUS From TBDOC" & strFiltro))
+            Assert.True(objNegocio.fnCancelarNFCESefaz(objNota, "CANCELAMENTO DE TESTE DA NOTA", New Drawing.Bitmap(10, 10), False))
+        End Using
+    End Sub
+
     ''' <summary>Relays each request to the stand-in at 18919, until the relay is closed.</summary>
     Private Shared Sub sbRepassar(ByVal p_objRepasse As Net.HttpListener, ByVal p_fnForaDePrazo As Func(Of Boolean))
         Try
