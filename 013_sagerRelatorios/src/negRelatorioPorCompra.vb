@@ -199,6 +199,7 @@ Public Class negRelatorioPorCompra
         Dim lstRelatoriosPorCompra As List(Of basRelatorioPorCompra)
         Try
             Dim RelatoriosPorCompra As New List(Of basbasRelatorioPorCompraResumo)
+            lstRelatoriosPorCompra = objRepositorio.fnConsultaTodos().Where(Function(RelatorioPorCompra) RelatorioPorCompra.Codigo = p_intCODIGO And RelatorioPorCompra.Fornecedor = p_strFORNECEDOR).ToList()
 
             fnConsultaResumo01 = (From RelatorioPorCompra In lstRelatoriosPorCompra Select New basbasRelatorioPorCompraResumo(RelatorioPorCompra)).ToList()
 

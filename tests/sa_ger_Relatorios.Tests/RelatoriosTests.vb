@@ -94,6 +94,16 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
+    Public Sub Melhores_fornecedores_por_compra_resumo_pelo_codigo_e_fornecedor()
+        Call New negRelatorioPorCompra().sbInserir(New basRelatorioPorCompra With {.Codigo = 60, .Fornecedor = "ZETA", .Qtdnotas = 3, .Valortotal = 30})
+        Call New negRelatorioPorCompra().sbInserir(New basRelatorioPorCompra With {.Codigo = 61, .Fornecedor = "ETA", .Qtdnotas = 1, .Valortotal = 5})
+
+        Dim lstResumo = New negRelatorioPorCompra().fnConsultaResumo01(60, "ZETA")
+        Assert.Equal({3}, lstResumo.Select(Function(r) r.Qtdnotas))
+        Assert.Empty(New negRelatorioPorCompra().fnConsultaResumo01(60, "ETA"))
+    End Sub
+
+    <Fact>
     Public Sub Melhores_fornecedores_por_venda_pelo_ultimo_fornecedor_do_produto()
         Dim lstRelatorio = New negMelhoresFornecedoresPorVenda().fnConsulta01(5, "2,4", "20240101", "20240131", "", "", "", "")
 
