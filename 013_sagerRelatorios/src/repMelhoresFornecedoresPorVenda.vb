@@ -186,18 +186,18 @@ Class repMelhoresFornecedoresPorVenda_SqlServer
         Return Retorno
     End Function
     ''' <summary>
-    ''' The row to change is matched on all four columns.
+    ''' Only Valor is changed, and the row is found by RazSocial, Codigo and Fornecedor.
     ''' </summary>
     Public Overridable Sub sbAlterar(ByVal p_MelhoresFornecedoresPorVenda As basMelhoresFornecedoresPorVenda) Implements IMelhoresFornecedoresPorVenda.sbAlterar
         Try
             Comando = "Update MelhoresFornecedoresPorVenda SET"
+            Comando += " Valor = @Valor,"
             Comando = Comando.Substring(0, Comando.Length - 1)
             Comando += " Where"
             Comando += " RazSocial = '" & Replace(p_MelhoresFornecedoresPorVenda.Razsocial, "'", "''") & "'"
             Comando += " And Codigo = " & p_MelhoresFornecedoresPorVenda.Codigo
             Comando += " And Fornecedor = '" & Replace(p_MelhoresFornecedoresPorVenda.Fornecedor, "'", "''") & "'"
-            Comando += " And Valor = " & p_MelhoresFornecedoresPorVenda.Valor.ToString(System.Globalization.CultureInfo.InvariantCulture)
-            objDados.sbExecutaComando(Comando)
+            objDados.sbExecutaComando(Comando, New Dictionary(Of String, Object) From {{"@Valor", p_MelhoresFornecedoresPorVenda.Valor}})
             objDados.sbFazCommit()
         Catch ExBanco As BancoDados.ExcecaoBancoDados
             Throw New Exception(ExBanco.Codigo & "/" & ExBanco.Mensagem)

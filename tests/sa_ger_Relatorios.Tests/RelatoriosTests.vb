@@ -125,6 +125,15 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
+    Public Sub Melhores_fornecedores_por_venda_regravam_o_valor_da_linha_gravada()
+        Call New negMelhoresFornecedoresPorVenda().sbInserir(New basMelhoresFornecedoresPorVenda With {.Razsocial = "EMPRESA", .Codigo = 50, .Fornecedor = "EPSILON", .Valor = 10})
+
+        Call New negMelhoresFornecedoresPorVenda().sbPersistir(New basMelhoresFornecedoresPorVenda With {.Razsocial = "EMPRESA", .Codigo = 50, .Fornecedor = "EPSILON", .Valor = 25})
+
+        Assert.Equal({25.0}, New negMelhoresFornecedoresPorVenda().fnConsultaTodos().Where(Function(r) r.Codigo = 50).Select(Function(r) r.Valor))
+    End Sub
+
+    <Fact>
     Public Sub Captura_de_tipos_de_movimento_de_entrada_para_compra_e_de_saida_para_venda()
         ' The purchase screen asks (True, False), the sales screen (False, True).
         Dim objTipos As New sa_cad_TipoMovimento.negTipoMovimento(1, "ADMIN")
