@@ -148,9 +148,9 @@ Class repMelhoresFornecedoresPorVenda_SqlServer
             Comando += " LEFT JOIN TBFOR T4 ON T3.Empresa = T4.Empresa AND T3.UltCForn = T4.CodForn" & vbCrLf
             Comando += " INNER JOIN TBPAR T5 ON T1.Empresa = T5.Empresa" & vbCrLf
             Comando += " Where" & vbCrLf
-            ' Only company 1 is read. The TBPAR join on the same company supplies the RazSocial
-            ' column.
-            Comando += " T1.Empresa = 1" & vbCrLf
+            ' Only the current company (Config.Empresa, set by the screen) is read. The TBPAR join
+            ' on the same company supplies the RazSocial column.
+            Comando += " T1.Empresa = @Empresa" & vbCrLf
             Comando += " AND T1.SEQ > 0" & vbCrLf
             ' The movement types pass through fnListaDeValores, so digits stay bare and any other
             ' text is quoted.
@@ -173,7 +173,7 @@ Class repMelhoresFornecedoresPorVenda_SqlServer
             Comando += " T5.RazSocial" & vbCrLf
             Comando += " ORDER BY" & vbCrLf
             Comando += " SUM(((T2.ValUnit * T2.QTDMAT) - T2.ValDesc) + T2.ValICMSS) DESC" & vbCrLf
-            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))
+            Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando, New Dictionary(Of String, Object) From {{"@Empresa", Configuracao.Config.Empresa}}))
         Catch ExBanco As BancoDados.ExcecaoBancoDados
             If ExBanco.Codigo = ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
                 Retorno = New List(Of basMelhoresFornecedoresPorVenda)

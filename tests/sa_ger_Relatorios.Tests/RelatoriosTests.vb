@@ -116,6 +116,17 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
+    Public Sub Melhores_fornecedores_por_venda_somente_da_empresa_da_tela()
+        ' The screen puts its company in Config.Empresa; company 2 has no sale.
+        Config.Empresa = 2
+        Try
+            Assert.Empty(New negMelhoresFornecedoresPorVenda().fnConsulta01(5, "2,4", "20240101", "20240131", "", "", "", ""))
+        Finally
+            Config.Empresa = 1
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Melhores_fornecedores_por_venda_gravam_valor_com_centavos()
         ' In the program's culture (comma decimals) a value with cents is stored as it is.
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
