@@ -147,8 +147,9 @@ Friend Class frmBuscaPedidos
 
             objPedidosDeCompras = objNegocio.fnBuscaPedidos(dpDataInicial.Value, dpDataFinal.Value, txNumPedInicial.Text.Trim, txNumPedFinal.Text.Trim, strCodigoFornecedor)
 
-            ' A search with no results leaves the grid showing its previous rows.
+            ' A search with no results empties the grid, so no row outlives the orders it showed.
             If objPedidosDeCompras Is Nothing Then
+                grdPedidos.Rows.Clear()
                 MostraMsg.sbMsgOk("A consulta não obteve resultados.", "Importador de XML de NFe", sa_glo_Componentes.ImagemMsg.Sucesso)
             Else
                 sbCarregaGrid()

@@ -155,4 +155,43 @@ Partial Public Class NegXmlNfeTests
         Assert.Equal({"Deseja associar algum pedido de compra a este XML?", "Xml da NF-e não encontrado."}, lstMensagens)
     End Sub
 
+    <Fact>
+    Public Sub Busca_de_pedidos_sem_resultado_esvazia_a_grade_e_a_tela_fecha()
+        ' An open order of the supplier placed today, which the order search lists as it opens.
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("INSERT INTO TBPEC (EMPRESA, NUMPED, DATAPED, DTEMISS, CODFOR, NOMEFOR, STATUS, TOTITENS, VALPED, TPMOV) VALUES (1, 620, @D, @D, 77, 'FORNECEDOR TESTE LTDA', '2', 10, 25, 1)",
+                                  New Dictionary(Of String, Object) From {{"@D", Format(Now, "yyyyMMdd")}})
+        objDados.sbExecutaComando("INSERT INTO TBPECIT (EMPRESA, NUMPED, ITEM, CODMAT, CODMAT2, DSCMAT, UNDMAT, GRPMAT, QTDMAT, QTDREC, VALUNIT, VALTOTAL) VALUES (1, 620, 1, '000123', '000123', 'PARAFUSO 10MM', 'UN', '01', 10, 0, 2.5, 25)")
+        objDados.sbFazCommit()
+
+        ' Then a search of a number no order has, and the screen is left (Ok and Escape both go through sbSair). The
+        ' importer that opens it keeps the company in use.
+        Dim objNegocio As New NegXmlNfe(1, "ADMIN")
+        Dim lstLinhas As New List(Of Integer)
+        Dim strErro As String = ""
+        Using frmBusca As Form = CType(Activator.CreateInstance(GetType(NegXmlNfe).Assembly.GetType("XmlNFe.frmBuscaPedidos"), "77"), Form)
+            Dim fnLinhas = Function(f As Form) CType(f.Controls.Find("grdPedidos", True).First, DataGridView).RowCount
+            Dim lstMensagens = fnConduz(Sub() frmBusca.ShowDialog(),
+                fnPasso("frmBuscaPedidos", Sub(f)
+                                               lstLinhas.Add(fnLinhas(f))
+                                               f.Controls.Find("txNumPedInicial", True).First.Text = "99999"
+                                               sbClica(f, "btnPesquisar")
+                                           End Sub),
+                fnPasso("MessageBoxForm", Sub(f) sbClica(f, "OK")),
+                fnPasso("frmBuscaPedidos", Sub(f)
+                                               lstLinhas.Add(fnLinhas(f))
+                                               Try
+                                                   f.GetType.GetMethod("sbSair", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {})
+                                               Catch ex As Reflection.TargetInvocationException
+                                                   strErro = ex.InnerException.Message
+                                               End Try
+                                           End Sub))
+            Assert.Equal({"A consulta não obteve resultados."}, lstMensagens)
+            Assert.Equal("", strErro)
+            Assert.True(lstLinhas(0) > 0)
+            Assert.Equal(0, lstLinhas(1))
+            Assert.Null(CType(frmBusca, Object).PedidosSelecionados)
+        End Using
+    End Sub
+
 End Class
