@@ -99,8 +99,8 @@ Friend Class frmBuscaPedidos
             objPedidosSelecionados = Nothing
 
             If grdPedidos.Rows.Count > 0 Then
-                ' Grid row i must still hold the order at array index i, because sbCarregaGrid
-                ' adds the rows in array order. Sorting the rows would tick the wrong orders.
+                ' Each row carries its own order in its Tag (sbCarregaGrid), so a row sorted by a
+                ' column header still gives back the order it shows.
                 For intI As Integer = 0 To objPedidosDeCompras.Length - 1
 
                     ' Column 0 is the tick column. sbCarregaGrid sets it to False on every row, so
@@ -115,7 +115,7 @@ Friend Class frmBuscaPedidos
                             ReDim Preserve objPedidosSelecionados(objPedidosSelecionados.Length)
                         End If
 
-                        objPedidosSelecionados(objPedidosSelecionados.Length - 1) = objPedidosDeCompras(intI)
+                        objPedidosSelecionados(objPedidosSelecionados.Length - 1) = grdPedidos.Rows(intI).Tag
                     End If
                 Next
             End If
@@ -188,6 +188,7 @@ Friend Class frmBuscaPedidos
                     ' characters throws here.
                     strData = strData.Substring(6, 2) + "/" + strData.Substring(4, 2) + "/" + strData.Substring(0, 4)
 
+                    grdPedidos.Rows(intI).Tag = objPedidosDeCompras(intI)
                     grdPedidos.Rows(intI).Cells(0).Value = False
                     grdPedidos.Rows(intI).Cells(1).Value = objPedidosDeCompras(intI).Pedido.Numped
                     grdPedidos.Rows(intI).Cells(2).Value = strData

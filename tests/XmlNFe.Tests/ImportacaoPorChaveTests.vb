@@ -194,4 +194,35 @@ Partial Public Class NegXmlNfeTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Pedido_marcado_na_grade_ordenada_pelo_total_e_o_que_a_busca_devolve()
+        ' Two open orders of the supplier placed today: 630 of 5,00 and 631 of 90,00.
+        Dim objDados As New Dados
+        For Each objLinha In {New Object() {630, 5}, New Object() {631, 90}}
+            Dim dicPedido As New Dictionary(Of String, Object) From {{"@D", Format(Now, "yyyyMMdd")}, {"@NUM", objLinha(0)}, {"@VAL", objLinha(1)}}
+            objDados.sbExecutaComando("INSERT INTO TBPEC (EMPRESA, NUMPED, DATAPED, DTEMISS, CODFOR, NOMEFOR, STATUS, TOTITENS, VALPED, TPMOV) VALUES (1, @NUM, @D, @D, 77, 'FORNECEDOR TESTE LTDA', '2', 1, @VAL, 1)", dicPedido)
+            objDados.sbExecutaComando("INSERT INTO TBPECIT (EMPRESA, NUMPED, ITEM, CODMAT, CODMAT2, DSCMAT, UNDMAT, GRPMAT, QTDMAT, QTDREC, VALUNIT, VALTOTAL) VALUES (1, @NUM, 1, '000123', '000123', 'PARAFUSO 10MM', 'UN', '01', 1, 0, @VAL, @VAL)", dicPedido)
+        Next
+        objDados.sbFazCommit()
+
+        ' Both searched by number, the grid sorted by the total from the highest (a click on its header), 630 ticked, Ok.
+        Dim objNegocio As New NegXmlNfe(1, "ADMIN")
+        Using frmBusca As Form = CType(Activator.CreateInstance(GetType(NegXmlNfe).Assembly.GetType("XmlNFe.frmBuscaPedidos"), "77"), Form)
+            fnConduz(Sub() frmBusca.ShowDialog(),
+                fnPasso("frmBuscaPedidos", Sub(f)
+                                               f.Controls.Find("txNumPedInicial", True).First.Text = "630"
+                                               f.Controls.Find("txNumPedFinal", True).First.Text = "631"
+                                               sbClica(f, "btnPesquisar")
+                                           End Sub),
+                fnPasso("frmBuscaPedidos", Sub(f)
+                                               Dim grdPedidos As DataGridView = f.Controls.Find("grdPedidos", True).First
+                                               grdPedidos.Sort(grdPedidos.Columns(4), ComponentModel.ListSortDirection.Descending)
+                                               grdPedidos.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(1).Value) = "630").Cells(0).Value = True
+                                               sbClica(f, "btOk")
+                                           End Sub))
+            Dim objSelecionados() As clsPedidoCompra = CType(frmBusca, Object).PedidosSelecionados
+            Assert.Equal({"630"}, objSelecionados.Select(Function(p) CStr(p.Pedido.Numped)))
+        End Using
+    End Sub
+
 End Class
