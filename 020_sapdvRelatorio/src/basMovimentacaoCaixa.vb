@@ -8,9 +8,8 @@ Public Class basMovimentacaoCaixa
     '
     Public TipoTransacao As Int64
     ''' <summary>
-    ''' TipoTransacao, this field and TotalATransportar are public fields that are never
-    ''' written to XML. The XML constructor and Clone leave them at 0, while Json.NET does include
-    ''' them in the JSON.
+    ''' TipoTransacao, this field and TotalATransportar are public fields, written to the XML
+    ''' (so Clone keeps them) and to the JSON.
     ''' </summary>
     Public TotalLiquido As Double
     Public TotalATransportar As Double
@@ -58,6 +57,12 @@ Public Class basMovimentacaoCaixa
              New XElement("Valor", strValor)
             )
             '
+            xmlRetorno.Elements("MovimentacaoCaixa").First.Add(
+             New XElement("TipoTransacao", TipoTransacao),
+             New XElement("TotalLiquido", TotalLiquido),
+             New XElement("TotalATransportar", TotalATransportar)
+            )
+            '
             Return xmlRetorno
             '
         Catch ex As Exception
@@ -67,11 +72,14 @@ Public Class basMovimentacaoCaixa
     End Function
     '
     Private Sub sbMontaPorXml(p_xmlEntrada As XDocument)
-        ' A missing element leaves its field as Nothing.
+        ' A missing Descicao or Valor element leaves its field as Nothing.
         Try
             '
             strDescicao = p_xmlEntrada.Elements("MovimentacaoCaixa").Elements("Descicao").Value
             strValor = p_xmlEntrada.Elements("MovimentacaoCaixa").Elements("Valor").Value
+            TipoTransacao = p_xmlEntrada.Elements("MovimentacaoCaixa").Elements("TipoTransacao").Value
+            TotalLiquido = Double.Parse(p_xmlEntrada.Elements("MovimentacaoCaixa").Elements("TotalLiquido").Value, Globalization.CultureInfo.InvariantCulture)
+            TotalATransportar = Double.Parse(p_xmlEntrada.Elements("MovimentacaoCaixa").Elements("TotalATransportar").Value, Globalization.CultureInfo.InvariantCulture)
             '
         Catch ex As Exception
             Throw ex
@@ -82,7 +90,7 @@ Public Class basMovimentacaoCaixa
     ''' Clona o objeto
     ''' </summary>
     Public Function Clone() As basMovimentacaoCaixa
-        ' The copy keeps only Descicao (trimmed) and Valor. The three public fields come back as 0.
+        ' The copy keeps Descicao (trimmed), Valor and the three public fields.
         Try
             '
             Return New basMovimentacaoCaixa(fnToXml)

@@ -224,6 +224,13 @@ Public Class RelatorioPdvTests
         Assert.Matches("Venda Bruta +200,00", strTexto)
     End Sub
 
+    ''' <summary>A cash movement's copy keeps its transaction type and the totals the report prints.</summary>
+    <Fact>
+    Public Sub Movimentacao_de_caixa_copia_guarda_os_totais()
+        Dim objCopia As basMovimentacaoCaixa = New basMovimentacaoCaixa With {.Descicao = "Dinheiro", .Valor = "144,75", .TipoTransacao = 1, .TotalLiquido = 200.1, .TotalATransportar = 169.6}.Clone
+        Assert.Equal({"Dinheiro", "144,75", "1", "200,1", "169,6"}, {objCopia.Descicao, objCopia.Valor, CStr(objCopia.TipoTransacao), CStr(objCopia.TotalLiquido), CStr(objCopia.TotalATransportar)})
+    End Sub
+
     <Fact>
     Public Sub Menu_faturamento_pesquisa_e_imprime_os_relatorios()
         Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
