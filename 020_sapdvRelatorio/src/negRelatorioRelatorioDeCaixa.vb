@@ -107,11 +107,14 @@ Public Class negRelatorioRelatorioDeCaixa
 
                 strTexto += p_objRelatorioDeCaixa.Dados(i).valorFisicoAtransportar & p_chrSeparador
 
-                ' The other totals are written through their ToString as a single field, not as
-                ' separate description and value fields.
-                strTexto += p_objRelatorioDeCaixa.Dados(i).outrosTotalizadores.ToString()
+                ' The row's two other-totals fields stay empty; each of its other totals follows on a
+                ' line of its own, description and value under their fields, the eight before empty.
+                strTexto += p_chrSeparador
 
                 swArquivo.WriteLine(strTexto)
+                For Each item In p_objRelatorioDeCaixa.Dados(i).outrosTotalizadores
+                    swArquivo.WriteLine(New String(p_chrSeparador, 8) & item.Descicao & p_chrSeparador & item.Valor)
+                Next
             Next
 
         Catch ex As Exception

@@ -231,6 +231,26 @@ Public Class RelatorioPdvTests
         Assert.Equal({"Dinheiro", "144,75", "1", "200,1", "169,6"}, {objCopia.Descicao, objCopia.Valor, CStr(objCopia.TipoTransacao), CStr(objCopia.TotalLiquido), CStr(objCopia.TotalATransportar)})
     End Sub
 
+    ''' <summary>The cash report as text: every line has the header's ten fields, and each of the other totals its description and value.</summary>
+    <Fact>
+    Public Sub Relatorio_de_caixa_em_texto_escreve_os_outros_totalizadores()
+        Dim objAssembly As Reflection.Assembly = GetType(negRelatorioRelatorioDeCaixa).Assembly
+        Dim objRelatorio As Object = Activator.CreateInstance(objAssembly.GetType("sa_pdv_Relatorio.basRelatorioDeCaixa"))
+        For Each strForma In {"Dinheiro", "CARTAO CREDITO"}
+            Dim objDado As Object = Activator.CreateInstance(objAssembly.GetType("sa_pdv_Relatorio.basDadosRelatorioDeCaixa"))
+            objDado.formaDePagamento = strForma
+            objRelatorio.Dados.Add(objDado)
+        Next
+        objRelatorio.Dados(1).outrosTotalizadores.Add(New basMovimentacaoCaixa With {.Descicao = "Sangrias", .Valor = "30,40"})
+        objRelatorio.Dados(1).outrosTotalizadores.Add(New basMovimentacaoCaixa With {.Descicao = "Venda Bruta", .Valor = "200,00"})
+        Dim strArquivo As String = Path.GetTempFileName()
+        GetType(negRelatorioRelatorioDeCaixa).GetMethod("sbGerarTXT", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New negRelatorioRelatorioDeCaixa, {objRelatorio, strArquivo, ";"c})
+
+        Dim strLinhas As String() = File.ReadAllLines(strArquivo)
+        Assert.All(strLinhas, Sub(l) Assert.Equal(10, l.Split(";"c).Length))
+        Assert.Equal({"Sangrias;30,40", "Venda Bruta;200,00"}, strLinhas.Skip(3).Select(Function(l) l.TrimStart(";"c)).ToArray)
+    End Sub
+
     <Fact>
     Public Sub Menu_faturamento_pesquisa_e_imprime_os_relatorios()
         Dim objNegocio As New sa_glo_ElroroGold.negElroroGold
