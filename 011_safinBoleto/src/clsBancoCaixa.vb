@@ -963,10 +963,10 @@ Public Class clsBancoCaixa
 
     Private Sub sbValidarArquivo(p_strLinha As String)
         Try
-            ' Index 142 is position 143, where "2" marks a return file. This is checked before the
-            ' bank code. A first line shorter than 143 characters throws from Substring instead.
-            If p_strLinha.Substring(142, 1) <> "2" Then Throw New Exception("O arquivo selecionado não é de retorno.")
-            If p_strLinha.Substring(0, 3) <> "104" Then Throw New Exception("O arquivo de retorno não é do Caixa(104).")
+            ' Index 1 is position 2 of the 400-column header, where "2" marks a return file. This is
+            ' checked before the bank code. A first line shorter than 79 characters throws from Substring instead.
+            If p_strLinha.Substring(1, 1) <> "2" Then Throw New Exception("O arquivo selecionado não é de retorno.")
+            If p_strLinha.Substring(76, 3) <> "104" Then Throw New Exception("O arquivo de retorno não é do Caixa(104).")
         Catch ex As Exception
             Throw
         End Try

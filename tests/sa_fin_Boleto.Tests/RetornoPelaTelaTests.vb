@@ -2,7 +2,7 @@ Imports System.IO
 Imports BancoDados
 Imports sa_fin_Boleto
 
-''' <summary>Retornos do Banco do Brasil e do Itaú pela tela de retorno: o arquivo que o banco devolve repete, no detalhe,
+''' <summary>Retornos do Banco do Brasil, da Caixa e do Itaú pela tela de retorno: o arquivo que o banco devolve repete, no detalhe,
 ''' a agência, a conta e o nosso número da remessa do título, com a ocorrência 06 (liquidação).</summary>
 Partial Public Class negFinBoletoTests
 
@@ -71,6 +71,22 @@ Partial Public Class negFinBoletoTests
         Assert.Equal(80.0, CDbl(objLinha.ValorPago))
         Assert.Equal("2", fnValor("Select SITDUP From TBDUP Where EMPRESA = 1 And NUMDUP = '000401'"))
         Assert.Equal(80.0, CDbl(fnValor("Select VALORREG From TBDUPEX Where EMPRESA = 1 And NUMDUP = '000401' And TIPOREG = 2")))
+    End Sub
+
+    ''' <summary>Caixa: o retorno de 400 posições (header "02RETORNO" com o banco 104 em 77) traz a agência, o código do
+    ''' beneficiário e o nosso número de 15 dígitos do boleto; o título pago é achado e baixado pelo valor pago.</summary>
+    <Fact>
+    Public Sub Retorno_da_Caixa_baixa_o_titulo_pago()
+        fnRemessaDoTitulo("104", "1", "123456", 45, "000451", "80")
+        Dim strDetalhe As String = "102" & "11222333000181" & "3456" & "123456"
+        strDetalhe = strDetalhe.PadRight(56) & "14" & fnValor("Select NossoNum From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '104' And NumDup = '000451'")
+        strDetalhe = strDetalhe.PadRight(152) & "0000000008000" & New String("0"c, 88) & "0000000008000" & New String("0"c, 27) & "150125"
+
+        Dim objLinha As clsDadosRetornoResumo = Assert.Single(fnImportarPelaTela("104", "C ECON FEDERAL", strDetalhe))
+
+        Assert.Equal({"000451", "PAGADOR 104"}, {objLinha.NumeroDuplicata, objLinha.RazaoSocialCliente})
+        Assert.Equal(80.0, CDbl(objLinha.ValorPago))
+        Assert.Equal("2", fnValor("Select SITDUP From TBDUP Where EMPRESA = 1 And NUMDUP = '000451'"))
     End Sub
 
     ''' <summary>Itaú: a remessa grava o lote que a conta passa a ter, e o retorno mostra e grava o texto da ocorrência.</summary>
