@@ -990,8 +990,8 @@ Public Class clsBancoCaixa
                     objLinha.ValorPago = CDbl(p_strLinha.Substring(253, 13)) / 100.0
                     ' The result is text, not a Date. It joins two two-digit groups and a
                     ' two-digit year prefixed with "20", so years are always read as 2000-2099.
-                    ' The character at index 297 is skipped.
-                    objLinha.DataPagamento = p_strLinha.Substring(293, 2) & "/" & p_strLinha.Substring(295, 2) & "/20" & p_strLinha.Substring(298, 2)
+                    ' The credit date is ddMMyy at positions 294 to 299.
+                    objLinha.DataPagamento = p_strLinha.Substring(293, 2) & "/" & p_strLinha.Substring(295, 2) & "/20" & p_strLinha.Substring(297, 2)
                     objLinha.CodigoOcorrencia = p_strLinha.Substring(79, 3)
                     objLinha.MotivoOcorrencia = fnIdentificaMotivos(p_strLinha.Substring(79, 3), p_strLinha.Substring(108, 2))
                     objRetorno = objLinha

@@ -74,7 +74,8 @@ Partial Public Class negFinBoletoTests
     End Sub
 
     ''' <summary>Caixa: o retorno de 400 posições (header "02RETORNO" com o banco 104 em 77) traz a agência, o código do
-    ''' beneficiário e o nosso número de 15 dígitos do boleto; o título pago é achado e baixado pelo valor pago.</summary>
+    ''' beneficiário, o nosso número de 15 dígitos do boleto e a data do crédito (ddMMaa em 294); o título pago é achado e baixado pelo
+    ''' valor pago, na data do crédito.</summary>
     <Fact>
     Public Sub Retorno_da_Caixa_baixa_o_titulo_pago()
         fnRemessaDoTitulo("104", "1", "123456", 45, "000451", "80")
@@ -87,6 +88,7 @@ Partial Public Class negFinBoletoTests
         Assert.Equal({"000451", "PAGADOR 104"}, {objLinha.NumeroDuplicata, objLinha.RazaoSocialCliente})
         Assert.Equal(80.0, CDbl(objLinha.ValorPago))
         Assert.Equal("2", fnValor("Select SITDUP From TBDUP Where EMPRESA = 1 And NUMDUP = '000451'"))
+        Assert.Equal("20250115", fnValor("Select DTPGTO From TBDUP Where EMPRESA = 1 And NUMDUP = '000451'"))
     End Sub
 
     ''' <summary>Itaú: a remessa grava o lote que a conta passa a ter, e o retorno mostra e grava o texto da ocorrência.</summary>
