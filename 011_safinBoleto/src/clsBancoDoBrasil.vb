@@ -43,14 +43,13 @@ Public Class clsBancoDoBrasil
 
                 'gerando o nosso numero:
                 If objBoleto.CodigoUsuarioRemessa.Length = 4 Then
-                    ' For a 4-digit code this is code + "00000" + the last two characters of
-                    ' NossoNumero = 11 characters, e.g. "1234" and "57" give "12340000057". A
-                    ' NossoNumero shorter than 2 characters makes Substring throw.
-                    strNossoNumero = objBoleto.CodigoUsuarioRemessa + "00000" + objBoleto.NossoNumero.Substring(objBoleto.NossoNumero.Length - 2, 2)
+                    ' For a 4-digit code this is code + the last 7 characters of the zero-padded
+                    ' NossoNumero = 11 characters, e.g. "1234" and "157" give "12340000157".
+                    strNossoNumero = objBoleto.CodigoUsuarioRemessa + Right("0000000" + objBoleto.NossoNumero.Trim(), 7)
                 ElseIf objBoleto.CodigoUsuarioRemessa.Length = 6 Then
-                    ' For a 6-digit code this is code + "000" + the last two characters = 11,
-                    ' e.g. "123456" and "57" give "12345600057".
-                    strNossoNumero = objBoleto.CodigoUsuarioRemessa + "000" + objBoleto.NossoNumero.Substring(objBoleto.NossoNumero.Length - 2, 2)
+                    ' For a 6-digit code this is code + the last 5 characters = 11,
+                    ' e.g. "123456" and "157" give "12345600157".
+                    strNossoNumero = objBoleto.CodigoUsuarioRemessa + Right("00000" + objBoleto.NossoNumero.Trim(), 5)
                 ElseIf objBoleto.CodigoUsuarioRemessa.Length = 7 Then
                     ' se já for o nosso número de 17 digitos, não faz nada
                     If objBoleto.NossoNumero.Length = 17 Then

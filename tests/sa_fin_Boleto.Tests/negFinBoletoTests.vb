@@ -216,6 +216,25 @@ Public Class negFinBoletoTests
         Assert.Equal("12345670000000202", strLinhas(2).Substring(63, 17))
     End Sub
 
+    ''' <summary>Banco do Brasil com convênio de 4 dígitos (agência 5601): o nosso número de 11 posições é o convênio e o
+    ''' contador da conta (200 dá 201) em 7 dígitos, não só os seus dois últimos.</summary>
+    <Theory>
+    <InlineData("1234", "5601", 81, "12340000201")>
+    Public Sub Boleto_do_Banco_do_Brasil_traz_o_contador_no_nosso_numero(ByVal p_strConvenio As String, ByVal p_strAgencia As String, ByVal p_intCliente As Integer, ByVal p_strNossoNumero As String)
+        Dim objDados As New Dados
+        objDados.sbExecutaComando("Insert Into TBBAN (EMPRESA, CODBCO, CODAGE, CODCTA, NOMBCO, NOMAGE, DIGAGE, DIGCTA, ESPECIE, MOEDA, NOSSONUM, CARTEIRA, CODUSUREM, LOTE, MENSAGEM, TPMORA, MORA, MULTA, INSTRUCAO, TIPOREMESSA, IDCOBR, PRAZOPROT) " &
+                                  "Values (1, '001', '" & p_strAgencia & "', '56789', 'BANCO DO BRASIL', 'CENTRO', '1', '5', 'DM', '9', '200', '17', '" & p_strConvenio & "', '3', ';;;', '0', 0, 0, '0000', 1, '0', '0')", False)
+        objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, ENDERECO, NUMERO, BAIRRO, CIDADE, UF, CEP, CGCCPF) " &
+                                  "Values (1, " & p_intCliente & ", 'J', 'PAGADOR 001', 'RUA DAS FLORES', 100, 'CENTRO', 'SAO PAULO', 'SP', '01001000', '11444777000161')", False)
+        objDados.sbExecutaComando("Insert Into TBDUP (EMPRESA, DTEMISS, NUMDUP, TPCODIGO, TPDUP, ACCDOC, CODIGO, DTVENCTO, DTPRORR, NUMNF, SITDUP, VALDUP, VALTOTAL, VALDESCCOND, VALDESC, VALABATEM, VALOUTDED, VALMULTA, VALJUROS, VALMORADIA, VALPARCIAL, VALOUTACR) " &
+                                  "Values (1, '20241101', '0" & p_intCliente & "001', 1, 1, 55, '" & p_intCliente & "', '20261231', '', 55, '0', 40, 40, 0, 0, 0, 0, 0, 0, 0, 0, 0)", False)
+        objDados.sbFechaBanco()
+        Dim objNegocio As New negFinBoleto(1, "TESTE")
+        objNegocio.sbGerarBoleto("001", p_strAgencia, "56789", objNegocio.fnConsultarDuplicatas(New clsFiltrosBoleto With {.CodigoCliente = CStr(p_intCliente)}, False), True, fnNovaPasta("pdf" & p_strAgencia))
+
+        Assert.Equal(p_strNossoNumero, fnValor("Select NossoNum From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '001' And NumDup = '0" & p_intCliente & "001'"))
+    End Sub
+
     ''' <summary>Boletos do corporativo (Boleto.fnImprimirBoletoCorporate): o título 7 vira PDF na pasta escolhida no diálogo,
     ''' e só vira arquivo, nenhum trabalho vai para a impressora padrão.</summary>
     <Fact>
