@@ -282,7 +282,8 @@ Public Class clsBancoDoBrasil
                     ' codigo de barras - Calula o digito verificador
                     strCodigoFixo = objBoleto.Banco + objBoleto.Moeda + codigoMod11 + objBoleto.FatorVencimento + objBoleto.ValorDocumento + codigoCarteira
                 Else
-                    codigoCarteira = objBoleto.NossoNumero + objBoleto.Agencia + "0000" + objBoleto.Conta + objBoleto.Carteira
+                    ' As for a 4-digit code: nosso número, agency, "0" and the 7-character account, carteira: 25 characters.
+                    codigoCarteira = objBoleto.NossoNumero + objBoleto.Agencia + "0" + objBoleto.Conta + objBoleto.Carteira
                     strCodigoFixo = objBoleto.Banco + objBoleto.Moeda + objBoleto.FatorVencimento + objBoleto.ValorDocumento + codigoCarteira
                     ' Efetua o "Verificar MOD11"
                     codigoMod11 = clsCalculos.Calcula_MOD11(strCodigoFixo)

@@ -216,10 +216,11 @@ Public Class negFinBoletoTests
         Assert.Equal("12345670000000202", strLinhas(2).Substring(63, 17))
     End Sub
 
-    ''' <summary>Banco do Brasil com convênio de 4 dígitos (agência 5601): o nosso número de 11 posições é o convênio e o
-    ''' contador da conta (200 dá 201) em 7 dígitos, não só os seus dois últimos.</summary>
+    ''' <summary>Banco do Brasil com convênio de 4 ou de 6 dígitos (agência 5601 ou 5602): o nosso número de 11 posições é o
+    ''' convênio e o contador da conta (200 dá 201) em 7 ou em 5 dígitos, não só os seus dois últimos; o código de barras tem 44.</summary>
     <Theory>
     <InlineData("1234", "5601", 81, "12340000201")>
+    <InlineData("123456", "5602", 82, "12345600201")>
     Public Sub Boleto_do_Banco_do_Brasil_traz_o_contador_no_nosso_numero(ByVal p_strConvenio As String, ByVal p_strAgencia As String, ByVal p_intCliente As Integer, ByVal p_strNossoNumero As String)
         Dim objDados As New Dados
         objDados.sbExecutaComando("Insert Into TBBAN (EMPRESA, CODBCO, CODAGE, CODCTA, NOMBCO, NOMAGE, DIGAGE, DIGCTA, ESPECIE, MOEDA, NOSSONUM, CARTEIRA, CODUSUREM, LOTE, MENSAGEM, TPMORA, MORA, MULTA, INSTRUCAO, TIPOREMESSA, IDCOBR, PRAZOPROT) " &
@@ -233,6 +234,7 @@ Public Class negFinBoletoTests
         objNegocio.sbGerarBoleto("001", p_strAgencia, "56789", objNegocio.fnConsultarDuplicatas(New clsFiltrosBoleto With {.CodigoCliente = CStr(p_intCliente)}, False), True, fnNovaPasta("pdf" & p_strAgencia))
 
         Assert.Equal(p_strNossoNumero, fnValor("Select NossoNum From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '001' And NumDup = '0" & p_intCliente & "001'"))
+        Assert.Equal(44, fnValor("Select CodBarra From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '001' And NumDup = '0" & p_intCliente & "001'").Length)
     End Sub
 
     ''' <summary>Boletos do corporativo (Boleto.fnImprimirBoletoCorporate): o título 7 vira PDF na pasta escolhida no diálogo,
