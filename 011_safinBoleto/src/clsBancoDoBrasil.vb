@@ -362,9 +362,8 @@ Public Class clsBancoDoBrasil
             ' "7" becomes "07".
             objBoleto.Carteira = Right("00" + objBoleto.Carteira.Trim(), 2)
             objBoleto.NossoNumero = String.Format("{0:00000000000}", objBoleto.NossoNumero.Trim())
-            ' Conta is padded with zeros on the right, not the left, then cut to 7, so "12345"
-            ' becomes "1234500".
-            objBoleto.Conta = Left(objBoleto.Conta.Trim() + "0000000", 7)
+            ' "12345" becomes "0012345"; longer values keep their last 7 characters.
+            objBoleto.Conta = Right("0000000" + objBoleto.Conta.Trim(), 7)
             ' The formatted copy always gets DigitoConta "0".
             objBoleto.DigitoConta = "0"
 

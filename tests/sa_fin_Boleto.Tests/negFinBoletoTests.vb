@@ -217,7 +217,8 @@ Public Class negFinBoletoTests
     End Sub
 
     ''' <summary>Banco do Brasil com convênio de 4 ou de 6 dígitos (agência 5601 ou 5602): o nosso número de 11 posições é o
-    ''' convênio e o contador da conta (200 dá 201) em 7 ou em 5 dígitos, não só os seus dois últimos; o código de barras tem 44.</summary>
+    ''' convênio e o contador da conta (200 dá 201) em 7 ou em 5 dígitos, não só os seus dois últimos; o campo livre do código de
+    ''' barras (de 20 a 44) é o nosso número, a agência, a conta 56789 em 8 dígitos e a carteira.</summary>
     <Theory>
     <InlineData("1234", "5601", 81, "12340000201")>
     <InlineData("123456", "5602", 82, "12345600201")>
@@ -234,7 +235,7 @@ Public Class negFinBoletoTests
         objNegocio.sbGerarBoleto("001", p_strAgencia, "56789", objNegocio.fnConsultarDuplicatas(New clsFiltrosBoleto With {.CodigoCliente = CStr(p_intCliente)}, False), True, fnNovaPasta("pdf" & p_strAgencia))
 
         Assert.Equal(p_strNossoNumero, fnValor("Select NossoNum From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '001' And NumDup = '0" & p_intCliente & "001'"))
-        Assert.Equal(44, fnValor("Select CodBarra From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '001' And NumDup = '0" & p_intCliente & "001'").Length)
+        Assert.Equal(p_strNossoNumero & p_strAgencia & "00056789" & "17", fnValor("Select CodBarra From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '001' And NumDup = '0" & p_intCliente & "001'").Substring(19))
     End Sub
 
     ''' <summary>Boletos do corporativo (Boleto.fnImprimirBoletoCorporate): o título 7 vira PDF na pasta escolhida no diálogo,
