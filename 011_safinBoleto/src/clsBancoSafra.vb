@@ -380,13 +380,13 @@ Public Class clsBancoSafra
 
                 'Detalhe
                 objLinha.Append("1")                                                                                                                   ' id do registro
-                ' Any value other than "F" is written as "02".
-                If objDados.TipoPessoa = "F" Then
+                ' The company's inscription: an 11-digit one (CPF) is written as "01", any other as "02".
+                If p_objBanco.CnpjDaEmpresa.Trim.Length = 11 Then
                     objLinha.Append("01")                                                                                                             ' tipo de inscricao
                 Else
                     objLinha.Append("02")                                                                                                             ' tipo de inscricao
                 End If
-                objLinha.Append(objDados.CPFCNPJ.Trim.PadLeft(14, "0"))                                                                             ' numero inscrição
+                objLinha.Append(p_objBanco.CnpjDaEmpresa.Trim.PadLeft(14, "0"))                                                                     ' numero inscrição
                 objLinha.Append(p_objBanco.Agencia.Trim.PadLeft(4, "0"))                                                                            ' Numero da agencia
                 objLinha.Append(p_objBanco.Conta.Trim.PadLeft(8, "0"))                                                                             ' Numero da conta
                 ' PadLeft(1) only fills an empty digit with a space; longer digits pass whole.

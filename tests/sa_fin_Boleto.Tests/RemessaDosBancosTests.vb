@@ -47,12 +47,14 @@ Partial Public Class negFinBoletoTests
         Assert.StartsWith("0" & p_intCliente & "001_CLIENTE S_A_", Path.GetFileName(Assert.Single(Directory.GetFiles(strPastaPdf, "*.pdf"))))
     End Sub
 
-    ''' <summary>Safra (422): cada detalhe traz o nosso número do seu título e o seu número de linha.</summary>
+    ''' <summary>Safra (422): cada detalhe traz a inscrição da empresa (CNPJ), não a do pagador, o nosso número do seu título e o
+    ''' seu número de linha.</summary>
     <Fact>
     Public Sub Remessa_do_Safra_traz_o_numero_e_a_linha_de_cada_titulo()
         sbBoletoERemessa("422", "1", "12345", 64, "064001:10", "064002:20")
 
         Dim strLinhas() As String = fnLinhasRemessa(Path.Combine(strPasta, "remessa422"))
+        Assert.Equal("0211222333000181", strLinhas(1).Substring(1, 16))
         Assert.Equal({"000000201", "000000202"}, {strLinhas(1).Substring(61, 9), strLinhas(2).Substring(61, 9)})
         Assert.Equal({"000002", "000003"}, {Right(strLinhas(1), 6), Right(strLinhas(2), 6)})
     End Sub
