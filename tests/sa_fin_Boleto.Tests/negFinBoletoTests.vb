@@ -233,6 +233,9 @@ Public Class negFinBoletoTests
         objDados.sbFechaBanco()
         Dim objNegocio As New negFinBoleto(1, "TESTE")
         objNegocio.sbGerarBoleto("001", p_strAgencia, "56789", objNegocio.fnConsultarDuplicatas(New clsFiltrosBoleto With {.CodigoCliente = CStr(p_intCliente)}, False), True, fnNovaPasta("pdf" & p_strAgencia))
+        ' O título fica liquidado, fora dos boletos do banco 001 que a remessa do Banco do Brasil pela tela soma.
+        objDados.sbExecutaComando("Update TBDUP Set SITDUP = '2' Where EMPRESA = 1 And NUMDUP = '0" & p_intCliente & "001'", False)
+        objDados.sbFechaBanco()
 
         Assert.Equal(p_strNossoNumero, fnValor("Select NossoNum From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '001' And NumDup = '0" & p_intCliente & "001'"))
         Assert.Equal(p_strNossoNumero & p_strAgencia & "00056789" & "17", fnValor("Select CodBarra From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '001' And NumDup = '0" & p_intCliente & "001'").Substring(19))
