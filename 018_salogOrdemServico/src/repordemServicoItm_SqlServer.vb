@@ -299,9 +299,8 @@ Friend Class repordemServicoItm_SqlServer
                 lstRetorno(intIndice).Hratu = p_Entrada.Tables(0).Rows(intIndice).Item("HRATU").ToString
                 lstRetorno(intIndice).Usuario = p_Entrada.Tables(0).Rows(intIndice).Item("USUARIO").ToString
                 lstRetorno(intIndice).NumeroLacre = p_Entrada.Tables(0).Rows(intIndice).Item("NUMEROLACRE").ToString
-                ' An empty UTILIZADO maps to 0 and is converted to the property's type on
-                ' assignment. It does not keep the empty string that fnConsultaItem accepts.
-                lstRetorno(intIndice).Utilizado = IIf(p_Entrada.Tables(0).Rows(intIndice).Item("UTILIZADO").ToString <> "", p_Entrada.Tables(0).Rows(intIndice).Item("UTILIZADO").ToString, 0)
+                ' An empty UTILIZADO stays empty, the value that fnConsultaItem accepts.
+                lstRetorno(intIndice).Utilizado = IIf(p_Entrada.Tables(0).Rows(intIndice).Item("UTILIZADO").ToString <> "", p_Entrada.Tables(0).Rows(intIndice).Item("UTILIZADO").ToString, "")
             Next
             fnMontaRetorno = lstRetorno
         Catch ex As Exception

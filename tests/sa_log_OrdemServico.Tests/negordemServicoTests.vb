@@ -87,6 +87,19 @@ Public Class negordemServicoTests
         Assert.Equal(2, objItens.fnConsultaItem(intId).Count)
     End Sub
 
+    ''' <summary>Item sem UTILIZADO: lido e gravado de volta pela alteração, continua vazio e na consulta dos itens da ordem.</summary>
+    <Fact>
+    Public Sub Item_sem_utilizado_lido_e_gravado_continua_na_consulta()
+        Dim intId As Integer = CInt(New negordemServico(1, "TESTE").fnInserir(fnNovaOrdem("SEM USO"), New List(Of basordemServicoItm) From {fnEquipamento("SER-U")}))
+        Dim objItens As New negordemServicoItm(1, "TESTE")
+        objItens.sbPersistir(New basordemServicoItm With {.Idordemservico = intId, .Coditem = "000321", .Descricao = "PARAFUSO", .Numeroserie = "",
+                                                          .Situacaolacre = "SEM LACRE", .Situacaoserie = "", .Quantidade = 2, .Dtinc = "20261201",
+                                                          .Hrinc = "090000", .Dtatu = "", .Hratu = "", .Usuario = "TESTE", .Utilizado = ""})
+        Dim objLido As basordemServicoItm = objItens.fnConsultaItem(intId).Single(Function(i) i.Coditem.Trim = "000321")
+        objItens.sbAlterar(objLido)
+        Assert.Equal("", objItens.fnConsultaItem(intId).Single(Function(i) i.Coditem.Trim = "000321").Utilizado.Trim)
+    End Sub
+
     ''' <summary>Oficina: a ordem finalizada com pendência dá a nova ordem com os dados dela, não os da última ordem gravada.</summary>
     <Fact>
     Public Sub Finalizada_com_pendencia_copia_a_propria_ordem()
