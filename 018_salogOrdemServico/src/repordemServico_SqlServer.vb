@@ -205,6 +205,7 @@ Friend Class repordemServico_SqlServer
         'Forma comando sql
         Comando = "Select"
         Comando &= " T1.IDORDEMSERVICO,"
+        Comando &= " T1.ccusto,"
         Comando &= " T1.CODCLI,"
         Comando &= " T1.RETORNO,"
         Comando &= " T1.CATEGORIA,"
@@ -258,7 +259,9 @@ Friend Class repordemServico_SqlServer
         Comando &= " T1.EtiquetaAfixada,"
         Comando &= " T1.Lacre01Afixado,"
         Comando &= " T1.Lacre02Afixado,"
-        Comando &= " T1.Observacao"
+        Comando &= " T1.Observacao,"
+        Comando &= " T1.osorigem,"
+        Comando &= " T5.Descricao"
         Comando &= " From"
         Comando &= " SATBLOG_ORDEMSERVICO T1"
         Comando &= " INNER JOIN TBCLI T3"
@@ -268,6 +271,7 @@ Friend Class repordemServico_SqlServer
             Comando &= " INNER JOIN SATBLOG_ORDEMSERVICO_ITM T4"
             Comando &= " ON T1.IDORDEMSERVICO = T4.IDORDEMSERVICO"
         End If
+        Comando &= " LEFT JOIN SATBCTB_CCUSTO T5 ON T1.ccusto = T5.CCusto "
         Comando &= wComando.Substring(0, wComando.Length - 3) & wComando2.Substring(0, wComando2.Length - 1)
 
         Try

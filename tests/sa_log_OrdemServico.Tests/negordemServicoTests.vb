@@ -100,6 +100,21 @@ Public Class negordemServicoTests
         Assert.Equal("", objItens.fnConsultaItem(intId).Single(Function(i) i.Coditem.Trim = "000321").Utilizado.Trim)
     End Sub
 
+    ''' <summary>Consulta de nove filtros (sem datas, origem e centro de custo): acha a ordem pela série com o centro de custo e a
+    ''' ordem de origem dela.</summary>
+    <Fact>
+    Public Sub Consulta_de_nove_filtros_traz_centro_de_custo_e_origem()
+        Dim objNegocio As New negordemServico(1, "TESTE")
+        Dim objOrdem As basordemServico = fnNovaOrdem("NOVE FILTROS")
+        objOrdem.CCusto = 202
+        objOrdem.OSorigem = 5
+        Dim intId As Integer = CInt(objNegocio.fnInserir(objOrdem, New List(Of basordemServicoItm) From {fnEquipamento("SER-N9")}))
+        Dim objAchada As basOrdemServicoCompleta = Assert.Single(objNegocio.fnConsultaOS("", "SER-N9", "", "10", "", "PENDENTE", "GERAL", "GERAL", ""))
+        Assert.Equal(intId, objAchada.Idordemservico)
+        Assert.Equal(202, objAchada.CCusto)
+        Assert.Equal(5, objAchada.OSorigem)
+    End Sub
+
     ''' <summary>Oficina: a ordem finalizada com pendência dá a nova ordem com os dados dela, não os da última ordem gravada.</summary>
     <Fact>
     Public Sub Finalizada_com_pendencia_copia_a_propria_ordem()
