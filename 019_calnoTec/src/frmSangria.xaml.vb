@@ -434,7 +434,7 @@ Public Class frmSangria
                         CaixaSelecao.Empresa = Config.Empresa
                         CaixaSelecao.Numeropdv = Me.intPDV
                         CaixaSelecao.Turno = Me.intTurno
-                        CaixaSangria.Data = Me.strDataMovimento
+                        CaixaSelecao.Data = Me.strDataMovimento
                         CaixaSelecao.Operacao = "C"
                         CaixaSelecao.Descricao = objListValoresSangria(intIndex).Descricao
                         CaixaSelecao.Codigotransacao = objListValoresSangria(intIndex).Codigotransacao
@@ -559,7 +559,7 @@ Public Class frmSangria
                     CaixaValor.Empresa = Config.Empresa
                     CaixaValor.Numeropdv = Me.intPDV
                     CaixaValor.Turno = Me.intTurno
-                    CaixaSangria.Data = Me.strDataMovimento
+                    CaixaValor.Data = Me.strDataMovimento
                     CaixaValor.Operacao = "C"
                     CaixaValor.Descricao = objListValoresSangria(intIndex).Descricao
                     CaixaValor.Codigotransacao = objListValoresSangria(intIndex).Codigotransacao
