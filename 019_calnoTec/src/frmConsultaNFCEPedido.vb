@@ -240,7 +240,7 @@ Public Class frmConsultaNFCEPedido
             ' After the form closes, Invoke fails. This check lets the thread end quietly in that
             ' case.
             If Me.IsDisposed OrElse Not Me.IsHandleCreated Then Exit Sub
-            Throw ex
+            Me.Invoke(Sub() MostraMsg.sbMsgErro(ex, Configuracao.Config.Usuario))
         End Try
     End Sub
 

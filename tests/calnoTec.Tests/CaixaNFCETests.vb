@@ -177,6 +177,35 @@ Public Class CaixaNFCETests
     End Sub
 
     <Fact>
+    Public Sub Consulta_de_nfce_por_pedido_com_comanda_colada_nao_numerica_mostra_o_erro_e_segue_aberta()
+        ' Text pasted into the order pad box passes the digits-only key filter; the periodic search that fails on it shows
+        ' the error on the screen, and the screen stays open until the operator leaves it.
+        Config.Empresa = 1
+        Dim lstTelas As New List(Of String)
+        Dim dtmLimite As Date = Date.Now.AddSeconds(20)
+        Dim tmrTela As New Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     For Each frmTela As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If TypeOf frmTela Is calnoTec.frmConsultaNFCEPedido Then
+                                             If frmTela.Tag Is Nothing Then
+                                                 frmTela.Tag = "colado"
+                                                 frmTela.Controls.Find("txtComanda", True).First.Text = "12A"
+                                             ElseIf lstTelas.Count > 0 OrElse Date.Now > dtmLimite Then
+                                                 frmTela.Close()
+                                             End If
+                                         Else
+                                             lstTelas.Add(frmTela.Text)
+                                             frmTela.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        tmrTela.Start()
+        calnoTec.negNFCE.sbAbreTelaConsultaNFCEContaCliente(1, "TESTE")
+        tmrTela.Stop()
+        Assert.Equal({"Erro"}, lstTelas.ToArray)
+    End Sub
+
+    <Fact>
     Public Sub Configuracao_da_nfce_salva_como_carregada_guarda_a_confirmacao_e_mantem_o_cliente_obrigatorio()
         ' The settings screen saved as it loads: the new-receipt confirmation is stored as SIM and the "customer required
         ' from 500" flag, which the screen shows no box for, stays as it was.
