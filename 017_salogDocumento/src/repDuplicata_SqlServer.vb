@@ -346,7 +346,7 @@ Friend Class repDuplicata_SqlServer
         Comando += " And TPCODIGO = " & p_intTpcodigo
         Comando += " And CODIGO = " & p_intCodigo
         Comando += " And DTVENCTO = '" & fnSqlTexto(p_strDtvencto) & "'"
-        Comando += " And VALDUP = " & p_dblValdup
+        Comando += " And VALDUP = " & Str(p_dblValdup)
         Comando += " And SITDUP = '" & fnSqlTexto(p_strSitdup) & "'"
 
         Try

@@ -58,6 +58,13 @@ Public Class DocumentoTests
     End Sub
 
     <Fact>
+    Public Sub Duplicata_achada_pelo_valor_com_centavos()
+        Call New Dados().sbExecutaComando("Insert Into TBDUP (EMPRESA, DTEMISS, NUMDUP, TPCODIGO, TPDUP, CODIGO, DTVENCTO, VALDUP, SITDUP) Values (1, '20261201', '88/1', 1, 1, '88', '20261231', 13.5, '0')", False)
+        ' O valor com vírgula na cultura pt-BR vai ao comando como número.
+        Assert.Equal("88/1", New negDuplicata(1, "TESTE").fnConsulta01(1, 1, 1, 88, "20261231", 13.5, "0").Single.Numdup.Trim)
+    End Sub
+
+    <Fact>
     Public Sub Xml_da_nota_guardado_e_lido_pelo_seq_so_enquanto_ativo()
         Dim objNegocio As New negXmlNFE(1, "TESTE")
         Dim objXml As New basXmlNFE With {.Empresa = 1, .Chvnfe = "35261200000000000000550010000000011000000011", .Numped = 9, .Seq = 900,
