@@ -525,9 +525,9 @@ Partial Public Class frmImportacao
 
     Private Sub sbAtualizarDepartamento()
         Try
-            ' The department is refreshed only when its box already holds text; with an empty box
+            ' The department is refreshed only when the buyer box holds text; with an empty box
             ' nothing here runs.
-            If txtDepartamento.Text <> "" Then
+            If txtComprador.Text <> "" Then
                 Dim lstDeptoResumo As List(Of sa_cad_Vendedor.basDepartamentoResumo) = objNegDepartamento.fnConsultaResumoEmpresa(Empresa)
 
                 If objComprador IsNot Nothing Then

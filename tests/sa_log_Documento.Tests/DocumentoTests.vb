@@ -211,6 +211,46 @@ Public Class DocumentoTests
                          Where(Function(r) r.TipoTransacao = "DV").Select(Function(r) r.NumCodBarra.Trim).ToArray)
     End Sub
 
+    ''' <summary>Digitação de documento (frmImportacao): o comprador digitado no documento novo, cujo departamento está
+    ''' vazio, traz o seu departamento.</summary>
+    <Fact>
+    Public Sub Comprador_digitado_no_documento_novo_traz_o_seu_departamento()
+        Call New Dados().sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME, DEPTO) Values (1, 44, 'COMPRADOR', '12')", False)
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+        Dim strDepartamento As String = Nothing
+        Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler tmrTela.Tick, Sub()
+                                     Dim frmTela As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+                                     If frmTela Is Nothing OrElse frmTela.Tag IsNot Nothing Then Return
+                                     frmTela.Tag = "visto"
+                                     If TypeOf frmTela Is frmImportacao Then
+                                         frmTela.BeginInvoke(New Action(Sub()
+                                                                            ' Novo (a pergunta é respondida pelo timer), o código digitado e a saída do campo.
+                                                                            CType(frmTela.Controls.Find("btnNovo", True)(0), Button).PerformClick()
+                                                                            Dim txtComprador As Control = frmTela.Controls.Find("txtComprador", True)(0)
+                                                                            txtComprador.Text = "44"
+                                                                            GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(txtComprador, {New ComponentModel.CancelEventArgs})
+                                                                            GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(txtComprador, {EventArgs.Empty})
+                                                                            strDepartamento = frmTela.Controls.Find("txtDepartamentoDescricao", True)(0).Text
+                                                                            ' Dispose, não Close: o Close valida as outras caixas da tela limpa.
+                                                                            frmTela.Dispose()
+                                                                        End Sub))
+                                     Else
+                                         ' O comprador 0 do documento novo não é achado; a tela é limpa (Yes).
+                                         Dim lstBotoes As List(Of Button) = frmTela.Controls.OfType(Of Button).ToList
+                                         If lstBotoes.Count > 0 Then Call If(lstBotoes.FirstOrDefault(Function(b) b.Text = "Yes"), lstBotoes.First).PerformClick()
+                                     End If
+                                 End Sub
+        tmrTela.Start()
+        Try
+            negDocumento.sbAbreTelaDigitacaoImportacao(1, "TESTE")
+        Finally
+            tmrTela.Stop()
+        End Try
+
+        Assert.Equal("12", strDepartamento)
+    End Sub
+
     ''' <summary>Relatório ELTARIO (sell-out) impresso pela sua tela: as quantidades e os valores das vendas saem como foram
     ''' vendidos (2 e 3 unidades, 100,00 e 90,00), não divididos por mil e por cem a mais.</summary>
     <Fact>
