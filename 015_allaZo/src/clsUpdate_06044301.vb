@@ -1287,7 +1287,7 @@ Friend NotInheritable Class clsUpdate_06044301
             strSQL = " if not exists (select * from sysobjects T inner join syscolumns C on C.Id = T.id where T.name = 'TBCXA' and T.type = 'U' and C.Name = 'StatusCalces')"
             strSQL += "  Begin"
             strSQL += "  alter table TBCXA add StatusCalces Varchar(10) null"
-            strSQL += "  Create Index ITBCXACALCES on TBMAT (Empresa, StatusCalces)"
+            strSQL += "  Create Index ITBCXACALCES on TBCXA (Empresa, StatusCalces)"
             strSQL += "  End"
             objRepositorio.sbExecutar(strSQL)
 
@@ -1300,7 +1300,7 @@ Friend NotInheritable Class clsUpdate_06044301
             strSQL = " if not exists (select * from sysobjects T inner join syscolumns C on C.Id = T.id where T.name = 'TBCXA' and T.type = 'U' and C.Name = 'StatusVertis')"
             strSQL += "  Begin"
             strSQL += "  alter table TBCXA add StatusVertis Varchar(10) null"
-            strSQL += "  Create Index ITBCXAVertis on TBMAT (Empresa, StatusVertis)"
+            strSQL += "  Create Index ITBCXAVertis on TBCXA (Empresa, StatusVertis)"
             strSQL += "  End"
             objRepositorio.sbExecutar(strSQL)
 

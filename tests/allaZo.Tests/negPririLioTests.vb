@@ -56,6 +56,8 @@ Public Class negPririLioTests
         ' What the first script and the last one create.
         Assert.True(fnExiste("TBPAF"))
         Assert.True(fnExiste("satblog_mdfe_motorista"))
+        ' The status indexes sit on the table whose columns were just added.
+        Assert.Equal({"TBCXA", "TBCXA"}, New Dados().fnExecutaComando("SELECT O.name FROM sysindexes I INNER JOIN sysobjects O ON O.id = I.id WHERE I.name IN ('ITBCXACALCES', 'ITBCXAVertis')").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)
     End Sub
 
     <Fact>
