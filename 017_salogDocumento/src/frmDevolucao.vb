@@ -532,6 +532,7 @@ Public Class frmDevolucao
             If lstnegDEVOLUCAO.Count > 0 Then
                 lstnegDEVOLUCAO.ForEach(Sub(Devolucao As sa_pdv_Recebimento.basDEVOLUCAO)
 
+                                            blnExistedevolução = False
                                             Dim lstnegnfce As List(Of basNFCE)
                                             lstnegnfce = objNegNfce.fnConsulta01(Devolucao.Empresa, Devolucao.IdNfceDevolucao, Devolucao.Numeropdv)
                                             If lstnegnfce.Count > 0 Then
@@ -542,9 +543,8 @@ Public Class frmDevolucao
                                                                        If lstnegdocumento.Count > 0 Then
                                                                            lstnegdocumento.ForEach(Sub(AuxDocumento As basDocumento)
                                                                                                        ' A linked document with Status "2" sets
-                                                                                                       ' blnExistedevolução. The flag is never reset, so
-                                                                                                       ' item matching is skipped for this record and for
-                                                                                                       ' every later one.
+                                                                                                       ' blnExistedevolução, so item matching is skipped
+                                                                                                       ' for this record only.
                                                                                                        If AuxDocumento.Status.Trim = "2" Then
                                                                                                            blnExistedevolução = True
                                                                                                        End If

@@ -119,12 +119,13 @@ Public Class DocumentoTests
         Assert.False(objNegocio.fnCancelarDoc(intSeq))
     End Sub
 
-    ''' <summary>Devolução de saída (a tela do menu MNUDOC_DEVOLUCAOSAI): a venda achada pelo documento traz os seus dois
-    ''' itens; todos vão para a devolução com o CFOP de devolução de venda e o tipo de entrada que a lista oferece, e a
-    ''' confirmação grava o documento de devolução ligado à venda, para o fornecedor do CPF do cliente: o estoque volta, e o
-    ''' sell-out mostra a devolução, uma vez emitida a sua nota.</summary>
-    <Fact>
-    Public Sub Venda_devolvida_pela_tela_com_os_seus_itens()
+    Private Shared blnCadastrosDaDevolucao As Boolean
+
+    ''' <summary>O cliente (também fornecedor pelo CPF), os tipos de movimento da venda (600) e da devolução (610), o CFOP de
+    ''' devolução e o vendedor das vendas devolvidas pela tela.</summary>
+    Private Shared Sub sbCadastrosDaDevolucao()
+        If blnCadastrosDaDevolucao Then Return
+        blnCadastrosDaDevolucao = True
         Dim objDados As New Dados
         objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, UF, CGCCPF) Values (1, 10, 'F', 'CLIENTE DE TESTE', 'SP', '12345678909')", False)
         objDados.sbExecutaComando("Insert Into TBFOR (EMPRESA, CODFORN, RAZSOCIAL, CGCCPF, UF) Values (1, 10, 'CLIENTE DE TESTE', '12345678909', 'SP')", False)
@@ -132,20 +133,16 @@ Public Class DocumentoTests
         objDados.sbExecutaComando("Insert Into TBPNF (EMPRESA, CODIGO, FLGES, NFEMISS, TIPODOC, DEVOLUCAO) Values (1, 610, '1', '1', '1', 'SIM')", False)
         objDados.sbExecutaComando("Insert Into TBNOP (EMPRESA, CODIGO, DESCRICAO) Values (1, '1202', 'DEVOLUCAO DE VENDA')", False)
         objDados.sbExecutaComando("Insert Into TBVEN (EMPRESA, CODVEND, NOME) Values (1, 43, 'VENDEDOR DA VENDA')", False)
-        For Each strItem As String In {"000001", "000002"}
-            objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, ULTCFORN, QTDITATU) Values (1, '" & strItem & "', '01', 10, 10)", False)
-        Next
-        Config.Empresa = 1 : Config.Usuario = "TESTE"
-        Dim objVenda As New basDocumentoExtendido With {.Empresa = 1, .Tpmov = 600, .Numnf = "2001", .Serienf = "1", .Tipofc = "1", .Codfc = 10, .Uf = "SP", .Vendedor = 43,
-                                                        .Status = "4", .Dtesdoc = Format(Now, "yyyyMMdd"), .Dtemdoc = Format(Now, "yyyyMMdd"), .Valtotnota = 50, .Valtotprod = 50, .Natoper = 5102}
-        objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 1, .Codmat = "000001", .Codmat2 = "000001", .Dscmat = "PARAFUSO", .Qtdmat = 3, .Valunit = 10, .Valtotal = 30, .Tpmov = 600, .Natoper = 5102})
-        objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 2, .Codmat = "000002", .Codmat2 = "000002", .Dscmat = "PORCA", .Qtdmat = 4, .Valunit = 5, .Valtotal = 20, .Tpmov = 600, .Natoper = 5102})
-        Dim intVenda As Integer = New negDocumento(1, "TESTE").fnInsereDoc(objVenda)
+    End Sub
 
+    ''' <summary>Abre a tela de devolução de saída, acha a venda pelo documento, devolve todos os seus itens com o CFOP 1202 e
+    ''' o tipo de entrada que a lista oferece e confirma; dá as mensagens mostradas e quantos itens a pesquisa achou.</summary>
+    Private Shared Function fnDevolvePelaTela(ByVal p_intVenda As Integer, ByRef p_intItensAchados As Integer) As List(Of String)
+        Dim intVenda As Integer = p_intVenda
+        Dim lstMensagens As New List(Of String)
         Dim intPasso As Integer = 0
         Dim intItensAchados As Integer = -1
         Dim intPerguntas As Integer = 0
-        Dim strSucesso As String = ""
         Dim tmrTela As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler tmrTela.Tick, Sub()
                                      Dim frmTela As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
@@ -155,7 +152,10 @@ Public Class DocumentoTests
                                          intPasso += 1
                                          Select Case intPasso
                                              Case 1
-                                                 frmTela.Controls.Find("txtSEQ", True)(0).Text = CStr(intVenda)
+                                                 ' O documento digitado vai ao filtro como na saída do campo (sem ele a pesquisa é só pela data).
+                                                 Dim txtSEQ As Control = frmTela.Controls.Find("txtSEQ", True)(0)
+                                                 txtSEQ.Text = CStr(intVenda)
+                                                 txtSEQ.DataBindings(0).WriteValue()
                                                  frmTela.BeginInvoke(New Action(AddressOf CType(frmTela.Controls.Find("btnPesquisar", True)(0), Button).PerformClick))
                                              Case 2
                                                  intItensAchados = CType(frmTela.Controls.Find("grdItens", True)(0), DataGridView).Rows.Count
@@ -184,7 +184,7 @@ Public Class DocumentoTests
                                          frmTela.Tag = "visto"
                                          Dim strTexto As String = String.Join(" ", frmTela.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                                                                                  Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(frmTela))))
-                                         If strTexto.Contains("sucesso") Then strSucesso = strTexto
+                                         lstMensagens.Add(strTexto)
                                          Dim btnResposta As Button = lstBotoes.FirstOrDefault(Function(b) b.Text = If(strTexto.Contains("repetir"), "Yes", "No"))
                                          If btnResposta Is Nothing Then btnResposta = lstBotoes.First
                                          btnResposta.PerformClick()
@@ -196,9 +196,33 @@ Public Class DocumentoTests
         Finally
             tmrTela.Stop()
         End Try
+        p_intItensAchados = intItensAchados
+        Return lstMensagens
+    End Function
+
+    ''' <summary>Devolução de saída (a tela do menu MNUDOC_DEVOLUCAOSAI): a venda achada pelo documento traz os seus dois
+    ''' itens; todos vão para a devolução com o CFOP de devolução de venda e o tipo de entrada que a lista oferece, e a
+    ''' confirmação grava o documento de devolução ligado à venda, para o fornecedor do CPF do cliente: o estoque volta, e o
+    ''' sell-out mostra a devolução, uma vez emitida a sua nota.</summary>
+    <Fact>
+    Public Sub Venda_devolvida_pela_tela_com_os_seus_itens()
+        Dim objDados As New Dados
+        sbCadastrosDaDevolucao()
+        For Each strItem As String In {"000001", "000002"}
+            objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, ULTCFORN, QTDITATU) Values (1, '" & strItem & "', '01', 10, 10)", False)
+        Next
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+        Dim objVenda As New basDocumentoExtendido With {.Empresa = 1, .Tpmov = 600, .Numnf = "2001", .Serienf = "1", .Tipofc = "1", .Codfc = 10, .Uf = "SP", .Vendedor = 43,
+                                                        .Status = "4", .Dtesdoc = Format(Now, "yyyyMMdd"), .Dtemdoc = Format(Now, "yyyyMMdd"), .Valtotnota = 50, .Valtotprod = 50, .Natoper = 5102}
+        objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 1, .Codmat = "000001", .Codmat2 = "000001", .Dscmat = "PARAFUSO", .Qtdmat = 3, .Valunit = 10, .Valtotal = 30, .Tpmov = 600, .Natoper = 5102})
+        objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 2, .Codmat = "000002", .Codmat2 = "000002", .Dscmat = "PORCA", .Qtdmat = 4, .Valunit = 5, .Valtotal = 20, .Tpmov = 600, .Natoper = 5102})
+        Dim intVenda As Integer = New negDocumento(1, "TESTE").fnInsereDoc(objVenda)
+
+        Dim intItensAchados As Integer
+        Dim lstMensagens As List(Of String) = fnDevolvePelaTela(intVenda, intItensAchados)
 
         Assert.Equal(2, intItensAchados)
-        Assert.Contains("Devolução realizada com sucesso", strSucesso)
+        Assert.Contains(lstMensagens, Function(m) m.Contains("Devolução realizada com sucesso"))
         Dim objDevolucao As DataRow = New Dados().fnExecutaComando("Select SEQ, TPMOV, TIPOFC, CODFC From TBDOC Where EMPRESA = 1 And SEQRELACIONADO = " & intVenda).Tables(0).Rows(0)
         Assert.Equal("610|0|10", CInt(objDevolucao("TPMOV")) & "|" & CStr(objDevolucao("TIPOFC")).Trim & "|" & CInt(objDevolucao("CODFC")))
         Assert.Equal({"1|000001|3|1202|" & intVenda, "2|000002|4|1202|" & intVenda},
@@ -209,6 +233,37 @@ Public Class DocumentoTests
         Call New Dados().sbExecutaComando("Update TBDOC Set STATUS = '4', NUMNF = '3001' Where EMPRESA = 1 And SEQ = " & CInt(objDevolucao("SEQ")), False)
         Assert.Equal({"000001", "000002"}, New negDocumento(1, "TESTE").fnConsultaELTARIO("1", "", Format(Now, "yyyyMMdd"), Format(Now, "yyyyMMdd")).
                          Where(Function(r) r.TipoTransacao = "DV").Select(Function(r) r.NumCodBarra.Trim).ToArray)
+    End Sub
+
+    ''' <summary>Devolução de saída de uma venda cujo item já foi devolvido no PDV: a devolução anterior cancelada (documento de
+    ''' status 2) não esconde a seguinte, ativa, e a tela recusa devolver o mesmo item outra vez.</summary>
+    <Fact>
+    Public Sub Item_ja_devolvido_no_PDV_apos_uma_devolucao_cancelada_e_recusado()
+        Dim objDados As New Dados
+        sbCadastrosDaDevolucao()
+        objDados.sbExecutaComando("Insert Into TBMAT (EMPRESA, CODITEM, GRPITEM, ULTCFORN, QTDITATU) Values (1, '000031', '01', 10, 10)", False)
+        Config.Empresa = 1 : Config.Usuario = "TESTE"
+        Dim objVenda As New basDocumentoExtendido With {.Empresa = 1, .Tpmov = 600, .Numnf = "2101", .Serienf = "1", .Tipofc = "1", .Codfc = 10, .Uf = "SP", .Vendedor = 43,
+                                                        .Status = "4", .Dtesdoc = Format(Now, "yyyyMMdd"), .Dtemdoc = Format(Now, "yyyyMMdd"), .Valtotnota = 30, .Valtotprod = 30, .Natoper = 5102}
+        objVenda.Itens.Add(New basItemDocumento With {.Empresa = 1, .Item = 1, .Codmat = "000031", .Codmat2 = "000031", .Dscmat = "ARRUELA", .Qtdmat = 3, .Valunit = 10, .Valtotal = 30, .Tpmov = 600, .Natoper = 5102})
+        Dim intVenda As Integer = New negDocumento(1, "TESTE").fnInsereDoc(objVenda)
+        ' As devoluções da NFC-e 2101 no PDV, em ordem: a 931, cujo documento foi cancelado, e a 932, que devolveu o item.
+        For Each strDevolucao As String In {"931, '2'", "932, '4'"}
+            Dim strValores() As String = strDevolucao.Split(","c)
+            objDados.sbExecutaComando("Insert Into TBDOC (EMPRESA, SEQ, STATUS) Values (1, " & strDevolucao & ")", False)
+            objDados.sbExecutaComando("Insert Into SATBPDV_NFCE (EMPRESA, ID, NUMEROPDV, TURNO, STATUS, TIPOMOVIMENTO, SEQDOC, SERIENFCE, NUMNFCE, CHAVENFCE, VENDEDOR, CLIENTE, DATA, HORA, DATAINICIO, HORAINICIO, VALORPRODUTOS, VALORDESCONTO, VALORACRESCIMO, VALORTOTAL, CARTAOFIDELIDADE, CARTAODESCONTO, ID_CAIXA, OPERADOR, STATUSVERTIS, STATUSCALCES)" &
+                                      " Values (1, " & strValores(0) & ", 1, 1, 1, 0, " & strValores(0) & ", '1', '" & strValores(0) & "', '', 0, 0, '20261201', '100000', '20261201', '100000', 10, 0, 0, 10, '', '', 1, 'TESTE', '', '')", False)
+            objDados.sbExecutaComando("Insert Into SATBPDV_DEVOLUCAO (EMPRESA, NUMEROPDV, STATUS, EMPRESA_NCFE, NUMEROPDV_NFCE, SERIENFCE, NUMERONFCE, DATA, HORA, VALOR, OPERADOR, STATUSCALCES, STATUSVERTIS, IDNFCEDEVOLUCAO)" &
+                                      " Values (1, 1, '', 1, 1, '1', 2101, '20261201', '100000', 10, 'TESTE', '', '', " & strValores(0) & ")", False)
+        Next
+        objDados.sbExecutaComando("Insert Into SATBPDV_NFCE_ITEM (EMPRESA, ID_NFCE, NUMEROPDV, SEQUENCIA, STATUS, CFOP, CODEQUIV, CODMAT, DESCRICAO, UNIDADE, QTDUNIDADE, QUANTIDADE, VALORUNITARIO, VALORTOTAL, VALORACRESCIMOS, VALORDESCONTO, VALORFINAL, TIPOPRECO)" &
+                                  " Values (1, 932, 1, 1, '', '1202', '000031', '000031', 'ARRUELA', 'UN', 1, 1, 10, 10, 0, 0, 10, 0)", False)
+
+        Dim intItensAchados As Integer
+        Dim lstMensagens As List(Of String) = fnDevolvePelaTela(intVenda, intItensAchados)
+
+        Assert.Contains(lstMensagens, Function(m) m.Contains("Devolução do Item ARRUELA já existente para Nota 2101"))
+        Assert.Equal(0, CInt(New Dados().fnExecutaComando("Select Count(*) From TBDOC Where EMPRESA = 1 And SEQRELACIONADO = " & intVenda).Tables(0).Rows(0)(0)))
     End Sub
 
     ''' <summary>Digitação de documento (frmImportacao): o comprador digitado no documento novo, cujo departamento está
