@@ -203,7 +203,7 @@ Public Class negMelhoresFornecedoresPorVenda
                                       ByVal p_dblVALOR As Double) As List(Of basMelhoresFornecedoresPorVendaResumo)
         Try
             Dim lstResultadoResumo As New List(Of basMelhoresFornecedoresPorVendaResumo)
-            Dim lstResultado As List(Of basMelhoresFornecedoresPorVenda)
+            Dim lstResultado As List(Of basMelhoresFornecedoresPorVenda) = objRepositorio.fnConsultaTodos().Where(Function(MelhoresFornecedoresPorVenda) MelhoresFornecedoresPorVenda.Razsocial = p_strRAZSOCIAL And MelhoresFornecedoresPorVenda.Codigo = p_intCODIGO And MelhoresFornecedoresPorVenda.Fornecedor = p_strFORNECEDOR And MelhoresFornecedoresPorVenda.Valor = p_dblVALOR).ToList()
             Return lstResultado.Select(Function(MelhoresFornecedoresPorVenda) New basMelhoresFornecedoresPorVendaResumo(MelhoresFornecedoresPorVenda)).ToList()
         Catch ex As Exception
             Throw ex

@@ -145,6 +145,15 @@ Public Class RelatoriosTests
     End Sub
 
     <Fact>
+    Public Sub Melhores_fornecedores_por_venda_resumo_da_linha_gravada()
+        Call New negMelhoresFornecedoresPorVenda().sbInserir(New basMelhoresFornecedoresPorVenda With {.Razsocial = "EMPRESA", .Codigo = 70, .Fornecedor = "TETA", .Valor = 30})
+        Call New negMelhoresFornecedoresPorVenda().sbInserir(New basMelhoresFornecedoresPorVenda With {.Razsocial = "EMPRESA", .Codigo = 71, .Fornecedor = "IOTA", .Valor = 5})
+
+        Assert.Equal({70}, New negMelhoresFornecedoresPorVenda().fnConsultaResumo01("EMPRESA", 70, "TETA", 30).Select(Function(r) r.Codigo))
+        Assert.Empty(New negMelhoresFornecedoresPorVenda().fnConsultaResumo01("EMPRESA", 70, "IOTA", 5))
+    End Sub
+
+    <Fact>
     Public Sub Captura_de_tipos_de_movimento_de_entrada_para_compra_e_de_saida_para_venda()
         ' The purchase screen asks (True, False), the sales screen (False, True).
         Dim objTipos As New sa_cad_TipoMovimento.negTipoMovimento(1, "ADMIN")
