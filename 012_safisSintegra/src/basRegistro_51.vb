@@ -11,7 +11,6 @@ Class basRegistro_51
     ' 3 - inscrição estadual inscrição estadual do emitente do contribuinte substituto alfa-numérico 14
     ' 4 - Data emissão/recebimento data de emissão/recebimento da nota fiscal no formato AAAAMMDD sn 08
     ' 5 - UF Sigla da unidade da Federação alfa 002
-    ' 6 - Modelo Sigla e número de ordem da nota fiscal sn 02
     ' 7 - Serie Serie da nota fiscal alfa-numérico 003
     ' 8 - Num. NF Numero da nota fiscal sn 06
     ' 9 - CFOP CFOP da nota fiscal sn 04
@@ -60,7 +59,6 @@ Class basRegistro_51
                    & Me.aInscEst _
                    & Me.aData _
                    & Me.aUF _
-                   & Me.aModelo _
                    & Me.aSerie _
                    & Me.aNumNf _
                    & Me.aCFOP _
@@ -187,7 +185,8 @@ Class basRegistro_51
         Set(value As String)
             Try
                 If value.Trim = "" Then value = "0"
-                ' A one-digit model gains a leading zero, so "6" becomes "06".
+                ' A one-digit model gains a leading zero, so "6" becomes "06". Record 51 has no
+                ' model field, so the value is kept but not written to the line.
                 value = Format(CDbl(value.Replace(".", ",")), "00")
                 value = value.Replace(",", "")
                 value = value.Replace(".", "")
