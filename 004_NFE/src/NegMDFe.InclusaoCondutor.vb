@@ -99,8 +99,11 @@ Partial Public Class NegMDFe
 
             Dim strCodigoStatus As String = pEntradaXml.<ENTRADA>.<DADOS>.<REG>.<MDFE>.<RETORNOSEFAZ>.<retEventoMDFe>.<infEvento>.<cStat>.Value.Trim
 
-            ' The authority's answer, including its status, travels only inside RETORNOSEFAZ.
-            ' SITUACAO and MENSAGEM are fixed.
+            ' As with the cancellation and the closing, a status other than 135 is stored on the
+            ' manifest as an error with its reason. SITUACAO and MENSAGEM are fixed.
+            If strCodigoStatus <> "135" Then
+                objRepositorio.sbAtualizaErro(CInt(pEntradaXml.<ENTRADA>.<DADOS>.<REG>.<MDFE>.<CMDFE>.Value), CInt(strCodigoStatus), pEntradaXml.<ENTRADA>.<DADOS>.<REG>.<MDFE>.<RETORNOSEFAZ>.<retEventoMDFe>.<infEvento>.<xMotivo>.Value)
+            End If
             Return xmlSaidaNFE
 
         Catch x As Exception
