@@ -281,7 +281,7 @@ Public Class negXmlAssinado
             sbAlterar(objXmlAssinado)
 
 
-            sbGravaArquivoXML(p_strChaveNFE, objXmlAssinado.Campo_xml.ToString, False)
+            sbGravaArquivoXML(p_strChaveNFE, objXmlAssinado.Campo_xml.ToString(SaveOptions.DisableFormatting), False)
 
         Catch ex As BancoDados.ExcecaoBancoDados
             ' Code 23 from the data layer is reported as no record found for the key.

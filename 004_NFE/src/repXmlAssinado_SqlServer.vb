@@ -180,7 +180,7 @@ Class repXmlAssinado_SqlServer
 		Comando &= " NLOTE = " & CStr(p_XmlAssinado.Nlote) & ","
 		' Campo_xml must not be Nothing here. Records read back with unparseable XML carry
 		' Nothing.
-		Comando &= " CAMPO_XML = '" & Replace(p_XmlAssinado.Campo_xml.ToString, "'", "''") & "',"
+		Comando &= " CAMPO_XML = '" & Replace(p_XmlAssinado.Campo_xml.ToString(SaveOptions.DisableFormatting), "'", "''") & "',"
 		Comando &= " USUARIO = '" & Replace(p_XmlAssinado.Usuario, "'", "''") & "',"
 		Comando &= " DTINC = '" & Replace(p_XmlAssinado.Dtinc, "'", "''") & "',"
 		Comando &= " HRINC = '" & Replace(p_XmlAssinado.Hrinc, "'", "''") & "',"
@@ -215,7 +215,7 @@ Class repXmlAssinado_SqlServer
 		Comando &= " Values ("
 		Comando &= "'" & Replace(p_XmlAssinado.Chavenfe, "'", "''") & "',"
 		Comando &= CStr(p_XmlAssinado.Nlote) & ","
-		Comando &= "'" & Replace(p_XmlAssinado.Campo_xml.ToString, "'", "''") & "',"
+		Comando &= "'" & Replace(p_XmlAssinado.Campo_xml.ToString(SaveOptions.DisableFormatting), "'", "''") & "',"
 		Comando &= "'" & Replace(p_XmlAssinado.Usuario, "'", "''") & "',"
 		Comando &= "'" & Replace(p_XmlAssinado.Dtinc, "'", "''") & "',"
 		Comando &= "'" & Replace(p_XmlAssinado.Hrinc, "'", "''") & "',"
@@ -260,7 +260,7 @@ Class repXmlAssinado_SqlServer
 			fnVerificaXml = Nothing
 
 			' Empty or malformed text makes Parse throw, and that is turned into Nothing.
-			Return XDocument.Parse(p_strEntrada)
+			Return XDocument.Parse(p_strEntrada, LoadOptions.PreserveWhitespace)
 
 		Catch ex As Exception
 			Return Nothing
