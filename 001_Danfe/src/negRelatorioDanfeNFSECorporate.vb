@@ -1017,7 +1017,7 @@ Public Class negRelatorioDanfeNFSECorporate
                                        False, _
                                        0 _
                                       )
-            objEstrutura.Textos.Last.sbAdicionaValor("Valor Total das Deduções:")
+            objEstrutura.Textos.Last.sbAdicionaValor("Valor Total dos Serviços:")
 
             objEstrutura.sbAdicionaTexto(Color.Black, _
                       "ARIAL", _
@@ -1484,7 +1484,7 @@ Public Class negRelatorioDanfeNFSECorporate
                         0 _
                        )
             ' The first totals cell prints strValorTotalServicos, right-aligned at x 55, under
-            ' the "Valor Total das Deduções:" label at x 11.
+            ' the "Valor Total dos Serviços:" label at x 11.
             objEstrutura.Textos.Last.sbAdicionaValor(p_objDanfeNFSECorporate.Cabecalho.strValorTotalServicos)
 
             objEstrutura.sbAdicionaTexto(Color.Black, _
