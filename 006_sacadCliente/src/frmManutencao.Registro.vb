@@ -295,8 +295,8 @@ Partial Class frmManutencao
                 Dim objClienteTemp As basCliente = objNegocio.fnConsultaProximoRegistro(Configuracao.Config.Empresa, objCliente.Codcliente)
 
                 Do Until objClienteTemp.Codcliente = intCliente Or (objClienteTemp.Sitcli = "0" Or objClienteTemp.Sitcli = "1")
-                    objClienteTemp = objNegocio.fnConsultaProximoRegistro(Configuracao.Config.Empresa, objCliente.Codcliente)
                     intCliente = objClienteTemp.Codcliente
+                    objClienteTemp = objNegocio.fnConsultaProximoRegistro(Configuracao.Config.Empresa, intCliente)
                 Loop
                 ' objCliente is replaced only when intCliente differs from the fetched code;
                 ' otherwise the current customer is shown again.
@@ -323,8 +323,8 @@ Partial Class frmManutencao
                 Dim objClienteTemp As basCliente = objNegocio.fnConsultaRegistroAnterior(Configuracao.Config.Empresa, objCliente.Codcliente)
 
                 Do Until objClienteTemp.Codcliente = intCliente Or (objClienteTemp.Sitcli = "0" Or objClienteTemp.Sitcli = "1")
-                    objClienteTemp = objNegocio.fnConsultaRegistroAnterior(Configuracao.Config.Empresa, objCliente.Codcliente)
                     intCliente = objClienteTemp.Codcliente
+                    objClienteTemp = objNegocio.fnConsultaRegistroAnterior(Configuracao.Config.Empresa, intCliente)
                 Loop
                 If intCliente <> objClienteTemp.Codcliente Then
                     objCliente = objClienteTemp
