@@ -1043,10 +1043,12 @@ Public Class negProducaoLote
                     ' Only the locality updates run inside this transaction. The material-lot rows
                     ' are written through a separate object, which is why the catch blocks delete
                     ' them by hand when a later step fails.
+                    Dim intGravados As Integer = 0
                     objLocalidade.sbBegin()
                     For Each matLote In objListaMatLote
                         Try
                             objNegMatLote.sbInserir(matLote)
+                            intGravados += 1
                             ' Each serialized component takes 1 unit out of the configured stock
                             ' location, identified by its item code and series.
                             objLocalidade.sbAtualizarPorLote(CInt(Config.GLO_ConfiguracaoProducao.Idestoque), matLote.Coditem, "", matLote.Serie, 1, False)
@@ -1054,6 +1056,9 @@ Public Class negProducaoLote
                             objLocalidade.sbRollBack()
                             objLocalidade.Dispose()
                             objLocalidade = Nothing
+                            For Each matLoteGravado In objListaMatLote.Take(intGravados)
+                                objNegMatLote.sbDelete(matLoteGravado.Empresa, matLoteGravado.Coditem, matLoteGravado.Serie)
+                            Next
                             Throw New Exception("Erro ao inserir em matLote, Item : " + matLote.Coditem + " Serie: " + matLote.Serie + " Erro: " + exL.Message)
                         End Try
                     Next
