@@ -1074,7 +1074,7 @@ Public Class negFornecedor
                     objFornecedor.Codage = IIf(dadosForn.Elements("TAB").Elements("REG").Elements("CodAge").Value Is Nothing, "", dadosForn.Elements("TAB").Elements("REG").Elements("CodAge").Value)
                     objFornecedor.Codcta = IIf(dadosForn.Elements("TAB").Elements("REG").Elements("CodCta").Value Is Nothing, "", dadosForn.Elements("TAB").Elements("REG").Elements("CodCta").Value)
                     objFornecedor.Autorizald = IIf(dadosForn.Elements("TAB").Elements("REG").Elements("CodAutorizacao").Value Is Nothing, "", dadosForn.Elements("TAB").Elements("REG").Elements("CodAutorizacao").Value)
-                    objFornecedor.Inscestind = IIf(dadosForn.Elements("TAB").Elements("REG").Elements("InscEstComRed").Value Is Nothing, "", dadosForn.Elements("TAB").Elements("REG").Elements("InscEstComRed").Value)
+                    objFornecedor.Inscestind = IIf(dadosForn.Elements("TAB").Elements("REG").Elements("InscEstInd").Value Is Nothing, "", dadosForn.Elements("TAB").Elements("REG").Elements("InscEstInd").Value)
                     objFornecedor.Inscredind = IIf(dadosForn.Elements("TAB").Elements("REG").Elements("InscEstIndRed").Value Is Nothing, "", dadosForn.Elements("TAB").Elements("REG").Elements("InscEstIndRed").Value)
 
                 End If
