@@ -992,8 +992,8 @@ Public Class clsBancoCaixa
                     ' two-digit year prefixed with "20", so years are always read as 2000-2099.
                     ' The credit date is ddMMyy at positions 294 to 299.
                     objLinha.DataPagamento = p_strLinha.Substring(293, 2) & "/" & p_strLinha.Substring(295, 2) & "/20" & p_strLinha.Substring(297, 2)
-                    objLinha.CodigoOcorrencia = p_strLinha.Substring(79, 3)
-                    objLinha.MotivoOcorrencia = fnIdentificaMotivos(p_strLinha.Substring(79, 3), p_strLinha.Substring(108, 2))
+                    objLinha.CodigoOcorrencia = p_strLinha.Substring(108, 2)
+                    objLinha.MotivoOcorrencia = fnIdentificaMotivos(p_strLinha.Substring(108, 2), p_strLinha.Substring(79, 3))
                     objRetorno = objLinha
                 End If
             End If
@@ -1012,9 +1012,9 @@ Public Class clsBancoCaixa
         Try
             If "02|03|26|30|".IndexOf(p_strCodOcorrencia & "|") <> -1 Then
                 sbRetorno.Append(clsMotivoCaixa.fnBuscarDescricao(p_strCodOcorrencia, "00"))
-                For i As Integer = 0 To 9 Step 2
-                    If p_strCodigosTexto.Substring(i, 2).Trim <> "" Then
-                        sbRetorno.Append("|" & clsMotivoCaixa.fnBuscarDescricao(p_strCodigosTexto.Substring(i, 2), "01"))
+                For i As Integer = 0 To p_strCodigosTexto.Length - 3 Step 3
+                    If p_strCodigosTexto.Substring(i, 3).Trim <> "" Then
+                        sbRetorno.Append("|" & clsMotivoCaixa.fnBuscarDescricao(p_strCodigosTexto.Substring(i, 3), "01"))
                     End If
                 Next
             Else

@@ -6,13 +6,14 @@ Imports sa_fin_Boleto
 ''' a agência, a conta e o nosso número da remessa do título, com a ocorrência 06 (liquidação).</summary>
 Partial Public Class negFinBoletoTests
 
-    ''' <summary>A conta 3456-1 / 12345-5 do banco (lote 3), o cliente e o título a vencer em 31/12/2026, com boleto e
-    ''' remessa gerados; devolve o detalhe da remessa.</summary>
+    ''' <summary>A conta 3456-1 / 12345-5 do banco (ou a agência e a conta dadas; lote 3, multa dada ou 0), o cliente e o título a
+    ''' vencer em 31/12/2026, com boleto e remessa gerados; devolve o detalhe da remessa.</summary>
     Private Shared Function fnRemessaDoTitulo(ByVal p_strBanco As String, ByVal p_strCarteira As String, ByVal p_strCodigoRemessa As String,
-                                              ByVal p_intCliente As Integer, ByVal p_strTitulo As String, ByVal p_strValor As String) As String
+                                              ByVal p_intCliente As Integer, ByVal p_strTitulo As String, ByVal p_strValor As String,
+                                              Optional ByVal p_strAgencia As String = "3456", Optional ByVal p_strConta As String = "12345", Optional ByVal p_strMulta As String = "0") As String
         Dim objDados As New Dados
         objDados.sbExecutaComando("Insert Into TBBAN (EMPRESA, CODBCO, CODAGE, CODCTA, NOMBCO, NOMAGE, DIGAGE, DIGCTA, ESPECIE, MOEDA, NOSSONUM, CARTEIRA, CODUSUREM, LOTE, MENSAGEM, TPMORA, MORA, MULTA, INSTRUCAO, TIPOREMESSA, IDCOBR, PRAZOPROT) " &
-                                  "Values (1, '" & p_strBanco & "', '3456', '12345', 'BANCO " & p_strBanco & "', 'CENTRO', '1', '5', 'DM', '9', '500', '" & p_strCarteira & "', '" & p_strCodigoRemessa & "', '3', ';;;', '0', 0, 0, '0000', 1, '0', '0')", False)
+                                  "Values (1, '" & p_strBanco & "', '" & p_strAgencia & "', '" & p_strConta & "', 'BANCO " & p_strBanco & "', 'CENTRO', '1', '5', 'DM', '9', '500', '" & p_strCarteira & "', '" & p_strCodigoRemessa & "', '3', ';;;', '0', 0, " & p_strMulta & ", '0000', 1, '0', '0')", False)
         objDados.sbExecutaComando("Insert Into TBCLI (EMPRESA, CODCLIENTE, FISJURID, RAZSOCIAL, ENDERECO, NUMERO, BAIRRO, CIDADE, UF, CEP, CGCCPF) " &
                                   "Values (1, " & p_intCliente & ", 'J', 'PAGADOR " & p_strBanco & "', 'RUA DAS FLORES', 100, 'CENTRO', 'SAO PAULO', 'SP', '01001000', '11444777000161')", False)
         objDados.sbExecutaComando("Insert Into TBDUP (EMPRESA, DTEMISS, NUMDUP, TPCODIGO, TPDUP, ACCDOC, CODIGO, DTVENCTO, DTPRORR, NUMNF, SITDUP, VALDUP, VALTOTAL, " &
@@ -20,15 +21,15 @@ Partial Public Class negFinBoletoTests
                                   "Values (1, '20241101', '" & p_strTitulo & "', 1, 1, 55, '" & p_intCliente & "', '20261231', '', 55, '0', " & p_strValor & ", " & p_strValor & ", 0, 0, 0, 0, 0, 0, 0, 0, 0)", False)
         objDados.sbFechaBanco()
         Dim objNegocio As New negFinBoleto(1, "TESTE")
-        objNegocio.sbGerarBoleto(p_strBanco, "3456", "12345", objNegocio.fnConsultarDuplicatas(New clsFiltrosBoleto With {.CodigoCliente = CStr(p_intCliente)}, False), True, fnNovaPasta("pdf" & p_strTitulo))
+        objNegocio.sbGerarBoleto(p_strBanco, p_strAgencia, p_strConta, objNegocio.fnConsultarDuplicatas(New clsFiltrosBoleto With {.CodigoCliente = CStr(p_intCliente)}, False), True, fnNovaPasta("pdf" & p_strTitulo))
         Dim strPasta As String = fnNovaPasta("remessa" & p_strTitulo)
-        objNegocio.sbGerarRemessa(p_strBanco, "3456", "12345", objNegocio.fnConsultarBoletosRemessas(New clsFiltrosRemessa With {.CodigoBanco = p_strBanco, .CodigoCliente = CStr(p_intCliente), .Situacoes = New List(Of Integer) From {0}}), strPasta)
+        objNegocio.sbGerarRemessa(p_strBanco, p_strAgencia, p_strConta, objNegocio.fnConsultarBoletosRemessas(New clsFiltrosRemessa With {.CodigoBanco = p_strBanco, .CodigoCliente = CStr(p_intCliente), .Situacoes = New List(Of Integer) From {0}}), strPasta)
         Return fnLinhasRemessa(strPasta)(1)
     End Function
 
     ''' <summary>O arquivo de retorno (header do banco, o detalhe e o trailer) importado na tela de retorno, com a conta
-    ''' 3456 do banco escolhida no combo; devolve as linhas da grade. Uma mensagem que a tela abra falha o teste.</summary>
-    Private Shared Function fnImportarPelaTela(ByVal p_strBanco As String, ByVal p_strNomeBanco As String, ByVal p_strDetalhe As String) As List(Of clsDadosRetornoResumo)
+    ''' 3456 (ou a agência dada) do banco escolhida no combo; devolve as linhas da grade. Uma mensagem que a tela abra falha o teste.</summary>
+    Private Shared Function fnImportarPelaTela(ByVal p_strBanco As String, ByVal p_strNomeBanco As String, ByVal p_strDetalhe As String, Optional ByVal p_strAgencia As String = "3456") As List(Of clsDadosRetornoResumo)
         Dim strArquivo As String = Path.Combine(strPasta, "RET" & p_strBanco & ".RET")
         File.WriteAllText(strArquivo, ("02RETORNO01COBRANCA".PadRight(76) & p_strBanco & p_strNomeBanco).PadRight(394) & "000001" & vbCrLf &
                                       p_strDetalhe.PadRight(394) & "000002" & vbCrLf & "9".PadRight(394) & "000003" & vbCrLf)
@@ -45,7 +46,7 @@ Partial Public Class negFinBoletoTests
         frmTela.Show()
         Application.DoEvents()
         Dim cbxBanco As ComboBox = CType(frmTela.Controls.Find("cbxBanco", True).Single, ComboBox)
-        cbxBanco.SelectedIndex = cbxBanco.Items.Cast(Of Object).ToList.FindIndex(Function(i) i.ToString.StartsWith(p_strBanco & "-") AndAlso i.ToString.Contains("ag. 3456"))
+        cbxBanco.SelectedIndex = cbxBanco.Items.Cast(Of Object).ToList.FindIndex(Function(i) i.ToString.StartsWith(p_strBanco & "-") AndAlso i.ToString.Contains("ag. " & p_strAgencia))
         frmTela.Controls.Find("txtArquivo", True).Single.Text = strArquivo
         CType(frmTela.Controls.Find("btnImportar", True).Single, Button).PerformClick()
         Application.DoEvents()
@@ -89,6 +90,22 @@ Partial Public Class negFinBoletoTests
         Assert.Equal(80.0, CDbl(objLinha.ValorPago))
         Assert.Equal("2", fnValor("Select SITDUP From TBDUP Where EMPRESA = 1 And NUMDUP = '000451'"))
         Assert.Equal("20250115", fnValor("Select DTPGTO From TBDUP Where EMPRESA = 1 And NUMDUP = '000451'"))
+    End Sub
+
+    ''' <summary>Caixa: a ocorrência vem em 109 a 110 e o código de rejeição, de três dígitos, em 80 a 82; a entrada rejeitada (03)
+    ''' traz, na grade e na remessa, o seu texto (o código 008 não está na tabela de motivos).</summary>
+    <Fact>
+    Public Sub Retorno_da_Caixa_traz_a_ocorrencia_e_o_motivo()
+        fnRemessaDoTitulo("104", "1", "123456", 46, "000461", "80", "3457")
+        Dim strDetalhe As String = "102" & "11222333000181" & "3457" & "123456"
+        strDetalhe = strDetalhe.PadRight(56) & "14" & fnValor("Select NossoNum From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '104' And NumDup = '000461'")
+        strDetalhe = strDetalhe.PadRight(79) & "008" & New String(" "c, 26) & "03" & "150125"
+        strDetalhe = strDetalhe.PadRight(152) & "0000000008000" & New String("0"c, 88) & "0000000000000"
+
+        Dim objLinha As clsDadosRetornoResumo = Assert.Single(fnImportarPelaTela("104", "C ECON FEDERAL", strDetalhe, "3457"))
+
+        Assert.Equal({"000461", "03", "Entrada rejeitada|"}, {objLinha.NumeroDuplicata, objLinha.CodigoOcorrencia, objLinha.MotivoOcorrencia})
+        Assert.Equal("03-Entrada rejeitada|", fnValor("Select OcorrenciaRetorno From SATBFIN_REMESSA Where Empresa = 1 And CodBco = '104' And NumDup = '000461'"))
     End Sub
 
     ''' <summary>Itaú: a remessa grava o lote que a conta passa a ter, e o retorno mostra e grava o texto da ocorrência.</summary>
