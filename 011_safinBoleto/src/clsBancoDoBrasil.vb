@@ -161,7 +161,7 @@ Public Class clsBancoDoBrasil
                                      }).ToList()
 
             ' Record numbering: the header is record 1, details start at 2, and
-            ' fnEscreverDetalhes returns the number of the last detail so the trailer takes
+            ' fnEscreverDetalhes returns the number of the last record so the trailer takes
             ' the next one. With three slips the header is 1, details are 2 to 4 and the
             ' trailer is 5. With no slips the trailer is record 2.
             Dim intLinhas As Integer = 0
@@ -979,14 +979,15 @@ Public Class clsBancoDoBrasil
                 If p_objBanco.Multa.Trim() <> "0" Then
                     ' The test compares against the exact text "0", so an empty Multa or
                     ' "0,00" also writes the type-5 record.
+                    intLinhas += 1
                     sbEscreverDetalhesTipo5(objDado, intLinhas, p_objArquivo, p_objBanco)
                 End If
 
-                ' The counter advances once per slip, after its detail and any type-5 record.
+                ' The counter advances past the last record written for the slip.
                 intLinhas += 1
             Next
 
-            ' This undoes the last increment so the value is the last detail's number. With no
+            ' This undoes the last increment so the value is the last record's number. With no
             ' slips it returns p_intLinhas - 1.
             Return intLinhas - 1
         Catch ex As Exception

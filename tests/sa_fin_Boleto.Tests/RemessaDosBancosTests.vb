@@ -59,6 +59,17 @@ Partial Public Class negFinBoletoTests
         Assert.Equal({"000002", "000003"}, {Right(strLinhas(1), 6), Right(strLinhas(2), 6)})
     End Sub
 
+    ''' <summary>Banco do Brasil com multa de 2 na conta (agência 3458): o registro 5 da multa, logo após o seu detalhe, tem o número da
+    ''' sua linha, e o trailer o da última (header 1, detalhe 2, multa 3, trailer 4).</summary>
+    <Fact>
+    Public Sub Remessa_do_Banco_do_Brasil_com_multa_numera_o_registro_5()
+        fnRemessaDoTitulo("001", "17", "1234567", 47, "000471", "80", "3458", "12345", "2")
+
+        Dim strLinhas() As String = fnLinhasRemessa(Path.Combine(strPasta, "remessa000471"))
+        Assert.Equal({"0", "7", "5", "9"}, strLinhas.Select(Function(l) l.Substring(0, 1)))
+        Assert.Equal({"000001", "000002", "000003", "000004"}, strLinhas.Select(Function(l) Right(l, 6)))
+    End Sub
+
     ''' <summary>Nordeste (004): o retorno traz o nosso número de 7 dígitos; a ocorrência vai para o registro da remessa.</summary>
     <Fact>
     Public Sub Retorno_do_Nordeste_grava_a_ocorrencia_na_remessa()
