@@ -1035,7 +1035,7 @@ Public Class clsBancoDoBrasil
             '04 GRAVA DATA 2
             objStrDetalhes.Append(CType(p_objBoleto.DataVencimento, DateTime).AddDays(1).ToString.Replace("/", "").Substring(6, 2))
             '05 GRAVA VALOR DA MULTA
-            objStrDetalhes.Append(fnFormataValor(p_objBanco.Multa, 2).ToString.Replace(",", "").PadRight(12, " "))
+            objStrDetalhes.Append(fnFormataValor(p_objBanco.Multa, 2).ToString.Replace(",", "").PadLeft(12, "0"))
             '06 GRAVA DIGITO DA CARTEIRA
             objStrDetalhes.Append(p_objBanco.DigitoConta.Trim().PadLeft(1, " "))
             '07 BRANCOS

@@ -60,7 +60,7 @@ Partial Public Class negFinBoletoTests
     End Sub
 
     ''' <summary>Banco do Brasil com multa de 2 na conta (agência 3458): o registro 5 da multa, logo após o seu detalhe, tem o número da
-    ''' sua linha, e o trailer o da última (header 1, detalhe 2, multa 3, trailer 4).</summary>
+    ''' sua linha, e o trailer o da última (header 1, detalhe 2, multa 3, trailer 4); a multa vai em 11 a 22 com zeros à esquerda.</summary>
     <Fact>
     Public Sub Remessa_do_Banco_do_Brasil_com_multa_numera_o_registro_5()
         fnRemessaDoTitulo("001", "17", "1234567", 47, "000471", "80", "3458", "12345", "2")
@@ -68,6 +68,7 @@ Partial Public Class negFinBoletoTests
         Dim strLinhas() As String = fnLinhasRemessa(Path.Combine(strPasta, "remessa000471"))
         Assert.Equal({"0", "7", "5", "9"}, strLinhas.Select(Function(l) l.Substring(0, 1)))
         Assert.Equal({"000001", "000002", "000003", "000004"}, strLinhas.Select(Function(l) Right(l, 6)))
+        Assert.Equal("000000000200", strLinhas(2).Substring(10, 12))
     End Sub
 
     ''' <summary>Nordeste (004): o retorno traz o nosso número de 7 dígitos; a ocorrência vai para o registro da remessa.</summary>
