@@ -397,7 +397,7 @@ Public Class clsBancoItau
             ' "12345" becomes "2345" and "12" becomes "0012".
             objDado.Agencia = Right("0000" & objDado.Agencia.Trim, 4)
             objDado.Carteira = Right("000" & objDado.Carteira.Trim, 3)
-            objDado.Conta = Left(objDado.Conta.Trim & "00000", 5)
+            objDado.Conta = Right("00000" & objDado.Conta.Trim, 5)
             ' An empty digit becomes "0".
             objDado.DigitoConta = Left(objDado.DigitoConta.Trim & "0", 1)
 

@@ -305,8 +305,8 @@ Public Class clsBancoSafra
             objDadosRetorno.Agencia = Right("0000" & objDadosRetorno.Agencia.Trim, 4)
             objDadosRetorno.Carteira = Right("00" & objDadosRetorno.Carteira.Trim, 2)
             objDadosRetorno.NossoNumero = String.Format("{0:00000000000}", objDadosRetorno.NossoNumero.Trim)
-            ' Pads with zeros on the right and cuts to 7: "12345" becomes "1234500".
-            objDadosRetorno.Conta = Left(objDadosRetorno.Conta.Trim + "0000000", 7)
+            ' "12345" becomes "0012345"; longer values keep their last 7 characters.
+            objDadosRetorno.Conta = Right("0000000" + objDadosRetorno.Conta.Trim, 7)
             objDadosRetorno.DigitoConta = "0"
             ' Drops comma and dot and keeps the last 10 digits: "1.234,56" becomes "0000123456".
             objDadosRetorno.ValorDocumento = Right("0000000000" & objDadosRetorno.ValorDocumento.Trim.Replace(",", "").Replace(".", ""), 10)

@@ -47,6 +47,17 @@ Partial Public Class negFinBoletoTests
         Assert.StartsWith("0" & p_intCliente & "001_CLIENTE S_A_", Path.GetFileName(Assert.Single(Directory.GetFiles(strPastaPdf, "*.pdf"))))
     End Sub
 
+    ''' <summary>Conta mais curta que o seu campo (Itaú: 6789 em 5; Safra: 56789 em 7): o código de barras a traz com zeros à esquerda, após
+    ''' a agência, como a remessa (Itaú: agência, conta, DAC e 000 de 32 a 44; Safra: 7, agência em 5 e conta em 9 de 20 a 34).</summary>
+    <Theory>
+    <InlineData("341", "109", "6789", 48, 31, "3459067895000")>
+    <InlineData("422", "1", "56789", 49, 19, "703459000056789")>
+    Public Sub Boleto_traz_a_conta_com_zeros_a_esquerda(ByVal p_strBanco As String, ByVal p_strCarteira As String, ByVal p_strConta As String, ByVal p_intCliente As Integer, ByVal p_intPosicao As Integer, ByVal p_strCampo As String)
+        fnRemessaDoTitulo(p_strBanco, p_strCarteira, "12345", p_intCliente, "0" & p_intCliente & "001", "80", "3459", p_strConta)
+
+        Assert.Equal(p_strCampo, fnValor("Select CodBarra From SATBFIN_BOLETO Where Empresa = 1 And CodBco = '" & p_strBanco & "' And NumDup = '0" & p_intCliente & "001'").Substring(p_intPosicao, p_strCampo.Length))
+    End Sub
+
     ''' <summary>Safra (422): cada detalhe traz a inscrição da empresa (CNPJ), não a do pagador, o nosso número do seu título e o
     ''' seu número de linha.</summary>
     <Fact>
