@@ -368,8 +368,8 @@ Partial Public Class frmCadastro
 
     ''' <summary>
     ''' True lets the caller go on. That happens when nothing changed, when the user chose to save
-    ''' (after sbSalvar runs), or when the user agreed to lose the edits. False means the user
-    ''' cancelled.
+    ''' and sbSalvar saved the edits, or when the user agreed to lose the edits. False means the user
+    ''' cancelled or the save did not go through.
     ''' </summary>
     Private Function fnVerificaAlteracoes() As Boolean
 
@@ -380,7 +380,7 @@ Partial Public Class frmCadastro
             If Not objProduto.Equals(objProdutoTela) Then
                 If sbMsgSimNao("Deseja salvar as alterações no produto atual?", "Produto", 0) = vbYes Then
                     sbSalvar()
-                    blnRetorno = True
+                    blnRetorno = objProduto.Equals(objProdutoTela)
 
                 ElseIf sbMsgSimNao("As alterações serão perdidas deseja continuar?", "Produto", 0) = vbYes Then
                     blnRetorno = True
