@@ -1352,93 +1352,103 @@ Friend Class repEquivalencia_SqlServer
     ''' <remarks>Desenvolvido em 17/01/2019</remarks>
     Public Function fnConsultaFiltrosEstoque(ByVal p_intEmpresa As Integer, ByVal p_objFiltros As basFiltros) As List(Of basEquivalenciaEstoque) Implements IEquivalencia.fnConsultaFiltrosEstoque
         Comando = "Select"
-        Comando += " EMPRESA,"
-        Comando += " CODEQUIV,"
-        Comando += " TIPO,"
-        Comando += " CODITEM,"
-        Comando += " UNDITEM,"
-        Comando += " QTDUND,"
-        Comando += " VALOR,"
-        Comando += " PERVALOR,"
-        Comando += " NIVEL,"
-        Comando += " DTIPROM,"
-        Comando += " DTFPROM,"
-        Comando += " PRCPROM,"
-        Comando += " STTR,"
-        Comando += " DSCITEM,"
-        Comando += " GRPITEM,"
-        Comando += " GRPITEM2,"
-        Comando += " GRPITEM3,"
-        Comando += " GRPITEM4,"
-        Comando += " ULTCFORN,"
-        Comando += " RAZFORNEC,"
-        Comando += " CODREF,"
-        Comando += " DISPON,"
-        Comando += " IPI,"
-        Comando += " CLASFISCAL,"
-        Comando += " SITTRIB,"
-        Comando += " PERCISEN,"
-        Comando += " CODICMSS,"
-        Comando += " PERCOMIS,"
-        Comando += " PERDESC,"
-        Comando += " FOTO,"
-        Comando += " MENSAGEM,"
-        Comando += " TEMAUTLD,"
-        Comando += " PESOLIQUIDO,"
-        Comando += " PESOBRUTO,"
-        Comando += " CODRETICMS,"
-        Comando += " UNDPESO,"
-        Comando += " FATORCONVGER,"
-        Comando += " UNDGER,"
-        Comando += " UNIDCOMPRA,"
-        Comando += " VALREDUZIDO,"
-        Comando += " CHAVEREG"
+        Comando += " t1.EMPRESA,"
+        Comando += " t1.CODEQUIV,"
+        Comando += " t1.TIPO,"
+        Comando += " t1.CODITEM,"
+        Comando += " t1.UNDITEM,"
+        Comando += " t1.QTDUND,"
+        Comando += " t1.VALOR,"
+        Comando += " t1.PERVALOR,"
+        Comando += " t1.NIVEL,"
+        Comando += " t1.DTIPROM,"
+        Comando += " t1.DTFPROM,"
+        Comando += " t1.PRCPROM,"
+        Comando += " t1.STTR,"
+        Comando += " t1.DSCITEM,"
+        Comando += " t1.GRPITEM,"
+        Comando += " t1.GRPITEM2,"
+        Comando += " t1.GRPITEM3,"
+        Comando += " t1.GRPITEM4,"
+        Comando += " t1.ULTCFORN,"
+        Comando += " t1.RAZFORNEC,"
+        Comando += " t1.CODREF,"
+        Comando += " t1.DISPON,"
+        Comando += " t1.IPI,"
+        Comando += " t1.CLASFISCAL,"
+        Comando += " t1.SITTRIB,"
+        Comando += " t1.PERCISEN,"
+        Comando += " t1.CODICMSS,"
+        Comando += " t1.PERCOMIS,"
+        Comando += " t1.PERDESC,"
+        Comando += " t1.FOTO,"
+        Comando += " t1.MENSAGEM,"
+        Comando += " t1.TEMAUTLD,"
+        Comando += " t1.PESOLIQUIDO,"
+        Comando += " t1.PESOBRUTO,"
+        Comando += " t1.CODRETICMS,"
+        Comando += " t1.UNDPESO,"
+        Comando += " t1.FATORCONVGER,"
+        Comando += " t1.UNDGER,"
+        Comando += " t1.UNIDCOMPRA,"
+        Comando += " t1.VALREDUZIDO,"
+        Comando += " t1.CHAVEREG,"
+        Comando += " t2.QtdItAtu,"
+        Comando += " t2.QtdItBloq,"
+        Comando += " (t2.QtdItAtu - (t2.QtdItBloq + t2.QtdItDan)) as EstoqueDisponivel, "
+        Comando += " (t2.PrcItem4 * t1.QTDUND) as PRECOCUSTO, "
+        Comando += " (t2.CustMed * t1.QTDUND) as CUSTOMEDIO, "
+        Comando += " (t2.UltCValor * t1.QTDUND) as ULTIMOPRECO, "
+        Comando += " (t2.QtdItAtu/t1.QTDUND) as Estoque "
         Comando += " From"
-        Comando += " TBMATEQ WITH(NOLOCK)"
+        Comando += " TBMATEQ as t1 WITH(NOLOCK)"
+        Comando += " inner join TBMAT as t2 on"
+        Comando += " t1.EMPRESA = t2.EMPRESA "
+        Comando += " And t1.CodItem = t2.CODITEM "
         Comando += " Where"
-        Comando += " Empresa = " & p_intEmpresa
+        Comando += " t1.Empresa = " & p_intEmpresa
 
         Dim dicParametros As New Dictionary(Of String, Object)
         Dim Cont As Integer
 
         If p_objFiltros.Fornecedor.Trim <> "" Then
-            Comando += " And UltCForn = @Fornecedor"
+            Comando += " And t1.UltCForn = @Fornecedor"
             dicParametros.Add("@Fornecedor", p_objFiltros.Fornecedor.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.Codigo.Trim <> "" Then
-            Comando += " And CodItem = @Codigo"
+            Comando += " And t1.CodItem = @Codigo"
             dicParametros.Add("@Codigo", p_objFiltros.Codigo.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.CodigoEquiv.Trim <> "" Then
-            Comando += " And CodEquiv = @CodigoEquiv"
+            Comando += " And t1.CodEquiv = @CodigoEquiv"
             dicParametros.Add("@CodigoEquiv", p_objFiltros.CodigoEquiv.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.ReferenciaProduto.Trim <> "" Then
-            Comando += " And CodRef = @ReferenciaProduto"
+            Comando += " And t1.CodRef = @ReferenciaProduto"
             dicParametros.Add("@ReferenciaProduto", p_objFiltros.ReferenciaProduto.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.ClasseFiscal.Trim <> "" Then
-            Comando += " And ClasFiscal = @ClasseFiscal"
+            Comando += " And t1.ClasFiscal = @ClasseFiscal"
             dicParametros.Add("@ClasseFiscal", p_objFiltros.ClasseFiscal.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoProduto.Trim <> "" Then
-            Comando += " And DscItem = @DescricaoProduto"
+            Comando += " And t1.DscItem = @DescricaoProduto"
             dicParametros.Add("@DescricaoProduto", p_objFiltros.DescricaoProduto.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.DescricaoAlternativa.Trim <> "" Then
-            Comando += " And Mensagem = @DescricaoAlternativa"
+            Comando += " And t1.Mensagem = @DescricaoAlternativa"
             dicParametros.Add("@DescricaoAlternativa", p_objFiltros.DescricaoAlternativa.Trim)
             Cont += 1
         End If
@@ -1448,28 +1458,28 @@ Friend Class repEquivalencia_SqlServer
         End If
 
         If p_objFiltros.SituacaoTributaria.Trim <> "" Then
-            Comando += " And SitTrib = @SituacaoTributaria"
+            Comando += " And t1.SitTrib = @SituacaoTributaria"
             dicParametros.Add("@SituacaoTributaria", p_objFiltros.SituacaoTributaria.Trim)
             Cont += 1
         End If
 
         If p_objFiltros.Grupo1.Trim <> "" Then
-            Comando += " And GrpItem in ('" & p_objFiltros.Grupo1.Trim & "')"
+            Comando += " And t1.GrpItem in ('" & p_objFiltros.Grupo1.Trim & "')"
             Cont += 1
         End If
 
         If p_objFiltros.Grupo2.Trim <> "" Then
-            Comando += " And GrpItem2 in ('" & p_objFiltros.Grupo2.Trim & "')"
+            Comando += " And t1.GrpItem2 in ('" & p_objFiltros.Grupo2.Trim & "')"
             Cont += 1
         End If
 
         If p_objFiltros.Grupo3.Trim <> "" Then
-            Comando += " And GrpItem3 in ('" & p_objFiltros.Grupo3.Trim & "')"
+            Comando += " And t1.GrpItem3 in ('" & p_objFiltros.Grupo3.Trim & "')"
             Cont += 1
         End If
 
         If p_objFiltros.Grupo4.Trim <> "" Then
-            Comando += " And GrpItem4 in ('" & p_objFiltros.Grupo4.Trim & "')"
+            Comando += " And t1.GrpItem4 in ('" & p_objFiltros.Grupo4.Trim & "')"
             Cont += 1
         End If
 
