@@ -112,6 +112,7 @@ Public Class NegGrupo
                 objRepositorio = Nothing
                 Repositorio = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub

@@ -59,6 +59,7 @@ Public Class negMaterialLote
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Configuracao.Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
 
         End Try

@@ -38,6 +38,7 @@ Public Class negUnidade
             objRepositorio = facUnidade.fnConstruir()
 
         Catch ex As Exception
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
             Throw ex
         End Try
     End Sub
@@ -61,6 +62,7 @@ Public Class negUnidade
             objRepositorio = facUnidade.fnConstruir(p_strServidor, p_strBanco, p_strUsuarioBanco, p_strSenhaBanco, p_intIdConexao)
 
         Catch ex As Exception
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
             Throw ex
         End Try
     End Sub
@@ -82,6 +84,7 @@ Public Class negUnidade
             objRepositorio = facUnidade.fnConstruir(p_strServidor, p_strBanco, p_intIdConexao)
 
         Catch ex As Exception
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
             Throw ex
         End Try
     End Sub
@@ -97,6 +100,7 @@ Public Class negUnidade
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub

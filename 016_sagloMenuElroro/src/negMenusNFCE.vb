@@ -145,6 +145,7 @@ Public Class negMenusNFCE
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
 
         Catch ex As Exception
 

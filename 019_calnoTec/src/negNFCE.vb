@@ -181,6 +181,7 @@ Partial Public Class negNFCE
                 objNegHeaderNotaFiscal = Nothing
             End If
             objnegCalculo = Nothing
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub
