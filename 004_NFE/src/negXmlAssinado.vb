@@ -77,6 +77,7 @@ Public Class negXmlAssinado
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Configuracao.Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
 
         End Try

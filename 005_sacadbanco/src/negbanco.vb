@@ -77,6 +77,7 @@ Public Class negbanco
                 Call objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Configuracao.Config.fnDesativarLock(strLockConfig)
         Catch ex2 As Exception
         End Try
     End Sub

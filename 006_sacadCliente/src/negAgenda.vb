@@ -34,6 +34,7 @@ Public Class negAgenda
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub

@@ -67,6 +67,7 @@ Public Class negCliente
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Configuracao.Config.fnDesativarLock(strLockConfig)
         Catch f As Exception
             'Não faz nada.
         End Try

@@ -161,6 +161,7 @@ Public Class negFichaFinanceira
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
             'O codigo passa direto
         End Try

@@ -111,6 +111,7 @@ Public Class negFornecedor
                 objRepFornecedor.Dispose()
                 objRepFornecedor = Nothing
             End If
+            If strLockConfig <> "" Then Configuracao.Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
             'nada a fazer
         End Try

@@ -69,6 +69,7 @@ Public Class negEquivalencia
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub

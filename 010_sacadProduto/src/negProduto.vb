@@ -96,6 +96,7 @@ Public Class negProduto
                 objnegUnidade.Dispose()
                 objnegUnidade = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub

@@ -143,6 +143,7 @@ Public Class negProdutoAgrupado
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Configuracao.Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub

@@ -171,6 +171,7 @@ Public Class negDocumento
                    objNegDuplicatas.Dispose()
                    objNegDuplicatas = Nothing
                End If
+               If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
 
            Catch ex As Exception
 

@@ -93,6 +93,7 @@ Public Class negCFOP
                 objDados.sbFechaBanco()
                 objDados = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub

@@ -38,6 +38,7 @@ Public Class negLocalidadeMaterial
                 objRepositorio.Dispose()
                 objRepositorio = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub

@@ -42,6 +42,7 @@ Public Class negCredito
                 objDados.sbFechaBanco()
                 objDados = Nothing
             End If
+            If strLockConfig <> "" Then Config.fnDesativarLock(strLockConfig)
         Catch ex As Exception
         End Try
     End Sub
