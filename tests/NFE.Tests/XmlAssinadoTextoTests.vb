@@ -2,22 +2,12 @@ Imports System.IO
 Imports BancoDados
 Imports NFE
 
-''' <summary>
-''' A signed NF-e kept in ADATBFIS_XMLASSINADO, read and saved again, keeps its text as it was signed: in the table, and
-''' in the nfeProc file the protocol writes.
-''' </summary>
-<Collection("NFE")>
-Public Class XmlAssinadoTextoTests
+Partial Public Class negXmlAssinadoTests
 
-    Private Const NS As String = "{http://www.portalfiscal.inf.br/nfe}"
-
-    Shared Sub New()
-        Call GetType(negXmlAssinadoTests).TypeInitializer.Invoke(Nothing, Nothing)
-    End Sub
-
-    Public Sub New(ByVal p_objAmbiente As AmbienteNFE)
-    End Sub
-
+    ''' <summary>
+    ''' A signed NF-e kept in ADATBFIS_XMLASSINADO, read and saved again, keeps its text as it was signed: in the table,
+    ''' and in the nfeProc file the protocol writes.
+    ''' </summary>
     <Fact>
     Public Sub Nota_assinada_lida_e_gravada_de_novo_guarda_o_seu_texto()
         Dim xmlRetorno As XElement = New NegNFE(1, "TESTE", False).fnExecutarNfe(
