@@ -187,9 +187,7 @@ Friend NotInheritable Class clsUpdate_06044201
 
             ' The index is counted as present only when ITBPEV5 has all five key columns in
             ' exactly this order. For example, an index with only EMPRESA, STATUS and
-            ' ORIGEMPED gives a count of 3, not 5, so CREATE INDEX runs. If that name already
-            ' exists, the create raises an error, the Catch logs it, and the column checks
-            ' after it are not run.
+            ' ORIGEMPED gives a count of 3, not 5, so it is dropped and rebuilt.
             sSQL = "IF (SELECT COUNT(*) FROM SYSINDEXKEYS X, SYSINDEXES Y, SYSCOLUMNS Z, SYSOBJECTS W WHERE W.ID=Z.ID AND X.ID=Y.ID AND X.INDID=Y.INDID AND X.ID=Z.ID"
             sSQL &= "    AND X.COLID=Z.COLID AND Y.INDID > 1 AND Y.NAME='ITBPEV5' AND W.NAME='TBPEV' AND("
             sSQL &= "   (X.KEYNO = 1 AND Z.NAME ='EMPRESA') OR"
@@ -198,6 +196,7 @@ Friend NotInheritable Class clsUpdate_06044201
             sSQL &= "   (X.KEYNO = 4 AND Z.NAME ='VALPED') OR"
             sSQL &= "   (X.KEYNO = 5 AND Z.NAME ='TOTITENS'))) <> 5"
             sSQL &= " BEGIN"
+            sSQL &= "    IF EXISTS(SELECT * FROM SYSINDEXES Y, SYSOBJECTS W WHERE W.NAME='TBPEV' AND Y.NAME='ITBPEV5' AND Y.ID=W.ID) DROP INDEX TBPEV.ITBPEV5"
             sSQL &= "    CREATE INDEX ITBPEV5 ON TBPEV (EMPRESA,STATUS,ORIGEMPED,VALPED,TOTITENS)"
             sSQL &= " END"
             objRepositorio.sbExecutar(sSQL)
