@@ -368,7 +368,7 @@ Friend NotInheritable Class clsUpdate_06044500
             'TABELA Alterada de lugar na documentação
             strSQL = "If Not exists(select * from syscolumns where id = object_id('TBBAN') and name = 'Mora')" & vbCrLf
             strSQL += "begin" & vbCrLf
-            strSQL += "alter table TBBAN add Mora Decimal null" & vbCrLf
+            strSQL += "alter table TBBAN add Mora Decimal(18,4) null" & vbCrLf
             strSQL += "End" & vbCrLf
 
             objRepositorio.sbExecutar(strSQL)
@@ -376,7 +376,7 @@ Friend NotInheritable Class clsUpdate_06044500
             'TABELA Alterada de lugar na documentação
             strSQL = "If Not exists(select * from syscolumns where id = object_id('TBBAN') and name = 'Multa')" & vbCrLf
             strSQL += "begin" & vbCrLf
-            strSQL += "alter table TBBAN add Multa Decimal null" & vbCrLf
+            strSQL += "alter table TBBAN add Multa Decimal(18,4) null" & vbCrLf
             strSQL += "End" & vbCrLf
 
             objRepositorio.sbExecutar(strSQL)
