@@ -18,8 +18,8 @@ Friend Class repMenuElroro_SqlServer
 	End Sub
 
 	''' <summary>
-	''' Reads one company's row. If the company has none (RegistroNaoEncontrado), it returns every
-	''' company's rows instead of an empty list.
+	''' Reads one company's row. If the company has none (RegistroNaoEncontrado), it returns an
+	''' empty list.
 	''' </summary>
 	Public Function fnConsulta01(ByVal p_intEmpresa As Integer) As List(Of basMenuElroro) Implements IMenuElroro.fnConsulta01 
 		
@@ -40,7 +40,7 @@ Friend Class repMenuElroro_SqlServer
 			Retorno = fnMontaRetorno(objDados.fnExecutaComando(Comando))				
 		Catch ex As BancoDados.ExcecaoBancoDados
 			If ex.Codigo = BancoDados.ExcecaoBancoDados.enmCodigoExecao.RegistroNaoEncontrado Then
-				Retorno = fnConsulta01()
+				Retorno = New List(Of basMenuElroro)
 			Else
 				' Other database errors are rethrown as a plain Exception, for example "code -
 				' message".
