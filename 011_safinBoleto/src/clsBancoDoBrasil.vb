@@ -509,7 +509,7 @@ Public Class clsBancoDoBrasil
                     ' "0001234".
                     objStrDetalhes.Append(p_objBanco.CodigoUsuarioRemessa.PadLeft(7, "0"))
                 ElseIf p_objBanco.CodigoUsuarioRemessa.Length > 7 Then
-                    objStrDetalhes.Append(p_objBanco.CodigoUsuarioRemessa.Substring(0, 8))
+                    objStrDetalhes.Append(p_objBanco.CodigoUsuarioRemessa.Substring(0, 7))
                 Else
                     objStrDetalhes.Append(p_objBanco.CodigoUsuarioRemessa)
                 End If
