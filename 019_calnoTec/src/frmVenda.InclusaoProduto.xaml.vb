@@ -64,9 +64,9 @@ Partial Public Class frmVenda
                 If p_objProduto.Naturezaprod = enuNaturezaProduto.PrecoVariavel AndAlso txtCodigo.Text.Trim.Length = 13 AndAlso Strings.Mid(txtCodigo.Text.Trim, 1, 1) = "2" AndAlso Config.IN_LerPesoPrecoBalanca = "PRECO" Then
 
                     ' For a scale barcode carrying the price, the quantity is derived from it. For
-                    ' example, 12.50 read from the barcode over a table price of 25.00 gives 0.5.
-                    ' The divisor is always the table Valor.
-                    objNota.Itens.Last.Quantidade = (dblPrecoBarra / p_objProduto.Equivalencias.First.Valor)
+                    ' example, 12.50 read from the barcode over a unit price of 25.00 gives 0.5.
+                    ' The divisor is the unit price set above, the promotional one while it lasts.
+                    objNota.Itens.Last.Quantidade = (dblPrecoBarra / objNota.Itens.Last.Valorunitario)
                     objNota.Itens.Last.Valortotal = dblPrecoBarra
                     objNota.Itens.Last.Valorfinal = objNota.Itens.Last.Valortotal
                     objNota.Itens.Last.Sequencia = objNota.Itens.Count
