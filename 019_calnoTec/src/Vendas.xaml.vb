@@ -194,6 +194,9 @@ Partial Public Class frmVenda
             ' Seq 0 means no document was chosen in the return screen. Nothing is written and no
             ' message is shown.
             If telaDevolucao.Seq <> 0 Then
+                ' .First throws when the original document is not found, before anything is
+                ' saved, and the error comes out as "Erro ao abrir tela de devolução."
+                objbasDoc = objNegDoc.fnConsulta01(Configuracao.Config.Empresa, telaDevolucao.SeqOriginal).First
                 'monta cabeçalho
 
 
@@ -282,11 +285,6 @@ Partial Public Class frmVenda
                 objBasDocExt.NumCupom = objNotadeDev.Id
                 Dim objBasDocee As New sa_log_Documento.basDocumento(objBasDocExt)
                 objNegDoc.sbAlterar(objBasDocee)
-
-                ' .First throws when the original document is not found. By then the note, its
-                ' items and the document update are already saved, and the error comes out as
-                ' "Erro ao abrir tela de devolução."
-                objbasDoc = objNegDoc.fnConsulta01(Configuracao.Config.Empresa, telaDevolucao.SeqOriginal).First
 
                 ' The refund entry points at the original note through its series and number. It
                 ' points at the new return note through IdNfceDevolucao.
