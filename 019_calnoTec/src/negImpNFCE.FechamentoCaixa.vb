@@ -416,16 +416,16 @@ Partial Public Class negImpNFCE
                 .Data = fnFormatarData(Date.Now),
                 .Hora = fnFormatarHora(Date.Now)}
 
-            ' Discount and surcharge are applied as stored to both the unit value and the line
-            ' total. For example, unit 10.00, discount 1.50 and surcharge 0.50 give a unit value
-            ' of 9.00.
+            ' Discount and surcharge are applied as stored to the line total and spread over the
+            ' quantity for the unit value. For example, 2 at 10.00, discount 1.50 and surcharge
+            ' 0.50 give a unit value of 9.50 and a total of 19.00.
             objDados.Dados = (From Item In p_objNfceItens Select New basDadosCupomDevolucaoNFCE With {
                                 .NumItem = Item.Sequencia,
                                 .CodItem = Item.Codmat,
                                 .DescricaoItem = Item.Descricao,
                                 .QuantidadeItem = Item.Quantidade,
                                 .UnidadeItem = Item.Unidade & " x",
-                                .ValorUnitItem = Item.Valorunitario - Item.Valordesconto + Item.Valoracrescimos,
+                                .ValorUnitItem = Item.Valorunitario - (Item.Valordesconto - Item.Valoracrescimos) / Item.Quantidade,
                                 .ValorTotalItem = Item.Valortotal - Item.Valordesconto + Item.Valoracrescimos}).ToList
 
             ' Same printer choice as the closing report: the thermal ticket or the formatted
@@ -484,15 +484,15 @@ Partial Public Class negImpNFCE
                 .Data = fnFormatarData(Date.Now),
                 .Hora = fnFormatarHora(Date.Now)}
 
-            ' Unit value and line total both take the item's discount and surcharge as stored. For
-            ' example, total 30.00, discount 1.50 and surcharge 0.50 give 29.00.
+            ' The line total takes the item's discount and surcharge as stored, the unit value its
+            ' share per unit. For example, total 30.00, discount 1.50 and surcharge 0.50 give 29.00.
             objDados.Dados = (From Item In p_objNfceItens Select New basDadosCupomDevolucaoNFCE With {
                                 .NumItem = Item.Sequencia,
                                 .CodItem = Item.Codmat,
                                 .DescricaoItem = Item.Descricao,
                                 .QuantidadeItem = Item.Quantidade,
                                 .UnidadeItem = Item.Unidade & " x",
-                                .ValorUnitItem = Item.Valorunitario - Item.Valordesconto + Item.Valoracrescimos,
+                                .ValorUnitItem = Item.Valorunitario - (Item.Valordesconto - Item.Valoracrescimos) / Item.Quantidade,
                                 .ValorTotalItem = Item.Valortotal - Item.Valordesconto + Item.Valoracrescimos}).ToList
 
             ' A thermal configuration prints the text ticket; anything else prints the formatted
