@@ -179,7 +179,7 @@ Public Class frmConsultaNFCEPedido
     Private Sub sbCarregarGrid(p_objNFCEPedidos As List(Of basNFCEPedido))
         Try
 
-            ' An empty result leaves the previous rows on screen.
+            ' An empty result clears the previous rows from the screen.
             If p_objNFCEPedidos.Count > 0 Then
 
                 ' The source is detached first because Rows.Clear throws on a data-bound grid.
@@ -216,6 +216,8 @@ Public Class frmConsultaNFCEPedido
                 grdNFCEPedido.Columns(6).HeaderText = "Data"
                 grdNFCEPedido.Columns(7).HeaderText = "Hora"
 
+            Else
+                grdNFCEPedido.DataSource = Nothing
             End If
 
         Catch ex As Exception
