@@ -43,7 +43,7 @@ Public Class frmRelatorioMelhoresFornecedoresPorCompra
         Try
             sbGerarImpressao("Gerar Arquivo")
         Catch ex As Exception
-
+            sa_glo_Componentes.MostraMsg.sbMsgErro("Erro ao Gerar Arquivo!", "Fornecedores por Compra", ex, "")
         End Try
     End Sub
 
