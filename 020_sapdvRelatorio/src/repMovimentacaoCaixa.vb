@@ -262,11 +262,10 @@ Public Class repMovimentacaoCaixa
             comando &= " where"
             comando &= " C.OPERACAO = 'D'"
             If p_objFiltro.Contigencia = True Then
-                ' Cash accepts only status 3, or 3 and 6 with Contigencia. Status 8 is left out
-                ' here, although the non-cash, change and gross-sale queries include it.
-                comando &= " and N.STATUS in (3,6)"
+                ' Cash accepts the same statuses as the non-cash, change and gross-sale queries.
+                comando &= " and N.STATUS in (3,6,8)"
             Else
-                comando &= " and N.STATUS in (3)"
+                comando &= " and N.STATUS in (3,8)"
             End If
             comando &= " and upper(C.DESCRICAO) = upper('dinheiro')"
 
