@@ -251,7 +251,7 @@ Public Class frmMovimentacaoCaixas
                 MostraMsg.sbMsgErro("Não há dados para impressão", "Atenção", Configuracao.Config.Usuario)
             End If
         Catch ex As Exception
-            Throw ex
+            Throw New Exception("Erro ao imprimir movimentações", ex)
         End Try
 
     End Sub
