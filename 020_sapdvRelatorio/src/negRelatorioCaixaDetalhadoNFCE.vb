@@ -360,8 +360,10 @@ Public Class negRelatorioCaixaDetalhadoNFCE
             For intIndice As Integer = 0 To p_objRelatorioCaixaDetalhadoNFCE.Dados.Count - 1
 
                 ' The break is checked before a row is added, so a new page only opens when
-                ' another detail row needs it. A page can therefore hold up to 52 counted lines.
-                If intNumeroDeLinhas >= CONST_IntQtdLinhas Then
+                ' another detail row needs it. A page can therefore hold up to 52 counted lines;
+                ' with page breaks by description, two of them stay free for the blank row and
+                ' subtotal that close a group.
+                If intNumeroDeLinhas >= CONST_IntQtdLinhas - If(p_blnQuebraPorPagina, 2, 0) Then
 
                     intNumPagina = intNumPagina + 1
                     fnMontaDados.Add(fnMontaPagina(p_objRelatorioCaixaDetalhadoNFCE, intNumPagina))
@@ -473,6 +475,8 @@ Public Class negRelatorioCaixaDetalhadoNFCE
                         fnMontaDados.Last.sbAdicionaValorAColuna("PARCELAS", "")
                         fnMontaDados.Last.sbAdicionaValorAColuna("NSU", "")
                         fnMontaDados.Last.sbAdicionaValorAColuna("NUMEROCHEQUE", "")
+
+                        intNumeroDeLinhas = intNumeroDeLinhas + 1
 
                         dtmValorTotal = 0
 
