@@ -188,7 +188,7 @@ Partial Class frmImportarXml
             dataSetSeguranca = objSeguranca.fnConsulta01(Config.Empresa, "XmlNFe")
 
             ' Permission is checked only when the task query returns data. Otherwise
-            ' boolImportadorXML stays False and nothing opens.
+            ' boolImportadorXML stays False and nothing is unlocked.
             If dataSetSeguranca IsNot Nothing Then
                 boolImportadorXML = sa_seg_Seguranca.negSeguranca.fnChecaSeguranca(Config.Empresa, Config.Usuario, "NFESIM", "IFOXML")
             End If
@@ -197,8 +197,13 @@ Partial Class frmImportarXml
 
                 If sbMsgSimNao("Alteração de valores pode causar problemas na geração do documento de compra. Deseja realmente desbloquear os campos de valores da Nota e de Itens ?", "Atenção", ImagemMsg.Alerta, 1) = MsgBoxResult.Yes Then
 
-                    Dim objImportado As NegXmlNfe = New NegXmlNfe(Config.Empresa, Config.Usuario)
-                    objImportado.sbAbreTelaImportadorXmlSimlificado(Config.Empresa, Config.Usuario)
+                    txBaseICMSSItem.ReadOnly = False
+                    txValorICMSSItem.ReadOnly = False
+                    txCSTItem.ReadOnly = False
+                    txBaseICMSSTotal.ReadOnly = False
+                    txValorICMSSTotal.ReadOnly = False
+                    txValorTotalNota.ReadOnly = False
+                    blnAjusteManualICMSS = True
 
                 End If
 
