@@ -1075,8 +1075,8 @@ Public Class frmConsultaNFCE
             objCupomDevolucao.Cabecalho.Hora = fnFormatarHora(Date.Now)
 
             If objNFCEITEM.Count <> 0 Then
-                ' Discount and surcharge are applied to both values. For example, Valortotal 30,
-                ' Valordesconto 3 and Valoracrescimos 1 give ValorTotalItem 28.
+                ' Discount and surcharge are applied to the total and, per unit, to the unit value. For
+                ' example, Valortotal 30, Valordesconto 3 and Valoracrescimos 1 give ValorTotalItem 28.
                 objCupomDevolucao.Dados = (From Item In objNFCEITEM
                                              Select New basDadosCupomDevolucaoNFCE With {
                             .NumItem = Item.Sequencia,
@@ -1084,7 +1084,7 @@ Public Class frmConsultaNFCE
                                                    .DescricaoItem = Item.Descricao,
                                                    .QuantidadeItem = Item.Quantidade,
                                                    .UnidadeItem = Item.Unidade & " x",
-                                                   .ValorUnitItem = (Item.Valorunitario - Item.Valordesconto) + Item.Valoracrescimos,
+                                                   .ValorUnitItem = Item.Valorunitario - (Item.Valordesconto - Item.Valoracrescimos) / Item.Quantidade,
                                                    .ValorTotalItem = (Item.Valortotal - Item.Valordesconto) + Item.Valoracrescimos}
                             ).ToList()
 
