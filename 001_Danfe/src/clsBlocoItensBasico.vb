@@ -214,10 +214,10 @@ Partial Friend Class clsBlocoItensBasico
                     ' non-Nothing.
                     If objDados.Valor("strCodigo")(intLinha).Trim <> "" Then
                         ' The line sits at the top of row intLinha. The rows step by font height
-                        ' plus CONS_ESPACAMENTO from the body top at PosicaoY + 7.5, and the line
-                        ' spans 0 to 200, the full width of the column boxes.
-                        objSaidaBloco.sbAdicionaLinha(Color.LightGray, 0.1, 0, (PosicaoY + 7.5) + (intLinha * (dblAlturaFonte + CONS_ESPACAMENTO)),
-                                                      200, (PosicaoY + 7.5) + (intLinha * (dblAlturaFonte + CONS_ESPACAMENTO)))
+                        ' plus CONS_ESPACAMENTO from the first row's top at PosicaoY + 9.5, where the
+                        ' columns start, and the line spans 0 to 200, the full width of the column boxes.
+                        objSaidaBloco.sbAdicionaLinha(Color.LightGray, 0.1, 0, (PosicaoY + 9.5) + (intLinha * (dblAlturaFonte + CONS_ESPACAMENTO)),
+                                                      200, (PosicaoY + 9.5) + (intLinha * (dblAlturaFonte + CONS_ESPACAMENTO)))
                     End If
                 End If
             Next
