@@ -144,6 +144,11 @@ Partial Public Class NegMDFe
                 Versao_msg = "4.00"
             End If
 
+            ' The protocol number, verification code and status come from the document stored
+            ' under this key for the current company; an unknown key throws.
+            Dim objDados As New RepNFE(Configuracao.Config.Empresa)
+            Dados = objDados.fnBuscaDadosCancelamento(objDados.fnBuscaSeqNFE(strchvNFE))
+
             Dim xProt As XElement() = _
             New XElement(0) _
             {New XElement(XName.Get("mdfeProc"), _
