@@ -345,6 +345,9 @@ Public Class negNFSE_SaoLuis
                     ' Alert 1301, or a description matching NFSE JA CANCELADA., is reported under
                     ' JaCancelada.
                     If strCodigoErro = 1301 Or strDescricaoErro.Trim.ToUpper = "NFSE JA CANCELADA." Then
+                        ' The number and code of the alerted note are in the alert's own ChaveNFe.
+                        strIdNota = xDocCancelamentoRetorno.Element(XName.Get("RetornoCancelamentoNFSe", "http://localhost:8080/WsNFe2/lote")).Elements(XName.Get("Alertas")).Elements(XName.Get("Alerta"))(i).Elements(XName.Get("ChaveNFe")).Elements(XName.Get("NumeroNFe")).Value
+                        strCodVerificacao = xDocCancelamentoRetorno.Element(XName.Get("RetornoCancelamentoNFSe", "http://localhost:8080/WsNFe2/lote")).Elements(XName.Get("Alertas")).Elements(XName.Get("Alerta"))(i).Elements(XName.Get("ChaveNFe")).Elements(XName.Get("CodigoVerificacao")).Value
                         objRetorno.Elements(XName.Get("RETORNO")).Elements(XName.Get("DADOS")).Elements(XName.Get("ListaAlerta")).First.Add(New XElement("JaCancelada",
                                                                                                                    New XElement("Numero", strIdNota),
                                                                                                                    New XElement("CodigoVerificacao", strCodVerificacao)))

@@ -4,7 +4,8 @@
 ' <operation>Return. It answers from what it gets: a batch of RPS (enviar, testeEnviar) is checked (count, totals,
 ' sender) and each RPS becomes an NFS-e with its number and verification code; the batch query (consultarLote)
 ' lists the notes of the batch, the RPS sequence (consultarSequencialRps) gives the last RPS number received from
-' the provider, and a cancellation (cancelar) cancels the notes whose number and verification code match.
+' the provider, and a cancellation (cancelar) cancels the notes whose number and verification code match, with an
+' alert (1301, the note's key in ChaveNFe) for one already cancelled.
 '------------------------------------------------------------------------------
 Imports System.Globalization
 
@@ -52,14 +53,16 @@ Public Class ServidorIssDigital
                                  New XElement("CPFCNPJRemetente", strCnpj), New XElement("SeriePrestacao", fnValor(p_xmlMensagem, "SeriePrestacao")),
                                  New XElement("NroUltimoRps", If(objUltimoRps.ContainsKey(strCnpj), objUltimoRps(strCnpj), 0))))
             Case "cancelar"
-                Dim lstCanceladas As New List(Of XElement), lstErros As New List(Of XElement)
+                Dim lstCanceladas As New List(Of XElement), lstAlertas As New List(Of XElement), lstErros As New List(Of XElement)
                 For Each xmlNota As XElement In p_xmlMensagem.Descendants("Nota")
                     Dim strNumero As String = fnValor(xmlNota, "NumeroNota"), strCodigo As String = fnValor(xmlNota, "CodigoVerificacao")
                     Dim xmlEmitida As XElement = objLotes.Values.SelectMany(Function(l) l).FirstOrDefault(Function(n) fnValor(n, "NumeroNFe") = strNumero AndAlso fnValor(n, "CodigoVerificacao") = strCodigo)
                     If xmlEmitida Is Nothing Then
                         lstErros.Add(fnErro("1308", "Nota " & strNumero & " com codigo de verificacao " & strCodigo & " nao encontrada"))
                     ElseIf fnValor(xmlEmitida, "SituacaoNF") = "C" Then
-                        lstErros.Add(fnErro("1309", "Nota " & strNumero & " ja cancelada"))
+                        lstAlertas.Add(New XElement("Alerta", New XElement("Codigo", "1301"), New XElement("Descricao", "NFSE JA CANCELADA."),
+                                                    New XElement("ChaveNFe", New XElement("InscricaoPrestador", fnValor(xmlNota, "InscricaoMunicipalPrestador")),
+                                                                 New XElement("NumeroNFe", strNumero), New XElement("CodigoVerificacao", strCodigo))))
                     Else
                         xmlEmitida.Element("SituacaoNF").Value = "C"
                         lstCanceladas.Add(New XElement("Nota", New XElement("InscricaoMunicipalPrestador", fnValor(xmlNota, "InscricaoMunicipalPrestador")),
@@ -69,7 +72,7 @@ Public Class ServidorIssDigital
                 Return New XElement(XName.Get("RetornoCancelamentoNFSe", NS_LOTE),
                     New XElement("Cabecalho", New XElement("CodCidade", fnValor(p_xmlMensagem, "CodCidade")), New XElement("Sucesso", If(lstErros.Count = 0, "true", "false")),
                                  New XElement("CPFCNPJRemetente", fnValor(p_xmlMensagem, "CPFCNPJRemetente"))),
-                    New XElement("NotasCanceladas", lstCanceladas), New XElement("Alertas"), New XElement("Erros", lstErros))
+                    New XElement("NotasCanceladas", lstCanceladas), New XElement("Alertas", lstAlertas), New XElement("Erros", lstErros))
             Case Else
                 Throw New Exception("Operacao nao reconhecida: " & p_strOperacao)
         End Select
