@@ -188,7 +188,7 @@ Partial Class frmImportarXml
             dataSetSeguranca = objSeguranca.fnConsulta01(Config.Empresa, "XmlNFe")
 
             ' Permission is checked only when the task query returns data. Otherwise
-            ' boolImportadorXML stays False and nothing is unlocked.
+            ' boolImportadorXML stays False and nothing is unlocked or opened.
             If dataSetSeguranca IsNot Nothing Then
                 boolImportadorXML = sa_seg_Seguranca.negSeguranca.fnChecaSeguranca(Config.Empresa, Config.Usuario, "NFESIM", "IFOXML")
             End If
@@ -204,6 +204,9 @@ Partial Class frmImportarXml
                     txValorICMSSTotal.ReadOnly = False
                     txValorTotalNota.ReadOnly = False
                     blnAjusteManualICMSS = True
+
+                    Dim objImportado As NegXmlNfe = New NegXmlNfe(Config.Empresa, Config.Usuario)
+                    objImportado.sbAbreTelaImportadorXmlSimlificado(Config.Empresa, Config.Usuario)
 
                 End If
 
