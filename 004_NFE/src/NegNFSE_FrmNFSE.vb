@@ -704,7 +704,7 @@ Public Class NegNFSE_FrmNFSE
                     'Cancela o documento no elroro.
                     sbCancelaDocumento(CInt(intSeqNFE))
 
-                    Repositorio.sbAtualizaCancelamento(CStr(intSeqNFE), xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaAlerta").Elements("JaCancelada")(y).Elements("CodVerificacao").Value.ToString.Trim)
+                    Repositorio.sbAtualizaCancelamento(CStr(intSeqNFE), xmlRetornoMetodo.Elements("RETORNO").Elements("DADOS").Elements("ListaAlerta").Elements("JaCancelada")(y).Elements("CodigoVerificacao").Value.ToString.Trim)
                     MostraMsg.sbMsgOk("Nota(s) cancelada(s).", "Nota Fiscal Eletrônica de Serviço.", ImagemMsg.Informacao)
                 Next
             End If
