@@ -151,7 +151,7 @@ Partial Friend Class clsBlocoItensComIPI
                     ' The separator y uses the same pitch as the rows (font height plus 0.5), so
                     ' it falls between rows. The first row and rows with a blank code get no line,
                     ' so those rows stay grouped with the row above.
-                    objSaidaBloco.sbAdicionaLinha(Color.LightGray, 0.1, 0, PosicaoY + 7.5 + (intCont * (dblAlturaFonte + CONS_ESPACAMENTO)), 200, PosicaoY + 7.5 + (intCont * (dblAlturaFonte + CONS_ESPACAMENTO)))
+                    objSaidaBloco.sbAdicionaLinha(Color.LightGray, 0.1, 0, PosicaoY + 9.5 + (intCont * (dblAlturaFonte + CONS_ESPACAMENTO)), 200, PosicaoY + 9.5 + (intCont * (dblAlturaFonte + CONS_ESPACAMENTO)))
                 End If
             Next
             For intCont As Integer = 0 To objDados.Valor("strDescricao").Count - 1
