@@ -65,7 +65,7 @@ Partial Friend Class clsBlocoItensBasico
 
                 ' Flushes the last line. Only this final line is checked for overflow, which
                 ' happens when it is one word wider than the column; it is then split character by
-                ' character.
+                ' character, its last piece on a line of its own.
                 If strValor.Trim <> "" Then
                     If gr.MeasureString(strValor.Trim, ftTexto).Width > CONS_TAMANHOMAXIMODESCRICAO Then
                         strResto = strValor
@@ -80,6 +80,7 @@ Partial Friend Class clsBlocoItensBasico
                                 strValor = strResto(i)
                             End If
                         Next
+                        resultados.Add(strValor)
                     Else
                         resultados.Add(strValor)
                     End If
@@ -132,6 +133,7 @@ Partial Friend Class clsBlocoItensBasico
                                 strValor = strResto(i)
                             End If
                         Next
+                        resultados.Add(strValor)
                     Else
                         resultados.Add(strValor)
                     End If
